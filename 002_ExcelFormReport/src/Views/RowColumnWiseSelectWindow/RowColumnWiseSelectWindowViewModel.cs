@@ -1,0 +1,19 @@
+using MvvmBase.Base;
+
+namespace ExcelFormReport.Views.RowColumnWiseSelectWindow
+{
+    /// <summary>
+    /// RowColumnWiseSelectWindowViewModel configuration
+    /// </summary>
+    public class RowColumnWiseSelectWindowViewModel : NotifyPropertyViewModel
+    {
+        /// <summary>
+        /// This view model adds nothing to its base, and the design-time view model derives from
+        /// it.
+        /// </summary>
+        public RowColumnWiseSelectWindowViewModel()
+            : base()
+        {
+        }
+    }
+}

@@ -1,0 +1,12 @@
+namespace SizeCommandViewControl.MvvmBase
+{
+	/// <summary>
+	/// Default is member zero, so an unset Options value means Default.
+	/// </summary>
+	public enum Options
+	{
+		Default,
+		RecieveMissedNotifies
+	}
+
+}

@@ -1,0 +1,15 @@
+namespace DimensionSharedViews.Models
+{
+    /// <summary>
+    /// These are best-fit choices. NoFit is first and therefore the default value 0.
+    /// </summary>
+    public enum BestFitAlgorithmType
+    {
+        NoFit,
+        LeastSqr,
+        VectorLstSqr,
+        MinMax,
+        VectorMinMax,
+        Optimized,
+    }
+}

@@ -1,0 +1,23 @@
+namespace DimensionSharedViews.Models
+{
+    /// <summary>
+    /// The datum type          
+    /// </summary>
+    public enum DatumType
+    {
+        /// <summary>
+        /// General datum
+        /// </summary>
+        General = 0,
+
+        /// <summary>
+        /// Common datum
+        /// </summary>
+        Common = 1,
+
+        /// <summary>
+        /// Pattern datum
+        /// </summary>
+        Pattern = 2,
+    }
+}

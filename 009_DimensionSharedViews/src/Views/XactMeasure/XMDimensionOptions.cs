@@ -1,0 +1,42 @@
+namespace DimensionSharedViews.Views.XactMeasure
+{
+    /// <summary>
+    /// Reordering these members changes their numeric values, and that matters wherever they are
+    /// stored or compared as numbers.
+    /// </summary>
+    public enum TwoSegmentSubTypes
+    {
+        Single,
+        SingleOnly,
+        Multiple,
+        Composite,
+        PerunitAllowed
+    }
+
+    public enum ToleranceStateTypes
+    {
+        Single,
+        Multiple,
+        Composite,
+        Perunit
+    }
+
+    public enum Segment1DatumState
+    {
+        Segment1DatAToAdd, Segment1DatBToAdd, Segment1DatCToAdd, Segment1ABC, Segment1A, Segment1AB, Segment1NoDatum
+    }
+
+    public enum Segment2DatumState
+    {
+        Segment2DatAToAdd, Segment2DatBToAdd, Segment2DatCToAdd, Segment2ABC, Segment2A, Segment2AB, Segment2NoDatum
+    }
+
+    /// <summary>
+    /// The declared order from Primary to Tertiary gives the values 0 to 2, which follow the datum
+    /// precedence.
+    /// </summary>
+    public enum DatumOrder
+    {
+        Primary, Secondary, Tertiary
+    }
+}

@@ -1,0 +1,39 @@
+using System;
+using System.CodeDom.Compiler;
+using System.ComponentModel;
+using System.Diagnostics;
+using System.Xml.Serialization;
+
+namespace qif30 {
+  [Serializable()]
+  [DesignerCategory("code")]
+  [DebuggerStepThrough()]
+  [GeneratedCode("xsd", "4.0.30319.1")]
+  [XmlType(Namespace="http://qifstandards.org/xsd/qif3")]
+  public class CorrectiveActionsType {
+    
+    private CorrectiveActionType[] correctiveActionField;
+    
+    private uint nField;
+    
+    [XmlElement("CorrectiveAction")]
+    public CorrectiveActionType[] CorrectiveAction {
+      get {
+        return this.correctiveActionField;
+      }
+      set {
+        this.correctiveActionField = value;
+      }
+    }
+    
+    [XmlAttribute]
+    public uint n {
+      get {
+        return this.nField;
+      }
+      set {
+        this.nField = value;
+      }
+    }
+  }
+}

@@ -1,0 +1,17 @@
+using System;
+using LanreFen.BlueFire.Core.Serialization;
+
+namespace LanreFen.BlueFire.Core.Data.Measurements
+{
+    [Serializable]
+    public abstract  class MeasurementSettings: IMeasurementSettings
+    {
+        /// <summary>
+        /// MemberwiseClone gives a shallow copy, so reference members are shared with the original.
+        /// </summary>
+        public object Clone()
+        {
+            return MemberwiseClone();
+        }
+    }
+}

@@ -1,0 +1,10 @@
+namespace LanreFen.BlueFire.Core.Interfaces
+{
+    /// <summary>
+    /// Vertex position as raw coordinates.
+    /// </summary>
+    public interface IConvexVertex
+    {
+        double[] Position { get; }
+    }
+}

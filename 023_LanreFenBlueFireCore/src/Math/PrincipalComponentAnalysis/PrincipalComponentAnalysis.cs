@@ -1,0 +1,174 @@
+using System;
+using System.Collections.Generic;
+using System.Linq;
+
+namespace LanreFen.BlueFire.Core.Math.PrincipalComponentAnalysis
+{
+    /// <summary>
+    ///   Class PrincipalComponentAnalysis.
+    /// </summary>
+    public class PrincipalComponentAnalysis
+    {
+        /// <summary>
+        ///   The the principal axis of the points with PCA.
+        /// </summary>
+        /// <param name="points">The points.</param>
+        /// <returns>The NormalVector of the principal axis.</returns>
+        public NormalVector ComputePrincipalAxis(List<Point> points)
+        {
+            // Calculate mean
+            Vector msv = new Vector();
+            // Covariance matrix, filled symmetrically below so the eigen decomposition sees a
+            // symmetric input.
+            Matrix cov = new Matrix(3, 3);
+
+            // An empty list leaves the mean at zero without dividing, but the eigen decomposition
+            // then works on a zero matrix.
+            for (int i = 0; i < points.Count; i++)
+            {
+                //Step 1: Calculate mean
+                msv += points[i].ToVector() / points.Count;
+            }
+
+            double value1 = 0.0;
+            double value2 = 0.0;
+            double value3 = 0.0;
+            double value4 = 0.0;
+            double value5 = 0.0;
+            double value6 = 0.0;
+
+            for (int i = 0; i < points.Count; i++)
+            {
+                //Step 2: Calcluate covariance
+                var p = points[i];
+                // Sums x·x minus mean·mean per point. Summed over n points this equals n times the
+                // covariance, so the scale is n-fold but the eigenvectors are the same.
+                value1 += p.X * p.X - msv.X * msv.X;
+                value2 += p.X * p.Y - msv.X * msv.Y;
+                value3 += p.X * p.Z - msv.X * msv.Z;
+                value4 += p.Y * p.Y - msv.Y * msv.Y;
+                value5 += p.Y * p.Z - msv.Y * msv.Z;
+                value6 += p.Z * p.Z - msv.Z * msv.Z;
+            }
+
+            cov[0, 0] = value1;
+            cov[0, 1] = value2;
+            cov[0, 2] = value3;
+
+            cov[1, 0] = value2;
+            cov[1, 1] = value4;
+            cov[1, 2] = value5;
+
+            cov[2, 0] = value3;
+            cov[2, 1] = value5;
+            cov[2, 2] = value6;
+
+            // The eigenvector with the largest eigenvalue is the direction of greatest spread.
+            return BuildAxis(cov);
+        }
+        /// <summary>
+        ///   The the transform of the points with PCA.
+        ///   The Position is in the center of all points, theX-Axis is the principal axis.
+        /// </summary>
+        /// <param name="points">The points.</param>
+        /// <returns>The transform of the points.</returns>
+        public Transform ComputeTransform(Point[] points)
+        {
+            // Calculate mean
+            Vector msv = new Vector();
+            // Same covariance build as ComputePrincipalAxis, kept separate because this overload
+            // takes an array.
+            Matrix cov = new Matrix(3, 3);
+
+            for (int i = 0; i < points.Length; i++)
+            {
+                //Step 1: Calculate mean
+                msv += points[i].ToVector() / points.Length;
+            }
+
+            double value1 = 0.0;
+            double value2 = 0.0;
+            double value3 = 0.0;
+            double value4 = 0.0;
+            double value5 = 0.0;
+            double value6 = 0.0;
+
+            for (int i = 0; i < points.Length; i++)
+            {
+                //Step 2: Calcluate covariance
+                var p = points[i];
+                value1 += p.X * p.X - msv.X * msv.X;
+                value2 += p.X * p.Y - msv.X * msv.Y;
+                value3 += p.X * p.Z - msv.X * msv.Z;
+                value4 += p.Y * p.Y - msv.Y * msv.Y;
+                value5 += p.Y * p.Z - msv.Y * msv.Z;
+                value6 += p.Z * p.Z - msv.Z * msv.Z;
+            }
+
+            cov[0, 0] = value1;
+            cov[0, 1] = value2;
+            cov[0, 2] = value3;
+
+            cov[1, 0] = value2;
+            cov[1, 1] = value4;
+            cov[1, 2] = value5;
+
+            cov[2, 0] = value3;
+            cov[2, 1] = value5;
+            cov[2, 2] = value6;
+
+            // The points are passed along so the frame can be centered on their extent, not on
+            // their mean.
+            return BuildTransform(cov, points);
+        }
+
+        private Transform BuildTransform(Matrix cov, Point[] points)
+        {
+            GenericVector eigenValues;
+            Matrix eigenVectors;
+
+            // Columns of the eigenvector matrix are the axes. Their order follows the
+            // decomposition, so the X axis is the first column, not necessarily the largest
+            // eigenvalue.
+            MathFactory.GetMatrixOperations(cov).GetEigenDecomposition(out eigenValues, out eigenVectors);
+
+            NormalVector n1 = new NormalVector(eigenVectors[0, 0], eigenVectors[1, 0], eigenVectors[2, 0]);
+            NormalVector n2 = new NormalVector(eigenVectors[0, 1], eigenVectors[1, 1], eigenVectors[2, 1]);
+            NormalVector n3 = new NormalVector(eigenVectors[0, 2], eigenVectors[1, 2], eigenVectors[2, 2]);
+
+            // Seeded with opposite extremes so the first point replaces both bounds.
+            Vector min = new Vector(double.MaxValue, double.MaxValue, double.MaxValue);
+            Vector max = new Vector(double.MinValue, double.MinValue, double.MinValue);
+            Transform t = Transform.CreateFromOriginXAxisYAxisZAxis(Point.Zero, n1, n2, n3);
+            // Points are brought into the frame's local coordinates so min and max form an
+            // axis-aligned box there.
+            Transform inv = t.Inverse();
+            for (int i = 0; i < points.Length; i++)
+            {
+                Point p = inv * points[i];
+                min.ReplaceElementwiseMin(p);
+                max.ReplaceElementwiseMax(p);
+            }
+
+            // The box center is local, so t maps it back to world before it becomes the position.
+            // For example, local bounds 0..4 on X give center 2, placed 2 units along n1.
+            Vector center = (max + min) * 0.5;
+            t.SetPosition(t * center.ToPoint());
+           
+            return t;
+        }
+
+        private NormalVector BuildAxis(Matrix cov)
+        {
+            GenericVector eigenValues;
+            Matrix eigenVectors;
+
+            MathFactory.GetMatrixOperations(cov).GetEigenDecomposition(out eigenValues, out eigenVectors);
+
+            // Picks the largest eigenvalue's column. The sign of the returned axis is whatever the
+            // decomposition gives.
+            int maxIndex = BfMath.MaxIndex(eigenValues.GetDataArray().ToList());
+            return new NormalVector(eigenVectors[0, maxIndex], eigenVectors[1, maxIndex], eigenVectors[2, maxIndex]);
+        }
+    }
+}

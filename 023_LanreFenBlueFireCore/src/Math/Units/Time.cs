@@ -1,0 +1,39 @@
+using LanreFen.BlueFire.Core.Interfaces;
+using System;
+
+namespace LanreFen.BlueFire.Core.Math.Units
+{
+    /// <summary>
+    /// Stored in seconds.
+    /// </summary>
+    [Serializable]
+    public class Time : BaseUnitValue
+    {
+        public Time(double rawValue)
+            : base(rawValue)
+        {
+        }
+
+        public Time(double rawValue, IUnitSystem units)
+            : base(rawValue, units)
+        {
+        }
+
+        public override double Value
+        {
+            get => TemperatureUnitConverter.Convert(_rawValue, Units.TemperatureUnit);
+            set => _rawValue = TemperatureUnitConverter.ConvertBack(value, Units.TemperatureUnit);
+        }
+
+        public override string Unit => TemperatureUnitConverter.GetIdentifier(Units.TemperatureUnit);
+
+        /// <summary>
+        /// The indexer uses the time converter, so this[TimeUnits.Minute] = 2 stores 120.
+        /// </summary>
+        public double this[TimeUnits unit]
+        {
+            get => TimeUnitConverter.Convert(_rawValue, unit);
+            set => _rawValue = TimeUnitConverter.ConvertBack(value, unit);
+        }
+    }
+}

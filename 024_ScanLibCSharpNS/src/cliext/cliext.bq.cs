@@ -1,0 +1,10 @@
+namespace cliext
+{
+	/// <summary>
+	/// Empty tag type with no state.
+	/// </summary>
+	class helper_tag_3
+	{
+		public helper_tag_3() { }
+	}
+}

@@ -1,0 +1,12 @@
+namespace cliext
+{
+	/// <summary>
+	/// Empty tag type with no state.
+	/// </summary>
+	class helper_tag_4
+	{
+		public helper_tag_4()
+		{
+		}
+	}
+}

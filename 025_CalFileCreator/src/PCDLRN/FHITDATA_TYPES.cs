@@ -1,0 +1,23 @@
+namespace PCDLRN
+{
+    using System.Runtime.InteropServices;
+    using System;
+    
+    
+    // Generated from:
+    // PCDLRN, Version=0.0.0.0, Culture=neutral, PublicKeyToken=null
+    // PCDLRN.FHITDATA_TYPES
+    [TypeIdentifierAttribute("17D40C93-5349-4DEF-B20D-ADEEE5300E42", "PCDLRN.FHITDATA_TYPES")]
+    public enum FHITDATA_TYPES
+    {
+        
+        /// <summary>
+        /// Values are fixed by the COM interface; 12 is not next to the others.
+        /// </summary>
+        FHITDATA_CENTROID = 0,
+        
+        FHITDATA_VECTOR = 1,
+        
+        FHITDATA_BALLCENTER = 12,
+    }
+}

@@ -1,0 +1,121 @@
+using System;
+using System.Collections.ObjectModel;
+using System.Windows;
+using System.Windows.Controls;
+using ConfigServerBridge.OptimizeSensorWindow;
+using CommonResources;
+using Cannoli.v5_0.Interfaces.Commands;
+using Cannoli.v5_0.Base.Views;
+using Cannoli.v5_0.Base.ViewModels.Dynamic;
+using Core;
+using EnumStrings;
+using EnumTypes;
+using Models;
+using RelayCommand;
+using RootWindow;
+using RootWindow.Models;
+using StrategyEditorServices;
+using StrategyEditorServices.Models;
+namespace ConfigServerBridge.FeatureDefaultEditorWindow
+{
+    /// <summary>
+    /// Interaction logic for FeatureDefaultEditorWindow.xaml
+    /// </summary>
+    public partial class FeatureDefaultEditorWindow : WindowViewBase {
+        /// <summary>
+        /// Passes false to the Cannoli window base; what that flag controls is decided in the base
+        /// class.
+        /// </summary>
+        public FeatureDefaultEditorWindow() : base(false)        
+        {
+            InitializeComponent();
+        }    
+        /// <summary>
+        /// Tells the Cannoli base which view model type belongs to this window.
+        /// </summary>
+        public override Type GetIViewModelType() => typeof(FeatureDefaultEditorWindowViewModel);
+        
+    }
+    /// <summary>
+    /// Holds the state the editor dialog binds to: the feature, sensor types, strategies,
+    /// parameters and units. Load and UnLoad do nothing here.
+    /// </summary>
+    public class FeatureDefaultEditorWindowViewModel : Core.ViewModelBase
+    {
+        /// <summary>
+        /// These commands are public fields, not properties, so XAML bindings cannot reach them;
+        /// only CloseCommand is a property.
+        /// </summary>
+        public IRelayCommand SaveCommand;
+        public IRelayCommand CancelCommand;
+        public IRelayCommand SetAsDefaultStrategyCommand;
+        public FeatureDefaultEditorWindowViewModel()
+        {
+            
+        }
+
+        public Feature SelectedFeature 
+        {
+             get => Get<Feature>();
+             set => Set<Feature>(value);
+        }
+        public ObservableCollection<SensorType> SensorTypes 
+        {
+             get => Get<ObservableCollection<SensorType>>();
+             set => Set<ObservableCollection<SensorType>>(value);
+        }
+        public ObservableCollection<Strategy> Strategies 
+        {
+             get => Get<ObservableCollection<Strategy>>();
+             set => Set<ObservableCollection<Strategy>>(value);
+        }
+
+        public ObservableCollection<DisplayParameter> DisplayParameters 
+        {
+             get => Get<ObservableCollection<DisplayParameter>>();
+             set => Set<ObservableCollection<DisplayParameter>>(value);
+        }
+
+        /// <summary>
+        /// Defaults to MM, the first enum member, until something sets it.
+        /// </summary>
+        public UnitTypeEnum UnitType 
+        {
+             get => Get<UnitTypeEnum>();
+             set => Set<UnitTypeEnum>(value);
+        }
+        public enum UnitTypeEnum
+        {
+            MM,
+            IN
+        }
+
+        
+        public IRelayCommand CloseCommand {get;set;}
+
+        public override void Load()
+        {
+        }
+        
+
+        public override void UnLoad()
+        {
+        }
+    }
+
+    /// <summary>
+    /// One entry in the sensor combo; the view shows its Name through DisplayMemberPath.
+    /// </summary>
+    public class SensorType : DynamicViewModelBase
+    {
+        public string Name
+        {
+             get => Get<string>();
+             set => Set<string>(value);
+        }
+
+        public SensorType()
+        {
+        }
+    }
+}

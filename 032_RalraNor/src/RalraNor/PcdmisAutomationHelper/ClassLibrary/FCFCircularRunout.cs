@@ -1,0 +1,31 @@
+namespace RalraNor.PcdmisAutomationHelper.ClassLibrary
+{
+    /// <summary>
+    /// Class representing GD&T Circular Runout output statements.
+    /// </summary>
+    public class FCFCircularRunout : FCFDimension
+    {
+        /// <summary>
+        /// Constructor
+        /// </summary>
+        /// <param name="cmd">PCD Dimension command to copy.</param>
+        public FCFCircularRunout(PCDLRN.Command cmd)
+        {
+            fromPcdmisCommand(cmd);
+            // ID details are stripped after copying, so comparisons do not depend on which command
+            // was read.
+            removeIdInfo();
+        }
+
+        public override bool fromPcdmisCommand(PCDLRN.Command cmd) {
+            if (!base.fromPcdmisCommand(cmd)) {
+                return false;
+            }
+            // These extra fields are read only after base parsing succeeds.
+            CadGraphicAnalysis1 = cmd.GetText(PCDLRN.ENUM_FIELD_TYPES.GRAPH_ANALYSIS, 1);
+            OutputType = cmd.GetText(PCDLRN.ENUM_FIELD_TYPES.OUTPUT_TYPE, 0);
+            StandardType = cmd.GetText(PCDLRN.ENUM_FIELD_TYPES.FCF_STANDARD_TYPE, 0);
+            return true;
+        }
+    }
+}

@@ -1,0 +1,18 @@
+namespace RalraNor.PcdmisAutomationHelper.Interfaces
+{
+	/// <summary>
+	/// Identifies shared portions of an object between the slim version, the predefined version, containde within a currently open part program's measurement routine, and the version that describes the collection of features and objects necessary to be created.
+	/// </summary>
+	public interface IHitPoint
+	{
+		/// <summary>
+		/// mutator to the point, vector point of the theoritical hit
+		/// </summary>
+		IVectorPoint TheoHit { get; set; }
+
+		/// <summary>
+		/// mutator to the point, vector point of the measured hit
+		/// </summary>
+		IVectorPoint MeasHit { get; set; }
+	}
+}

@@ -1,0 +1,102 @@
+using System;
+using System.Collections.Generic;
+using EnumStrings;
+using EnumTypes;
+using ConfigServerInterface;
+
+
+namespace DefaultsUtils
+{
+	/// <summary>
+	/// Answers what the strategy editor may offer for one probe and machine mode, based on the
+	/// configured strategies.
+	/// </summary>
+	public class DefaultsHelper
+	{
+        private readonly List<StrategyData> strategies;
+
+        private readonly ProbeMachineMode probeMachineMode;
+        private readonly MachineModeEnum machineMode;
+
+        public DefaultsHelper(List<StrategyData> _strategies, ProbeMachineMode _probeMachineMode, MachineModeEnum _machineMode)     // constructor
+        {
+            strategies = _strategies;
+            probeMachineMode = _probeMachineMode;
+            machineMode = _machineMode;
+        }
+
+        private ProbeMachineMode GetProbeMode(StrategyData strategy)
+        {
+            return ProbeModeStrings.Mode(strategy.SensorType, strategy.MachineMode);
+        }
+
+        /// <summary>
+        /// CLEARANCE and REMEASURE ignore the strategy list entirely and return the fixed vision
+        /// set. A null list yields an empty result rather than an exception.
+        /// </summary>
+        public IEnumerable<FeatureTypeEnum> GetCommandTypes()
+        {
+            // check for special mode first
+            if ((probeMachineMode == ProbeMachineMode.CLEARANCE) || (probeMachineMode == ProbeMachineMode.REMEASURE))
+            {
+                return GetAllowedVisionCommandTypes();
+            }
+
+            // A HashSet collapses repeat feature types, so each command is listed once even if
+            // several strategies share it.
+            HashSet<FeatureTypeEnum> _strategies = new HashSet<FeatureTypeEnum>();  // something to store our strategies in
+
+            if (strategies != null)
+            {
+                foreach (StrategyData strategy in strategies)
+                {
+                    // LASER strategies are never offered in Config machine mode, even when their
+                    // probe mode matches.
+                    if ((strategy.FeatureType == FeatureTypeEnum.LASER) && machineMode == MachineModeEnum.Config)
+                    {
+                        continue;
+                    }
+                    // A strategy counts only when its sensor and machine-mode strings resolve to
+                    // the current probe mode.
+                    if (GetProbeMode(strategy) == probeMachineMode)
+                    {
+                        _strategies.Add(strategy.FeatureType);
+                    }
+                }
+            }
+        
+            return _strategies;  // return it all
+        }
+
+        public IEnumerable<FeatureTypeEnum> GetAllowedVisionCommandTypes()
+        {
+            return (new HashSet<FeatureTypeEnum> { FeatureTypeEnum.EXTERNAL_SENSOR_SEARCH, FeatureTypeEnum.THICKNESS, FeatureTypeEnum.STRUCTURED_LIGHT, FeatureTypeEnum.CALIBRATE,
+                        FeatureTypeEnum.MEASURE, FeatureTypeEnum.X_AXIS, FeatureTypeEnum.Y_AXIS, FeatureTypeEnum.GOTO, FeatureTypeEnum.Z_AXIS1, FeatureTypeEnum.Z_AXIS2, 
+                        FeatureTypeEnum.SENSOR_SEARCH, FeatureTypeEnum.PATTERN });
+        }
+
+        /// <summary>
+        /// Gathers parameter types from every strategy with this feature type, whatever its probe
+        /// mode. Types are not deduplicated, so a type shared by two matching strategies appears
+        /// twice.
+        /// </summary>
+        public List<ParameterTypeEnum> GetParameterTypes(FeatureTypeEnum strategyType)
+        {
+            List<ParameterTypeEnum> parameterTypes = new List<ParameterTypeEnum>();
+            if (strategies != null)
+            {
+                foreach (StrategyData strategy in strategies)
+                {
+                    if (strategy.FeatureType == strategyType)
+                    {
+                        foreach (ParameterData parameter in strategy.Parameters)
+                        {
+                            parameterTypes.Add(parameter.Type);
+                        }
+                    }
+                }
+            }
+            return parameterTypes;
+        }
+    }
+}

@@ -1,0 +1,83 @@
+using Newtonsoft.Json;
+using BelleZa.SdcSchema.lanrefen.generated;
+using System;
+using System.ComponentModel;
+using System.Linq;
+
+namespace BelleZa.SdcSchema.lanrefen.metr.result.v1_0_0
+{
+    [TypeConverter(typeof(SdcReferenceTypeConverter<SdcISOSizeToleranceResult__Ref>))]
+    [JsonConverter(typeof(SdcReferenceJsonConverter))]
+    public readonly struct SdcISOSizeToleranceResult__Ref : ISdc__Ref
+    {
+        /// <summary>
+        /// A reference is stored as "ISOSIZETOLERANCERESULT:&lt;guid&gt;" and serialized as that
+        /// single string.
+        /// </summary>
+        public const string Knuckle = "ISOSIZETOLERANCERESULT";
+
+        public static SdcISOSizeToleranceResult__Ref Empty = new SdcISOSizeToleranceResult__Ref(Guid.Empty);
+        public static readonly Type TypeReferredTo = typeof(SdcISOSizeToleranceResult);
+
+        /// <summary>
+        /// If the value holds no colon, the prefix is added, so "abc" becomes
+        /// "ISOSIZETOLERANCERESULT:abc". If it holds a colon, it is kept unchanged. A null value
+        /// throws.
+        /// </summary>
+        public SdcISOSizeToleranceResult__Ref(string value)
+        {
+            if (value.Contains(':'))
+            {
+                AsString = value;
+            }
+            else
+            {
+                AsString = $"{Knuckle}:{value}";
+            }
+        }
+
+        public SdcISOSizeToleranceResult__Ref(Guid source)
+        { AsString = $"{Knuckle}:{source.ToString()}"; }
+
+        /// <summary>
+        /// Each parameterless construction creates a new random Guid.
+        /// </summary>
+        public SdcISOSizeToleranceResult__Ref() : this(Guid.NewGuid()) { }
+
+        public string AsString { get; init; }
+
+        // Without colon
+        [JsonIgnore]
+        public Guid AsGuid => Guid.Parse(GuidString);
+
+        /// <summary>
+        /// Takes the text after the last colon. AsGuid throws if this text is not a Guid.
+        /// </summary>
+        public string GuidString => AsString.Split(':').Last();
+
+        public override string ToString() => AsString;
+
+        /// <summary>
+        /// Only the Guid part is compared, so the prefix does not affect equality.
+        /// </summary>
+        public static bool operator ==(SdcISOSizeToleranceResult__Ref lhs, SdcISOSizeToleranceResult__Ref rhs) => lhs.GuidString == rhs.GuidString;
+        public static bool operator !=(SdcISOSizeToleranceResult__Ref lhs, SdcISOSizeToleranceResult__Ref rhs) => lhs.GuidString != rhs.GuidString;
+        public bool Equals(SdcISOSizeToleranceResult__Ref other) => this.GuidString == other.GuidString;
+        public override bool Equals(object? obj)
+        {
+            if (obj is SdcISOSizeToleranceResult__Ref SdcISOSizeToleranceResult__Ref)
+            {
+                return Equals(SdcISOSizeToleranceResult__Ref);
+            }
+
+            return false;
+        }
+        public override int GetHashCode() => this.AsString.GetHashCode();
+
+        /// <summary>
+        /// A source with a colon keeps its existing prefix.
+        /// </summary>
+        public static explicit operator SdcISOSizeToleranceResult__Ref(Sdc__Ref source) => new SdcISOSizeToleranceResult__Ref(source.AsString);
+        public static implicit operator Sdc__Ref(SdcISOSizeToleranceResult__Ref source) => new Sdc__Ref(source.AsString);
+    }
+}

@@ -1,0 +1,38 @@
+using cruiser.lanrefen.vm.v1_0_0;
+using Newtonsoft.Json;
+
+namespace cruiser.lanrefen.vm.v1_0_0
+{
+    [JsonObject]
+    public class SdcQualificationGauge : SdcAbstractHardware, cruiser.generated.IRefable
+    {
+        /// <summary>
+        /// These dimensions have no explicit JSON names, so they are written under the property
+        /// names themselves.
+        /// </summary>
+        public double ConeHeight { get; set; }
+        public double ConeMajorDiameter { get; set; }
+        public double ConeMinorDiameter { get; set; }
+        public double Diameter { get; set; }
+        public double StemLength { get; set; }
+
+        [JsonIgnore]
+        new public virtual cruiser.generated.SdcRef Ref { get { return this.SdcQualificationGaugeRef; } }
+
+        [JsonProperty("_id")]
+        public SdcQualificationGaugeRef SdcQualificationGaugeRef  { get; set; } = new SdcQualificationGaugeRef();
+
+        public SdcQualificationGauge() : base() { }
+
+        /// <summary>
+        /// The dimensions are not copied, so a copy or Clone has all of them at zero.
+        /// </summary>
+        public SdcQualificationGauge(SdcQualificationGauge source)
+        : base(source) {
+        }
+
+        public override object Clone() { return new SdcQualificationGauge(this); }
+
+        protected override string SdcJsonType { get { return "cruiser.lanrefen.vm:QualificationGauge-1.0.0"; } }
+    }
+}

@@ -1,0 +1,29 @@
+using CytaVik.Toolkit;
+using CytaVik.Toolkit.Command;
+using CytaVik.Toolkit.Features;
+using System.Runtime.InteropServices;
+using System.Runtime.ExceptionServices;
+
+/// <summary>
+/// Point cloud mesh adapter that adds nothing beyond the base command and disposal chain.
+/// </summary>
+class LegacyPointCloudMesh : LegacyCommand, IPointCloudMesh
+{
+    public unsafe LegacyPointCloudMesh(DataModel.ICommand* i_PCDMISCommand, ICommandManager i_CmdMgr) : base(i_PCDMISCommand, i_CmdMgr) { }
+    [HandleProcessCorruptedStateExceptions]
+    protected override void Dispose([MarshalAs(UnmanagedType.U1)] bool A_0)
+    {
+        if (A_0)
+        {
+            try
+            {
+            }
+            finally
+            {
+                base.Dispose(A_0);
+            }
+        }
+        else
+            base.Dispose(A_0);
+    }
+}

@@ -1,0 +1,79 @@
+using PCDLRN;
+using System;
+using System.Collections.Generic;
+
+namespace ExecutionTimeCalibrationTool.Models
+{
+    /// <summary>
+    /// Element that sets the retract distance, either as a fixed number or as an expression.
+    /// </summary>
+    public class RetractDistance : Element
+    {
+        public double Distance { get; set; }
+        public string DistanceExpression { get; set; }
+        public bool UseExpression { get; set; }
+
+        public override List<OBTYPE> SupportedCommandTypes => new List<OBTYPE>() { OBTYPE.RETRACT_DISTANCE };
+
+        public RetractDistance() {
+
+        }
+
+        public RetractDistance(Command cmd) {
+            fromPcdmisCommand(cmd);
+        }
+
+        public RetractDistance(RetractDistance retract) {
+            this.Distance = retract.Distance;
+            this.DistanceExpression = retract.DistanceExpression;
+            this.UseExpression = retract.UseExpression;
+        }
+
+        public override bool fromPcdmisCommand(Command cmd) {
+            if(cmd.Type != OBTYPE.RETRACT_DISTANCE) return false;
+
+            // Only the numeric text is read back; DistanceExpression and UseExpression keep
+            // whatever values they had.
+            Distance = Convert.ToDouble(cmd.GetText(ENUM_FIELD_TYPES.DISTANCE, 0));
+
+            return true;
+        }
+
+        public override bool toPcdmisCommand(ref Command cmd) {
+            if(cmd.Type != OBTYPE.RETRACT_DISTANCE) return false;
+
+            // When UseExpression is set the expression is written and Distance is ignored, and the
+            // other way round.
+            if(UseExpression) {
+                cmd.SetExpression(DistanceExpression, ENUM_FIELD_TYPES.DISTANCE, 0);
+            } else {
+                // ToString uses the current culture, so the decimal separator follows the system
+                // settings.
+                cmd.PutText(Distance.ToString(), ENUM_FIELD_TYPES.DISTANCE, 0);
+            }
+
+            return true;
+        }
+
+        public override Command CreateCommand(PartProgram partProgram) {
+            Command cmd = partProgram.Commands.Add(OBTYPE.RETRACT_DISTANCE, true);
+            this.toPcdmisCommand(ref cmd);
+            return cmd;
+        }
+
+        public override object Clone() {
+            return new RetractDistance(this);
+        }
+
+        /// <summary>
+        /// Any two retract elements compare equal, whatever their distances.
+        /// </summary>
+        public override int CompareTo(object obj) {
+            if(!(obj is RetractDistance)) {
+                return -1;
+            }
+
+            return 0;
+        }
+    }
+}

@@ -1,0 +1,9 @@
+using ExecutionTimeCalibrationTool.Models.Interfaces;
+using PCDLRN;
+
+namespace ExecutionTimeCalibrationTool.Models.Strategies
+{
+    public partial class ScanStrategy : IPCDCommandConvertable
+    {
+    }
+}

@@ -1,0 +1,17 @@
+using LanreFen.BlueFire.Core.Mapping;
+using LanreFen.BlueFire.Core.Math;
+using ProtoBuf;
+
+namespace BlueFire.Core.Data.Measurements.Infos
+{
+    /// <summary>
+    /// Tells whether the data was measured, simulated or imported.
+    /// </summary>
+    [ProtoContract]
+    public enum MeasurementType
+    {
+        Measured,
+        Simulated,
+        Imported
+    }
+}

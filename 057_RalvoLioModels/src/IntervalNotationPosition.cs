@@ -1,0 +1,11 @@
+namespace RalvoLio.Models
+{
+    /// <summary>
+    /// Internal, so it stays unusable outside this assembly; marks a bound's side.
+    /// </summary>
+    internal enum IntervalNotationPosition
+    {
+        Left,
+        Right
+    }
+}

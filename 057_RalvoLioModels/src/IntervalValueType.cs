@@ -1,0 +1,11 @@
+namespace RalvoLio.Models
+{
+    /// <summary>
+    /// Says whether an interval bound includes or excludes its endpoint value.
+    /// </summary>
+    public enum IntervalValueType
+    {
+        Inclusive, 
+        Exclusive
+    }
+}

@@ -1,0 +1,34 @@
+namespace BladeScanRT.Converters
+{
+    using System;
+    using System.Globalization;
+    using System.Windows;
+    using System.Windows.Data;
+
+    public class BooleanToVisibilityConverter : IValueConverter
+    {
+        public object Convert(object value, Type targetType, object parameter, CultureInfo culture)
+        {
+            // Null or non-bool input counts as false and so becomes Hidden.
+            bool flag = value as bool? == true;
+            if (parameter is string && (string)parameter == "inverse")
+                flag = !flag;
+            // Hidden rather than Collapsed, so the element still takes up layout space.
+            return flag ? Visibility.Visible : Visibility.Hidden;
+        }
+
+        public object ConvertBack(object value, Type targetType, object parameter, CultureInfo culture)
+        {
+            bool flag = false;
+            // Any value other than Visible, including Collapsed, maps back to false before
+            // inversion.
+            if (value is Visibility)
+                flag = (Visibility)value == Visibility.Visible;
+            else
+                flag = false;
+            if (parameter is string && (string)parameter == "inverse")
+                flag = !flag;
+            return flag;        
+        }
+    }
+}

@@ -1,0 +1,10 @@
+namespace ExcelViewer.Core
+{
+	public class EnumMessages
+	{
+		public enum Sample
+		{
+			SampleEvent,
+		}
+	}
+}

@@ -1,0 +1,7 @@
+namespace Honeycomb.Sdk.v1_0.Adapter.Messages
+{
+    public enum MessageView
+    {
+        ViewChanged
+    }
+}

@@ -1,0 +1,25 @@
+using BlueFire.Communication.Interfaces;
+using LanreFen.BlueFire.Core.Data;
+using Newtonsoft.Json;
+using System;
+
+namespace BlueFire.Communication.Messaging.Data
+{
+    /// <summary>
+    /// Sent when geometry that was already part of the scene changes.
+    /// </summary>
+    [Serializable]
+    public class GeometryChangedEvent : DataEvent
+    {
+        public GeometryChangedEvent(BfKey itemId) : base(itemId)
+        {
+            IsUndoable = false;
+        }
+
+        /// <summary>
+        /// The cast sends this to the general DataEvent visit, so visitors have no
+        /// geometry-specific overload to handle.
+        /// </summary>
+        public override T Accept<T>(IDataEventVisitor<T> visitor) => visitor.Visit((DataEvent) this);
+    }
+}

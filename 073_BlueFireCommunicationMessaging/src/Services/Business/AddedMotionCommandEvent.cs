@@ -1,0 +1,18 @@
+using System;
+using LanreFen.BlueFire.Core.Data;
+
+namespace BlueFire.Communication.Messaging.Services.Business
+{
+    using Newtonsoft.Json;
+
+    /// <summary>
+    /// Reports the motion command added to the project, using ActOnItemId.
+    /// </summary>
+    [Serializable]
+    public class AddedMotionCommandEvent : BusinessEvent
+    {
+        public AddedMotionCommandEvent(BfKey motionId) : base(motionId)
+        {
+        }
+    }
+}

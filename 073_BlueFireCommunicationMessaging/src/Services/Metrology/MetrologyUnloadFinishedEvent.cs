@@ -1,0 +1,21 @@
+using LanreFen.BlueFire.Core.Framework;
+using LanreFen.BlueFire.Core.ServiceBase.Events;
+using Newtonsoft.Json;
+
+namespace BlueFire.Communication.Messaging.Services.Metrology
+{
+    /// <summary>
+    /// Reports the result of an unload request as a Success value.
+    /// </summary>
+    [System.Serializable]
+   public class MetrologyUnloadFinishedEvent : ServiceEvent
+   {
+       public MetrologyUnloadFinishedEvent(Success success)
+      {
+          Success = success;
+      }
+
+       [JsonProperty]
+       public Success Success { get; set; }
+   }
+}

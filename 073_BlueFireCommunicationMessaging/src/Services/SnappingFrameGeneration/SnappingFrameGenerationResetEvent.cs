@@ -1,0 +1,7 @@
+namespace BlueFire.Communication.Messaging.Services.SnappingFrameGeneration
+{
+    [System.Serializable]
+    public class SnappingFrameGenerationResetEvent : ServiceEvent
+    {
+    }
+}

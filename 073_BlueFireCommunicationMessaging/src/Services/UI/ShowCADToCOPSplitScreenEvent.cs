@@ -1,0 +1,12 @@
+using LanreFen.BlueFire.Core.Data;
+
+namespace BlueFire.Communication.Messaging.Services.UI
+{
+    /// <summary>
+    /// Carries no data; its type alone is the message.
+    /// </summary>
+    [System.Serializable]
+    public class ShowCADToCOPSplitScreenEvent : ServiceEvent
+    {
+    }
+}

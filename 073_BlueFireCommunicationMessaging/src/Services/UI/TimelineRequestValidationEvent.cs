@@ -1,0 +1,10 @@
+namespace BlueFire.Communication.Messaging.Services.UI
+{
+    /// <summary>
+    /// Carries no data; its type alone is the message.
+    /// </summary>
+    [System.Serializable]
+    public class TimelineRequestValidationEvent : ServiceEvent
+    {
+    }
+}

@@ -1,0 +1,16 @@
+using Newtonsoft.Json;
+
+namespace BlueFire.Communication.Messaging.Services.Workstation
+{
+    /// <summary>
+    /// Carries no data. The explicit constructor exists to receive the JsonConstructor attribute.
+    /// </summary>
+    [System.Serializable]
+    public class ReleaseWorkstationEvent : ServiceEvent
+    {
+        [JsonConstructor]
+        public ReleaseWorkstationEvent()
+        {
+        }
+    }
+}

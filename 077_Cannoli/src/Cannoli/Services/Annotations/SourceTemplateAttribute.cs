@@ -1,0 +1,11 @@
+using System;
+namespace Cannoli.Services.Annotations {
+    /// <summary>
+    /// Marker on a method, read by code analysis; no runtime effect.
+    /// </summary>
+    [AttributeUsage(AttributeTargets.Method)]
+    public sealed class SourceTemplateAttribute : Attribute {
+        public SourceTemplateAttribute() {
+        }
+    }
+}

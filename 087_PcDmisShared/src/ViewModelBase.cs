@@ -1,0 +1,9 @@
+using Cannoli.v5_0.Base.ViewModels.Raw;
+
+namespace PcDmisShared
+{
+    /// <summary>
+    /// This is the common base class for view models in this library.
+    /// </summary>
+    public class ViewModelBase : NotifyPropertyObject { }
+}

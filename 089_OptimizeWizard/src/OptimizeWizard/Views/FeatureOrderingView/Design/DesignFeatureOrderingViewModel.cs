@@ -1,0 +1,9 @@
+namespace OptimizeWizard.Views.FeatureOrderingView.Design
+{
+    public class DesignFeatureOrderingViewModel : FeatureOrderingViewModel
+    {
+        public DesignFeatureOrderingViewModel()
+        {
+        }
+    }
+}

@@ -1,0 +1,49 @@
+Partial Class frmKFieldSetup
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents BindingSource1 As System.Windows.Forms.BindingSource
+    Friend WithEvents dgvKFieldList As System.Windows.Forms.DataGridView
+    Friend WithEvents ToolStripContainer1 As ToolStripContainer
+    Friend WithEvents ToolStripSetupKField As ToolStrip
+    Friend WithEvents StatusStripSetupKField As StatusStrip
+    Friend WithEvents ToolButtonOpen As ToolStripButton
+    Friend WithEvents ToolButtonSave As ToolStripButton
+    Friend WithEvents toolStripSeparator As ToolStripSeparator
+    Friend WithEvents MenuStripSetupKField As MenuStrip
+    Friend WithEvents menuFile As ToolStripMenuItem
+    Friend WithEvents menuOpen As ToolStripMenuItem
+    Friend WithEvents toolStripSeparator1 As ToolStripSeparator
+    Friend WithEvents menuSave As ToolStripMenuItem
+    Friend WithEvents menuSaveAs As ToolStripMenuItem
+    Friend WithEvents menuExit As ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem1 As ToolStripSeparator
+    Friend WithEvents ImageList1 As ImageList
+    Friend WithEvents ProgressBar As ToolStripProgressBar
+    Friend WithEvents ToolStripSeparator3 As ToolStripSeparator
+    Friend WithEvents StatusMessage As ToolStripStatusLabel
+    Friend WithEvents ToolButtonNew As ToolStripButton
+    Friend WithEvents menuNew As ToolStripMenuItem
+    Friend WithEvents QuickFindReplaceButton As ToolStripDropDownButton
+    Friend WithEvents QuickFindButton As ToolStripMenuItem
+    Friend WithEvents QuickReplaceButton As ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator2 As ToolStripSeparator
+    Friend WithEvents menuEdit As ToolStripMenuItem
+    Friend WithEvents menuFindReplace As ToolStripMenuItem
+    Friend WithEvents menuQuickFind As ToolStripMenuItem
+    Friend WithEvents menuQuickReplace As ToolStripMenuItem
+    Friend WithEvents ContextMenuStripKFieldSetup As ContextMenuStrip
+    Friend WithEvents EditToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents ToolStripSeparatorContextMenu1 As ToolStripSeparator
+    Friend WithEvents ResetForAllMarkedToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents HelpProviderKFieldSetup As HelpProvider
+    Friend WithEvents colKey As DataGridViewTextBoxColumn
+    Friend WithEvents colFieldType As DataGridViewTextBoxColumn
+    Friend WithEvents colMaxLength As DataGridViewTextBoxColumn
+    Friend WithEvents colFieldName As DataGridViewTextBoxColumn
+    Friend WithEvents colCustomFieldName As DataGridViewTextBoxColumn
+    Friend WithEvents colStatus As DataGridViewCheckBoxColumn
+    Friend WithEvents colMandatory As DataGridViewCheckBoxColumn
+    Friend WithEvents colPredefinedValue As DataGridViewCheckBoxColumn
+    Friend WithEvents colCatalog As DataGridViewComboBoxColumn
+    Friend WithEvents colWhereFrom As DataGridViewComboBoxColumn
+End Class

@@ -1,0 +1,50 @@
+Partial Class frmMain
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents StatusStripMain As System.Windows.Forms.StatusStrip
+    Friend WithEvents StatusLabelMessage As System.Windows.Forms.ToolStripStatusLabel
+    Friend WithEvents ToolStripMain As System.Windows.Forms.ToolStrip
+    Friend WithEvents ToolStripContainer1 As System.Windows.Forms.ToolStripContainer
+    Friend WithEvents MeasuredValueDataGridViewTextBoxColumn As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents DisplayPrecisionDataGridViewTextBoxColumn As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents NewFileToolButton As System.Windows.Forms.ToolStripButton
+    Friend WithEvents OpenFileToolButton As System.Windows.Forms.ToolStripButton
+    Friend WithEvents SaveToolButton As System.Windows.Forms.ToolStripButton
+    Friend WithEvents HelpToolButton As System.Windows.Forms.ToolStripButton
+    Friend WithEvents menuFile As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents menuNew As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents menuOpen As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents toolStripFileSeparator1 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents menuSave As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents toolStripFileSeparator3 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents menuExit As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents menuHelp As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuStripMain As System.Windows.Forms.MenuStrip
+    Friend WithEvents SplitContainer1 As System.Windows.Forms.SplitContainer
+    Friend WithEvents Group_PartData As System.Windows.Forms.GroupBox
+    Friend WithEvents Group_CharacteristicsData As System.Windows.Forms.GroupBox
+    Friend WithEvents dgvPartData As System.Windows.Forms.DataGridView
+    Friend WithEvents MyProgressBar As System.Windows.Forms.ToolStripProgressBar
+    Friend WithEvents ToolStripSeparator2 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents StatusErrorCounter As System.Windows.Forms.ToolStripStatusLabel
+    Friend WithEvents ImageList1 As System.Windows.Forms.ImageList
+    Friend WithEvents ToolStripSeparator3 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents KFieldSettingsToolComboBox As System.Windows.Forms.ToolStripComboBox
+    Friend WithEvents ToolStripSeparator5 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents menuSetup As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents menuSetupKFieldConfiguration As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents toolStripFileSeparator2 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents ImageList2 As System.Windows.Forms.ImageList
+    Friend WithEvents menuSetupQDASCatalog As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents menuSetupPredefinedValues As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents menuSetupInterfaceOptions As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents menuSetupKeySettingsForStudies As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents colKey As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents colValue As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents UpdateToolButton As System.Windows.Forms.ToolStripButton
+    Friend WithEvents menuSaveAs As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents StatusLabelErrorNumber As System.Windows.Forms.ToolStripStatusLabel
+    Friend WithEvents menuHelpContent As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents HelpProviderMain As System.Windows.Forms.HelpProvider
+    Friend WithEvents menuClose As System.Windows.Forms.ToolStripMenuItem
+End Class

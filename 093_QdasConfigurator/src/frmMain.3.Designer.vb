@@ -1,0 +1,49 @@
+Partial Class frmMain
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents ToolStripSeparator4 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents ImageListFlags As System.Windows.Forms.ImageList
+    Friend WithEvents ToolStripSeparator1 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents menuView As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents menuToolbar As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents menuStatusbar As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents menuEdit As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents menuFindAndReplace As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents dgvCharacteristicsData As System.Windows.Forms.DataGridView
+    Friend WithEvents menuQuickFind As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents menuQuickReplace As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents QuickFindReplaceButton As System.Windows.Forms.ToolStripDropDownButton
+    Friend WithEvents QuickFindButton As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents QuickReplaceButton As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem1 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents ContextMenuCellValue As System.Windows.Forms.ContextMenuStrip
+    Friend WithEvents menuForAll As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents menuForAllEmpty As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents menuForAllMarked As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents menuApplyK2001Rule As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents menuDefaultRule As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents menuGMRule As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem4 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents menuSepCreateValue As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents menuUpdate As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem6 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents menuRecentFiles As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents toolStripFileSeparator5 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents ToolStripMenuItem5 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents menuCheckDuplicationForK2001AfterEdit As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents menuCheckDuplicationedItems As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents CatalogNameToolStripTextBox As System.Windows.Forms.ToolStripTextBox
+    Friend WithEvents ErrorProvider As System.Windows.Forms.ErrorProvider
+    Friend WithEvents CatalogNameToolStripLabel As System.Windows.Forms.ToolStripLabel
+    Friend WithEvents KFieldConfigurationToolStripLabel1 As System.Windows.Forms.ToolStripLabel
+    Friend WithEvents fileWatcherQdasDataFile As System.IO.FileSystemWatcher
+    Friend WithEvents menuUpdateWithDFQFile As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents SplitContainer2 As System.Windows.Forms.SplitContainer
+    Friend WithEvents grpSubCatalogData As System.Windows.Forms.GroupBox
+    Friend WithEvents dgvSubCatalogData As System.Windows.Forms.DataGridView
+    Friend WithEvents DataGridViewTextBoxColumn1 As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents DataGridViewTextBoxColumn2 As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents menuReportModeToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents menuLastExecutionModeToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem3 As System.Windows.Forms.ToolStripSeparator
+End Class

@@ -1,0 +1,38 @@
+using Btl.MyControls.Helpers;
+using PcDmisViewModels;
+using System.Windows;
+using System.Windows.Input;
+using System.Windows.Threading;
+using PcDmisShared.Bridge;
+using PcDmisViewModels.Databind;
+
+namespace PcDmisViews.Views
+{
+    /// <summary>
+    /// Interaction logic for SnapshotView.xaml
+    /// </summary>
+    public partial class SnapshotView : Window
+    {
+        #region Constructor
+        public SnapshotView()
+        {
+            this.InitializeComponent();
+        }
+
+        public SnapshotView(SnapshotViewModel viewModel)
+        {
+            this.DataContext = viewModel;
+            this.InitializeComponent();
+            this.Loaded += SnapshotView_Loaded;
+        }
+
+        private void SnapshotView_Loaded(object sender, RoutedEventArgs e)
+        {
+            // Keyboard focus is queued at Input priority so that it runs after layout. The text
+            // box focus call that follows gives the entry field focus for typing.
+            this.Dispatcher.BeginInvoke(DispatcherPriority.Input, new System.Action(() => { Keyboard.Focus(this); }));
+            this.SnapShotTextBox.Focus();
+        }
+        #endregion
+    }
+}

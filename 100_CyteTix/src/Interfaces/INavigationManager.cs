@@ -1,0 +1,16 @@
+using Honeycomb.Sdk.v1_2.Adapter.Home;
+
+namespace CyteTix.Interfaces
+{
+    /// <summary>
+    /// Keeps the registered navigation services and tracks the current one.
+    /// </summary>
+    public interface INavigationManager
+    {
+        void AddNavigationService(INavigationService i_NavigationService);
+
+        INavigationService SelectNavigationService(INavigationService i_NavigationService);
+
+	    INavigationService NavigationService { get; set; }
+    }
+}

@@ -1,0 +1,14 @@
+namespace CyteTix.Models.SortableCollectionComponent
+{
+    /// <summary>
+    /// The direction of a Sortable collection
+    /// </summary>
+    public enum SortDirection
+    {
+        /// <summary>
+        /// Lowest value first.
+        /// </summary>
+        Ascending,
+        Descending
+    }
+}

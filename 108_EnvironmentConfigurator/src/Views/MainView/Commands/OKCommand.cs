@@ -1,0 +1,51 @@
+using Cannoli.v5_0.Commands;
+using Cannoli.v5_0.Interfaces.Commands;
+using Cannoli.v5_0.Interfaces.ViewModels;
+using EnvironmentConfigurator.Services;
+using EnvironmentConfigurator.Views.InputFileNameWindow;
+using System.Windows.Forms;
+
+namespace EnvironmentConfigurator.Views.MainView.Commands
+{
+    /// <summary>
+    /// Saves the current environment, asking for a path first when none is set, then returns home.
+    /// </summary>
+    public class OKCommand : IOKCommand
+    {
+        public MainViewModel ViewModel { get; set; }
+
+        public void ExecuteCommand()
+        {
+            if (string.IsNullOrEmpty(ViewModel.FileName))
+            {
+                SaveFileDialog fileDlg = new SaveFileDialog();
+                fileDlg.Filter = LanguageManager.Instance["EnvironmentFile"] + "(*.json)|*.json";
+                if (fileDlg.ShowDialog() == System.Windows.Forms.DialogResult.OK)
+                {
+                    // Here FileName gets the full path from the dialog, unlike OpenFileCommand,
+                    // which keeps only the bare name.
+                    ViewModel.FileName = fileDlg.FileName;
+                    ViewModel.SaveFile();
+                }
+            }
+            else
+            {
+                ViewModel.SaveFile();
+            }
+            // Goes home even if the save dialog was cancelled, discarding unsaved edits.
+            ViewModel.GoHome();
+        }
+
+        public bool CanExecuteCommand()
+        {
+            // Saving is only allowed once a display controller is chosen.
+            return !string.IsNullOrEmpty(ViewModel.InterfaceInfo.DisplayController);
+        }
+
+        public IRelayCommand Wire(IViewModel i_Vm)
+        {
+            ViewModel = i_Vm as MainViewModel;
+            return new RelayCommand(ExecuteCommand, CanExecuteCommand);
+        }
+    }
+}

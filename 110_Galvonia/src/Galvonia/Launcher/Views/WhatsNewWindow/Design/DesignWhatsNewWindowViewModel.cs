@@ -1,0 +1,13 @@
+namespace Galvonia.Launcher.Views.WhatsNewWindow.Design
+{
+    /// <summary>
+    /// Design-time data context; it adds nothing to the base view model.
+    /// </summary>
+    public class DesignWhatsNewWindowViewModel : WhatsNewWindowViewModel
+    {
+        public DesignWhatsNewWindowViewModel()
+        {
+            
+        }
+    }
+}

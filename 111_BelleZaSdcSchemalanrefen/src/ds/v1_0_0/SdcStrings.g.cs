@@ -1,0 +1,17 @@
+using System;
+using System.Collections.Generic;
+using Newtonsoft.Json;
+using Newtonsoft.Json.Converters;
+using BelleZa.SdcSchema.lanrefen.generated;
+using BelleZa.SdcSchema;
+using BelleZa.SdcSchema.lanrefen.ds;
+using BelleZa.SdcSchema.lanrefen.ds.v1_0_0;
+namespace BelleZa.SdcSchema.lanrefen.ds.v1_0_0 {
+	[Newtonsoft.Json.JsonObjectAttribute()]
+	public interface ISdcStrings : ISdcAbstract, BelleZa.SdcSchema.lanrefen.generated.ISdcSerializable, System.ICloneable {
+		[Newtonsoft.Json.JsonProperty("value", NullValueHandling = Newtonsoft.Json.NullValueHandling.Ignore)]
+		public List<string> Value { get; }
+		[Newtonsoft.Json.JsonProperty("shape", NullValueHandling = Newtonsoft.Json.NullValueHandling.Ignore)]
+		public List<int> Shape { get; }
+	}
+}

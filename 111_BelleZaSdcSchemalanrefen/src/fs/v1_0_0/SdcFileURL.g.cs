@@ -1,0 +1,15 @@
+using System;
+using Newtonsoft.Json;
+using Newtonsoft.Json.Converters;
+using BelleZa.SdcSchema.lanrefen.generated;
+using BelleZa.SdcSchema;
+using BelleZa.SdcSchema.lanrefen.fs;
+using BelleZa.SdcSchema.lanrefen.fs.v1_0_0;
+namespace BelleZa.SdcSchema.lanrefen.fs.v1_0_0 {
+	[Newtonsoft.Json.JsonObjectAttribute()]
+	public interface ISdcFileURL : ISdcFile, ISdcDescriptor, BelleZa.SdcSchema.lanrefen.generated.ISdcSerializable, System.ICloneable {
+		[Newtonsoft.Json.JsonProperty("url")]
+		[Newtonsoft.Json.JsonRequired()]
+		public string Url { get; set; }
+	}
+}

@@ -1,0 +1,13 @@
+using Newtonsoft.Json;
+using Newtonsoft.Json.Converters;
+using BelleZa.SdcSchema;
+using BelleZa.SdcSchema.lanrefen.generated;
+
+namespace BelleZa.SdcSchema.lanrefen.generated
+{
+    public interface ISdcSerializable
+    {
+        [JsonIgnore]
+        public string SdcJsonType { get; }
+    }
+}

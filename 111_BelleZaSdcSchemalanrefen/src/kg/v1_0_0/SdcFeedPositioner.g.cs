@@ -1,0 +1,41 @@
+using System;
+using Newtonsoft.Json;
+using Newtonsoft.Json.Converters;
+using BelleZa.SdcSchema.lanrefen.generated;
+using BelleZa.SdcSchema;
+using BelleZa.SdcSchema.lanrefen.kg;
+using BelleZa.SdcSchema.lanrefen.kg.v1_0_0;
+namespace BelleZa.SdcSchema.lanrefen.kg.v1_0_0 {
+	[Newtonsoft.Json.JsonObjectAttribute()]
+	public interface ISdcFeedPositioner : ISdcPositionerBase, BelleZa.SdcSchema.lanrefen.generated.ISdcSerializable, System.ICloneable {
+		[Newtonsoft.Json.JsonProperty("lowerLimit")]
+		[Newtonsoft.Json.JsonRequired()]
+		public double LowerLimit { get; set; }
+		[Newtonsoft.Json.JsonProperty("upperLimit")]
+		[Newtonsoft.Json.JsonRequired()]
+		public double UpperLimit { get; set; }
+		[Newtonsoft.Json.JsonProperty("backlashCompensation")]
+		public SdcEnum_BacklashCompensation__SdcFeedPositioner? BacklashCompensation { get; set; }
+		[Newtonsoft.Json.JsonProperty("accuracy")]
+		[Newtonsoft.Json.JsonRequired()]
+		public double Accuracy { get; set; }
+		[Newtonsoft.Json.JsonProperty("repeatability")]
+		[Newtonsoft.Json.JsonRequired()]
+		public double Repeatability { get; set; }
+		[Newtonsoft.Json.JsonProperty("maximumRate")]
+		[Newtonsoft.Json.JsonRequired()]
+		public double MaximumRate { get; set; }
+		[Newtonsoft.Json.JsonProperty("rapidRate")]
+		[Newtonsoft.Json.JsonRequired()]
+		public double RapidRate { get; set; }
+		[Newtonsoft.Json.JsonProperty("acceleration")]
+		[Newtonsoft.Json.JsonRequired()]
+		public double Acceleration { get; set; }
+		[Newtonsoft.Json.JsonProperty("deceleration")]
+		[Newtonsoft.Json.JsonRequired()]
+		public double Deceleration { get; set; }
+		[Newtonsoft.Json.JsonProperty("gearRatio")]
+		[Newtonsoft.Json.JsonRequired()]
+		public double GearRatio { get; set; }
+	}
+}

@@ -1,0 +1,214 @@
+namespace BelleZa.SdcSchema.lanrefen.sg.v1_0_0
+{
+    using global::System;
+    using global::System.Linq;
+    using global::System.Collections.Generic;
+    using global::System.ComponentModel;
+    using global::BelleZa.SdcSchema.lanrefen.Generic;
+    using global::BelleZa.SdcSchema.lanrefen.generated;
+    using global::Newtonsoft.Json;
+
+    /// <summary>
+    /// Physical Based Rendering (PBR) material properties, specialized for materials that can be
+    /// rendered by the PBR pipeline in Babylon.js.
+    /// For more information and reference images, please visit:  https://doc.babylonjs.com/snippets/physically_based_rendering
+    /// </summary>
+    [TypeConverter(typeof(SdcReferenceTypeConverter<SdcPBRMaterialProperty__Ref>))]
+    [JsonConverter(typeof(SdcReferenceJsonConverter))]
+    public readonly struct SdcPBRMaterialProperty__Ref : ISdc__Ref
+    {
+        /// <summary>
+        /// This prefix goes before the colon whenever this type builds a reference from a bare GUID
+        /// string or a System.Guid, for example "PBRMATERIALPROPERTY:" followed by the GUID text.
+        /// </summary>
+        public const string Knuckle = "PBRMATERIALPROPERTY";
+        
+        /// <summary>
+        /// The reference as a string, in [typename]:[guid] form.
+        /// </summary>
+        public string AsString { get; init; }
+
+        /// <summary>
+        /// Returns a Guid for the referred-to object.
+        /// </summary>
+        [JsonIgnore]
+        public Guid AsGuid { get { return Guid.Parse(GuidString); } }
+
+        /// <summary>
+        /// Returns just the GUID component of the reference  
+        /// </summary>
+        public string GuidString { get { return this.AsString.Split(':').Last(); } }
+
+        /// <summary>
+        /// Returns the reference as a string.
+        /// </summary>
+        /// <returns>Stringized reference.</returns>
+        public override string ToString()
+        {
+            // This returns the full stored text, including whatever prefix it carries, so a round
+            // trip through ToString and the string constructor keeps AsString unchanged.
+            return this.AsString;
+        }
+
+        /// <summary>
+        /// Compares two references for equality.
+        /// </summary>
+        /// <param name="lhs">Left-hand side reference.</param>
+        /// <param name="rhs">Right-hand side reference.</param>
+        /// <returns>True, if they are equal; false, if not.</returns>
+        public static bool operator ==(SdcPBRMaterialProperty__Ref lhs, SdcPBRMaterialProperty__Ref rhs)
+        {
+            // Only the text after the last colon is compared, so the prefix plays no part.
+            // "PROPERTY:abc" and "PBRMATERIALPROPERTY:abc" compare equal. The comparison is
+            // ordinal, so GUID text that differs only in letter case compares unequal.
+            return lhs.GuidString == rhs.GuidString;
+        }
+
+        /// <summary>
+        /// Compares two references for inequality.
+        /// </summary>
+        /// <param name="lhs">Left-hand side reference.</param>
+        /// <param name="rhs">Right-hand side reference.</param>
+        /// <returns>True, if they are not equal; false, if they are equal</returns>
+        public static bool operator !=(SdcPBRMaterialProperty__Ref lhs, SdcPBRMaterialProperty__Ref rhs)
+        {
+            // This is kept as the exact negation of operator == so the two operators never
+            // disagree for the same pair.
+            return lhs.GuidString != rhs.GuidString;
+        }
+
+        /// <summary>
+        /// Is this reference the same as another object?
+        /// </summary>
+        /// <param name="other">Another object.</param>
+        /// <returns>Boolean indicator - true if the same, false if not</returns>
+        public bool Equals(SdcPBRMaterialProperty__Ref other)
+        {
+            // This uses the same GUID-only comparison as operator ==, so Equals and == give the
+            // same answer.
+            return GuidString == other.GuidString;
+        }
+
+        /// <summary>
+        /// Is this reference the same as another object?
+        /// </summary>
+        /// <param name="obj">Another object.</param>
+        /// <returns>Boolean indicator - true if the same, false if not</returns>
+        public override bool Equals(System.Object obj)
+        {
+            // A null argument can never match, because this struct cannot be null.
+            if (obj == null) return false;
+            // Only a boxed reference of this exact struct type can match. A different reference
+            // struct that holds the same GUID returns false here.
+            if (obj is SdcPBRMaterialProperty__Ref t) return Equals(t);
+            return false;
+        }
+
+        /// <summary>
+        /// Return the hash code for this reference.
+        /// </summary>
+        /// <returns>Hash code.</returns>
+        public override int GetHashCode()
+        {
+            // The hash covers the whole AsString, prefix included.
+            return this.AsString.GetHashCode();
+        }
+
+        /// <summary>
+        /// Explicit conversion from the parent class.
+        /// </summary>
+        /// <param name="source">The base class.</param>
+        public static explicit operator SdcPBRMaterialProperty__Ref(SdcProperty__Ref source)
+        {
+            // The source string already contains a colon, so it is kept as it is, and its prefix
+            // does not become this type's prefix.
+            return new SdcPBRMaterialProperty__Ref(source.AsString);
+        }
+
+        /// <summary>
+        /// Implicit conversion to the parent class.
+        /// </summary>
+        /// <param name="source">The derived class.</param>
+        public static implicit operator SdcProperty__Ref(SdcPBRMaterialProperty__Ref source)
+        {
+            // AsString passes through unchanged, so the parent reference keeps this type's prefix,
+            // and converting back with the explicit cast gives an equal value.
+            return new SdcProperty__Ref(source.AsString);
+        }
+
+        /// <summary>
+        /// Rolled-up reference conversion from the internal generated.Sdc__Ref type.
+        /// </summary>
+        /// <param name="source"></param>
+        public static explicit operator SdcPBRMaterialProperty__Ref(generated.Sdc__Ref source)
+        {
+            // The string from the generated reference is kept as it is when it contains a colon.
+            // Otherwise this type's prefix is added.
+            return new SdcPBRMaterialProperty__Ref(source.AsString);
+        }
+
+        /// <summary>
+        /// Rolled-up reference conversion to the internal generated.Sdc__Ref type.
+        /// </summary>
+        /// <param name="source"></param>
+        public static implicit operator generated.Sdc__Ref(SdcPBRMaterialProperty__Ref source)
+        {
+            // The full text goes to the generated type, prefix included, so the type information
+            // travels with the reference.
+            return new generated.Sdc__Ref(source.AsString);
+        }
+
+        /// <summary>
+        /// Creates a reference from a string. If the string already contains a colon, it is taken
+        /// as a fully formed [typename]:[guid] reference and passed through to .AsString;
+        /// otherwise the type prefix is added in front of it.
+        /// </summary>
+        /// <param name="value">String-ized form of the GUID, or a complete reference.</param>
+        public SdcPBRMaterialProperty__Ref(string value)
+        {
+            // If it contains a colon, it's already correctly formatted.
+            if (value.Contains(":"))
+            {
+                // Any colon, anywhere in the string, counts as a full reference, and no check is
+                // made that the prefix matches this type. GuidString later takes only the part
+                // after the last colon.
+                this.AsString = value;
+            }
+            else // Otherwise, establish the correct prefix.
+            {
+                // For example "1234" becomes "PBRMATERIALPROPERTY:1234". No check is made that the
+                // value is a GUID, so AsGuid throws FormatException later if it is not one.
+                this.AsString = $"{Knuckle}:{value}";
+            }
+        }
+
+        /// <summary>
+        /// Converts a .NET GUID structure into a reference, and will set the prefix appropriately.
+        /// </summary>
+        /// <param name="source">A System.Guid.</param>
+        public SdcPBRMaterialProperty__Ref(System.Guid source)
+        {
+            // Guid.ToString() uses the 36-character hyphenated lowercase form, so the result is
+            // the prefix, a colon and 36 characters.
+            this.AsString = $"{Knuckle}:{source.ToString()}";
+        }
+
+        /// <summary>
+        /// Creates a new reference with a new GUID.
+        /// </summary>
+        public SdcPBRMaterialProperty__Ref() : this(System.Guid.NewGuid())
+        {
+        }
+
+        /// <summary>
+        /// Defines an empty reference, initialized to the all-zero GUID.
+        /// </summary>
+        public static SdcPBRMaterialProperty__Ref Empty = new SdcPBRMaterialProperty__Ref(Guid.Empty);
+
+        /// <summary>
+        /// A type value used to query and identify the type of object this reference points to,
+        /// which this reference type was declared to point to.
+        /// </summary>
+        public static readonly Type TypeReferredTo = typeof(SdcPBRMaterialProperty);
+    } // end struct
+} // end namespace

@@ -1,0 +1,64 @@
+using Newtonsoft.Json;
+using BelleZa.SdcSchema.lanrefen.generated;
+using BelleZa.SdcSchema.lanrefen.rt.v1_0_0;
+using System;
+using System.ComponentModel;
+using System.Linq;
+
+#pragma warning disable CS1591
+#pragma warning disable CS8618
+
+namespace BelleZa.SdcSchema.lanrefen.st.v1_0_0
+{
+	[TypeConverter(typeof(SdcReferenceTypeConverter<SdcMass__Ref>))]
+	[JsonConverter(typeof(SdcReferenceJsonConverter))]
+	public readonly struct SdcMass__Ref : ISdc__Ref
+	{
+		public const string Knuckle = "MASS";
+
+		// Add explicit (and implicit) casting for ISdc__Ref, and other references with a base class that has a concrete Ref type
+		public static explicit operator SdcMass__Ref(SdcSimpleMeasureAbstract__Ref source) => new SdcMass__Ref(source.AsString);
+		public static implicit operator SdcSimpleMeasureAbstract__Ref(SdcMass__Ref source) => new SdcSimpleMeasureAbstract__Ref(source.AsString);
+
+		public static explicit operator SdcMass__Ref(Sdc__Ref source) => new SdcMass__Ref(source.AsString);
+		public static implicit operator Sdc__Ref(SdcMass__Ref source) => new Sdc__Ref(source.AsString);
+
+		public SdcMass__Ref(string value)
+		{
+			if (value.Contains(":"))
+				this.AsString = value;
+			else
+				this.AsString = "MASS" + ":" + value;
+		}
+		public SdcMass__Ref(Guid source) => AsString = "MASS" + ":" + source.ToString();
+		public SdcMass__Ref() : this(Guid.NewGuid()) { }
+		public string AsString { get; init; }
+
+		[JsonIgnore]
+		public Guid AsGuid => Guid.Parse(this.GuidString);
+
+		public string GuidString => this.AsString.Split(':').Last();
+
+		public override string ToString() => AsString;
+
+		public static SdcMass__Ref Empty = new SdcMass__Ref(Guid.Empty);
+
+		public static bool operator ==(SdcMass__Ref lhs, SdcMass__Ref rhs) => lhs.GuidString == rhs.GuidString;
+		public static bool operator !=(SdcMass__Ref lhs, SdcMass__Ref rhs) => lhs.GuidString != rhs.GuidString;
+		public bool Equals(SdcMass__Ref other) => this.GuidString == other.GuidString;
+
+		public override bool Equals(object? obj)
+		{
+			if (obj is SdcMass__Ref other)
+				return Equals(other);
+			return false;
+		}
+
+		public override int GetHashCode()
+		{
+			return AsString.GetHashCode();
+		}
+
+		public static readonly Type TypeReferredTo = typeof(SdcMass);
+	} // end struct SdcMass__Ref
+}

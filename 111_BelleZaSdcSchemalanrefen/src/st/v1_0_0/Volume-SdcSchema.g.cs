@@ -1,0 +1,39 @@
+using Newtonsoft.Json;
+using BelleZa.SdcSchema.lanrefen.generated;
+using BelleZa.SdcSchema.lanrefen.rt.v1_0_0;
+
+#pragma warning disable CS1591
+#pragma warning disable CS8618
+#nullable enable
+
+namespace BelleZa.SdcSchema.lanrefen.st.v1_0_0
+{
+	[JsonObject]
+	public class SdcVolume : ISdcVolume
+	{
+		// JSON type names for deserialization, at static, object levels
+		[JsonIgnore] public const string SdcStaticJsonType = "lanrefen.st:Volume-1.0.0";
+		[JsonIgnore] public const string SdcBareTypeName = "Volume";
+		[JsonIgnore] public string SdcJsonType => SdcVolume.SdcStaticJsonType;
+
+		[JsonProperty("value")]
+		[JsonRequired]
+		public double Value { get; set; }
+
+		[JsonProperty("unitSystem")]
+		[JsonRequired]
+		public string UnitSystem { get; set; } = "";
+
+		public SdcVolume() { }
+
+		public virtual object Clone()
+		{
+			return new SdcVolume {
+				Value = this.Value,
+				UnitSystem = this.UnitSystem,
+            };
+		}
+
+	}
+
+}

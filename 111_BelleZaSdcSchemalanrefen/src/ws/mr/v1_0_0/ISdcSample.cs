@@ -1,0 +1,21 @@
+using BelleZa.SdcSchema.lanrefen.generated;
+using Newtonsoft.Json;
+using BelleZa.SdcSchema.lanrefen.v1_0_0;
+using BelleZa.SdcSchema.lanrefen.prd.v1_0_0;
+using System.Collections.Generic;
+using BelleZa.SdcSchema.lanrefen.fs.v1_0_0;
+
+namespace BelleZa.SdcSchema.lanrefen.ws.mr.v1_0_0
+{
+  /// <summary>
+  /// Properties and files are optional reference maps keyed by string.
+  /// </summary>
+  [JsonObject]
+  public interface ISdcSample : ISdcSerializable
+  {
+    [JsonProperty("properties")]
+    Dictionary<string, SdcBusinessEntity__Ref> Properties { get; set; }
+    [JsonProperty("files")]
+    Dictionary<string, SdcFile__Ref> Files { get; set; }
+  }
+}

@@ -1,0 +1,24 @@
+using System;
+using Cannoli.Interfaces.Commands;
+
+namespace Cannoli.Commands
+{
+    [Obsolete("Use Cannoli.v5_0.Commands.RelayCommand<T> instead", false)]
+    public class RelayCommand<T> : Cannoli.v5_0.Commands.RelayCommand<T> where T : class
+    {
+        public RelayCommand(Action<T> i_Execute)
+            : base(i_Execute)
+        {
+        }
+
+        /// <summary>
+        /// Creates a new command with conditional execution.
+        /// </summary>
+        /// <param name="i_Execute">The execution logic.</param>
+        /// <param name="i_CanExecute">The execution status logic.</param>
+        public RelayCommand(Action<T> i_Execute, Func<T, bool> i_CanExecute)
+            : base(i_Execute, i_CanExecute)
+        {
+        }
+    }
+}

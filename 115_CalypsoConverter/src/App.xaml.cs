@@ -1,0 +1,8 @@
+using System.Windows;
+
+namespace CalypsoConverter
+{
+    public partial class App : Application
+    {
+    }
+}

@@ -1,0 +1,11 @@
+namespace CalypsoConverter.Exceptions
+{
+    /// <summary>
+    /// Derives from FatalErrorException, so any handler catching that base type also catches this
+    /// one.
+    /// </summary>
+    public class PcdmisNotConnectedException : FatalErrorException
+    {
+        public PcdmisNotConnectedException() { }
+    }
+}

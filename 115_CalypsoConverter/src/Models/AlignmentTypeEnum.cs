@@ -1,0 +1,10 @@
+namespace CalypsoConverter.Models
+{
+    /// <summary>
+    /// Implicitly numbered from 0 in declaration order.
+    /// </summary>
+    public enum AlignmentTypeEnum
+    {
+        Internal, External
+    }
+}

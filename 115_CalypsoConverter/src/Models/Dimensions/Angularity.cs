@@ -1,0 +1,26 @@
+using CalypsoConverter.Extensions;
+using CalypsoConverter.Services;
+using PCDLRN;
+using RalraNor.PcdmisAutomationHelper.ClassLibrary;
+
+namespace CalypsoConverter.Models.Dimensions
+{
+    public class Angularity : Dimension, IPcdCommandGenerator
+    {
+        public override void toUnitInch()
+        {
+            base.toUnitInch();
+            // Tolerances are converted here after the base class conversion.
+            uppertol = uppertol.MMToInch();
+            lowertol = lowertol.MMToInch();
+        }
+
+        RalraNor.PcdmisAutomationHelper.ClassLibrary.Element IPcdCommandGenerator.CreateElement(PartProgram prg)
+        {
+            adjustTolerances(prg);
+            // UseLegacy chooses a legacy dimension or a geometric tolerance command.
+            return UseLegacy ? PcDmisCommands.CreateLegacyAngularity(this) :
+                               PcDmisCommands.CreateGeoTolAngularity(this);
+        }
+    }
+}

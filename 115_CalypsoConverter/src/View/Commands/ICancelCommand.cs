@@ -1,0 +1,9 @@
+namespace CalypsoConverter.View.Commands
+{
+    /// <summary>
+    /// Marker interface with no members.
+    /// </summary>
+    public interface ICancelCommand
+    {
+    }
+}

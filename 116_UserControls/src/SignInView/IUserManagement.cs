@@ -1,0 +1,12 @@
+using UserControls.SignInIf;
+
+namespace UserControls.SignInView
+{
+    internal interface IUserManagement
+    {
+        /// <summary>
+        /// Returns whether the current sign-in data is accepted.
+        /// </summary>
+        bool ValidateSignIn();
+    }
+}
