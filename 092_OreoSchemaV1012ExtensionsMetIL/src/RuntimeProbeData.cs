@@ -1,5 +1,3 @@
-using BelleZa.SdcSchema._base.lanrefen.data.v1_0_0;
-using BelleZa.SdcSchema.lanrefen.pkg.v1_0_0;
 using BelleZa.SdcSchema.lanrefen.vm.v1_0_0;
 using System;
 

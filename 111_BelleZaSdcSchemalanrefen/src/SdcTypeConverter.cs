@@ -118,7 +118,7 @@ public class SdcTypeConverter : JsonConverter {
         return list.Count switch {
             0 => null,
             1 => list[0],
-            _ => throw new JsonSerializationException($"There is more than one possible matching type to deserialize this json as. Target {debuggingHint} matches: {String.Join(',', list)}")
+            _ => throw new JsonSerializationException($"There is more than one possible matching type to deserialize this json as. Target {debuggingHint} matches: {String.Join(",", list)}")
         };
     }
 

@@ -15,7 +15,6 @@ using BelleZa.SdcSchema.lanrefen.metr.measure.v1_0_0;
 using BelleZa.SdcSchema.lanrefen.metr.mm.v1_0_0;
 using BelleZa.SdcSchema.lanrefen.metr.mrs.v1_0_0;
 using BelleZa.SdcSchema.lanrefen.metr.mset.v1_0_0;
-using BelleZa.SdcSchema.lanrefen.metr.mt.v1_0_0;
 using BelleZa.SdcSchema.lanrefen.metr.nmi.v1_0_0;
 using BelleZa.SdcSchema.lanrefen.metr.qb.v1_0_0;
 using BelleZa.SdcSchema.lanrefen.metr.resource.v1_0_0;
@@ -46,9 +45,9 @@ namespace BelleZa.SdcSchema.lanrefen.metr.characteristic.v1_0_0 {
 		/// instances a valid non-null value.
 		/// </summary>
 		[JsonProperty("symbol", Required = Required.Always)]
-		public BelleZa.SdcSchema.lanrefen.metr.gdt.v1_0_0.ISdcToleranceSymbol Symbol { get; set; } = new BelleZa.SdcSchema.lanrefen.metr.gdt.v1_0_0.SdcToleranceSymbol();
+		public BelleZa.SdcSchema.lanrefen.metr.characteristic.v1_0_0.ISdcToleranceSymbol Symbol { get; set; } = new BelleZa.SdcSchema.lanrefen.metr.characteristic.v1_0_0.SdcToleranceSymbol();
 		[JsonProperty("toleranceSection", Required = Required.Always)]
-		public BelleZa.SdcSchema.lanrefen.metr.gdt.v1_0_0.ISdcISOToleranceSection ToleranceSection { get; set; } = new BelleZa.SdcSchema.lanrefen.metr.gdt.v1_0_0.SdcISOToleranceSection();
+		public BelleZa.SdcSchema.lanrefen.metr.characteristic.v1_0_0.ISdcISOToleranceSection ToleranceSection { get; set; } = new BelleZa.SdcSchema.lanrefen.metr.characteristic.v1_0_0.SdcISOToleranceSection();
 		/// <summary>
 		/// Initialized empty, so a frame with no datum cells writes [] and not a missing field.
 		/// </summary>
@@ -89,8 +88,8 @@ namespace BelleZa.SdcSchema.lanrefen.metr.characteristic.v1_0_0 {
 		/// </summary>
 		public virtual object Clone() {
 			return new SdcISOFeatureControlFrame() {
-				Symbol = (BelleZa.SdcSchema.lanrefen.metr.gdt.v1_0_0.ISdcToleranceSymbol)(((ICloneable)Symbol).Clone()),
-				ToleranceSection = (BelleZa.SdcSchema.lanrefen.metr.gdt.v1_0_0.ISdcISOToleranceSection)(((ICloneable)ToleranceSection).Clone()),
+				Symbol = (BelleZa.SdcSchema.lanrefen.metr.characteristic.v1_0_0.ISdcToleranceSymbol)(((ICloneable)Symbol).Clone()),
+				ToleranceSection = (BelleZa.SdcSchema.lanrefen.metr.characteristic.v1_0_0.ISdcISOToleranceSection)(((ICloneable)ToleranceSection).Clone()),
 				DatumReferenceCells = DatumReferenceCells.ToList(),
 				IntersectionPlaneIndicator = (IntersectionPlaneIndicator != null ? (ISdcISOAuxiliaryFeatureIndicator)(((ICloneable)IntersectionPlaneIndicator).Clone()) : null),
 				OrientationPlaneIndicator = (OrientationPlaneIndicator != null ? (ISdcISOAuxiliaryFeatureIndicator)(((ICloneable)OrientationPlaneIndicator).Clone()) : null),

@@ -15,7 +15,6 @@ using BelleZa.SdcSchema.lanrefen.metr.measure.v1_0_0;
 using BelleZa.SdcSchema.lanrefen.metr.mm.v1_0_0;
 using BelleZa.SdcSchema.lanrefen.metr.mrs.v1_0_0;
 using BelleZa.SdcSchema.lanrefen.metr.mset.v1_0_0;
-using BelleZa.SdcSchema.lanrefen.metr.mt.v1_0_0;
 using BelleZa.SdcSchema.lanrefen.metr.nmi.v1_0_0;
 using BelleZa.SdcSchema.lanrefen.metr.qb.v1_0_0;
 using BelleZa.SdcSchema.lanrefen.metr.resource.v1_0_0;

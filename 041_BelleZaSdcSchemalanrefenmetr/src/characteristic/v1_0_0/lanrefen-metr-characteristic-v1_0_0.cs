@@ -1,4 +1,5 @@
 using BelleZa.SdcSchema.lanrefen.generated;
+using BelleZa.SdcSchema.lanrefen.generated.annotations;
 using System;
 using System.Collections.Generic;
 using System.ComponentModel;

@@ -9,8 +9,6 @@ using BelleZa.SdcSchema.lanrefen.generated;
 using BelleZa.SdcSchema.lanrefen.mt.v1_0_0;
 using BelleZa.SdcSchema.lanrefen.vm.v1_0_0;
 
-using static BelleZa.SdcSchema.lanrefen.mt.v1_0_0.SdcMatVectorTypes;
-using static BelleZa.SdcSchema.lanrefen.vm.v1_0_0.SdcVmCoordinateSystemTypes;
 
 namespace BelleZa.SdcSchema.lanrefen.metr.kinematiclibrary.v1_0_0 {
 	/// <summary>

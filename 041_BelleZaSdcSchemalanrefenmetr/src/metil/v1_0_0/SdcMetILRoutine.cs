@@ -19,6 +19,7 @@ using Guid = System.Guid;
 
 namespace BelleZa.SdcSchema.lanrefen.metr.metil.v1_0_0
 {
+#if false // another copy of this interface: ISdcMetILRoutine.cs is built
 	/// <summary>
 	/// A named routine tied to a machine assembly, holding ordered instructions and a trace log.
 	/// </summary>
@@ -30,6 +31,7 @@ namespace BelleZa.SdcSchema.lanrefen.metr.metil.v1_0_0
 		List<BelleZa.SdcSchema.lanrefen.metr.metil.instructions.v1_0_0.ISdcMetILInstruction> Instructions { get; set; }
 		List<ISdcMetILTrace> TraceLog { get; set; }
 	}
+#endif
 
 	// Class to instantiate ISdcMetILRoutine
 	[JsonObject]

@@ -23,6 +23,7 @@ using Guid = System.Guid;
 
 namespace BelleZa.SdcSchema.lanrefen.metr.metil.v1_0_0
 {
+#if false // another copy of this interface: ISdcMetILTrace_gen.cs is built
 	/// <summary>
 	/// One trace log entry with a time, a level, optional texts and free key/value data.
 	/// </summary>
@@ -35,6 +36,7 @@ namespace BelleZa.SdcSchema.lanrefen.metr.metil.v1_0_0
 		SdcEnum_TraceLevel__SdcMetILTrace TraceLevel { get; set; }
 		Dictionary<string, string> Data { get; set; }
 	}
+#endif
 
 	// Class to instantiate ISdcMetILTrace
 	[JsonObject]

@@ -20,6 +20,7 @@ using Guid = System.Guid;
 
 namespace BelleZa.SdcSchema.lanrefen.metr.metil.v1_0_0
 {
+#if false // another copy of this interface: ISdcSurfacePoint.cs is built
 	/// <summary>
 	/// A point on a surface with an optional normal and an optional integer tag.
 	/// </summary>
@@ -29,6 +30,7 @@ namespace BelleZa.SdcSchema.lanrefen.metr.metil.v1_0_0
 		ISdcVector3? Normal { get; set; }
 		int? Tag { get; set; }
 	}
+#endif
 
 	// Class to instantiate ISdcSurfacePoint
 	[JsonObject]

@@ -4,6 +4,7 @@ using BelleZa.SdcSchema.lanrefen.generated;
 
 namespace BelleZa.SdcSchema.lanrefen.metr.result.v1_0_0;
 
+#if false // another, shorter version of this enum: SdcEnum_ErrorCode__SdcASMEGdtErrorCode.cs is built
 #region Types
 /// <summary>
 /// Serialized through the shared enum converter, so the JSON form is whatever that converter
@@ -21,6 +22,7 @@ public enum SdcEnum_ErrorCode__SdcASMEGdtErrorCode
     ERROR_SIZE_ZERO_RADIUS
 }
 #endregion Types
+#endif
 
 #region Type definition
 [JsonObject]

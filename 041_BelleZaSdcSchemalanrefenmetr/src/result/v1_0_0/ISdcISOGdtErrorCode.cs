@@ -5,6 +5,7 @@ using BelleZa.SdcSchema.lanrefen.generated;
 
 namespace BelleZa.SdcSchema.lanrefen.metr.result.v1_0_0
 {
+#if false // another, shorter version of this enum: SdcEnum_ErrorCode__SdcISOGdtErrorCode.cs is built
   #region Enums
 
   /// <summary>
@@ -40,6 +41,7 @@ namespace BelleZa.SdcSchema.lanrefen.metr.result.v1_0_0
   }
 
   #endregion
+#endif
 
   /// <summary>
   /// Wraps the error enum in an object under "errorCode". The property is not marked JsonRequired,

@@ -10,7 +10,7 @@ namespace BelleZa.SdcSchema.lanrefen.metr.result.v1_0_0
     /// Typed reference to an ASMEToleranceRequestResult, stored as
     /// "ASMETOLERANCEREQUESTRESULT:&lt;guid&gt;" and serialized through SdcReferenceJsonConverter.
     /// </summary>
-    [System.ComponentModel.TypeConverter(typeof(BelleZa.SdcSchema.lanrefen.generated.SdcReferenceTypeConverter<SdcASMEToleranceRequestResult__Ref>))]
+    [System.ComponentModel.TypeConverter(typeof(BelleZa.SdcSchema.lanrefen.SdcReferenceTypeConverter<SdcASMEToleranceRequestResult__Ref>))]
     [Newtonsoft.Json.JsonConverter(typeof(SdcReferenceJsonConverter))]
     public readonly struct SdcASMEToleranceRequestResult__Ref : ISdc__Ref
     {

@@ -10,7 +10,7 @@ namespace BelleZa.SdcSchema.lanrefen.metr.result.v1_0_0
     /// Typed reference to an ISODatumFeatureResult, using the form
     /// "ISODATUMFEATURERESULT:&lt;guid&gt;".
     /// </summary>
-    [System.ComponentModel.TypeConverter(typeof(BelleZa.SdcSchema.lanrefen.generated.SdcReferenceTypeConverter<SdcISODatumFeatureResult__Ref>))]
+    [System.ComponentModel.TypeConverter(typeof(BelleZa.SdcSchema.lanrefen.SdcReferenceTypeConverter<SdcISODatumFeatureResult__Ref>))]
     [Newtonsoft.Json.JsonConverter(typeof(SdcReferenceJsonConverter))]
     public readonly struct SdcISODatumFeatureResult__Ref : ISdc__Ref
     {

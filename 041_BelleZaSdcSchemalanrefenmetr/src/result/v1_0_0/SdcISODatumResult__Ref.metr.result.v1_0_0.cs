@@ -9,7 +9,7 @@ namespace BelleZa.SdcSchema.lanrefen.metr.result.v1_0_0
     /// <summary>
     /// Typed reference to an ISODatumResult, using the form "ISODATUMRESULT:&lt;guid&gt;".
     /// </summary>
-    [System.ComponentModel.TypeConverter(typeof(BelleZa.SdcSchema.lanrefen.generated.SdcReferenceTypeConverter<SdcISODatumResult__Ref>))]
+    [System.ComponentModel.TypeConverter(typeof(BelleZa.SdcSchema.lanrefen.SdcReferenceTypeConverter<SdcISODatumResult__Ref>))]
     [Newtonsoft.Json.JsonConverter(typeof(SdcReferenceJsonConverter))]
     public readonly struct SdcISODatumResult__Ref : ISdc__Ref
     {

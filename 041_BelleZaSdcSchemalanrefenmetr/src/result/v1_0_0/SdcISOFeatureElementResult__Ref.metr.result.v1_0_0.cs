@@ -10,7 +10,7 @@ namespace BelleZa.SdcSchema.lanrefen.metr.result.v1_0_0
     /// Typed reference to an ISOFeatureElementResult, using the form
     /// "ISOFEATUREELEMENTRESULT:&lt;guid&gt;".
     /// </summary>
-    [System.ComponentModel.TypeConverter(typeof(BelleZa.SdcSchema.lanrefen.generated.SdcReferenceTypeConverter<SdcISOFeatureElementResult__Ref>))]
+    [System.ComponentModel.TypeConverter(typeof(BelleZa.SdcSchema.lanrefen.SdcReferenceTypeConverter<SdcISOFeatureElementResult__Ref>))]
     [Newtonsoft.Json.JsonConverter(typeof(SdcReferenceJsonConverter))]
     public readonly struct SdcISOFeatureElementResult__Ref : ISdc__Ref
     {

@@ -46,8 +46,8 @@ namespace BelleZa.SdcSchema.lanrefen.ds.v1_0_0
 
 namespace BelleZa.SdcSchema.lanrefen.ds.v1_0_0
 {
-    [global::System.ComponentModel.TypeConverter(typeof(global::BelleZa.SdcSchema.lanrefen.generated.SdcReferenceTypeConverter<SdcCompartmented__Ref>))]
-    [global::Newtonsoft.Json.JsonConverter(typeof(global::BelleZa.SdcSchema.lanrefen.generated.SdcReferenceJsonConverter))]
+    [global::System.ComponentModel.TypeConverter(typeof(global::BelleZa.SdcSchema.lanrefen.SdcReferenceTypeConverter<SdcCompartmented__Ref>))]
+    [global::Newtonsoft.Json.JsonConverter(typeof(global::BelleZa.SdcSchema.lanrefen.SdcReferenceJsonConverter))]
     public readonly struct SdcCompartmented__Ref : global::BelleZa.SdcSchema.lanrefen.generated.ISdc__Ref
     {
         ///  <summary>
@@ -152,8 +152,8 @@ namespace BelleZa.SdcSchema.lanrefen.ds.v1_0_0
 
 namespace BelleZa.SdcSchema.lanrefen.ds.v1_0_0
 {
-    [global::System.ComponentModel.TypeConverter(typeof(global::BelleZa.SdcSchema.lanrefen.generated.SdcReferenceTypeConverter<SdcEnum__Ref>))]
-    [global::Newtonsoft.Json.JsonConverter(typeof(global::BelleZa.SdcSchema.lanrefen.generated.SdcReferenceJsonConverter))]
+    [global::System.ComponentModel.TypeConverter(typeof(global::BelleZa.SdcSchema.lanrefen.SdcReferenceTypeConverter<SdcEnum__Ref>))]
+    [global::Newtonsoft.Json.JsonConverter(typeof(global::BelleZa.SdcSchema.lanrefen.SdcReferenceJsonConverter))]
     public readonly struct SdcEnum__Ref : BelleZa.SdcSchema.lanrefen.generated.ISdc__Ref
     {
         ///  <summary>
@@ -296,8 +296,8 @@ namespace BelleZa.SdcSchema.lanrefen.ds.v1_0_0
 
 namespace BelleZa.SdcSchema.lanrefen.ds.v1_0_0
 {
-    [global::System.ComponentModel.TypeConverter(typeof(global::BelleZa.SdcSchema.lanrefen.generated.SdcReferenceTypeConverter<SdcExternal__Ref>))]
-    [global::Newtonsoft.Json.JsonConverter(typeof(global::BelleZa.SdcSchema.lanrefen.generated.SdcReferenceJsonConverter))]
+    [global::System.ComponentModel.TypeConverter(typeof(global::BelleZa.SdcSchema.lanrefen.SdcReferenceTypeConverter<SdcExternal__Ref>))]
+    [global::Newtonsoft.Json.JsonConverter(typeof(global::BelleZa.SdcSchema.lanrefen.SdcReferenceJsonConverter))]
     public readonly struct SdcExternal__Ref : BelleZa.SdcSchema.lanrefen.generated.ISdc__Ref
     {
         ///  <summary>
@@ -517,8 +517,8 @@ namespace BelleZa.SdcSchema.lanrefen.ds.v1_0_0
 
 namespace BelleZa.SdcSchema.lanrefen.ds.v1_0_0
 {
-    [global::System.ComponentModel.TypeConverter(typeof(global::BelleZa.SdcSchema.lanrefen.generated.SdcReferenceTypeConverter<SdcFloat32s__Ref>))]
-    [global::Newtonsoft.Json.JsonConverter(typeof(global::BelleZa.SdcSchema.lanrefen.generated.SdcReferenceJsonConverter))]
+    [global::System.ComponentModel.TypeConverter(typeof(global::BelleZa.SdcSchema.lanrefen.SdcReferenceTypeConverter<SdcFloat32s__Ref>))]
+    [global::Newtonsoft.Json.JsonConverter(typeof(global::BelleZa.SdcSchema.lanrefen.SdcReferenceJsonConverter))]
     public readonly struct SdcFloat32s__Ref : BelleZa.SdcSchema.lanrefen.generated.ISdc__Ref
     {
         ///  <summary>
@@ -591,8 +591,8 @@ namespace BelleZa.SdcSchema.lanrefen.ds.v1_0_0
 
 namespace BelleZa.SdcSchema.lanrefen.ds.v1_0_0
 {
-    [global::System.ComponentModel.TypeConverter(typeof(global::BelleZa.SdcSchema.lanrefen.generated.SdcReferenceTypeConverter<SdcFloat32__Ref>))]
-    [global::Newtonsoft.Json.JsonConverter(typeof(global::BelleZa.SdcSchema.lanrefen.generated.SdcReferenceJsonConverter))]
+    [global::System.ComponentModel.TypeConverter(typeof(global::BelleZa.SdcSchema.lanrefen.SdcReferenceTypeConverter<SdcFloat32__Ref>))]
+    [global::Newtonsoft.Json.JsonConverter(typeof(global::BelleZa.SdcSchema.lanrefen.SdcReferenceJsonConverter))]
     public readonly struct SdcFloat32__Ref : BelleZa.SdcSchema.lanrefen.generated.ISdc__Ref
     {
         ///  <summary>
@@ -812,8 +812,8 @@ namespace BelleZa.SdcSchema.lanrefen.ds.v1_0_0
 
 namespace BelleZa.SdcSchema.lanrefen.ds.v1_0_0
 {
-    [global::System.ComponentModel.TypeConverter(typeof(global::BelleZa.SdcSchema.lanrefen.generated.SdcReferenceTypeConverter<SdcFloat64s__Ref>))]
-    [global::Newtonsoft.Json.JsonConverter(typeof(global::BelleZa.SdcSchema.lanrefen.generated.SdcReferenceJsonConverter))]
+    [global::System.ComponentModel.TypeConverter(typeof(global::BelleZa.SdcSchema.lanrefen.SdcReferenceTypeConverter<SdcFloat64s__Ref>))]
+    [global::Newtonsoft.Json.JsonConverter(typeof(global::BelleZa.SdcSchema.lanrefen.SdcReferenceJsonConverter))]
     public readonly struct SdcFloat64s__Ref : BelleZa.SdcSchema.lanrefen.generated.ISdc__Ref
     {
         ///  <summary>

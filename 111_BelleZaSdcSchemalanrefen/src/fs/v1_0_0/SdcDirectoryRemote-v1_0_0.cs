@@ -11,7 +11,7 @@ namespace BelleZa.SdcSchema.lanrefen.fs.v1_0_0
 	/// kinds.
 	/// </summary>
 	[TypeConverter(typeof(SdcReferenceTypeConverter<SdcDirectoryRemote__Ref>))]
-    [Newtonsoft.Json.JsonConverter(typeof(global::BelleZa.SdcSchema.lanrefen.generated.SdcReferenceJsonConverter))]
+    [Newtonsoft.Json.JsonConverter(typeof(global::BelleZa.SdcSchema.lanrefen.SdcReferenceJsonConverter))]
     public readonly struct SdcDirectoryRemote__Ref : BelleZa.SdcSchema.lanrefen.generated.ISdc__Ref
     {
         public const string Knuckle = "DIRECTORYREMOTE";

@@ -13,7 +13,7 @@ namespace BelleZa.SdcSchema.lanrefen.fs.v1_0_0
 	/// kinds.
 	/// </summary>
 	[TypeConverter(typeof(SdcReferenceTypeConverter<SdcFileRemote__Ref>))]
-    [Newtonsoft.Json.JsonConverter(typeof(global::BelleZa.SdcSchema.lanrefen.generated.SdcReferenceJsonConverter))]
+    [Newtonsoft.Json.JsonConverter(typeof(global::BelleZa.SdcSchema.lanrefen.SdcReferenceJsonConverter))]
     public readonly struct SdcFileRemote__Ref : BelleZa.SdcSchema.lanrefen.generated.ISdc__Ref
     {
         public const string Knuckle = "FILEREMOTE";

@@ -13,7 +13,7 @@ namespace BelleZa.SdcSchema.lanrefen.kg.v1_0_0 {
 	/// A typed reference to a SdcVariableSpeedPositioner, held as a "KIND:id" string; the kind
 	/// prefix tags the string but only the part after the last colon decides equality.
 	/// </summary>
-	[Newtonsoft.Json.JsonConverter(typeof(global::BelleZa.SdcSchema.lanrefen.generated.SdcReferenceJsonConverter))]
+	[Newtonsoft.Json.JsonConverter(typeof(global::BelleZa.SdcSchema.lanrefen.SdcReferenceJsonConverter))]
 	[TypeConverter(typeof(SdcReferenceTypeConverter<SdcVariableSpeedPositioner__Ref>))]
 	public readonly struct SdcVariableSpeedPositioner__Ref : BelleZa.SdcSchema.lanrefen.generated.ISdc__Ref {
 		public const string Knuckle = "VARIABLESPEEDPOSITIONER";

@@ -3,7 +3,6 @@ using System.Collections.Generic;
 using System.ComponentModel;
 using BelleZa.SdcSchema.lanrefen.generated;
 using Newtonsoft.Json;
-using SdcSerializationBase;
 using System.Linq;
 
 //*******************************************************************************************

@@ -2,7 +2,6 @@ using System;
 using System.ComponentModel;
 using BelleZa.SdcSchema.lanrefen.generated;
 using Newtonsoft.Json;
-using SdcSerializationBase;
 using System.Linq;
 
 //*******************************************************************************************

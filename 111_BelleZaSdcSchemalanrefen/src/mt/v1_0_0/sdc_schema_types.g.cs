@@ -3,7 +3,7 @@ namespace BelleZa.SdcSchema.lanrefen.mt.v1_0_0
     using Newtonsoft.Json;
 
 
-    [System.ComponentModel.TypeConverter(typeof(BelleZa.SdcSchema.lanrefen.generated.SdcReferenceTypeConverter<SdcVector3__Ref>)), JsonConverter(typeof(BelleZa.SdcSchema.lanrefen.generated.SdcReferenceJsonConverter))]
+    [System.ComponentModel.TypeConverter(typeof(BelleZa.SdcSchema.lanrefen.SdcReferenceTypeConverter<SdcVector3__Ref>)), JsonConverter(typeof(BelleZa.SdcSchema.lanrefen.SdcReferenceJsonConverter))]
     public readonly struct SdcVector3__Ref : BelleZa.SdcSchema.lanrefen.generated.ISdc__Ref
     {
         /// <summary> 'VECTOR3' </summary>
@@ -73,6 +73,7 @@ namespace BelleZa.SdcSchema.lanrefen.mt.v1_0_0
     using Newtonsoft.Json;
 
 
+#if false // another copy of this interface: ISdcVector4.cs and mg/v1_0_0/SdcSchema.lanrefen.mg.v1_0_0.cs are built
     #region Model Interface
     public  partial interface ISdcVector4 : BelleZa.SdcSchema.lanrefen.generated.ISdcSerializable
     {
@@ -80,6 +81,7 @@ namespace BelleZa.SdcSchema.lanrefen.mt.v1_0_0
 
     }
     #endregion Model Interface
+#endif
 
     [JsonObject]
     public  class SdcVector4 : ISdcVector4
@@ -129,7 +131,7 @@ namespace BelleZa.SdcSchema.lanrefen.mt.v1_0_0
     using Newtonsoft.Json;
 
 
-    [System.ComponentModel.TypeConverter(typeof(BelleZa.SdcSchema.lanrefen.generated.SdcReferenceTypeConverter<SdcVector4__Ref>)), JsonConverter(typeof(BelleZa.SdcSchema.lanrefen.generated.SdcReferenceJsonConverter))]
+    [System.ComponentModel.TypeConverter(typeof(BelleZa.SdcSchema.lanrefen.SdcReferenceTypeConverter<SdcVector4__Ref>)), JsonConverter(typeof(BelleZa.SdcSchema.lanrefen.SdcReferenceJsonConverter))]
     public readonly struct SdcVector4__Ref : BelleZa.SdcSchema.lanrefen.generated.ISdc__Ref
     {
         /// <summary> 'VECTOR4' </summary>
@@ -199,6 +201,7 @@ namespace BelleZa.SdcSchema.lanrefen.mg.v1_0_0
     using Newtonsoft.Json;
 
 
+#if false // another copy of this interface: ISdcVector4.cs and mg/v1_0_0/SdcSchema.lanrefen.mg.v1_0_0.cs are built
     #region Model Interface
     public  partial interface ISdcBox : ISdcSurface
     {
@@ -208,6 +211,7 @@ namespace BelleZa.SdcSchema.lanrefen.mg.v1_0_0
 
     }
     #endregion Model Interface
+#endif
 
     [JsonObject]
     public  class SdcBox : ISdcBox
@@ -253,7 +257,7 @@ namespace BelleZa.SdcSchema.lanrefen.mg.v1_0_0
     using Newtonsoft.Json;
 
 
-    [System.ComponentModel.TypeConverter(typeof(BelleZa.SdcSchema.lanrefen.generated.SdcReferenceTypeConverter<SdcBox__Ref>)), JsonConverter(typeof(BelleZa.SdcSchema.lanrefen.generated.SdcReferenceJsonConverter))]
+    [System.ComponentModel.TypeConverter(typeof(BelleZa.SdcSchema.lanrefen.SdcReferenceTypeConverter<SdcBox__Ref>)), JsonConverter(typeof(BelleZa.SdcSchema.lanrefen.SdcReferenceJsonConverter))]
     public readonly struct SdcBox__Ref : BelleZa.SdcSchema.lanrefen.generated.ISdc__Ref
     {
         /// <summary> 'BOX' </summary>
@@ -328,6 +332,7 @@ namespace BelleZa.SdcSchema.lanrefen.mg.v1_0_0
     using Newtonsoft.Json;
 
 
+#if false // another copy of this interface: ISdcVector4.cs and mg/v1_0_0/SdcSchema.lanrefen.mg.v1_0_0.cs are built
     #region Model Interface
     public  partial interface ISdcCircle : ISdcCurve
     {
@@ -347,6 +352,7 @@ namespace BelleZa.SdcSchema.lanrefen.mg.v1_0_0
 
     }
     #endregion Model Interface
+#endif
 
     [JsonObject]
     public  class SdcCircle : ISdcCircle
@@ -416,7 +422,7 @@ namespace BelleZa.SdcSchema.lanrefen.mg.v1_0_0
     using Newtonsoft.Json;
 
 
-    [System.ComponentModel.TypeConverter(typeof(BelleZa.SdcSchema.lanrefen.generated.SdcReferenceTypeConverter<SdcCircle__Ref>)), JsonConverter(typeof(BelleZa.SdcSchema.lanrefen.generated.SdcReferenceJsonConverter))]
+    [System.ComponentModel.TypeConverter(typeof(BelleZa.SdcSchema.lanrefen.SdcReferenceTypeConverter<SdcCircle__Ref>)), JsonConverter(typeof(BelleZa.SdcSchema.lanrefen.SdcReferenceJsonConverter))]
     public readonly struct SdcCircle__Ref : BelleZa.SdcSchema.lanrefen.generated.ISdc__Ref
     {
         /// <summary> 'CIRCLE' </summary>
@@ -491,6 +497,7 @@ namespace BelleZa.SdcSchema.lanrefen.mg.v1_0_0
     using Newtonsoft.Json;
 
 
+#if false // another copy of this interface: ISdcVector4.cs and mg/v1_0_0/SdcSchema.lanrefen.mg.v1_0_0.cs are built
     #region Model Interface
     public  partial interface ISdcCone : ISdcSurface
     {
@@ -512,6 +519,7 @@ namespace BelleZa.SdcSchema.lanrefen.mg.v1_0_0
 
     }
     #endregion Model Interface
+#endif
 
     [JsonObject]
     public  class SdcCone : ISdcCone
@@ -586,7 +594,7 @@ namespace BelleZa.SdcSchema.lanrefen.mg.v1_0_0
     using Newtonsoft.Json;
 
 
-    [System.ComponentModel.TypeConverter(typeof(BelleZa.SdcSchema.lanrefen.generated.SdcReferenceTypeConverter<SdcCone__Ref>)), JsonConverter(typeof(BelleZa.SdcSchema.lanrefen.generated.SdcReferenceJsonConverter))]
+    [System.ComponentModel.TypeConverter(typeof(BelleZa.SdcSchema.lanrefen.SdcReferenceTypeConverter<SdcCone__Ref>)), JsonConverter(typeof(BelleZa.SdcSchema.lanrefen.SdcReferenceJsonConverter))]
     public readonly struct SdcCone__Ref : BelleZa.SdcSchema.lanrefen.generated.ISdc__Ref
     {
         /// <summary> 'CONE' </summary>
@@ -661,6 +669,7 @@ namespace BelleZa.SdcSchema.lanrefen.mg.v1_0_0
     using Newtonsoft.Json;
 
 
+#if false // another copy of this interface: ISdcVector4.cs and mg/v1_0_0/SdcSchema.lanrefen.mg.v1_0_0.cs are built
     #region Model Interface
     public  partial interface ISdcConicalCylinder : ISdcSurface
     {
@@ -684,6 +693,7 @@ namespace BelleZa.SdcSchema.lanrefen.mg.v1_0_0
 
     }
     #endregion Model Interface
+#endif
 
     [JsonObject]
     public  class SdcConicalCylinder : ISdcConicalCylinder
@@ -763,7 +773,7 @@ namespace BelleZa.SdcSchema.lanrefen.mg.v1_0_0
     using Newtonsoft.Json;
 
 
-    [System.ComponentModel.TypeConverter(typeof(BelleZa.SdcSchema.lanrefen.generated.SdcReferenceTypeConverter<SdcConicalCylinder__Ref>)), JsonConverter(typeof(BelleZa.SdcSchema.lanrefen.generated.SdcReferenceJsonConverter))]
+    [System.ComponentModel.TypeConverter(typeof(BelleZa.SdcSchema.lanrefen.SdcReferenceTypeConverter<SdcConicalCylinder__Ref>)), JsonConverter(typeof(BelleZa.SdcSchema.lanrefen.SdcReferenceJsonConverter))]
     public readonly struct SdcConicalCylinder__Ref : BelleZa.SdcSchema.lanrefen.generated.ISdc__Ref
     {
         /// <summary> 'CONICALCYLINDER' </summary>

@@ -12,7 +12,6 @@ using System.Dynamic;
 using BelleZa.SdcSchema.lanrefen.common.vCurrent;
 using BelleZa.SdcSchema.lanrefen.generated;
 using BelleZa.SdcSchema.lanrefen.prd.v1_0_0;
-using static BelleZa.SdcSchema.lanrefen.rt.v1_0_0.SdcFieldTypeHelpers;
 namespace BelleZa.SdcSchema.lanrefen.parm.v1_0_0 {
 [TypeConverter(typeof(SdcReferenceTypeConverter<SdcConstraintExpression__Ref>))]
 [JsonConverter(typeof(SdcReferenceJsonConverter))]

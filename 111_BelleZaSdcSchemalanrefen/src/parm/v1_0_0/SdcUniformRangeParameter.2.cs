@@ -12,6 +12,7 @@ using System.Runtime.CompilerServices;
 
 namespace BelleZa.SdcSchema.lanrefen.parm.v1_0_0
 {
+#if false // another version of the class: SdcUniformRangeParameter.cs is built, it implements ISdcUniformRangeParameter
   /// <summary>
   /// Parameter whose value is a single numeric range; serialized opt-in, so only members marked
   /// JsonProperty reach the JSON.
@@ -121,6 +122,8 @@ namespace BelleZa.SdcSchema.lanrefen.parm.v1_0_0
     /// </summary>
     [JsonIgnore] public string SdcJsonType => SdcStaticJsonType;
   }
+
+#endif
 
   /// <summary>
   ///Reference type for SdcUniformRangeParameter.

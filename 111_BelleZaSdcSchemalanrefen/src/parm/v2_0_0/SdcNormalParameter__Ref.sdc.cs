@@ -1,5 +1,7 @@
 using Newtonsoft.Json;
 using BelleZa.SdcSchema.lanrefen.generated;
+using BelleZa.SdcSchema.lanrefen.parm.v1_0_0;
+using BelleZa.SdcSchema.lanrefen.prd.v1_0_0;
 using System;
 using System.ComponentModel;
 using System.Linq;

@@ -4,6 +4,7 @@ using BelleZa.SdcSchema.lanrefen.mm.v1_0_0;
 using BelleZa.SdcSchema.lanrefen.mt.v1_0_0;
 using BelleZa.SdcSchema.lanrefen.prd.v1_0_0;
 using BelleZa.SdcSchema.lanrefen.uq.v1_0_0;
+using ISdcReference = BelleZa.SdcSchema.lanrefen.uq.v1_0_0.ISdcReference;
 using Newtonsoft.Json;
 using System;
 using System.Collections.Generic;

@@ -5,6 +5,7 @@ using BelleZa.SdcSchema.lanrefen.ds.v1_0_0;
 using BelleZa.SdcSchema.lanrefen.generated;
 using BelleZa.SdcSchema.lanrefen.prd.v1_0_0;
 using BelleZa.SdcSchema.lanrefen.uq.v1_0_0;
+using ISdcReference = BelleZa.SdcSchema.lanrefen.uq.v1_0_0.ISdcReference;
 
 namespace BelleZa.SdcSchema.lanrefen.rt.v1_0_0
 {

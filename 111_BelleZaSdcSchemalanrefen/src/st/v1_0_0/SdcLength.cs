@@ -3,7 +3,6 @@ using BelleZa.SdcSchema.lanrefen.generated;
 using Newtonsoft.Json;
 using System;
 using System.Net.Http.Headers;
-using static BelleZa.SdcSchema.lanrefen.generated.Codec;
 namespace BelleZa.SdcSchema.lanrefen.st.v1_0_0
 {
     /// <summary>

@@ -5,7 +5,6 @@ using Newtonsoft.Json;
 using System;
 using System.Linq;
 using System.Net.Http.Headers;
-using static BelleZa.SdcSchema.lanrefen.generated.Codec;
 namespace BelleZa.SdcSchema.lanrefen.st.v1_0_0
 {
     /// <summary>

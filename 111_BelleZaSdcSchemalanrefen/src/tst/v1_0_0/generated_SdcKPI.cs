@@ -9,8 +9,6 @@ using BelleZa.SdcSchema.lanrefen.generated;
 using BelleZa.SdcSchema.lanrefen.uq.v1_0_0;
 using BelleZa.SdcSchema.lanrefen.rt.v1_0_0;
 using BelleZa.SdcSchema.lanrefen.prd.v1_0_0;
-using static BelleZa.SdcSchema.lanrefen.prd.v1_0_0.SdcAuthoritativeReferenceRegex;
-using static BelleZa.SdcSchema.lanrefen.prd.v1_0_0.SdcKnuckleRegex;
 
 namespace BelleZa.SdcSchema.lanrefen.tst.v1_0_0
 {

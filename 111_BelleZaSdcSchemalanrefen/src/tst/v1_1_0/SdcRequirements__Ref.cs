@@ -6,8 +6,6 @@ using Newtonsoft.Json;
 
 using BelleZa.SdcSchema.lanrefen.generated;
 using BelleZa.SdcSchema.lanrefen.prd.v1_0_0;
-using static BelleZa.SdcSchema.lanrefen.prd.v1_0_0.SdcAuthoritativeReferenceRegex;
-using static BelleZa.SdcSchema.lanrefen.prd.v1_0_0.SdcKnuckleRegex;
 
 namespace BelleZa.SdcSchema.lanrefen.tst.v1_1_0
 {

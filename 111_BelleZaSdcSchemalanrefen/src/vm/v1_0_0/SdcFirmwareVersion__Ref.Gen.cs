@@ -9,8 +9,8 @@ namespace BelleZa.SdcSchema.lanrefen.vm.v1_0_0
     /// </summary>
     [SuppressMessage("Redundancy", "RCS1169:UU", Justification = "Generated code pattern for semantic equality")]
     [SuppressMessage("ReSharper", "RedundantNameQualifier", Justification = "Generated code requires explicit namespace qualification for disambiguation")]
-    [System.ComponentModel.TypeConverter(typeof(BelleZa.SdcSchema.lanrefen.vm.v1_0_0.SdcReferenceTypeConverter<BelleZa.SdcSchema.lanrefen.vm.v1_0_0.SdcFirmwareVersion__Ref>))]
-    [Newtonsoft.Json.JsonConverter(typeof(BelleZa.SdcSchema.lanrefen.vm.v1_0_0.SdcReferenceJsonConverter))]
+    [System.ComponentModel.TypeConverter(typeof(BelleZa.SdcSchema.lanrefen.SdcReferenceTypeConverter<BelleZa.SdcSchema.lanrefen.vm.v1_0_0.SdcFirmwareVersion__Ref>))]
+    [Newtonsoft.Json.JsonConverter(typeof(BelleZa.SdcSchema.lanrefen.SdcReferenceJsonConverter))]
     public readonly struct SdcFirmwareVersion__Ref : 
             BelleZa.SdcSchema.lanrefen.generated.ISdc__Ref
     {

@@ -15,6 +15,7 @@ namespace BelleZa.SdcSchema.lanrefen.vm.v1_0_0
     /// wider reference kinds are implicit and keep the string unchanged; conversions from them are
     /// explicit because nothing checks that the source actually names a magazine.
     /// </summary>
+#if false // another copy of SdcMagazine__Ref: lanrefen.vm.SdcMagazine-1.0.0.gen.cs is built
     [System.ComponentModel.TypeConverter(typeof(SdcReferenceTypeConverter<SdcMagazine__Ref>))]
     [Newtonsoft.Json.JsonConverter(typeof(SdcReferenceJsonConverter))]
     public struct @SdcMagazine__Ref: BelleZa.SdcSchema.lanrefen.generated.ISdc__Ref
@@ -128,6 +129,7 @@ namespace BelleZa.SdcSchema.lanrefen.vm.v1_0_0
     /// <summary>
     /// An abstract part or product that represents a magazine with cartridges
     /// </summary>
+#endif
     [Newtonsoft.Json.JsonObject]
     public class @SdcMagazine: ISdcMagazine
     {

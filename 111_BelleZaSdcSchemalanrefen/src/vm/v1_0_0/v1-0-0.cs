@@ -4,9 +4,6 @@ using System.Linq;
 using Newtonsoft.Json;
 using BelleZa.SdcSchema.lanrefen.generated;
 using System.ComponentModel;
-using static BelleZa.SdcSchema.lanrefen.WarningLogger;
-using static BelleZa.SdcSchema.lanrefen.vm.v1_0_0.SdcEnumStringParser;
-using static BelleZa.SdcSchema.lanrefen.vm.v1_0_0.SdcRegexPatterns;
 
 
 namespace BelleZa.SdcSchema.lanrefen.vm.v1_0_0;

@@ -9,8 +9,8 @@ namespace BelleZa.SdcSchema.lanrefen.wf.v1_0_0
 {
     #nullable enable
 
-    [TypeConverter(typeof(BelleZa.SdcSchema.lanrefen.generated.SdcReferenceTypeConverter<SdcExecutionGeneric__Ref>))]
-    [JsonConverter(typeof(BelleZa.SdcSchema.lanrefen.generated.SdcReferenceJsonConverter))]
+    [TypeConverter(typeof(BelleZa.SdcSchema.lanrefen.SdcReferenceTypeConverter<SdcExecutionGeneric__Ref>))]
+    [JsonConverter(typeof(BelleZa.SdcSchema.lanrefen.SdcReferenceJsonConverter))]
     public readonly struct SdcExecutionGeneric__Ref : BelleZa.SdcSchema.lanrefen.generated.ISdc__Ref
     {
         public const string Knuckle="EXECUTIONGENERIC";
@@ -156,8 +156,8 @@ namespace BelleZa.SdcSchema.lanrefen.wf.v1_0_0
         }
     }
 
-    [TypeConverter(typeof(BelleZa.SdcSchema.lanrefen.generated.SdcReferenceTypeConverter<SdcExecutionLog__Ref>))]
-    [JsonConverter(typeof(BelleZa.SdcSchema.lanrefen.generated.SdcReferenceJsonConverter))]
+    [TypeConverter(typeof(BelleZa.SdcSchema.lanrefen.SdcReferenceTypeConverter<SdcExecutionLog__Ref>))]
+    [JsonConverter(typeof(BelleZa.SdcSchema.lanrefen.SdcReferenceJsonConverter))]
     public readonly struct SdcExecutionLog__Ref : BelleZa.SdcSchema.lanrefen.generated.ISdc__Ref
     {
         public const string Knuckle="EXECUTIONLOG";
@@ -210,8 +210,8 @@ namespace BelleZa.SdcSchema.lanrefen.wf.v1_0_0
         public static SdcExecutionLog__Ref Empty = new SdcExecutionLog__Ref(System.Guid.Empty);
     }
 
-    [TypeConverter(typeof(BelleZa.SdcSchema.lanrefen.generated.SdcReferenceTypeConverter<SdcExecution__Ref>))]
-    [JsonConverter(typeof(BelleZa.SdcSchema.lanrefen.generated.SdcReferenceJsonConverter))]
+    [TypeConverter(typeof(BelleZa.SdcSchema.lanrefen.SdcReferenceTypeConverter<SdcExecution__Ref>))]
+    [JsonConverter(typeof(BelleZa.SdcSchema.lanrefen.SdcReferenceJsonConverter))]
     public readonly struct SdcExecution__Ref : BelleZa.SdcSchema.lanrefen.generated.ISdc__Ref
     {
         public const string Knuckle="EXECUTION";
@@ -303,8 +303,8 @@ namespace BelleZa.SdcSchema.lanrefen.wf.v1_0_0
         }
     }
 
-    [TypeConverter(typeof(BelleZa.SdcSchema.lanrefen.generated.SdcReferenceTypeConverter<SdcMutex__Ref>))]
-    [JsonConverter(typeof(BelleZa.SdcSchema.lanrefen.generated.SdcReferenceJsonConverter))]
+    [TypeConverter(typeof(BelleZa.SdcSchema.lanrefen.SdcReferenceTypeConverter<SdcMutex__Ref>))]
+    [JsonConverter(typeof(BelleZa.SdcSchema.lanrefen.SdcReferenceJsonConverter))]
     public readonly struct SdcMutex__Ref : BelleZa.SdcSchema.lanrefen.generated.ISdc__Ref
     {
         public const string Knuckle="MUTEX";
@@ -434,8 +434,8 @@ namespace BelleZa.SdcSchema.lanrefen.wf.v1_0_0
         }
     }
 
-    [TypeConverter(typeof(BelleZa.SdcSchema.lanrefen.generated.SdcReferenceTypeConverter<SdcProcessInstanceGeneric__Ref>))]
-    [JsonConverter(typeof(BelleZa.SdcSchema.lanrefen.generated.SdcReferenceJsonConverter))]
+    [TypeConverter(typeof(BelleZa.SdcSchema.lanrefen.SdcReferenceTypeConverter<SdcProcessInstanceGeneric__Ref>))]
+    [JsonConverter(typeof(BelleZa.SdcSchema.lanrefen.SdcReferenceJsonConverter))]
     public readonly struct SdcProcessInstanceGeneric__Ref : BelleZa.SdcSchema.lanrefen.generated.ISdc__Ref
     {
         public const string Knuckle="PROCESSINSTANCEGENERIC";
@@ -505,8 +505,8 @@ namespace BelleZa.SdcSchema.lanrefen.wf.v1_0_0
         public static SdcProcessInstanceGeneric__Ref Empty = new SdcProcessInstanceGeneric__Ref(System.Guid.Empty);
     }
 
-    [TypeConverter(typeof(BelleZa.SdcSchema.lanrefen.generated.SdcReferenceTypeConverter<SdcProcessInstance__Ref>))]
-    [JsonConverter(typeof(BelleZa.SdcSchema.lanrefen.generated.SdcReferenceJsonConverter))]
+    [TypeConverter(typeof(BelleZa.SdcSchema.lanrefen.SdcReferenceTypeConverter<SdcProcessInstance__Ref>))]
+    [JsonConverter(typeof(BelleZa.SdcSchema.lanrefen.SdcReferenceJsonConverter))]
     public readonly struct SdcProcessInstance__Ref : BelleZa.SdcSchema.lanrefen.generated.ISdc__Ref
     {
         public const string Knuckle="PROCESSINSTANCE";

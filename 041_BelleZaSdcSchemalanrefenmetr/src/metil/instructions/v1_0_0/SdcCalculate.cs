@@ -19,6 +19,7 @@ using Guid = System.Guid;
 
 namespace BelleZa.SdcSchema.lanrefen.metr.metil.instructions.v1_0_0
 {
+#if false // another copy of this interface: v1_0_0.cs is built
 	/// <summary>
 	/// A calculation step in a routine: a script run over input transforms to produce one output
 	/// transform.
@@ -35,6 +36,7 @@ namespace BelleZa.SdcSchema.lanrefen.metr.metil.instructions.v1_0_0
 		Dictionary<string, string> AdditionalParameters { get; set; }
 		int? EstimatedExecutionTimeMilliseconds { get; set; }
 	}
+#endif
 
 	// Class to instantiate ISdcCalculate
 	[JsonObject]

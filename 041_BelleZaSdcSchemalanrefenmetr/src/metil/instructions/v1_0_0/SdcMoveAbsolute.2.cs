@@ -7,6 +7,7 @@ using System.Linq;
 
 namespace BelleZa.SdcSchema.lanrefen.metr.metil.instructions.v1_0_0
 {
+#if false // another, shorter version of the class (no ToolEndIndex, no Clone): SdcMoveAbsolute.cs is built
     /// <summary>
     ///     Moves linearly to a position in limited soft space, in absolute coordinates, until the move is completed.
     ///     Errors out if anything is in the way.
@@ -79,6 +80,7 @@ namespace BelleZa.SdcSchema.lanrefen.metr.metil.instructions.v1_0_0
         /// </summary
         [JsonIgnore] public string SdcJsonType => SdcStaticJsonType;
     }
+#endif
 
     /// <summary>
     ///     Represents a reference (i.e. URI) to a blueprint of type SdcMoveAbsolute.

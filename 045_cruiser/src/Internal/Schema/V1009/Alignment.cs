@@ -1,4 +1,3 @@
-using AutoMapper;
 using Internal.Schema.V1009;
 using Newtonsoft.Json;
 

@@ -1,4 +1,5 @@
 using System.ComponentModel;
+using cruiser.generated;
 using Internal.Schema.V1009.MetIL;
 
 #nullable enable

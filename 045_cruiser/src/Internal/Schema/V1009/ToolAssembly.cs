@@ -1,5 +1,4 @@
 using System.Linq;
-using AutoMapper;
 using Internal.Schema.V1009;
 using Internal.Schema.V1009.Exceptions;
 using Newtonsoft.Json;

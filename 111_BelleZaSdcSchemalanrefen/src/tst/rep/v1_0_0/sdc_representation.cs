@@ -6,7 +6,6 @@ using System.Collections.Generic;
 using System.Linq;
 using BelleZa.SdcSchema.lanrefen.prd.v1_0_0;
 using System.Net.Http.Headers;
-using static BelleZa.SdcSchema.lanrefen.generated.Codec;
 namespace BelleZa.SdcSchema.lanrefen.tst.rep.v1_0_0
 {
     /// <summary>

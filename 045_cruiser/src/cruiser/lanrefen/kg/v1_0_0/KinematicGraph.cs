@@ -1,4 +1,5 @@
 using cruiser.generated;
+using SdcEnum_Gender__SdcMountNode = BelleZa.SdcSchema.lanrefen.kg.v1_0_0.SdcEnum_Gender__SdcMountNode;
 using System.Collections.Generic;
 
 namespace cruiser.lanrefen.kg.v1_0_0 {

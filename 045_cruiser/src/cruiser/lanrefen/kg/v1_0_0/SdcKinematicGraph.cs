@@ -1,4 +1,6 @@
 using cruiser.generated;
+using SdcEnum_Gender__SdcConnectorNode = BelleZa.SdcSchema.lanrefen.kg.v1_0_0.SdcEnum_Gender__SdcConnectorNode;
+using SdcEnum_BacklashCompensation__SdcFeedPositioner = BelleZa.SdcSchema.lanrefen.kg.v1_0_0.SdcEnum_BacklashCompensation__SdcFeedPositioner;
 using System;
 using System.Collections.Generic;
 using System.Linq;

@@ -1,4 +1,5 @@
 using cruiser.lanrefen.vm.v1_0_0;
+using SdcEnum_KindOfMachine__SdcMachine = BelleZa.SdcSchema.lanrefen.vm.v1_0_0.SdcEnum_KindOfMachine__SdcMachine;
 using Newtonsoft.Json;
 
 namespace cruiser.lanrefen.vm.v1_0_0

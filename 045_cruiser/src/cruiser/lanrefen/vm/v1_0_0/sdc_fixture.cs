@@ -1,6 +1,8 @@
 // N.B. This code is auto-generated; do not hand edit
 #pragma warning disable 0105
 using cruiser.generated;
+using SdcEnum_HoldType__SdcFixture = BelleZa.SdcSchema.lanrefen.vm.v1_0_0.SdcEnum_HoldType__SdcFixture;
+using SdcEnum_FixtureCheckType__SdcFixture = BelleZa.SdcSchema.lanrefen.vm.v1_0_0.SdcEnum_FixtureCheckType__SdcFixture;
 using cruiser.lanrefen.mg.v1_0_0;
 using cruiser.lanrefen.mt.v1_0_0;
 using cruiser.lanrefen.prd.v1_0_0;

@@ -1,0 +1,8 @@
+// Interfaces of the schema that its classes implement or that its members are typed with, but
+// that the generated files do not hold.
+using BelleZa.SdcSchema.lanrefen.generated;
+
+namespace BelleZa.SdcSchema.lanrefen.ds.v1_0_0
+{
+    public interface ISdcEnum : ISdcSerializable, System.ICloneable { }
+}

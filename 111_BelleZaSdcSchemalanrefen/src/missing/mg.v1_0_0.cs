@@ -1,0 +1,10 @@
+// Interfaces of the schema that its classes implement or that its members are typed with, but
+// that the generated files do not hold.
+using BelleZa.SdcSchema.lanrefen.generated;
+
+namespace BelleZa.SdcSchema.lanrefen.mg.v1_0_0
+{
+    public interface ISdcGeometry : ISdcSerializable, System.ICloneable { }
+    public interface ISdcCurve : ISdcGeometry { }
+    public interface ISdcSurface : ISdcGeometry { }
+}

@@ -1,0 +1,11 @@
+// Interfaces of the schema that its classes implement or that its members are typed with, but
+// that the generated files do not hold.
+using BelleZa.SdcSchema.lanrefen.generated;
+
+namespace BelleZa.SdcSchema.lanrefen.parm.v1_0_0
+{
+    public interface ISdcSampleSpec : ISdcSerializable, System.ICloneable { }
+    public interface ISdcApplicator : ISdcSerializable, System.ICloneable { }
+    public interface ISdcAdamsApplicator : ISdcApplicator { }
+    public interface ISdcNastranApplicator : ISdcApplicator { }
+}

@@ -1,0 +1,88 @@
+using System.Collections.Generic;
+using System.IO;
+using System.Linq;
+using BelleZa.SdcSchema.lanrefen;
+using BelleZa.SdcSchema.lanrefen.metr.analysis.v1_0_0;
+using BelleZa.SdcSchema.lanrefen.metr.characteristic.v1_0_0;
+using BelleZa.SdcSchema.lanrefen.metr.metil.instructions.v1_0_0;
+using BelleZa.SdcSchema.lanrefen.metr.metil.v1_0_0;
+using BelleZa.SdcSchema.lanrefen.mt.v1_0_0;
+using BelleZa.SdcSchema.lanrefen.v1_0_0;
+using BelleZa.SdcSchema.lanrefen.vm.v1_0_0;
+using Oreo.Schema.V1012.Extensions.MetIL;
+using Xunit;
+
+namespace BelleZa.SdcSchema.lanrefen.metr.Tests
+{
+    public class SchemaJsonTests
+    {
+        [Fact]
+        public void RoutineIsWrittenAndReadBack()
+        {
+            var routine = new SdcMetILRoutineEx {
+                MetILRoutineRef = new SdcMetILRoutine__Ref("11111111-1111-1111-1111-111111111111"),
+                Name = "Bore check",
+                MachineAssembly = new SdcMachineAssembly__Ref("22222222-2222-2222-2222-222222222222"),
+                CreationTime = new SdcDateTime { TimestampMs = 1700000000000 },
+            };
+            routine.Instructions.Add(new SdcMoveAbsolute { ToolEndIndex = 2, Destination = new SdcSparseVector3 { X = 1.5, Z = -3 } });
+            routine.RuntimeEstimates.Probes.Add(new RuntimeProbeData {
+                Name = "T1A0B0", ToolAssemblyRef = new SdcToolAssembly__Ref("44444444-4444-4444-4444-444444444444") });
+
+            string json = JsonConvert.SerializeObject(routine);
+            Assert.Contains("\"$type\":\"lanrefen.metr.metil.instructions:MoveAbsolute-1.0.0\"", json);
+            Assert.Contains("\"machineAssembly\":\"MACHINEASSEMBLY:22222222-2222-2222-2222-222222222222\"", json);
+
+            var read = JsonConvert.DeserializeObject<SdcMetILRoutineEx>(json);
+            Assert.Equal("METILROUTINE:11111111-1111-1111-1111-111111111111", read.MetILRoutineRef.AsString);
+            Assert.Equal(routine.MachineAssembly, read.MachineAssembly);
+            Assert.Equal(1700000000000d, ((SdcDateTime)read.CreationTime).TimestampMs);
+            var move = Assert.IsType<SdcMoveAbsolute>(Assert.Single(read.Instructions));
+            Assert.Equal(2u, move.ToolEndIndex);
+            Assert.Equal(-3, move.Destination.Z);
+            Assert.Equal("TOOLASSEMBLY:44444444-4444-4444-4444-444444444444",
+                         Assert.Single(read.RuntimeEstimates.Probes).ToolAssemblyRef.AsString);
+        }
+
+        [Fact]
+        public void AnalysisDocumentIsReadAndWrittenBack()
+        {
+            var document = JsonConvert.DeserializeObject<SdcAnalysisDocument>(File.ReadAllText(Path.Combine("Data", "analysis.json")));
+            var again = JsonConvert.DeserializeObject<SdcAnalysisDocument>(JsonConvert.SerializeObject(document));
+
+            Assert.Equal(SdcEnum_StandardType__SdcAnalysisDocument.ASME_Y_14_5_2018, again.StandardType);
+            Assert.Equal("METILROUTINE:11111111-1111-1111-1111-111111111111", again.MetILRoutine.AsString);
+            Assert.Equal("ANALYSISDOCUMENT:55555555-5555-5555-5555-555555555555", again.AnalysisDocumentRef.AsString);
+            var datum = Assert.IsType<SdcASMEDatum>(Assert.Single(again.Datums));
+            Assert.Equal(new ulong[] { 7 }, datum.FeatureIds);
+            var tolerance = Assert.IsType<SdcPlusMinusDistanceTolerance>(Assert.Single(again.PlusMinusDistanceTolerances));
+            Assert.Equal((40.0, 0.05, -0.05), (tolerance.Nominal, tolerance.UpperLimit, tolerance.LowerLimit));
+            Assert.True(tolerance.IsKeyCharacteristic);
+            Assert.Equal("P-100", again.AdditionalData["part"]);
+        }
+
+        [Fact]
+        public void ProbeAndMachineListsAreWrittenAndReadBack()
+        {
+            var probes = new List<KeyValuePair<string, string>> { new("T1A0B0", "TOOLASSEMBLY:4"), new("T2A90B0", "TOOLASSEMBLY:5") };
+            var machines = new Dictionary<string, string> { ["CMM-1"] = "MACHINEASSEMBLY:2" };
+
+            var probesRead = JsonConvert.DeserializeObject<List<KeyValuePair<string, string>>>(JsonConvert.SerializeObject(probes));
+            var machinesRead = JsonConvert.DeserializeObject<Dictionary<string, string>>(JsonConvert.SerializeObject(machines));
+
+            Assert.Equal(probes, probesRead);
+            Assert.Equal(machines, machinesRead);
+        }
+
+        [Theory]
+        [InlineData("null", typeof(InvalidDataException))]
+        [InlineData("{\"name\":\"x\"", typeof(Newtonsoft.Json.JsonReaderException))]
+        [InlineData("{\"$type\":\"lanrefen.metr.metil:MetILRoutine-9.0.0\",\"name\":\"x\"}", typeof(JsonNewerThanCodeException))]
+        [InlineData("{\"$type\":\"lanrefen.metr.metil:MetILRoutine\"}", typeof(Newtonsoft.Json.JsonSerializationException))]
+        public void MalformedJsonIsRefused(string json, System.Type expected)
+        {
+            var thrown = Record.Exception(() => JsonConvert.DeserializeObject<SdcMetILRoutine>(json));
+            Assert.IsType(expected, thrown);
+        }
+    }
+}
