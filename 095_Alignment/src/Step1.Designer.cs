@@ -499,7 +499,7 @@ namespace Alignment
             string WindowClass = "CytaVikIncPC-DMISWndClass";
             int PCD_Win;
             string argnull = null;
-            PCD_Win = FindWindow(ref WindowClass, ref argnull);
+            PCD_Win = FindWindow(WindowClass, argnull);
 
             if (PCD_Win == 0)
             {
@@ -573,7 +573,7 @@ namespace Alignment
         public short numPPLines = 0;
 
         [DllImport("user32", EntryPoint = "FindWindowA", CharSet = CharSet.Ansi, ExactSpelling = true, SetLastError = true)]
-        private static extern int FindWindow([MarshalAs(UnmanagedType.VBByRefStr)] ref string lpClassName, [MarshalAs(UnmanagedType.VBByRefStr)] ref string lpWindowName);
+        private static extern int FindWindow([MarshalAs(UnmanagedType.LPStr)] string lpClassName, [MarshalAs(UnmanagedType.LPStr)] string lpWindowName);
 
         public delegate void AddObjectHandlerType(PCDLRN.Command NewCmd);
 

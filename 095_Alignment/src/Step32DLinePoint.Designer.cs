@@ -1,6 +1,7 @@
 using Microsoft.VisualBasic;
 using Microsoft.VisualBasic.CompilerServices;
 using PCDLRN;
+using Application = System.Windows.Forms.Application;
 using System;
 using System.ComponentModel;
 using System.Diagnostics;

@@ -648,7 +648,7 @@ namespace Alignment
 		private void NextButn_Click(object eventSender, EventArgs eventArgs)
 		{
 			Hide();
-			My.MyProject.Forms.Step5.Show();
+			My.MyProject.Forms.Finish.Show();
 		}
 
 		private void PrevButn_Click(object eventSender, EventArgs eventArgs)

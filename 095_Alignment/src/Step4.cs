@@ -523,7 +523,7 @@ namespace Alignment
 			if (Cursor.Current.Equals(Cursors.Default))
 				Cursor.Current = Cursors.WaitCursor;
 			Hide();
-			My.MyProject.Forms.Step5.Show();
+			My.MyProject.Forms.Finish.Show();
 		}
 
 		private void AddPoint(string ID)

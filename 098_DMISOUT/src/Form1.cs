@@ -122,7 +122,7 @@ namespace DMIS_OUT
 			int count;
 			object args = null;
 			
-			hWnd = FindWindow(ref className, ref windowName);
+			hWnd = FindWindow(className, windowName);
 			if (hWnd == 0)
 			{
 				Interaction.MsgBox(My.Resources.Resources.str103, MsgBoxStyle.OkOnly, My.Resources.Resources.str102);
@@ -590,8 +590,8 @@ namespace DMIS_OUT
 		}
 		
 		[DllImport("user32", EntryPoint = "FindWindowA", ExactSpelling = true, CharSet=CharSet.Ansi, SetLastError = true)]
-		private static extern int FindWindow([MarshalAs(UnmanagedType.VBByRefStr)] ref string lpClassName,
-			[MarshalAs(UnmanagedType.VBByRefStr)] ref string lpWindowName);
+		private static extern int FindWindow([MarshalAs(UnmanagedType.LPStr)] string lpClassName,
+			[MarshalAs(UnmanagedType.LPStr)] string lpWindowName);
 		
 		[DllImport("kernel32", EntryPoint = "GetPrivateProfileStringA", ExactSpelling = true, CharSet=CharSet.Ansi, SetLastError = true)]
 		private static extern int GetPrivateProfileString([MarshalAs(UnmanagedType.VBByRefStr)] ref string lpAppName,
