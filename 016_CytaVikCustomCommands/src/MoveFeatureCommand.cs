@@ -929,7 +929,15 @@ namespace CytaVik.CustomCommands
             if (MotionMethod.Selected == StringsTable.MoveTo && i_Mgr is IMoveMachine)
             {
                 double f = CommandManager.PartProgramManager.CurrentSettings.MoveSpeed;
-                (i_Mgr as IMoveMachine).MoveMachine(MovePosition, f);
+                Point3 target = MovePosition;
+                // A typed position (no reference) is held as the dialog shows it; the machine moves
+                // in X, Y, Z, so a polar one is converted first.
+                if (ReferenceCommandGuid == Guid.Empty && !IsCartesianSelected())
+                {
+                    target = new Point3();
+                    MoveFeatureCommandDialog.PolarToCartesian(MovePosition, target);
+                }
+                (i_Mgr as IMoveMachine).MoveMachine(target, f);
             }
             else if (MotionMethod.Selected == StringsTable.PointTo && i_Mgr as IExecuteCustomCommand != null)
             {

@@ -372,10 +372,10 @@ namespace CytaVik.CustomCommands
 
                 this.Theo = ( i_command.Theo.Selected == StringsTable.Theo );
 
-                // The stored method is upper-cased before the comparison, so it matches regardless
-                // of letter case when PointTo is upper case.
+                // Both sides are upper-cased before the comparison, so it matches regardless of
+                // letter case.
                 if ( ( ( i_command.MotionMethod != null ) && 
-                        ( ( i_command.MotionMethod.Selected.ToUpper (  ) == StringsTable.PointTo ) ) ) )
+                        ( ( i_command.MotionMethod.Selected.ToUpper (  ) == StringsTable.PointTo.ToUpper (  ) ) ) ) )
                 {
                     this.radioButtonPointTo.Checked = true;
                     // Filter and point-to controls appear only when the reference is a dimension,

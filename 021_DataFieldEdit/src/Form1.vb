@@ -20,7 +20,7 @@ Friend Class Form1
     ''' Passing vbNullString as the title matches any window of the class. The result is 0 when none
     ''' exists.
     ''' </summary>
-    Private Declare Function FindWindow Lib "user32" Alias "FindWindowA" (ByVal lpClassName As String, ByVal lpWindowName As String) As Integer
+    Private Declare Function FindWindow Lib "user32" Alias "FindWindowA" (ByVal lpClassName As String, <System.Runtime.InteropServices.MarshalAs(System.Runtime.InteropServices.UnmanagedType.LPStr)> ByVal lpWindowName As String) As Integer
 
 
     Private Function EstablishConnection() As Boolean

@@ -8,7 +8,7 @@ Module Module1
 
     Public Declare Function OpenIcon Lib "user32" (ByVal hwnd As Integer) As Integer
     Public Declare Function FindWindow Lib "user32" Alias "FindWindowA" _
-  (ByVal lpClassName As String, ByVal lpWindowName As String) _
+  (ByVal lpClassName As String, <System.Runtime.InteropServices.MarshalAs(System.Runtime.InteropServices.UnmanagedType.LPStr)> ByVal lpWindowName As String) _
   As Integer
     Public Declare Function GetWindow Lib "user32" _
   (ByVal hwnd As Integer, ByVal wCmd As Integer) As Integer

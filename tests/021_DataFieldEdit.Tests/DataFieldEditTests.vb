@@ -1,0 +1,81 @@
+Imports System.IO
+Imports System.Linq
+Imports System.Reflection
+Imports System.Windows.Forms
+Imports Xunit
+
+''' <summary>
+''' Runs Form1 of DataFieldEdit.exe in this process against the PCDLRN stand-in: the host's window is on the
+''' desktop (USER32_WINDOWS) and a part program file is open in it.
+''' </summary>
+Public Class DataFieldEditTests
+
+    Private Const Program As String =
+        "PCDLRN STAND-IN PART PROGRAM" & vbLf &
+        "COMMAND AUTO_CIRCLE" & vbLf & "ID 0 CIR1" & vbLf & "THEO_X 0 10" & vbLf & "THEO_DIAM 0 10" & vbLf & "END" & vbLf &
+        "COMMAND AUTO_CIRCLE" & vbLf & "ID 0 CIR2" & vbLf & "THEO_X 0 30" & vbLf & "THEO_DIAM 0 12" & vbLf & "END" & vbLf &
+        "COMMAND AUTO_PLANE" & vbLf & "ID 0 PLN1" & vbLf & "THEO_K 0 1" & vbLf & "END" & vbLf
+
+    Private Shared Function OpenPart() As PCDLRN.PartProgram
+        Environment.SetEnvironmentVariable("USER32_WINDOWS", "CytaVikIncPC-DMISWndClass")
+        Dim file As String = Path.Combine(Path.GetTempPath(), "DataFieldEdit" & Guid.NewGuid().ToString("N") & ".prg")
+        System.IO.File.WriteAllText(file, Program)
+        Return New PCDLRN.Application().PartPrograms.Open(file, "")
+    End Function
+
+    Private Shared Function ShowForm() As Form
+        Dim f As Form = CType(Activator.CreateInstance(Assembly.Load("DataFieldEdit").GetType("DataFieldEdit.Form1")), Form)
+        f.Show()
+        Return f
+    End Function
+
+    Private Shared Function Find(Of T As Control)(ByVal f As Form, ByVal name As String) As T
+        Return CType(f.Controls.Find(name, True)(0), T)
+    End Function
+
+    Private Shared Function Items(ByVal c As ComboBox) As String()
+        Return c.Items.Cast(Of Object)().Select(Function(i) i.ToString()).ToArray()
+    End Function
+
+    <Fact>
+    Public Sub FillsTheCombosFromTheActiveProgram()
+        OpenPart()
+        Using f As Form = ShowForm()
+            Dim types As ComboBox = Find(Of ComboBox)(f, "CommandTypesCombo")
+            Assert.Equal({"(All command types)", "Auto Circle", "Auto Plane"}, Items(types))
+
+            types.SelectedIndex = 2
+            Assert.Equal({"ID", "THEO_K"}, Items(Find(Of ComboBox)(f, "DataTypesCombo")))
+        End Using
+    End Sub
+
+    ' Commands without the data type are skipped; with "change from" only fields holding that text change.
+    <Theory>
+    <InlineData("Auto Circle", "THEO_DIAM", "10", "11,12,")>
+    <InlineData("(All command types)", "THEO_X", Nothing, "11,11,")>
+    Public Sub ChangesTheFieldOfTheChosenCommands(ByVal commandType As String, ByVal dataType As String, ByVal changeFrom As String, ByVal expected As String)
+        Dim part As PCDLRN.PartProgram = OpenPart()
+        Using f As Form = ShowForm()
+            Dim types As ComboBox = Find(Of ComboBox)(f, "CommandTypesCombo")
+            types.SelectedIndex = types.Items.IndexOf(commandType)
+            Dim data As ComboBox = Find(Of ComboBox)(f, "DataTypesCombo")
+            data.SelectedIndex = data.Items.IndexOf(dataType)
+            Find(Of TextBox)(f, "Text1").Text = "0"
+            Find(Of TextBox)(f, "ChangeToText").Text = "11"
+            Find(Of CheckBox)(f, "UseChangeFrom").Checked = changeFrom IsNot Nothing
+            Find(Of TextBox)(f, "ChangeFromEdit").Text = changeFrom
+            Find(Of Button)(f, "Command1").PerformClick()
+
+            Dim field As PCDLRN.ENUM_FIELD_TYPES = [Enum].Parse(GetType(PCDLRN.ENUM_FIELD_TYPES), dataType)
+            Dim result As String = String.Join(",", part.Commands.Cast(Of PCDLRN.Command)().Select(Function(c) c.GetText(field, 0)))
+            Assert.Equal(expected, result)
+            Dim log As ListBox = Find(Of ListBox)(f, "Output")
+            Assert.Equal("Done.", log.Items(log.Items.Count - 1))
+            Assert.StartsWith("Changed Auto Circle CIR1 with UID = (", log.Items(0).ToString())
+
+            part.Save()
+            Assert.Contains(dataType & " 0 11", System.IO.File.ReadAllText(part.FullName))
+        End Using
+    End Sub
+
+End Class
