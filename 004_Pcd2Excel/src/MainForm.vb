@@ -6,7 +6,7 @@ Friend Class MainForm
 	Private FullPartProgName As String
 	Private PartProgPath As String
 	''' <summary>
-	''' Full path of this program's settings file: the .P2X file next to the program, in uppercase.
+	''' Full path of this program's settings file: the .P2X file next to the program.
 	''' </summary>
 	Private Pcd2ExcelFullIniFile As String
 	''' <summary>
@@ -171,9 +171,9 @@ Friend Class MainForm
 		'Seleziona file pcd2excel associato
 		Position = InStrRev(Test3, ".PRG") - 1
 		' Both names must contain ".PRG", or Position becomes -1 and Left raises an error. The
-		' settings file sits next to the program with the extension changed, in uppercase, e.g.
-		' "C:\PARTS\ABC.P2X".
-		Pcd2ExcelFullIniFile = Microsoft.VisualBasic.Left(Test3, Position) & ".P2X"
+		' settings file sits next to the program with the extension changed, e.g.
+		' "C:\Parts\ABC.P2X".
+		Pcd2ExcelFullIniFile = Microsoft.VisualBasic.Left(FullName, Position) & ".P2X"
 		
 		Position = InStrRev(Test2, ".PRG") - 1
 		Pcd2ExcelIniFile = Microsoft.VisualBasic.Left(Test2, Position) & ".P2X"

@@ -4,7 +4,7 @@ Option Explicit On
 Imports Microsoft.VisualBasic.Compatibility
 Module Pcd2Excel
 
-    Declare Function FindWindow Lib "user32" Alias "FindWindowA" (ByVal lpClassName As String, ByVal lpWindowName As String) As Integer
+    Declare Function FindWindow Lib "user32" Alias "FindWindowA" (ByVal lpClassName As String, <System.Runtime.InteropServices.MarshalAs(System.Runtime.InteropServices.UnmanagedType.LPStr)> ByVal lpWindowName As String) As Integer
     Declare Function GetPrivateProfileString Lib "kernel32" Alias "GetPrivateProfileStringA" (ByVal lpAppName As String, ByVal lpKeyName As String, ByVal lpDefault As String, ByVal lpReturnedString As String, ByVal nSize As Integer, ByVal lpFileName As String) As Integer
     Declare Function GetPrivateProfileInt Lib "kernel32" Alias "GetPrivateProfileIntA" (ByVal lpAppName As String, ByVal lpKeyName As String, ByVal nDefault As Integer, ByVal lpFileName As String) As Integer
     Declare Function WritePrivateProfileString Lib "kernel32" Alias "WritePrivateProfileStringA" (ByVal AppName As String, ByVal KeyName As String, ByVal keydefault As String, ByVal filename As String) As Boolean
@@ -164,7 +164,7 @@ Module Pcd2Excel
         pstr = FullName
 
         pi = InStrRev(FullPartProgName, ".PRG") - 1
-        pstr2 = Left(FullPartProgName, pi) + ".P2X"
+        pstr2 = Left(FullName, pi) + ".P2X"
 
         pi = InStrRev(PartProgName, ".PRG") - 1
         szPartName = Left(PartProgName, pi) + ".P2X"
@@ -236,8 +236,9 @@ Module Pcd2Excel
         InitResString(DmisCmd)
         If Not bBatchExecution Then
             MyStartForm = New StartForm
-            MyStartForm.SetExportParam(FullPartProgName, PartProgName)
+            ' Shown first: its Load event sets the captions that SetExportParam completes.
             MyStartForm.Show()
+            MyStartForm.SetExportParam(FullPartProgName, PartProgName)
             StartRes = MyStartForm.Execute
             MyStartForm = Nothing
             ' 3 opens the option dialog and 1 quits. Any other result goes straight to the export.
@@ -261,10 +262,10 @@ Module Pcd2Excel
             End Select
         End If
         MyProgressForm = New ProgressForm
-        MyProgressForm.SetExportParam(FullPartProgName, PartProgName, DmisApp.Path, bBatchExecution)
         MyProgressForm.Show()
+        MyProgressForm.SetExportParam(FullPartProgName, PartProgName, DmisApp.Path, bBatchExecution)
 
-        ExportOrExecutionMode = GetExecMode(FullPartProgName, PartProgName, DmisApp.Path)
+        ExportOrExecutionMode = GetExecMode(DmisPart.FullName, DmisPart.Name, DmisApp.Path)
         ' Mode 0 exports every command in the program. Any other value exports only the commands
         ' that were executed.
         If ExportOrExecutionMode = 0 Then

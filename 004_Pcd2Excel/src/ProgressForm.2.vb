@@ -260,9 +260,9 @@ Partial Friend Class ProgressForm
         PartProgramNameText.Text = FullName
         '-> Find out if the .ini file is present
         ProgFileIndex = InStrRev(FullPartProgName, ".PRG") - 1
-        ' The settings file sits beside the program with .P2X in place of .PRG, built from the
-        ' upper-cased full name, e.g. "C:\PROGS\PART1.P2X".
-        Pcd2ExcelFullIniFile = Microsoft.VisualBasic.Left(FullPartProgName, ProgFileIndex) & ".P2X"
+        ' The settings file sits beside the program with .P2X in place of .PRG, in the case
+        ' of the full name, e.g. "C:\Progs\Part1.P2X".
+        Pcd2ExcelFullIniFile = Microsoft.VisualBasic.Left(FullName, ProgFileIndex) & ".P2X"
         ProgFileIndex = InStrRev(PartProgName, ".PRG") - 1
         Pcd2ExcelIniFile = Microsoft.VisualBasic.Left(PartProgName, ProgFileIndex) & ".P2X"
         ' Dir returns only the file name, or an empty string when nothing matches, so the check is

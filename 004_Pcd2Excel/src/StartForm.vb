@@ -34,10 +34,10 @@ Partial Friend Class StartForm
         PartProgramNameText.Text = FullName
 
         ' The settings file sits beside the program. For example, "C:\Parts\Abc.prg" gives
-        ' "C:\PARTS\ABC.P2X" and FileName "ABC.P2X". A path without ".PRG" makes j -1, and Left
+        ' "C:\Parts\Abc.P2X" and FileName "ABC.P2X". A path without ".PRG" makes j -1, and Left
         ' then throws.
         j = Microsoft.VisualBasic.InStrRev(UpperFullName, ".PRG") - 1
-        FileExcel = Microsoft.VisualBasic.Left(UpperFullName, j) & ".P2X"
+        FileExcel = Microsoft.VisualBasic.Left(FullName, j) & ".P2X"
 
         j = Microsoft.VisualBasic.InStrRev(Prg, ".PRG") - 1
         FileName = Microsoft.VisualBasic.Left(Prg, j) & ".P2X"

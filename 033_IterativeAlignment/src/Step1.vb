@@ -12,7 +12,7 @@ Friend Class Step1
     'UPGRADE_WARNING: WithEvents has a new behavior. Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="CA5CB7B4-01EA-479B-BD83-F1C1D410CCD1"'
     Public WithEvents AppEvents As PCDLRN.ApplicationObjectEvents
 
-    Private Declare Function FindWindow Lib "user32" Alias "FindWindowA" (ByVal lpClassName As String, ByVal lpWindowName As String) As Integer
+    Private Declare Function FindWindow Lib "user32" Alias "FindWindowA" (<System.Runtime.InteropServices.MarshalAs(System.Runtime.InteropServices.UnmanagedType.LPStr)> ByVal lpClassName As String, <System.Runtime.InteropServices.MarshalAs(System.Runtime.InteropServices.UnmanagedType.LPStr)> ByVal lpWindowName As String) As Integer
 	
 	''' <summary>
 	''' This runs on every activation, so the active part program and its commands are read again

@@ -151,7 +151,7 @@ Friend Class Step43D
         If NewCmd.IsFeature() = True Then
             Add3DItem((NewCmd.ID()))
         Else
-            MsgBox("LoadResString(150)", , My.Resources.Resources.str102)
+            MsgBox(My.Resources.Resources.str150, , My.Resources.Resources.str102)
         End If
     End Sub
 	
@@ -188,4 +188,19 @@ Friend Class Step43D
             End If
         End If
     End Sub
+
+    Private m_OnAddObject As PCDLRN.ApplicationObjectEvents_OnAddObjectEventHandler
+
+    ''' <summary>
+    ''' While this step shows, each command the host adds reaches AppEvents_OnAddObject.
+    ''' </summary>
+    Private Sub Step43D_VisibleChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+        If m_OnAddObject Is Nothing Then m_OnAddObject = AddressOf AppEvents_OnAddObject
+        If Me.Visible Then
+            AddHandler Step1.AppEvents.OnAddObject, m_OnAddObject
+        Else
+            RemoveHandler Step1.AppEvents.OnAddObject, m_OnAddObject
+        End If
+    End Sub
+
 End Class

@@ -166,4 +166,18 @@ Partial Friend Class Step53D
 
     Public Delegate Sub AddObjectHandlerType(ByVal NewCmd As PCDLRN.Command)
 
+    Private m_OnAddObject As PCDLRN.ApplicationObjectEvents_OnAddObjectEventHandler
+
+    ''' <summary>
+    ''' While this step shows, each command the host adds reaches AppEvents_OnAddObject.
+    ''' </summary>
+    Private Sub Step53D_VisibleChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+        If m_OnAddObject Is Nothing Then m_OnAddObject = AddressOf AppEvents_OnAddObject
+        If Me.Visible Then
+            AddHandler Step1.AppEvents.OnAddObject, m_OnAddObject
+        Else
+            RemoveHandler Step1.AppEvents.OnAddObject, m_OnAddObject
+        End If
+    End Sub
+
 End Class

@@ -19,5 +19,6 @@ namespace BlueFire.Core.Data
         Edge = 4,
         Line = 5,
         Shaded = 6,
+        None = 7,
     }
 }

@@ -9,7 +9,7 @@ Friend Class Step1
     Dim Part As PCDLRN.PartProgram
     Dim ProbeList As PCDLRN.Probes
     Dim bNameOK As Boolean
-    Private Declare Function FindWindow Lib "user32" Alias "FindWindowA" (ByVal lpClassName As String, ByVal lpWindowName As String) As Integer
+    Private Declare Function FindWindow Lib "user32" Alias "FindWindowA" (<System.Runtime.InteropServices.MarshalAs(System.Runtime.InteropServices.UnmanagedType.LPStr)> ByVal lpClassName As String, <System.Runtime.InteropServices.MarshalAs(System.Runtime.InteropServices.UnmanagedType.LPStr)> ByVal lpWindowName As String) As Integer
 
     ''' <summary>
     ''' End stops the whole process at once, skipping the later wizard steps.

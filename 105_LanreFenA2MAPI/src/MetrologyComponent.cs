@@ -29,6 +29,7 @@ using LanreFen.HW.Common;
 using LanreFen.HW.MetrologyServer;
 using LanreFen.HW.TrackerServer;
 using Point = LanreFen.BlueFire.Core.Math.Point;
+using NormalVector = LanreFen.BlueFire.Core.Math.NormalVector;
 using LanreFen.BlueFire.Core;
 using System;
 using System.Collections.Generic;

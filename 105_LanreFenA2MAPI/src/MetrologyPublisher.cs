@@ -5,8 +5,8 @@ using System;
 namespace LanreFen.A2M.API
   {
   /// <summary>
-  /// Wraps another publisher and stamps every outgoing event as sent by IntegratorMet; all other
-  /// members pass straight through.
+  /// Wraps another publisher and stamps every outgoing event as sent by ExternalMetrology (the
+  /// component's own sender, which it skips on receipt); all other members pass straight through.
   /// </summary>
   public class MetrologyPublisher : IPublisher
     {
@@ -24,7 +24,7 @@ namespace LanreFen.A2M.API
     public void Publish( Event data )
       {
       // This overwrites any sender the caller set on the event.
-      data.Sender = SenderComponent.IntegratorMet;
+      data.Sender = SenderComponent.ExternalMetrology;
       _publisher.Publish( data );
       }
 

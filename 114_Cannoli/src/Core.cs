@@ -1,4 +1,4 @@
-using Cannoli.Threading.Dispatcher;
+using Cannoli.v5_0.Helpers;
 
 namespace Cannoli
 {

@@ -18,7 +18,7 @@ namespace Cannoli
     {
         #region Properties
 
-        public abstract global::Microsoft.Practices.ServiceLocation.IServiceLocator Container { get; }
+        public abstract global::CommonServiceLocator.IServiceLocator Container { get; }
 
         public static IoC Current { get; set; }
 

@@ -298,7 +298,7 @@ Partial Public Class Calibrator
             ' the output can contain unclosed elements. The error is counted and logged together
             ' with the MMID.
             FatalErrors += 1
-            Call Logfile("", vbCrLf & LangString.Item(119) & ": " & Microsoft.VisualBasic.Trim(ME_Data_.MMID) & vbCrLf & LangString.Item(120) & vbCrLf & ex.Message & vbCrLf & ex.StackTrace & vbCrLf)
+            Call Logfile("", vbCrLf & LangString(119) & ": " & Microsoft.VisualBasic.Trim(ME_Data_.MMID) & vbCrLf & LangString(120) & vbCrLf & ex.Message & vbCrLf & ex.StackTrace & vbCrLf)
         End Try
     End Sub
 

@@ -58,13 +58,13 @@ Partial Public Class Calibrator
             ' Starting at -1 means the x test always passes, so an all-zero vector still yields an
             ' axis ("-x", since 0 is not > 0).
             Dim V_Achse_Max As Double = -1
-            ' Line elements take their direction from V_X, all others from V_Z. The text is split
+            ' Line elements take their direction from VectorX2, all others from VectorZ2. The text is split
             ' on single spaces, and fewer than three parts make V_Achse(2) throw into the catch.
             If LCase(MeasureElements(Trim(SatzNr_PM(PM_Data_.MMID).RefMMNR)).Typ) = "line" Then
-                V_Achse = (MeasureElements(Trim(SatzNr_PM(PM_Data_.MMID).RefMMNR)).V_X).Split(CChar(" "))
+                V_Achse = (MeasureElements(Trim(SatzNr_PM(PM_Data_.MMID).RefMMNR)).VectorX2).Split(CChar(" "))
 
             Else
-                V_Achse = (MeasureElements(Trim(SatzNr_PM(PM_Data_.MMID).RefMMNR)).V_Z).Split(CChar(" "))
+                V_Achse = (MeasureElements(Trim(SatzNr_PM(PM_Data_.MMID).RefMMNR)).VectorZ2).Split(CChar(" "))
             End If
             ' Hauptachse suchen
             If Math.Abs(Val(V_Achse(0))) > V_Achse_Max Then

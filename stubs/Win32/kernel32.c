@@ -156,3 +156,39 @@ int WritePrivateProfileStringA(const char *section, const char *key, const char 
     free(out);
     return 1;
 }
+
+/* The number stored under key in section (leading digits, as Windows reads them); def when the key is missing. */
+int GetPrivateProfileIntA(const char *section, const char *key, int def, const char *file)
+{
+    char value[4096];
+    const char *missing = "\001";
+    GetPrivateProfileStringA(section, key, missing, value, sizeof value, file);
+    if (strcmp(value, missing) == 0) return def;
+    return (int)strtol(value, 0, 10);
+}
+
+#include <langinfo.h>
+#include <locale.h>
+
+/*
+ * Locale information of the user's locale (LANG, LC_ALL...): LOCALE_SDECIMAL (0x0E) and LOCALE_SLIST (0x0C), the list
+ * separator, which is ';' where the decimal sign is ',' and ',' elsewhere, as Windows has them. Gives the characters
+ * written with the NUL, the size needed when cch is 0, and 0 when the buffer is too small or the kind is unknown.
+ */
+int GetLocaleInfoA(int locale, int lctype, char *data, int cch)
+{
+    const char *decimal = ".";
+    locale_t loc = newlocale(LC_NUMERIC_MASK, "", (locale_t)0);
+    if (loc != (locale_t)0) decimal = nl_langinfo_l(RADIXCHAR, loc);
+    char text[16];
+    if (lctype == 0x0E) snprintf(text, sizeof text, "%s", decimal);
+    else if (lctype == 0x0C) snprintf(text, sizeof text, "%s", strcmp(decimal, ",") == 0 ? ";" : ",");
+    else text[0] = 0;
+    if (loc != (locale_t)0) freelocale(loc);
+    int need = (int)strlen(text) + 1;
+    if (need == 1) return 0;
+    if (cch == 0) return need;
+    if (cch < need) return 0;
+    memcpy(data, text, need);
+    return need;
+}

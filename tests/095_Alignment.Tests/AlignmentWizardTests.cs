@@ -21,15 +21,17 @@ public class AlignmentWizardTests
         var psi = new ProcessStartInfo("mono", "\"" + Assembly.GetExecutingAssembly().Location + "\" drive")
         {
             UseShellExecute = false,
+            RedirectStandardError = true,
             WorkingDirectory = AppDomain.CurrentDomain.BaseDirectory,
         };
         psi.EnvironmentVariables["PCDLRN_PARTPROGRAM"] = prg;
         psi.EnvironmentVariables["USER32_WINDOWS"] = "CytaVikIncPC-DMISWndClass";
         using (Process p = Process.Start(psi))
         {
+            var errors = p.StandardError.ReadToEndAsync();
             bool ended = p.WaitForExit(60000);
             if (!ended) p.Kill();
-            Assert.True(ended && p.ExitCode == 0, "wizard did not end well (its errors are in the log above)");
+            Assert.True(ended && p.ExitCode == 0, "wizard did not end well: " + errors.Result);
         }
 
         // The host stand-in writes the changed part program back when the wizard's process ends.

@@ -8,5 +8,6 @@ namespace LanreFen.BlueFire.Core.Framework
         Continue,
         Abort,
         Cancel,
+        Stop,
     }
 }

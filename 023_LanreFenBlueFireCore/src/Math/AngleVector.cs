@@ -1,6 +1,5 @@
 using System;
 using LanreFen.BlueFire.Core.Math;
-using LanreFen.BlueFire.Core.Utilities;
 using Newtonsoft.Json;
 
 namespace LanreFen.BlueFire.Core.Math

@@ -23,6 +23,10 @@ namespace LanreFen.BlueFire.Core.Math
         /// </summary>
         public const double EqualityLimit = 1e-6;
         /// <summary>
+        /// Default tolerance of the vector parallel/perpendicular tests (as NormalVector's 1e-6).
+        /// </summary>
+        public const double Epsilon = EqualityLimit;
+        /// <summary>
         /// A new vector is built on every access, so callers may modify the result without
         /// affecting later reads.
         /// </summary>

@@ -1905,7 +1905,7 @@ namespace LanreFen.BlueFire.Core.Math
                 // With sin(Beta) near 0 the two Z turns collapse into one: Alpha is fixed to 0 and
                 // everything goes into Gamma, with the sign chosen by Beta being 0 or π.
                 zyz.Alpha = 0;
-                zyz.Gamma = zyz.Beta - BfMath.PiOver2 < 0.0 ?
+                zyz.Gamma = zyz.Beta - BfMath.Rad90 < 0.0 ?
                     BfMath.Atan2(-_data[4], _data[0]) :
                     BfMath.Atan2(_data[4], -_data[0]);
             }

@@ -128,7 +128,7 @@ namespace LanreFen.BlueFire.Core.Math
             // gives 0 and opposite direction gives pi/2.
             var angleBetweenPlus = System.Math.Atan2((thisNormal - vecNormal).Length, (thisNormal + vecNormal).Length);
             // Aligned therefore means parallel or antiparallel, within BfMath tolerance.
-            return BfMath.IsZero(angleBetweenPlus) || BfMath.Equals(angleBetweenPlus, BfMath.HalfPi);
+            return BfMath.IsZero(angleBetweenPlus) || BfMath.Equals(angleBetweenPlus, BfMath.Rad90);
         }
 
         /// <summary>Scales the vector by a factor</summary>

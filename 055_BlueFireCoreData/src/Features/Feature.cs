@@ -1,5 +1,5 @@
-using LanreFen.BlueFire.Core.Data.Interfaces;
-using LanreFen.BlueFire.Core.Data.Modelling;
+using BlueFire.Core.Data.Interfaces;
+using BlueFire.Core.Data.Modelling;
 using LanreFen.BlueFire.Core.Math;
 using BlueFire.Core.Data.Features.Behaviours;
 using BlueFire.Core.Data.Features.Constraints;

@@ -1,6 +1,6 @@
 using BlueFire.Core.Data.Cell;
 using LanreFen.BlueFire.Core.Data;
-using BlueFire.Core.Data.Workspace;
+using BlueFire.Core.Data.Workspaces;
 using LanreFen.BlueFire.Core.Math.Units;
 using System.Collections.Generic;
 using LanreFen.BlueFire.Core.Math;

@@ -2,9 +2,7 @@ using LanreFen.BlueFire.Core.Math;
 using LanreFen.BlueFire.Core.Data;
 using BlueFire.Core.Data.Primitives;
 using System.Collections.Generic;
-using LanreFen.BlueFire.Core.Graphics;
 using BlueFire.Core.Data.Cell;
-using LanreFen.BlueFire.Core.Interface;
 
 namespace BlueFire.Core.Data.Interfaces
 {

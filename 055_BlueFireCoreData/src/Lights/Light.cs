@@ -1,4 +1,4 @@
-using LanreFen.BlueFire.Core.Data.Interfaces;
+using BlueFire.Core.Data.Interfaces;
 using LanreFen.BlueFire.Core.Math;
 using System;
 

@@ -1,7 +1,6 @@
 using BlueFire.Core.Data.Measurements.Data;
 using LanreFen.BlueFire.Core.Data.Measurements;
 using LanreFen.BlueFire.Core.Math;
-using LanreFen.BlueFire.Core.Math.Geometry;
 using System;
 using System.Collections.Generic;
 using System.Threading;

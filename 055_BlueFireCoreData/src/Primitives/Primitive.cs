@@ -25,7 +25,7 @@ namespace BlueFire.Core.Data.Primitives
         /// <summary>
         /// If true then the normal will be rendered in addition to the primitive.
         /// </summary>
-        [ProtoMember(field: 3, DataFormat = DataFormat.Default)]
+        [ProtoMember(tag: 3, DataFormat = DataFormat.Default)]
         [DefaultValue(value: true)]
         public bool ShowNormal { get; set; } = true;
 

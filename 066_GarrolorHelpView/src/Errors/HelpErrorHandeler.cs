@@ -11,7 +11,7 @@ namespace Garrolor.Help.View.Errors
   /// <summary>
   /// Registered as a singleton, so all subscribers share one error source.
   /// </summary>
-  [Unity(Type = UnityType.Singleton)]
+  [Unity(Type = UnityType.Interface)]
   public interface IHelpErrorHandler
   {
     event HelpErrorHandler OnHelpError;

@@ -6,7 +6,7 @@ namespace Garrolor.Help.View.Interfaces
   /// <summary>
   /// Singleton, so every behavior that resolves it drives the same help view.
   /// </summary>
-  [Unity(Type = UnityType.Singleton)]
+  [Unity(Type = UnityType.Interface)]
   public interface IHelpView
   {
     void ShowMainPage();

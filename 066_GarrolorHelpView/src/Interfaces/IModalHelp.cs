@@ -11,7 +11,7 @@ namespace Garrolor.Help.View.Interfaces
   /// <summary>
   /// Singleton shared by all callers of ShowModalHelp.
   /// </summary>
-  [Unity(Type = UnityType.Singleton)]
+  [Unity(Type = UnityType.Interface)]
   public interface IModalHelp
   {
     void ShowModalHelp(HelpMessage helpMessage);

@@ -1,6 +1,5 @@
 using System;
 using BlueFire.Communication.Interfaces;
-using BlueFire.Core.Enums;
 using Newtonsoft.Json;
 
 namespace BlueFire.Communication.Messaging.Services

@@ -7,6 +7,7 @@ using pbr = global::Google.Protobuf.Reflection;
 using scg = global::System.Collections.Generic;
 namespace LanreFen.HW.RobotServer {
 
+#if OLD_JOINTDTO_SCHEMA // an older holder (protobuffers/schema/*.proto files not shipped); JointDtoReflection.cs is the one built
   /// <summary>Holder for reflection information generated from protobuffers/schema/JointDto.proto</summary>
   public static partial class JointDtoReflection {
 
@@ -52,6 +53,7 @@ namespace LanreFen.HW.RobotServer {
     #endregion
 
   }
+#endif
 
   public sealed partial class JointDTO : pb::IMessage<JointDTO>, pb::IBufferMessage {
     /// <summary>

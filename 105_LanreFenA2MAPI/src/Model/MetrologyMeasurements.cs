@@ -47,22 +47,22 @@ namespace LanreFen.A2M.API.Model
       OnMeasurementLines?.Invoke(this, e);
       }
 
-    internal void FireScanStart(EventArgs e)
+    internal void FireScanStart(EventArgs e = null)
       {
       // The EventArgs passed in is discarded; handlers of these four events always receive null
       // args.
       OnScanStarted?.Invoke(this, null);
       }
-    internal void FireScanFinish(EventArgs e)
+    internal void FireScanFinish(EventArgs e = null)
       {
       OnScanFinished?.Invoke(this, null);
       }
 
-    internal void FireProgramStart(EventArgs e)
+    internal void FireProgramStart(EventArgs e = null)
       {
       OnProgramStarted?.Invoke(this, null);
       }
-    internal void FireProgramFinish(EventArgs e)
+    internal void FireProgramFinish(EventArgs e = null)
       {
       OnProgramFinished?.Invoke(this, null);
       }

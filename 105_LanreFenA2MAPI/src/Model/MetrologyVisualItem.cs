@@ -1,5 +1,4 @@
 using System;
-using LanreFen.A2M.API.Exceptions;
 using LanreFen.A2M.API.Interfaces;
 using LanreFen.BlueFire.Core.Attributes;
 using BlueFire.Communication.Channel.Interfaces;

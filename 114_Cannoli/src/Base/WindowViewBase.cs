@@ -21,6 +21,10 @@ namespace Cannoli.Base
 		{
 		}
 
+		protected WindowViewBase(bool i_ForceViewModelCreation) : base(i_ForceViewModelCreation)
+		{
+		}
+
 		protected abstract Type GetViewModelType();
 
 		public override System.Type GetIViewModelType()

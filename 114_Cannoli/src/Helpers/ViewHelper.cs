@@ -6,7 +6,7 @@ using Cannoli.Interfaces;
 using Cannoli.Interfaces.Enums;
 using Cannoli.Threading.Dispatcher;
 using Cannoli.Threading.Mediator;
-using Microsoft.Practices.ServiceLocation;
+using CommonServiceLocator;
 
 namespace Cannoli.Helpers
 {
@@ -156,7 +156,7 @@ namespace Cannoli.Helpers
                 // An existing DataContext is kept and reused on every reload. Windows pass an
                 // empty shared name and get their own instance.
                 if (i_MvvmControl.DataContext == null)
-                { i_MvvmControl.DataContext = ViewModelFactory.ConstructViewModel(viewModelType, sharedInstanceViewModelName); }
+                { i_MvvmControl.DataContext = v4_0.Helpers.ViewModelFactory.ConstructViewModel(viewModelType, sharedInstanceViewModelName); }
 
                 // Load runs on every change to Loaded, including when the model is reused.
                 var viewStatusAwareViewModel = i_MvvmControl.DataContext as IViewStatusAware;
@@ -175,12 +175,12 @@ namespace Cannoli.Helpers
             ViewBase view = i_MvvmControl as ViewBase;
 
             if (view != null)
-                viewModelType = view.GetViewModelType();
+                viewModelType = view.GetIViewModelType();
 
             WindowViewBase window = i_MvvmControl as WindowViewBase;
 
             if (window != null)
-                viewModelType = window.GetViewModelType();
+                viewModelType = window.GetIViewModelType();
 
             return viewModelType;
         }

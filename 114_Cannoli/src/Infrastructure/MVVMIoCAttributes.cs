@@ -7,7 +7,7 @@ namespace Cannoli.Infrastructure
 	/// Class registration types.  Class will register itself by the type provided here.
 	/// </summary>
 	[Obsolete("Use Cannoli.Boostrap.UnityType instead", true)]
-	public enum WaiMvvmIocType
+	public enum SolletixMvvmIocType
 	{
 		/// <summary>
 		/// Obsolete with error set to true, so any reference to this enum breaks the build.
@@ -20,7 +20,7 @@ namespace Cannoli.Infrastructure
 	/// Class registration behavior, which properties to auto wire up on resolve. 
 	/// </summary>
 	[Obsolete("Use Cannoli.Boostrap.UnityBehavior instead", true)]
-	public enum WaiMvvmIocBehavior
+	public enum SolletixMvvmIocBehavior
 	{
 		/// <summary>
 		/// Behavior decides which properties are filled in when the class is resolved.
@@ -34,7 +34,7 @@ namespace Cannoli.Infrastructure
 	/// Class registration lifetime. 
 	/// </summary>
 	[Obsolete("Use Cannoli.Boostrap.UnityLifetime instead", true)]
-	public enum WaiMvvmIocLifetime
+	public enum SolletixMvvmIocLifetime
 	{
 		/// <summary>
 		/// Lifetime decides whether each resolve shares one instance or gets a new one.

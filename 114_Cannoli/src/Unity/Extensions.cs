@@ -21,7 +21,7 @@ namespace Cannoli.Unity
 				    lifetimeManager = new ContainerControlledLifetimeManager();
 				    break;
 
-			    case ctu.UnityLifetime.Instance:
+			    case ctu.UnityLifetime.Transient:
 				    lifetimeManager = new TransientLifetimeManager();
 				    break;
 		    }

@@ -24,7 +24,8 @@ namespace UserControls.BaseIf
         /// <typeparam name="T"></typeparam>
         /// <param name="i_ParamName"></param>
         /// <returns></returns>
-        public abstract T Get<T>([CallerMemberName] string i_ParamName = null);
+        public virtual T Get<T>([CallerMemberName] string i_ParamName = null)
+            => i_ParamName != null && Values_.TryGetValue(i_ParamName, out var value) && value is T typed ? typed : default(T);
         /// <summary>
         /// Set class memeber with naming protection
         /// </summary>
@@ -32,7 +33,16 @@ namespace UserControls.BaseIf
         /// <param name="i_Value"></param>
         /// <param name="i_PropName"></param>
         /// <returns></returns>
-        public abstract bool Set<T>(T i_Value, [CallerMemberName] string i_PropName = null);
+        public virtual bool Set<T>(T i_Value, [CallerMemberName] string i_PropName = null)
+        {
+            if (Values_.TryGetValue(i_PropName, out var current) && Equals(current, i_Value))
+                return false;
+            Values_[i_PropName] = i_Value;
+            NotifyPropertyChanged(i_PropName);
+            return true;
+        }
+
+        private readonly System.Collections.Generic.Dictionary<string, object> Values_ = new System.Collections.Generic.Dictionary<string, object>();
         #endregion
 
         /// <summary>
@@ -50,7 +60,7 @@ namespace UserControls.BaseIf
         /// </summary>
         protected ViewModelBase()
         {
-            // Both commands route to the abstract Load and UnLoad, so derived constructors run
+            // Both commands route to the overridable Load and UnLoad, so derived constructors run
             // after these exist and XAML can bind them immediately.
             RelayCommand_Load = new ViewModelRelayCommand(o => Load(o));
             RelayCommand_UnLoad = new ViewModelRelayCommand(o => UnLoad(o));
@@ -60,19 +70,19 @@ namespace UserControls.BaseIf
         /// Call to initial data
         /// </summary>
         /// <param name="obj"></param>
-        protected abstract void Load(object obj);
+        protected virtual void Load(object obj) { }
 
         /// <summary>
         /// Call to destruct data
         /// </summary>
         /// <param name="obj"></param>
-        protected abstract void UnLoad(object obj);
+        protected virtual void UnLoad(object obj) { }
 
         /// <summary>
         /// Send notification with calling member
         /// </summary>
         /// <param name="propertyName"></param>
-        protected void NotifyPropertyChanged(string propertyName)
+        protected void NotifyPropertyChanged([CallerMemberName] string propertyName = null)
         {
             // The event is read once via the null-conditional, so a subscriber removed
             // concurrently cannot cause a null call.

@@ -11,7 +11,7 @@ namespace UserControls.BaseView
         /// Returning null means view model types are not resolved here. Each control sets its
         /// DataContext in XAML.
         /// </summary>
-        public sealed override Type GetViewModelType() => null;
+        public sealed override Type GetIViewModelType() => null;
         protected ViewControlBase()
         {
             this.OnStateChanged += this.ViewControlBase_OnStateChanged;
@@ -27,10 +27,10 @@ namespace UserControls.BaseView
             {
                 switch (i_State)
                 {
-                    case States.Load:
+                    case var _ when i_State == States.Loaded:
                         vmcb.Load();
                         break;
-                    case States.UnLoad:
+                    case var _ when i_State == States.Unloaded:
                         vmcb.UnLoad();
                         break;
                 }
@@ -41,7 +41,7 @@ namespace UserControls.BaseView
         /// </summary>
         private void ViewControlBase_OnViewModelLoaded()
         {
-            this.ViewControlBase_OnStateChanged(States.Load);
+            this.ViewControlBase_OnStateChanged(States.Loaded);
         }
     }
 }

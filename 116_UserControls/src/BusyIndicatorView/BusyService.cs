@@ -1,4 +1,3 @@
-using Cannoli.v5_0.Constants;
 using System;
 using System.Windows;
 using System.Windows.Controls;

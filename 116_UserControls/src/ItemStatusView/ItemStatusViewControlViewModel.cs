@@ -55,7 +55,7 @@ namespace UserControls.ItemStatusView
         /// </summary>
         internal ItemStatusViewIf.ItemStatus GetItemStatus()
         {
-            return this.StatusViewModel.ViewModelItemViewControl.ViewModelCommand.GetExecute() as ItemStatusViewIf.ItemStatus;
+            return this.StatusViewModel.ViewModelItemViewControl.ViewModelCommand.GetExecute(null) as ItemStatusViewIf.ItemStatus;
         }
         /// <summary>
         /// The status goes to the item view command first and is then stored as the current status.

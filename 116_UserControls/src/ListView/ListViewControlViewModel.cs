@@ -9,6 +9,7 @@ using UserControls.CommandBar;
 using UserControls.DataIf;
 using UserControls.ListViewIf;
 using UserControls.Services;
+using Cannoli.Services.MessageBox.Types;
 
 namespace UserControls.ListView
 {

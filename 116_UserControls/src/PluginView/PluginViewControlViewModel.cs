@@ -1,4 +1,3 @@
-using Cannoli.v5_0.Interfaces.Services;
 using System;
 using System.Windows.Controls;
 using UserControls.BaseIf;

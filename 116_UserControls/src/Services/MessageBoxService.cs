@@ -15,7 +15,7 @@ namespace UserControls.Services
         public static DialogResults ShowYesNo(string Message, string Caption = null, Window Owner = null)
         {
             LoggingRequest.LogMessageBox($"MessageBoxService:ShowYesNo --- {Message}", MessageBoxImage.Question);
-            return new Cannoli.Services.MessageBox.MessageBoxService().ShowYesNo(Message, Caption, Owner ?? Application.Current.MainWindow);
+            return new Cannoli.Services.MessageBox.MessageBoxService().ShowYesNo(Message, Caption, i_Owner: Owner ?? Application.Current.MainWindow);
         }
 
         /// <summary>

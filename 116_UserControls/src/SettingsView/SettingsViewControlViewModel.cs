@@ -7,7 +7,6 @@ using UserControls.ItemView;
 using UserControls.ItemViewIf;
 using UserControls.PluginView;
 using UserControls.PluginViewIf;
-using UserControls.SettingView;
 using UserControls.SettingViewIf;
 using UserControls.TabView;
 

@@ -2,7 +2,7 @@ using UserControls.SignInIf;
 
 namespace UserControls.SignInView
 {
-    internal interface IUserManagement
+    public partial interface IUserManagement
     {
         /// <summary>
         /// Returns whether the current sign-in data is accepted.

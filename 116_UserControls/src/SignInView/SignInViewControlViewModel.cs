@@ -11,7 +11,7 @@ using UserControls.BaseView;
 
 namespace UserControls.SignInView
 {
-    public interface IUserManagement  {
+    public partial interface IUserManagement  {
         string UserName { get; }
         bool IsUserNameChanged();
     }

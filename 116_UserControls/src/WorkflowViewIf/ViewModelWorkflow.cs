@@ -110,7 +110,7 @@ namespace UserControls.WorkflowViewIf
                 {
                     Status.Color = new SolidColorBrush(Colors.DarkGoldenrod);
                 }
-                else if(ProgressState_ == ProgressState.NotStarted)
+                else if(ProgressState_ == ProgressState.Open)
                 {
                     Status.Color = new SolidColorBrush(Colors.Red);
                 }

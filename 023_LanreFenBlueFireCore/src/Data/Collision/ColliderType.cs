@@ -7,6 +7,7 @@ namespace LanreFen.BlueFire.Core.Data.Collision
     {
         Kinematic,
         Static,
-        Dynamic
+        Dynamic,
+        Box
     }
 }

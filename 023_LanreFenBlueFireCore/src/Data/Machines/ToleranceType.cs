@@ -11,6 +11,7 @@ namespace LanreFen.BlueFire.Core.Data.Machines
         Linear,
         Table,
         Slider,
-        Default
+        Default,
+        UserJoint
     }
 }

@@ -1,5 +1,4 @@
 using System;
-using LanreFen.BlueFire.Core.Serialization;
 
 namespace LanreFen.BlueFire.Core.Data.Measurements
 {

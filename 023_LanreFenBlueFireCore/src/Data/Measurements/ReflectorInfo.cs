@@ -1,6 +1,5 @@
 using LanreFen.BlueFire.Core.Math;
 using System;
-using LanreFen.BlueFire.Core.Serialization;
 
 namespace LanreFen.BlueFire.Core.Data.Measurements
 {
@@ -93,10 +92,10 @@ namespace LanreFen.BlueFire.Core.Data.Measurements
                 case ReflectorType.RFI:
                 case ReflectorType.Custom:
                 case ReflectorType.Cateye_75:
-                    return BfMath.PiOver4;
+                    return BfMath.Rad45;
                 case ReflectorType.SCE:
                 case ReflectorType.SCRT:
-                    return Math.BfMath.PiOver2;
+                    return Math.BfMath.Rad90;
                 default:
                     throw new ArgumentOutOfRangeException(nameof(reflectorType), reflectorType, null);
             }

@@ -19,6 +19,10 @@ namespace LanreFen.BlueFire.Core.Data.Motion
 
         SIEMENS_TURN_TABLE,
 
-        OTHER
+        OTHER,
+
+        Unknown,
+
+        Restricted
     }
 }

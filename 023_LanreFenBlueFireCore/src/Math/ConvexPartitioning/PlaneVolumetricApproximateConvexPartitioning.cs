@@ -4,7 +4,7 @@ using System.Linq;
 using System.Runtime.CompilerServices;
 using LanreFen.BlueFire.Core.Interfaces;
 using LanreFen.BlueFire.Core.Math.Analysis;
-using LanreFen.BlueFire.Core.Math.Combinatory;
+using LanreFen.BlueFire.Core.Math.Probability;
 using LanreFen.BlueFire.Core.Math.ConvexPartitioning.MeasureAndConstants;
 using LanreFen.BlueFire.Core.Math.Graph;
 using LanreFen.BlueFire.Core.Math.Meshing;
@@ -146,7 +146,7 @@ namespace LanreFen.BlueFire.Core.Math.ConvexPartitioning
             // Each axis with n cuts has n + 1 cells, indexed 0..n, so every index FindPlaneIndex
             // can return has a key here.
             var superLists = new List<List<int>> {Enumerable.Range(0, partitionPlanes[0].Count + 1).ToList(), Enumerable.Range(0, partitionPlanes[1].Count + 1).ToList(), Enumerable.Range(0, partitionPlanes[2].Count + 1).ToList()};
-            var combinations = Combination.Combine(superLists);
+            var combinations = Combinatory.GetAllCombinations(superLists.ToList<IList<int>>());
             var regions = new Dictionary<Tuple<int, int, int>, RegionalPartition>();
 
             foreach (var indexes in combinations)

@@ -3,7 +3,6 @@ using System.Collections.Concurrent;
 using System.Collections.Generic;
 using System.Linq;
 using LanreFen.BlueFire.Core.Data;
-using LanreFen.BlueFire.Core.Data.Paths;
 
 namespace LanreFen.BlueFire.Core.Services.Validation
 {

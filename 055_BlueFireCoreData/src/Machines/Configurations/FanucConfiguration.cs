@@ -14,7 +14,7 @@ namespace BlueFire.Core.Data.Machines.Configurations
 
         #region Attributes
 
-        public override RobotType Type => RobotType.Fanuc;
+        public override RobotType Type => RobotType.FANUC;
 
         #endregion
 

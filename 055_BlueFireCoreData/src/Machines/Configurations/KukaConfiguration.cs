@@ -17,7 +17,7 @@ namespace BlueFire.Core.Data.Machines.Configurations
         /// <summary>
         /// Vendor tag used to tell configuration types apart.
         /// </summary>
-        public override RobotType Type => RobotType.Kuka;
+        public override RobotType Type => RobotType.KUKA;
 
         #endregion
 

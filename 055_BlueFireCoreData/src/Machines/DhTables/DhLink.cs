@@ -1,5 +1,4 @@
 using BlueFire.Core.Data.Modelling.Joints;
-using BlueFire.Core.Data.Modelling.Kinematics;
 using LanreFen.BlueFire.Core.Math;
 using System;
 using LanreFen.BlueFire.Core.Data;

@@ -1,5 +1,4 @@
 using System;
-using BlueFire.Core.Data.Measurements.Enumerations;
 using LanreFen.BlueFire.Core.Data;
 using ProtoBuf;
 

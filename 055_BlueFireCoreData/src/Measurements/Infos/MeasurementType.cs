@@ -1,4 +1,3 @@
-using LanreFen.BlueFire.Core.Mapping;
 using LanreFen.BlueFire.Core.Math;
 using ProtoBuf;
 

@@ -23,13 +23,13 @@ namespace BlueFire.Core.Data.Modelling.Joints
         {
             switch (jointType)
             {
-                case ToleranceType.RotationalJoint:
+                case ToleranceType.Rotational:
                     return PositionTolerance.Rotational;
-                case ToleranceType.LinearJoint:
+                case ToleranceType.Linear:
                     return PositionTolerance.Linear;
-                case ToleranceType.TableJoint:
+                case ToleranceType.Table:
                     return PositionTolerance.Table;
-                case ToleranceType.SliderJoint:
+                case ToleranceType.Slider:
                     return PositionTolerance.Slider;
                 case ToleranceType.UserJoint:
                     return 1e-06;
@@ -53,13 +53,13 @@ namespace BlueFire.Core.Data.Modelling.Joints
         {
             switch (jointType)
             {
-                case ToleranceType.RotationalJoint:
+                case ToleranceType.Rotational:
                     return DestinationTolerance.Rotational;
-                case ToleranceType.LinearJoint:
+                case ToleranceType.Linear:
                     return DestinationTolerance.Linear;
-                case ToleranceType.TableJoint:
+                case ToleranceType.Table:
                     return DestinationTolerance.Table;
-                case ToleranceType.SliderJoint:
+                case ToleranceType.Slider:
                     return DestinationTolerance.Slider;
                 case ToleranceType.UserJoint:
                     return 1e-06;

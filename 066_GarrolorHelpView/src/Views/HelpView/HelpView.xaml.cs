@@ -1,5 +1,6 @@
 using Cannoli;
 using Cannoli.Base;
+using ViewBase = Cannoli.Base.ViewBase;
 using Garrolor.Help.View.Enums;
 using Garrolor.Help.View.Errors;
 using Garrolor.Help.View.Interfaces;
@@ -235,7 +236,7 @@ namespace Garrolor.Help.View.Views.HelpView
     public void ShowMainPage()
     {
       SetEventsHandler();
-      HelpViewDataContext?.ShowHelp(null, isModal: false);
+      HelpViewDataContext?.ShowHelp(null, i_ShowHtmlAsSeparatedWindow: false);
     }
 
     public void ShowHelp(object i_Object)
@@ -243,14 +244,14 @@ namespace Garrolor.Help.View.Views.HelpView
       // The current event subscribers are copied onto the view model before each show, so handlers
       // attached after loading still take effect.
       SetEventsHandler();
-      HelpViewDataContext?.ShowHelp(i_Object, isModal: false);
+      HelpViewDataContext?.ShowHelp(i_Object, i_ShowHtmlAsSeparatedWindow: false);
     }
     public void ShowModalHelp(HelpMessage i_helpMessage)
     {
       SetEventsHandler();
       // Unlike the non-modal calls, this dereferences HelpViewDataContext without a null check and
       // throws if no HelpView has loaded yet.
-      HelpViewDataContext.ShowHelp(i_helpMessage, isModal: true);
+      HelpViewDataContext.ShowHelp(i_helpMessage, i_ShowHtmlAsSeparatedWindow: true);
     }
 
     public void AddHelpTopic(string i_TopicKey, object i_Topic)

@@ -60,7 +60,7 @@ namespace Garrolor.Help.View.Views.HelpView {
 			// reports itself, embedded pages go through the mediator rather than HelpHtmlUrl.
 			Mediator.Register<MediatorMessages>(MediatorMessages.WebControlCreated,
 			                                    i_Obj => IsWebControl = true,
-			                                    Cannoli.Threading.Mediator.Options.RegisterAsWeak);
+			                                    Cannoli.v5_0.Interfaces.Options.Default);
 		}
 
 		public void CheckWebConnection() => Task.Run(() => {

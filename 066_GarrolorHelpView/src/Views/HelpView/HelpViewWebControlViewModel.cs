@@ -2,7 +2,6 @@ using System;
 using System.Diagnostics;
 using Cannoli.Base;
 using Cannoli.Commands;
-using Garrolor.Help.View.Extensions;
 using Garrolor.Help.View.Mediator;
 using Garrolor.Help.View.Models;
 

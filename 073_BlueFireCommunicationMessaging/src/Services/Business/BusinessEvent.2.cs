@@ -9,6 +9,7 @@ namespace BlueFire.Communication.Messaging.Services.Business
     using BlueFire.Core.Data.Modelling.Joints;
 
     using LanreFen.BlueFire.Core.Data;
+    using LanreFen.BlueFire.Core.Data.Machines;
     using Core = LanreFen.BlueFire.Core.Data;
     using Modelling = BlueFire.Core.Data.Modelling;
     using BfCore = BlueFire.Core.Data.Primitives;

@@ -15,7 +15,7 @@ namespace BlueFire.Communication.Messaging.Services.Business
         /// RequestId stays null unless the subclass supplies one.
         /// </summary>
         [JsonConstructor]
-        protected BusinessEvent(BfKey actOnItemId, Guid? requestId = null)
+        protected BusinessEvent(BfKey actOnItemId = null, Guid? requestId = null)
         {
             ActOnItemId = actOnItemId;
             RequestId = requestId;

@@ -82,12 +82,12 @@ namespace BlueFire.Communication.Messaging.Services.RequestResponse
     }
 
     /// <summary>
-    /// Also sees the request that was itself just published, since it carries the same id; that
-    /// request can release the wait unless its IsResponse is checked.
+    /// Also sees the request that was itself just published, since it carries the same id; only
+    /// the answer (IsResponse) releases the wait.
     /// </summary>
     private void OnEventArrived<T>(T response) where T : RequestResponseEvent
     {
-      if (response.ResponseId != _expectedResponseId) return;
+      if (response.ResponseId != _expectedResponseId || !response.IsResponse) return;
       _response = response;
       _awaiter.Set();
     }

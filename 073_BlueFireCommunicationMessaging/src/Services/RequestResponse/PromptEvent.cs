@@ -10,7 +10,7 @@ namespace BlueFire.Communication.Messaging.Services.RequestResponse
   [Serializable]
   public class PromptEvent : RequestResponseEvent
   {
-    public PromptEvent(string text, bool blocking = true, Severity severity = Severity.Information) 
+    public PromptEvent(string text, bool blocking = true, Severity severity = Severity.Info) 
       : base(Guid.NewGuid())
     {
       Text = text;
@@ -29,6 +29,6 @@ namespace BlueFire.Communication.Messaging.Services.RequestResponse
 
     public bool Blocking { get; set; } = true;
 
-    public Severity Severity { get; set; } = Severity.Information;
+    public Severity Severity { get; set; } = Severity.Info;
   }
 }

@@ -10,7 +10,7 @@ namespace BlueFire.Communication.Messaging.Services.RequestResponse
   [Serializable]
   public class PromptYesNoEvent : PromptEvent
   {
-    public PromptYesNoEvent(string text) : base(text, true, Severity.Information)
+    public PromptYesNoEvent(string text) : base(text, true, Severity.Info)
     {
       // Repeats what the base constructor has already set.
       Text = text;

@@ -1,6 +1,5 @@
 using System;
 using BlueFire.Communication.Messaging.Services.Business;
-using BlueFire.Core.Properties;
 using LanreFen.BlueFire.Core.Data;
 
 namespace BlueFire.Communication.Messaging.Services.UI

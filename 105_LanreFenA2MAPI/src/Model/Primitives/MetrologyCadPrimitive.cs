@@ -7,7 +7,6 @@ using BlueFire.Communication.Messaging;
 using BlueFire.Communication.Messaging.Services.Metrology;
 using BlueFire.Core.Data;
 using BlueFire.Core.Data.Primitives;
-using LanreFen.A2M.API.Exceptions;
 using BFColor = LanreFen.BlueFire.Core.Data.Color;
 using Color = LanreFen.BlueFire.Core.Data.Color;
 using CADPrimitive = BlueFire.Core.Data.Primitives.CadPrimitive;

@@ -9,7 +9,7 @@ namespace Cannoli.Threading.Mediator
     /// Marked obsolete as an error, so any use fails to compile.
     /// </summary>
     [Obsolete("Use Cannoli.v5_0.Messaging.Mediator instead", true)]
-    public sealed class Mediator : IMediator
+    public sealed class Mediator : v5_0.Messaging.Mediator, IMediator
     {
 
     }

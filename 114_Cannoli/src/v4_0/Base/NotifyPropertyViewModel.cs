@@ -11,7 +11,7 @@ namespace Cannoli.v4_0.Base
     /// </summary>
     [Obsolete("Use Cannoli.v5_0.Base.ViewModels.Raw.NotifyPropertyViewModel instead", false)]
     [DataContract, Serializable]
-    public class NotifyPropertyViewModel : v5_0.Base.ViewModels.Raw.NotifyPropertyViewModel
+    public class NotifyPropertyViewModel : v5_0.Base.ViewModels.Raw.NotifyPropertyViewModel, Cannoli.Interfaces.ViewModels.IViewModel
     {
     }
 }

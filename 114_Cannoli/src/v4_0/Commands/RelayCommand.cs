@@ -3,7 +3,7 @@ using System;
 namespace Cannoli.v4_0.Commands
 {
     [System.Obsolete(@"Use Cannoli.v5_0.Commands.RelayCommand instead", false)]
-    public class RelayCommand : Cannoli.v5_0.Commands.RelayCommand
+    public class RelayCommand : Cannoli.v5_0.Commands.RelayCommand, IRelayCommand
     {
         #region Constructors
 

@@ -10,7 +10,7 @@ namespace Cannoli.v4_0.Commands
 	/// An ICommand whose Execute delegate takes a strongly typed parameter .
 	/// </summary>
     [Obsolete(@"Use Cannoli.v5_0.Commands.RelayCommand<T> instead", false)]
-    public class RelayCommand<T> : Cannoli.v5_0.Commands.RelayCommand<T> where T : class
+    public class RelayCommand<T> : Cannoli.v5_0.Commands.RelayCommand<T>, IRelayCommand<T> where T : class
     {
         #region Constructors
 

@@ -1,6 +1,6 @@
 using System;
 
-using Microsoft.Practices.ServiceLocation;
+using CommonServiceLocator;
 
 using Cannoli.Infrastructure.Logger;
 using Cannoli.Interfaces.Enums;

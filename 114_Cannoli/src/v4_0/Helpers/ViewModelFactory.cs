@@ -3,7 +3,7 @@ using System.Collections.Generic;
 
 using Cannoli.Infrastructure.Logger;
 using Cannoli.v4_0.Base;
-using Microsoft.Practices.ServiceLocation;
+using CommonServiceLocator;
 
 namespace Cannoli.v4_0.Helpers
 {

@@ -2,7 +2,6 @@ using System;
 using System.Collections.Generic;
 using System.Windows;
 using System.Windows.Controls;
-using Cannoli.Disposables;
 
 namespace Cannoli.v4_0.Helpers
 {

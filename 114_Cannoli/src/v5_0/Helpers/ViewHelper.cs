@@ -6,7 +6,7 @@ using Cannoli.v5_0.Base.Views;
 using Cannoli.v5_0.Interfaces;
 using Cannoli.v5_0.Interfaces.Enums;
 using Cannoli.v5_0.Interfaces.ViewModels;
-using Microsoft.Practices.ServiceLocation;
+using CommonServiceLocator;
 
 namespace Cannoli.v5_0.Helpers
 {

@@ -2,7 +2,7 @@ using System;
 using System.Collections.Generic;
  using Cannoli.v5_0.Base.Utilities;
  using Cannoli.v5_0.Interfaces;
-using Microsoft.Practices.ServiceLocation;
+using CommonServiceLocator;
 
 namespace Cannoli.v5_0.Helpers
 {

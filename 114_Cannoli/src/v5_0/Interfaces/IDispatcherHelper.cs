@@ -9,7 +9,7 @@ namespace Cannoli.v5_0.Interfaces
 	/// The named Type argument sets Interface as the registration type, alongside the Class given
 	/// by position.
 	/// </summary>
-	[Unity(UnityBehavior.AutoRegister, UnityType.Class, UnityLifetime.Singleton, Type = UnityType.Interface)]
+	[UnityBootstrap.Unity(UnityBehavior.AutoRegister, UnityType.Class, UnityLifetime.Singleton, Type = UnityType.Interface)]
 	public interface IDispatcherHelper
 	{
 		/// <summary>

@@ -2,7 +2,7 @@ using System;
 using System.Linq;
 using System.Reflection;
 using Cannoli.UnityBootstrap;
-using Microsoft.Practices.ServiceLocation;
+using CommonServiceLocator;
 using Microsoft.Practices.Unity;
 using Cannoli.v5_0.Base.ViewModels.Simple;
 using Cannoli.v5_0.Interfaces;
@@ -31,10 +31,10 @@ namespace Cannoli.v5_0.Unity
             LifetimeManager lifetimeManger = null;
             switch (i_Attribute.Lifetime)
             {
-                case UnityLifetime.Instance:
+                case UnityLifetime.Singleton:
                     lifetimeManger = new ContainerControlledLifetimeManager();
                     break;
-                case UnityLifetime.Standard:
+                case UnityLifetime.Transient:
                     lifetimeManger = new TransientLifetimeManager();
                     break;
                 default:

@@ -52,9 +52,11 @@ namespace Cannoli.v5_0.Unity
             Container.RegisterInstance(_settings);
             Container.RegisterInstance(Container);
             Container.RegisterInstance(IoC.Current.Container);
+            // The framework's own services resolve ILogger (DispatcherHelper, Mediator, ViewModelFactory).
+            Container.RegisterType<Interfaces.ILogger, Logging.NLoggerAdapter>(new ContainerControlledLifetimeManager());
 
             // With a path, assemblies there matching FilePattern are scanned. Without one, only
-            // the assembly defining SimpleViewModelBase is registered, and that happens
+            // the assembly defining SimpleStateViewModelBase is registered, and that happens
             // sequentially.
             if (!string.IsNullOrEmpty(_settings.DefaultPath))
             {
@@ -62,7 +64,7 @@ namespace Cannoli.v5_0.Unity
             }
             else
             {
-                var types = typeof(SimpleViewModelBase).Assembly.GetTypes().Select(i_X => new TypeContainer(i_X, _settings.DefaultPath)).ToList();
+                var types = typeof(SimpleStateViewModelBase).Assembly.GetTypes().Select(i_X => new TypeContainer(i_X, _settings.DefaultPath)).ToList();
                 Bootstrap.RegisterUnityTypes(Container, types, false);
             }
         }

@@ -2,7 +2,7 @@
 
 using System;
 using Microsoft.Practices.Unity;
-using Microsoft.Practices.ServiceLocation;
+using CommonServiceLocator;
 
 #endregion //End Using Statements
 

@@ -40,12 +40,9 @@ namespace BlueFire.Communication.Logging
                 // The file name comes from the local time of day with colons replaced, so two
                 // enables within the same second open the same file. OpenOrCreate does not
                 // truncate an existing file.
-                using (var stream = File.Open($"EventLog_{DateTime.Now.ToLongTimeString().Replace(':', '-')}.{Extension}", FileMode.OpenOrCreate, FileAccess.Write))
-                {
-                    // The writer wraps a stream that the using block closes when it exits, so
-                    // _writer is bound to a closed stream after this method returns.
-                    _writer = new StreamWriter(stream);
-                }
+                var stream = File.Open($"EventLog_{DateTime.Now.ToLongTimeString().Replace(':', '-')}.{Extension}", FileMode.OpenOrCreate, FileAccess.Write);
+                // The writer owns the stream and keeps it open for Log until the next OpenFile.
+                _writer = new StreamWriter(stream);
             }
             catch (Exception ex)
             {
@@ -56,17 +53,29 @@ namespace BlueFire.Communication.Logging
         }
 
         /// <summary>
-        /// Does nothing with the event.
+        /// While enabled, appends the event to the log file as one serialized entry.
         /// </summary>
         public void Log(Event bfEvent) {
+            if (!_enalbed || _writer == null || bfEvent == null)
+                return;
+            if (_serializer.TrySerialize(bfEvent, out var message))
+            {
+                _writer.WriteLine(message);
+                _writer.Flush();
+            }
         }
 
         public void Enable(bool enabled)
         {
             _enalbed = enabled;
-            // Turning logging off only changes the flag. Any open writer is left as it is.
+            // Turning logging off closes the open log file, so it can be read (Load) meanwhile.
             if (enabled)
                 OpenFile();
+            else
+            {
+                _writer?.Dispose();
+                _writer = null;
+            }
         }
 
         public EventLog Load(string fileName)

@@ -123,11 +123,11 @@ namespace BlueFire.Communication.Processing
                             continue;
                         }
 
-                        // This leaves the whole method, not just the switch, so the rest of the
-                        // batch and OnBatchProcessingFinished are skipped.
+                        // An answered sync event (such as this component's own reply coming
+                        // back) is skipped; the rest of the batch is still processed.
                         if (syncEvent.WasProcessed)
                         {
-                            return;
+                            continue;
                         }
 
                         // Marks the event processed and stamps this component as sender before

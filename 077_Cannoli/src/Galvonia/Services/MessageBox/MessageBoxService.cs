@@ -4,14 +4,14 @@ using System.Linq;
 using System.Media;
 using System.Runtime.InteropServices;
 using System.Windows;
-using Galvonia.Icon;
-using Galvonia.Services.MessageBox.Models;
-using Galvonia.Services.MessageBox.Types;
-using Galvonia.Services.Properties;
-using Galvonia.Services.Services;
-using Galvonia.Services.Views.MessageBoxWindow;
+using Cannoli.Icon;
+using Cannoli.Services.MessageBox.Models;
+using Cannoli.Services.MessageBox.Types;
+using Cannoli.Services.Properties;
+using Cannoli.Services.Services;
+using Cannoli.Services.Views.MessageBoxWindow;
 
-namespace Galvonia.Services.MessageBox
+namespace Cannoli.Services.MessageBox
 {
     /// <summary>
     /// Shows dialogs as a themed MessageBoxWindow when WindowService reports styles, otherwise as
@@ -138,7 +138,7 @@ namespace Galvonia.Services.MessageBox
             return ShowMessage<T>(i_Message, i_Caption, i_Icons, i_Buttons, i_Owner);
         }
 
-        public override T ShowCustom<T>(string i_Message, string i_Caption = null, IEnumerable<CustomMessageBoxButton> i_Buttons = null, GalvoniaIcon i_Icon = null, Window i_Owner = null)
+        public override T ShowCustom<T>(string i_Message, string i_Caption = null, IEnumerable<CustomMessageBoxButton> i_Buttons = null, CannoliIcon i_Icon = null, Window i_Owner = null)
         {
             return ShowCustomDialog<T>(i_Message, i_Caption, i_Buttons, i_Icon, i_Owner);
         }
@@ -290,7 +290,7 @@ namespace Galvonia.Services.MessageBox
         /// The icon is shown as it is, with no colour mapping. A null icon hides the icon area. The
         /// system path shows an OK box with no icon and ignores i_Buttons.
         /// </summary>
-        internal T ShowCustomDialog<T>(string i_Message, string i_Heading, IEnumerable<CustomMessageBoxButton> i_Buttons, GalvoniaIcon i_Icon, Window i_Owner)
+        internal T ShowCustomDialog<T>(string i_Message, string i_Heading, IEnumerable<CustomMessageBoxButton> i_Buttons, CannoliIcon i_Icon, Window i_Owner)
         {
             PreviewShowMessageBox(this, null);
             return WindowService.RunOnUi(() =>

@@ -9,7 +9,7 @@ using System.Windows.Data;
 using Cannoli.v5_0.Helpers;
 using Cannoli.v5_0.Interfaces.ViewModels;
 
-using IoC = Cannoli.UnityBootstrap.IoC;
+using IoC = Cannoli.IoC;
 
 namespace Cannoli.v5_0.Base.Utilities
 {
@@ -58,7 +58,7 @@ namespace Cannoli.v5_0.Base.Utilities
 		    {
 			    // Fall back to a local dispatcher when the container is not ready or cannot
 			    // resolve one, so the static initializer never throws.
-			    _dispatcher = UnityBootstrap.IoC.Current.Container.GetInstance<Interfaces.IDispatcherHelper>();
+			    _dispatcher = IoC.Current.Container.GetInstance<Interfaces.IDispatcherHelper>();
 		    }
 		    catch
 		    {
@@ -163,6 +163,24 @@ namespace Cannoli.v5_0.Base.Utilities
 				VerifyDependancies( type );
                 return dependencyObject;
             }
+        }
+
+        /// <summary>
+        /// Passes a change of i_Name on to what depends on it: dependent properties are raised,
+        /// CanExecute_ methods re-raise their command's CanExecuteChanged, and parameterless
+        /// methods run.
+        /// </summary>
+        public static void RaisePropertyChanged<T>( T i_Instance, string i_Name ) where T : class, ISupportDependsUpon
+        {
+            var type = i_Instance.GetType();
+
+            if( _propertyMap.TryGetValue( type, out var properties ) && properties.ContainsKey( i_Name ) )
+            {
+                properties[ i_Name ].Each( i_Instance.RaisePropertyChanged );
+            }
+
+            ExecuteDependentMethods( i_Instance, i_Name );
+            FireChangesOnDependentCommands( type, i_Name, i_Instance.RaiseCanExecuteChangedEvent );
         }
 
         /// <summary>

@@ -1,7 +1,7 @@
 using System;
 using System.ComponentModel;
 using System.Windows;
-using Microsoft.Practices.ServiceLocation;
+using CommonServiceLocator;
 using Cannoli.v5_0.Interfaces.Enums;
 
 // Found a great MVVM pattern so I rolled it into ViewBase as a dependency property
@@ -29,7 +29,7 @@ namespace Cannoli.v5_0.Base.Views {
         #endregion IView
 
         #region Lazy
-        private Interfaces.ICoreSettings Settings { get; set; }
+        private ICoreSettings Settings { get; set; }
 
         // To be used on Loaded/UnLoad
         public event CannoliStateChanged OnStateChanged;

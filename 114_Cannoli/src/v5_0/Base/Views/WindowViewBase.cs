@@ -1,7 +1,7 @@
 using System;
 using System.ComponentModel;
 using System.Windows;
-using Microsoft.Practices.ServiceLocation;
+using CommonServiceLocator;
 using Cannoli.v5_0.Interfaces.Views;
 
 namespace Cannoli.v5_0.Base.Views {
@@ -21,7 +21,7 @@ namespace Cannoli.v5_0.Base.Views {
         #endregion IView
 
         #region Lazy
-        private Interfaces.ICoreSettings Settings { get; set; }
+        private ICoreSettings Settings { get; set; }
 
         /// <summary>
         /// Identifies the <see cref="State"/> Dependency Property

@@ -1,7 +1,7 @@
-using Galvonia.Services.MessageBox.Types;
-using Galvonia.Services.Properties;
+using Cannoli.Services.MessageBox.Types;
+using Cannoli.Services.Properties;
 
-namespace Galvonia.Services.MessageBox.Models
+namespace Cannoli.Services.MessageBox.Models
 {
     /// <summary>
     /// Describes one button in the themed message box. Result is the value the dialog hands back

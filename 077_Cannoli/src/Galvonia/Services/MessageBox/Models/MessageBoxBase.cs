@@ -1,10 +1,10 @@
 using System;
 using System.Collections.Generic;
 using System.Windows;
-using Galvonia.Icon;
-using Galvonia.Services.MessageBox.Types;
+using Cannoli.Icon;
+using Cannoli.Services.MessageBox.Types;
 
-namespace Galvonia.Services.MessageBox.Models
+namespace Cannoli.Services.MessageBox.Models
 {
     /// <summary>
     /// Declares the generic dialog contract. T is the type the caller expects back: a button Result
@@ -32,6 +32,6 @@ namespace Galvonia.Services.MessageBox.Models
         public abstract T ShowYesNoCancel<T>(string i_Message, string i_Caption = null, DialogIcons i_Icons = DialogIcons.Question, IEnumerable<CustomMessageBoxButton> i_Buttons = null, Window i_Owner = null);
         public abstract T ShowOkCancel<T>(string i_Message, string i_Caption = null, DialogIcons i_Icon = DialogIcons.Information, Window i_Owner = null);
         public abstract T ShowOkCancel<T>(string i_Message, string i_Caption = null, DialogIcons i_Icon = DialogIcons.Information, IEnumerable<CustomMessageBoxButton> i_Buttons = null, Window i_Owner = null);
-        public abstract T ShowCustom<T>(string i_Message, string i_Caption = null, IEnumerable<CustomMessageBoxButton> i_Buttons = null, GalvoniaIcon i_Icon = null, Window i_Owner = null);
+        public abstract T ShowCustom<T>(string i_Message, string i_Caption = null, IEnumerable<CustomMessageBoxButton> i_Buttons = null, CannoliIcon i_Icon = null, Window i_Owner = null);
     }
 }

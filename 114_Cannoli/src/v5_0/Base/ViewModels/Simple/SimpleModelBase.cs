@@ -108,7 +108,7 @@ namespace Cannoli.v5_0.Base.ViewModels.Simple
                     }
                 catch
                     {
-                    _mediator = new Mediator(Logger, Dispatcher);
+                    _mediator = new Messaging.Mediator(Logger, Dispatcher);
                     }
 
                 return _mediator;

@@ -6,7 +6,7 @@ namespace Garrolor.Workflow.Control.Interfaces
   /// <summary>
   /// Gives the commands their CanExecute answers and takes the view model in Wire.
   /// </summary>
-  [Unity(Type = UnityType.Concern)]
+  [Unity(Type = UnityType.Interface)]
   public interface IWorkModel
   {
     WorkflowViewModel ViewModel { get; set; }

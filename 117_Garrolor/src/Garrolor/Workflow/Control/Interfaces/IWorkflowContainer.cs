@@ -7,7 +7,7 @@ namespace Garrolor.Workflow.Control.Interfaces
   /// <summary>
   /// The steps host that a WorkflowControl gets through its Container property.
   /// </summary>
-  [Unity(Type = UnityType.Concern)]
+  [Unity(Type = UnityType.Interface)]
   public interface IWorkflowContainer
   {
     ObservableCollection<IWorkflowStepView> Steps { get; set; }

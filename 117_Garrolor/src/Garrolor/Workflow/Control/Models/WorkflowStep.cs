@@ -1,4 +1,4 @@
-using Core;
+using Cannoli.v5_0.Base.ViewModels.Simple;
 using Garrolor.Workflow.Control.Enums;
 using Garrolor.Workflow.Control.Interfaces;
 

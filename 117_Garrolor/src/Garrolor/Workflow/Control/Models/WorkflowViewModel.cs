@@ -1,4 +1,5 @@
-using Core;
+using Cannoli.v5_0.Base.ViewModels.Simple;
+using Cannoli.v5_0.Commands;
 using Garrolor.Workflow.Control.Interfaces;
 using System.Collections.ObjectModel;
 

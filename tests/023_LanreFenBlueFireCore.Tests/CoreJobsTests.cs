@@ -1,0 +1,146 @@
+using System;
+using System.Collections.Generic;
+using System.IO;
+using System.Linq;
+using System.Threading;
+using LanreFen.BlueFire.Core.Data;
+using LanreFen.BlueFire.Core.Data.Measurements;
+using LanreFen.BlueFire.Core.Interfaces;
+using LanreFen.BlueFire.Core.Logging;
+using LanreFen.BlueFire.Core.Math;
+using LanreFen.BlueFire.Core.Math.ConvexHull;
+using LanreFen.BlueFire.Core.Math.Solver;
+using LanreFen.BlueFire.Core.Math.Triangulation;
+using LanreFen.BlueFire.Core.Math.Units;
+using LanreFen.BlueFire.Core.Services.Serialization.JSon;
+using Moq;
+using Xunit;
+
+namespace LanreFen.BlueFire.Core.Tests
+{
+    public class CoreJobsTests
+    {
+        private static void Near(double expected, double actual, double tol = 1e-9) =>
+            Assert.True(System.Math.Abs(expected - actual) < tol, $"expected {expected}, got {actual}");
+
+        [Fact]
+        public void Transform_MapsPoints_InvertsAndTravelsAsDto()
+        {
+            var t = Transform.Create(10, 20, 30, 0.1, -0.2, 0.3);
+            var p = new Point(1, 2, 3);
+
+            var back = t.Inverse() * (t * p);
+            Near(1, back.X); Near(2, back.Y); Near(3, back.Z);
+
+            // A quarter turn about Z takes the X axis onto the Y axis.
+            var q = Transform.Create(0, 0, 0, 0, 0, System.Math.PI / 2) * new Point(1, 0, 0);
+            Near(0, q.X); Near(1, q.Y); Near(0, q.Z);
+
+            LanreFen.HW.Common.TransformDTO dto = t;
+            Transform fromDto = dto;
+            Near(0.1, dto.Rx); Near(-0.2, dto.Ry); Near(0.3, dto.Rz);
+            Assert.True((fromDto * t.Inverse()).IsIdentity);
+        }
+
+        [Theory]
+        [InlineData(UnitMode.Metric, 25.4, 25.4, "[mm]", 100.0, 100.0)]
+        [InlineData(UnitMode.Imperial, 25.4, 1.0, "[in]", 100.0, 212.0)]
+        public void UnitSystem_ShowsStoredValuesInTheModesUnits(UnitMode mode, double mm, double shown, string unit, double celsius, double shownTemperature)
+        {
+            var units = new UnitSystem { Mode = UnitMode.Custom };
+            units.Mode = mode;
+
+            var length = new Length(mm, units);
+            Near(shown, length.Value);
+            Assert.Equal(unit, length.Unit);
+            Near(shownTemperature, units.Convert(celsius, UnitType.Temperature));
+            Near(celsius, units.ConvertBack(shownTemperature, UnitType.Temperature));
+
+            length.Value = 2 * shown;
+            Near(2 * mm, length[LengthUnits.Millimeter]);
+        }
+
+        private class Parabola : ISolvable
+        {
+            // Residuals x0 - 3 and x1 + 1: the minimum is at (3, -1).
+            public void GetSystemSize(out int nEq, out int nVar) { nEq = 2; nVar = 2; }
+            public void SetPerturbation(GenericVector dx) { dx[0] = 1; dx[1] = 1; }
+            public void Evaluate(GenericVector rhs, GenericVector x) { rhs[0] = x[0] - 3; rhs[1] = x[1] + 1; }
+            public void Evaluate(GenericVector rhs, GenericVector nullSpaceOptimization, GenericVector x) => Evaluate(rhs, x);
+        }
+
+        [Fact]
+        public void HookeJeevesSolver_FindsTheMinimum()
+        {
+            var random = new Random(7);
+            var randomSource = new Mock<IRandom>();
+            randomSource.Setup(r => r.GetInt(It.IsAny<int>(), It.IsAny<int>())).Returns((int min, int max) => random.Next(min, max + 1));
+            var provider = new Mock<IMathServiceProvider>();
+            provider.Setup(p => p.GetRandomGenerator()).Returns(randomSource.Object);
+            MathFactory.Register(provider.Object);
+            var settings = new Mock<ISolverSettings>();
+            settings.SetupGet(s => s.PerturbationGain).Returns(1.0);
+            settings.SetupGet(s => s.MinimumPerturbationGain).Returns(1e-8);
+            settings.SetupGet(s => s.Decay).Returns(0.5);
+
+            var solver = MathFactory.GetHooksAndJeeves(new Parabola(), settings.Object);
+            Assert.True((bool)solver.Solve(new GenericVector(0.0, 0.0), CancellationToken.None));
+
+            Near(3, solver.Result[0], 1e-6);
+            Near(-1, solver.Result[1], 1e-6);
+        }
+
+        [Fact]
+        public void ConvexHull_DropsInnerPoints_AndTriangulates()
+        {
+            var square = new List<Vector2D> { new Vector2D(0.0, 0.0), new Vector2D(2.0, 0.0), new Vector2D(1.0, 1.0), new Vector2D(2.0, 2.0), new Vector2D(0.0, 2.0), new Vector2D(1.0, 0.5) };
+            var hull2D = ConvexHull2D.ComputeConvexHull(square);
+            Assert.Equal(4, hull2D.Count);
+            Near(4, new ConvexHull2D(Transform.Identity).SolveConvexArea(square.Select(v => new Point(v.X, v.Y, 0)).ToList()));
+
+            var cube = new List<double[]>();
+            for (var i = 0; i < 8; i++) cube.Add(new double[] { i & 1, (i >> 1) & 1, (i >> 2) & 1 });
+            cube.Add(new[] { 0.5, 0.5, 0.5 });
+            Assert.True(ConvexHull.Create(cube, out var hull3D));
+            Assert.Equal(8, hull3D.Points.Count());
+            Assert.Equal(12, hull3D.Faces.Count());
+            Near(1, hull3D.ComputeVolume());
+
+            var delaunay = Triangulation.CreateDelaunay(new List<double[]> { new double[] { 0, 0 }, new double[] { 1, 0 }, new double[] { 0, 1 }, new double[] { 1, 1.2 } });
+            Assert.Equal(2, delaunay.Cells.Count());
+        }
+
+        [Fact]
+        public void JsonSerializationService_WritesAndReadsBack()
+        {
+            var service = new JsonSerializationService(new ILogTestDouble());
+            var file = Path.Combine(Path.GetTempPath(), Guid.NewGuid() + ".json");
+            var shared = new Point(1, 2, 3);
+            var data = new List<object>
+            {
+                shared,
+                shared,
+                new CompensationSet { CellTransform = Transform.Create(1, 2, 3, 0, 0, 0.5), PartHolderId = Guid.NewGuid() },
+                Tuple.Create(new LanreFen.HW.Common.TransformDTO { X = 4, Rz = 0.25 }),
+                Tuple.Create(new System.Net.IPEndPoint(System.Net.IPAddress.Parse("127.0.0.1"), 5001))
+            };
+            try
+            {
+                Assert.True(service.TryWriteFile(data, file));
+                Assert.True(service.TryReadFile(out List<object> read, file));
+
+                Assert.Same(read[0], read[1]);
+                Assert.Equal(shared, read[0]);
+                var compensation = (CompensationSet)read[2];
+                Assert.Equal(((CompensationSet)data[2]).PartHolderId, compensation.PartHolderId);
+                Assert.True((compensation.CellTransform * ((CompensationSet)data[2]).CellTransform.Inverse()).IsIdentity);
+                Assert.Equal(data[3], read[3]);
+                Assert.Equal(data[4], read[4]);
+            }
+            finally
+            {
+                File.Delete(file);
+            }
+        }
+    }
+}

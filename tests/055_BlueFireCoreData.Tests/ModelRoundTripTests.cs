@@ -1,0 +1,65 @@
+using System;
+using System.IO;
+using System.Linq;
+using BlueFire.Core.Data;
+using BlueFire.Core.Data.Features;
+using BlueFire.Core.Data.Machines;
+using BlueFire.Core.Data.Machines.DhTables;
+using BlueFire.Core.Data.Parts;
+using BlueFire.Core.Data.Primitives;
+using BlueFire.Core.Data.Sensors.Tracker.Alrinor;
+using LanreFen.BlueFire.Core.Logging;
+using LanreFen.BlueFire.Core.Math;
+using LanreFen.BlueFire.Core.Services.Serialization.JSon;
+using Xunit;
+
+namespace BlueFire.Core.Data.Tests
+{
+    public class ModelRoundTripTests
+    {
+        [Fact]
+        public void CellModel_RoundTripsThroughTheJsonService()
+        {
+            var circle = new Circle { Name = "Bore", Radius = 4.5, Transform = Transform.Create(10, 0, 0, 0, 0, 0) };
+            var part = new Part { Name = "Bracket", PartNumber = "P-1", Transform = Transform.Create(100, 200, 0, 0, 0, 1) };
+            part.Primitives.Add(circle);
+            var feature = new Feature { Name = "Circle 1", Datum = "A" };
+            feature.Primitives.Add(circle);
+            part.Features.Add(feature);
+            var robot = new Robot { Name = "R1", Configuration = "FUT 000" };
+            var tracker = new AlrinorAT960Sensor { Name = "AT960", Range = AT960Range.LR };
+            var repository = new Repository { Name = "Cell" };
+            repository.Parts.Add(part);
+            repository.AddItem(robot);
+            repository.Sensors.Add(tracker);
+            var table = new DhTable();
+            table.AddJoint(new DhLink { A = 150, Alpha = -Math.PI / 2, D = 450 });
+            table.AddJoint(new DhLink { A = 600 });
+
+            var service = new JsonSerializationService(new ILogTestDouble());
+            var file = Path.Combine(Path.GetTempPath(), Guid.NewGuid() + ".json");
+            try
+            {
+                Assert.True(service.TryWriteFile(Tuple.Create(repository, table), file));
+                Assert.True(service.TryReadFile(out Tuple<Repository, DhTable> read, file));
+
+                var readPart = Assert.IsType<Part>(read.Item1.Parts.Single());
+                Assert.Equal("P-1", readPart.PartNumber);
+                Assert.True((readPart.Transform * part.Transform.Inverse()).IsIdentity);
+                var readFeature = Assert.IsType<Feature>(readPart.Features.Single());
+                // The circle is one object shared by the part and its feature, before and after.
+                Assert.Same(readPart.Primitives.Single(), readFeature.Primitives.Single());
+                Assert.Equal(circle, readPart.Primitives.Single());
+                Assert.Equal(part.Id, readPart.Id);
+                Assert.Equal("FUT 000", Assert.IsType<Robot>(read.Item1.Machines.Single()).Configuration);
+                Assert.Equal(AT960Range.LR, Assert.IsType<AlrinorAT960Sensor>(read.Item1.Sensors.Single()).Range);
+                Assert.Equal(new[] { 150.0, 600.0 }, read.Item2.Joints.Select(j => j.A));
+                Assert.Equal(2, read.Item2.HomePosition.Count);
+            }
+            finally
+            {
+                File.Delete(file);
+            }
+        }
+    }
+}
