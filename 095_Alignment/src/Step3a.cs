@@ -373,6 +373,9 @@ namespace Alignment
 
 		private void Step3a_VisibleChanged(object eventSender, EventArgs eventArgs)
 		{
+			My.MyProject.Forms.Step1.AppEvents.OnAddObject -= AppEvents_OnAddObject;
+			if (Visible)
+				My.MyProject.Forms.Step1.AppEvents.OnAddObject += AppEvents_OnAddObject;
 			if (!Visible)
 				My.MyProject.Forms.MeasureLine.Hide();
 		}

@@ -1,5 +1,7 @@
 // The steps hook VisibleChanged to these handlers, which the conversion did not carry over: a step that is
-// hidden (the wizard moves on or back) also hides the helper form it opened for measuring a new feature.
+// hidden (the wizard moves on or back) also hides the helper form it opened for measuring a new feature. While a
+// step shows, its AppEvents_OnAddObject handles the host's OnAddObject (Step1.AppEvents), as the lost VB
+// Handles clauses did, so a feature measured meanwhile reaches its list.
 using System;
 
 namespace Alignment
@@ -8,6 +10,9 @@ namespace Alignment
 	{
 		private void Step2_VisibleChanged(object eventSender, EventArgs eventArgs)
 		{
+			My.MyProject.Forms.Step1.AppEvents.OnAddObject -= AppEvents_OnAddObject;
+			if (Visible)
+				My.MyProject.Forms.Step1.AppEvents.OnAddObject += AppEvents_OnAddObject;
 			if (!Visible)
 			{
 				My.MyProject.Forms.MeasurePlane.Hide();
@@ -20,6 +25,9 @@ namespace Alignment
 	{
 		private void Step3b_VisibleChanged(object eventSender, EventArgs eventArgs)
 		{
+			My.MyProject.Forms.Step1.AppEvents.OnAddObject -= AppEvents_OnAddObject;
+			if (Visible)
+				My.MyProject.Forms.Step1.AppEvents.OnAddObject += AppEvents_OnAddObject;
 			if (!Visible)
 				My.MyProject.Forms.MeasureCircle.Hide();
 		}
@@ -29,6 +37,9 @@ namespace Alignment
 	{
 		private void Step3c_VisibleChanged(object eventSender, EventArgs eventArgs)
 		{
+			My.MyProject.Forms.Step1.AppEvents.OnAddObject -= AppEvents_OnAddObject;
+			if (Visible)
+				My.MyProject.Forms.Step1.AppEvents.OnAddObject += AppEvents_OnAddObject;
 			if (!Visible)
 				My.MyProject.Forms.MeasurePoint.Hide();
 		}
@@ -38,6 +49,9 @@ namespace Alignment
 	{
 		private void Step32DLinePoint_VisibleChanged(object eventSender, EventArgs eventArgs)
 		{
+			My.MyProject.Forms.Step1.AppEvents.OnAddObject -= AppEvents_OnAddObject;
+			if (Visible)
+				My.MyProject.Forms.Step1.AppEvents.OnAddObject += AppEvents_OnAddObject;
 			if (!Visible)
 				My.MyProject.Forms.MeasureLine.Hide();
 		}
@@ -47,6 +61,9 @@ namespace Alignment
 	{
 		private void Step4_VisibleChanged(object eventSender, EventArgs eventArgs)
 		{
+			My.MyProject.Forms.Step1.AppEvents.OnAddObject -= AppEvents_OnAddObject;
+			if (Visible)
+				My.MyProject.Forms.Step1.AppEvents.OnAddObject += AppEvents_OnAddObject;
 			if (!Visible)
 				My.MyProject.Forms.MeasurePoint.Hide();
 		}

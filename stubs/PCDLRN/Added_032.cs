@@ -3,7 +3,7 @@
 // 004's ".Ex:" values), as expressions, and its toolkit data (the values a toolkit command or strategy keeps by key); a
 // command's kind (measured feature), its hits, flow control, basic scan and dimension views; toolkit commands added by
 // their creation GUID; a range of commands removed; the host enums 032 names; the application's documents folder and
-// text settings; the type of the host's ProgId (Host.GetTypeFromProgID).
+// text settings; the type of the host's ProgId (Host.GetTypeFromProgID); a command as a cursor (Next, Prev).
 //
 // File format additions (".<name> <text>" lines of a command):
 //   .Expr:<FIELD>:<index> <expression>     an expression set on a field (SetExpression)
@@ -141,6 +141,78 @@ namespace PCDLRN
         }
     }
 
+    /// <summary>
+    /// The host's Command is a cursor over its part program: Next() and Prev() move the same object to the following or
+    /// preceding command (false at either end), and a cursor whose command was removed moves on from where it stood. The
+    /// stand-in's Command is the command itself, so a moving object hands the command it leaves to a copy standing in its
+    /// place and takes over the state of the command it moves to (that command's old object is left detached); the insertion
+    /// point follows. A command a cursor passes over keeps its fields, but its unique ID (GetUniqueID) is new.
+    /// </summary>
+    public partial class Command
+    {
+        /// <summary>The place (0-based) each moved cursor stood last: where a removed cursor moves on from.</summary>
+        static readonly System.Runtime.CompilerServices.ConditionalWeakTable<Command, StrongBox> cursorPlace =
+            new System.Runtime.CompilerServices.ConditionalWeakTable<Command, StrongBox>();
+
+        sealed class StrongBox
+        {
+            public int Value;
+        }
+
+        public bool Next()
+        {
+            List<Command> list = part.Commands.List;
+            int at = list.IndexOf(this);
+            int to = at >= 0 ? at + 1 : (cursorPlace.TryGetValue(this, out StrongBox b) ? b.Value : list.Count);
+            if (to >= list.Count) return false;
+            MoveCursor(at, to);
+            return true;
+        }
+
+        public bool Prev()
+        {
+            List<Command> list = part.Commands.List;
+            int at = list.IndexOf(this);
+            int to = at >= 0 ? at - 1 : (cursorPlace.TryGetValue(this, out StrongBox b) ? b.Value - 1 : -1);
+            if (to < 0 || to >= list.Count) return false;
+            MoveCursor(at, to);
+            return true;
+        }
+
+        void MoveCursor(int at, int to)
+        {
+            Commands commands = part.Commands;
+            List<Command> list = commands.List;
+            if (at >= 0)
+            {
+                Command stay = new Command(part, Type);
+                stay.TakeState(this);
+                list[at] = stay;
+                commands.Redirect(this, stay);
+            }
+            Command target = list[to];
+            TakeState(target);
+            list[to] = this;
+            commands.Redirect(target, this);
+            cursorPlace.Remove(this);
+            cursorPlace.Add(this, new StrongBox { Value = to });
+        }
+
+        void TakeState(Command other)
+        {
+            Type = other.Type;
+            Marked = other.Marked;
+            Executed = other.Executed;
+            List<Field> fields = new List<Field>(other.Fields);
+            Fields.Clear();
+            Fields.AddRange(fields);
+            KeyValuePair<string, string>[] properties = new KeyValuePair<string, string>[other.Properties.Count];
+            ((ICollection<KeyValuePair<string, string>>)other.Properties).CopyTo(properties, 0);
+            Properties.Clear();
+            foreach (KeyValuePair<string, string> p in properties) Properties.Add(p.Key, p.Value);
+        }
+    }
+
     public partial class Commands
     {
         /// <summary>
@@ -152,6 +224,13 @@ namespace PCDLRN
             Command c = Add(OBTYPE.EXTERNAL_COMMAND, AutoPosition);
             c.SetProperty("CreationGuid", guid.ToString("D"));
             return c;
+        }
+
+        /// <summary>The insertion point and current command follow a command that another object now stands for.</summary>
+        internal void Redirect(Command from, Command to)
+        {
+            if (InsertAfter == from) InsertAfter = to;
+            if (Current == from) Current = to;
         }
 
         /// <summary>Deletes the commands from StartCommand to EndCommand (both included, in program order).</summary>

@@ -112,9 +112,9 @@ namespace PCDLRN
         /// <summary>Whether the command ran in the last execution of its part program.</summary>
         public bool Executed { get; internal set; }
 
-        public PartProgram Parent
+        public Commands Parent
         {
-            get { return part; }
+            get { return part.Commands; }
         }
 
         /// <summary>The command type in words, e.g. "Auto Circle" for AUTO_CIRCLE.</summary>

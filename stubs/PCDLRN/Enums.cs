@@ -1062,6 +1062,12 @@ namespace PCDLRN
         kToggleUseXDirection = 1055,
         kToggleUseYDirection = 1056,
         kToggleUseZDirection = 1057,
+        ILLUM_BULB_INTENSITY_SURFACE = 1058,
+        ILLUM_CALOVERRIDE_TOGGLE_SURFACE = 1059,
+        ILLUM_OFFON_TOGGLE_SURFACE = 1060,
+        TARGET_SURFACE_HEIGHT = 1061,
+        TARGET_SURFACE_SENSILIGHT = 1062,
+        TARGET_SURFACE_WIDTH = 1063,
     }
 
     public enum OBTYPE

@@ -150,3 +150,17 @@ int64_t PostMessageW(int64_t hwnd, int64_t msg, int64_t wparam, int64_t lparam)
     handler(dlg, item, (int)msg, wparam, lparam);
     return 1;
 }
+
+/* IsWindowVisible of a process's main window (Process.MainWindowHandle). Mono has no windows of other programs and gives
+   0 as every process's main window; the stand-in then answers whether the desktop shows a window of another program
+   (USER32_WINDOWS) or of a stand-in. Any other handle as IsWindowVisible. A program whose IsWindowVisible asks about
+   Process.MainWindowHandle maps it here in its .config:
+   <dllmap dll="user32"><dllentry dll="user32" name="IsWindowVisible" target="Win32StandIn_IsMainWindowVisible"/></dllmap> */
+int Win32StandIn_IsMainWindowVisible(intptr_t hwnd)
+{
+    if (hwnd != 0) return IsWindowVisible(hwnd);
+    load_env();
+    for (int i = 0; i < MAXWIN; i++)
+        if (windows[i].used && windows[i].visible) return 1;
+    return 0;
+}

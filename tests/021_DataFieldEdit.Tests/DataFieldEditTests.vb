@@ -1,3 +1,4 @@
+Imports System.Collections.Generic
 Imports System.IO
 Imports System.Linq
 Imports System.Reflection
@@ -16,10 +17,10 @@ Public Class DataFieldEditTests
         "COMMAND AUTO_CIRCLE" & vbLf & "ID 0 CIR2" & vbLf & "THEO_X 0 30" & vbLf & "THEO_DIAM 0 12" & vbLf & "END" & vbLf &
         "COMMAND AUTO_PLANE" & vbLf & "ID 0 PLN1" & vbLf & "THEO_K 0 1" & vbLf & "END" & vbLf
 
-    Private Shared Function OpenPart() As PCDLRN.PartProgram
+    Private Shared Function OpenPart(Optional ByVal text As String = Program) As PCDLRN.PartProgram
         Environment.SetEnvironmentVariable("USER32_WINDOWS", "CytaVikIncPC-DMISWndClass")
         Dim file As String = Path.Combine(Path.GetTempPath(), "DataFieldEdit" & Guid.NewGuid().ToString("N") & ".prg")
-        System.IO.File.WriteAllText(file, Program)
+        System.IO.File.WriteAllText(file, text)
         Return New PCDLRN.Application().PartPrograms.Open(file, "")
     End Function
 
@@ -75,6 +76,42 @@ Public Class DataFieldEditTests
 
             part.Save()
             Assert.Contains(dataType & " 0 11", System.IO.File.ReadAllText(part.FullName))
+        End Using
+    End Sub
+
+    ' With verification on, each command is asked for first (Yes / No / Cancel box): Yes changes it, No skips it,
+    ' Cancel ends the run and the commands after it stay as they were.
+    <Fact>
+    Public Sub AsksBeforeEachChange()
+        Dim part As PCDLRN.PartProgram = OpenPart(Program & "COMMAND AUTO_CIRCLE" & vbLf & "ID 0 CIR3" & vbLf & "END" & vbLf)
+        Using f As Form = ShowForm(), answer As New System.Windows.Forms.Timer() With {.Interval = 50}
+            ' The box is a modal form; the timer ticks in its message loop and presses the next answer's button
+            ' (Yes for any box after the third).
+            Dim answers As New Queue(Of String)({"Yes", "No", "Cancel"})
+            Dim answered As Form = Nothing
+            AddHandler answer.Tick,
+                Sub()
+                    Dim box As Form = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(o) o.Modal AndAlso o IsNot answered)
+                    If box Is Nothing Then Return
+                    answered = box
+                    Dim text As String = If(answers.Count > 0, answers.Dequeue(), "Yes")
+                    box.Controls.OfType(Of Button)().First(Function(b) b.Text = text).PerformClick()
+                End Sub
+            answer.Start()
+
+            Dim types As ComboBox = Find(Of ComboBox)(f, "CommandTypesCombo")
+            types.SelectedIndex = types.Items.IndexOf("(All command types)")
+            Dim data As ComboBox = Find(Of ComboBox)(f, "DataTypesCombo")
+            data.SelectedIndex = data.Items.IndexOf("ID")
+            Find(Of TextBox)(f, "Text1").Text = "0"
+            Find(Of TextBox)(f, "ChangeToText").Text = "X"
+            Find(Of CheckBox)(f, "VerifyCheck").Checked = True
+            Find(Of Button)(f, "Command1").PerformClick()
+
+            Assert.Equal("X,CIR2,PLN1,CIR3", String.Join(",", part.Commands.Cast(Of PCDLRN.Command)().Select(Function(c) c.ID)))
+            Dim log As ListBox = Find(Of ListBox)(f, "Output")
+            Assert.StartsWith("Skipped Auto Circle CIR2", log.Items(1).ToString())
+            Assert.Equal("Cancelled. The changes made so far stay.", log.Items(log.Items.Count - 1))
         End Using
     End Sub
 

@@ -3,6 +3,7 @@ using System.Collections.Generic;
 using System.IO;
 using System.Linq;
 using System.Threading;
+using BlueFireMath;
 using LanreFen.BlueFire.Core.Data;
 using LanreFen.BlueFire.Core.Data.Measurements;
 using LanreFen.BlueFire.Core.Interfaces;
@@ -13,13 +14,15 @@ using LanreFen.BlueFire.Core.Math.Solver;
 using LanreFen.BlueFire.Core.Math.Triangulation;
 using LanreFen.BlueFire.Core.Math.Units;
 using LanreFen.BlueFire.Core.Services.Serialization.JSon;
-using Moq;
 using Xunit;
 
 namespace LanreFen.BlueFire.Core.Tests
 {
     public class CoreJobsTests
     {
+        // The host registers the maths library once, before any job runs.
+        public CoreJobsTests() => MathFactory.Register(new MathServiceProvider());
+
         private static void Near(double expected, double actual, double tol = 1e-9) =>
             Assert.True(System.Math.Abs(expected - actual) < tol, $"expected {expected}, got {actual}");
 
@@ -69,25 +72,62 @@ namespace LanreFen.BlueFire.Core.Tests
             public void Evaluate(GenericVector rhs, GenericVector nullSpaceOptimization, GenericVector x) => Evaluate(rhs, x);
         }
 
+        private class SolverSettings : ISolverSettings
+        {
+            public int MaxNumIterations { get; set; } = 100;
+            public double AcceptanceCriteria => 1e-20;
+            public double ConvergenceTolerance => 1e-12;
+            public double LineSearchDamping => 0.5;
+            public double SingularTolerance => 1e-12;
+            public bool UseNullspace { get; set; }
+            public bool OptimizeMax => false;
+            public double Decay => 0.5;
+            public double PerturbationGain => 1.0;
+            public double MinimumPerturbationGain => 1e-8;
+        }
+
         [Fact]
         public void HookeJeevesSolver_FindsTheMinimum()
         {
-            var random = new Random(7);
-            var randomSource = new Mock<IRandom>();
-            randomSource.Setup(r => r.GetInt(It.IsAny<int>(), It.IsAny<int>())).Returns((int min, int max) => random.Next(min, max + 1));
-            var provider = new Mock<IMathServiceProvider>();
-            provider.Setup(p => p.GetRandomGenerator()).Returns(randomSource.Object);
-            MathFactory.Register(provider.Object);
-            var settings = new Mock<ISolverSettings>();
-            settings.SetupGet(s => s.PerturbationGain).Returns(1.0);
-            settings.SetupGet(s => s.MinimumPerturbationGain).Returns(1e-8);
-            settings.SetupGet(s => s.Decay).Returns(0.5);
-
-            var solver = MathFactory.GetHooksAndJeeves(new Parabola(), settings.Object);
+            var solver = MathFactory.GetHooksAndJeeves(new Parabola(), new SolverSettings());
             Assert.True((bool)solver.Solve(new GenericVector(0.0, 0.0), CancellationToken.None));
 
             Near(3, solver.Result[0], 1e-6);
             Near(-1, solver.Result[1], 1e-6);
+        }
+
+        private class SphereFit : ISolvable
+        {
+            // Unknowns centre x, y, z and radius; one residual (distance to the centre - radius) per point.
+            private readonly List<Point> _points;
+            public SphereFit(List<Point> points) { _points = points; }
+            public void GetSystemSize(out int nEq, out int nVar) { nEq = _points.Count; nVar = 4; }
+            public void SetPerturbation(GenericVector dx) { for (var i = 0; i < 4; i++) dx[i] = 1e-7; }
+            public void Evaluate(GenericVector rhs, GenericVector x)
+            {
+                for (var i = 0; i < _points.Count; i++)
+                    rhs[i] = _points[i].DistanceToPoint(new Point(x[0], x[1], x[2])) - x[3];
+            }
+            public void Evaluate(GenericVector rhs, GenericVector nullSpaceOptimization, GenericVector x) => Evaluate(rhs, x);
+        }
+
+        [Fact]
+        public void GaussNewtonSolver_FitsASphereThroughTheSvdStep()
+        {
+            var centre = new Point(1, -2, 3);
+            var points = new List<Point>();
+            foreach (var d in new[] { new Vector(1, 0, 0), new Vector(0, -1, 0), new Vector(0, 0, 1), new Vector(1, 1, 1), new Vector(-1, 2, -0.5), new Vector(-2, -1, 1), new Vector(0.5, -1, -2) })
+                points.Add(centre + d * (5 / d.Length));
+
+            var solver = MathFactory.GetQuasiGausNewtonSolver(new SphereFit(points), new SolverSettings(), null);
+            Assert.True((bool)solver.Solve(new GenericVector(0.0, 0.0, 0.0, 1.0), CancellationToken.None));
+
+            Near(1, solver.Result[0], 1e-6);
+            Near(-2, solver.Result[1], 1e-6);
+            Near(3, solver.Result[2], 1e-6);
+            Near(5, solver.Result[3], 1e-6);
+            // Gauss-Newton steps converge in a few rounds; a step off the least-squares one crawls to the limit.
+            Assert.True(solver.IterationCount < 20, $"{solver.IterationCount} iterations");
         }
 
         [Fact]

@@ -8,34 +8,17 @@ using Xunit;
 
 public class AlignmentWizardTests
 {
+    // This process keeps a connection to the X server open, so that the server does not reset (and turn the
+    // next wizard process away) each time a wizard process, its only other client, ends.
+    static AlignmentWizardTests()
+    {
+        _ = Screen.PrimaryScreen;
+    }
+
     [Fact]
     public void PlaneLinePointWizardAppendsAlignmentToPartProgram()
     {
-        string dir = Path.Combine(Path.GetTempPath(), "alignment-" + Guid.NewGuid().ToString("N"));
-        Directory.CreateDirectory(dir);
-        string prg = Path.Combine(dir, "block.prg");
-        File.WriteAllText(prg, "PCDLRN STAND-IN PART PROGRAM\nNAME BLOCK\n" +
-            "COMMAND MEASURED_PLANE\nID 0 PLN1\nEND\nCOMMAND MEASURED_CIRCLE\nID 0 CIR1\nEND\n" +
-            "COMMAND MEASURED_LINE\nID 0 LIN1\nEND\nCOMMAND MEASURED_POINT\nID 0 PNT1\nEND\n");
-
-        var psi = new ProcessStartInfo("mono", "\"" + Assembly.GetExecutingAssembly().Location + "\" drive")
-        {
-            UseShellExecute = false,
-            RedirectStandardError = true,
-            WorkingDirectory = AppDomain.CurrentDomain.BaseDirectory,
-        };
-        psi.EnvironmentVariables["PCDLRN_PARTPROGRAM"] = prg;
-        psi.EnvironmentVariables["USER32_WINDOWS"] = "CytaVikIncPC-DMISWndClass";
-        using (Process p = Process.Start(psi))
-        {
-            var errors = p.StandardError.ReadToEndAsync();
-            bool ended = p.WaitForExit(60000);
-            if (!ended) p.Kill();
-            Assert.True(ended && p.ExitCode == 0, "wizard did not end well: " + errors.Result);
-        }
-
-        // The host stand-in writes the changed part program back when the wizard's process ends.
-        string[] lines = File.ReadAllLines(prg);
+        string[] lines = RunWizard("drive", out _);
         Assert.Equal(new[] { "MEASURED_PLANE", "MEASURED_CIRCLE", "MEASURED_LINE", "MEASURED_POINT", "START_ALIGN", "ROTATE_ALIGN",
                 "TRANS_ALIGN", "TRANS_ALIGN", "TRANS_ALIGN", "END_ALIGN" },
             lines.Where(l => l.StartsWith("COMMAND ")).Select(l => l.Substring(8)).ToArray());
@@ -44,8 +27,52 @@ public class AlignmentWizardTests
         Assert.Equal(new[] { ".AXIS AXIS_XPLUS", ".AXIS AXIS_YPLUS", ".AXIS AXIS_ZPLUS" }, lines.Where(l => l.StartsWith(".AXIS")).ToArray());
     }
 
+    // A plane the user measures while Step2 shows reaches Step2 through the host's OnAddObject: it is listed and
+    // selected there, and Finish takes it as the level feature.
+    [Fact]
+    public void PlaneMeasuredWhileStep2ShowsIsPickedThere()
+    {
+        string[] lines = RunWizard("measure", out string output);
+        Assert.Contains("LevelID PLN2", output);
+        Assert.Equal(new[] { "MEASURED_PLANE", "MEASURED_CIRCLE", "MEASURED_LINE", "MEASURED_POINT", "MEASURED_PLANE", "START_ALIGN" },
+            lines.Where(l => l.StartsWith("COMMAND ")).Select(l => l.Substring(8)).Take(6).ToArray());
+    }
+
+    static string[] RunWizard(string mode, out string output)
+    {
+        string dir = Path.Combine(Path.GetTempPath(), "alignment-" + Guid.NewGuid().ToString("N"));
+        Directory.CreateDirectory(dir);
+        string prg = Path.Combine(dir, "block.prg");
+        File.WriteAllText(prg, "PCDLRN STAND-IN PART PROGRAM\nNAME BLOCK\n" +
+            "COMMAND MEASURED_PLANE\nID 0 PLN1\nEND\nCOMMAND MEASURED_CIRCLE\nID 0 CIR1\nEND\n" +
+            "COMMAND MEASURED_LINE\nID 0 LIN1\nEND\nCOMMAND MEASURED_POINT\nID 0 PNT1\nEND\n");
+
+        var psi = new ProcessStartInfo("mono", "\"" + Assembly.GetExecutingAssembly().Location + "\" " + mode)
+        {
+            UseShellExecute = false,
+            RedirectStandardError = true,
+            RedirectStandardOutput = true,
+            WorkingDirectory = AppDomain.CurrentDomain.BaseDirectory,
+        };
+        psi.EnvironmentVariables["PCDLRN_PARTPROGRAM"] = prg;
+        psi.EnvironmentVariables["USER32_WINDOWS"] = "CytaVikIncPC-DMISWndClass";
+        using (Process p = Process.Start(psi))
+        {
+            var errors = p.StandardError.ReadToEndAsync();
+            var outText = p.StandardOutput.ReadToEndAsync();
+            bool ended = p.WaitForExit(60000);
+            if (!ended) p.Kill();
+            Assert.True(ended && p.ExitCode == 0, "wizard did not end well: " + errors.Result);
+            output = outText.Result;
+        }
+
+        // The host stand-in writes the changed part program back when the wizard's process ends.
+        return File.ReadAllLines(prg);
+    }
+
     // The wizard's own path, as a user clicks it: Step1 (plane - line - point) -> Step2 (plane) -> Step3a (line)
-    // -> Step4 (point) -> Finish, each step's list filled from the active part program and its first entry picked.
+    // -> Step4 (point) -> Finish, each step's list filled from the active part program and its first entry picked
+    // ("measure": the plane is measured while Step2 shows instead).
     public static int Main(string[] args)
     {
         Type my = Type.GetType("Alignment.My.MyProject, Alignment", true);
@@ -57,7 +84,18 @@ public class AlignmentWizardTests
 
         form("Step1").Show();
         click(form("Step1"), "NextButn_Click");
-        pickFirst(form("Step2"), "lstPlanes");
+        if (args[0] == "measure")
+        {
+            // The user measures a plane in the host while Step2 shows: the host adds the command, names it and
+            // raises OnAddObject. Finish's level feature is written out as the process ends.
+            PCDLRN.PartProgram part = new PCDLRN.Application().ActivePartProgram;
+            part.OnAddObject += cmd => { if (cmd.Type == PCDLRN.OBTYPE.MEASURED_PLANE) cmd.ID = "PLN2"; };
+            part.Commands.Add(PCDLRN.OBTYPE.MEASURED_PLANE, true);
+            FieldInfo level = form("Finish").GetType().GetField("LevelID", BindingFlags.NonPublic | BindingFlags.Instance);
+            AppDomain.CurrentDomain.ProcessExit += (s, e) => Console.WriteLine("LevelID " + level.GetValue(form("Finish")));
+        }
+        else
+            pickFirst(form("Step2"), "lstPlanes");
         click(form("Step2"), "NextButn_Click");
         pickFirst(form("Step3a"), "lstLines");
         click(form("Step3a"), "NextButn_Click");

@@ -281,7 +281,7 @@ namespace PcdmisAutomationHelper.GeoTolCommands
             return geoTol;
         }
 
-        public static GeoTol IsProjectedZoneUsedToCommand(this GeoTol geoTol, bool IsProjectedZoneUsed, int SegIndex)
+        public static GeoTol IsProjectedZoneUsedToCommand(this GeoTol geoTol, bool IsProjectedZoneUsed, int SegIndex = 1)
         {
             // Writes "1" or "0" to the USE_AXIS field, using SegIndex both as the field index and
             // in the SEG qualifier.
@@ -297,7 +297,7 @@ namespace PcdmisAutomationHelper.GeoTolCommands
             return geoTol;
         }
 
-        public static GeoTol ProejctZoneToCommand(this GeoTol geoTol, double proejctZone, int segIndex)
+        public static GeoTol ProejctZoneToCommand(this GeoTol geoTol, double proejctZone, int segIndex = 1)
         {
             geoTol.PcdCommand.PutTextEx(proejctZone.ToString(), ENUM_FIELD_TYPES.DIM_LENGTH, segIndex, $"SEG={segIndex}");
             return geoTol;

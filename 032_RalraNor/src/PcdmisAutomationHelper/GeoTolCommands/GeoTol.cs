@@ -8,13 +8,6 @@ using RalraNor.PcdmisAutomationHelper.ClassLibrary;
 namespace PcdmisAutomationHelper.GeoTolCommands
 {
     /// <summary>
-    /// ASME starts at 1, so an unset StandardType (0) is neither ASME nor ISO.
-    /// </summary>
-    public enum StandardType
-    {
-        ASME=1,ISO
-    }
-    /// <summary>
     /// Base for ASME/ISO geometric tolerance commands; it writes the ID, reference IDs, feature
     /// math type, output type, units and the options toggle.
     /// </summary>

@@ -70,7 +70,7 @@ namespace PcdmisAutomationHelper.GeoTolCommands
                 .DatumSizeReportFromCommand(() => ReportDatumSize)
                 .DatumMathFromCommand(() => DatumMath)
                 .AnalysisOptionFromCommand(() => Segment1AnalysisOption, 1);
-            EnableDFOutput = Convert.ToBoolean(cmd.GetText(ENUM_FIELD_TYPES.USE_SIZE, 1));
+            EnableDFOutput = cmd.GetText(ENUM_FIELD_TYPES.USE_SIZE, 1) == "1";
             return true;
         }
     }

@@ -84,7 +84,7 @@ namespace PcdmisAutomationHelper.GeoTolCommands
                 }
             }
             catch (Exception) { }
-            EnableDFOutput = Convert.ToBoolean(cmd.GetText(ENUM_FIELD_TYPES.USE_SIZE, 1));
+            EnableDFOutput = cmd.GetText(ENUM_FIELD_TYPES.USE_SIZE, 1) == "1";
             return true;
         }
     }

@@ -41,13 +41,13 @@ namespace PcdmisAutomationHelper.GeoTolCommands
                 .SegmentToleranceZoneMathTypeFromCommand(() => Segment1ToleranceZoneMathType, 1)
                 .SegmentToleranceFromCommand(() => Segment1Tolerance, 1)
                 .AnalysisOptionFromCommand(() => Segment1AnalysisOption, 1);
-            EnableDFOutput = Convert.ToBoolean(cmd.GetText(ENUM_FIELD_TYPES.USE_SIZE, 1));
+            EnableDFOutput = cmd.GetText(ENUM_FIELD_TYPES.USE_SIZE, 1) == "1";
             return true;
         }
 
         public override int CompareTo(object obj)
         {
-            return CompareTo(obj);
+            return base.CompareTo(obj);
         }
 
         public override object Clone()

@@ -105,6 +105,7 @@ namespace PcdmisAutomationHelper.GeoTolCommands
         /// </summary>
         public override bool fromPcdmisCommand(Command cmd)
         {
+            if (!base.fromPcdmisCommand(cmd)) return false;
             IsPerUnit = cmd.get_GetToggleValue(ENUM_FIELD_TYPES.SEGMENT_TYPE, 2) > 0;
 
             FormTolerance1 = Convert.ToDouble(cmd.GetText(ENUM_FIELD_TYPES.FORM_TOLERANCE, 1));

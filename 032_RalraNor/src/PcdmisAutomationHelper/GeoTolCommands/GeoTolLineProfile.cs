@@ -176,7 +176,7 @@ namespace PcdmisAutomationHelper.GeoTolCommands
                 .DatumSizeReportFromCommand(() => ReportDatumSize)
                 .DatumMathFromCommand(() => DatumMath)
                 .AnalysisOptionFromCommand(() => Segment1AnalysisOption);
-            EnableDFOutput = Convert.ToBoolean(cmd.GetText(PCDLRN.ENUM_FIELD_TYPES.USE_SIZE, 1));
+            EnableDFOutput = cmd.GetText(PCDLRN.ENUM_FIELD_TYPES.USE_SIZE, 1) == "1";
 
             return true;
         }
@@ -250,7 +250,7 @@ namespace PcdmisAutomationHelper.GeoTolCommands
                 .DatumMathFromCommand(() => DatumMath)
                 .DatumSizeReportFromCommand(() => ReportDatumSize);
 
-            EnableDFOutput = Convert.ToBoolean(cmd.GetText(PCDLRN.ENUM_FIELD_TYPES.USE_SIZE, 1));
+            EnableDFOutput = cmd.GetText(PCDLRN.ENUM_FIELD_TYPES.USE_SIZE, 1) == "1";
 
             // Up to three datum tolerances are read. If a read throws, reading stops and the ones
             // already read are kept.
@@ -433,7 +433,7 @@ namespace PcdmisAutomationHelper.GeoTolCommands
                 .DatumSizeReportFromCommand(() => ReportDatumSize)
                 .DatumMathFromCommand(() => DatumMath)
                 .AnalysisOptionFromCommand(() => Segment1AnalysisOption);
-            EnableDFOutput = Convert.ToBoolean(cmd.GetText(PCDLRN.ENUM_FIELD_TYPES.USE_SIZE, 1));
+            EnableDFOutput = cmd.GetText(PCDLRN.ENUM_FIELD_TYPES.USE_SIZE, 1) == "1";
 
             return true;
         }
@@ -547,7 +547,7 @@ namespace PcdmisAutomationHelper.GeoTolCommands
 
         public override int CompareTo(object obj)
         {
-            return CompareTo(obj);
+            return base.CompareTo(obj);
         }
 
         public override object Clone()
@@ -641,7 +641,7 @@ namespace PcdmisAutomationHelper.GeoTolCommands
 
         public override int CompareTo(object obj)
         {
-            return CompareTo(obj);
+            return base.CompareTo(obj);
         }
 
         public override object Clone()

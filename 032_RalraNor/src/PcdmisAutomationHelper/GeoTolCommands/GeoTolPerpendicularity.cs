@@ -65,7 +65,7 @@ namespace PcdmisAutomationHelper.GeoTolCommands
                 .DatumFromCommand(() => SecondaryDatum, 1, 2)
                 .IsProjectedZoneUsedFromCommand(() => IsProjectedZoneUsed, 1)
                 .ProjectedZoneFromCommand(() => ProjectedZone, 1);
-            EnableDFOutput = Convert.ToBoolean(cmd.GetText(ENUM_FIELD_TYPES.USE_SIZE, 1));
+            EnableDFOutput = cmd.GetText(ENUM_FIELD_TYPES.USE_SIZE, 1) == "1";
             return true;
         }
     }

@@ -4,16 +4,6 @@ using RalraNor.PcdmisAutomationHelper.ClassLibrary;
 
 namespace PcdmisAutomationHelper.GeoTolCommands
 {
-	/// <summary>
-	/// The member order is the stored value. ToCommand writes the int and FromCommand parses it
-	/// back, so reordering or inserting members changes how existing commands are read.
-	/// </summary>
-	public enum UnequallyDisposedOrDynamicProfile
-	{
-		NONE,
-		NON_UNIFORM,
-		DYNAMIC
-	}
 	public class GeoTolProfileSegment : GeoTolSegment
 	{
 		public UnequallyDisposedOrDynamicProfile UnequallyDisposedOrDynamicProfile { get; set; }

@@ -2,15 +2,6 @@ using PCDLRN;
 
 namespace PcdmisAutomationHelper.GeoTolCommands
 {
-    /// <summary>
-    /// Member order matters: FromCommand builds the value by casting 0 or 1, so CIRCULAR_ELEMENTS
-    /// must stay first and DERIVED_ELEMENTS second.
-    /// </summary>
-    public enum LocalSizeOption
-    {
-        CIRCULAR_ELEMENTS,
-        DERIVED_ELEMENTS
-    }
     public class GeoTolSize
     {
         /// <summary>
@@ -53,8 +44,7 @@ namespace PcdmisAutomationHelper.GeoTolCommands
         {
             var showOpts = cmd.GetTextEx(ENUM_FIELD_TYPES.SHOW_OPTIONS, 0, "SIZE");
             // "NO" in the show options means no local size option. The cast maps CIRCULAR_ELEMENTS
-            // to 1 and anything else to 0, the reverse of the enum order, so a value written by
-            // ToCommand may come back as the other option.
+            // to 1 (CircularElements) and anything else to 0 (OpposedPoints).
             LocalSizeOption = showOpts == "NO" ? null :  (LocalSizeOption?) (cmd.GetTextEx(ENUM_FIELD_TYPES.LOCAL_SIZE_OPTION, 0, "SIZE") == "CIRCULAR_ELEMENTS" ? 1 : 0);
             SizeUpperTolerance = cmd.GetTextEx(ENUM_FIELD_TYPES.UPPER_TOLERANCE, 0, "SIZE").ToDouble();
             SizeLowerTolerance = cmd.GetTextEx(ENUM_FIELD_TYPES.LOWER_TOLERANCE, 0, "SIZE").ToDouble();

@@ -31,15 +31,16 @@ namespace PcdmisAutomationHelper.GeoTolCommands
             // ToString uses the current culture, so the decimal separator follows the machine's
             // regional settings.
             cmd.PutText(this.FormTolerance1.ToString(), ENUM_FIELD_TYPES.FORM_TOLERANCE, 1);
-            // Stored as "1" or "0", while the reader below parses it with Convert.ToBoolean.
+            // Stored as "1" or "0".
             cmd.PutText((this.EnableDFOutput ? "1" : "0"), ENUM_FIELD_TYPES.USE_SIZE, 1);
             return true;
         }
 
         public override bool fromPcdmisCommand(Command cmd)
         {
+            if (!base.fromPcdmisCommand(cmd)) return false;
             FormTolerance1 = Convert.ToDouble(cmd.GetText(ENUM_FIELD_TYPES.FORM_TOLERANCE, 1));
-            EnableDFOutput = Convert.ToBoolean(cmd.GetText(ENUM_FIELD_TYPES.USE_SIZE, 1));
+            EnableDFOutput = cmd.GetText(ENUM_FIELD_TYPES.USE_SIZE, 1) == "1";
 
             // Read order differs from write order; each call addresses its field by type and
             // segment, so order does not matter here.
@@ -52,7 +53,7 @@ namespace PcdmisAutomationHelper.GeoTolCommands
 
         public override int CompareTo(object obj)
         {
-            return CompareTo(obj);
+            return base.CompareTo(obj);
         }
 
         public override object Clone()

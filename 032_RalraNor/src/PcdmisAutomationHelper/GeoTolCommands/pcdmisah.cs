@@ -24,7 +24,14 @@ namespace PcdmisAutomationHelper.GeoTolCommands
         /// </summary>
         Default,
         LeastSquares,
-        CL2
+        CL2,
+        // Names the GeoTol commands read and write: DEFAULT text is the default math type, any other is a best fit.
+        Basic = Default,
+        DEFAULT = Default,
+        FeatureFittingMathTypeDefault = Default,
+        Generic = LeastSquares,
+        BEST_FIT = LeastSquares,
+        FeatureFittingMathTypeBestFit = LeastSquares
     }
     public enum LocalSizeOption
     {
@@ -34,12 +41,16 @@ namespace PcdmisAutomationHelper.GeoTolCommands
     public enum PerUnitShapeEnum
     {
         UA,
-        SQUARE_AREA
+        SQUARE_AREA,
+        PerUnitShapeCircle = UA,
+        PerUnitShapeSquare = SQUARE_AREA
     }
     public enum PositionSegment
     {
         MEDIA_POINT,
-        AXIS
+        AXIS,
+        PositionSegmentPosition = MEDIA_POINT,
+        PositionSegmentAXIS = AXIS
     }
     /// <summary>
     /// Members are grouped by control type, but the numeric values are not in declaration order.
@@ -118,7 +129,8 @@ namespace PcdmisAutomationHelper.GeoTolCommands
         NONE,        // None
         PLANAR,      // Planar
         DIAMETER,    // Diameter
-        SPHERICAL    // Spherical
+        SPHERICAL,   // Spherical
+        SingleLimits = NONE
     }
     public enum UnequallyDisposedOrDynamicProfile
     {
@@ -460,6 +472,8 @@ namespace RalraNor.PcdmisAutomationHelper.ClassLibrary {
     public enum CircleTypeEnum {
         OUT = 1,
         IN = 2,
+        CIRCLE_OUTSIDE = OUT,
+        CIRCLE_INSIDE = IN,
     }
 
     /// <summary>
@@ -1089,6 +1103,7 @@ namespace RalraNor.PcdmisAutomationHelper.ClassLibrary {
         MMC = 1,
         RFS = 2,
         LMC = 3,
+        No_Modifier = NONE,
     }
 
     public enum LegacyDimensionLocationAxisTypeEnum {

@@ -91,7 +91,7 @@ namespace RalraNor.PcdmisAutomationHelper
                     }
 
                     //Clear the hit list
-                    basicHits.Clear();
+                    BasicHits.Clear();
 
                     // The toggle value is cast straight to ProbeDirectionEnum, so the enum values
                     // must match the toggle indexes.

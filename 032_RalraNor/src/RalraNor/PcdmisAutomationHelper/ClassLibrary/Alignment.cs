@@ -449,7 +449,7 @@ namespace RalraNor.PcdmisAutomationHelper.ClassLibrary
         /// </summary>
         public override bool fromPcdmisCommand(Command cmd)
         {
-            if (!cmd.IsAlignment)
+            if (!cmd.IsAlignment())
             { return false; }
 
             id = cmd.ID;
@@ -543,7 +543,7 @@ namespace RalraNor.PcdmisAutomationHelper.ClassLibrary
         public override bool toPcdmisCommand(ref Command cmd)
         {
             //make sure that it is an alignment.
-            if (!cmd.IsAlignment)
+            if (!cmd.IsAlignment())
             { return false; }
             cmd.PutText(id, ENUM_FIELD_TYPES.ID, 0);
             cmd.PutText(recallAlignmentID, ENUM_FIELD_TYPES.REF_ID, 1);

@@ -119,11 +119,11 @@ namespace RalraNor.PcdmisAutomationHelper.ClassLibrary
             {
                 // Casts the toggle value straight to the enum, so the enum values must match the
                 // command's toggle indices.
-                CalibrationMode = (CalibrationModeEnum)cmd.GetToggleValue[ENUM_FIELD_TYPES.MEASURE_ORDER_TYPE];
-                MeasureMode = cmd.GetToggleValue[ENUM_FIELD_TYPES.MODE_TYPE] == (int)MODE_TYPE.MANUAL ? ModeTypeEnum.MANUAL : ModeTypeEnum.DCC;
+                CalibrationMode = (CalibrationModeEnum)cmd.get_GetToggleValue(ENUM_FIELD_TYPES.MEASURE_ORDER_TYPE);
+                MeasureMode = cmd.get_GetToggleValue(ENUM_FIELD_TYPES.MODE_TYPE) == (int)MODE_TYPE.MANUAL ? ModeTypeEnum.MANUAL : ModeTypeEnum.DCC;
                 // Read from toggle index 1 but written with the RADIO_ORIENTPART index. Both must
                 // name the same toggle for a round trip to keep the value.
-                OperationType = (OperationTypeEnum)cmd.GetToggleValue[ENUM_FIELD_TYPES.ORIENTATION_ORIGIN_TOGGLE, 1];
+                OperationType = (OperationTypeEnum)cmd.get_GetToggleValue(ENUM_FIELD_TYPES.ORIENTATION_ORIGIN_TOGGLE, 1);
 
                 QualToolId = cmd.GetText(ENUM_FIELD_TYPES.REF_ID, 0);
                 SphereCenter = cmd.GetText(ENUM_FIELD_TYPES.CPOINT_TYPE, 0);

@@ -125,11 +125,11 @@ namespace RalraNor.PcdmisAutomationHelper.ClassLibrary
                     Convert.ToDouble(cmdPcdmis.GetText(ENUM_FIELD_TYPES.PINVEC_K, 0)));
                 // Toggle value 1 maps to false and any other value maps to true. toPcdmisCommand
                 // writes 2 for true, so a round trip keeps the flag.
-                slotMinMaxType = (cmdPcdmis.GetToggleValue[ENUM_FIELD_TYPES.SLOT_MIN_MAX_TYPE] == 1) ? false : true;
+                slotMinMaxType = (cmdPcdmis.get_GetToggleValue(ENUM_FIELD_TYPES.SLOT_MIN_MAX_TYPE) == 1) ? false : true;
                 theoHeight = Convert.ToDouble(cmdPcdmis.GetText(ENUM_FIELD_TYPES.THEO_HEIGHT, 0));
                 // Same inversion as the min/max toggle: 1 means no pin and anything else means
                 // pin.
-                usePin = (cmdPcdmis.GetToggleValue[ENUM_FIELD_TYPES.USEPIN_TYPE] == 1) ? false : true;
+                usePin = (cmdPcdmis.get_GetToggleValue(ENUM_FIELD_TYPES.USEPIN_TYPE) == 1) ? false : true;
                 cornerRadius = Convert.ToDouble(cmdPcdmis.GetText(ENUM_FIELD_TYPES.F_CORNER_RADIUS, 0));
             }
             catch (Exception)

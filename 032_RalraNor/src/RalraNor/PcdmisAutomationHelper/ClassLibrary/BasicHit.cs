@@ -66,6 +66,16 @@ namespace RalraNor.PcdmisAutomationHelper.ClassLibrary
             useTheo = true;
         }
 
+        /// <summary>
+        /// A sample hit: nominal point and vector, measured point (its vector defaults as in VectorPoint).
+        /// </summary>
+        public BasicHit(double theoX, double theoY, double theoZ, double theoI, double theoJ, double theoK,
+            double measX, double measY, double measZ)
+        {
+            theoHit = new VectorPoint(theoX, theoY, theoZ, theoI, theoJ, theoK);
+            measHit = new VectorPoint(new Point(measX, measY, measZ));
+        }
+
         public BasicHit(double theoX, double theoY, double theoZ, double theoI, double theoJ, double theoK,
             double measX, double measY, double measZ, double measI, double measJ, double measK)
         {

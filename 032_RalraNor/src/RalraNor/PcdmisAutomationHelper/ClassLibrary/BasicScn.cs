@@ -415,8 +415,8 @@ namespace RalraNor.PcdmisAutomationHelper.ClassLibrary
             // Toggle fields read from the command use 2 for "on". Any other value, 1 included,
             // reads as false, and toPcdmisCommand writes 1 or 2 back to match.
             ID = (cmd.GetText(PCDLRN.ENUM_FIELD_TYPES.ID, 0));
-            ShowDetails = cmd.GetToggleValue[PCDLRN.ENUM_FIELD_TYPES.SHOW_DETAILS, 0] == 2;
-            DisplayHits = cmd.GetToggleValue[PCDLRN.ENUM_FIELD_TYPES.DISPLAY_HITS, 0] == 2;
+            ShowDetails = cmd.get_GetToggleValue(PCDLRN.ENUM_FIELD_TYPES.SHOW_DETAILS, 0) == 2;
+            DisplayHits = cmd.get_GetToggleValue(PCDLRN.ENUM_FIELD_TYPES.DISPLAY_HITS, 0) == 2;
 
             string method = (cmd.GetText(PCDLRN.ENUM_FIELD_TYPES.BSMETHOD_TYPE, 1000001));
             // The command reports this method as "Grid Scan", which does not match any enum name,
@@ -462,7 +462,7 @@ namespace RalraNor.PcdmisAutomationHelper.ClassLibrary
             // converters receive this instance, and they may read state already set on it.
             modesFromPcdmis(cmd);
 
-            BasicScnHitType = (BasicScnHitTypeEnum)cmd.GetToggleValue[PCDLRN.ENUM_FIELD_TYPES.HIT_TYPE, 1000005];
+            BasicScnHitType = (BasicScnHitTypeEnum)cmd.get_GetToggleValue(PCDLRN.ENUM_FIELD_TYPES.HIT_TYPE, 1000005);
 
             if (double.TryParse(cmd.GetText(PCDLRN.ENUM_FIELD_TYPES.F_INCREMENT, 1000002), out x))
             {
@@ -474,14 +474,14 @@ namespace RalraNor.PcdmisAutomationHelper.ClassLibrary
                 Tolerance = x;
             }
 
-            AutoMove = cmd.GetToggleValue[PCDLRN.ENUM_FIELD_TYPES.MOVE_TYPE, 1000001] == 2;
+            AutoMove = cmd.get_GetToggleValue(PCDLRN.ENUM_FIELD_TYPES.MOVE_TYPE, 1000001) == 2;
             if (double.TryParse(cmd.GetText(PCDLRN.ENUM_FIELD_TYPES.F_AUTOMOVE, 1000001), out x))
             {
                 AutoMoveDistance = x;
             }
-            ProbeCompensation = cmd.GetToggleValue[PCDLRN.ENUM_FIELD_TYPES.PROBE_COMP, 1000001] == 2;
+            ProbeCompensation = cmd.get_GetToggleValue(PCDLRN.ENUM_FIELD_TYPES.PROBE_COMP, 1000001) == 2;
 
-            BoundaryType = (BasicScnBoundaryTypeEnum)cmd.GetToggleValue[PCDLRN.ENUM_FIELD_TYPES.SCAN_BNDRY_TYPE, 1000004];
+            BoundaryType = (BasicScnBoundaryTypeEnum)cmd.get_GetToggleValue(PCDLRN.ENUM_FIELD_TYPES.SCAN_BNDRY_TYPE, 1000004);
 
             if (double.TryParse(cmd.GetText(PCDLRN.ENUM_FIELD_TYPES.SCAN_CUTPLANEVEC_I, 1000001), out x)
                 && double.TryParse(cmd.GetText(PCDLRN.ENUM_FIELD_TYPES.SCAN_CUTPLANEVEC_J, 1000001), out y)
@@ -561,9 +561,9 @@ namespace RalraNor.PcdmisAutomationHelper.ClassLibrary
                 EndAngle = x;
             }
 
-            CCE = cmd.GetToggleValue[PCDLRN.ENUM_FIELD_TYPES.CONICAL_CONTROL_ELEMENT, 1000003] == 2;
+            CCE = cmd.get_GetToggleValue(PCDLRN.ENUM_FIELD_TYPES.CONICAL_CONTROL_ELEMENT, 1000003) == 2;
 
-            InOutType = (BasicScnInOutTypeEnum)cmd.GetToggleValue[PCDLRN.ENUM_FIELD_TYPES.INOUT_TYPE, 1000001];
+            InOutType = (BasicScnInOutTypeEnum)cmd.get_GetToggleValue(PCDLRN.ENUM_FIELD_TYPES.INOUT_TYPE, 1000001);
 
             if (double.TryParse(cmd.GetText(PCDLRN.ENUM_FIELD_TYPES.THEO_DIAM, 1000001), out x))
             {
@@ -753,11 +753,11 @@ namespace RalraNor.PcdmisAutomationHelper.ClassLibrary
         private void modesFromPcdmis(PCDLRN.Command cmd)
         {
             BasicScnLearnModeConverter learnModeConverter = new BasicScnLearnModeConverter(this, cmd);
-            int index = cmd.GetToggleValue[PCDLRN.ENUM_FIELD_TYPES.NORM_RELEARN, 1000003];
+            int index = cmd.get_GetToggleValue(PCDLRN.ENUM_FIELD_TYPES.NORM_RELEARN, 1000003);
             BasicScnLearnMode = learnModeConverter.fromPcdmisIndex(index);
 
             BasicScnFindNomsConverter findNomsConverter = new BasicScnFindNomsConverter(this);
-            index = cmd.GetToggleValue[PCDLRN.ENUM_FIELD_TYPES.FIND_NOMS_TYPE, 1000006];
+            index = cmd.get_GetToggleValue(PCDLRN.ENUM_FIELD_TYPES.FIND_NOMS_TYPE, 1000006);
             BasicScnNomsMode = findNomsConverter.fromPcdmisIndex(index);
         }
 

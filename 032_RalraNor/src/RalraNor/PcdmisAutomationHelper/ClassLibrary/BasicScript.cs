@@ -83,7 +83,7 @@ namespace RalraNor.PcdmisAutomationHelper.ClassLibrary
                 subName = cmd.GetText(ENUM_FIELD_TYPES.SUB_NAME, 0);
                 // Only MESSAGEBOX counts as showing details. Any other toggle value reads as
                 // false.
-                showDetails = cmd.GetToggleValue[ENUM_FIELD_TYPES.SHOW_DETAILS] == (int)SHOW_PLUGIN_UI.MESSAGEBOX; 
+                showDetails = cmd.get_GetToggleValue(ENUM_FIELD_TYPES.SHOW_DETAILS) == (int)SHOW_PLUGIN_UI.MESSAGEBOX; 
                 return true;
             }
             return false;

@@ -194,7 +194,7 @@ namespace RalraNor.PcdmisAutomationHelper.ClassLibrary
 
             // The toggle value is cast straight to InOutTypeEnum, so the enum values must match
             // the numbers used for this field.
-            InOutType = (InOutTypeEnum) cmd.GetToggleValue[PCDLRN.ENUM_FIELD_TYPES.INOUT_TYPE, 0];
+            InOutType = (InOutTypeEnum) cmd.get_GetToggleValue(PCDLRN.ENUM_FIELD_TYPES.INOUT_TYPE, 0);
 
             double i = 0;
             double j = 0;

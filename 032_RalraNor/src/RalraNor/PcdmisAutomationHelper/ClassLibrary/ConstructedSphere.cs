@@ -135,7 +135,7 @@ namespace RalraNor.PcdmisAutomationHelper.ClassLibrary
             double.TryParse(cmd.GetText(PCDLRN.ENUM_FIELD_TYPES.MEAS_DIAM, 0), out val);
             measDiameter = val;
 
-            InOutType = (InOutTypeEnum) cmd.GetToggleValue[PCDLRN.ENUM_FIELD_TYPES.INOUT_TYPE, 0];
+            InOutType = (InOutTypeEnum) cmd.get_GetToggleValue(PCDLRN.ENUM_FIELD_TYPES.INOUT_TYPE, 0);
             return true;
         }
 

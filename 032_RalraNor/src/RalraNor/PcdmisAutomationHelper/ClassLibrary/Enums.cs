@@ -30,7 +30,8 @@ namespace RalraNor.PcdmisAutomationHelper.ClassLibrary
         /// <summary>
         /// A leading underscore is needed because a C# identifier cannot start with a digit.
         /// </summary>
-        _3D = 5
+        _3D = 5,
+        NO_COMPENSATION = OFF
     }
 
     public enum PositionTableColumnIDEnum
@@ -76,7 +77,9 @@ namespace RalraNor.PcdmisAutomationHelper.ClassLibrary
     public enum ReportModeEnum
     {
         Insert,
-        Switch
+        Switch,
+        CREATE = Insert,
+        MODIFY = Switch
     }
 
     public enum ReportTheoreticalEnum
@@ -157,7 +160,8 @@ namespace RalraNor.PcdmisAutomationHelper.ClassLibrary
     public enum SearchModeTypeEnum
     {
         BOX = 1,
-        CIRCULAR = 2
+        CIRCULAR = 2,
+        POINT = 3
     }
 
     /// <summary>
@@ -387,5 +391,22 @@ namespace RalraNor.PcdmisAutomationHelper.ClassLibrary
         NoGraph = 1,
         GraphWorstAxis = 2,
         GraphEachAxis = 3
+    }
+
+    /// <summary>
+    /// Where a trace field's value comes from, stored as its number; 0 is the list of value options.
+    /// </summary>
+    public enum TraceDataSourceEnum
+    {
+        VALUE_OPTIONS = 0
+    }
+
+    /// <summary>
+    /// The kind of a sample hit: "Basic Hit" is 0 and any other kind -1, as AutoCone and AutoBasicSlot read them.
+    /// </summary>
+    public enum HitsTypeEnum
+    {
+        BASIC_HIT = 0,
+        HIGH_POINT_HIT = -1
     }
 }

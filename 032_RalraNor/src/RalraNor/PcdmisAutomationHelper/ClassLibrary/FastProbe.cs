@@ -67,7 +67,7 @@ namespace RalraNor.PcdmisAutomationHelper.ClassLibrary
             // previous value.
             try
             {
-                int onOff = cmd.GetToggleValue[ENUM_FIELD_TYPES.ONOFF_TYPE, 0];
+                int onOff = cmd.get_GetToggleValue(ENUM_FIELD_TYPES.ONOFF_TYPE, 0);
                 this.IsOn = onOff == 2;
             }
             catch (Exception)

@@ -80,7 +80,7 @@ namespace RalraNor.PcdmisAutomationHelper.ClassLibrary
             // previous value.
             try
             {
-                int onOffType = cmd.GetToggleValue[ENUM_FIELD_TYPES.FLY_MODE_TYPE, 0];
+                int onOffType = cmd.get_GetToggleValue(ENUM_FIELD_TYPES.FLY_MODE_TYPE, 0);
                 this.IsFlyModeOn = onOffType == 2;
             }
             catch (Exception)

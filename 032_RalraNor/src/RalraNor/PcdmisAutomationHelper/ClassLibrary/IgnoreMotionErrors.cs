@@ -68,7 +68,7 @@ namespace RalraNor.PcdmisAutomationHelper.ClassLibrary
             // previous value.
             try
             {
-                int onOff = cmd.GetToggleValue[ENUM_FIELD_TYPES.IGNOREMOTIONERRORS_TYPE, 0];
+                int onOff = cmd.get_GetToggleValue(ENUM_FIELD_TYPES.IGNOREMOTIONERRORS_TYPE, 0);
                 this.IsOn = onOff == 2;
             }
             catch (Exception)

@@ -147,14 +147,14 @@ namespace RalraNor.PcdmisAutomationHelper.ClassLibrary
                 {
                     // Toggle value 2 means on and any other value means off. toPcdmisCommand
                     // writes 2 for true and 1 for false.
-                    fitToDatums = cmd.GetToggleValue[ENUM_FIELD_TYPES.FIT, 0] == 2 ? true : false;
-                    perpendicularToCenterLine = cmd.GetToggleValue[ENUM_FIELD_TYPES.DEV_PERPEN_CENTERLINE, 0] == 2 ? true : false;
-                    displayAsRadius = cmd.GetToggleValue[ENUM_FIELD_TYPES.RADIUS_TYPE, 0] == 2 ? true : false;
+                    fitToDatums = cmd.get_GetToggleValue(ENUM_FIELD_TYPES.FIT, 0) == 2 ? true : false;
+                    perpendicularToCenterLine = cmd.get_GetToggleValue(ENUM_FIELD_TYPES.DEV_PERPEN_CENTERLINE, 0) == 2 ? true : false;
+                    displayAsRadius = cmd.get_GetToggleValue(ENUM_FIELD_TYPES.RADIUS_TYPE, 0) == 2 ? true : false;
                     referenceLength = Convert.ToDouble(cmd.GetText(ENUM_FIELD_TYPES.DIM_LENGTH, 0));
                     // The raw toggle number is cast straight to the enum. The enum values must
                     // therefore stay aligned with the toggle numbers, since toPcdmisCommand writes
                     // the cast back.
-                    useAxisMode = (LegacyDimensionPositionUseAxisModeEnum)cmd.GetToggleValue[ENUM_FIELD_TYPES.USE_AXIS, 0];
+                    useAxisMode = (LegacyDimensionPositionUseAxisModeEnum)cmd.get_GetToggleValue(ENUM_FIELD_TYPES.USE_AXIS, 0);
                     if (cmd != null)
                     {
                         axesOutput = new LegacyDimensionPositionAxisCollection();
@@ -283,7 +283,7 @@ namespace RalraNor.PcdmisAutomationHelper.ClassLibrary
 			axisInfo.FeatureModifier = Utilities.ConvertStringToTPModifierEnum(axisCommand.GetText(ENUM_FIELD_TYPES.TP_MODIFIER, 0));
 			
 			// Only toggle value 2 counts as output to report. Any other value clears the flag.
-			if (axisCommand.GetToggleValue[ENUM_FIELD_TYPES.OUTPUT_TO_REPORT, 0] == 2)
+			if (axisCommand.get_GetToggleValue(ENUM_FIELD_TYPES.OUTPUT_TO_REPORT, 0) == 2)
 				axisInfo.OutputToReport = true;
 			else
 				axisInfo.OutputToReport = false;

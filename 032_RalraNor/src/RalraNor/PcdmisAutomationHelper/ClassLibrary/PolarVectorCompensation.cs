@@ -78,7 +78,7 @@ namespace RalraNor.PcdmisAutomationHelper.ClassLibrary
 
             // The toggle integer is cast straight to the enum with no range check, so any value it
             // returns is stored as it is.
-            this.compensation = (PolarVectorCompensationEnum)cmd.GetToggleValue[ENUM_FIELD_TYPES.POLAR_VECTOR_COMPENSATION, 0];
+            this.compensation = (PolarVectorCompensationEnum)cmd.get_GetToggleValue(ENUM_FIELD_TYPES.POLAR_VECTOR_COMPENSATION, 0);
 
             return true;
         }

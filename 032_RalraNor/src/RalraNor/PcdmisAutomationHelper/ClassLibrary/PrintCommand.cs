@@ -83,11 +83,11 @@ namespace RalraNor.PcdmisAutomationHelper.ClassLibrary
             {
                 return false;
             }
-            execMode = (ExecModeEnum)cmd.GetToggleValue[ENUM_FIELD_TYPES.MODE_TYPE];
+            execMode = (ExecModeEnum)cmd.get_GetToggleValue(ENUM_FIELD_TYPES.MODE_TYPE);
             // The OUTPUT_TO_REPORT toggle stores 2 for on and any other value for off;
             // toPcdmisCommand writes 2 or 1 to match.
-            toExcelOutput = cmd.GetToggleValue[ENUM_FIELD_TYPES.OUTPUT_TO_REPORT] == 2;
-            previousRuns = (PreviousRunsEnum)cmd.GetToggleValue[ENUM_FIELD_TYPES.PRINT_DELETE_RUNS];
+            toExcelOutput = cmd.get_GetToggleValue(ENUM_FIELD_TYPES.OUTPUT_TO_REPORT) == 2;
+            previousRuns = (PreviousRunsEnum)cmd.get_GetToggleValue(ENUM_FIELD_TYPES.PRINT_DELETE_RUNS);
             // Short-circuit order means that if toFile fails, the printer and DMIS settings are
             // not read and keep their previous values.
             return toFile.fromPcdmisCommand(cmd) && toPrinter.fromPcdmisCommand(cmd) && toDMIS.fromPcdmisCommand(cmd);

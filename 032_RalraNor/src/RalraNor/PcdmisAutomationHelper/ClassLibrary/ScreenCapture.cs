@@ -70,9 +70,9 @@ namespace RalraNor.PcdmisAutomationHelper.ClassLibrary
             }
 
             Comment = cmd.GetText(ENUM_FIELD_TYPES.COMMENT_FIELD);
-            viewType = (CaptureViewType)cmd.GetToggleValue[ENUM_FIELD_TYPES.SCREEN_CAPTURE_TYPE];
-            viewScale = (CaptureViewScale)cmd.GetToggleValue[ENUM_FIELD_TYPES.SCREEN_CAPTURE_SCALE];
-            viewQuality = (CaptureViewQuality)cmd.GetToggleValue[ENUM_FIELD_TYPES.SCREEN_CAPTURE_QUALITY];
+            viewType = (CaptureViewType)cmd.get_GetToggleValue(ENUM_FIELD_TYPES.SCREEN_CAPTURE_TYPE);
+            viewScale = (CaptureViewScale)cmd.get_GetToggleValue(ENUM_FIELD_TYPES.SCREEN_CAPTURE_SCALE);
+            viewQuality = (CaptureViewQuality)cmd.get_GetToggleValue(ENUM_FIELD_TYPES.SCREEN_CAPTURE_QUALITY);
             return true;
         }
 

@@ -644,15 +644,15 @@ namespace RalraNor.PcdmisAutomationHelper.ClassLibrary
                 return false;
             }
 
-            tableID = (TableIDEnum)cmd.GetToggleValue[ENUM_FIELD_TYPES.DISPLAY_ID];
-            displayType = (GRIDRESIZETYPE)(cmd.GetToggleValue[ENUM_FIELD_TYPES.DISPLAY_TYPE]);
+            tableID = (TableIDEnum)cmd.get_GetToggleValue(ENUM_FIELD_TYPES.DISPLAY_ID);
+            displayType = (GRIDRESIZETYPE)(cmd.get_GetToggleValue(ENUM_FIELD_TYPES.DISPLAY_TYPE));
 
             // The command indexes are 1-based, so entry i of the list maps to index i + 1.
-            int count = cmd.GetDataTypeCount[PCDLRN.ENUM_FIELD_TYPES.COLUMN_ID];
+            int count = cmd.get_GetDataTypeCount(PCDLRN.ENUM_FIELD_TYPES.COLUMN_ID);
             IDCheckPairList idlist = new IDCheckPairList();
             for (int i = 0; i < count; i++)
             {
-                int item = cmd.GetToggleValue[PCDLRN.ENUM_FIELD_TYPES.COLUMN_ID, i + 1];
+                int item = cmd.get_GetToggleValue(PCDLRN.ENUM_FIELD_TYPES.COLUMN_ID, i + 1);
                 // The column flag is an expression string where "1" means shown; the row flag
                 // below is a toggle where 2 means shown.
                 bool show = (cmd.GetExpression(PCDLRN.ENUM_FIELD_TYPES.SHOW_COLUMN, i + 1) == "1");
@@ -662,12 +662,12 @@ namespace RalraNor.PcdmisAutomationHelper.ClassLibrary
             // reports, in the command's order.
             Columns = idlist;
 
-            count = cmd.GetDataTypeCount[PCDLRN.ENUM_FIELD_TYPES.ROW_ID];
+            count = cmd.get_GetDataTypeCount(PCDLRN.ENUM_FIELD_TYPES.ROW_ID);
             IDCheckPairList idlist2 = new IDCheckPairList();
             for (int i = 0; i < count; i++)
             {
-                int item = cmd.GetToggleValue[PCDLRN.ENUM_FIELD_TYPES.ROW_ID, i + 1];
-                bool show = (cmd.GetToggleValue[PCDLRN.ENUM_FIELD_TYPES.SHOW_ROW, i + 1] == 2);
+                int item = cmd.get_GetToggleValue(PCDLRN.ENUM_FIELD_TYPES.ROW_ID, i + 1);
+                bool show = (cmd.get_GetToggleValue(PCDLRN.ENUM_FIELD_TYPES.SHOW_ROW, i + 1) == 2);
                 idlist2.Add(new IDCheckPair(item, show));
             }
             Rows = idlist2;

@@ -86,8 +86,8 @@ namespace RalraNor.PcdmisAutomationHelper.ClassLibrary
                 filename = cmd.GetText(ENUM_FIELD_TYPES.FILE_NAME);
                 sectionIndex = Convert.ToInt32(cmd.GetText(ENUM_FIELD_TYPES.SECTION_INDEX));
                 // Toggle value 1 means CREATE; every other value is read as MODIFY.
-                reportMode = (ReportModeEnum)((cmd.GetToggleValue[ENUM_FIELD_TYPES.REPORT_MODE] == 1) ? ReportModeEnum.CREATE : ReportModeEnum.MODIFY);
-                int argCount = cmd.GetDataTypeCount[ENUM_FIELD_TYPES.SRC_EXPR];
+                reportMode = (ReportModeEnum)((cmd.get_GetToggleValue(ENUM_FIELD_TYPES.REPORT_MODE) == 1) ? ReportModeEnum.CREATE : ReportModeEnum.MODIFY);
+                int argCount = cmd.get_GetDataTypeCount(ENUM_FIELD_TYPES.SRC_EXPR);
                 // Cleared before reading so repeated reads do not accumulate parameters.
                 param.Clear();
                 for(int i = 1; i <= argCount; i++)

@@ -138,7 +138,7 @@ namespace RalraNor.PcdmisAutomationHelper.ClassLibrary
                 case FilePrintMethodEnum.AUTO:
                     // Only the active method's field is read, so the other keeps its previous
                     // value.
-                    startIndex = cmd[ENUM_FIELD_TYPES.INDEX_START, 0];
+                    startIndex = Convert.ToInt32(cmd[ENUM_FIELD_TYPES.INDEX_START, 0]);
                     break;
             }
             return true;

@@ -75,7 +75,7 @@ namespace RalraNor.PcdmisAutomationHelper.ClassLibrary
 
             isOn = cmd.get_GetToggleValue(ENUM_FIELD_TYPES.PRINT_TO_PRINTER, 0) == 2;
             // The copy count is stored in the INDEX_END field.
-            count = cmd[ENUM_FIELD_TYPES.INDEX_END, 0];
+            count = Convert.ToInt32(cmd[ENUM_FIELD_TYPES.INDEX_END, 0]);
             return true;
         }
         /// <summary>

@@ -3,7 +3,7 @@ namespace RalraNor.PcdmisAutomationHelper.Interfaces
     /// <summary>
     /// A common interface for a combination of a point and vector. 
     /// </summary>
-    public interface IVectorPoint
+    public interface IVectorPoint : System.ICloneable
     {
         /// <summary>
         /// An accessor and mutator to the point describing a feature
