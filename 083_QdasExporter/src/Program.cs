@@ -44,7 +44,7 @@ namespace QdasExporter
         /// <summary>
         /// Stays DFQ unless an /F: switch picks DFD_DFX.
         /// </summary>
-        private static classQdasInterfaceSettings.EnumQdasFileType outputFileFormat = classQdasInterfaceSettings.EnumQdasFileType.eDfq;  // Default Q-DAS output file is DFQ
+        private static classQdasInterfaceSettings.EnumQdasFileType outputFileFormat = classQdasInterfaceSettings.EnumQdasFileType.DFQ;  // Default Q-DAS output file is DFQ
 
         private static string culture = "en-US";
 
@@ -185,11 +185,11 @@ namespace QdasExporter
                 if (arg.ToUpper().StartsWith("/F:"))
                 {
                     if (arg.ToUpper() == "/F:DFQ")
-                        outputFileFormat = classQdasInterfaceSettings.EnumQdasFileType.eDfq;
+                        outputFileFormat = classQdasInterfaceSettings.EnumQdasFileType.DFQ;
                     else if (arg.ToUpper() == "/F:DFD_DFX")
-                        outputFileFormat = classQdasInterfaceSettings.EnumQdasFileType.eDfd_Dfx;
+                        outputFileFormat = classQdasInterfaceSettings.EnumQdasFileType.DFD_DFX;
                     else
-                        outputFileFormat = classQdasInterfaceSettings.EnumQdasFileType.eDfq;  // Default value
+                        outputFileFormat = classQdasInterfaceSettings.EnumQdasFileType.DFQ;  // Default value
                 }
 
                 if (arg.ToUpper().StartsWith("/O:"))

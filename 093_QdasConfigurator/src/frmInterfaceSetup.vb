@@ -32,7 +32,7 @@ Public Class frmInterfaceSetup
             ' An empty label opens the browser at My Computer. Otherwise the current folder is
             ' preselected.
             If LabelDefaultFolder.Text = "" Then
-                .RootFolder = Environment.SpecialFolder.MyComputer
+                .RootFolder = System.Environment.SpecialFolder.MyComputer
             Else
                 .SelectedPath = LabelDefaultFolder.Text
             End If
@@ -66,20 +66,20 @@ Public Class frmInterfaceSetup
         Try
 
             If RadioButtonPartProgramFolder.Checked Then
-                InterfaceSettings.FolderSetting = classQdasInterfaceSettings.EnumFolder.PartProgram
+                InterfaceSettings.FolderSetting = classQdasInterfaceSettings.EnumFolder.PartProgramFolder
             ElseIf RadioButtonDefaultFolder.Checked Then
-                InterfaceSettings.FolderSetting = classQdasInterfaceSettings.EnumFolder.Filepath
+                InterfaceSettings.FolderSetting = classQdasInterfaceSettings.EnumFolder.DefaultFolder
             End If
 
             InterfaceSettings.DefaultFolder = LabelDefaultFolder.Text
 
             ' These three values have no control on the form. Whatever was loaded is replaced by
             ' these fixed values on every OK.
-            InterfaceSettings.WriteFileMode = classQdasInterfaceSettings.EnumWriteFileMode.Separate
+            InterfaceSettings.WriteFileMode = classQdasInterfaceSettings.EnumWriteFileMode.OneFilePerMeasurement
 
-            InterfaceSettings.QdasFileType = classQdasInterfaceSettings.EnumQdasFileType.Qdas
+            InterfaceSettings.QdasFileType = classQdasInterfaceSettings.EnumQdasFileType.DFQ
 
-            InterfaceSettings.Attribute = classQdasInterfaceSettings.EnumAttribute.None
+            InterfaceSettings.Attribute = classQdasInterfaceSettings.EnumAttribute.A_255
 
             If CheckBoxUse4DigitsCounter.Checked Then
                 InterfaceSettings.Use4DigitsCounter = True
@@ -99,106 +99,106 @@ Public Class frmInterfaceSetup
                 InterfaceSettings.TracefieldFileNameRule = True
             End If
 
-            ' Index 0 is None, then 1 PartNumber, 2 Serialnumber, 3 Measplan, 4 Machine and 5
-            ' Date. This must match the resource item order and the mapping in LoadSettings. A
-            ' SelectedIndex of -1 falls to None.
+            ' Index 0 is Empty, then 1 PartName, 2 SerialNumber, 3 RevisionNumber, 4 Time_ and 5
+            ' Date_. This must match the resource item order and the mapping in LoadSettings. A
+            ' SelectedIndex of -1 falls to Empty.
             Select Case ComboBoxFileName1.SelectedIndex
                 Case 1
-                    InterfaceSettings.FileNameSegment1 = classQdasInterfaceSettings.EnumFileName.PartNumber
+                    InterfaceSettings.FileNameSegment1 = classQdasInterfaceSettings.EnumFileName.PartName
                 Case 2
                     InterfaceSettings.FileNameSegment1 = classQdasInterfaceSettings.EnumFileName.Serialnumber
                 Case 3
-                    InterfaceSettings.FileNameSegment1 = classQdasInterfaceSettings.EnumFileName.Measplan
+                    InterfaceSettings.FileNameSegment1 = classQdasInterfaceSettings.EnumFileName.RevisionNumber
                 Case 4
-                    InterfaceSettings.FileNameSegment1 = classQdasInterfaceSettings.EnumFileName.Machine
+                    InterfaceSettings.FileNameSegment1 = classQdasInterfaceSettings.EnumFileName.Time_
                 Case 5
-                    InterfaceSettings.FileNameSegment1 = classQdasInterfaceSettings.EnumFileName.Date
+                    InterfaceSettings.FileNameSegment1 = classQdasInterfaceSettings.EnumFileName.Date_
                 Case Else
-                    InterfaceSettings.FileNameSegment1 = classQdasInterfaceSettings.EnumFileName.None
+                    InterfaceSettings.FileNameSegment1 = classQdasInterfaceSettings.EnumFileName.Empty
             End Select
 
             Select Case ComboBoxFileName2.SelectedIndex
                 Case 1
-                    InterfaceSettings.FileNameSegment2 = classQdasInterfaceSettings.EnumFileName.PartNumber
+                    InterfaceSettings.FileNameSegment2 = classQdasInterfaceSettings.EnumFileName.PartName
                 Case 2
                     InterfaceSettings.FileNameSegment2 = classQdasInterfaceSettings.EnumFileName.Serialnumber
                 Case 3
-                    InterfaceSettings.FileNameSegment2 = classQdasInterfaceSettings.EnumFileName.Measplan
+                    InterfaceSettings.FileNameSegment2 = classQdasInterfaceSettings.EnumFileName.RevisionNumber
                 Case 4
-                    InterfaceSettings.FileNameSegment2 = classQdasInterfaceSettings.EnumFileName.Machine
+                    InterfaceSettings.FileNameSegment2 = classQdasInterfaceSettings.EnumFileName.Time_
                 Case 5
-                    InterfaceSettings.FileNameSegment2 = classQdasInterfaceSettings.EnumFileName.Date
+                    InterfaceSettings.FileNameSegment2 = classQdasInterfaceSettings.EnumFileName.Date_
                 Case Else
-                    InterfaceSettings.FileNameSegment2 = classQdasInterfaceSettings.EnumFileName.None
+                    InterfaceSettings.FileNameSegment2 = classQdasInterfaceSettings.EnumFileName.Empty
             End Select
 
             Select Case ComboBoxFileName3.SelectedIndex
                 Case 1
-                    InterfaceSettings.FileNameSegment3 = classQdasInterfaceSettings.EnumFileName.PartNumber
+                    InterfaceSettings.FileNameSegment3 = classQdasInterfaceSettings.EnumFileName.PartName
                 Case 2
                     InterfaceSettings.FileNameSegment3 = classQdasInterfaceSettings.EnumFileName.Serialnumber
                 Case 3
-                    InterfaceSettings.FileNameSegment3 = classQdasInterfaceSettings.EnumFileName.Measplan
+                    InterfaceSettings.FileNameSegment3 = classQdasInterfaceSettings.EnumFileName.RevisionNumber
                 Case 4
-                    InterfaceSettings.FileNameSegment3 = classQdasInterfaceSettings.EnumFileName.Machine
+                    InterfaceSettings.FileNameSegment3 = classQdasInterfaceSettings.EnumFileName.Time_
                 Case 5
-                    InterfaceSettings.FileNameSegment3 = classQdasInterfaceSettings.EnumFileName.Date
+                    InterfaceSettings.FileNameSegment3 = classQdasInterfaceSettings.EnumFileName.Date_
                 Case Else
-                    InterfaceSettings.FileNameSegment3 = classQdasInterfaceSettings.EnumFileName.None
+                    InterfaceSettings.FileNameSegment3 = classQdasInterfaceSettings.EnumFileName.Empty
             End Select
 
             Select Case ComboBoxFileName4.SelectedIndex
                 Case 1
-                    InterfaceSettings.FileNameSegment4 = classQdasInterfaceSettings.EnumFileName.PartNumber
+                    InterfaceSettings.FileNameSegment4 = classQdasInterfaceSettings.EnumFileName.PartName
                 Case 2
                     InterfaceSettings.FileNameSegment4 = classQdasInterfaceSettings.EnumFileName.Serialnumber
                 Case 3
-                    InterfaceSettings.FileNameSegment4 = classQdasInterfaceSettings.EnumFileName.Measplan
+                    InterfaceSettings.FileNameSegment4 = classQdasInterfaceSettings.EnumFileName.RevisionNumber
                 Case 4
-                    InterfaceSettings.FileNameSegment4 = classQdasInterfaceSettings.EnumFileName.Machine
+                    InterfaceSettings.FileNameSegment4 = classQdasInterfaceSettings.EnumFileName.Time_
                 Case 5
-                    InterfaceSettings.FileNameSegment4 = classQdasInterfaceSettings.EnumFileName.Date
+                    InterfaceSettings.FileNameSegment4 = classQdasInterfaceSettings.EnumFileName.Date_
                 Case Else
-                    InterfaceSettings.FileNameSegment4 = classQdasInterfaceSettings.EnumFileName.None
+                    InterfaceSettings.FileNameSegment4 = classQdasInterfaceSettings.EnumFileName.Empty
             End Select
 
             Select Case ComboBoxFileName5.SelectedIndex
                 Case 1
-                    InterfaceSettings.FileNameSegment5 = classQdasInterfaceSettings.EnumFileName.PartNumber
+                    InterfaceSettings.FileNameSegment5 = classQdasInterfaceSettings.EnumFileName.PartName
                 Case 2
                     InterfaceSettings.FileNameSegment5 = classQdasInterfaceSettings.EnumFileName.Serialnumber
                 Case 3
-                    InterfaceSettings.FileNameSegment5 = classQdasInterfaceSettings.EnumFileName.Measplan
+                    InterfaceSettings.FileNameSegment5 = classQdasInterfaceSettings.EnumFileName.RevisionNumber
                 Case 4
-                    InterfaceSettings.FileNameSegment5 = classQdasInterfaceSettings.EnumFileName.Machine
+                    InterfaceSettings.FileNameSegment5 = classQdasInterfaceSettings.EnumFileName.Time_
                 Case 5
-                    InterfaceSettings.FileNameSegment5 = classQdasInterfaceSettings.EnumFileName.Date
+                    InterfaceSettings.FileNameSegment5 = classQdasInterfaceSettings.EnumFileName.Date_
                 Case Else
-                    InterfaceSettings.FileNameSegment5 = classQdasInterfaceSettings.EnumFileName.None
+                    InterfaceSettings.FileNameSegment5 = classQdasInterfaceSettings.EnumFileName.Empty
             End Select
 
             ' The separator is matched by its displayed text, and LoadSettings writes the same
             ' strings back. Both lists must stay in step with the resource items. Any other text,
             ' including empty, saves None.
             If ComboBoxSeparator.Text = "-" Then
-                InterfaceSettings.FileNameSeparator = classQdasInterfaceSettings.EnumSeparator.Minus
+                InterfaceSettings.FileNameSeparator = classQdasInterfaceSettings.EnumSeparator.OneHyphen
             ElseIf ComboBoxSeparator.Text = "--" Then
-                InterfaceSettings.FileNameSeparator = classQdasInterfaceSettings.EnumSeparator.DoubleMinus
+                InterfaceSettings.FileNameSeparator = classQdasInterfaceSettings.EnumSeparator.TwoHyphens
             ElseIf ComboBoxSeparator.Text = "---" Then
-                InterfaceSettings.FileNameSeparator = classQdasInterfaceSettings.EnumSeparator.TripleMinus
+                InterfaceSettings.FileNameSeparator = classQdasInterfaceSettings.EnumSeparator.ThreeHyphens
             ElseIf ComboBoxSeparator.Text = "_" Then
-                InterfaceSettings.FileNameSeparator = classQdasInterfaceSettings.EnumSeparator.UnderLine
+                InterfaceSettings.FileNameSeparator = classQdasInterfaceSettings.EnumSeparator.OneUnderline
             ElseIf ComboBoxSeparator.Text = "__" Then
-                InterfaceSettings.FileNameSeparator = classQdasInterfaceSettings.EnumSeparator.DoubleUnderLine
+                InterfaceSettings.FileNameSeparator = classQdasInterfaceSettings.EnumSeparator.TwoUnderlines
             ElseIf ComboBoxSeparator.Text = "___" Then
-                InterfaceSettings.FileNameSeparator = classQdasInterfaceSettings.EnumSeparator.TripleUnderLine
+                InterfaceSettings.FileNameSeparator = classQdasInterfaceSettings.EnumSeparator.ThreeUnderlines
             Else
-                InterfaceSettings.FileNameSeparator = classQdasInterfaceSettings.EnumSeparator.None
+                InterfaceSettings.FileNameSeparator = classQdasInterfaceSettings.EnumSeparator.Empty
             End If
 
 
-            If rdoKFieldsFormat.Checked Then InterfaceSettings.QdasFileFormat = classQdasInterfaceSettings.EnumQdasFileFormat.KFIELDS _
-                Else InterfaceSettings.QdasFileFormat = classQdasInterfaceSettings.EnumQdasFileFormat.LineByLine
+            If rdoKFieldsFormat.Checked Then InterfaceSettings.QdasFileFormat = classQdasInterfaceSettings.EnumQdasFileFormat.KFieldsFormat _
+                Else InterfaceSettings.QdasFileFormat = classQdasInterfaceSettings.EnumQdasFileFormat.LineByLineFormat
 
             ' Only the position of the encoding item is kept, so reordering the resource items
             ' changes the meaning of saved values.
@@ -286,12 +286,12 @@ Public Class frmInterfaceSetup
 
             ' Any other FolderSetting value leaves the radios as the designer set them, with the
             ' part program folder checked.
-            If InterfaceSettings.FolderSetting = classQdasInterfaceSettings.EnumFolder.PartProgram Then
+            If InterfaceSettings.FolderSetting = classQdasInterfaceSettings.EnumFolder.PartProgramFolder Then
                 RadioButtonPartProgramFolder.Checked = True
                 RadioButtonDefaultFolder.Checked = False
                 LabelDefaultFolder.Enabled = False
                 ButtonSearchDefaultFolder.Enabled = False
-            ElseIf InterfaceSettings.FolderSetting = classQdasInterfaceSettings.EnumFolder.Filepath Then
+            ElseIf InterfaceSettings.FolderSetting = classQdasInterfaceSettings.EnumFolder.DefaultFolder Then
                 RadioButtonPartProgramFolder.Checked = False
                 RadioButtonDefaultFolder.Checked = True
                 LabelDefaultFolder.Enabled = True
@@ -309,71 +309,71 @@ Public Class frmInterfaceSetup
 
             ' This is the reverse of the index mapping in ButtonOK_Click. None and any unlisted
             ' value select index 0.
-            If InterfaceSettings.FileNameSegment1 = classQdasInterfaceSettings.EnumFileName.PartNumber Then
+            If InterfaceSettings.FileNameSegment1 = classQdasInterfaceSettings.EnumFileName.PartName Then
                 ComboBoxFileName1.SelectedIndex = 1
             ElseIf InterfaceSettings.FileNameSegment1 = classQdasInterfaceSettings.EnumFileName.Serialnumber Then
                 ComboBoxFileName1.SelectedIndex = 2
-            ElseIf InterfaceSettings.FileNameSegment1 = classQdasInterfaceSettings.EnumFileName.Measplan Then
+            ElseIf InterfaceSettings.FileNameSegment1 = classQdasInterfaceSettings.EnumFileName.RevisionNumber Then
                 ComboBoxFileName1.SelectedIndex = 3
-            ElseIf InterfaceSettings.FileNameSegment1 = classQdasInterfaceSettings.EnumFileName.Machine Then
+            ElseIf InterfaceSettings.FileNameSegment1 = classQdasInterfaceSettings.EnumFileName.Time_ Then
                 ComboBoxFileName1.SelectedIndex = 4
-            ElseIf InterfaceSettings.FileNameSegment1 = classQdasInterfaceSettings.EnumFileName.Date Then
+            ElseIf InterfaceSettings.FileNameSegment1 = classQdasInterfaceSettings.EnumFileName.Date_ Then
                 ComboBoxFileName1.SelectedIndex = 5
             Else
                 ComboBoxFileName1.SelectedIndex = 0
             End If
 
-            If InterfaceSettings.FileNameSegment2 = classQdasInterfaceSettings.EnumFileName.PartNumber Then
+            If InterfaceSettings.FileNameSegment2 = classQdasInterfaceSettings.EnumFileName.PartName Then
                 ComboBoxFileName2.SelectedIndex = 1
             ElseIf InterfaceSettings.FileNameSegment2 = classQdasInterfaceSettings.EnumFileName.Serialnumber Then
                 ComboBoxFileName2.SelectedIndex = 2
-            ElseIf InterfaceSettings.FileNameSegment2 = classQdasInterfaceSettings.EnumFileName.Measplan Then
+            ElseIf InterfaceSettings.FileNameSegment2 = classQdasInterfaceSettings.EnumFileName.RevisionNumber Then
                 ComboBoxFileName2.SelectedIndex = 3
-            ElseIf InterfaceSettings.FileNameSegment2 = classQdasInterfaceSettings.EnumFileName.Machine Then
+            ElseIf InterfaceSettings.FileNameSegment2 = classQdasInterfaceSettings.EnumFileName.Time_ Then
                 ComboBoxFileName2.SelectedIndex = 4
-            ElseIf InterfaceSettings.FileNameSegment2 = classQdasInterfaceSettings.EnumFileName.Date Then
+            ElseIf InterfaceSettings.FileNameSegment2 = classQdasInterfaceSettings.EnumFileName.Date_ Then
                 ComboBoxFileName2.SelectedIndex = 5
             Else
                 ComboBoxFileName2.SelectedIndex = 0
             End If
 
-            If InterfaceSettings.FileNameSegment3 = classQdasInterfaceSettings.EnumFileName.PartNumber Then
+            If InterfaceSettings.FileNameSegment3 = classQdasInterfaceSettings.EnumFileName.PartName Then
                 ComboBoxFileName3.SelectedIndex = 1
             ElseIf InterfaceSettings.FileNameSegment3 = classQdasInterfaceSettings.EnumFileName.Serialnumber Then
                 ComboBoxFileName3.SelectedIndex = 2
-            ElseIf InterfaceSettings.FileNameSegment3 = classQdasInterfaceSettings.EnumFileName.Measplan Then
+            ElseIf InterfaceSettings.FileNameSegment3 = classQdasInterfaceSettings.EnumFileName.RevisionNumber Then
                 ComboBoxFileName3.SelectedIndex = 3
-            ElseIf InterfaceSettings.FileNameSegment3 = classQdasInterfaceSettings.EnumFileName.Machine Then
+            ElseIf InterfaceSettings.FileNameSegment3 = classQdasInterfaceSettings.EnumFileName.Time_ Then
                 ComboBoxFileName3.SelectedIndex = 4
-            ElseIf InterfaceSettings.FileNameSegment3 = classQdasInterfaceSettings.EnumFileName.Date Then
+            ElseIf InterfaceSettings.FileNameSegment3 = classQdasInterfaceSettings.EnumFileName.Date_ Then
                 ComboBoxFileName3.SelectedIndex = 5
             Else
                 ComboBoxFileName3.SelectedIndex = 0
             End If
 
-            If InterfaceSettings.FileNameSegment4 = classQdasInterfaceSettings.EnumFileName.PartNumber Then
+            If InterfaceSettings.FileNameSegment4 = classQdasInterfaceSettings.EnumFileName.PartName Then
                 ComboBoxFileName4.SelectedIndex = 1
             ElseIf InterfaceSettings.FileNameSegment4 = classQdasInterfaceSettings.EnumFileName.Serialnumber Then
                 ComboBoxFileName4.SelectedIndex = 2
-            ElseIf InterfaceSettings.FileNameSegment4 = classQdasInterfaceSettings.EnumFileName.Measplan Then
+            ElseIf InterfaceSettings.FileNameSegment4 = classQdasInterfaceSettings.EnumFileName.RevisionNumber Then
                 ComboBoxFileName4.SelectedIndex = 3
-            ElseIf InterfaceSettings.FileNameSegment4 = classQdasInterfaceSettings.EnumFileName.Machine Then
+            ElseIf InterfaceSettings.FileNameSegment4 = classQdasInterfaceSettings.EnumFileName.Time_ Then
                 ComboBoxFileName4.SelectedIndex = 4
-            ElseIf InterfaceSettings.FileNameSegment4 = classQdasInterfaceSettings.EnumFileName.Date Then
+            ElseIf InterfaceSettings.FileNameSegment4 = classQdasInterfaceSettings.EnumFileName.Date_ Then
                 ComboBoxFileName4.SelectedIndex = 5
             Else
                 ComboBoxFileName4.SelectedIndex = 0
             End If
 
-            If InterfaceSettings.FileNameSegment5 = classQdasInterfaceSettings.EnumFileName.PartNumber Then
+            If InterfaceSettings.FileNameSegment5 = classQdasInterfaceSettings.EnumFileName.PartName Then
                 ComboBoxFileName5.SelectedIndex = 1
             ElseIf InterfaceSettings.FileNameSegment5 = classQdasInterfaceSettings.EnumFileName.Serialnumber Then
                 ComboBoxFileName5.SelectedIndex = 2
-            ElseIf InterfaceSettings.FileNameSegment5 = classQdasInterfaceSettings.EnumFileName.Measplan Then
+            ElseIf InterfaceSettings.FileNameSegment5 = classQdasInterfaceSettings.EnumFileName.RevisionNumber Then
                 ComboBoxFileName5.SelectedIndex = 3
-            ElseIf InterfaceSettings.FileNameSegment5 = classQdasInterfaceSettings.EnumFileName.Machine Then
+            ElseIf InterfaceSettings.FileNameSegment5 = classQdasInterfaceSettings.EnumFileName.Time_ Then
                 ComboBoxFileName5.SelectedIndex = 4
-            ElseIf InterfaceSettings.FileNameSegment5 = classQdasInterfaceSettings.EnumFileName.Date Then
+            ElseIf InterfaceSettings.FileNameSegment5 = classQdasInterfaceSettings.EnumFileName.Date_ Then
                 ComboBoxFileName5.SelectedIndex = 5
             Else
                 ComboBoxFileName5.SelectedIndex = 0
@@ -381,17 +381,17 @@ Public Class frmInterfaceSetup
 
             ' An empty Text stands for None. It must not equal any separator string tested in
             ' ButtonOK_Click.
-            If InterfaceSettings.FileNameSeparator = classQdasInterfaceSettings.EnumSeparator.Minus Then
+            If InterfaceSettings.FileNameSeparator = classQdasInterfaceSettings.EnumSeparator.OneHyphen Then
                 ComboBoxSeparator.Text = "-"
-            ElseIf InterfaceSettings.FileNameSeparator = classQdasInterfaceSettings.EnumSeparator.DoubleMinus Then
+            ElseIf InterfaceSettings.FileNameSeparator = classQdasInterfaceSettings.EnumSeparator.TwoHyphens Then
                 ComboBoxSeparator.Text = "--"
-            ElseIf InterfaceSettings.FileNameSeparator = classQdasInterfaceSettings.EnumSeparator.TripleMinus Then
+            ElseIf InterfaceSettings.FileNameSeparator = classQdasInterfaceSettings.EnumSeparator.ThreeHyphens Then
                 ComboBoxSeparator.Text = "---"
-            ElseIf InterfaceSettings.FileNameSeparator = classQdasInterfaceSettings.EnumSeparator.UnderLine Then
+            ElseIf InterfaceSettings.FileNameSeparator = classQdasInterfaceSettings.EnumSeparator.OneUnderline Then
                 ComboBoxSeparator.Text = "_"
-            ElseIf InterfaceSettings.FileNameSeparator = classQdasInterfaceSettings.EnumSeparator.DoubleUnderLine Then
+            ElseIf InterfaceSettings.FileNameSeparator = classQdasInterfaceSettings.EnumSeparator.TwoUnderlines Then
                 ComboBoxSeparator.Text = "__"
-            ElseIf InterfaceSettings.FileNameSeparator = classQdasInterfaceSettings.EnumSeparator.TripleUnderLine Then
+            ElseIf InterfaceSettings.FileNameSeparator = classQdasInterfaceSettings.EnumSeparator.ThreeUnderlines Then
                 ComboBoxSeparator.Text = "___"
             Else
                 ComboBoxSeparator.Text = ""
@@ -403,7 +403,7 @@ Public Class frmInterfaceSetup
                 CheckBoxUse4DigitsCounter.Checked = False
             End If
 
-            If InterfaceSettings.QdasFileFormat = classQdasInterfaceSettings.EnumQdasFileFormat.KFIELDS Then
+            If InterfaceSettings.QdasFileFormat = classQdasInterfaceSettings.EnumQdasFileFormat.KFieldsFormat Then
                 rdoKFieldsFormat.Checked = True
             Else
                 rdoLineByLineFormat.Checked = True

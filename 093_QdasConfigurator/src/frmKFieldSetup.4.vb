@@ -75,7 +75,7 @@ Partial Public Class frmKFieldSetup
                     dgRow.Cells.Item("colCatalog").ReadOnly = True
 
                     ' The source is stored as the enum member's name text, not its numeric value.
-                    dgRow.Cells.Item("colWhereFrom").Value = classKeyField.EnumWhereFromValues.Predefined.ToString
+                    dgRow.Cells.Item("colWhereFrom").Value = classKeyField.EnumWhereFromValues.PCD_DIM.ToString
                     dgRow.Cells.Item("colWhereFrom").Style.BackColor = Color.LightGray
                     dgRow.Cells.Item("colWhereFrom").ReadOnly = True
 
@@ -96,7 +96,7 @@ Partial Public Class frmKFieldSetup
                     dgRow.Cells.Item("colCatalog").Style.BackColor = Color.LightGray
                     dgRow.Cells.Item("colCatalog").ReadOnly = True
 
-                    dgRow.Cells.Item("colWhereFrom").Value = classKeyField.EnumWhereFromValues.Predefined.ToString
+                    dgRow.Cells.Item("colWhereFrom").Value = classKeyField.EnumWhereFromValues.PCD_DIM.ToString
                     dgRow.Cells.Item("colWhereFrom").Style.BackColor = Color.LightGray
                     dgRow.Cells.Item("colWhereFrom").ReadOnly = True
 
@@ -120,7 +120,7 @@ Partial Public Class frmKFieldSetup
                     dgRow.Cells.Item("colCatalog").Style.BackColor = Color.LightGray
                     dgRow.Cells.Item("colCatalog").ReadOnly = True
 
-                    dgRow.Cells.Item("colWhereFrom").Value = classKeyField.EnumWhereFromValues.FromPCM.ToString
+                    dgRow.Cells.Item("colWhereFrom").Value = classKeyField.EnumWhereFromValues.SYST.ToString
                     dgRow.Cells.Item("colWhereFrom").Style.BackColor = Color.LightGray
                     dgRow.Cells.Item("colWhereFrom").ReadOnly = True
 
@@ -232,7 +232,7 @@ Partial Public Class frmKFieldSetup
                     dgRow.Cells.Item("colCatalog").Style.BackColor = Color.LightGray
                     dgRow.Cells.Item("colCatalog").ReadOnly = True
 
-                    dgRow.Cells.Item("colWhereFrom").Value = classKeyField.EnumWhereFromValues.Predefined.ToString
+                    dgRow.Cells.Item("colWhereFrom").Value = classKeyField.EnumWhereFromValues.SYST.ToString
                     dgRow.Cells.Item("colWhereFrom").Style.BackColor = Color.LightGray
                     dgRow.Cells.Item("colWhereFrom").ReadOnly = True
 
@@ -741,7 +741,7 @@ Partial Public Class frmKFieldSetup
                     dgRow.Cells.Item("colCatalog").ReadOnly = True
 
 
-                    dgRow.Cells.Item("colWhereFrom").Value = classKeyField.EnumWhereFromValues.Predefined.ToString
+                    dgRow.Cells.Item("colWhereFrom").Value = classKeyField.EnumWhereFromValues.PCD_DIM.ToString
                     dgRow.Cells.Item("colWhereFrom").Style.BackColor = Color.LightGray
                     dgRow.Cells.Item("colWhereFrom").ReadOnly = True
 

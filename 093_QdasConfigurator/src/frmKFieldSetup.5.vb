@@ -25,7 +25,7 @@ Partial Public Class frmKFieldSetup
     ''' Each flag set to True removes that source from this row's drop-down, unless it is the value
     ''' the cell already shows. The shown value stays, so the cell still has a matching item.
     ''' </summary>
-    Private Sub RemoveItemsFromComboBoxWhereFrom(ByRef row As DataGridViewRow, ByVal header As Boolean, ByVal trac As Boolean, ByVal dimension As Boolean, ByVal system As Boolean, ByVal userInterface As Boolean, ByVal config As Boolean, ByVal comment As Boolean, ByVal renvatec As Boolean, ByVal runtimeXml As Boolean)
+    Private Sub RemoveItemsFromComboBoxWhereFrom(ByRef row As DataGridViewRow, ByVal NotCalcPartNo As Boolean, ByVal FromPartDef As Boolean, ByVal FromMeasEnvDef As Boolean, ByVal FromMachineTable As Boolean, ByVal FromInspCharDef As Boolean, ByVal PreDefined As Boolean, ByVal FromQmp As Boolean, ByVal FromInspPlanDef As Boolean, ByVal AddDatasetDependently As Boolean)
 
         ' The colWhereFrom cell must be a DataGridViewComboBoxCell. Otherwise TryCast yields
         ' Nothing and the next line throws.
@@ -37,39 +37,39 @@ Partial Public Class frmKFieldSetup
         Dim catchedValue As String = CStr(dataGridViewComboBoxCell.FormattedValue)
 
         '1) Remove the special entries from out of the list which are NOT relevant
-        If header And catchedValue <> classKeyField.EnumWhereFromValues.fromHEADER.ToString Then
-            dataGridViewComboBoxCell.Items.Remove(classKeyField.EnumWhereFromValues.fromHEADER.ToString)
+        If NotCalcPartNo And catchedValue <> classKeyField.EnumWhereFromValues.PCD_HEADER.ToString Then
+            dataGridViewComboBoxCell.Items.Remove(classKeyField.EnumWhereFromValues.PCD_HEADER.ToString)
         End If
-        If trac And catchedValue <> classKeyField.EnumWhereFromValues.fromTRACEABILITY.ToString Then
-            dataGridViewComboBoxCell.Items.Remove(classKeyField.EnumWhereFromValues.fromTRACEABILITY.ToString)
+        If FromPartDef And catchedValue <> classKeyField.EnumWhereFromValues.TRACE.ToString Then
+            dataGridViewComboBoxCell.Items.Remove(classKeyField.EnumWhereFromValues.TRACE.ToString)
         End If
-        If dimension And catchedValue <> classKeyField.EnumWhereFromValues.fromDIMENSION.ToString Then
-            dataGridViewComboBoxCell.Items.Remove(classKeyField.EnumWhereFromValues.fromDIMENSION.ToString)
+        If FromMeasEnvDef And catchedValue <> classKeyField.EnumWhereFromValues.PCD_DIM.ToString Then
+            dataGridViewComboBoxCell.Items.Remove(classKeyField.EnumWhereFromValues.PCD_DIM.ToString)
         End If
-        If system And catchedValue <> classKeyField.EnumWhereFromValues.fromSYSTEM.ToString Then
-            dataGridViewComboBoxCell.Items.Remove(classKeyField.EnumWhereFromValues.fromSYSTEM.ToString)
+        If FromMachineTable And catchedValue <> classKeyField.EnumWhereFromValues.SYST.ToString Then
+            dataGridViewComboBoxCell.Items.Remove(classKeyField.EnumWhereFromValues.SYST.ToString)
         End If
-        If runtimeXml And catchedValue <> classKeyField.EnumWhereFromValues.fromRUNTIMEXML.ToString Then
-            dataGridViewComboBoxCell.Items.Remove(classKeyField.EnumWhereFromValues.fromRUNTIMEXML.ToString)
+        If AddDatasetDependently And catchedValue <> classKeyField.EnumWhereFromValues.RUNTIME_XML.ToString Then
+            dataGridViewComboBoxCell.Items.Remove(classKeyField.EnumWhereFromValues.RUNTIME_XML.ToString)
         End If
         ' The three user-interface sources are kept or dropped together. If the cell shows any one
         ' of them, all three stay.
-        If userInterface And _
-        catchedValue <> classKeyField.EnumWhereFromValues.fromUSERINTERFACE1.ToString _
-        And catchedValue <> classKeyField.EnumWhereFromValues.fromUSERINTERFACE2.ToString _
-        And catchedValue <> classKeyField.EnumWhereFromValues.fromUSERINTERFACE3.ToString Then
-            dataGridViewComboBoxCell.Items.Remove(classKeyField.EnumWhereFromValues.fromUSERINTERFACE1.ToString)
-            dataGridViewComboBoxCell.Items.Remove(classKeyField.EnumWhereFromValues.fromUSERINTERFACE2.ToString)
-            dataGridViewComboBoxCell.Items.Remove(classKeyField.EnumWhereFromValues.fromUSERINTERFACE3.ToString)
+        If FromInspCharDef And _
+        catchedValue <> classKeyField.EnumWhereFromValues.UI_1.ToString _
+        And catchedValue <> classKeyField.EnumWhereFromValues.UI_2.ToString _
+        And catchedValue <> classKeyField.EnumWhereFromValues.UI_3.ToString Then
+            dataGridViewComboBoxCell.Items.Remove(classKeyField.EnumWhereFromValues.UI_1.ToString)
+            dataGridViewComboBoxCell.Items.Remove(classKeyField.EnumWhereFromValues.UI_2.ToString)
+            dataGridViewComboBoxCell.Items.Remove(classKeyField.EnumWhereFromValues.UI_3.ToString)
         End If
-        If config And catchedValue <> classKeyField.EnumWhereFromValues.fromCONFIGDATA.ToString Then
-            dataGridViewComboBoxCell.Items.Remove(classKeyField.EnumWhereFromValues.fromCONFIGDATA.ToString)
+        If PreDefined And catchedValue <> classKeyField.EnumWhereFromValues.QDAS_CFG.ToString Then
+            dataGridViewComboBoxCell.Items.Remove(classKeyField.EnumWhereFromValues.QDAS_CFG.ToString)
         End If
-        If comment And catchedValue <> classKeyField.EnumWhereFromValues.fromSPECIAL1.ToString Then
-            dataGridViewComboBoxCell.Items.Remove(classKeyField.EnumWhereFromValues.fromSPECIAL1.ToString)
+        If FromQmp And catchedValue <> classKeyField.EnumWhereFromValues.PCD_COMMENT.ToString Then
+            dataGridViewComboBoxCell.Items.Remove(classKeyField.EnumWhereFromValues.PCD_COMMENT.ToString)
         End If
-        If renvatec And catchedValue <> classKeyField.EnumWhereFromValues.fromRENVATEC.ToString Then
-            dataGridViewComboBoxCell.Items.Remove(classKeyField.EnumWhereFromValues.fromRENVATEC.ToString)
+        If FromInspPlanDef And catchedValue <> classKeyField.EnumWhereFromValues.RENVATEC.ToString Then
+            dataGridViewComboBoxCell.Items.Remove(classKeyField.EnumWhereFromValues.RENVATEC.ToString)
         End If
 
     End Sub

@@ -62,6 +62,10 @@ Partial Public Class frmMain
             Dim colTypePicture As New DataGridViewImageColumn
             With colTypePicture
                 .Name = "CmdTypePicture"
+                ' Every row's type cell is an ImageCell (it carries the sort number). The column's
+                ' template makes it, since under Mono Cells(...) = cell inserts a cell instead of
+                ' replacing one.
+                .CellTemplate = New ImageCell
                 .HeaderText = gRM.GetString("sType")
                 .HeaderCell.Style.Alignment = DataGridViewContentAlignment.MiddleCenter
                 .DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleCenter
@@ -209,13 +213,13 @@ Partial Public Class frmMain
             'add dynamic colums
             For keyIndex = 3 To gMyKeyList.Count - 1
                 MyProgressBar.Value = keyIndex
-                ' And binds tighter than Or, so Status is tested only together with the Catalog
-                ' source. A key from Trace, HeaderA or HeaderO enters the body whatever its
+                ' And binds tighter than Or, so Status is tested only together with the QDAS_CFG
+                ' source. A key from TRACE, PCD_HEADER or PCD_COMMENT enters the body whatever its
                 ' Status. Under Option Compare Text these WhereFrom tests also ignore case.
-                If (gMyKeyList.Item(keyIndex).Status And (gMyKeyList.Item(keyIndex).WhereFrom = PcdQdas_ObjectLibrary.classKeyField.EnumWhereFromValues.Catalog.ToString) Or _
+                If (gMyKeyList.Item(keyIndex).Status And (gMyKeyList.Item(keyIndex).WhereFrom = PcdQdas_ObjectLibrary.classKeyField.EnumWhereFromValues.QDAS_CFG.ToString) Or _
                         (gMyKeyList.Item(keyIndex).WhereFrom = PcdQdas_ObjectLibrary.classKeyField.EnumWhereFromValues.Trace.ToString) Or _
-                        (gMyKeyList.Item(keyIndex).WhereFrom = PcdQdas_ObjectLibrary.classKeyField.EnumWhereFromValues.HeaderA.ToString) Or _
-                        (gMyKeyList.Item(keyIndex).WhereFrom = PcdQdas_ObjectLibrary.classKeyField.EnumWhereFromValues.HeaderO.ToString)) Then
+                        (gMyKeyList.Item(keyIndex).WhereFrom = PcdQdas_ObjectLibrary.classKeyField.EnumWhereFromValues.PCD_HEADER.ToString) Or _
+                        (gMyKeyList.Item(keyIndex).WhereFrom = PcdQdas_ObjectLibrary.classKeyField.EnumWhereFromValues.PCD_COMMENT.ToString)) Then
 
                     Dim key As String = gMyKeyList.Item(keyIndex).Key ' K2002
                     Dim fieldname As String = gMyKeyList.Item(keyIndex).FieldName
@@ -346,12 +350,12 @@ jump1:
                                 tmpRowB.Cells(0).ReadOnly = True
                                 ' if where from Trace -> readonly
                                 tmpRowB.Cells(1).ReadOnly = False
-                                ' Only Trace and HeaderA rows lock the value cell. Catalog and
-                                ' HeaderO rows stay editable with the default colour.
+                                ' Only TRACE and PCD_HEADER rows lock the value cell. QDAS_CFG and
+                                ' PCD_COMMENT rows stay editable with the default colour.
                                 If gMyKeyList.Item(keyIndex).WhereFrom = PcdQdas_ObjectLibrary.classKeyField.EnumWhereFromValues.Trace.ToString Then
                                     tmpRowB.Cells(1).Style.BackColor = myColorManager.TraceValueCellBackColor
                                     tmpRowB.Cells(1).ReadOnly = True
-                                ElseIf gMyKeyList.Item(keyIndex).WhereFrom = PcdQdas_ObjectLibrary.classKeyField.EnumWhereFromValues.HeaderA.ToString Then
+                                ElseIf gMyKeyList.Item(keyIndex).WhereFrom = PcdQdas_ObjectLibrary.classKeyField.EnumWhereFromValues.PCD_HEADER.ToString Then
                                     tmpRowB.Cells(1).Style.BackColor = myColorManager.PcdmisHeaderCellBackColor
                                     tmpRowB.Cells(1).ReadOnly = True
                                 Else

@@ -55,9 +55,8 @@ Partial Public Class frmMain
 
         dgvCharacteristicsData.Rows.Insert(index + 1, 1)
         Dim NewRow As DataGridViewRow = dgvCharacteristicsData.Rows(index + 1)
-        ' The cell must become an ImageCell before the CType on CmdTypePicture below reads its
-        ' SortType.
-        NewRow.Cells(2) = New ImageCell
+        ' The CmdTypePicture cell is an ImageCell (the column's template), so the CType below can
+        ' read its SortType.
         With NewRow
             .Cells("CmdCounter").Value = chardata.CmdCounter
             .Cells("UID").Value = chardata.UID
@@ -153,7 +152,7 @@ Partial Public Class frmMain
             ' must be a key found in gMyKeyList, because the result is used without a Nothing
             ' check.
             Dim mandatorykeyfield As classKeyField = gMyKeyList.Search(dgvCharacteristicsData.Columns(Index2).HeaderText)
-            If mandatorykeyfield.Mandatory = True And (mandatorykeyfield.WhereFrom = classKeyField.EnumWhereFromValues.CharacteristicsData.ToString()) Then
+            If mandatorykeyfield.Mandatory = True And (mandatorykeyfield.WhereFrom = classKeyField.EnumWhereFromValues.QDAS_CFG.ToString()) Then
                 ' A blank mandatory characteristic cell adds one to the error count each time a
                 ' row is added. Nothing in this method lowers the count again.
                 If cell.FormattedValue.ToString().Trim() = "" Then

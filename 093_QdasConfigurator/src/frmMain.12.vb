@@ -137,7 +137,7 @@ Partial Public Class frmMain
         If cellValue = "" Then
             Dim myKeyCode As classKeyField = gMyKeyList.Search(CStr(dgvPartData.Rows(e.RowIndex).Cells(0).FormattedValue))
             ' The mandatory rule applies only to fields sourced from part information.
-            If myKeyCode.Mandatory And myKeyCode.WhereFrom = classKeyField.EnumWhereFromValues.PartInformation.ToString Then
+            If myKeyCode.Mandatory And myKeyCode.WhereFrom = classKeyField.EnumWhereFromValues.QDAS_CFG.ToString Then
                 dgvPartData.Rows(e.RowIndex).Cells(e.ColumnIndex).ErrorText = gRM.GetString("sMandatoryField")
                 IncreaseErrorCount()
                 UpdateErrorCounterOnStatusbar()
@@ -271,7 +271,7 @@ Partial Public Class frmMain
                 End If
         End Select
 
-        If myKeyCode.Mandatory And myKeyCode.WhereFrom = classKeyField.EnumWhereFromValues.PartInformation.ToString Then
+        If myKeyCode.Mandatory And myKeyCode.WhereFrom = classKeyField.EnumWhereFromValues.QDAS_CFG.ToString Then
             Dim tmpValue As String = dgvCharacteristicsData.Rows(rowIndex).Cells(columnIndex).FormattedValue.ToString.Trim
             If tmpValue = "" Then
                 dgvCharacteristicsData.Rows(rowIndex).Cells(columnIndex).ErrorText = gRM.GetString("sMandatoryField")
@@ -349,7 +349,7 @@ Partial Public Class frmMain
                 End If
         End Select
 
-        If myKeyCode.Mandatory And myKeyCode.WhereFrom = classKeyField.EnumWhereFromValues.PartInformation.ToString Then
+        If myKeyCode.Mandatory And myKeyCode.WhereFrom = classKeyField.EnumWhereFromValues.QDAS_CFG.ToString Then
             Dim tmpValue As String = dgvCharacteristicsData.Rows(rowIndex).Cells(columnIndex).FormattedValue.ToString.Trim
             If tmpValue = "" Then
                 ' The mandatory error is set only when the cell has no other error text, so one

@@ -472,7 +472,7 @@ Partial Public Class frmMain
             Dim lClassKeyField As classKeyField = gMyKeyList.Search(lPartCurrentDataKeyName)
             ' Only enabled keys that come from the DFQ import list take values from the file. Keys
             ' missing from the DFQ data keep their current value.
-            If (lClassKeyField.Status = True And lClassKeyField.WhereFrom = classKeyField.EnumWhereFromValues.DFQImportList.ToString) Then
+            If (lClassKeyField.Status = True And lClassKeyField.WhereFrom = classKeyField.EnumWhereFromValues.QDAS_CFG.ToString) Then
                 If partData.ContainsKey(lPartCurrentDataKeyName) Then
                     Dim lPartDfqDataKeyValue As String = partData(lPartCurrentDataKeyName)
                     Dim lCell As DataGridViewCell = lRow.Cells(1)

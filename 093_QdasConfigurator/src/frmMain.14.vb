@@ -54,7 +54,7 @@ Partial Public Class frmMain
                 ' and only when the key comes from the catalog file.
                 If keyName.StartsWith("K2") And keyName.Length = 5 Then
                     Dim ikfCatalog = gMyKeyList.Search(keyName)
-                    If ikfCatalog.Status And ikfCatalog.WhereFrom = classKeyField.EnumWhereFromValues.CatalogFile.ToString() Then
+                    If ikfCatalog.Status And ikfCatalog.WhereFrom = classKeyField.EnumWhereFromValues.QDAS_CFG.ToString() Then
                         If characteristicItemToUpdate.ContainsKey(keyName) Then
                             Dim theCell = dgvCharacteristicsData.Rows(rowIdx).Cells(i)
                             Dim cellValue = characteristicItemToUpdate(keyName)

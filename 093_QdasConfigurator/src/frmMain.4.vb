@@ -9,10 +9,6 @@ Partial Public Class frmMain
 
 #Region "Private member"
 
-    ''' <summary>
-    ''' IsHelpUrlAvailable uses this prefix to tell web help from local help.
-    ''' </summary>
-    Private Const DefaultWebHelpUrl As String = "http://docs.example/pcdmis"
 
 #Region " Windows Form Designer generated code "
 #End Region

@@ -92,7 +92,6 @@ Partial Public Class frmMain
                         'Add UID cell
                         .Cells("UID").Value = myCharacteristicData.UID
                         'Add command type picture
-                        .Cells("CmdTypePicture") = New ImageCell
                         ' ConvertCmdTypeToPicture writes intSortType through its ByRef parameter,
                         ' so this call must stay before the line that reads it. Because every
                         ' branch assigns a sort number, no value from a previous row is carried
@@ -173,7 +172,7 @@ Partial Public Class frmMain
                         'Verify if the keylist for a given heading is found
                         Dim myKeyField As classKeyField = gMyKeyList.Search(dgvCharacteristicsData.Columns(intCount).HeaderText)
                         'If the key field is found , it begins to check if the key field is mandatory and from DMIS
-                        If myKeyField.Mandatory And myKeyField.WhereFrom = classKeyField.EnumWhereFromValues.DMIS.ToString Then
+                        If myKeyField.Mandatory And myKeyField.WhereFrom = classKeyField.EnumWhereFromValues.PCD_DIM.ToString Then
                             'If it is a mandatory field and the cell value of this field is empty
                             If myCell.FormattedValue.ToString.Trim = "" Then
                                 'Set the error property in the cell
@@ -249,7 +248,7 @@ Partial Public Class frmMain
                 'It check if each part field value meets the mandatory check based on the key field mandatory flag
                 Dim myKeyField As classKeyField = gMyKeyList.Search(myRow.Cells(0).FormattedValue.ToString)
                 'If it is from DMIS key list field
-                If myKeyField.Mandatory And myKeyField.WhereFrom = classKeyField.EnumWhereFromValues.DMIS.ToString Then
+                If myKeyField.Mandatory And myKeyField.WhereFrom = classKeyField.EnumWhereFromValues.PCD_DIM.ToString Then
                     'If certain part value is empty
                     If myRow.Cells(1).FormattedValue.ToString.Trim = "" Then
                         'Set the cell error message

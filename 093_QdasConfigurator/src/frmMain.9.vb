@@ -195,7 +195,7 @@ Partial Public Class frmMain
         ' four flags False.
         If Not myCurCharacteristicsCollection Is Nothing Then
             'Check Header info
-            If gMyKeyList.Search("K1001").WhereFrom = classKeyField.EnumWhereFromValues.CurrentPartprogram.ToString Then
+            If gMyKeyList.Search("K1001").WhereFrom = classKeyField.EnumWhereFromValues.PCD_HEADER.ToString Then
                 Dim tmpSerialNumber As String = ""
                 If dataSourceType = DataSourceTypeEnum.StatXmlFile Then
                     tmpSerialNumber = mySavedStatData.PartData.SerialNumber
@@ -209,7 +209,7 @@ Partial Public Class frmMain
                 End If
             End If
 
-            If gMyKeyList.Search("K1002").WhereFrom = classKeyField.EnumWhereFromValues.CurrentPartprogram.ToString Then
+            If gMyKeyList.Search("K1002").WhereFrom = classKeyField.EnumWhereFromValues.PCD_HEADER.ToString Then
                 Dim tmpPartName As String = ""
                 If dataSourceType = DataSourceTypeEnum.StatXmlFile Then
                     tmpPartName = mySavedStatData.PartData.PartName
@@ -223,7 +223,7 @@ Partial Public Class frmMain
                 End If
             End If
 
-            If gMyKeyList.Search("K1004").WhereFrom = classKeyField.EnumWhereFromValues.CurrentPartprogram.ToString Then
+            If gMyKeyList.Search("K1004").WhereFrom = classKeyField.EnumWhereFromValues.PCD_HEADER.ToString Then
                 Dim tmpRevision As String = ""
                 If dataSourceType = DataSourceTypeEnum.StatXmlFile Then
                     tmpRevision = mySavedStatData.PartData.RevisionNumber
@@ -734,7 +734,7 @@ Partial Public Class frmMain
         ' This always compares against gPcdPart, even when the data source is a stat XML file.
         ' Items are added in the order K1001, K1002, K1004, and the list is empty when nothing
         ' differs.
-        If gMyKeyList.Search("K1001").WhereFrom = classKeyField.EnumWhereFromValues.CurrentPartprogram.ToString And
+        If gMyKeyList.Search("K1001").WhereFrom = classKeyField.EnumWhereFromValues.PCD_HEADER.ToString And
             Not myQdasData.PartData.K1001 = gPcdPart.SerialNumber Then
             tmpHeaderItem = New HeaderItem
             tmpHeaderItem.Name = "K1001"
@@ -743,7 +743,7 @@ Partial Public Class frmMain
             retVal.Add(tmpHeaderItem)
         End If
 
-        If gMyKeyList.Search("K1002").WhereFrom = classKeyField.EnumWhereFromValues.CurrentPartprogram.ToString And
+        If gMyKeyList.Search("K1002").WhereFrom = classKeyField.EnumWhereFromValues.PCD_HEADER.ToString And
             Not myQdasData.PartData.K1002 = gPcdPart.PartName Then
             tmpHeaderItem = New HeaderItem
             tmpHeaderItem.Name = "K1002"
@@ -751,7 +751,7 @@ Partial Public Class frmMain
             tmpHeaderItem.Value = gPcdPart.PartName
             retVal.Add(tmpHeaderItem)
         End If
-        If gMyKeyList.Search("K1004").WhereFrom = classKeyField.EnumWhereFromValues.CurrentPartprogram.ToString And
+        If gMyKeyList.Search("K1004").WhereFrom = classKeyField.EnumWhereFromValues.PCD_HEADER.ToString And
             Not myQdasData.PartData.K1004 = gPcdPart.RevisionNumber Then
             tmpHeaderItem = New HeaderItem
             tmpHeaderItem.Name = "K1004"

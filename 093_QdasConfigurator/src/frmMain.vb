@@ -28,7 +28,7 @@ Partial Public Class frmMain
     ''' returns IntPtr.Zero when no top-level window matches, and either argument may be Nothing to
     ''' match any.
     ''' </summary>
-    Private Declare Auto Function FindWindow Lib "user32" (ByVal lpClassName As String, ByVal lpWindowName As String) As IntPtr
+    Private Declare Auto Function FindWindow Lib "user32" (ByVal lpClassName As String, <MarshalAs(UnmanagedType.LPStr)> ByVal lpWindowName As String) As IntPtr
 
     Private myQdasData As PcdQdas_ObjectLibrary.classQdasData                     'Die Qdasdaten die vom ExportDialog erstellt werden bzw. von der XML-Datei importiert werden
 

@@ -36,7 +36,7 @@ namespace PCDLRN
         public string GetSystemHiddenFolder(bool WithVersion)
         {
             string folder = Path.Combine(Environment.GetEnvironmentVariable("PUBLIC") ?? "/tmp/public", "ProgramData", "Garrolor", "PC-DMIS");
-            return WithVersion ? Path.Combine(folder, "2024.2") : folder;
+            return WithVersion ? Path.Combine(folder, VersionString) : folder;
         }
 
         /// <summary>A number from the host's settings; the stand-in host keeps none, so the default is given.</summary>

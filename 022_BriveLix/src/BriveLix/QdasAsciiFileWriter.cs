@@ -253,7 +253,7 @@ namespace BriveLix
 
                 switch (fileType)
                 {
-                    case PcdQdas_ObjectLibrary.classQdasInterfaceSettings.EnumQdasFileType.DFQ_ONLY:
+                    case PcdQdas_ObjectLibrary.classQdasInterfaceSettings.EnumQdasFileType.DFQ:
                         writeDfqFile(fileName + currentFileName + ".dfq", PartData, characteristicDataList, encoding);
                         break;
                     case PcdQdas_ObjectLibrary.classQdasInterfaceSettings.EnumQdasFileType.DFD_DFX:

@@ -77,10 +77,10 @@ namespace BriveLix
                         QdasObject.classCharacteristicData subCharacteristicData = CharacteristicDataList[callout];
                         subCharacteristicData.Executed = false;
                         subCharacteristicData.K0001 = "0";
-                        // K0002 is "255" under ATTRIB_NORMAL and "256" under any other attribute
+                        // K0002 is "255" under A_255 and "256" under any other attribute
                         // setting. Characteristics that no dimension updates keep this value,
                         // while a matched characteristic is overwritten with "0" further down.
-                        subCharacteristicData.K0002 = qdasData.InterfaceSettings.Attribute == PcdQdas_ObjectLibrary.classQdasInterface.AttributeEnum.ATTRIB_NORMAL ? "255" : "256";
+                        subCharacteristicData.K0002 = qdasData.InterfaceSettings.Attribute == PcdQdas_ObjectLibrary.classQdasInterfaceSettings.EnumAttribute.A_255 ? "255" : "256";
                         // The timestamp uses InvariantCulture and the literal pattern
                         // dd.MM.yyyy/HH:mm:ss, so the current thread culture never changes it. For
                         // example, 5 March 2024 at 14:07:09 gives "05.03.2024/14:07:09".
@@ -109,7 +109,7 @@ namespace BriveLix
                     {
                         PcdmisDataStructure.DimensionCommandElement dimensionCmd = (cmdElement as PcdmisDataStructure.DimensionCommandElement);
                         // export a dimension with a OutputMode setting to both of mode or only a PCD mode.
-                        if ((dimensionCmd.OutputMode == PcdmisDataStructure.OutputModeEnum.BOTH) || (dimensionCmd.OutputMode == PcdmisDataStructure.OutputModeEnum.ONLY_PCD))
+                        if ((dimensionCmd.OutputMode == PcdmisDataStructure.OutputModeEnum.BOTH) || (dimensionCmd.OutputMode == PcdmisDataStructure.OutputModeEnum.STATS))
                         {
                             // The identifier is the only link between a dimension and its template
                             // characteristic. Changing any suffix produced by createPcdId stops

@@ -3623,9 +3623,9 @@ namespace BriveLix
                 {
                     DimensionCommandElement dimCommand = cmd as DimensionCommandElement;
 
-                    // Only dimensions that write data (BOTH or DATA_ONLY) become characteristics.
+                    // Only dimensions that write data (BOTH or STATS) become characteristics.
                     // Others are skipped and use no counter.
-                    if ((dimCommand.OutputMode == OutputModeEnum.BOTH) || (dimCommand.OutputMode == OutputModeEnum.DATA_ONLY))
+                    if ((dimCommand.OutputMode == OutputModeEnum.BOTH) || (dimCommand.OutputMode == OutputModeEnum.STATS))
                     {
                         if ((dimCommand.DimensionType == DimensionTypeEnum.DIMENSION_TRUE_DIAM_LOCATION) && (dimCommand.Axis == "B"))
                         {

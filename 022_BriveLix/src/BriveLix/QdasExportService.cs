@@ -241,9 +241,8 @@ namespace BriveLix
             if (key.PredefinedValue)
             {
                 // The file name follows the pattern KEY.culture.xml with the key upper-cased, for
-                // example "K0015.en-US.xml" for key k0015 and culture en-US. The separator is
-                // hard-coded as a backslash.
-                string predefinedFile = predefinedValuesFolder +"\\" + key.Key.ToUpper() + "." + culture + ".xml";
+                // example "K0015.en-US.xml" for key k0015 and culture en-US.
+                string predefinedFile = Path.Combine(predefinedValuesFolder, key.Key.ToUpper() + "." + culture + ".xml");
                 // A missing predefined-values file gives an empty list, not an error.
                 if(!File.Exists(predefinedFile))
                 {
@@ -259,7 +258,7 @@ namespace BriveLix
                 // catalogsFolder\catalogName-without-extension\CatalogName.QdasCatalog.xml. This
                 // is the layout ParseCatalogFile writes: one sub-folder per .dfd catalog, with one
                 // xml file per catalog inside it.
-                classQdasMainCatalog qdasCatalog = classQdasMainCatalog.XmlDeserializeclassQdasMainCatalog(Path.Combine(catalogsFolder, Path.GetFileNameWithoutExtension(catalogName))+ "\\" + key.Catalog + ".QdasCatalog.xml");
+                classQdasMainCatalog qdasCatalog = classQdasMainCatalog.XmlDeserializeclassQdasMainCatalog(Path.Combine(catalogsFolder, Path.GetFileNameWithoutExtension(catalogName), key.Catalog + ".QdasCatalog.xml"));
                 if (qdasCatalog.CatalogValues == null)
                 {
                     return result;

@@ -1,7 +1,6 @@
 using System.Collections.Generic;
 
 using PcdQdas_ObjectLibrary;
-using PC_DMIS_Core;
 using System.IO;
 using System.Xml.Serialization;
 

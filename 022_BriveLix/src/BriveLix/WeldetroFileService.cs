@@ -1,11 +1,11 @@
 using PcdmisSettings;
-using PcdWeldetro_ObjectLibrary;
+using PcdQdas_ObjectLibrary;
 using System.Resources;
 using System.Xml.Serialization;
 
 namespace BriveLix
 {
-    public static partial class WeldetroFileService
+    public static partial class QdasFileService
     {
         /// <summary>
         /// Writes the allowed values of one field key to fileName through

@@ -3,7 +3,7 @@ using System.Collections;
 using System.Collections.Generic;
 using System.Linq;
 
-namespace PcdWeldetro_ObjectLibrary
+namespace PcdQdas_ObjectLibrary
 {
     /// <summary>
     /// Class is the collection of 

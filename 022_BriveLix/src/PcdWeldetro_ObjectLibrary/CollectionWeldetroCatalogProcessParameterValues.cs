@@ -2,15 +2,15 @@ using System;
 using System.Collections.Generic;
 using System.Xml.Serialization;
 
-namespace PcdWeldetro_ObjectLibrary
+namespace PcdQdas_ObjectLibrary
 {
     /// <summary>
     /// Class is the collection of 
-    /// "classWeldetroCatalogProcessParameterValue" objects!
+    /// "classQdasCatalogProcessParameterValue" objects!
     /// </summary>
     [Serializable]
-    public class CollectionWeldetroCatalogProcessParameterValues : List<
-        classWeldetroCatalogProcessParameterValue>
+    public class CollectionQdasCatalogProcessParameterValues : List<
+        classQdasCatalogProcessParameterValue>
     {
         #region Member Variables
 
@@ -18,9 +18,9 @@ namespace PcdWeldetro_ObjectLibrary
         #endregion
 
         #region Public Variables + Methods
-        public CollectionWeldetroCatalogProcessParameterValues() { }
-        public CollectionWeldetroCatalogProcessParameterValues(
-            ICollection<classWeldetroCatalogProcessParameterValue> collection)
+        public CollectionQdasCatalogProcessParameterValues() { }
+        public CollectionQdasCatalogProcessParameterValues(
+            ICollection<classQdasCatalogProcessParameterValue> collection)
             : base(collection) { }
 
   
@@ -29,12 +29,12 @@ namespace PcdWeldetro_ObjectLibrary
         /// When the number is not found, a new empty object is returned rather than null, unlike
         /// the catalog and sub-catalog Search methods.
         /// </summary>
-        public classWeldetroCatalogProcessParameterValue Search(
+        public classQdasCatalogProcessParameterValue Search(
             int number)
         {
-            classWeldetroCatalogProcessParameterValue locWeldetroCatalogData =
-                new classWeldetroCatalogProcessParameterValue();
-            foreach (classWeldetroCatalogProcessParameterValue weldetroCatalogData in this)
+            classQdasCatalogProcessParameterValue locWeldetroCatalogData =
+                new classQdasCatalogProcessParameterValue();
+            foreach (classQdasCatalogProcessParameterValue weldetroCatalogData in this)
             {
                 if (weldetroCatalogData.Number == number)
                 {
@@ -51,7 +51,7 @@ namespace PcdWeldetro_ObjectLibrary
         /// </summary>
         public bool Delete(int number)
         {
-            foreach (classWeldetroCatalogProcessParameterValue loc in this)
+            foreach (classQdasCatalogProcessParameterValue loc in this)
                 if (loc.Number == number)
                 {
                     Remove(loc);
@@ -70,8 +70,8 @@ namespace PcdWeldetro_ObjectLibrary
         /// <summary>
         /// An unknown sort key, or an exception, yields -1, so the order is then not consistent.
         /// </summary>
-        private int WeldetroCatalogProcessParameterValueComparisor(classWeldetroCatalogProcessParameterValue x,
-            classWeldetroCatalogProcessParameterValue y)
+        private int WeldetroCatalogProcessParameterValueComparisor(classQdasCatalogProcessParameterValue x,
+            classQdasCatalogProcessParameterValue y)
         {
             try
             {
@@ -100,7 +100,7 @@ namespace PcdWeldetro_ObjectLibrary
 
         public bool MatchcodeChecken(int matchcode)
         {
-            foreach (classWeldetroCatalogProcessParameterValue loc in this)
+            foreach (classQdasCatalogProcessParameterValue loc in this)
                 if (loc.Number == matchcode)
                     return true;
 

@@ -2,14 +2,14 @@ using System;
 using System.Collections.Generic;
 using System.Xml.Serialization;
 
-namespace PcdWeldetro_ObjectLibrary
+namespace PcdQdas_ObjectLibrary
 {
     /// <summary>
     /// Class is the collection of 
-    /// "classWeldetroCatalogValue" objects!
+    /// "classQdasCatalogValue" objects!
     /// </summary>
     [Serializable]
-    public class CollectionWeldetroCatalogValues : List<classWeldetroCatalogValue>
+    public class CollectionQdasCatalogValues : List<classQdasCatalogValue>
     {
         #region Member Variables
 
@@ -17,17 +17,17 @@ namespace PcdWeldetro_ObjectLibrary
         #endregion
 
         #region Public Variables + Methods
-        public CollectionWeldetroCatalogValues() { }
-        public CollectionWeldetroCatalogValues(
-            ICollection<classWeldetroCatalogValue> collection)
+        public CollectionQdasCatalogValues() { }
+        public CollectionQdasCatalogValues(
+            ICollection<classQdasCatalogValue> collection)
             : base(collection) { }
          /// <summary>
          /// Returns null when no match is found.
          /// </summary>
-         public classWeldetroCatalogValue Search(
+         public classQdasCatalogValue Search(
             int number)
         {
-            foreach (classWeldetroCatalogValue loc in this)
+            foreach (classQdasCatalogValue loc in this)
                 if (loc.Number == number)
                     return loc;
 
@@ -40,7 +40,7 @@ namespace PcdWeldetro_ObjectLibrary
         /// </summary>
         public bool Delete(int number)
         {
-            foreach (classWeldetroCatalogValue loc in this)
+            foreach (classQdasCatalogValue loc in this)
                 if (loc.Number == number)
                 {
                     Remove(loc);
@@ -56,8 +56,8 @@ namespace PcdWeldetro_ObjectLibrary
             Sort(WeldetroCatalogValueComparisor);
         }
 
-        private int WeldetroCatalogValueComparisor(classWeldetroCatalogValue x,
-            classWeldetroCatalogValue y)
+        private int WeldetroCatalogValueComparisor(classQdasCatalogValue x,
+            classQdasCatalogValue y)
         {
             try
             {
@@ -97,7 +97,7 @@ namespace PcdWeldetro_ObjectLibrary
 
         public bool MatchcodeChecken(int matchcode)
         {
-            foreach (classWeldetroCatalogValue loc in this)
+            foreach (classQdasCatalogValue loc in this)
                 if (loc.Number == matchcode)
                     return true;
 

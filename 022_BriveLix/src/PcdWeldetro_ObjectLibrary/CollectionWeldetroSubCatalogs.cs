@@ -2,15 +2,15 @@ using System;
 using System.Collections.Generic;
 using System.Xml.Serialization;
 
-namespace PcdWeldetro_ObjectLibrary
+namespace PcdQdas_ObjectLibrary
 {
     /// <summary>
     /// Class is the collection of 
-    /// "classWeldetroSubCatalog" objects!
+    /// "classQdasSubCatalog" objects!
     /// </summary>
     [Serializable]
-    public class CollectionWeldetroSubCatalogs : List<
-        classWeldetroSubCatalog>
+    public class CollectionQdasSubCatalogs : List<
+        classQdasSubCatalog>
     {
         #region Member Variables
 
@@ -18,18 +18,18 @@ namespace PcdWeldetro_ObjectLibrary
         #endregion
 
         #region Public Variables + Methods
-        public CollectionWeldetroSubCatalogs() { }
-        public CollectionWeldetroSubCatalogs(
-            ICollection<classWeldetroSubCatalog> collection)
+        public CollectionQdasSubCatalogs() { }
+        public CollectionQdasSubCatalogs(
+            ICollection<classQdasSubCatalog> collection)
             : base(collection) { }
 
         /// <summary>
         /// Returns null when no match is found.
         /// </summary>
-        public classWeldetroSubCatalog Search(int number)
+        public classQdasSubCatalog Search(int number)
         {
             // searches in "numbers only"! not in  texts!
-            foreach(classWeldetroSubCatalog subCat in this)
+            foreach(classQdasSubCatalog subCat in this)
             {
                 if (subCat.SubCatalogNumber == number)
                     return subCat;
@@ -43,7 +43,7 @@ namespace PcdWeldetro_ObjectLibrary
         /// </summary>
         public bool Delete(int number)
         {
-            foreach (classWeldetroSubCatalog loc in this)
+            foreach (classQdasSubCatalog loc in this)
                 if (loc.SubCatalogNumber == number)
                 {
                     Remove(loc);
@@ -62,8 +62,8 @@ namespace PcdWeldetro_ObjectLibrary
         /// <summary>
         /// The only supported key is SubCatalogNumber; anything else ends up as -1.
         /// </summary>
-        private int WeldetroCatalogComparisor(classWeldetroSubCatalog x,
-            classWeldetroSubCatalog y)
+        private int WeldetroCatalogComparisor(classQdasSubCatalog x,
+            classQdasSubCatalog y)
         {
             try
             {
@@ -86,7 +86,7 @@ namespace PcdWeldetro_ObjectLibrary
 
         public bool MatchcodeChecken(int matchcode)
         {
-            foreach (classWeldetroSubCatalog loc in this)
+            foreach (classQdasSubCatalog loc in this)
                 if (loc.SubCatalogNumber == matchcode)
                     return true;
 

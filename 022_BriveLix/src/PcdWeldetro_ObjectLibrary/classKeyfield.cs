@@ -1,7 +1,7 @@
 using System;
 using System.Linq;
 
-namespace PcdWeldetro_ObjectLibrary
+namespace PcdQdas_ObjectLibrary
 {
     /// <summary>
     /// This class contains information about WELDETRO-Configuration-KeyFields.
@@ -32,7 +32,7 @@ namespace PcdWeldetro_ObjectLibrary
         {
             SYST,	// System value
             TRACE,	// Trace information as stored in the ALOK-Tracefile.
-            WELDETRO_CFG,
+            QDAS_CFG,
             RUNTIME_XML,
             UI_1,
             UI_2,
