@@ -1,6 +1,10 @@
 // Stand-in for the host automation members 115_CalypsoConverter uses (added for 115): the host's transformation
 // matrix (DmisMatrix), an alignment given by the axis normal to a work plane and an origin, turned about that axis
-// and moved; it carries points and vectors into the alignment (forward) and back out of it.
+// and moved; it carries points and vectors into the alignment (forward) and back out of it. Also: a command's field
+// as a number (cmd[field]) and the command before it (GetPrev), the host's UI language, a yes/no setting, the part
+// program's settings (MinusTolerancesShowNegative), its CAD view and path lines, a tip command when the wrist must
+// turn (none: the stand-in's wrist turns by itself), and the probe head: fixed (0) or wrist (1, a probe with a
+// component named ...WRIST...), the wrist's angle ranges, the closest tip of a fixed head, saving the probe dialog.
 using System;
 
 namespace PCDLRN
@@ -106,6 +110,139 @@ namespace PCDLRN
                 K = axes[2, 0] * v[0] + axes[2, 1] * v[1] + axes[2, 2] * v[2],
             };
             return true;
+        }
+    }
+
+    /// <summary>Values of a feature's AUTO_PH9 toggle (1 the tip stays, 2 the wrist turns to the feature).</summary>
+    public enum auto_update_type
+    {
+        AUTO = 2,
+    }
+
+    public partial class Command
+    {
+        /// <summary>The field (type index 0) as a number: a toggle field's option number.</summary>
+        public int this[ENUM_FIELD_TYPES DataType]
+        {
+            get { return GetToggleValue(DataType, 0); }
+        }
+
+        /// <summary>The command before this one in its part program, null for the first.</summary>
+        public Command GetPrev()
+        {
+            int at = part.Commands.List.IndexOf(this);
+            return at > 0 ? part.Commands.List[at - 1] : null;
+        }
+    }
+
+    public partial class Application
+    {
+        /// <summary>The language of the host's user interface.</summary>
+        public Enum_Language_Type CurrentLanguage { get; set; } = Enum_Language_Type.Eng;
+
+        /// <summary>A yes/no setting of the host (a text setting "1"/"0" or "true"/"false"); Default when unset.</summary>
+        public bool GetRegistryBool(string Section, string Entry, bool Default)
+        {
+            string text = GetRegistryString(Section, Entry, "");
+            if (bool.TryParse(text, out bool b)) return b;
+            return int.TryParse(text, out int i) ? i != 0 : Default;
+        }
+    }
+
+    /// <summary>The part program's settings.</summary>
+    public partial class PartProgramSettings
+    {
+        /// <summary>1 when minus tolerances are entered and shown as negative numbers, 0 when as positive ones.</summary>
+        public int MinusTolerancesShowNegative { get; set; }
+    }
+
+    /// <summary>The part program's CAD view; the stand-in draws none.</summary>
+    public partial class CadModel
+    {
+        public bool ScaleToFit()
+        {
+            return true;
+        }
+    }
+
+    public partial class PartProgram
+    {
+        public PartProgramSettings PartProgramSettings { get; } = new PartProgramSettings();
+
+        public CadModel CadModel { get; } = new CadModel();
+
+        /// <summary>The host draws path lines in the background; the stand-in draws none, so they are done at once.</summary>
+        public bool WaitUntilCreatingPathLinesDone()
+        {
+            return true;
+        }
+
+        /// <summary>
+        /// The host puts a tip command before a feature whose wrist turns (AUTO_PH9 AUTO) when it needs one; the
+        /// stand-in's wrist turns to each feature by itself, so none is needed.
+        /// </summary>
+        public bool InsertTipCommandIfRequired(Command Feature)
+        {
+            return false;
+        }
+    }
+
+    public partial class EditWindow
+    {
+        /// <summary>Path lines of the commands from Start to End; the stand-in draws none.</summary>
+        public bool createPathLines(Command Start, Command End)
+        {
+            return Start != null && End != null;
+        }
+    }
+
+    public partial class Probes
+    {
+        /// <summary>Keeps the probe edits and closes the probe dialog.</summary>
+        public bool SaveChangesAndCloseDialog()
+        {
+            Visible = false;
+            return SaveChanges();
+        }
+    }
+
+    public partial class probe
+    {
+        /// <summary>0 for a fixed head, 1 for a wrist (a component whose name holds WRIST).</summary>
+        public int ProbeHeadType
+        {
+            get { return Chain.Exists(c => c.IndexOf("WRIST", StringComparison.OrdinalIgnoreCase) >= 0) ? 1 : 0; }
+        }
+
+        /// <summary>The wrist's A and B angle ranges and steps (degrees); left unchanged for a fixed head.</summary>
+        public bool GetWristProbeInfo(ref double MinA, ref double MaxA, ref double IncrementA, ref double MinB, ref double MaxB, ref double IncrementB)
+        {
+            if (ProbeHeadType != 1) return false;
+            MinA = 0; MaxA = 105; IncrementA = 7.5;
+            MinB = -180; MaxB = 180; IncrementB = 7.5;
+            return true;
+        }
+
+        /// <summary>
+        /// The ID of the tip whose direction is closest to (I, J, K); a diameter or offsets other than 0 are not kept by
+        /// the stand-in's tips, so the direction alone decides. "" when the probe has no tip.
+        /// </summary>
+        public string FindClosestTipForFixedHead(double I, double J, double K, double Diameter, double OffsetX, double OffsetY, double OffsetZ)
+        {
+            string best = "";
+            double bestDot = double.NegativeInfinity;
+            double length = Math.Sqrt(I * I + J * J + K * K);
+            foreach (Tip t in Tips.List)
+            {
+                PointData d = t.IJK;
+                double dot = length == 0 ? 0 : (d.I * I + d.J * J + d.K * K) / length;
+                if (dot > bestDot)
+                {
+                    bestDot = dot;
+                    best = t.ID;
+                }
+            }
+            return best;
         }
     }
 }

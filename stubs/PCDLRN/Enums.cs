@@ -1,6 +1,6 @@
 // Stand-in for the measuring host's automation type library (PCDLRN): its enums, with the members the
 // programs of this repository name. The numbers are the stand-in's own; part program files store names.
-// ENUM_PLANE_TYPE, FDATA_*, FHITDATA_TYPES, BSCANOPMODE_ENUM and ENUM_DIM_OUTPUTTYPE are in EnumsFromParts.cs.
+// ENUM_PLANE_TYPE, FDATA_*, FHITDATA_TYPES, BSCANOPMODE_ENUM and ENUM_DIM_OUTPUTTYPE are built from the parts that carry them (see PCDLRN.csproj).
 namespace PCDLRN
 {
     public enum ENUM_FIELD_TYPES

@@ -7,7 +7,6 @@ namespace PCDLRN
     // Generated from:
     // PCDLRN, Version=0.0.0.0, Culture=neutral, PublicKeyToken=null
     // PCDLRN.ENUM_PLANE_TYPE
-    [TypeIdentifierAttribute("17D40C93-5349-4DEF-B20D-ADEEE5300E42", "PCDLRN.ENUM_PLANE_TYPE")]
     public enum ENUM_PLANE_TYPE
     {
         

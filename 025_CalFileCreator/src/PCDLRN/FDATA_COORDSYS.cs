@@ -7,7 +7,6 @@ namespace PCDLRN
     // Generated from:
     // PCDLRN, Version=0.0.0.0, Culture=neutral, PublicKeyToken=null
     // PCDLRN.FDATA_COORDSYS
-    [TypeIdentifierAttribute("17D40C93-5349-4DEF-B20D-ADEEE5300E42", "PCDLRN.FDATA_COORDSYS")]
     public enum FDATA_COORDSYS
     {
         

@@ -7,7 +7,6 @@ namespace PCDLRN
     // Generated from:
     // PCDLRN, Version=0.0.0.0, Culture=neutral, PublicKeyToken=null
     // PCDLRN.FHITDATA_TYPES
-    [TypeIdentifierAttribute("17D40C93-5349-4DEF-B20D-ADEEE5300E42", "PCDLRN.FHITDATA_TYPES")]
     public enum FHITDATA_TYPES
     {
         

@@ -6,7 +6,6 @@ namespace PCDLRN
     /// The numeric values must match the interop library's, so they are explicit and must not be
     /// renumbered.
     /// </summary>
-    [TypeIdentifier("17D40C93-5349-4DEF-B20D-ADEEE5300E42", "PCDLRN.BSCANOPMODE_ENUM")]
     public enum BSCANOPMODE_ENUM
     {
         BSCANOPMODE_REGULARLEARN = 500011,
