@@ -14,7 +14,7 @@ using System.Threading;
 using System.Threading.Tasks;
 using System.Windows;
 using System.Windows.Forms;
-using ZCal_DLL;
+using ZCal = CalibrationLibrary.Calibrator;
 
 namespace CalypsoConverter
 {

@@ -1,7 +1,7 @@
 using CalypsoConverter.Services;
 using CalypsoConverter.View.Commands;
-using MvvmBase.Base;
-using MvvmBase.Commands;
+using Cannoli.v4_0.Base; using Cannoli.Interfaces.ViewModels;
+using Cannoli.v4_0.Commands;
 using System.Threading;
 
 namespace CalypsoConverter

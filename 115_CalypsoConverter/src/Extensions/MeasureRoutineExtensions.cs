@@ -7,6 +7,9 @@ using RalraNor.PcdmisAutomationHelper.ClassLibrary;
 using CalypsoConverter.Models.Dimensions;
 using CalypsoConverter.Services;
 using CalypsoConverter.Exceptions;
+using Feature = CalypsoConverter.Models.Features.Feature;
+using Comment = CalypsoConverter.Models.Comment;
+using SaveAlignment = CalypsoConverter.Models.SaveAlignment;
 
 namespace CalypsoConverter.Extensions
 {
@@ -28,7 +31,7 @@ namespace CalypsoConverter.Extensions
             // The start comment is added first so it is the first command generated. The matching
             // "done" text is fetched now for the early return taken when only the manual alignment
             // is built.
-            cmdLst.Add(new Comment() { CommentType = CommentTypesEnum.cdtKey, Content = importingStarted });
+            cmdLst.Add(new Comment() { CommentType = CommentTypesEnum.PCD_COMMENT_DOCUMENTATION, Content = importingStarted });
             string importingDone = LanguageManager.Instance["ImportingDone"];
 
             // 1. get the usedFeaturesByStartingSystemAlignment, usedFeaturesByBasissystemAlignment list
@@ -95,7 +98,7 @@ namespace CalypsoConverter.Extensions
                     // In manual-only mode, the output stops after the alignment is saved. No
                     // features or dimensions are generated.
                     cmdLst.Add(new SaveAlignment());
-                    cmdLst.Add(new Comment() { CommentType = CommentTypesEnum.cdtKey, Content = importingDone });
+                    cmdLst.Add(new Comment() { CommentType = CommentTypesEnum.PCD_COMMENT_DOCUMENTATION, Content = importingDone });
                     return cmdLst;
                 }
             }
@@ -137,7 +140,7 @@ namespace CalypsoConverter.Extensions
                 // absent is silently dropped.
                 int pos = commandList.FindIndex(cmd => cmd is Feature && string.Compare((cmd as Feature).ID, asCmd.InsertBefore, true) == 0);
                 if (pos >= 0)
-                    commandList.Insert(pos, asCmd);
+                    commandList.Insert(pos, (IPcdCommandGenerator)asCmd);
             }
         }
         #endregion
@@ -157,7 +160,7 @@ namespace CalypsoConverter.Extensions
 
             cmdLst.AddRange(CommandsCreator.CreateDimensions(measureRoutine));
 
-            cmdLst.Add(new Comment() { CommentType = CommentTypesEnum.cdtKey, Content = LanguageManager.Instance["ImportingDone"] });
+            cmdLst.Add(new Comment() { CommentType = CommentTypesEnum.PCD_COMMENT_DOCUMENTATION, Content = LanguageManager.Instance["ImportingDone"] });
 
             return cmdLst;
         }

@@ -7,6 +7,7 @@ using System.Collections.Generic;
 using System.Linq;
 using System.Text.RegularExpressions;
 using Xml = CalypsoConverter.Models.Xml;
+using CoordinateTypeEnum = RalraNor.PcdmisAutomationHelper.ClassLibrary.CoordinateTypeEnum;
 
 namespace CalypsoConverter.Extensions
 {
@@ -423,7 +424,7 @@ namespace CalypsoConverter.Extensions
             {                
                 Feature = temp.feature,
                 CreationMethod = temp.creationmethod.ToUpper() == "constructed".ToUpper() ?
-                                CreationMethod.constructed : CreationMethod.measured
+                                CreationMethod.Constructed : CreationMethod.Auto
             };
             return ret;
         }

@@ -1,7 +1,6 @@
 using CalypsoConverter.Models;
 using CalypsoConverter.Services;
 using PCDLRN;
-using ZDLRN;
 
 namespace CalypsoConverter.Extensions
 {
@@ -62,7 +61,7 @@ namespace CalypsoConverter.Extensions
             // a tip inserted.
             while (cmd != null && cmd.Next())
             {
-                if (cmd.IsFeature && cmd[ENUM_FIELD_TYPES.AUTO_PH9] == (ushort) auto_update_type.AUTO)
+                if (cmd.IsFeature() && cmd[ENUM_FIELD_TYPES.AUTO_PH9] == (ushort) auto_update_type.AUTO)
                 {
                     prg.InsertTipCommandIfRequired(cmd);
                 }

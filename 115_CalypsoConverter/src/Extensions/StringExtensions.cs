@@ -1,12 +1,15 @@
 using CalypsoConverter.Models;
 using CalypsoConverter.Models.Dimensions;
 using CalypsoConverter.Models.Features;
-using PcdmisAutomationHelper.DataObjects;
 using System;
 using System.Collections.Generic;
 using System.Linq;
 using System.Text.RegularExpressions;
 using RalraNor.PcdmisAutomationHelper.ClassLibrary;
+using AxisType = CalypsoConverter.Models.Dimensions.AxisType;
+using Vector = CalypsoConverter.Models.Vector;
+using DimensionFeatureInfo = CalypsoConverter.Models.Dimensions.DimensionFeatureInfo;
+using StandardType = PcdmisAutomationHelper.GeoTolCommands.StandardType;
 
 namespace CalypsoConverter.Extensions
 {
@@ -595,7 +598,7 @@ namespace CalypsoConverter.Extensions
             {
                 return null;
             }
-            return str == "inside" ? InOut.INSIDE : InOut.OUTSIDE;
+            return str == "inside" ? InOut.In : InOut.Out;
         }
 
         static Dictionary<string, FeatureType> featureTypeMap = new Dictionary<string, FeatureType>() {
@@ -832,13 +835,13 @@ namespace CalypsoConverter.Extensions
         {
             if (String.IsNullOrEmpty(str))
             {
-                return RalraNor.PcdmisAutomationHelper.ClassLibrary.ProbeDirectionEnum.Counterclockwise;
+                return RalraNor.PcdmisAutomationHelper.ClassLibrary.ProbeDirectionEnum.CCW;
             }
             if (str.ToUpper() == "clockwise".ToUpper())
             {
-                return RalraNor.PcdmisAutomationHelper.ClassLibrary.ProbeDirectionEnum.Clockwise;
+                return RalraNor.PcdmisAutomationHelper.ClassLibrary.ProbeDirectionEnum.CW;
             }
-            return RalraNor.PcdmisAutomationHelper.ClassLibrary.ProbeDirectionEnum.Counterclockwise;
+            return RalraNor.PcdmisAutomationHelper.ClassLibrary.ProbeDirectionEnum.CCW;
         }
 
         static Dictionary<string, EvaluationMethod> EvaluationMethodMap = new Dictionary<string, EvaluationMethod>() {

@@ -1,6 +1,6 @@
 using System.Collections.Generic;
 
-namespace CalypsoConverter.Models
+namespace CalypsoConverter.Models.Dimensions
 {
     public class CompositeTolerance
     {

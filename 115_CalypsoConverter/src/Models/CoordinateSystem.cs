@@ -4,11 +4,10 @@ using PCDLRN;
 using RalraNor.PcdmisAutomationHelper.ClassLibrary;
 using CalypsoConverter.Models.Features;
 using CalypsoConverter.Services;
-using ProcessPlanRuntimeProperties;
-using RalraNor.PcdmisAutomationHelper.BLL;
-using Zeiss.Pcdmis.Model;
 using CalypsoConverter.Models.InspectionPlan;
 using CalypsoConverter.Validators;
+using CalypsoConverter.Extensions;
+using Feature = CalypsoConverter.Models.Features.Feature;
 
 namespace CalypsoConverter.Models
 {
@@ -77,7 +76,7 @@ namespace CalypsoConverter.Models
         /// </summary>
         public String getAlnOrigFeatInSpatialAxis()
         {
-            if (spatial_axis == CalypsoAxisType.NoSet)
+            if (spatial_axis == CalypsoAxisType.None)
                 return string.Empty;
 
             string origFeat = string.Empty;
@@ -262,7 +261,7 @@ namespace CalypsoConverter.Models
         /// </summary>
         public string getRotateOffsetExpression(string refFeatId="")
         {
-            if (this.RotateAboutAxis == CalypsoAxisType.NoSet)
+            if (this.RotateAboutAxis == CalypsoAxisType.None)
                 return "";
 
             if (this.Type == TransformationType.RotateToOriginLine)
@@ -289,7 +288,7 @@ namespace CalypsoConverter.Models
             Double? dist;
             // This guard is never reached from getRotateOffsetExpression, which returns early on
             // NoSet.
-            var rotAxis = this.RotateAboutAxis == CalypsoAxisType.NoSet ? CalypsoAxisType.PlusZ : RotateAboutAxis;
+            var rotAxis = this.RotateAboutAxis == CalypsoAxisType.None ? CalypsoAxisType.PlusZ : RotateAboutAxis;
             dist = rotAxisIsPositive(rotAxis) ? Distance : (-1 * Distance);
             return asin + leftBracket + dist + "/" + refFeatId+".PR" + rightBracket +arcToDegree;
         }

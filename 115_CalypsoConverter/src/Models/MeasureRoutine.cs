@@ -4,9 +4,9 @@ using CalypsoConverter.Validators;
 using PCDLRN;
 using System;
 using System.Collections.Generic;
-using RalraNor.PcdmisAutomationHelper.BLL;
 using RalraNor.PcdmisAutomationHelper.ClassLibrary;
-using Zeiss.Pcdmis.Model;
+using Feature = CalypsoConverter.Models.Features.Feature;
+using Dimension = CalypsoConverter.Models.Dimensions.Dimension;
 
 namespace CalypsoConverter.Models
 {

@@ -7,8 +7,8 @@ using CalypsoConverter.Services;
 using CalypsoConverter.Extensions;
 using CalypsoConverter.Models.Features;
 using System.Windows.Forms;
-using RalraNor.PcdmisAutomationHelper.BLL;
 using CalypsoConverter.Models.Dimensions;
+using Feature = CalypsoConverter.Models.Features.Feature;
 
 namespace CalypsoConverter.Models
 {

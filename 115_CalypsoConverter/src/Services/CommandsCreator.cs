@@ -6,7 +6,7 @@ using CalypsoConverter.Models.Dimensions;
 using CalypsoConverter.Models.Features;
 using CalypsoConverter.Properties;
 
-using MvvmBase;
+using Cannoli;
 
 using PCDLRN;
 
@@ -19,6 +19,18 @@ using System.Windows.Forms.VisualStyles;
 using RalraNor.PcdmisAutomationHelper.ClassLibrary;
 
 using Application = System.Windows.Forms.Application;
+using Feature = CalypsoConverter.Models.Features.Feature;
+using Dimension = CalypsoConverter.Models.Dimensions.Dimension;
+using StartLoop = CalypsoConverter.Models.StartLoop;
+using Vector = CalypsoConverter.Models.Vector;
+using Assign = CalypsoConverter.Models.Assign;
+using Comment = CalypsoConverter.Models.Comment;
+using Datum = CalypsoConverter.Models.Datum;
+using EndLoop = CalypsoConverter.Models.EndLoop;
+using LoadProbe = CalypsoConverter.Models.LoadProbe;
+using RecallAlignment = CalypsoConverter.Models.RecallAlignment;
+using TipData = CalypsoConverter.Models.TipData;
+using WorkPlane = CalypsoConverter.Models.WorkPlane;
 
 
 namespace CalypsoConverter.Services
@@ -122,7 +134,7 @@ namespace CalypsoConverter.Services
 
                 // Model values are converted to inches in place when the part program uses inch
                 // units, so every later generator emits values in the program's unit.
-                if (pcdPrg.Units == UNITS_TYPE.INCH)
+                if (pcdPrg.Units == UNITTYPE.INCH)
                 {
                     commandContainer.toUnitInch();
                 }
@@ -248,6 +260,7 @@ namespace CalypsoConverter.Services
             // loopCmd always refers to the last StartLoop seen at depth one or deeper.
             int loopLevel = 0;
             var lastCmd = insertionAfter;
+            var blockEnd = insertionAfter;
             string id = string.Empty, type = string.Empty;
 
             foreach (var cmdGenerator in commandList)
@@ -266,12 +279,15 @@ namespace CalypsoConverter.Services
                     id = getElementId(cmdGenerator);
                     type = getElementType(cmdGenerator);
                     // The insertion point is reset on every item because creating a command can
-                    // move it. For example, a failed command replaced by a comment still returns
-                    // the inserted comment as lastCmd.
-                    pcdPrg.Commands.InsertionPointAfter(lastCmd);
+                    // move it. It goes after the last command the previous item inserted: an
+                    // alignment or dimension returns its first command (START_ALIGN, the
+                    // dimension start) and adds its actions or axes and its end command after it.
+                    // A failed command replaced by a comment still returns the inserted comment.
+                    pcdPrg.Commands.InsertionPointAfter(blockEnd);
                     // Never throws for a creation failure; createPcdmisCommand substitutes a
                     // warning comment.
                     lastCmd = createPcdmisCommand(cmdGenerator);
+                    blockEnd = pcdPrg.Commands.CurrentCommand;
                     CalypsoConverterImportPlanService.Logger.WriteLog($"Creating Command(ID={lastCmd.ID}, Type={lastCmd.TypeDescription})...", LogType.Info);
 
                     if (isFeature)
@@ -537,7 +553,7 @@ namespace CalypsoConverter.Services
             CalypsoConverterImportPlanService.Logger.WriteLog($"Creating Comment Command with Message - {warningMessage}", LogType.Info);
             Comment comment = new Comment
             {
-                CommentType = CommentTypesEnum.cte_BeforeInSquareBrackets, // Use [ ] for comment
+                CommentType = CommentTypesEnum.PCD_COMMENT_OPER, // Use [ ] for comment
                 Content = warningMessage
             };
 
@@ -1205,7 +1221,7 @@ namespace CalypsoConverter.Services
 
             var comment = new Comment
             {
-                CommentType = CommentTypesEnum.cte_BeforeInSquareBrackets, // Use [ ] for comment
+                CommentType = CommentTypesEnum.PCD_COMMENT_OPER, // Use [ ] for comment
                 Content = LanguageManager.Instance["DCCChangingWarning"]
             };
 
@@ -1604,7 +1620,7 @@ namespace CalypsoConverter.Services
                     continue;
                 }
 
-                if (aRefFeat.Template.CreationMethod == CreationMethod.PCDMIS)
+                if (aRefFeat.Template.CreationMethod == CreationMethod.Auto)
                 {
                     commandList.AddRange(createProbeAndTipIfRequired(aRefFeat));
                 }
@@ -1613,7 +1629,7 @@ namespace CalypsoConverter.Services
                 aRefFeat.Created = true;
             }
 
-            if (feature.Template.CreationMethod == CreationMethod.PCDMIS)
+            if (feature.Template.CreationMethod == CreationMethod.Auto)
             {
                 commandList.AddRange(createProbeAndTipIfRequired(feature));
             }
@@ -1698,8 +1714,8 @@ namespace CalypsoConverter.Services
                     sys.Transformations = createTransformsForRotationPattern(pattern);
                     break;
 
-                case PatternType.Irregular:
-                case PatternType.LoopsOfRotations:
+                case PatternType.Linear1D:
+                case PatternType.Linear2D:
                     sys.Transformations = pattern.AlignmentTransformations;
                     break;
             }

@@ -3,6 +3,7 @@ using CalypsoConverter.Models.Features;
 using System.Linq;
 using System.Collections.Generic;
 using RalraNor.PcdmisAutomationHelper.ClassLibrary;
+using Feature = CalypsoConverter.Models.Features.Feature;
 
 namespace CalypsoConverter.Services
 {
@@ -38,7 +39,7 @@ namespace CalypsoConverter.Services
             var bf2dAln = new AlignByBestfit2D
             {
                 AutofitConstraint = afConstraint,
-                BestFitMathType = AlignBesifitMathTypeEnum.RMS,
+                BestFitMathType = AlignBesifitMathTypeEnum.LEAST_SQR,
                 DeviationThreshold = 0.01,
                 ShowIDs = false,
                 FeatureList = new List<BestfitAlignFeature>()
@@ -63,7 +64,7 @@ namespace CalypsoConverter.Services
             var bfUserAln = new AlignByBestfitUser
             {
                 UserfitConstraint1 = constraint1,
-                UserfitConstraint2 = ConstrainRotationEnum.All,
+                UserfitConstraint2 = ConstrainRotationEnum.ALL,
                 DeviationThreshold = 0.01,
                 ShowIDs = false,
             };
@@ -136,22 +137,22 @@ namespace CalypsoConverter.Services
             if (r1Feat.FeatureType == FeatureType.Plane)
             {
                 // normal to z axis
-                actions.Add(new AlignByTranslate(NormalAxisType.Z, r1Feat.ID));
+                actions.Add(new AlignByTranslate(NormalAxisType.ZAXIS, r1Feat.ID));
                 t3Done = true;
             }
             else
             {
                 // normal to x axis
-                actions.Add(new AlignByTranslate(NormalAxisType.X, r1Feat.ID));
+                actions.Add(new AlignByTranslate(NormalAxisType.XAXIS, r1Feat.ID));
                 t2Done = true;
                 // normal to y axis
-                actions.Add(new AlignByTranslate(NormalAxisType.Y, r1Feat.ID));
+                actions.Add(new AlignByTranslate(NormalAxisType.YAXIS, r1Feat.ID));
                 t1Done = true;
                 // if there are not low restriction, for example Cone
                 if (r1Feat.FeatureType == FeatureType.Cone)
                 {
                     // normal to z axis
-                    actions.Add(new AlignByTranslate(NormalAxisType.Z, r1Feat.ID));
+                    actions.Add(new AlignByTranslate(NormalAxisType.ZAXIS, r1Feat.ID));
                     t3Done = true;
                 }
             }
@@ -173,10 +174,10 @@ namespace CalypsoConverter.Services
                     if (canBeOriginXYFeature(feature))
                     {
                         // normal to x axis
-                        actions.Add(new AlignByTranslate(NormalAxisType.X, feature.ID));
+                        actions.Add(new AlignByTranslate(NormalAxisType.XAXIS, feature.ID));
                         t2Done = true;
                         // normal to y axis
-                        actions.Add(new AlignByTranslate(NormalAxisType.Y, feature.ID));
+                        actions.Add(new AlignByTranslate(NormalAxisType.YAXIS, feature.ID));
                         t1Done = true;
                     }
                 }
@@ -187,7 +188,7 @@ namespace CalypsoConverter.Services
                     if (canBeOriginYFeature(feature))
                     {
                         // normal to x axis
-                        actions.Add(new AlignByTranslate(NormalAxisType.X, feature.ID));
+                        actions.Add(new AlignByTranslate(NormalAxisType.XAXIS, feature.ID));
                         t2Done = true;
                     }
                 }
@@ -198,7 +199,7 @@ namespace CalypsoConverter.Services
                     if (canBeOriginXFeature(feature))
                     {
                         // normal to y axis
-                        actions.Add(new AlignByTranslate(NormalAxisType.Y, feature.ID));
+                        actions.Add(new AlignByTranslate(NormalAxisType.YAXIS, feature.ID));
                         t1Done = true;
                     }
                 }
@@ -210,7 +211,7 @@ namespace CalypsoConverter.Services
                 if (canBeOriginZFeature(feature))
                 {
                     // normal to z axis
-                    actions.Add(new AlignByTranslate(NormalAxisType.Z, feature.ID));
+                    actions.Add(new AlignByTranslate(NormalAxisType.ZAXIS, feature.ID));
                 }
             }
             return actions;
@@ -229,25 +230,25 @@ namespace CalypsoConverter.Services
                 if (!t3Done)
                 {
                     // constraint rotation x, y, z 
-                    actions.Add(createBfUserAln(ConstrainTranslationEnum.Z));
+                    actions.Add(createBfUserAln(ConstrainTranslationEnum.ZONLY));
                 }
                 // none translated
                 else if (!t1Done && !t2Done)
                 {
                     // constraint rotation x, y, translate z, an1, an2, an3 
-                    actions.Add(createBf2dAln(AutofitConstraintEnum.XY));
+                    actions.Add(createBf2dAln(AutofitConstraintEnum.TRANSONLY));
                 }
                 // x translated
                 else if (!t1Done && t2Done)
                 {
                     // constraint rotation x, y, translate z, y, an1, an2, an3 
-                    actions.Add(createBfUserAln(ConstrainTranslationEnum.ZY));
+                    actions.Add(createBfUserAln(ConstrainTranslationEnum.YANDZ));
                 }
                 // y translated
                 else if (t1Done && !t2Done)
                 {
                     // constraint rotation x, y, translate z, x, an1, an2, an3 
-                    actions.Add(createBfUserAln(ConstrainTranslationEnum.ZX));
+                    actions.Add(createBfUserAln(ConstrainTranslationEnum.ZANDX));
                 }
             }
             // not r2
@@ -257,12 +258,12 @@ namespace CalypsoConverter.Services
                 if (!t1Done || !t2Done || !t3Done)
                 {
                     // constraint z, an1, an2, an3 
-                    actions.Add(createBf2dAln(AutofitConstraintEnum.Z));
+                    actions.Add(createBf2dAln(AutofitConstraintEnum.ROTANDTRANS));
                 }
                 else
                 {
                     // constraint z, xy, an1, an2, an3 
-                    actions.Add(createBf2dAln(AutofitConstraintEnum.ZXY));
+                    actions.Add(createBf2dAln(AutofitConstraintEnum.ROTONLY));
                 }
             }
             return actions;
@@ -290,7 +291,7 @@ namespace CalypsoConverter.Services
                 return null;
 
             // normal to z axis
-            alignment.AlignActions.Add(new AlignByLevel(AxisType.Z, alnFeatures[0].ID));
+            alignment.AlignActions.Add(new AlignByLevel(AxisType.ZPLUS, alnFeatures[0].ID));
             // LevelOnly returns after just the level action, with no origins and no best-fit step.
             if (LevelOnly)
                 return alignment;
@@ -301,7 +302,7 @@ namespace CalypsoConverter.Services
             if (alnFeatures.Count < 2)
             {
                 // Best-FIT 2D
-                alignment.AlignActions.Add(createBf2dAln(AutofitConstraintEnum.Z));
+                alignment.AlignActions.Add(createBf2dAln(AutofitConstraintEnum.ROTANDTRANS));
                 return alignment;
             }
 
@@ -312,14 +313,14 @@ namespace CalypsoConverter.Services
             else
             {
                 // x normal to z axis
-                alignment.AlignActions.Add(new AlignByRotate(AxisType.X, AxisType.Z, alnFeatures[1].ID));
+                alignment.AlignActions.Add(new AlignByRotate(AxisType.XPLUS, AxisType.ZPLUS, alnFeatures[1].ID));
                 // r2 done
                 r2Done = true;
                 // if feature heave low restriction, for example Cone, 
                 if (!t2Done && alnFeatures[1].FeatureType != FeatureType.Plane)
                 {
                     // y normal to x axis
-                    alignment.AlignActions.Add(new AlignByTranslate(NormalAxisType.Y, alnFeatures[1].ID));
+                    alignment.AlignActions.Add(new AlignByTranslate(NormalAxisType.YAXIS, alnFeatures[1].ID));
                     t2Done = true;
                 }
             }
@@ -329,7 +330,7 @@ namespace CalypsoConverter.Services
                 if (!r2Done && canBeRotateFeature(alnFeatures[2], alnFeatures[0]))
                 {
                     // x normal to z axis
-                    alignment.AlignActions.Add(new AlignByRotate(AxisType.X, AxisType.Z, alnFeatures[2].ID));
+                    alignment.AlignActions.Add(new AlignByRotate(AxisType.XPLUS, AxisType.ZPLUS, alnFeatures[2].ID));
                     r2Done = true;
                 }
                 // anpaying attionton translated xyz

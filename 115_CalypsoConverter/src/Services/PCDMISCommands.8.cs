@@ -2,6 +2,7 @@ using PcdmisAutomationHelper.GeoTolCommands;
 using System.Collections.Generic;
 using System;
 using CalypsoConverter.Models.Dimensions;
+using ToleranceZoneType = CalypsoConverter.Models.Dimensions.ToleranceZoneType;
 
 namespace CalypsoConverter.Services
 {
@@ -48,7 +49,7 @@ namespace CalypsoConverter.Services
             {
                 // Only datums with a material boundary modifier get a datum tolerance; a plain
                 // datum has no size to report.
-                if (convertBoundaySymbolToBoundarySymbolType(featureInfo.BoundarySymbol) != PcdmisAutomationHelper.GeoTolCommands.BoundarySymbolType.None)
+                if (convertBoundaySymbolToBoundarySymbolType(featureInfo.BoundarySymbol) != PcdmisAutomationHelper.GeoTolCommands.BoundarySymbolType.RFS)
                 {
                     dimGeoTolConcentricity.DatumTolerances.Add(new PcdmisAutomationHelper.GeoTolCommands.DatumTolerance
                     {
@@ -148,7 +149,7 @@ namespace CalypsoConverter.Services
                 ShowExpanded = true,
                 OutputType = PCDLRN.ENUM_DIM_OUTPUTTYPE.DIMOUTPUT_BOTH,
                 Segment1Tolerance = dim.uppertol ?? 0,
-                PositionSegment = PositionSegment.Composite
+                PositionSegment = PositionSegment.MEDIA_POINT
                 
             };
 
@@ -169,7 +170,7 @@ namespace CalypsoConverter.Services
             PcdmisAutomationHelper.GeoTolCommands.GeoTolLineProfile dimProfile = new PcdmisAutomationHelper.GeoTolCommands.GeoTolLineProfile
             {
                 ID = dim.ID,                
-                DisplayType = PcdmisAutomationHelper.GeoTolCommands.AlignmentType.Basic,
+                DisplayType = PcdmisAutomationHelper.GeoTolCommands.AlignmentType.DatumReferenceFrame,
                 StandardType = dim.GdtStardard,
                 
             };
@@ -210,7 +211,7 @@ namespace CalypsoConverter.Services
             PcdmisAutomationHelper.GeoTolCommands.GeoTolSurfaceProfile dimProfile = new PcdmisAutomationHelper.GeoTolCommands.GeoTolSurfaceProfile
             {
                 ID = dim.ID,
-                DisplayType = PcdmisAutomationHelper.GeoTolCommands.AlignmentType.Basic,
+                DisplayType = PcdmisAutomationHelper.GeoTolCommands.AlignmentType.DatumReferenceFrame,
                 StandardType = dim.GdtStardard,
                 IterateAndRePierceCAD = false
 
@@ -243,7 +244,7 @@ namespace CalypsoConverter.Services
             // keeps its default and UnequalValue is ignored.
             if(dim.ToleranceZone == ToleranceZoneType.Unequal)
             {
-                profileSegment1.UnequallyDisposedOrDynamicProfile = PcdmisAutomationHelper.GeoTolCommands.UnequallyDisposedOrDynamicProfile.UnequallyDisposed;
+                profileSegment1.UnequallyDisposedOrDynamicProfile = PcdmisAutomationHelper.GeoTolCommands.UnequallyDisposedOrDynamicProfile.U_UZ;
                 // A missing unequal value becomes zero.
                 profileSegment1.UnequallyDisposedZone = dim.UnequalValue ?? 0;
             }
@@ -267,13 +268,13 @@ namespace CalypsoConverter.Services
             legacyDimensionPerpendicularity.Units = dim.Units;
             legacyDimensionPerpendicularity.RefID1 = dim.RefFeature1Id;
             legacyDimensionPerpendicularity.RefID2 = dim.PrimaryDatum.ID;
-            legacyDimensionPerpendicularity.RefID1FeatureModifier = RalraNor.PcdmisAutomationHelper.ClassLibrary.LegacyDimensionFeatureModifierEnum.None;
-            legacyDimensionPerpendicularity.RefID2FeatureModifier = RalraNor.PcdmisAutomationHelper.ClassLibrary.LegacyDimensionFeatureModifierEnum.None;
+            legacyDimensionPerpendicularity.RefID1FeatureModifier = RalraNor.PcdmisAutomationHelper.ClassLibrary.LegacyDimensionFeatureModifierEnum.NONE;
+            legacyDimensionPerpendicularity.RefID2FeatureModifier = RalraNor.PcdmisAutomationHelper.ClassLibrary.LegacyDimensionFeatureModifierEnum.NONE;
             legacyDimensionPerpendicularity.ExtendLength = dim.RefLength ?? 0;                                                              
             // Axes "M" is passed as given; plus and minus default to zero when the input lacks
             // them.
             legacyDimensionPerpendicularity.Tolerances = new RalraNor.PcdmisAutomationHelper.ClassLibrary.LegacyDimensionTolerances { Plus = dim.uppertol ?? 0, Minus = dim.lowertol ?? 0, Nominal = 0, Axes = "M" };
-            legacyDimensionPerpendicularity.OutputType = RalraNor.PcdmisAutomationHelper.ClassLibrary.LegacyDimensionOutputTypeEnum.Both;
+            legacyDimensionPerpendicularity.OutputType = RalraNor.PcdmisAutomationHelper.ClassLibrary.LegacyDimensionOutputTypeEnum.BOTH;
             // Analysis is off for both flags, with 10 passed as the third argument.
             legacyDimensionPerpendicularity.Analysis = new RalraNor.PcdmisAutomationHelper.ClassLibrary.LegacyDimensionAnalysis(false, false, 10);
 
@@ -284,10 +285,10 @@ namespace CalypsoConverter.Services
                 // info present throws here.
                 string boundaySymbol = dim.DimensionFeatureInfo.BoundarySymbol.ToUpper();
                 // MMC is tested first, so text that holds both names maps to maximum.
-                legacyDimensionPerpendicularity.RefID1FeatureModifier = boundaySymbol.Contains("MMC") ? RalraNor.PcdmisAutomationHelper.ClassLibrary.LegacyDimensionFeatureModifierEnum.Maximum : boundaySymbol.Contains("LMC") ? RalraNor.PcdmisAutomationHelper.ClassLibrary.LegacyDimensionFeatureModifierEnum.Minimum : RalraNor.PcdmisAutomationHelper.ClassLibrary.LegacyDimensionFeatureModifierEnum.None;
+                legacyDimensionPerpendicularity.RefID1FeatureModifier = boundaySymbol.Contains("MMC") ? RalraNor.PcdmisAutomationHelper.ClassLibrary.LegacyDimensionFeatureModifierEnum.MMC : boundaySymbol.Contains("LMC") ? RalraNor.PcdmisAutomationHelper.ClassLibrary.LegacyDimensionFeatureModifierEnum.LMC : RalraNor.PcdmisAutomationHelper.ClassLibrary.LegacyDimensionFeatureModifierEnum.NONE;
                 // Diameter tolerances are only copied when a modifier applies, since without one
                 // there is no bonus to compute.
-                if (legacyDimensionPerpendicularity.RefID1FeatureModifier != RalraNor.PcdmisAutomationHelper.ClassLibrary.LegacyDimensionFeatureModifierEnum.None)
+                if (legacyDimensionPerpendicularity.RefID1FeatureModifier != RalraNor.PcdmisAutomationHelper.ClassLibrary.LegacyDimensionFeatureModifierEnum.NONE)
                 {
                     legacyDimensionPerpendicularity.DiameterPlusTol = dim.DimensionFeatureInfo.UpperTolerance;
                     legacyDimensionPerpendicularity.DiameterMinusTol = dim.DimensionFeatureInfo.LowerTolerance;
@@ -309,18 +310,18 @@ namespace CalypsoConverter.Services
             legacyDimensionParallelism.Units = dim.Units;
             legacyDimensionParallelism.RefID1 = dim.RefFeature1Id;
             legacyDimensionParallelism.RefID2 = dim.PrimaryDatum.ID;
-            legacyDimensionParallelism.RefID1FeatureModifier = RalraNor.PcdmisAutomationHelper.ClassLibrary.LegacyDimensionFeatureModifierEnum.None;
-            legacyDimensionParallelism.RefID2FeatureModifier = RalraNor.PcdmisAutomationHelper.ClassLibrary.LegacyDimensionFeatureModifierEnum.None;
+            legacyDimensionParallelism.RefID1FeatureModifier = RalraNor.PcdmisAutomationHelper.ClassLibrary.LegacyDimensionFeatureModifierEnum.NONE;
+            legacyDimensionParallelism.RefID2FeatureModifier = RalraNor.PcdmisAutomationHelper.ClassLibrary.LegacyDimensionFeatureModifierEnum.NONE;
             legacyDimensionParallelism.ExtendLength = dim.RefLength ?? 0;
             legacyDimensionParallelism.Tolerances = new RalraNor.PcdmisAutomationHelper.ClassLibrary.LegacyDimensionTolerances { Plus = dim.uppertol ?? 0, Minus = dim.lowertol ?? 0, Nominal = 0, Axes = "M" };
-            legacyDimensionParallelism.OutputType = RalraNor.PcdmisAutomationHelper.ClassLibrary.LegacyDimensionOutputTypeEnum.Both;
+            legacyDimensionParallelism.OutputType = RalraNor.PcdmisAutomationHelper.ClassLibrary.LegacyDimensionOutputTypeEnum.BOTH;
             legacyDimensionParallelism.Analysis = new RalraNor.PcdmisAutomationHelper.ClassLibrary.LegacyDimensionAnalysis(false, false, 10);
 
             if (dim.DimensionFeatureInfo != null)
             {
                 string boundaySymbol = dim.DimensionFeatureInfo.BoundarySymbol.ToUpper();
-                legacyDimensionParallelism.RefID1FeatureModifier = boundaySymbol.Contains("MMC") ? RalraNor.PcdmisAutomationHelper.ClassLibrary.LegacyDimensionFeatureModifierEnum.Maximum : boundaySymbol.Contains("LMC") ? RalraNor.PcdmisAutomationHelper.ClassLibrary.LegacyDimensionFeatureModifierEnum.Minimum : RalraNor.PcdmisAutomationHelper.ClassLibrary.LegacyDimensionFeatureModifierEnum.None;
-                if (legacyDimensionParallelism.RefID1FeatureModifier != RalraNor.PcdmisAutomationHelper.ClassLibrary.LegacyDimensionFeatureModifierEnum.None)
+                legacyDimensionParallelism.RefID1FeatureModifier = boundaySymbol.Contains("MMC") ? RalraNor.PcdmisAutomationHelper.ClassLibrary.LegacyDimensionFeatureModifierEnum.MMC : boundaySymbol.Contains("LMC") ? RalraNor.PcdmisAutomationHelper.ClassLibrary.LegacyDimensionFeatureModifierEnum.LMC : RalraNor.PcdmisAutomationHelper.ClassLibrary.LegacyDimensionFeatureModifierEnum.NONE;
+                if (legacyDimensionParallelism.RefID1FeatureModifier != RalraNor.PcdmisAutomationHelper.ClassLibrary.LegacyDimensionFeatureModifierEnum.NONE)
                 {
                     legacyDimensionParallelism.DiameterPlusTol = dim.DimensionFeatureInfo.UpperTolerance;
                     legacyDimensionParallelism.DiameterMinusTol = dim.DimensionFeatureInfo.LowerTolerance;
@@ -355,7 +356,7 @@ namespace CalypsoConverter.Services
                     Nominal = dim.value,
                     Axes = "M"
                 };
-            legacyDimensionAngle.OutputType = RalraNor.PcdmisAutomationHelper.ClassLibrary.LegacyDimensionOutputTypeEnum.Both;
+            legacyDimensionAngle.OutputType = RalraNor.PcdmisAutomationHelper.ClassLibrary.LegacyDimensionOutputTypeEnum.BOTH;
 
 
             return legacyDimensionAngle;
@@ -372,7 +373,7 @@ namespace CalypsoConverter.Services
             // below reuses the previous axis's name and type, or an empty name with NoAxis when it
             // is the first.
             string axisName = "";
-            var axisType = RalraNor.PcdmisAutomationHelper.ClassLibrary.LegacyDimensionLocationAxisTypeEnum.NoAxis;
+            var axisType = RalraNor.PcdmisAutomationHelper.ClassLibrary.LegacyDimensionLocationAxisTypeEnum.None;
 
             var legacyDimensionLocation = new RalraNor.PcdmisAutomationHelper.ClassLibrary.LegacyLocation();
             
@@ -389,7 +390,7 @@ namespace CalypsoConverter.Services
                 Plus = dim.uppertol ?? 0,
                 Minus = dim.lowertol ?? 0
             };
-            legacyDimensionLocation.OutputType = RalraNor.PcdmisAutomationHelper.ClassLibrary.LegacyDimensionOutputTypeEnum.Both;
+            legacyDimensionLocation.OutputType = RalraNor.PcdmisAutomationHelper.ClassLibrary.LegacyDimensionOutputTypeEnum.BOTH;
             legacyDimensionLocation.Analysis = new RalraNor.PcdmisAutomationHelper.ClassLibrary.LegacyDimensionAnalysis(false, false, 10);
             legacyDimensionLocation.AxesOutput = new RalraNor.PcdmisAutomationHelper.ClassLibrary.LegacyDimensionLocationAxisCollection();
 
@@ -399,11 +400,11 @@ namespace CalypsoConverter.Services
                 {
                     case AxisType.A:
                         axisName = "A";
-                        axisType = RalraNor.PcdmisAutomationHelper.ClassLibrary.LegacyDimensionLocationAxisTypeEnum.Angular;
+                        axisType = RalraNor.PcdmisAutomationHelper.ClassLibrary.LegacyDimensionLocationAxisTypeEnum.A;
                         break;
                     case AxisType.HALFA:
                         axisName = "A/2";
-                        axisType = RalraNor.PcdmisAutomationHelper.ClassLibrary.LegacyDimensionLocationAxisTypeEnum.Angular;
+                        axisType = RalraNor.PcdmisAutomationHelper.ClassLibrary.LegacyDimensionLocationAxisTypeEnum.A;
                         break;
                     case AxisType.Z:
                         axisName = "Z";
@@ -419,15 +420,15 @@ namespace CalypsoConverter.Services
                         break;
                     case AxisType.D:
                         axisName = "D";
-                        axisType = RalraNor.PcdmisAutomationHelper.ClassLibrary.LegacyDimensionLocationAxisTypeEnum.Diameter;
+                        axisType = RalraNor.PcdmisAutomationHelper.ClassLibrary.LegacyDimensionLocationAxisTypeEnum.D;
                         break;
                     case AxisType.R:
                         axisName = "R";
-                        axisType = RalraNor.PcdmisAutomationHelper.ClassLibrary.LegacyDimensionLocationAxisTypeEnum.Radial;
+                        axisType = RalraNor.PcdmisAutomationHelper.ClassLibrary.LegacyDimensionLocationAxisTypeEnum.R;
                         break;
                     case AxisType.T:
                         axisName = "T";
-                        axisType = RalraNor.PcdmisAutomationHelper.ClassLibrary.LegacyDimensionLocationAxisTypeEnum.Total;
+                        axisType = RalraNor.PcdmisAutomationHelper.ClassLibrary.LegacyDimensionLocationAxisTypeEnum.T;
                         break;
                     // A form axis maps by feature type: lines to straightness, planes to flatness,
                     // points to total, round features to roundness.
@@ -440,17 +441,17 @@ namespace CalypsoConverter.Services
                             case Models.FeatureType.Line:
                             case Models.FeatureType.Line3d:
                                 axisName = "ST";
-                                axisType = RalraNor.PcdmisAutomationHelper.ClassLibrary.LegacyDimensionLocationAxisTypeEnum.Straightness;
+                                axisType = RalraNor.PcdmisAutomationHelper.ClassLibrary.LegacyDimensionLocationAxisTypeEnum.STRAIGHTNESS;
                                 break;
 
                             case Models.FeatureType.Plane:
                                 axisName = "FL";
-                                axisType = RalraNor.PcdmisAutomationHelper.ClassLibrary.LegacyDimensionLocationAxisTypeEnum.Flatness;
+                                axisType = RalraNor.PcdmisAutomationHelper.ClassLibrary.LegacyDimensionLocationAxisTypeEnum.FLATNESS;
                                 break;
 
                             case Models.FeatureType.Point:
                                 axisName = "T";
-                                axisType = RalraNor.PcdmisAutomationHelper.ClassLibrary.LegacyDimensionLocationAxisTypeEnum.Total;
+                                axisType = RalraNor.PcdmisAutomationHelper.ClassLibrary.LegacyDimensionLocationAxisTypeEnum.T;
                                 break;
 
                             case Models.FeatureType.Circle:
@@ -458,7 +459,7 @@ namespace CalypsoConverter.Services
                             case Models.FeatureType.Cone:
                             case Models.FeatureType.Sphere:
                                 axisName = "RN";
-                                axisType = RalraNor.PcdmisAutomationHelper.ClassLibrary.LegacyDimensionLocationAxisTypeEnum.RoundnessOrCircularity;
+                                axisType = RalraNor.PcdmisAutomationHelper.ClassLibrary.LegacyDimensionLocationAxisTypeEnum.ROUNDNESS;
                                 break;
 
                         }
@@ -466,7 +467,7 @@ namespace CalypsoConverter.Services
                     // Any other axis type falls back to a linear axis named L.
                     default:
                         axisName = "L";
-                        axisType = RalraNor.PcdmisAutomationHelper.ClassLibrary.LegacyDimensionLocationAxisTypeEnum.Linear;
+                        axisType = RalraNor.PcdmisAutomationHelper.ClassLibrary.LegacyDimensionLocationAxisTypeEnum.L;
                         break;
                 }
 

@@ -10,6 +10,7 @@ using RalraNor.PcdmisAutomationHelper.Services;
 using Feature = CalypsoConverter.Models.Features.Feature;
 using Point = CalypsoConverter.Models.Point;
 using Vector = CalypsoConverter.Models.Vector;
+using VectorPoint = RalraNor.PcdmisAutomationHelper.ClassLibrary.VectorPoint;
 
 /// <summary>
 /// Designed to abstract PC-DMIS.
@@ -28,11 +29,11 @@ namespace CalypsoConverter.Services
 
         private static Dictionary<StrategyType, ConstructedCircleTypeEnum> ConsCircleTypeMap = new Dictionary<StrategyType, ConstructedCircleTypeEnum>
         {
-            { StrategyType.Intersect, ConstructedCircleTypeEnum.Intersect},
-            { StrategyType.ConeCircle, ConstructedCircleTypeEnum.RPTO },
-            { StrategyType.Reverse, ConstructedCircleTypeEnum.Projection },
-            { StrategyType.RecallPoints, ConstructedCircleTypeEnum.Projection },
-            { StrategyType.BfReComp, ConstructedCircleTypeEnum.Direct }
+            { StrategyType.Intersect, ConstructedCircleTypeEnum.CONST_INT_CIRCLE},
+            { StrategyType.ConeCircle, ConstructedCircleTypeEnum.CONST_CONE_CIRCLE },
+            { StrategyType.Reverse, ConstructedCircleTypeEnum.CONST_REV_CIRCLE },
+            { StrategyType.RecallPoints, ConstructedCircleTypeEnum.CONST_BF_CIRCLE },
+            { StrategyType.BfReComp, ConstructedCircleTypeEnum.CONST_BFRE_CIRCLE }
         };
             /// <summary>
             /// Each map holds only the strategies that have a target equivalent, so a lookup on any
@@ -40,26 +41,26 @@ namespace CalypsoConverter.Services
             /// </summary>
             private static Dictionary<StrategyType, ConstructedPlaneTypeEnum> ConsPlaneTypeMap = new Dictionary<StrategyType, ConstructedPlaneTypeEnum>
         {
-            { StrategyType.Mid, ConstructedPlaneTypeEnum.Center },
-            { StrategyType.Reverse, ConstructedPlaneTypeEnum.Projection },
-            { StrategyType.TranslatedPlane, ConstructedPlaneTypeEnum.Direct }
+            { StrategyType.Mid, ConstructedPlaneTypeEnum.CONST_MID_PLANE },
+            { StrategyType.Reverse, ConstructedPlaneTypeEnum.CONST_REV_PLANE },
+            { StrategyType.TranslatedPlane, ConstructedPlaneTypeEnum.CONST_TRANSLATED_PLANE }
         };
         private static Dictionary<StrategyType, ConstructedLineTypeEnum> ConsLineTypeMap = new Dictionary<StrategyType, ConstructedLineTypeEnum>
         {
-            { StrategyType.Intersect, ConstructedLineTypeEnum.Intersect },
-            { StrategyType.PRTO, ConstructedLineTypeEnum.PRTO },
-            { StrategyType.PROJ, ConstructedLineTypeEnum.SlicingPlane },
-            { StrategyType.Reverse, ConstructedLineTypeEnum.Polygon },
-            { StrategyType.Mid, ConstructedLineTypeEnum.DefineByCenters },
-            { StrategyType.CAST, ConstructedLineTypeEnum.Cast }
+            { StrategyType.Intersect, ConstructedLineTypeEnum.CONST_INT_LINE },
+            { StrategyType.PRTO, ConstructedLineTypeEnum.CONST_PRTO_LINE },
+            { StrategyType.PROJ, ConstructedLineTypeEnum.CONST_PROJ_LINE },
+            { StrategyType.Reverse, ConstructedLineTypeEnum.CONST_REV_LINE },
+            { StrategyType.Mid, ConstructedLineTypeEnum.CONST_MID_LINE },
+            { StrategyType.CAST, ConstructedLineTypeEnum.CONST_CAST_LINE }
         };
         private static Dictionary<StrategyType, ConstructedPointTypeEnum> ConsPointTypeMap = new Dictionary<StrategyType, ConstructedPointTypeEnum>
         {
-            { StrategyType.Pierce, ConstructedPointTypeEnum.Pierce },
-            { StrategyType.Intersect, ConstructedPointTypeEnum.Intersect },
-            { StrategyType.Orig, ConstructedPointTypeEnum.AverageOfPtsAndCons },
-            { StrategyType.PROJ, ConstructedPointTypeEnum.Projection },
-            { StrategyType.CAST, ConstructedPointTypeEnum.Cast }
+            { StrategyType.Pierce, ConstructedPointTypeEnum.CONST_PIERCE_POINT },
+            { StrategyType.Intersect, ConstructedPointTypeEnum.CONST_INT_POINT },
+            { StrategyType.Orig, ConstructedPointTypeEnum.CONST_ORIG_POINT },
+            { StrategyType.PROJ, ConstructedPointTypeEnum.CONST_PROJ_POINT },
+            { StrategyType.CAST, ConstructedPointTypeEnum.CONST_CAST_POINT }
         };
 
         /// <summary>
@@ -67,17 +68,17 @@ namespace CalypsoConverter.Services
         /// </summary>
         private static Dictionary<StrategyType, ConstructedEllipseTypeEnum> ConsEllipseTypeMap = new Dictionary<StrategyType, ConstructedEllipseTypeEnum>
         {
-            { StrategyType.Intersect, ConstructedEllipseTypeEnum.Intersect},
+            { StrategyType.Intersect, ConstructedEllipseTypeEnum.CONST_INT_ELLIPSE},
         };
 
         private static Dictionary<StrategyType, ConstructedCylinderTypeEnum> ConsCylinderTypeMap = new Dictionary<StrategyType, ConstructedCylinderTypeEnum>
         {
-            { StrategyType.Reverse, ConstructedCylinderTypeEnum.Projection}
+            { StrategyType.Reverse, ConstructedCylinderTypeEnum.CONST_REV_CYLINDER}
         };
 
         private static Dictionary<StrategyType, ConstructedConeTypeEnum> ConsConeTypeMap = new Dictionary<StrategyType, ConstructedConeTypeEnum>
         {
-            { StrategyType.RecallPoints, ConstructedConeTypeEnum.RawCone }
+            { StrategyType.RecallPoints, ConstructedConeTypeEnum.CONST_BF_CONE }
         };
         /// <summary>
         /// Builds a one-hit measured point whose theoretical and measured values are both the
@@ -104,7 +105,7 @@ namespace CalypsoConverter.Services
                         new BasicHit(
                             geo.Center.X, geo.Center.Y, geo.Center.Z, hitLdx, hitLdy, hitLdz,
                             geo.Center.X, geo.Center.Y, geo.Center.Z, hitLdx, hitLdy, hitLdz,
-                            LearnModeEnum.Automatic
+                            LearnModeEnum.NORMAL, true
                         )
                     }
             };
@@ -126,12 +127,12 @@ namespace CalypsoConverter.Services
             // WorkPlane and ConsBest are mapped from the source strategy type, then cast to int
             // and on to the target enums, so the returned value must be a valid member of those
             // enums.
-            int workPlane = (int)GetPcDmisEnumEntityFromOrigStrategy("WorkPlane", modelsFeature.strategy.Type);
-            int bestfitMathType = (int)GetPcDmisEnumEntityFromOrigStrategy("ConsBest", modelsFeature.strategy.Type);
+            int workPlane = (int)GetPcDmisEnumEntityFromOrigStrategy("WorkPlane", modelsFeature.strategy.type);
+            int bestfitMathType = (int)GetPcDmisEnumEntityFromOrigStrategy("ConsBest", modelsFeature.strategy.type);
             // Any value other than In, including an unset one, is treated as an external circle.
             CircularFeatureTypeEnum circularFeatureType = (modelsFeature.Geo.io == CalypsoConverter.Models.InOut.In
-                ? CircularFeatureTypeEnum.Internal
-                : CircularFeatureTypeEnum.External);
+                ? CircularFeatureTypeEnum.IN
+                : CircularFeatureTypeEnum.OUT);
             double startAngle = modelsFeature.strategy.startangle ?? 0;
             // EndAngle is absolute, not a span: a start of 30 with a range of 90 gives an end of
             // 120, and with neither value set the arc runs from 0 to 360.
@@ -168,7 +169,7 @@ namespace CalypsoConverter.Services
                         new BasicHit(
                             new VectorPoint(p.X, p.Y, p.Z, v.I, v.J, v.K),
                             new VectorPoint(p.X, p.Y, p.Z, v.I, v.J, v.K),
-                            LearnModeEnum.Automatic
+                            LearnModeEnum.NORMAL, true
                         ));
                 }
             }
@@ -192,7 +193,7 @@ namespace CalypsoConverter.Services
                 CoordinateType = geo.CoordinateType,
                 MeasPoint = new VectorPoint(geo.Center.X, geo.Center.Y, geo.Center.Z, geo.vz.I, geo.vz.J, geo.vz.K),
                 TheoPoint = new VectorPoint(geo.Center.X, geo.Center.Y, geo.Center.Z, geo.vz.I, geo.vz.J, geo.vz.K),
-                DisplayType = PlaneDisplayTypeEnum.Plane1
+                DisplayType = PlaneDisplayTypeEnum.NONE
             };
 
             BasicHits basicHits = new BasicHits();
@@ -208,7 +209,7 @@ namespace CalypsoConverter.Services
                         new BasicHit(
                             new VectorPoint(p.X, p.Y, p.Z, v.I, v.J, v.K),
                             new VectorPoint(p.X, p.Y, p.Z, v.I, v.J, v.K),
-                            LearnModeEnum.Automatic
+                            LearnModeEnum.NORMAL, true
                         ));
                 }
             }

@@ -10,6 +10,7 @@ using AdaptiveScanStrategy = PcdmisAutomationHelper.Strategies.AdaptiveScanStrat
 using CalypsoConverter.Models;
 using CalypsoConverter.Models.Features;
 using Feature = CalypsoConverter.Models.Features.Feature;
+using Vector = RalraNor.PcdmisAutomationHelper.ClassLibrary.Vector;
 
 namespace CalypsoConverter.Services
 {
@@ -46,9 +47,9 @@ namespace CalypsoConverter.Services
             autoEllipse.MeasWidth = feature.minorDiameter ?? 0;
             autoEllipse.TargetSlotVector = new Vector(feature.vx.I, feature.vx.J, feature.vx.K);
             // A missing io is treated as Out, which makes the ellipse External.
-            autoEllipse.CircleType = (feature.io ?? InOut.Out) == InOut.In ? CircleTypeEnum.Internal : CircleTypeEnum.External;
+            autoEllipse.CircleType = (feature.io ?? InOut.Out) == InOut.In ? CircleTypeEnum.IN : CircleTypeEnum.OUT;
             autoEllipse.AngleVector = new Vector(feature.vx.I, feature.vx.J, feature.vx.K);
-            autoEllipse.CircularMove = CircularMovesEnum.Yes;
+            autoEllipse.CircularMove = CircularMovesEnum.CIRCULAR;
             autoEllipse.EnableReMeasure = false;
             autoEllipse.CoordinateType = feature.CoordinateType;
             // Three entries are added, one for each remeasure reference, and all of them point to
@@ -57,9 +58,9 @@ namespace CalypsoConverter.Services
             autoEllipse.RemeasFeatID.Add("<Current Alignment>");
             autoEllipse.RemeasFeatID.Add("<Current Alignment>");            
             
-            autoEllipse.MathType = MathsTypeEnum.BestFit;
-            autoEllipse.FindNomsType = FindNomsTypeEnum.FromPercent;
-            autoEllipse.ThicknessType = ThicknessTypeEnum.Calculate;
+            autoEllipse.MathType = MathsTypeEnum.LEAST_SQR;
+            autoEllipse.FindNomsType = FindNomsTypeEnum.FIND_NOMS;
+            autoEllipse.ThicknessType = ThicknessTypeEnum.MEAS_THICKNESS;
             autoEllipse.Thickness = 0;
             autoEllipse.AutoWrist = modelsFeature.AutoWrist;
             autoEllipse.VoidDetect = false;
@@ -82,17 +83,17 @@ namespace CalypsoConverter.Services
             // else branch can never apply, because that branch runs only when a value is present.
             if (!modelsFeature.strategy.clearencedistance.HasValue)
             {
-                autoEllipse.MoveType = MoveTypeEnum.None;
+                autoEllipse.MoveType = MoveTypeEnum.NO;
             }
             else
             {
-                autoEllipse.MoveType = MoveTypeEnum.Avoidance;
+                autoEllipse.MoveType = MoveTypeEnum.BOTH;
                 autoEllipse.AvoidanceMoveDistance = modelsFeature.strategy.clearencedistance ?? 10.0;
-                autoEllipse.AvoidenseMoveDirection = AvoidenseMoveDirectionEnum.Normal;
+                autoEllipse.AvoidenseMoveDirection = AvoidenseMoveDirectionEnum.AlongFeatureVecotr;
             }
-            autoEllipse.SampleMethod = SampleMethodEnum.UsePointsPar;
+            autoEllipse.SampleMethod = SampleMethodEnum.SAMPLE_HITS;
             autoEllipse.PermHits = 0;
-            autoEllipse.FindHole = FindHoleEnum.FindHole;
+            autoEllipse.FindHole = FindHoleEnum.Center;
             autoEllipse.AutoOnErrorType = false;       
             autoEllipse.ReadPosition = false;
 
@@ -166,9 +167,9 @@ namespace CalypsoConverter.Services
             var feature = modelsFeature.Geo;
             autoPlane.updateFeatureCenter(feature);
             autoPlane.AngleVector = new Vector(feature.vx.I, feature.vx.J, feature.vx.K);
-            autoPlane.DisplayType = DisplayTypeEnum.XY;
-            autoPlane.PatternType = PatternTypeEnum.SquareRec;
-            autoPlane.CircularMove = CircularMovesEnum.Yes;
+            autoPlane.DisplayType = DisplayTypeEnum.NONE;
+            autoPlane.PatternType = PatternTypeEnum.SQUARE;
+            autoPlane.CircularMove = CircularMovesEnum.CIRCULAR;
             // Two hits per row is the fallback when the strategy leaves hitsperlevel unset.
             autoPlane.HitsNum = modelsFeature.strategy.hitsperlevel ?? 2;
             // Without an explicit level count, the rows fall back to half the hit count using
@@ -182,8 +183,8 @@ namespace CalypsoConverter.Services
             autoPlane.RemeasFeatID.Add("<Current Alignment>");
             autoPlane.RemeasFeatID.Add("<Current Alignment>");
             autoPlane.RemeasFeatID.Add("<Current Alignment>");
-            autoPlane.FindNomsType = FindNomsTypeEnum.FromPercent;
-            autoPlane.ThicknessType = ThicknessTypeEnum.Calculate;
+            autoPlane.FindNomsType = FindNomsTypeEnum.FIND_NOMS;
+            autoPlane.ThicknessType = ThicknessTypeEnum.MEAS_THICKNESS;
             autoPlane.Thickness = 0;
             autoPlane.VoidDetect = false;
             autoPlane.GraphAanlysis = false;
@@ -197,33 +198,33 @@ namespace CalypsoConverter.Services
 
             if (!modelsFeature.strategy.clearencedistance.HasValue)
             {
-                autoPlane.MoveType = MoveTypeEnum.None;
+                autoPlane.MoveType = MoveTypeEnum.NO;
             }
             else
             {
-                autoPlane.MoveType = MoveTypeEnum.Avoidance;
+                autoPlane.MoveType = MoveTypeEnum.BOTH;
                 autoPlane.AvoidanceMoveDistance = modelsFeature.strategy.clearencedistance ?? 10.0;
-                autoPlane.AvoidenseMoveDirection = AvoidenseMoveDirectionEnum.Normal;
+                autoPlane.AvoidenseMoveDirection = AvoidenseMoveDirectionEnum.AlongFeatureVecotr;
             }
             autoPlane.DisplayHits = false;
 
             switch (modelsFeature.SelectedStrategyType)
             {
-                case StrategyTypes.Line:
+                case StrategyTypes.AdaptivePlaneLineScan:
                     var planeLineStrategy = new AdaptivePlaneLineScanStrategy();
                     planeLineStrategy.DefinedPath = false;
                     planeLineStrategy.UseFormTolerance = true;
                     planeLineStrategy.FormTolerance = 0.02;
                     autoPlane.SelectedStrategy = planeLineStrategy;
                     break;
-                case StrategyTypes.Circle:
-                case StrategyTypes.TTPCircle:
+                case StrategyTypes.AdaptivePlaneCircleScan:
+                case StrategyTypes.TTPPlaneCircle:
                     // Both circle kinds share one builder, and the only difference is the TTP
                     // flag.
-                    var planeCircleStrategy = createPlaneCircleStrategy(modelsFeature, modelsFeature.SelectedStrategyType ==  StrategyTypes.TTPCircle);
+                    var planeCircleStrategy = createPlaneCircleStrategy(modelsFeature, modelsFeature.SelectedStrategyType ==  StrategyTypes.TTPPlaneCircle);
                     autoPlane.SelectedStrategy = planeCircleStrategy;
                     break;
-                case StrategyTypes.Freeform:
+                case StrategyTypes.AdaptiveFreeFormPlaneScan:
                     var planeFreeFormStrategy = new AdaptiveFreeFormPlaneScanStrategy();
                     var pathPlaneFreeForm = new List<Point3Dto>();
                     var pathPlaneFreeFormPointsType = new List<int>();
@@ -262,7 +263,7 @@ namespace CalypsoConverter.Services
                     planeFreeFormStrategy.NominalPathPointType = pathPlaneFreeFormPointsType;
                     autoPlane.SelectedStrategy = planeFreeFormStrategy;
                     break;
-                case StrategyTypes.TTPFreeForm:
+                case StrategyTypes.TTPFreeFormPlaneStrategy:
                     // Every touch-trigger freeform hit gets type 0, with no start, direction or
                     // end markers.
                     var ttpPlaneFreeFormStrategy = new TTPFreeformPlaneStrategy();

@@ -1,12 +1,9 @@
 using System;
 using System.Windows;
-using PcdmisAutomationHelper.Measure;
-using ZmetAutomationLib;
 using RalraNor.PcdmisAutomationHelper.Interfaces;
 using RalraNor.PcdmisAutomationHelper.ClassLibrary;
 using CalypsoConverter.Models.Features;
 using CalypsoConverter.Models;
-using static CalypsoConverter.Services.WindowsServices;
 using Vector = RalraNor.PcdmisAutomationHelper.ClassLibrary.Vector;
 using Point = RalraNor.PcdmisAutomationHelper.ClassLibrary.Point;
 using Feature = CalypsoConverter.Models.Features.Feature;
@@ -49,23 +46,22 @@ namespace CalypsoConverter.Services
             autoFeature.StartAngle = starAngleVal;
             autoFeature.EndAngle = endAngleVal;
             autoFeature.AngleVector = new Vector(geo.vx.I, geo.vx.J, geo.vx.K);
-            autoFeature.CircularMove = CircularMovesEnum.Asynchronous;
-            // An inner feature maps to CircleOutside and an outer one to CircleInside, so the enum
-            // is named the other way round from the geometry.
-            autoFeature.CircleType = modelsFeature.Geo.io == InOut.In ? CircleTypeEnum.CircleOutside : CircleTypeEnum.CircleInside;
+            autoFeature.CircularMove = CircularMovesEnum.CIRCULAR;
+            // An inner feature maps to CIRCLE_INSIDE and an outer one to CIRCLE_OUTSIDE.
+            autoFeature.CircleType = modelsFeature.Geo.io == InOut.In ? CircleTypeEnum.CIRCLE_INSIDE : CircleTypeEnum.CIRCLE_OUTSIDE;
             autoFeature.EnableReMeasure = false;
             // A positive range probes counter-clockwise. Zero or a negative range probes
             // clockwise.
-            autoFeature.ProbeDirection = angleRangeVal > 0 ? ProbeDirectionEnum.CounterClockwise : ProbeDirectionEnum.Clockwise;
+            autoFeature.ProbeDirection = angleRangeVal > 0 ? ProbeDirectionEnum.CCW : ProbeDirectionEnum.CW;
             autoFeature.CoordinateType = geo.CoordinateType;
             // Three entries are added, one per remeasure reference, and all point to the current
             // alignment.
             autoFeature.RemeasFeatID.Add("<Current Alignment>");
             autoFeature.RemeasFeatID.Add("<Current Alignment>");
             autoFeature.RemeasFeatID.Add("<Current Alignment>");
-            autoFeature.MathType = MathsTypeEnum.LeastSquares;
-            autoFeature.FindNomsType = FindNomsTypeEnum.None;
-            autoFeature.ThicknessType = ThicknessTypeEnum.None;
+            autoFeature.MathType = MathsTypeEnum.LEAST_SQR;
+            autoFeature.FindNomsType = FindNomsTypeEnum.NONE;
+            autoFeature.ThicknessType = ThicknessTypeEnum.THICKNESS_NONE;
             autoFeature.Thickness = 0;
             autoFeature.AutoWrist = modelsFeature.AutoWrist;
 
@@ -85,18 +81,18 @@ namespace CalypsoConverter.Services
             // HasValue has already been checked.
             if (!modelsFeature.strategy.clearencedistance.HasValue)
             {
-                autoFeature.MoveType = MoveTypeEnum.MoveAway;
+                autoFeature.MoveType = MoveTypeEnum.NO;
             }
             else
             {
-                autoFeature.MoveType = MoveTypeEnum.MoveIntermediate;
+                autoFeature.MoveType = MoveTypeEnum.BOTH;
                 autoFeature.AvoidanceMoveDistance = modelsFeature.strategy.clearencedistance ?? 10;
-                autoFeature.AvoidenseMoveDirection = AvoidenseMoveDirectionEnum.AwayOrigin;
+                autoFeature.AvoidenseMoveDirection = AvoidenseMoveDirectionEnum.AlongFeatureVecotr;
             }
 
             autoFeature.RowsNum = modelsFeature.strategy.levels ?? 0;
             autoFeature.HitsNum = modelsFeature.strategy.hitsperlevel ?? 0;
-            autoFeature.SampleMethod = SampleMethodEnum.Rows;
+            autoFeature.SampleMethod = SampleMethodEnum.SAMPLE_HITS;
 
             if (modelsFeature.strategy.type == StrategyType.Helix)
             {
@@ -166,11 +162,11 @@ namespace CalypsoConverter.Services
                     autoCylinderConStrategy.UPR = 50;
                     autoFeature.SelectedStrategy = autoCylinderConStrategy;
                     break;
-                case PcdmisAutomationHelper.Strategies.StrategyTypes.AdaptiveCylinderHelixScan:
+                case PcdmisAutomationHelper.Strategies.StrategyTypes.CylinderCenteringThreadScanStrategy:
                     PcdmisAutomationHelper.AdaptiveStrategies.CylinderCenteringThreadScanStrategy autoCylinderCenteringThreadScanStrategy = new PcdmisAutomationHelper.AdaptiveStrategies.CylinderCenteringThreadScanStrategy();
                     autoFeature.SelectedStrategy = autoCylinderCenteringThreadScanStrategy;
                     break;
-                case PcdmisAutomationHelper.Strategies.StrategyTypes.Blank:
+                case PcdmisAutomationHelper.Strategies.StrategyTypes.Default:
                     // Determine the start and end row values
                     if (autoFeature.RowsNum == 0 || autoFeature.HitsNum == 0)
                     {
@@ -226,7 +222,7 @@ namespace CalypsoConverter.Services
             autoFeature.MeasDiam = modelsFeature.Geo.diameter ?? 0;
             autoFeature.MeasHeight = geo.length ?? 0;
             autoFeature.MeasAngle = geo.coneAngle ?? 0;
-            autoFeature.CircleType = geo.io == InOut.In ? CircleTypeEnum.CircleOutside : CircleTypeEnum.CircleInside;
+            autoFeature.CircleType = geo.io == InOut.In ? CircleTypeEnum.CIRCLE_INSIDE : CircleTypeEnum.CIRCLE_OUTSIDE;
 
             var starAngleVal = modelsFeature.strategy.startangle ?? 0;
             var angleRangeVal = modelsFeature.strategy.anglerange ?? 360;
@@ -235,14 +231,14 @@ namespace CalypsoConverter.Services
             autoFeature.StartAngle = starAngleVal;
             autoFeature.EndAngle = endAngleVal;
             autoFeature.AngleVector = new Vector(geo.vx.I, geo.vx.J, geo.vx.K);
-            autoFeature.CircularMove = CircularMovesEnum.Asynchronous;
+            autoFeature.CircularMove = CircularMovesEnum.CIRCULAR;
             autoFeature.CoordinateType = geo.CoordinateType;
             autoFeature.RemeasFeatID.Add("<Current Alignment>");
             autoFeature.RemeasFeatID.Add("<Current Alignment>");
             autoFeature.RemeasFeatID.Add("<Current Alignment>");
-            autoFeature.MathType = MathsTypeEnum.LeastSquares;
-            autoFeature.FindNomsType = FindNomsTypeEnum.None;
-            autoFeature.ThicknessType = ThicknessTypeEnum.None;
+            autoFeature.MathType = MathsTypeEnum.LEAST_SQR;
+            autoFeature.FindNomsType = FindNomsTypeEnum.NONE;
+            autoFeature.ThicknessType = ThicknessTypeEnum.THICKNESS_NONE;
             autoFeature.Thickness = 0;
 
             autoFeature.AutoWrist = modelsFeature.AutoWrist;
@@ -266,37 +262,37 @@ namespace CalypsoConverter.Services
 
             if (!modelsFeature.strategy.clearencedistance.HasValue)
             {
-                autoFeature.MoveType = MoveTypeEnum.MoveAway;
+                autoFeature.MoveType = MoveTypeEnum.NO;
             }
             else
             {
-                autoFeature.MoveType = MoveTypeEnum.MoveIntermediate;
+                autoFeature.MoveType = MoveTypeEnum.BOTH;
                 autoFeature.AvoidanceMoveDistance = modelsFeature.strategy.clearencedistance ?? 10;
-                autoFeature.AvoidenseMoveDirection = AvoidenseMoveDirectionEnum.AwayOrigin;
+                autoFeature.AvoidenseMoveDirection = AvoidenseMoveDirectionEnum.AlongFeatureVecotr;
             }
 
-            autoFeature.SampleMethod = SampleMethodEnum.Rows;
+            autoFeature.SampleMethod = SampleMethodEnum.SAMPLE_HITS;
             autoFeature.AutoOnErrorType = false;
             autoFeature.ReadPosition = false;
             autoFeature.DisplayHits = false;
 
-            autoFeature.ProbeDirection = angleRangeVal > 0 ? ProbeDirectionEnum.CounterClockwise : ProbeDirectionEnum.Clockwise;
+            autoFeature.ProbeDirection = angleRangeVal > 0 ? ProbeDirectionEnum.CCW : ProbeDirectionEnum.CW;
 
             // This repeats the circle type set earlier from the same rule, so the value is
             // unchanged.
-            autoFeature.CircleType = geo.io == InOut.In ? CircleTypeEnum.CircleOutside : CircleTypeEnum.CircleInside;
+            autoFeature.CircleType = geo.io == InOut.In ? CircleTypeEnum.CIRCLE_INSIDE : CircleTypeEnum.CIRCLE_OUTSIDE;
 
             // Only the two up-cone scans set a strategy. Every other type leaves it unset.
             switch (modelsFeature.SelectedStrategyType)
             {
-                case PcdmisAutomationHelper.Strategies.StrategyTypes.UpConeLineScan:
+                case PcdmisAutomationHelper.Strategies.StrategyTypes.AdaptiveConeLineScan:
                     PcdmisAutomationHelper.AdaptiveStrategies.AdaptiveConeLineScanStrategy autoUpLinescanStrategy = new PcdmisAutomationHelper.AdaptiveStrategies.AdaptiveConeLineScanStrategy();
                     autoUpLinescanStrategy.DefinedPath = false;
                     autoUpLinescanStrategy.UseFormTolerance = true;
                     autoUpLinescanStrategy.FormTolerance = 0.020;
                     autoFeature.SelectedStrategy = autoUpLinescanStrategy;
                     break;
-                case PcdmisAutomationHelper.Strategies.StrategyTypes.UpConeConConcentricScan:
+                case PcdmisAutomationHelper.Strategies.StrategyTypes.AdaptiveConeConcentricCircleScan:
                     PcdmisAutomationHelper.AdaptiveStrategies.AdaptiveConeConcentricCircleScanStrategy autoUpSpiralscanStrategy = new PcdmisAutomationHelper.AdaptiveStrategies.AdaptiveConeConcentricCircleScanStrategy();
                     autoUpSpiralscanStrategy.DefinedPath = false;
                     autoUpSpiralscanStrategy.UseFormTolerance = true;

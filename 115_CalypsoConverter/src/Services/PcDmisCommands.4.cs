@@ -3,6 +3,8 @@ using CalypsoConverter.Models.Features;
 using CalypsoConverter.Services.Extensions;
 using RalraNor.PcdmisAutomationHelper.ClassLibrary;
 using RalraNor.PcdmisAutomationHelper.Interfaces;
+using InOut = CalypsoConverter.Models.InOut;
+using Feature = CalypsoConverter.Models.Features.Feature;
 
 namespace CalypsoConverter.Services
 {
@@ -30,7 +32,7 @@ namespace CalypsoConverter.Services
             //meas diam
             pcDmisFeature.MeasDiam = modelsFeature.Geo.diameter ?? 0.0;
             //circle type (inner or outer)
-            pcDmisFeature.CircleType = (featureGeo.io == InOut.In) ? CircleTypeEnum.Inside : CircleTypeEnum.Outside;
+            pcDmisFeature.CircleType = (featureGeo.io == InOut.In) ? CircleTypeEnum.IN : CircleTypeEnum.OUT;
             //start angle 1 & end angle 1
             double startAngle1, angleRange, endAngle1;
             startAngle1 = modelsFeature.strategy.startangle ?? 0.0;
@@ -67,7 +69,7 @@ namespace CalypsoConverter.Services
             // circle vector
             pcDmisFeature.AngleVector = new Vector(featureGeo.vx.I, featureGeo.vx.J, featureGeo.vx.K);
             // surface trace
-            pcDmisFeature.CircularMove = CircularMovesEnum.SurfaceTrace;
+            pcDmisFeature.CircularMove = CircularMovesEnum.CIRCULAR;
             //coordinate type
             pcDmisFeature.CoordinateType = featureGeo.CoordinateType;
             //restore feature
@@ -76,11 +78,11 @@ namespace CalypsoConverter.Services
             pcDmisFeature.RemeasFeatID.Add("<Current Alignment>");
             pcDmisFeature.RemeasFeatID.Add("<Current Alignment>");
             //circle math type
-            pcDmisFeature.MathType = MathsTypeEnum.LSQ;
+            pcDmisFeature.MathType = MathsTypeEnum.LEAST_SQR;
             //finding nominals type
-            pcDmisFeature.FindNomsType = FindNomsTypeEnum.UsePreviousTheo;
+            pcDmisFeature.FindNomsType = FindNomsTypeEnum.NOMINALS;
             //thickness type
-            pcDmisFeature.ThicknessType = ThicknessTypeEnum.Auto;
+            pcDmisFeature.ThicknessType = ThicknessTypeEnum.THEO_THICKNESS;
             //thickness value
             pcDmisFeature.Thickness = 0;
             //auto wrist
@@ -110,19 +112,19 @@ namespace CalypsoConverter.Services
             //clearence distance
             if (modelsFeature.strategy.clearencedistance == null)
             {
-                pcDmisFeature.MoveType = MoveTypeEnum.Shortest;
+                pcDmisFeature.MoveType = MoveTypeEnum.NO;
             }
             else
             {
                 // avoidance move parameter
-                pcDmisFeature.MoveType = MoveTypeEnum.AvoidanceMove;
+                pcDmisFeature.MoveType = MoveTypeEnum.BOTH;
                 // This branch runs only when the clearance distance is set, so the 10.0 fallback
                 // is never used here. A null clearance takes the Shortest move instead.
                 pcDmisFeature.AvoidanceMoveDistance = modelsFeature.strategy.clearencedistance ?? 10.0;
-                pcDmisFeature.AvoidenseMoveDirection = AvoidenseMoveDirectionEnum.MoveAwayFromCADNormal;
+                pcDmisFeature.AvoidenseMoveDirection = AvoidenseMoveDirectionEnum.AlongFeatureVecotr;
             }
             //sample method
-            pcDmisFeature.SampleMethod = SampleMethodEnum.Circle;
+            pcDmisFeature.SampleMethod = SampleMethodEnum.SAMPLE_HITS;
             //PcDmisHist
             pcDmisFeature.SampleHistNum = 0;
             //Auto Adjust 
@@ -133,7 +135,7 @@ namespace CalypsoConverter.Services
             pcDmisFeature.DisplayHits = false;
             // CircleType gets the same value it was given earlier from io, so removing either
             // assignment leaves the result unchanged.
-            pcDmisFeature.CircleType = featureGeo.io == InOut.In ? CircleTypeEnum.Inside : CircleTypeEnum.Outside;
+            pcDmisFeature.CircleType = featureGeo.io == InOut.In ? CircleTypeEnum.IN : CircleTypeEnum.OUT;
             return pcDmisFeature;
         }
 
@@ -171,7 +173,7 @@ namespace CalypsoConverter.Services
             pcDmisFeature.TargetAngleSlotVector = new Vector(featureGeo.vx.I, featureGeo.vx.J, featureGeo.vx.K);
 
             //CircleType
-            pcDmisFeature.CircleType = (featureGeo.io == InOut.In) ? CircleTypeEnum.Inside : CircleTypeEnum.Outside;
+            pcDmisFeature.CircleType = (featureGeo.io == InOut.In) ? CircleTypeEnum.IN : CircleTypeEnum.OUT;
             pcDmisFeature.TheoHeight = 0.0;
             pcDmisFeature.EnableReMeasure = false;
             //restore feature
@@ -183,9 +185,9 @@ namespace CalypsoConverter.Services
             //use pin
             pcDmisFeature.UsePin = false;
             //finding nominals type
-            pcDmisFeature.FindNomsType = FindNomsTypeEnum.UsePreviousTheo;
+            pcDmisFeature.FindNomsType = FindNomsTypeEnum.NOMINALS;
             //thickness type
-            pcDmisFeature.ThicknessType = ThicknessTypeEnum.Auto;
+            pcDmisFeature.ThicknessType = ThicknessTypeEnum.THEO_THICKNESS;
             //thickness value
             pcDmisFeature.Thickness = 0;
             //MeasAngle
@@ -216,20 +218,20 @@ namespace CalypsoConverter.Services
             //clearence distance
             if (modelsFeature.strategy.clearencedistance == null)
             {
-                pcDmisFeature.MoveType = MoveTypeEnum.Shortest;
+                pcDmisFeature.MoveType = MoveTypeEnum.NO;
             }
             else
             {
                 // avoidance move parameter
-                pcDmisFeature.MoveType = MoveTypeEnum.AvoidanceMove;
+                pcDmisFeature.MoveType = MoveTypeEnum.BOTH;
                 // This branch runs only when the clearance distance is set, so the 10.0 fallback
                 // never applies. A null clearance takes the Shortest move instead.
                 pcDmisFeature.AvoidanceMoveDistance = modelsFeature.strategy.clearencedistance ?? 10.0;
-                pcDmisFeature.AvoidenseMoveDirection = AvoidenseMoveDirectionEnum.MoveAwayFromCADNormal;
+                pcDmisFeature.AvoidenseMoveDirection = AvoidenseMoveDirectionEnum.AlongFeatureVecotr;
             }
-            pcDmisFeature.SampleMethod = SampleMethodEnum.Circle;
+            pcDmisFeature.SampleMethod = SampleMethodEnum.SAMPLE_HITS;
             //FindHole
-            pcDmisFeature.FindHole = FindHoleEnum.Normal;
+            pcDmisFeature.FindHole = FindHoleEnum.Disabled;
             //Auto Adjust 
             pcDmisFeature.AutoOnErrorType = false;
             //Read Position 
@@ -265,7 +267,7 @@ namespace CalypsoConverter.Services
             pcDmisFeature.Depth = -1.0 * (modelsFeature.strategy.depth ?? 0.0);
 
             //CircleType
-            pcDmisFeature.CircleType = (featureGeo.io == InOut.In) ? CircleTypeEnum.Inside : CircleTypeEnum.Outside;
+            pcDmisFeature.CircleType = (featureGeo.io == InOut.In) ? CircleTypeEnum.IN : CircleTypeEnum.OUT;
             pcDmisFeature.TheoHeight = 0.0;
             pcDmisFeature.EnableReMeasure = false;
             //Corner Radius
@@ -289,9 +291,9 @@ namespace CalypsoConverter.Services
             //use pin
             pcDmisFeature.UsePin = false;
             //finding nominals type
-            pcDmisFeature.FindNomsType = FindNomsTypeEnum.UsePreviousTheo;
+            pcDmisFeature.FindNomsType = FindNomsTypeEnum.NOMINALS;
             //thickness type
-            pcDmisFeature.ThicknessType = ThicknessTypeEnum.Auto;
+            pcDmisFeature.ThicknessType = ThicknessTypeEnum.THEO_THICKNESS;
             //thickness value
             pcDmisFeature.Thickness = 0;
             //auto wrist
@@ -316,20 +318,20 @@ namespace CalypsoConverter.Services
             //clearence distance
             if (modelsFeature.strategy.clearencedistance == null)
             {
-                pcDmisFeature.MoveType = MoveTypeEnum.Shortest;
+                pcDmisFeature.MoveType = MoveTypeEnum.NO;
             }
             else
             {
                 // avoidance move parameter
-                pcDmisFeature.MoveType = MoveTypeEnum.AvoidanceMove;
+                pcDmisFeature.MoveType = MoveTypeEnum.BOTH;
                 // This branch runs only when the clearance distance is set, so the 10.0 fallback
                 // never applies. A null clearance takes the Shortest move instead.
                 pcDmisFeature.AvoidanceMoveDistance = modelsFeature.strategy.clearencedistance ?? 10.0;
-                pcDmisFeature.AvoidenseMoveDirection = AvoidenseMoveDirectionEnum.MoveAwayFromCADNormal;
+                pcDmisFeature.AvoidenseMoveDirection = AvoidenseMoveDirectionEnum.AlongFeatureVecotr;
             }
-            pcDmisFeature.SampleMethod = SampleMethodEnum.Circle;
+            pcDmisFeature.SampleMethod = SampleMethodEnum.SAMPLE_HITS;
             //FindHole
-            pcDmisFeature.FindHole = FindHoleEnum.Normal;
+            pcDmisFeature.FindHole = FindHoleEnum.Disabled;
             //Auto Adjust 
             pcDmisFeature.AutoOnErrorType = false;
             //Read Position 

@@ -11,6 +11,16 @@ using Alignment = RalraNor.PcdmisAutomationHelper.ClassLibrary.Alignment;
 using Point = RalraNor.PcdmisAutomationHelper.ClassLibrary.Point;
 using Vector = RalraNor.PcdmisAutomationHelper.ClassLibrary.Vector;
 using PcdmisCommand = PCDLRN.Command;
+using Comment = RalraNor.PcdmisAutomationHelper.ClassLibrary.Comment;
+using SaveAlignment = RalraNor.PcdmisAutomationHelper.ClassLibrary.SaveAlignment;
+using LoadProbe = RalraNor.PcdmisAutomationHelper.ClassLibrary.LoadProbe;
+using TipData = RalraNor.PcdmisAutomationHelper.ClassLibrary.TipData;
+using WorkPlane = RalraNor.PcdmisAutomationHelper.ClassLibrary.WorkPlane;
+using Datum = RalraNor.PcdmisAutomationHelper.ClassLibrary.Datum;
+using RecallAlignment = RalraNor.PcdmisAutomationHelper.ClassLibrary.RecallAlignment;
+using StartLoop = RalraNor.PcdmisAutomationHelper.ClassLibrary.StartLoop;
+using VectorPoint = RalraNor.PcdmisAutomationHelper.ClassLibrary.VectorPoint;
+using Assign = RalraNor.PcdmisAutomationHelper.ClassLibrary.Assign;
 
 namespace CalypsoConverter.Services
 {
@@ -21,11 +31,11 @@ namespace CalypsoConverter.Services
         public static Element CreateFreeformScan(CalypsoConverter.Models.Features.Feature modelsFeature)
         {
             DccScan newFeature = new DccScan();
-            newFeature.MethodType = ScanMethodTypeEnum.Single;
+            newFeature.MethodType = ScanMethodTypeEnum.FreeForm;
             newFeature.ID = modelsFeature.ID;
             // A missing point count becomes 0 here and again on the basic scan.
             newFeature.NumberHits = modelsFeature.strategy.NumberOfPoints ?? 0;
-            newFeature.ScanTechnique = ScanTechniqueEnum.Interpolated;
+            newFeature.ScanTechnique = ScanTechniqueEnum.NullFilter;
             newFeature.Increment = 0;
             newFeature.ProbeCompensation = true;
             newFeature.ShowDetails = true;
@@ -44,17 +54,17 @@ namespace CalypsoConverter.Services
             // with Optional nominals.
             if (modelsFeature.strategy.probingstrategy == ProbingStrategyType.ttp)
             {
-                newFeature.LearnMode = LearnModeEnum.Learn;
-                newFeature.NomsMode = FindNomsTypeEnum.Optimal;
-                basicScan.BasicScnLearnMode = BasicScnLearnModeEnum.Learn;
-                basicScan.BasicScnNomsMode = FindNomsTypeEnum.Optimal;
+                newFeature.LearnMode = LearnModeEnum.NORMAL;
+                newFeature.NomsMode = FindNomsTypeEnum.FIND_NOMS;
+                basicScan.BasicScnLearnMode = BasicScnLearnModeEnum.NORMAL;
+                basicScan.BasicScnNomsMode = FindNomsTypeEnum.FIND_NOMS;
             }
             else
             {
-                newFeature.LearnMode = LearnModeEnum.NomsLearn;
-                newFeature.NomsMode = FindNomsTypeEnum.Optional;
-                basicScan.BasicScnLearnMode = BasicScnLearnModeEnum.NomsLearnOnly;
-                basicScan.BasicScnNomsMode = FindNomsTypeEnum.Optional;
+                newFeature.LearnMode = LearnModeEnum.DEFINED;
+                newFeature.NomsMode = FindNomsTypeEnum.NOMINALS;
+                basicScan.BasicScnLearnMode = BasicScnLearnModeEnum.DEFINED;
+                basicScan.BasicScnNomsMode = FindNomsTypeEnum.NOMINALS;
                 // CAD compensation is enabled only for non-touch scans whose hits do not lie in
                 // one plane.
                 if (!modelsFeature.strategy.Hits.areHitsCoplanar())
@@ -62,9 +72,9 @@ namespace CalypsoConverter.Services
                     newFeature.CadCompensation = true;
                 }
             }
-            basicScan.BasicScnMethodType = BasicScnMethodTypeEnum.Unlimited;
+            basicScan.BasicScnMethodType = BasicScnMethodTypeEnum.Freeform;
             basicScan.CrossingTotal = 1;
-            basicScan.FilterType = BasicScnFilterTypeEnum.Absolute;
+            basicScan.FilterType = BasicScnFilterTypeEnum.Distance;
 
             basicScan.Increment = 1;
             var geo = modelsFeature.Geo;
@@ -88,7 +98,7 @@ namespace CalypsoConverter.Services
                 foreach (var hit in modelsFeature.strategy.Hits)
                 {
                     var scanPoint = new ScanPoint();
-                    scanPoint.HitType = ScanPointHitTypeEnum.Teaching;
+                    scanPoint.HitType = ScanPointHitTypeEnum.Vector;
                     scanPoint.TValue = 0;
                     var p = hit.Center;
                     var v = hit.Vector;
@@ -155,10 +165,10 @@ namespace CalypsoConverter.Services
                 var val = (double)trans.XOffset;
                 if (Math.Abs(val) > 0.000001)
                 {
-                    // The X offset is sent with Plus_Y_Axis, Y with Plus_Z_Axis and Z with
-                    // Plus_X_Axis. createAlignment maps origin features the same way, so both
+                    // The X offset is sent with XAXIS, Y with YAXIS and Z with ZAXIS.
+                    // createAlignment maps origin features the same way, so both
                     // paths must change together.
-                    AlignByTranslateOffset align = new AlignByTranslateOffset(NormalAxisType.Plus_Y_Axis, val);
+                    AlignByTranslateOffset align = new AlignByTranslateOffset(NormalAxisType.XAXIS, val);
                     alignment.AlignActions.Add(align);
                 }
             }
@@ -167,7 +177,7 @@ namespace CalypsoConverter.Services
                 var val = (double)trans.YOffset;
                 if (Math.Abs(val) > 0.000001)
                 {
-                    AlignByTranslateOffset align = new AlignByTranslateOffset(NormalAxisType.Plus_Z_Axis, val);
+                    AlignByTranslateOffset align = new AlignByTranslateOffset(NormalAxisType.YAXIS, val);
                     alignment.AlignActions.Add(align);
                 }
             }
@@ -176,7 +186,7 @@ namespace CalypsoConverter.Services
                 var val = (double)trans.ZOffset;
                 if (Math.Abs(val) > 0.000001)
                 {
-                    AlignByTranslateOffset align = new AlignByTranslateOffset(NormalAxisType.Plus_X_Axis, val);
+                    AlignByTranslateOffset align = new AlignByTranslateOffset(NormalAxisType.ZAXIS, val);
                     alignment.AlignActions.Add(align);
                 }
             }
@@ -196,7 +206,7 @@ namespace CalypsoConverter.Services
                     // the next line would then throw.
                     for (int i = 1; i <= modelsAln.Transformations.Count; i++)
                     {
-                        var trans = modelsAln.Transformations.Find(x => x.Order == i);
+                        var trans = modelsAln.Transformations.Find(x => x.Index == i);
                         if (trans.Type == TransformationType.Offset)
                         {
                             OffsetAlignment(trans, ref alignment);
@@ -205,7 +215,7 @@ namespace CalypsoConverter.Services
                         {
                             alignment.AlignActions.Add(new AlignByRotateOffset
                             {
-                                AxisRotatedAbout = trans.RotateAboutAxis == CalypsoAxisType.None ? CalypsoAxisType.PlusZ : trans.RotateAboutAxis,
+                                AxisRotatedAbout = (AxisType)(trans.RotateAboutAxis == CalypsoAxisType.None ? CalypsoAxisType.PlusZ : trans.RotateAboutAxis),
                                 OffsetAngle = trans.RotationAngle ?? 0,
                                 OffsetAngleString = trans.RotationAngleExpr
                             });
@@ -231,7 +241,7 @@ namespace CalypsoConverter.Services
             {
                 action = new AlignByBestfit3D
                 {
-                    BestFitMathType = AlignBesifitMathTypeEnum.Minimum_Level_Deviation
+                    BestFitMathType = AlignBesifitMathTypeEnum.MIN_MAX
                 };
                 action.FeatureList = new List<BestfitAlignFeature>();
                 foreach (var elem in modelsAln.BestFits.BestFitElements.Elements)
@@ -309,7 +319,7 @@ namespace CalypsoConverter.Services
             aln.AlignActions = new List<AlignAction>();
             if (modelsAln.spatial_axis != CalypsoAxisType.None && !String.IsNullOrEmpty(modelsAln.spatial_rotation_feature))
             {
-                var align = new AlignByLevel(modelsAln.spatial_axis, modelsAln.spatial_rotation_feature);
+                var align = new AlignByLevel((AxisType)modelsAln.spatial_axis, modelsAln.spatial_rotation_feature);
                 aln.AlignActions.Add(align);
             }
             if (modelsAln.planar_axis != CalypsoAxisType.None)
@@ -323,32 +333,32 @@ namespace CalypsoConverter.Services
                 }
                 if (!String.IsNullOrEmpty(modelsAln.planar_rotation_feature))
                 {
-                    var align = new AlignByRotate(modelsAln.planar_axis, modelsAln.spatial_axis, modelsAln.planar_rotation_feature);
+                    var align = new AlignByRotate((AxisType)modelsAln.planar_axis, (AxisType)modelsAln.spatial_axis, modelsAln.planar_rotation_feature);
                     aln.AlignActions.Add(align);
                 }
                 else if (modelsAln.planar_rotation_features != null && modelsAln.planar_rotation_features.Count > 1)
                 {
-                    var align = new AlignByRotateCircle(modelsAln.spatial_axis, modelsAln.planar_axis, modelsAln.planar_rotation_features[0], modelsAln.planar_rotation_features[1]);
+                    var align = new AlignByRotateCircle((AxisType)modelsAln.spatial_axis, (AxisType)modelsAln.planar_axis, modelsAln.planar_rotation_features[0], modelsAln.planar_rotation_features[1]);
                     aln.AlignActions.Add(align);
                 }
             }
 
-            // Origin axes follow the same X to Plus_Y_Axis, Y to Plus_Z_Axis, Z to Plus_X_Axis
+            // Origin axes follow the same X to XAXIS, Y to YAXIS, Z to ZAXIS
             // mapping as OffsetAlignment. Origins come after level and rotate, and transformations
             // are appended last by ExecuteTransformation.
             if (!String.IsNullOrEmpty(modelsAln.x_origin_feature))
             {
-                var align = new AlignByTranslate(NormalAxisType.Plus_Y_Axis, modelsAln.x_origin_feature);
+                var align = new AlignByTranslate(NormalAxisType.XAXIS, modelsAln.x_origin_feature);
                 aln.AlignActions.Add(align);
             }
             if (!String.IsNullOrEmpty(modelsAln.y_origin_feature))
             {
-                var align = new AlignByTranslate(NormalAxisType.Plus_Z_Axis, modelsAln.y_origin_feature);
+                var align = new AlignByTranslate(NormalAxisType.YAXIS, modelsAln.y_origin_feature);
                 aln.AlignActions.Add(align);
             }
             if (!String.IsNullOrEmpty(modelsAln.z_origin_feature))
             {
-                var align = new AlignByTranslate(NormalAxisType.Plus_X_Axis, modelsAln.z_origin_feature);
+                var align = new AlignByTranslate(NormalAxisType.ZAXIS, modelsAln.z_origin_feature);
                 aln.AlignActions.Add(align);
             }
             ExecuteTransformation(modelsAln, ref aln);
@@ -416,7 +426,7 @@ namespace CalypsoConverter.Services
             SaveAlignment newCmd = new SaveAlignment();
             newCmd.ID = id;
             newCmd.FileName = fileName;
-            newCmd.Mode = AlignSaveModeEnum.Command;
+            newCmd.Mode = AlignSaveModeEnum.MachineToParts;
             return newCmd;
         }
 
@@ -436,7 +446,7 @@ namespace CalypsoConverter.Services
         public static WorkPlane CreateWorkPlane(CalypsoAxisType type)
         {
             WorkPlane wp = new WorkPlane();
-            wp.ActivePlane = type;
+            wp.ActivePlane = (AxisType)type;
             return wp;
         }
         public static Datum CreateDatum(string datumId, string refFeature)

@@ -10,6 +10,8 @@ using ClassLibrary = RalraNor.PcdmisAutomationHelper.ClassLibrary;
 using CalypsoConverter.Exceptions;
 using RalraNor.PcdmisAutomationHelper.ClassLibrary;
 using RalraNor.PcdmisAutomationHelper.Interfaces;
+using Vector = RalraNor.PcdmisAutomationHelper.ClassLibrary.Vector;
+using VectorPoint = RalraNor.PcdmisAutomationHelper.ClassLibrary.VectorPoint;
 
 namespace CalypsoConverter.Services
 {
@@ -22,7 +24,7 @@ namespace CalypsoConverter.Services
 
             // A strategy type found in ConsConeTypeMap wins; otherwise the cone is Recomp or
             // Nominal depending on shouldUseRecomp.
-            ConstructedConeTypeEnum type = ConsConeTypeMap.ContainsKey(modelsFeature.strategy.type) ? ConsConeTypeMap[modelsFeature.strategy.type] : (shouldUseRecomp(modelsFeature) ? ConstructedConeTypeEnum.Recomp : ConstructedConeTypeEnum.Nominal);
+            ConstructedConeTypeEnum type = ConsConeTypeMap.ContainsKey(modelsFeature.strategy.type) ? ConsConeTypeMap[modelsFeature.strategy.type] : (shouldUseRecomp(modelsFeature) ? ConstructedConeTypeEnum.CONST_BFRE_CONE : ConstructedConeTypeEnum.CONST_BF_CONE);
             var cone = new ConstructedCone();
             cone.Type = type;
             cone.ID = modelsFeature.ID;
@@ -32,7 +34,7 @@ namespace CalypsoConverter.Services
             cone.TheoPoint = modelsFeature.strategy.UserDefinedTheos ? new VectorPoint(geo.Center.X, geo.Center.Y, geo.Center.Z, geo.vz.I, geo.vz.J, geo.vz.K) : null;
             // An In feature maps to Material and every other value, including Out, maps to
             // Clearance.
-            cone.InOutType = geo.io == Models.InOut.In ? InOutTypeEnum.Material : InOutTypeEnum.Clearance;
+            cone.InOutType = geo.io == Models.InOut.In ? InOutTypeEnum.IN : InOutTypeEnum.OUT;
 
             // Both end diameters take the same single diameter, so the cone's theoretical
             // diameters are equal; a missing diameter or length becomes 0.
@@ -63,11 +65,11 @@ namespace CalypsoConverter.Services
 
             var sphere = new ConstructedSphere();
             // A constructed sphere is always built as MaxMat, whatever the strategy type.
-            sphere.Type = ConstructedSphereTypeEnum.MaxMat;
+            sphere.Type = ConstructedSphereTypeEnum.CONST_BF_SPHERE;
             sphere.ID = modelsFeature.ID;
             sphere.TheoDiameter = modelsFeature.Geo.diameter ?? 0;
             sphere.CoordinateType = geo.CoordinateType;
-            sphere.InOutType = geo.io == Models.InOut.In ? InOutTypeEnum.Material : InOutTypeEnum.Clearance;
+            sphere.InOutType = geo.io == Models.InOut.In ? InOutTypeEnum.IN : InOutTypeEnum.OUT;
             sphere.TheoPoint = modelsFeature.strategy.UserDefinedTheos ? new VectorPoint(geo.Center.X, geo.Center.Y, geo.Center.Z, geo.vz.I, geo.vz.J, geo.vz.K) : null;
             sphere.UserDefinedTheos = modelsFeature.strategy.UserDefinedTheos;
 
@@ -103,7 +105,7 @@ namespace CalypsoConverter.Services
             // per-unit area is always treated as a rectangle.
             geoTol.PerUnitLength = dim.PartialLength1 ?? 0;
             geoTol.PerUnitWidth = dim.PartialLength2 ?? 0;
-            geoTol.PerUnitShape = GeoTolObj.PerUnitShapeEnum.Rectangle;
+            geoTol.PerUnitShape = GeoTolObj.PerUnitShapeEnum.PerUnitShapeSquare;
             geoTol.Segment1AnalysisOption.IsReportTextual = false;
             geoTol.Segment2AnalysisOption.IsReportTextual = false;
             return geoTol;
@@ -116,7 +118,7 @@ namespace CalypsoConverter.Services
             geoTol.StandardType = dim.GdtStardard;
             geoTol.FormTolerance1 = dim.uppertol ?? 0;
             geoTol.RefIDs.Add(dim.RefFeature1Id);
-            geoTol.TolZoneMathType = FeatureFittingMathType.LSQ;
+            geoTol.TolZoneMathType = FeatureFittingMathType.LeastSquares;
             geoTol.Size.LocalSizeOption = null;
             geoTol.ShowExpanded = true;
             geoTol.Units = (UNITTYPE)(dim.Units);
@@ -241,11 +243,11 @@ namespace CalypsoConverter.Services
             // planes; every other combination falls back to two parallel lines.
             if (dim.ToleranceZone == Models.Dimensions.ToleranceZoneType.Rec && isAxisFeature(dim.RefFeature1.FeatureType))
             {
-                geoTol.ToleranceZoneType = GeoTolObj.ToleranceZoneType.ParallelPlanes;
+                geoTol.ToleranceZoneType = GeoTolObj.ToleranceZoneType.PLANAR;
             }
             else
             {
-                geoTol.ToleranceZoneType = GeoTolObj.ToleranceZoneType.TwoParallelLines;
+                geoTol.ToleranceZoneType = GeoTolObj.ToleranceZoneType.PLANAR;
             }
 
             return geoTol;
@@ -258,7 +260,7 @@ namespace CalypsoConverter.Services
         /// </summary>
         private static BoundarySymbolType convertBoundaySymbolToBoundarySymbolType(string bdSymbol)
         {
-            if (string.IsNullOrEmpty(bdSymbol)) return BoundarySymbolType.Undefined;
+            if (string.IsNullOrEmpty(bdSymbol)) return BoundarySymbolType.RFS;
             if (string.Compare(bdSymbol, "MMC", true) == 0)
             {
                 return BoundarySymbolType.MMB;
@@ -267,7 +269,7 @@ namespace CalypsoConverter.Services
             {
                 return BoundarySymbolType.LMB;
             }
-            return BoundarySymbolType.Undefined;
+            return BoundarySymbolType.RFS;
         }
 
         /// <summary>
@@ -349,9 +351,9 @@ namespace CalypsoConverter.Services
                 TertiaryDatum = (datums.Count > 2 ? new GeoTolObj.GeoTolDatum() { Name = datums[2], MaterialBoundary = convertBoundaySymbolToBoundarySymbolType(dim.DatumsFeatureInfo[2].BoundarySymbol) } : null),
                 Tolerance = segTolerance.Tolerance,
                 SummaryAxis = getAxisNames(dim),
-                ToleranceZoneType = dim.ToleranceZoneShape,
+                ToleranceZoneType = (GeoTolObj.ToleranceZoneType)dim.ToleranceZoneShape,
                 OrientationVector = convertZoneOrientationToVector(dim.ZoneOrientation),
-                SegmentBoundary = (dimInfo == null ? BoundarySymbolType.Undefined : convertBoundaySymbolToBoundarySymbolType(dimInfo.BoundarySymbol)),
+                SegmentBoundary = (dimInfo == null ? BoundarySymbolType.RFS : convertBoundaySymbolToBoundarySymbolType(dimInfo.BoundarySymbol)),
                 IsProjectedZoneUsed = (dimInfo != null && dimInfo.IsProjectedZoneUsed),
                 ProjectedZone = (dimInfo == null ? 0.0d : dimInfo.ProjectedZone)
             };
@@ -383,7 +385,7 @@ namespace CalypsoConverter.Services
             int index = 1;
             foreach (var datum in dim.DatumsFeatureInfo)
             {
-                if (convertBoundaySymbolToBoundarySymbolType(datum.BoundarySymbol) != BoundarySymbolType.Undefined)
+                if (convertBoundaySymbolToBoundarySymbolType(datum.BoundarySymbol) != BoundarySymbolType.RFS)
                 {
 
                 geoTol.DatumTolerances.Add(new DatumTolerance()

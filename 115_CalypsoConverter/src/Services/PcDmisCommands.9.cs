@@ -4,7 +4,7 @@ using RalraNor.PcdmisAutomationHelper.ClassLibrary;
 
 namespace CalypsoConverter.Services
 {
-    public class PcDmisCommands
+    public partial class PcDmisCommands
     {
         #region Create Dimension Objects
 
@@ -35,13 +35,13 @@ namespace CalypsoConverter.Services
                     Nominal = dim.value,
                     Axes = ""
                 },
-                OutputType = LegacyDimensionOutputTypeEnum.ALL_AXES, 
+                OutputType = LegacyDimensionOutputTypeEnum.BOTH, 
                 Analysis = new LegacyDimensionAnalysis( false, false, 10),
                 FitToDatums = true,
                 DisplayAsRadius = false,
                 PerpendicularToCenterLine = false,
                 ReferenceLength = dim.DimensionFeatureInfo==null?dim.RefLength.GetValueOrDefault():dim.DimensionFeatureInfo.ProjectedZone,
-                UseAxisMode = dim.DimensionFeatureInfo != null && dim.DimensionFeatureInfo.IsProjectedZoneUsed ? LegacyDimensionPositionUseAxisModeEnum.USE_ZONE : LegacyDimensionPositionUseAxisModeEnum.NONE
+                UseAxisMode = dim.DimensionFeatureInfo != null && dim.DimensionFeatureInfo.IsProjectedZoneUsed ? LegacyDimensionPositionUseAxisModeEnum.BOTHENDS : LegacyDimensionPositionUseAxisModeEnum.AVERAGE
 
             };
             // AxesOutput is set after the initializer, so it overrides anything the initializer
@@ -77,8 +77,8 @@ namespace CalypsoConverter.Services
                 RefID1 = dim.RefFeature1Id,
                 RefID2 = dim.RefFeature2Id,
                 RefID3 = dim.RefFeature3Id,
-                Orient = dim.Orient,
-                RadiusType = dim.RadiusType,
+                Orient = (PcdmisAutomationHelper.LegacyDimensions.Orientation)dim.Orient,
+                RadiusType = (LegacyDimensionDistanceRadiusTypeEnum)dim.RadiusType,
                 Tolerances = new LegacyDimensionTolerances()
                 {
                     Plus = dim.uppertol.GetValueOrDefault(),
@@ -104,9 +104,9 @@ namespace CalypsoConverter.Services
                 Units = dim.Units,
                 RefID1 = dim.RefFeature1Id,
                 RefID2 = dim.RefFeature2Id,
-                DimensionalType = LegacySizeDimensionalTypeEnum.THREE_AXES,
+                DimensionalType = LegacySizeDimensionalTypeEnum.ThreeDimensional,
                 Shortest = dim.Shortest,
-                RadiusType = dim.RadiusType,
+                RadiusType = (LegacyDimensionDistanceRadiusTypeEnum)dim.RadiusType,
                 Tolerances = new LegacyDimensionTolerances()
                 {
                     Plus = dim.uppertol.GetValueOrDefault(),
@@ -161,7 +161,7 @@ namespace CalypsoConverter.Services
                     Nominal = dim.value,
                     Axes = "M"
                 },
-                OutputType = LegacyDimensionOutputTypeEnum.ALL_AXES
+                OutputType = LegacyDimensionOutputTypeEnum.BOTH
             };
             return newDimension;
         }
@@ -185,22 +185,22 @@ namespace CalypsoConverter.Services
                     Nominal = dim.value,
                     Axes = "M"
                 },
-                OutputType = LegacyDimensionOutputTypeEnum.ALL_AXES,
+                OutputType = LegacyDimensionOutputTypeEnum.BOTH,
                 Analysis = new LegacyDimensionAnalysis(false, false, 10),
                 // determined to move to bestfit for unreferenced objects. 
-                FormType = LegacyDimensionProfileFormTypeEnum.BESTFIT,
+                FormType = LegacyDimensionProfileFormTypeEnum.FormOnly,
             };
             // The in-initializer BESTFIT default is always replaced here: a primary datum that
             // carries an alignment gives a DATUM profile, otherwise a best fit with a 3D fit
             // option. A null PrimaryDatum throws before either branch runs.
             if (dim.PrimaryDatum.Alignment != null)
             {
-                newDimension.FormType = LegacyDimensionProfileFormTypeEnum.DATUM;
+                newDimension.FormType = LegacyDimensionProfileFormTypeEnum.FormAndLocation;
             }
             else
             {
-                newDimension.FormType = LegacyDimensionProfileFormTypeEnum.BESTFIT;
-                newDimension.BestfitOptions = LegacyDimensionProfileSurfaceBestfitOptionsEnum.FIT_3D;
+                newDimension.FormType = LegacyDimensionProfileFormTypeEnum.FormOnly;
+                newDimension.BestfitOptions = LegacyDimensionProfileSurfaceBestfitOptionsEnum.LEAST_SQR;
 
             }
             return newDimension;
@@ -222,9 +222,9 @@ namespace CalypsoConverter.Services
                     Nominal = dim.value,
                     Axes = "M"
                 },
-                OutputType = LegacyDimensionOutputTypeEnum.ALL_AXES,
+                OutputType = LegacyDimensionOutputTypeEnum.BOTH,
                 Analysis = new LegacyDimensionAnalysis(false, false, 10),
-                FormType = LegacyDimensionProfileFormTypeEnum.BESTFIT,
+                FormType = LegacyDimensionProfileFormTypeEnum.FormOnly,
 
             };
             // Same rule as the surface profile: a primary datum with an alignment gives a DATUM
@@ -232,12 +232,12 @@ namespace CalypsoConverter.Services
             // here.
             if (dim.PrimaryDatum.Alignment != null)
             {
-                newDimension.FormType = LegacyDimensionProfileFormTypeEnum.DATUM;
+                newDimension.FormType = LegacyDimensionProfileFormTypeEnum.FormAndLocation;
             }
             else
             {
-                newDimension.FormType = LegacyDimensionProfileFormTypeEnum.BESTFIT;
-                newDimension.BestfitOptions = LegacyDimensionProfileLineBestfitOptionsEnum.FIT_3D;
+                newDimension.FormType = LegacyDimensionProfileFormTypeEnum.FormOnly;
+                newDimension.BestfitOptions = LegacyDimensionProfileLineBestfitOptionsEnum.LEAST_SQR;
 
             }
             return newDimension;
@@ -264,7 +264,7 @@ namespace CalypsoConverter.Services
                     Nominal = dim.value,
                     Axes = "M"
                 },
-                OutputType = LegacyDimensionOutputTypeEnum.ALL_AXES
+                OutputType = LegacyDimensionOutputTypeEnum.BOTH
 
 
             };
@@ -291,7 +291,7 @@ namespace CalypsoConverter.Services
                     Nominal = dim.value,
                     Axes = "M"
                 },
-                OutputType = LegacyDimensionOutputTypeEnum.ALL_AXES
+                OutputType = LegacyDimensionOutputTypeEnum.BOTH
 
 
             };
@@ -320,7 +320,7 @@ namespace CalypsoConverter.Services
                     Nominal = dim.value,
                     Axes = "M"
                 },
-                OutputType = LegacyDimensionOutputTypeEnum.ALL_AXES
+                OutputType = LegacyDimensionOutputTypeEnum.BOTH
 
 
             };
@@ -339,7 +339,7 @@ namespace CalypsoConverter.Services
             {
                 ID = dim.ID,
                 Display = false,
-                Units = UnitTypeEnum.METRIC,
+                Units = UnitTypeEnum.MM,
                 Feat1 = dim.RefFeature1Id,
                 Feat2 = dim.PrimaryDatum.ID,
                 Tolerances = new LegacyDimensionTolerances()
@@ -349,7 +349,7 @@ namespace CalypsoConverter.Services
                     Nominal = dim.value,
                     Axes = "M"
                 },
-                OutputType = LegacyDimensionOutputTypeEnum.ALL_AXES
+                OutputType = LegacyDimensionOutputTypeEnum.BOTH
 
 
             };
@@ -367,7 +367,7 @@ namespace CalypsoConverter.Services
             {
                 ID = dim.ID,
                 Display = false,
-                Units = UnitTypeEnum.METRIC,
+                Units = UnitTypeEnum.MM,
                 Feat1 = dim.RefFeature1Id,
                 Feat2 = dim.PrimaryDatum.ID,
                 Tolerances = new LegacyDimensionTolerances()
@@ -377,7 +377,7 @@ namespace CalypsoConverter.Services
                     Nominal = dim.value,
                     Axes = "M"
                 },
-                OutputType = LegacyDimensionOutputTypeEnum.ALL_AXES
+                OutputType = LegacyDimensionOutputTypeEnum.BOTH
             };
             return newDistance;
         }
@@ -399,7 +399,7 @@ namespace CalypsoConverter.Services
                     Minus = dim.lowertol.GetValueOrDefault(),
                     Nominal = dim.value
                 },
-                OutputType = LegacyDimensionOutputTypeEnum.ALL_AXES
+                OutputType = LegacyDimensionOutputTypeEnum.BOTH
 
             }; 
             return newKeyIn;
@@ -426,7 +426,7 @@ namespace CalypsoConverter.Services
                     Nominal = 0,  
                     Axes = "M"
                 },
-                OutputType = LegacyDimensionOutputTypeEnum.ALL_AXES,
+                OutputType = LegacyDimensionOutputTypeEnum.BOTH,
                 Analysis = new LegacyDimensionAnalysis(false, false, 10)
             };
             return newSymmetry;
@@ -447,8 +447,8 @@ namespace CalypsoConverter.Services
                 Units = dim.Units,
                 Feat1 = dim.RefFeature1Id, 
                 Feat2 = dim.RefFeature2Id,
-                DimensionalType = dim.DimensionalType,
-                ToOrFrom = dim.ToOrFrom, 
+                DimensionalType = (LegacySizeDimensionalTypeEnum)dim.DimensionalType,
+                ToOrFrom = (LegacySizeDimensionToOrFromEnum)dim.ToOrFrom, 
                 SupplementalAngle = dim.useSupplementalAngle(),
                 Tolerances = new LegacyDimensionTolerances()
                 {
@@ -457,7 +457,7 @@ namespace CalypsoConverter.Services
                     Nominal = dim.value,
                     Axes = "A"
                 },
-                OutputType = LegacyDimensionOutputTypeEnum.ALL_AXES
+                OutputType = LegacyDimensionOutputTypeEnum.BOTH
  
             };
             return newDistance;
@@ -486,7 +486,7 @@ namespace CalypsoConverter.Services
                     Nominal = dim.value,
                     Axes = "M"
                 },
-                OutputType = LegacyDimensionOutputTypeEnum.ALL_AXES
+                OutputType = LegacyDimensionOutputTypeEnum.BOTH
 
 
             };

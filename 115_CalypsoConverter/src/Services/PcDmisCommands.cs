@@ -8,14 +8,13 @@ using CalypsoConverter.Models;
 using PcdmisAutomationHelper;
 using PcdmisAutomationHelper.Strategies;
 using PcdmisAutomationHelper.AdaptiveStrategies;
-using Plane = RalraNor.PcdmisAutomationHelper.ClassLibrary.Plane;
-using Line = RalraNor.PcdmisAutomationHelper.ClassLibrary.Line;
 using Vector = RalraNor.PcdmisAutomationHelper.ClassLibrary.Vector;
 using ScanStrategy = PcdmisAutomationHelper.AdaptiveStrategies.ScanStrategy;
+using VectorPoint = RalraNor.PcdmisAutomationHelper.ClassLibrary.VectorPoint;
 
 namespace CalypsoConverter.Services
 {
-    public class PcDmisCommands
+    public partial class PcDmisCommands
     {
         private const double PI = 3.14159265;
 
@@ -38,8 +37,8 @@ namespace CalypsoConverter.Services
 
             // point specific parameters
             point.RemeasFeatID = new List<string> { "<Current Alignment>", "<Current Alignment>", "<Current Alignment>" };
-            point.FindNomsType = FindNomsTypeEnum.fnEigen;
-            point.ThicknessType = ThicknessTypeEnum.ttEigen;
+            point.FindNomsType = FindNomsTypeEnum.NOMINALS;
+            point.ThicknessType = ThicknessTypeEnum.THEO_THICKNESS;
             point.Thickness = 0;
             point.VoidDetect = false;
             point.GraphAanlysis = false;
@@ -52,19 +51,19 @@ namespace CalypsoConverter.Services
 
             if (modelsFeature.strategy.clearencedistance == null)
             {
-                point.MoveType = MoveTypeEnum.MovesReorderIndividualMove;
+                point.MoveType = MoveTypeEnum.NO;
             }
             else
             {
-                point.MoveType = MoveTypeEnum.mtIndividualMoveLift;
+                point.MoveType = MoveTypeEnum.BOTH;
                 point.AvoidanceMoveDistance = modelsFeature.strategy.clearencedistance ?? 10;
-                point.AvoidenseMoveDirection = AvoidenseMoveDirectionEnum.amdToolIJK;
+                point.AvoidenseMoveDirection = AvoidenseMoveDirectionEnum.AlongTipVector;
             }
 
             point.DisplayHits = false;
             point.LocatorWav = false;
 
-            if (modelsFeature.SelectedStrategyType == StrategyTypes.AdaptiveSelfCenteringPoint)
+            if (modelsFeature.SelectedStrategyType == StrategyTypes.SelfCenteringPoint)
             {
                 SelfCenteringPoint selfCenteringPoint = new SelfCenteringPoint();
                 point.SelectedStrategy = selfCenteringPoint;
@@ -102,7 +101,7 @@ namespace CalypsoConverter.Services
             line.EdgeTargetVector = new Vector(geo.vz.I, geo.vz.J, geo.vz.K);
 
             line.IsBounded = false;
-            line.ThicknessTypeEdge = ThicknessTypeEnum.ttEigen;
+            line.ThicknessTypeEdge = ThicknessTypeEnum.THEO_THICKNESS;
 
             line.CoordinateType = geo.CoordinateType;
 
@@ -111,8 +110,8 @@ namespace CalypsoConverter.Services
             line.RemeasFeatID.Add("<Current Alignment>");
             line.RemeasFeatID.Add("<Current Alignment>");
 
-            line.FindNomsType = FindNomsTypeEnum.fnEigen;
-            line.ThicknessType = ThicknessTypeEnum.ttEigen;
+            line.FindNomsType = FindNomsTypeEnum.NOMINALS;
+            line.ThicknessType = ThicknessTypeEnum.THEO_THICKNESS;
             line.Thickness = 0;
             line.VoidDetect = false;
             line.GraphAanlysis = false;
@@ -139,18 +138,18 @@ namespace CalypsoConverter.Services
 
             if (modelsFeature.strategy.clearencedistance == null)
             {
-                line.MoveType = MoveTypeEnum.MovesReorderIndividualMove;
+                line.MoveType = MoveTypeEnum.NO;
             }
             else
             {
-                line.MoveType = MoveTypeEnum.mtIndividualMoveLift;
+                line.MoveType = MoveTypeEnum.BOTH;
                 line.AvoidanceMoveDistance = modelsFeature.strategy.clearencedistance ?? 10;
-                line.AvoidenseMoveDirection = AvoidenseMoveDirectionEnum.amdToolIJK;
+                line.AvoidenseMoveDirection = AvoidenseMoveDirectionEnum.AlongTipVector;
             }
 
 
             line.Depth = 0;
-            line.SampleMethod = SampleMethodEnum.smEqualHitAngle;
+            line.SampleMethod = SampleMethodEnum.SAMPLE_HITS;
 
             if(modelsFeature.SelectedStrategyType == StrategyTypes.AdaptiveLinearScan)
             {
@@ -198,10 +197,10 @@ namespace CalypsoConverter.Services
         /// </summary>
         public static Element CreateAutoCircle(Models.Features.Feature modelsFeature)
         {
-            // The inside/outside mapping is crossed: an In geometry becomes circle type O and
-            // anything else becomes I. Keep this in step with the depth sign flip below, which
+            // An In geometry (a hole) becomes circle type IN and anything else OUT. Keep this in
+            // step with the depth sign flip below, which
             // also keys on InOut.In.
-            CircleTypeEnum circleType = modelsFeature.Geo.io == InOut.In ? CircleTypeEnum.O : CircleTypeEnum.I;
+            CircleTypeEnum circleType = modelsFeature.Geo.io == InOut.In ? CircleTypeEnum.IN : CircleTypeEnum.OUT;
 
             double diameter = modelsFeature.Geo.diameter ?? 0;
 
@@ -246,7 +245,7 @@ namespace CalypsoConverter.Services
             circle.EndAngle = endAngle;
             // Angles are counted from vx, while the punch and pin vectors are fixed to +Z.
             circle.AngleVector = new Vector(geo.vx.I, geo.vx.J, geo.vx.K);
-            circle.CircularMove = CircularMovesEnum.CircularMoveCCW;
+            circle.CircularMove = CircularMovesEnum.CIRCULAR;
             circle.EnableReMeasure = false;
             // Only a strictly positive range probes counter-clockwise; a zero or negative range
             // probes clockwise.
@@ -258,10 +257,10 @@ namespace CalypsoConverter.Services
             circle.RemeasFeatID.Add("<Current Alignment>");
 
             circle.UsePin = false;
-            circle.MathType = MathsTypeEnum.mtLeastSquares;
+            circle.MathType = MathsTypeEnum.LEAST_SQR;
 
-            circle.FindNomsType = FindNomsTypeEnum.fnEigen;
-            circle.ThicknessType = ThicknessTypeEnum.ttEigen;
+            circle.FindNomsType = FindNomsTypeEnum.NOMINALS;
+            circle.ThicknessType = ThicknessTypeEnum.THEO_THICKNESS;
             circle.Thickness = 0;
             circle.AutoWrist = modelsFeature.AutoWrist;
             circle.VoidDetect = false;
@@ -305,18 +304,18 @@ namespace CalypsoConverter.Services
             // lines and circles.
             if (strategy.clearencedistance == null)
             {
-                circle.MoveType = MoveTypeEnum.MovesReorderIndividualMove;
+                circle.MoveType = MoveTypeEnum.NO;
             }
             else
             {
-                circle.MoveType = MoveTypeEnum.mtIndividualMoveLift;
+                circle.MoveType = MoveTypeEnum.BOTH;
                 circle.AvoidanceMoveDistance = strategy.clearencedistance ?? 10;
-                circle.AvoidenseMoveDirection = AvoidenseMoveDirectionEnum.amdToolIJK;
+                circle.AvoidenseMoveDirection = AvoidenseMoveDirectionEnum.AlongTipVector;
             }
 
-            circle.SampleMethod = SampleMethodEnum.smEqualHitAngle;
+            circle.SampleMethod = SampleMethodEnum.SAMPLE_HITS;
 
-            circle.FindHole = FindHoleEnum.fhOriginal;
+            circle.FindHole = FindHoleEnum.Disabled;
             circle.AutoOnErrorType = false;
             circle.ReadPosition = false;
             circle.DisplayHits = false;
@@ -345,7 +344,7 @@ namespace CalypsoConverter.Services
                 acss.ScanPathDensity = .1;
                 acss.DefinedPath = true;
             }
-            else if(modelsFeature.SelectedStrategyType == StrategyTypes.AdaptiveGageScanCalibration)
+            else if(modelsFeature.SelectedStrategyType == StrategyTypes.GageScanCalibration)
             {
                 GageScanCalibration gageCalibration = new GageScanCalibration();
                 gageCalibration.DefinedPath = false;

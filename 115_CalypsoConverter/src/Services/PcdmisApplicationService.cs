@@ -4,7 +4,7 @@ using System;
 
 namespace CalypsoConverter.Services
 {
-    public static class PcdmisApplicationService
+    public static partial class PcdmisApplicationService
     {
         public static PCDLRN.Application ConnectToPcdmis()
         {

@@ -3,6 +3,10 @@ using System;
 using System.Collections.Generic;
 using RalraNor.PcdmisAutomationHelper.ClassLibrary;
 using RalraNor.PcdmisAutomationHelper.Interfaces;
+using EndLoop = RalraNor.PcdmisAutomationHelper.ClassLibrary.EndLoop;
+using VectorPoint = RalraNor.PcdmisAutomationHelper.ClassLibrary.VectorPoint;
+using Vector = RalraNor.PcdmisAutomationHelper.ClassLibrary.Vector;
+using Point = RalraNor.PcdmisAutomationHelper.ClassLibrary.Point;
 
 namespace CalypsoConverter.Services
 {
@@ -38,7 +42,7 @@ namespace CalypsoConverter.Services
             // A mapped strategy wins. Otherwise it is RecomputeCircle when shouldUseRecomp agrees,
             // else BestFit.
             ConstructedCircleTypeEnum circleType = ConsCircleTypeMap.ContainsKey(modelsFeature.strategy.type) ?
-                 ConsCircleTypeMap[modelsFeature.strategy.type] : shouldUseRecomp(modelsFeature) ? ConstructedCircleTypeEnum.RecomputeCircle : ConstructedCircleTypeEnum.BestFit;
+                 ConsCircleTypeMap[modelsFeature.strategy.type] : shouldUseRecomp(modelsFeature) ? ConstructedCircleTypeEnum.CONST_BFRE_CIRCLE : ConstructedCircleTypeEnum.CONST_BF_CIRCLE;
 
             // The theoretical point is set only for user-defined theoreticals and is null
             // otherwise. Both theoretical and measured diameter default to 0 when the geometry has
@@ -52,7 +56,7 @@ namespace CalypsoConverter.Services
                 modelsGeo.vz.I, modelsGeo.vz.J, modelsGeo.vz.K) : null,
                 TheoDiameter = modelsGeo.diameter ?? 0,
                 MeasDiameter = modelsGeo.diameter ?? 0,
-                InOutType = modelsGeo.io == InOut.In ? InOutTypeEnum.Inside : InOutTypeEnum.Outside,
+                InOutType = modelsGeo.io == InOut.In ? InOutTypeEnum.IN : InOutTypeEnum.OUT,
                 UserDefinedTheos = modelsFeature.strategy.UserDefinedTheos,
             };
 
@@ -66,11 +70,11 @@ namespace CalypsoConverter.Services
                     constCircle.ConstructedMethod = new CircleConeMethod()
                     {
                         RefId = modelsFeature.ReferenceFeatures[0].ID,
-                        CircularType = modelsFeature.strategy.ConeMethod.Type,
+                        CircularType = (ConstructedCircleCircularTypeEnum)modelsFeature.strategy.ConeMethod.Type,
                         TraceValue = modelsFeature.strategy.ConeMethod.Trace,
                         TraceValueExpression = modelsFeature.strategy.ConeMethod.TraceExpression,
-                        RefPoint = modelsFeature.strategy.ConeMethod.ConeCircleRefType,
-                        RefVector = ConstructedCircleConeRefVectorTypeEnum.Origin
+                        RefPoint = (ConstructedCircleConeRefPointTypeEnum)modelsFeature.strategy.ConeMethod.ConeCircleRefType,
+                        RefVector = ConstructedCircleConeRefVectorTypeEnum.CONE_VECTOR
                     };
                 }
             }
@@ -83,7 +87,7 @@ namespace CalypsoConverter.Services
                     UseFilter = false,
                     CutoffWavelength = 0,
                     TwoDThreeDType = TwoDThreeDTypeEnum.TwoD,
-                    BestFitMathType = BesifitMathTypeEnum.LeastQualSquares
+                    BestFitMathType = BesifitMathTypeEnum.LEAST_SQR
                 };
             }
 
@@ -129,7 +133,7 @@ namespace CalypsoConverter.Services
             Models.Features.Geo modelsGeo = modelsFeature.Geo;
 
             ConstructedPlaneTypeEnum planeType = ConsPlaneTypeMap.ContainsKey(modelsFeature.strategy.type) ?
-                 ConsPlaneTypeMap[modelsFeature.strategy.type] : shouldUseRecomp(modelsFeature) ? ConstructedPlaneTypeEnum.RecomputePlane : ConstructedPlaneTypeEnum.FigurePoints;
+                 ConsPlaneTypeMap[modelsFeature.strategy.type] : shouldUseRecomp(modelsFeature) ? ConstructedPlaneTypeEnum.CONST_BFRE_PLANE : ConstructedPlaneTypeEnum.CONST_BF_PLANE;
 
             ConstructedPlane constPlane = new ConstructedPlane()
             {
@@ -138,16 +142,16 @@ namespace CalypsoConverter.Services
                 CoordinateType = modelsGeo.CoordinateType,
                 TheoPoint = modelsFeature.strategy.UserDefinedTheos ? new VectorPoint(modelsGeo.Center.X, modelsGeo.Center.Y, modelsGeo.Center.Z,
                 modelsGeo.vz.I, modelsGeo.vz.J, modelsGeo.vz.K) : null,
-                DisplayType = ConstructedPlaneDisplayTypeEnum.Standard,
+                DisplayType = ConstructedPlaneDisplayTypeEnum.None,
                 UserDefinedTheos = modelsFeature.strategy.UserDefinedTheos
             };
 
             // Only a plane mapped to BestFit gets a method, built from the strategy's standard
             // deviation multiple. All other plane types leave ConstructedMethod unset.
-            if (planeType == ConstructedPlaneTypeEnum.BestFit)
+            if (planeType == ConstructedPlaneTypeEnum.CONST_BF_PLANE)
                 constPlane.ConstructedMethod = new PlaneTranslatedMethod
                 {
-                    MethodType = ConstructedPlaneTranslatedMethodTypeEnum.StdDev,
+                    MethodType = ConstructedPlaneTranslatedMethodTypeEnum.STANDARD_DEVIATION,
                     StandardDeviationMultiple = modelsFeature.strategy.StandardDeviationMultiple
                 };
 
@@ -169,7 +173,7 @@ namespace CalypsoConverter.Services
             var type = modelsFeature.TwoDThreeDType == TwoDThreeDEnum.ThreeD ? TwoDThreeDTypeEnum.ThreeD : TwoDThreeDTypeEnum.TwoD;
 
             ConstructedLineTypeEnum lineType = ConsLineTypeMap.ContainsKey(strategy.type) ?
-                 ConsLineTypeMap[strategy.type] : shouldUseRecomp(modelsFeature) ? ConstructedLineTypeEnum.RecomputeLine : ConstructedLineTypeEnum.FigurePoints;
+                 ConsLineTypeMap[strategy.type] : shouldUseRecomp(modelsFeature) ? ConstructedLineTypeEnum.CONST_BFRE_LINE : ConstructedLineTypeEnum.CONST_BF_LINE;
 
             // UserDefinedTheos is fixed to false here, so the theoretical-vector block below is
             // never entered as written.
@@ -178,7 +182,7 @@ namespace CalypsoConverter.Services
                 Type = lineType,
                 ID = modelsFeature.ID,
                 CoordinateType = modelsGeo.CoordinateType,
-                BoundType = BoundTypeEnum.Unbounded,
+                BoundType = BoundTypeEnum.UNBOUNDED,
                 ConstructedMethod = new BestFitMethod()
                 {
                     TwoDThreeDType = type,
@@ -218,9 +222,9 @@ namespace CalypsoConverter.Services
             // With no mapped strategy, a single reference becomes an intersection point, and zero
             // or several references become a best fit. Throws if ReferenceFeatures is null.
             if (modelsFeature.ReferenceFeatures.Count != 1)
-                return ConstructedPointTypeEnum.BestFit;
+                return ConstructedPointTypeEnum.CONST_MID_POINT;
 
-            return ConstructedPointTypeEnum.CreatePointFromFeatureAtIntersection;
+            return ConstructedPointTypeEnum.CONST_CAST_POINT;
         }
 
         public static Element CreateConstructedPoint(Models.Features.Feature modelsFeature)
@@ -249,7 +253,7 @@ namespace CalypsoConverter.Services
 
             // Intersection points take no user theoreticals, so the flag copied from the strategy
             // above is overridden here, after the object is built.
-            if (constPoint.Type == ConstructedPointTypeEnum.CreatePointFromFeatureAtIntersection)
+            if (constPoint.Type == ConstructedPointTypeEnum.CONST_CAST_POINT)
                 constPoint.UserDefinedTheos = false;
 
             return constPoint;
@@ -283,7 +287,7 @@ namespace CalypsoConverter.Services
                 
                 UserDefinedTheos = modelsFeature.strategy.UserDefinedTheos,
 
-                InOutType = modelsGeo.io == InOut.In ? InOutTypeEnum.Inside : InOutTypeEnum.Outside,
+                InOutType = modelsGeo.io == InOut.In ? InOutTypeEnum.IN : InOutTypeEnum.OUT,
             };
 
             // Vector formulas are applied only when at least three entries exist. Entries beyond
@@ -322,7 +326,7 @@ namespace CalypsoConverter.Services
             Models.Features.Geo modelsGeo = modelsFeature.Geo;
             // The fallback when there is no map entry and no recompute is FigurePoints.
             ConstructedEllipseTypeEnum ellipseType = ConsEllipseTypeMap.ContainsKey(modelsFeature.strategy.type) ?
-                 ConsEllipseTypeMap[modelsFeature.strategy.type] : shouldUseRecomp(modelsFeature) ? ConstructedEllipseTypeEnum.RecomputeEllipse : ConstructedEllipseTypeEnum.FigurePoints;
+                 ConsEllipseTypeMap[modelsFeature.strategy.type] : shouldUseRecomp(modelsFeature) ? ConstructedEllipseTypeEnum.CONST_BFRE_ELLIPSE : ConstructedEllipseTypeEnum.CONST_BF_ELLIPSE;
 
             ConstructedEllipse constEllipse = new ConstructedEllipse()
             {
@@ -331,7 +335,7 @@ namespace CalypsoConverter.Services
                 CoordinateType = modelsGeo.CoordinateType,
                 TheoPoint = modelsFeature.strategy.UserDefinedTheos ? new VectorPoint(modelsGeo.Center.X, modelsGeo.Center.Y, modelsGeo.Center.Z,
                 modelsGeo.vz.I, modelsGeo.vz.J, modelsGeo.vz.K) : null,
-                InOutType = modelsGeo.io == InOut.In ? InOutTypeEnum.Inside : InOutTypeEnum.Outside,
+                InOutType = modelsGeo.io == InOut.In ? InOutTypeEnum.IN : InOutTypeEnum.OUT,
                 UserDefinedTheos = modelsFeature.strategy.UserDefinedTheos,
                 TheoMajorAxis = modelsFeature.Geo.diameter ?? 0,
             };
@@ -348,7 +352,7 @@ namespace CalypsoConverter.Services
             Models.Features.Geo modelsGeo = modelsFeature.Geo;
             // The fallback when there is no map entry and no recompute is FigureCylinder.
             ConstructedCylinderTypeEnum cylType = ConsCylinderTypeMap.ContainsKey(modelsFeature.strategy.type) ?
-                 ConsCylinderTypeMap[modelsFeature.strategy.type] : shouldUseRecomp(modelsFeature) ? ConstructedCylinderTypeEnum.RecomputeCylinder : ConstructedCylinderTypeEnum.FigureCylinder;
+                 ConsCylinderTypeMap[modelsFeature.strategy.type] : shouldUseRecomp(modelsFeature) ? ConstructedCylinderTypeEnum.CONST_BFRE_CYLINDER : ConstructedCylinderTypeEnum.CONST_BF_CYLINDER;
 
             ConstructedCylinder constCylinder = new ConstructedCylinder()
             {
@@ -357,7 +361,7 @@ namespace CalypsoConverter.Services
                 CoordinateType = modelsGeo.CoordinateType,
                 TheoPoint = modelsFeature.strategy.UserDefinedTheos ? new VectorPoint(modelsGeo.Center.X, modelsGeo.Center.Y, modelsGeo.Center.Z,
                 modelsGeo.vz.I, modelsGeo.vz.J, modelsGeo.vz.K) : null,
-                InOutType = modelsGeo.io == InOut.In ? InOutTypeEnum.Inside : InOutTypeEnum.Outside,
+                InOutType = modelsGeo.io == InOut.In ? InOutTypeEnum.IN : InOutTypeEnum.OUT,
                 TheoDiameter = modelsFeature.Geo.diameter ?? 0,
                 TheoLength = modelsFeature.Geo.length ?? 0,
                 UserDefinedTheos = modelsFeature.strategy.UserDefinedTheos,

@@ -17,6 +17,17 @@ using PcdmisAutomationHelper.Strategies;
 using System.Runtime.InteropServices;
 using System.Windows.Forms;
 using Path = CalypsoConverter.Models.Features.Path;
+using Comment = CalypsoConverter.Models.Comment;
+using Dimension = CalypsoConverter.Models.Dimensions.Dimension;
+using DefinedPath = CalypsoConverter.Models.Features.DefinedPath;
+using Geo = CalypsoConverter.Models.Features.Geo;
+using LinkElements = CalypsoConverter.Models.Features.LinkElements;
+using Recalls = CalypsoConverter.Models.Features.Recalls;
+using Strategy = CalypsoConverter.Models.Features.Strategy;
+using Template = CalypsoConverter.Models.Features.Template;
+using StylusSys = CalypsoConverter.Models.StylusSys;
+using CoordinateTypeEnum = RalraNor.PcdmisAutomationHelper.ClassLibrary.CoordinateTypeEnum;
+using StandardType = PcdmisAutomationHelper.GeoTolCommands.StandardType;
 
 namespace CalypsoConverter.Services
 {
@@ -825,7 +836,7 @@ namespace CalypsoConverter.Services
                 // This doesn't happen in PCDMIS, because there is no user access to those circles (or the hits) - instead we set them at the sphere level. 
                 // In this case that's the safest.
                 Filter = new Filter() { OutlierMultiple = 3, FilterType = FilterTypeEnum.LowPass, UPR = 50 },
-                ControlElementType = ControlElementTypeEnum.ExternalCenter,
+                ControlElementType = ControlElementTypeEnum.SPHERICAL,
                 ControlCenter = sphere.Geo.Center
             };
             derivedCircle.Geo = new Geo(sphere.Geo);
@@ -1039,7 +1050,7 @@ namespace CalypsoConverter.Services
                 return new Comment()
                 {
                     InsertBefore = feature.ID,
-                    CommentType = RalraNor.PcdmisAutomationHelper.ClassLibrary.CommentTypesEnum.General,
+                    CommentType = RalraNor.PcdmisAutomationHelper.ClassLibrary.CommentTypesEnum.PCD_COMMENT_OPER,
                     Content = string.Format(msgToShow, feature.ReferenceFeatures[0].FeatureType.ToString(), feature.ReferenceFeatures[1].FeatureType.ToString())
                 };
             }

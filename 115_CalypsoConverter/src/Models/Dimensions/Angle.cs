@@ -5,6 +5,7 @@ using PCDLRN;
 using RalraNor.PcdmisAutomationHelper.ClassLibrary;
 using System;
 using System.Collections.Generic;
+using Feature = CalypsoConverter.Models.Features.Feature;
 
 namespace CalypsoConverter.Models.Dimensions
 {
@@ -307,7 +308,7 @@ namespace CalypsoConverter.Models.Dimensions
         /// </summary>
         private bool supplementaryAngleRequired()
         {
-            return (AngleResultMode == AngleResultMode.Angle1 ||
+            return (AngleResultMode == AngleResultMode.Starndard ||
                     AngleResultMode == AngleResultMode.Angle3) &&
                    arePlaneCylinderReferenced();
         }

@@ -8,8 +8,8 @@ using System;
 using System.Collections.Generic;
 using System.Linq;
 using RalraNor.PcdmisAutomationHelper.ClassLibrary;
-using RalraNor.PcdmisAutomationHelper.ClassLibrary.Commands.Dimensions;
-using ToleranceZone = RalraNor.PcdmisAutomationHelper.ClassLibrary.Commands.Dimensions.ToleranceZone;
+using Feature = CalypsoConverter.Models.Features.Feature;
+using StandardType = PcdmisAutomationHelper.GeoTolCommands.StandardType;
 
 #endregion
 namespace CalypsoConverter.Models.Dimensions
@@ -27,7 +27,7 @@ namespace CalypsoConverter.Models.Dimensions
 
         public string NominalExpr { get; set; }
 
-        public UnitEnum Units { get; set; }
+        public UnitTypeEnum Units { get; set; }
 
         public DimensionType DimensionType { get; set; }
 
@@ -123,7 +123,7 @@ namespace CalypsoConverter.Models.Dimensions
         {
             this.DatumsFeatureInfo = new List<DimensionFeatureInfo>();
             this.CompositeTolerances = new List<CompositeTolerance>();
-            this.Units = UnitEnum.MM;
+            this.Units = UnitTypeEnum.MM;
         }
 
         #endregion
@@ -164,7 +164,7 @@ namespace CalypsoConverter.Models.Dimensions
             if (DimensionFeatureInfo != null) DimensionFeatureInfo.MMToInch();
             foreach (DimensionFeatureInfo dimFeatureInfo in this.DatumsFeatureInfo) dimFeatureInfo?.MMToInch();
             // Units is set last, after every value has been converted.
-            this.Units = UnitEnum.INCH;
+            this.Units = UnitTypeEnum.INCH;
         }
 
 

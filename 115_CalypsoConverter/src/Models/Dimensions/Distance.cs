@@ -774,7 +774,7 @@ namespace CalypsoConverter.Models.Dimensions
                     break;
                 default:
                     // Types not listed above fall back to a location command.
-                    elem = PcDmisCommands.CreateLegacyLocation(this);
+                    elem = PcDmisCommands.CreateLegacyLocation((Location)(Dimension)this);
                     break;
             }
 

@@ -1,4 +1,5 @@
 using RalraNor.PcdmisAutomationHelper.ClassLibrary;
+using CalypsoConverter.Services;
 
 namespace CalypsoConverter.Models.Dimensions
 {

@@ -17,7 +17,7 @@ namespace CalypsoConverter.Models.Dimensions
         /// </summary>
         public override List<IPcdCommandGenerator> createDimensionDependencies(MeasureRoutine measureRoutine)
         {
-            return new List<IPcdCommandGenerator>() { new Comment() { CommentType = CommentTypesEnum.None, Content = Comment } };
+            return new List<IPcdCommandGenerator>() { new Comment() { CommentType = CommentTypesEnum.PCD_COMMENT_DOCUMENTATION, Content = Comment } };
         }
 
         RalraNor.PcdmisAutomationHelper.ClassLibrary.Element IPcdCommandGenerator.CreateElement(PartProgram prg)

@@ -126,7 +126,7 @@ namespace CalypsoConverter.Models.Dimensions
 
             // Set after converting so the dimension never claims inches while it still holds
             // millimetre values.
-            this.Units = UnitEnum.INCH;
+            this.Units = UnitTypeEnum.INCH;
 
         }
 

@@ -7,6 +7,7 @@ using System.Collections.Generic;
 using System.Linq;
 using RalraNor.PcdmisAutomationHelper.ClassLibrary;
 using Element = RalraNor.PcdmisAutomationHelper.ClassLibrary.Element;
+using Feature = CalypsoConverter.Models.Features.Feature;
 
 namespace CalypsoConverter.Models.Dimensions
 {
@@ -71,19 +72,19 @@ namespace CalypsoConverter.Models.Dimensions
         {
             if (string.IsNullOrEmpty(boundarySymbol))
             {
-                return LegacyDimensionFeatureModifierEnum.AT_LEAST; //Return the default value
+                return LegacyDimensionFeatureModifierEnum.NONE; //Return the default value
             }
 
             string boundarySymbolTemp = boundarySymbol.ToUpper();
             if (boundarySymbolTemp.Contains("MMC"))
             {
-                return LegacyDimensionFeatureModifierEnum.MAX_MATERIAL_CONDITION;
+                return LegacyDimensionFeatureModifierEnum.MMC;
             }
             else if (boundarySymbolTemp.Contains("LMC"))
             {
-                return LegacyDimensionFeatureModifierEnum.LEAST_MATERIAL_CONDITION;
+                return LegacyDimensionFeatureModifierEnum.LMC;
             }
-            return LegacyDimensionFeatureModifierEnum.REGARDLESS_OF_FEATURE_SIZE;
+            return LegacyDimensionFeatureModifierEnum.RFS;
         }
         /// <summary>
         /// Rebuilds the legacy axis rows in this order: zone axes, then the feature size row when
@@ -122,15 +123,15 @@ namespace CalypsoConverter.Models.Dimensions
                 switch (axis)
                 {
                     case AxisType.X:
-                        LegacyDimensionPositionAxisInfo xAxis = new LegacyDimensionPositionAxisInfo("X", LegacyDimensionPositionAxisTypeEnum.POSITION_ON_X, upperTol, lowerTol);
+                        LegacyDimensionPositionAxisInfo xAxis = new LegacyDimensionPositionAxisInfo("X", LegacyDimensionPositionAxisTypeEnum.X, upperTol, lowerTol);
                         AxesOutput.Add(xAxis);
                         break;
                     case AxisType.Y:
-                        LegacyDimensionPositionAxisInfo yAxis = new LegacyDimensionPositionAxisInfo("Y", LegacyDimensionPositionAxisTypeEnum.POSITION_ON_Y, upperTol, lowerTol);
+                        LegacyDimensionPositionAxisInfo yAxis = new LegacyDimensionPositionAxisInfo("Y", LegacyDimensionPositionAxisTypeEnum.Y, upperTol, lowerTol);
                         AxesOutput.Add(yAxis);
                         break;
                     case AxisType.Z:
-                        LegacyDimensionPositionAxisInfo zAxis = new LegacyDimensionPositionAxisInfo("Z", LegacyDimensionPositionAxisTypeEnum.POSITION_ON_Z, upperTol, lowerTol);
+                        LegacyDimensionPositionAxisInfo zAxis = new LegacyDimensionPositionAxisInfo("Z", LegacyDimensionPositionAxisTypeEnum.Z, upperTol, lowerTol);
                         AxesOutput.Add(zAxis);
                         break;
 
@@ -138,7 +139,7 @@ namespace CalypsoConverter.Models.Dimensions
 
             }
 
-            LegacyDimensionPositionAxisInfo tpAxis = new LegacyDimensionPositionAxisInfo("TP", LegacyDimensionPositionAxisTypeEnum.TOTAL_POSITION_DIAM, upperTol, lowerTol);
+            LegacyDimensionPositionAxisInfo tpAxis = new LegacyDimensionPositionAxisInfo("TP", LegacyDimensionPositionAxisTypeEnum.TP, upperTol, lowerTol);
 
             // For a hole pattern, the pattern's feature size data takes precedence over this
             // dimension's own.
@@ -147,13 +148,13 @@ namespace CalypsoConverter.Models.Dimensions
             {
                 tpAxis.FeatureModifier = convertBoundaySymbolToModifierEnum(featureInfo.BoundarySymbol);
 
-                LegacyDimensionPositionAxisInfo dfAxis = new LegacyDimensionPositionAxisInfo("DF", LegacyDimensionPositionAxisTypeEnum.DIAMETER_SIZE, featureInfo.UpperTolerance, featureInfo.LowerTolerance);
+                LegacyDimensionPositionAxisInfo dfAxis = new LegacyDimensionPositionAxisInfo("DF", LegacyDimensionPositionAxisTypeEnum.DF, featureInfo.UpperTolerance, featureInfo.LowerTolerance);
                 dfAxis.Nominal = featureInfo.NominalSize;
                 AxesOutput.Add(dfAxis);
             }
             else
             {
-                tpAxis.FeatureModifier = LegacyDimensionFeatureModifierEnum.REGARDLESS_OF_FEATURE_SIZE;
+                tpAxis.FeatureModifier = LegacyDimensionFeatureModifierEnum.RFS;
             }
 
             AxesOutput.Add(tpAxis);
@@ -169,17 +170,17 @@ namespace CalypsoConverter.Models.Dimensions
                 String rd = String.Empty;
                 switch (info.Type)
                 {
-                    case LegacyDimensionPositionAxisTypeEnum.POSITION_ON_Z:
+                    case LegacyDimensionPositionAxisTypeEnum.Z:
                         rd = "TZ"; break;
-                    case LegacyDimensionPositionAxisTypeEnum.POSITION_ON_X:
+                    case LegacyDimensionPositionAxisTypeEnum.X:
                         rd = "TX"; break;
-                    case LegacyDimensionPositionAxisTypeEnum.POSITION_ON_Y:
+                    case LegacyDimensionPositionAxisTypeEnum.Y:
                         rd = "TY"; break;
-                    case LegacyDimensionPositionAxisTypeEnum.TOTAL_POSITION_ANGULAR:
+                    case LegacyDimensionPositionAxisTypeEnum.PANG:
                         rd = "TPA"; break;
-                    case LegacyDimensionPositionAxisTypeEnum.DIAMETER_SIZE:
+                    case LegacyDimensionPositionAxisTypeEnum.DF:
                         rd = "TDIAM"; break;
-                    case LegacyDimensionPositionAxisTypeEnum.TOTAL_POSITION_RADIAL:
+                    case LegacyDimensionPositionAxisTypeEnum.PRAD:
                         rd = "TPR"; break;
                 }
 

@@ -6,6 +6,7 @@ using System.Collections.Generic;
 using System.Linq;
 using RalraNor.PcdmisAutomationHelper.ClassLibrary;
 using Element = RalraNor.PcdmisAutomationHelper.ClassLibrary.Element;
+using Feature = CalypsoConverter.Models.Features.Feature;
 
 namespace CalypsoConverter.Models.Dimensions
 {
@@ -122,7 +123,7 @@ namespace CalypsoConverter.Models.Dimensions
             if (UseLegacy == true)
                 return;
 
-            if (GdtStardard == GdtStdEnum.ISO)
+            if (GdtStardard == PcdmisAutomationHelper.GeoTolCommands.StandardType.ISO)
             {
                 if (this.ToleranceZone == ToleranceZoneType.Unequal)
                 {

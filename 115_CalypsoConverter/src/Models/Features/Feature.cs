@@ -31,7 +31,7 @@ namespace CalypsoConverter.Models.Features
             {
                 // The strategy is worked out lazily on first read and cached; a result of
                 // NoStrategySelected is computed again on each read.
-                if (selectedStrategyType == PcdmisAutomationHelper.Strategies.StrategyTypes.NoStrategySelected)
+                if (selectedStrategyType == PcdmisAutomationHelper.Strategies.StrategyTypes.Default)
                 {
                     selectedStrategyType = getSelectedStrategy();
                 }
@@ -306,11 +306,11 @@ namespace CalypsoConverter.Models.Features
                 case FeatureType.Plane:
                     // A grid plane keeps 4 of its existing hits; a plane with no recognised
                     // strategy gets 2 levels of 2 hits instead.
-                    if (getSelectedStrategy() == PcdmisAutomationHelper.Strategies.StrategyTypes.GridStrategyWithTTP)
+                    if (getSelectedStrategy() == PcdmisAutomationHelper.Strategies.StrategyTypes.TTPFreeFormPlaneStrategy)
                     {
                         keepRequestedHits(4);
                     }
-                    else if (getSelectedStrategy() == PcdmisAutomationHelper.Strategies.StrategyTypes.NoStrategySelected)
+                    else if (getSelectedStrategy() == PcdmisAutomationHelper.Strategies.StrategyTypes.Default)
                     {
                         this.strategy.levels = 2;
                         this.strategy.hitsperlevel = 2;
@@ -453,7 +453,7 @@ namespace CalypsoConverter.Models.Features
             bool movePathPointsToHits = false;
             if (FeatureType == FeatureType.Plane)
             {
-                if (SelectedStrategyType == PcdmisAutomationHelper.Strategies.StrategyTypes.TTPWithThreeUniformHitsOnARow || SelectedStrategyType == PcdmisAutomationHelper.Strategies.StrategyTypes.GridStrategyWithTTP)
+                if (SelectedStrategyType == PcdmisAutomationHelper.Strategies.StrategyTypes.AdaptiveFreeFormPlaneScan || SelectedStrategyType == PcdmisAutomationHelper.Strategies.StrategyTypes.TTPFreeFormPlaneStrategy)
                 {
                     movePathPointsToHits = true;
                 }
@@ -482,17 +482,17 @@ namespace CalypsoConverter.Models.Features
         {
             if (FeatureType == FeatureType.Plane)
             {
-                if (SelectedStrategyType == PcdmisAutomationHelper.Strategies.StrategyTypes.TTPWithThreeUniformHitsOnARow ||
-                    SelectedStrategyType == PcdmisAutomationHelper.Strategies.StrategyTypes.GridStrategyWithTTP ||
-                    SelectedStrategyType == PcdmisAutomationHelper.Strategies.StrategyTypes.ScanningForShell ||
-                    SelectedStrategyType == PcdmisAutomationHelper.Strategies.StrategyTypes.TTPWithPlaneCircle)
+                if (SelectedStrategyType == PcdmisAutomationHelper.Strategies.StrategyTypes.AdaptiveFreeFormPlaneScan ||
+                    SelectedStrategyType == PcdmisAutomationHelper.Strategies.StrategyTypes.TTPFreeFormPlaneStrategy ||
+                    SelectedStrategyType == PcdmisAutomationHelper.Strategies.StrategyTypes.AdaptivePlaneCircleScan ||
+                    SelectedStrategyType == PcdmisAutomationHelper.Strategies.StrategyTypes.TTPPlaneCircle)
                 {
                     return false;
                 }
             }
             else if (FeatureType == FeatureType.FreeFormScan)
             {
-                if (Template.CreationMethod == CreationMethod.AutoFeature)
+                if (Template.CreationMethod == CreationMethod.Auto)
                 {
                     return false;
                 }
@@ -528,20 +528,20 @@ namespace CalypsoConverter.Models.Features
         /// </summary>
         private PcdmisAutomationHelper.Strategies.StrategyTypes getSelectedStrategy()
         {
-            var strategyType = PcdmisAutomationHelper.Strategies.StrategyTypes.NoStrategySelected;
+            var strategyType = PcdmisAutomationHelper.Strategies.StrategyTypes.Default;
             switch (FeatureType)
             {
                 case FeatureType.Plane:
                     {
-                        if (Template.CreationMethod == CreationMethod.AutoFeature)
+                        if (Template.CreationMethod == CreationMethod.Auto)
                         {
                             if (strategy.type == StrategyType.SinglePoints && strategy.probingstrategy == ProbingStrategyType.ttp)
                             {
-                                strategyType = PcdmisAutomationHelper.Strategies.StrategyTypes.GridStrategyWithTTP;
+                                strategyType = PcdmisAutomationHelper.Strategies.StrategyTypes.TTPFreeFormPlaneStrategy;
                             }
                             else if (strategy.type == StrategyType.PolyLine && strategy.probingstrategy == ProbingStrategyType.scanning)
                             {
-                                strategyType = PcdmisAutomationHelper.Strategies.StrategyTypes.TTPWithThreeUniformHitsOnARow;
+                                strategyType = PcdmisAutomationHelper.Strategies.StrategyTypes.AdaptiveFreeFormPlaneScan;
                             }
                             else if (strategy.type == StrategyType.PlaneCircle)
                             {
@@ -549,12 +549,12 @@ namespace CalypsoConverter.Models.Features
                                 // them applies.
                                 if (strategy.probingstrategy == ProbingStrategyType.scanning)
                                 {
-                                    strategyType = PcdmisAutomationHelper.Strategies.StrategyTypes.ScanningForShell;
+                                    strategyType = PcdmisAutomationHelper.Strategies.StrategyTypes.AdaptivePlaneCircleScan;
                                 }
 
                                 if (strategy.probingstrategy == ProbingStrategyType.ttp)
                                 {
-                                    strategyType = PcdmisAutomationHelper.Strategies.StrategyTypes.TTPWithPlaneCircle;
+                                    strategyType = PcdmisAutomationHelper.Strategies.StrategyTypes.TTPPlaneCircle;
                                 }
                             }
                         }
@@ -562,30 +562,30 @@ namespace CalypsoConverter.Models.Features
                     break;
                 case FeatureType.Circle:
                     {
-                        if (Template.CreationMethod == CreationMethod.AutoFeature)
+                        if (Template.CreationMethod == CreationMethod.Auto)
                         {
                             if (strategy.probingstrategy == ProbingStrategyType.scanning)
                             {
-                                strategyType = PcdmisAutomationHelper.Strategies.StrategyTypes.ScanningForNurbs;
+                                strategyType = PcdmisAutomationHelper.Strategies.StrategyTypes.AdaptiveCircleScan;
                             }
                         }
                     }
                     break;
                 case FeatureType.Cylinder:
-                    if (Template.CreationMethod == CreationMethod.AutoFeature)
+                    if (Template.CreationMethod == CreationMethod.Auto)
                     {
                         if (strategy.type == StrategyType.ConcentricCircles)
                         {
-                            strategyType = strategy.probingstrategy == ProbingStrategyType.ttp ? PcdmisAutomationHelper.Strategies.StrategyTypes.NoStrategySelected : PcdmisAutomationHelper.Strategies.StrategyTypes.ScanningForNurbsOnCylinder;
+                            strategyType = strategy.probingstrategy == ProbingStrategyType.ttp ? PcdmisAutomationHelper.Strategies.StrategyTypes.Default : PcdmisAutomationHelper.Strategies.StrategyTypes.AdaptiveCylinderConcentricCircleScan;
                         }
                         else if (strategy.type == StrategyType.Helix)
                         {
-                            strategyType = strategy.probingstrategy == ProbingStrategyType.scanning ? PcdmisAutomationHelper.Strategies.StrategyTypes.ScanningOnConv : PcdmisAutomationHelper.Strategies.StrategyTypes.NoStrategySelected;
+                            strategyType = strategy.probingstrategy == ProbingStrategyType.scanning ? PcdmisAutomationHelper.Strategies.StrategyTypes.AdaptiveCylinderSpiralScan : PcdmisAutomationHelper.Strategies.StrategyTypes.Default;
                         }
                     }
                     break;
                 default:
-                    strategyType = PcdmisAutomationHelper.Strategies.StrategyTypes.NoStrategySelected;
+                    strategyType = PcdmisAutomationHelper.Strategies.StrategyTypes.Default;
                     break;
             }
 
@@ -606,7 +606,7 @@ namespace CalypsoConverter.Models.Features
                     {
                         if (IsGenericFeature())
                         {
-                            element = Services.PcDmisCommands.CreateConstructedGeneric(GenericFeatureTypeEnum.ConstructedPoint, this);
+                            element = Services.PcDmisCommands.CreateConstructedGeneric(GenericFeatureTypeEnum.Point, this);
                         }
                         else
                         {
@@ -617,7 +617,7 @@ namespace CalypsoConverter.Models.Features
                     {
                         element = Services.PcDmisCommands.CreateMeasuredPoint(this);
                     }
-                    else if (Template.CreationMethod == CreationMethod.AutoFeature)
+                    else if (Template.CreationMethod == CreationMethod.Auto)
                     {
                         element = Services.PcDmisCommands.CreateAutoVectorPoint(this);
                     }
@@ -629,14 +629,14 @@ namespace CalypsoConverter.Models.Features
                     {
                         if (IsGenericFeature())
                         {
-                            element = Services.PcDmisCommands.CreateConstructedGeneric(GenericFeatureTypeEnum.ConstructedLine, this);
+                            element = Services.PcDmisCommands.CreateConstructedGeneric(GenericFeatureTypeEnum.Line, this);
                         }
                         else
                         {
                             element = Services.PcDmisCommands.CreateConstructedLine(this);
                         }
                     }
-                    else if (Template.CreationMethod == CreationMethod.AutoFeature)
+                    else if (Template.CreationMethod == CreationMethod.Auto)
                     {
                         element = Services.PcDmisCommands.CreateAutoLine(this);
                     }
@@ -647,14 +647,14 @@ namespace CalypsoConverter.Models.Features
                     {
                         if (IsGenericFeature())
                         {
-                            element = Services.PcDmisCommands.CreateConstructedGeneric(GenericFeatureTypeEnum.ConstructedPlane, this);
+                            element = Services.PcDmisCommands.CreateConstructedGeneric(GenericFeatureTypeEnum.Plane, this);
                         }
                         else
                         {
                             element = Services.PcDmisCommands.CreateConstructedPlane(this);
                         }
                     }
-                    else if (Template.CreationMethod == CreationMethod.AutoFeature)
+                    else if (Template.CreationMethod == CreationMethod.Auto)
                     {
                         element = Services.PcDmisCommands.CreateAutoPlane(this);
                     }
@@ -668,7 +668,7 @@ namespace CalypsoConverter.Models.Features
                     {
                         if (IsGenericFeature())
                         {
-                            element = Services.PcDmisCommands.CreateConstructedGeneric(GenericFeatureTypeEnum.ConstructedCircle, this);
+                            element = Services.PcDmisCommands.CreateConstructedGeneric(GenericFeatureTypeEnum.Circle, this);
                         }
                         else
                         {
@@ -679,7 +679,7 @@ namespace CalypsoConverter.Models.Features
                     {
                         element = Services.PcDmisCommands.CreateMeasuredCircle(this);
                     }
-                    else if (Template.CreationMethod == CreationMethod.AutoFeature)
+                    else if (Template.CreationMethod == CreationMethod.Auto)
                     {
                         element = Services.PcDmisCommands.CreateAutoCircle(this);
                     }
@@ -689,7 +689,7 @@ namespace CalypsoConverter.Models.Features
                     {
                         if (IsGenericFeature())
                         {
-                            element = Services.PcDmisCommands.CreateConstructedGeneric(GenericFeatureTypeEnum.ConstructedCylinder, this);
+                            element = Services.PcDmisCommands.CreateConstructedGeneric(GenericFeatureTypeEnum.Cylinder, this);
                         }
                         else
                         {
@@ -698,7 +698,7 @@ namespace CalypsoConverter.Models.Features
                     }
                     // This is a separate if, not an else-if, which has no effect because the two
                     // creation methods cannot both match.
-                    if (Template.CreationMethod == CreationMethod.AutoFeature)
+                    if (Template.CreationMethod == CreationMethod.Auto)
                     {
                         element = Services.PcDmisCommands.createAutoCylinder(this);
                     }
@@ -708,14 +708,14 @@ namespace CalypsoConverter.Models.Features
                     {
                         if (IsGenericFeature())
                         {
-                            element = Services.PcDmisCommands.CreateConstructedGeneric(GenericFeatureTypeEnum.ConstructedCone, this);
+                            element = Services.PcDmisCommands.CreateConstructedGeneric(GenericFeatureTypeEnum.Cone, this);
                         }
                         else
                         {
                             element = Services.PcDmisCommands.CreateConstructedCone(this);
                         }
                     }
-                    else if (Template.CreationMethod == CreationMethod.AutoFeature)
+                    else if (Template.CreationMethod == CreationMethod.Auto)
                     {
                         element = Services.PcDmisCommands.CreateAutoCone(this);
                     }
@@ -725,10 +725,10 @@ namespace CalypsoConverter.Models.Features
                     {
                         if (IsGenericFeature())
                         {
-                            element = Services.PcDmisCommands.CreateConstructedGeneric(GenericFeatureTypeEnum.ConstructedRoundSlot, this);
+                            element = Services.PcDmisCommands.CreateConstructedGeneric(GenericFeatureTypeEnum.RoundSlot, this);
                         }
                     }
-                    else if (Template.CreationMethod == CreationMethod.AutoFeature)
+                    else if (Template.CreationMethod == CreationMethod.Auto)
                     {
                         element = Services.PcDmisCommands.CreateAutoRoundSlot(this);
                     }
@@ -738,10 +738,10 @@ namespace CalypsoConverter.Models.Features
                     {
                         if (IsGenericFeature())
                         {
-                            element = Services.PcDmisCommands.CreateConstructedGeneric(GenericFeatureTypeEnum.ConstructedRectangularSlot, this);
+                            element = Services.PcDmisCommands.CreateConstructedGeneric(GenericFeatureTypeEnum.SquareSlot, this);
                         }
                     }
-                    else if (Template.CreationMethod == CreationMethod.AutoFeature)
+                    else if (Template.CreationMethod == CreationMethod.Auto)
                     {
                         element = Services.PcDmisCommands.CreateAutoSquareSlot(this);
                     }
@@ -751,14 +751,14 @@ namespace CalypsoConverter.Models.Features
                     {
                         if (IsGenericFeature())
                         {
-                            element = Services.PcDmisCommands.CreateConstructedGeneric(GenericFeatureTypeEnum.ConstructedSphere, this);
+                            element = Services.PcDmisCommands.CreateConstructedGeneric(GenericFeatureTypeEnum.Sphere, this);
                         }
                         else
                         {
                             element = Services.PcDmisCommands.CreateConstructedSphere(this);
                         }
                     }
-                    else if (Template.CreationMethod == CreationMethod.AutoFeature)
+                    else if (Template.CreationMethod == CreationMethod.Auto)
                     {
                         element = Services.PcDmisCommands.CreateAutoSphere(this);
                     }
@@ -768,7 +768,7 @@ namespace CalypsoConverter.Models.Features
                     {
                         element = Services.PcDmisCommands.CreateConstructedEllipse(this);
                     }
-                    else if (Template.CreationMethod == CreationMethod.AutoFeature)
+                    else if (Template.CreationMethod == CreationMethod.Auto)
                     {
                         element = Services.PcDmisCommands.CreateAutoEllipse(this);
                     }
@@ -779,7 +779,7 @@ namespace CalypsoConverter.Models.Features
                     {
                         element = Services.PcDmisCommands.CreateConstructedSet(this);
                     }
-                    else if (Template.CreationMethod == CreationMethod.AutoFeature)
+                    else if (Template.CreationMethod == CreationMethod.Auto)
                     {
                         element = Services.PcDmisCommands.CreateFreeformScan(this);
                     }
@@ -1004,7 +1004,7 @@ namespace CalypsoConverter.Models.Features
 
         public bool autoFeatureHasFormula()
         {
-            if (Template.CreationMethod == CreationMethod.AutoFeature)
+            if (Template.CreationMethod == CreationMethod.Auto)
             {
                 if (!string.IsNullOrEmpty(Geo.NomXFormula) || !string.IsNullOrEmpty(Geo.NomYFormula) || !string.IsNullOrEmpty(Geo.NomZFormula))
                 {

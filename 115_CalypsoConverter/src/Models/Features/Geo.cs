@@ -4,6 +4,7 @@ using System.CodeDom;
 using System.Collections.Generic;
 using CalypsoConverter.Helpers;
 using Point = CalypsoConverter.Models.Point;
+using CoordinateTypeEnum = RalraNor.PcdmisAutomationHelper.ClassLibrary.CoordinateTypeEnum;
 
 
 namespace CalypsoConverter.Models.Features

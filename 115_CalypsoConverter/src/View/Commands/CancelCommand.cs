@@ -1,6 +1,6 @@
 using CalypsoConverter.View.Commands;
-using MvvmBase.Base;
-using MvvmBase.Commands;
+using Cannoli.v4_0.Base; using Cannoli.Interfaces.ViewModels;
+using Cannoli.v4_0.Commands;
 
 namespace CalypsoConverter.View.Commands
 {
