@@ -271,7 +271,7 @@ Public Class PcdAdapter
             RaiseEvent PCDNotify("B" & dActualB.ToString())
         End If
     End Sub
-    Public Sub PCDMsgBoxOpen(ByVal pcdMsgBox As PCDLRN.PCDMessageBox)
+    Public Sub PCDMsgBoxOpen(ByVal pcdMsgBox As PCDLRN.PCDMessageBox) Handles AppEvents.OnOpenPCDMessageBox
         Dim PcdButtonValue As Integer
         m_pcdMsgBox = pcdMsgBox
         swDebugger.Send("PCD_Event: PCDMsgBoxOpen: Caption:" & pcdMsgBox.Caption)
@@ -302,7 +302,7 @@ Public Class PcdAdapter
         ' The format is ";<message>;WAIBTN;<code>".
         RaiseEvent PCDNotify(";" & pcdMsgBox.Message & ";WAIBTN;" & PcdButtonValue)
     End Sub
-    Public Sub PCDMsgBoxClose(ByVal pcdMsgBox As PCDLRN.PCDMessageBox, ByVal iButton As Integer)
+    Public Sub PCDMsgBoxClose(ByVal pcdMsgBox As PCDLRN.PCDMessageBox, ByVal iButton As Integer) Handles AppEvents.OnClosePCDMessageBox
         swDebugger.Send("PCD_Event: PCDMsgBoxClose: Caption:" & pcdMsgBox.Caption)
         swDebugger.Send("PCD_Event: PCDMsgBoxClose: IsClosed:" & pcdMsgBox.IsClosed.ToString())
         swDebugger.Send("PCD_Event: PCDMsgBoxClose: Message:" & pcdMsgBox.Message)
@@ -347,14 +347,16 @@ Public Class PcdAdapter
 
         End If
     End Sub
-    Private Sub start_calibration(ByVal ppPartProgram As PCDLRN.PartProgram) Handles MyPartProgram.OnStartExecution
+    Private Sub start_calibration(ByVal ppPartProgram As PCDLRN.PartProgram) Handles AppEvents.OnStartExecution
+        If ppPartProgram IsNot MyPartProgram Then Return
         swDebugger.Send("PCD_Event: OnStartExecution")
         ' bInExecute suppresses hit-count polling and the custom commands 80 and 81.
         bInExecute = True
 
         RaiseEvent PCDNotify("EXECUTE")
     End Sub
-    Private Sub end_calibration(ByVal ppPartProgram As PCDLRN.PartProgram, ByVal iTermType As Integer) Handles MyPartProgram.OnEndExecution
+    Private Sub end_calibration(ByVal ppPartProgram As PCDLRN.PartProgram, ByVal iTermType As Integer) Handles AppEvents.OnEndExecution
+        If ppPartProgram IsNot MyPartProgram Then Return
         swDebugger.Send("PCD_Event: OnStartExecution")
         bInExecute = False
         RaiseEvent PCDNotify("LEARN")

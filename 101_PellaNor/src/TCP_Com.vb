@@ -32,8 +32,8 @@ Public Class TCP_Com
             tcpClient = tcp_Listener.AcceptTcpClient()
             stream = tcpClient.GetStream
             thdTcp = New Threading.Thread(AddressOf GetTdpData)
-            thdTcp.Start()
             bRunning = True
+            thdTcp.Start()
             bConnected = False
 
         Catch ex As Exception
@@ -57,14 +57,15 @@ Public Class TCP_Com
     End Sub
 
     Private Sub GetTdpData()
-        ' Errors skip to the next statement, so the loop keeps running until Abort in Close.
+        ' Errors skip to the next statement, so the loop keeps running until Close clears bRunning (its Abort does
+        ' not end it under Mono, where On Error Resume Next swallows the abort).
         On Error Resume Next
 
         ' bytes(1024) holds 1025 bytes. One read may contain part of a message or several
         ' messages, and each chunk is raised as is.
         Dim bytes(1024) As Byte
         Dim data As String = Nothing
-        While True
+        While bRunning
             Dim iRead As Integer = stream.Read(bytes, 0, bytes.Length)
             ' Translate data bytes to a ASCII string.
             If iRead Then
