@@ -42,7 +42,7 @@ Partial Public Class frmKFieldSetup
 
     Private Sub menuQuickReplace_Click(sender As Object, e As EventArgs) Handles QuickReplaceButton.Click, menuQuickReplace.Click
         Try
-            myFindReplaceForm = New FormFindReplace(Me, FindReplaceModeEnum.FindMode, FindDateGirdViewTypeEnum.KFieldData)
+            myFindReplaceForm = New FormFindReplace(Me, FindReplaceModeEnum.ReplaceMode, FindDateGirdViewTypeEnum.KFieldData)
             myFindReplaceForm.Show(Me)
         Catch ex As Exception
             gLogManager.Print("[Exception Error] Exception is thrown in menuQuickReplace.Click in frmKFieldSetup, Error Message:" & ex.Message)

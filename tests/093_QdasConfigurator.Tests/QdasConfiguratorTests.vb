@@ -21,7 +21,18 @@ Public Class QdasConfiguratorTests
         System.Environment.SetEnvironmentVariable("PCDMIS_SETTINGS_DIR", Path.Combine(Root, "Settings"))
         ' The host's language file (common application data\Garrolor\Language.dat) names the culture.
         File.WriteAllText(Path.Combine(Root, "Public", "ProgramData", "Garrolor", "Language.dat"), "en")
+        ' The program's user settings (kept per user between runs) start as at installation.
+        For Each setting As Configuration.SettingsProperty In ProgramSettings.Properties
+            ProgramSettings(setting.Name) = ComponentModel.TypeDescriptor.GetConverter(setting.PropertyType).ConvertFromInvariantString(CStr(setting.DefaultValue))
+        Next
     End Sub
+
+    ''' <summary>The program's My.Settings.</summary>
+    Private Shared ReadOnly Property ProgramSettings As Configuration.ApplicationSettingsBase
+        Get
+            Return CType(GetType(frmMain).Assembly.GetType("QdasConfigurator.My.MySettings").GetProperty("Default").GetValue(Nothing), Configuration.ApplicationSettingsBase)
+        End Get
+    End Property
 
     ''' <summary>
     ''' Plays the operator on this thread's message loop: hands every open dialog to the test's handler, closes
@@ -222,6 +233,306 @@ Public Class QdasConfiguratorTests
         Finally
             File.Delete(Path.Combine(Root, "Settings", "SystemSettings.json"))
         End Try
+    End Sub
+
+    ''' <summary>
+    ''' Opens a data file made by the engine from the given routine's statistics, as the program's command line
+    ''' opens one (named after the routine, so that an update finds them matching).
+    ''' </summary>
+    Private Shared Function OpenDataFileOf(form As frmMain, part As PCDLRN.PartProgram) As String
+        Dim settings As String = Path.Combine(PcdQdas_ObjectLibrary.FileManager.GetSystemVisibleDataPath(True), "Settings")
+        Dim stat As String = Path.ChangeExtension(part.FullName, ".stat.xml")
+        part.ExportStatsFile(stat, False)
+        Dim dataFile As String = Path.ChangeExtension(part.FullName, ".QdasData.xml")
+        BriveLix.QdasExportService.CreateQdasDataFile(Path.Combine(settings, "Default.qdascfg.xml"),
+            Path.Combine(PcdQdas_ObjectLibrary.FileManager.GetSystemVisibleDataPath(False), "Catalogs", "DefaultCatalog.dfd"),
+            Path.Combine(settings, "Settings.xml"), Path.Combine(Path.GetDirectoryName(settings), "PredefinedValues"), "en-US", stat, dataFile)
+        Assert.True(CBool(form.GetType().GetMethod("OpenQdasDataFile", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(form, {dataFile})))
+        Return dataFile
+    End Function
+
+    ''' <summary>A routine of its own (a copy of part.prg): the host's active one until it is closed.</summary>
+    Private Shared Function OpenRoutineCopy(name As String) As PCDLRN.PartProgram
+        Dim file As String = Path.Combine(Root, name & ".prg")
+        IO.File.Copy(Path.Combine(Root, "part.prg"), file, True)
+        Return New PCDLRN.Application().PartPrograms.Open(file, "")
+    End Function
+
+    <Fact>
+    Public Sub UpdateTakesTheRoutinesNewAndChangedCharacteristics()
+        Using op As New TestOperator()
+            Dim form As frmMain = NewMainForm()
+            Dim part As PCDLRN.PartProgram = OpenRoutineCopy("update")
+            Try
+                form.Show()
+                Dim dataFile As String = OpenDataFileOf(form, part)
+
+                ' The routine changes: LOC1's nominal moves, LOC2 is added.
+                part.Commands.Item("LOC1").PutText("10.5", PCDLRN.ENUM_FIELD_TYPES.NOMINAL, 0)
+                Dim added As PCDLRN.Command = part.Commands.Add(PCDLRN.OBTYPE.DIMENSION_Y_LOCATION, True)
+                added.PutText("LOC2", PCDLRN.ENUM_FIELD_TYPES.ID, 0)
+                added.PutText("CIR1", PCDLRN.ENUM_FIELD_TYPES.REF_ID, 0)
+                added.PutText("Y", PCDLRN.ENUM_FIELD_TYPES.AXIS, 0)
+                added.PutText("20", PCDLRN.ENUM_FIELD_TYPES.NOMINAL, 0)
+                added.PutText("0.1", PCDLRN.ENUM_FIELD_TYPES.F_PLUS_TOL, 0)
+                added.PutText("-0.1", PCDLRN.ENUM_FIELD_TYPES.F_MINUS_TOL, 0)
+
+                ' File|Update: check the routine, take every change, save.
+                Click(form, "menuUpdate")
+                Dim update As Form = Application.OpenForms.Cast(Of Form)().Single(Function(f) f.Name = "FormUpdate")
+                Find(Of Button)(update, "btnCheckUpdate").PerformClick()
+                Find(Of Button)(update, "btnUpdate").PerformClick()
+                update.Close()
+                Click(form, "menuSave")
+
+                Dim saved = PcdQdas_ObjectLibrary.classQdasData.XmlDeserializeQdasData(dataFile).CharacteristicsData.Cast(Of PcdQdas_ObjectLibrary.classCharacteristicData)()
+                Assert.Equal({"LOC1.X", "LOC2.Y"}, saved.Where(Function(c) c.CmdCounter <> 0).Select(Function(c) c.PcdId).OrderBy(Function(id) id))
+                Assert.Equal(10.5, CDbl(saved.Single(Function(c) c.PcdId = "LOC1.X").Nominal), 6)
+                Assert.Empty(op.Errors)
+                Assert.Empty(op.Messages)
+            Finally
+                Finish(form)
+                part.Close()
+            End Try
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub KFieldSetupSavesAChangedField()
+        Dim cfgFile As String = Path.Combine(PcdQdas_ObjectLibrary.FileManager.GetSystemVisibleDataPath(True), "Settings", "Default.qdascfg.xml")
+        Dim before As String = File.ReadAllText(cfgFile)
+        Using op As New TestOperator()
+            Dim form As frmMain = NewMainForm()
+            Try
+                form.Show()
+                Click(form, "menuSetupKFieldConfiguration")
+                Dim setup As Form = Application.OpenForms.Cast(Of Form)().Single(Function(f) f.Name = "frmKFieldSetup")
+                Dim grid As DataGridView = Find(Of DataGridView)(setup, "dgvKFieldList")
+                Dim row As DataGridViewRow = grid.Rows.Cast(Of DataGridViewRow)().First(Function(r) CStr(r.Cells("colKey").Value) = "K1001")
+                row.Cells("colCustomFieldName").Value = "Serial"
+                Click(setup, "menuSave")
+                setup.Close()
+
+                Assert.Equal("Serial", PcdQdas_ObjectLibrary.CollectionKeyFields.XmlDeserializeKeyFields(cfgFile).Search("K1001").CustomFieldName)
+                Assert.True(form.Visible)
+                Assert.Empty(op.Errors)
+                Assert.Empty(op.Messages)
+            Finally
+                Finish(form)
+                File.WriteAllText(cfgFile, before)
+            End Try
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub CatalogSetupTakesTheChosenCatalogIntoTheOpenDataFile()
+        Dim catalogs As String = Path.Combine(PcdQdas_ObjectLibrary.FileManager.GetSystemVisibleDataPath(False), "Catalogs")
+        Dim catalogFile As String = Path.Combine(catalogs, "Workshop.dfd")
+        ' The default catalog file with one more operator.
+        File.WriteAllText(catalogFile, File.ReadAllText(Path.Combine(catalogs, "DefaultCatalog.dfd")).Replace("K4090/0 Operator Catalog", "K4090/0 Operator Catalog" & vbLf & "K4092/9 P009" & vbLf & "K4093/9 Operator Nine"))
+        Dim answer As Func(Of Form, Boolean) =
+            Function(f)
+                If f.Name = "frmQdasCatalogSetup" Then
+                    Find(Of TextBox)(f, "txtCurrentCatalogFile").Text = catalogFile
+                    Find(Of Button)(f, "btnOK").PerformClick()
+                ElseIf f.GetType().Name = "MessageBoxForm" AndAlso f.AcceptButton IsNot Nothing Then
+                    ' Save the open data file with the new catalog: Yes.
+                    CType(f.AcceptButton, Button).PerformClick()
+                Else
+                    Return False
+                End If
+                Return True
+            End Function
+        Dim catalogSettings As String() = {CStr(ProgramSettings("DefaultCatalogFile")), CStr(ProgramSettings("CurrentCatalogFile"))}
+        Using op As New TestOperator(answer)
+            Dim form As frmMain = NewMainForm()
+            Dim part As PCDLRN.PartProgram = OpenRoutineCopy("catalog")
+            Try
+                form.Show()
+                Dim dataFile As String = OpenDataFileOf(form, part)
+                Click(form, "menuSetupQDASCatalog")
+
+                Assert.Contains("<Kxxx3>Operator Nine</Kxxx3>", File.ReadAllText(Path.Combine(catalogs, "Workshop", "K4090.QdasCatalog.xml")))
+                Dim saved As PcdQdas_ObjectLibrary.classCatalogFile = PcdQdas_ObjectLibrary.classQdasData.XmlDeserializeQdasData(dataFile).CatalogFile
+                Assert.Equal({catalogs, "Workshop.dfd"}, {saved.CatalogFilePath, saved.CatalogFileName})
+                Assert.Empty(op.Errors)
+            Finally
+                Finish(form)
+                part.Close()
+                ' The catalog chosen here is the default for this test only.
+                ProgramSettings("DefaultCatalogFile") = catalogSettings(0)
+                ProgramSettings("CurrentCatalogFile") = catalogSettings(1)
+            End Try
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub StudySettingsSaveTheChangedLimits()
+        Dim answer As Func(Of Form, Boolean) =
+            Function(f)
+                If f.Name <> "frmStudySettings" Then Return False
+                Find(Of ListBox)(f, "lstStudyName").SelectedItem = "Type2"
+                ' K2205 (number of parts): default 10, minimum 5, maximum 25.
+                Dim grid As DataGridView = Find(Of DataGridView)(f, "DataGridViewStudySetting")
+                grid.Rows(0).Cells("colDef").Value = "10"
+                grid.Rows(0).Cells("colMin").Value = "5"
+                grid.Rows(0).Cells("colMax").Value = "25"
+                Find(Of Button)(f, "btnOK").PerformClick()
+                Return True
+            End Function
+        Using op As New TestOperator(answer)
+            Dim form As frmMain = NewMainForm()
+            Try
+                form.Show()
+                Click(form, "menuSetupKeySettingsForStudies")
+
+                Dim k2205 As XElement = XElement.Load(Path.Combine(PcdQdas_ObjectLibrary.FileManager.GetSystemVisibleDataPath(True), "Settings", "Type2.StudySettings.xml")).Element("K2205")
+                Assert.Equal({"10", "5", "25", "false"}, {k2205.Element("Def").Value, k2205.Element("Min").Value, k2205.Element("Max").Value, k2205.Element("Fix").Value})
+                Assert.Empty(op.Errors)
+            Finally
+                Finish(form)
+            End Try
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub PredefinedValueIsSaved()
+        Dim answer As Func(Of Form, Boolean) =
+            Function(f)
+                If f.Name <> "frmDefinedFieldContents" Then Return False
+                Dim keys As ListBox = Find(Of ListBox)(f, "listKeys")
+                keys.SelectedIndex = keys.Items.Cast(Of String)().ToList().FindIndex(Function(k) k.StartsWith("K1010"))
+                Find(Of DataGridView)(f, "dgvPredefinedValues").Rows(0).Cells("colDescription").Value = "No documentation"
+                Find(Of Button)(f, "btnOK").PerformClick()
+                Return True
+            End Function
+        Using op As New TestOperator(answer)
+            Dim form As frmMain = NewMainForm()
+            Try
+                form.Show()
+                Click(form, "menuSetupPredefinedValues")
+
+                Assert.Contains("<Description>No documentation</Description>", File.ReadAllText(Path.Combine(PcdQdas_ObjectLibrary.FileManager.GetSystemVisibleDataPath(True), "PredefinedValues", "K1010.en-US.xml")))
+                Assert.Empty(op.Errors)
+            Finally
+                Finish(form)
+            End Try
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ReplaceAllChangesTheValueInTheGrid()
+        Using op As New TestOperator()
+            Dim form As frmMain = NewMainForm()
+            Dim part As PCDLRN.PartProgram = OpenRoutineCopy("replace")
+            Try
+                form.Show()
+                Dim dataFile As String = OpenDataFileOf(form, part)
+
+                ' Edit|Replace in the characteristics: the description LOC1.X becomes Bore X (the host's IDs stay).
+                Click(form, "menuQuickReplace")
+                Dim replace As Form = Application.OpenForms.Cast(Of Form)().Single(Function(f) f.Name = "FormFindReplace")
+                Find(Of ComboBox)(replace, "cboFindWhat").Text = "LOC1.X"
+                Find(Of ComboBox)(replace, "cboReplaceWith").Text = "Bore X"
+                Find(Of Button)(replace, "btnReplaceAll").PerformClick()
+                replace.Close()
+                Click(form, "menuSave")
+
+                Dim saved As PcdQdas_ObjectLibrary.classCharacteristicData = PcdQdas_ObjectLibrary.classQdasData.XmlDeserializeQdasData(dataFile).CharacteristicsData.Cast(Of PcdQdas_ObjectLibrary.classCharacteristicData)().Single(Function(c) c.CmdCounter <> 0)
+                Assert.Equal({"LOC1.X", "Bore X"}, {saved.PcdId, saved.K2002})
+                Assert.Contains(op.Messages, Function(m) m.EndsWith("2 item(s) replaced."))
+                Assert.Empty(op.Errors)
+            Finally
+                Finish(form)
+                part.Close()
+            End Try
+        End Using
+    End Sub
+
+    ' Quick Replace of the K-field setup opens on the replace page and replaces in the K-field grid.
+    <Fact>
+    Public Sub KFieldSetupReplacesInItsGrid()
+        Dim cfgFile As String = Path.Combine(PcdQdas_ObjectLibrary.FileManager.GetSystemVisibleDataPath(True), "Settings", "Default.qdascfg.xml")
+        Dim before As String = File.ReadAllText(cfgFile)
+        Using op As New TestOperator()
+            Dim form As frmMain = NewMainForm()
+            Try
+                form.Show()
+                Click(form, "menuSetupKFieldConfiguration")
+                Dim setup As Form = Application.OpenForms.Cast(Of Form)().Single(Function(f) f.Name = "frmKFieldSetup")
+                Dim grid As DataGridView = Find(Of DataGridView)(setup, "dgvKFieldList")
+                grid.Rows.Cast(Of DataGridViewRow)().First(Function(r) CStr(r.Cells("colKey").Value) = "K1001").Cells("colCustomFieldName").Value = "Serial"
+                Click(setup, "menuQuickReplace")
+                Dim replace As Form = Application.OpenForms.Cast(Of Form)().Single(Function(f) f.Name = "FormFindReplace")
+                Find(Of ComboBox)(replace, "cboFindWhat").Text = "Serial"
+                Find(Of ComboBox)(replace, "cboReplaceWith").Text = "Serial number"
+                Find(Of Button)(replace, "btnReplaceAll").PerformClick()
+                replace.Close()
+                Click(setup, "menuSave")
+                setup.Close()
+
+                Assert.Equal("Serial number", PcdQdas_ObjectLibrary.CollectionKeyFields.XmlDeserializeKeyFields(cfgFile).Search("K1001").CustomFieldName)
+                Assert.Empty(op.Errors)
+            Finally
+                Finish(form)
+                File.WriteAllText(cfgFile, before)
+            End Try
+        End Using
+    End Sub
+
+    ' The host's settings ask for administrator rights or not; the platform says whether this user is one (under
+    ' Mono an administrator is a member of the group root).
+    <Theory>
+    <InlineData("{ ""Q-DASNeedAdminRightsForQDASConfigurator"": ""TRUE"" }", True)>
+    <InlineData("{ ""Q-DASNeedAdminRightsForQDASConfigurator"": ""FALSE"" }", False)>
+    Public Sub AdministratorRightsSettingDecidesTheStart(systemSettings As String, adminRightsNeeded As Boolean)
+        Dim isAdministrator As Boolean = New Security.Principal.WindowsPrincipal(Security.Principal.WindowsIdentity.GetCurrent()).IsInRole(Security.Principal.WindowsBuiltInRole.Administrator)
+        Directory.CreateDirectory(Path.Combine(Root, "Settings"))
+        File.WriteAllText(Path.Combine(Root, "Settings", "SystemSettings.json"), systemSettings)
+        Dim title As String = Nothing
+        Dim answer As Func(Of Form, Boolean) =
+            Function(f)
+                If f.Name <> "frmMain" Then Return False
+                title = f.Text
+                CType(f, frmMain).SetFileDirty(False)
+                f.Close()
+                Return True
+            End Function
+        Try
+            Using op As New TestOperator(answer)
+                Dim form As frmMain = NewMainForm()
+                GetType(frmMain).Assembly.GetType("QdasConfigurator.Startup").GetMethod("Main").Invoke(Nothing, Nothing)
+                If adminRightsNeeded And Not isAdministrator Then
+                    Assert.Null(title)
+                    Assert.Equal({"Q-DAS Configurator: Admin privileges required"}, op.Messages)
+                Else
+                    Assert.Equal(isAdministrator, title.Contains("(Administrator)"))
+                    Assert.Empty(op.Messages)
+                End If
+            End Using
+        Finally
+            File.Delete(Path.Combine(Root, "Settings", "SystemSettings.json"))
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub HelpRequestHandsTheHelpPageToTheHelpProvider()
+        Using op As New TestOperator()
+            Dim form As frmMain = NewMainForm()
+            Try
+                form.Show()
+                ' F1 on the menu bar: the window gets WM_HELP, which raises HelpRequested.
+                Dim menu As MenuStrip = CType(Member(form, "MenuStripMain"), MenuStrip)
+                GetType(Control).GetMethod("OnHelpRequested", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(menu, {New HelpEventArgs(Drawing.Point.Empty)})
+
+                ' Offline, the help is the local help beside the program, in the folder of the UI language.
+                Dim local As String = Path.Combine(Path.GetDirectoryName(Application.ExecutablePath), "en", "helpcenter", "mergedProjects", "qdasconfigurator")
+                Assert.Equal("file:///" & local & "/Q_DAS_Configurator_Menu_Bar.htm", CType(Member(form, "HelpProviderMain"), HelpProvider).HelpNamespace)
+                Assert.Empty(op.Errors)
+            Finally
+                Finish(form)
+            End Try
+        End Using
     End Sub
 
 End Class
