@@ -11,7 +11,8 @@ using Cannoli;
 using Cannoli.v5_0;
 using Cannoli.v5_0.Interfaces;
 using Cannoli.v5_0.Unity;
-using MvvmBase.Helper;
+using Cannoli.v5_0.Helpers;
+using CoreSettings = Cannoli.v5_0.CoreSettings;
 
 namespace PcDmisShared
 {

@@ -1,3 +1,4 @@
+using System;
 using Cannoli.v5_0.Base.ViewModels.Raw;
 
 namespace PcDmisShared
@@ -5,5 +6,14 @@ namespace PcDmisShared
     /// <summary>
     /// This is the common base class for view models in this library.
     /// </summary>
-    public class ViewModelBase : NotifyPropertyObject { }
+    public class ViewModelBase : NotifyPropertyObject, IDisposable
+    {
+        /// <summary>
+        /// The base holds nothing to release; view models that hold native layers or
+        /// registrations override this.
+        /// </summary>
+        public virtual void Dispose()
+        {
+        }
+    }
 }
