@@ -1,7 +1,7 @@
 using DimensionSharedViews.Behaviors;
 using DimensionSharedViews.Models;
-using MvvmBase;
-using MvvmBase.Commands;
+using Cannoli.v5_0.Base.ViewModels.Dynamic; using Cannoli.v5_0.Interfaces;
+using Cannoli.v4_0.Commands;
 using System.Collections.Generic;
 using System.Windows;
 using System.Windows.Controls;
@@ -78,7 +78,7 @@ namespace DimensionSharedViews
             {
                 Formats.Clear();
                 Formats.AddRange(DefaultFormats);
-                Mediator.Instance.NotifyColleagues(typeof(DimsionAxisCheckBehavior), null);
+                DynamicViewModelBase.Mediator.NotifyColleagues(typeof(DimsionAxisCheckBehavior), null);
             });
 
             // Reset leaves only Auto selected, whatever the defaults hold, and then notifies the
@@ -87,7 +87,7 @@ namespace DimensionSharedViews
             {
                 Formats.Clear();
                 Formats.Add(DimensionInfoFormatType.Auto);
-                Mediator.Instance.NotifyColleagues(typeof(DimsionAxisCheckBehavior), null);
+                DynamicViewModelBase.Mediator.NotifyColleagues(typeof(DimsionAxisCheckBehavior), null);
             });
         }
 

@@ -1,5 +1,5 @@
 using DimensionSharedViews.Models;
-using MvvmBase;
+using Cannoli.v5_0.Base.ViewModels.Dynamic; using Cannoli.v5_0.Interfaces;
 using System;
 using System.Collections.Generic;
 using System.Windows;
@@ -35,7 +35,7 @@ namespace DimensionSharedViews.Behaviors
         /// </summary>
         private static void PropertyChangedCallback(DependencyObject i_DependencyObject, DependencyPropertyChangedEventArgs i_DependencyPropertyChangedEventArgs)
         {
-            Mediator.Instance.NotifyColleagues(typeof(DimsionAxisCheckBehavior), null);
+            DynamicViewModelBase.Mediator.NotifyColleagues(typeof(DimsionAxisCheckBehavior), null);
         }
 
         public List<DimensionInfoFormatType> FormatTypes
@@ -61,7 +61,7 @@ namespace DimensionSharedViews.Behaviors
             base.OnAttached();
             AssociatedObject.Checked += new RoutedEventHandler(this.AssociatedObject_Checked);
             AssociatedObject.Unchecked += new RoutedEventHandler(this.AssociatedObject_Unchecked);
-            Mediator.Instance.Register(typeof(DimsionAxisCheckBehavior),OnAxisChanged);
+            DynamicViewModelBase.Mediator.Register(typeof(DimsionAxisCheckBehavior),OnAxisChanged);
         }
 
         private void OnAxisChanged(object i_Obj)
@@ -98,7 +98,7 @@ namespace DimensionSharedViews.Behaviors
             {
                 this.FormatTypes.Remove(AxisType);
                 // Notifies only on a real removal, so peers renumber after the list shrinks.
-                Mediator.Instance.NotifyColleagues(typeof(DimsionAxisCheckBehavior), null);
+                DynamicViewModelBase.Mediator.NotifyColleagues(typeof(DimsionAxisCheckBehavior), null);
             }
         }
 
@@ -124,7 +124,7 @@ namespace DimensionSharedViews.Behaviors
             {
                 this.FormatTypes.Add(AxisType);
                 // The broadcast unchecks peers cleared above and renumbers the rest.
-                Mediator.Instance.NotifyColleagues(typeof(DimsionAxisCheckBehavior), null);
+                DynamicViewModelBase.Mediator.NotifyColleagues(typeof(DimsionAxisCheckBehavior), null);
             }
         }
 
@@ -136,7 +136,7 @@ namespace DimensionSharedViews.Behaviors
                 this.AssociatedObject.Checked -= new RoutedEventHandler(this.AssociatedObject_Checked);
                 AssociatedObject.Unchecked -= new RoutedEventHandler(this.AssociatedObject_Unchecked);
                 // Unregisters so a detached behaviour no longer reacts to peer notifications.
-                Mediator.Instance.UnRegister(OnAxisChanged);
+                DynamicViewModelBase.Mediator.UnRegister(OnAxisChanged);
             }
         }
     }

@@ -95,7 +95,7 @@ namespace DimensionSharedViews.Behaviors
         /// </summary>
         private static void UpdateToleranceZoneShapeVisibility(FrameworkElement control, ObservableCollection<ZoneSymbolViewItem> zoneSymBols)
         {
-            control.Visibility = zoneSymBols.Count(i_Item => i_Item.IsMatched) == 1 && zoneSymBols.First(i_Item => i_Item.IsMatched).ZoneSymbolType == GeoTolZoneSymbolType.ZoneLessThan
+            control.Visibility = zoneSymBols.Count(i_Item => i_Item.IsMatched) == 1 && zoneSymBols.First(i_Item => i_Item.IsMatched).ZoneSymbolType == ZoneSymbolType.ZoneLessThan
                 ? Visibility.Collapsed : (zoneSymBols.Count(i_Item => i_Item.IsMatched) != 0 ? Visibility.Visible : Visibility.Collapsed);
         }
     }

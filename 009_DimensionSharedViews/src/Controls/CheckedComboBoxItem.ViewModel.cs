@@ -1,6 +1,6 @@
 using System;
 
-using MvvmBase.Base;
+using Cannoli.v4_0.Base; using Cannoli.Interfaces.ViewModels;
 
 namespace DimensionSharedViews.Controls
 {

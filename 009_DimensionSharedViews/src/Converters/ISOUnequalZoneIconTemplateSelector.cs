@@ -18,9 +18,9 @@ namespace DimensionSharedViews.Converters
             {
                 UnequalZoneSymbolType unequalZoneSymbolType = (UnequalZoneSymbolType)i_Item;
 
-                // Non is excluded from the prefixed lookup and drops to the shared "None" template
+                // None is excluded from the prefixed lookup and drops to the shared "None" template
                 // below.
-                if (unequalZoneSymbolType != UnequalZoneSymbolType.Non)
+                if (unequalZoneSymbolType != UnequalZoneSymbolType.None)
                 {
                     string symbolTypeString = "ISO" + unequalZoneSymbolType.ToString();
                     return element.FindResource(symbolTypeString) as DataTemplate;
@@ -32,7 +32,7 @@ namespace DimensionSharedViews.Converters
     }
 
     /// <summary>
-    /// ISO display variant; Non shows the same hint as the non-ISO selector.
+    /// ISO display variant; None shows the same hint as the non-ISO selector.
     /// </summary>
     public class ISOUnequalZoneDisplayTemplateSelector : DataTemplateSelector
     {
@@ -46,7 +46,7 @@ namespace DimensionSharedViews.Converters
 
                 switch (unequalZoneSymbolType)
                 {
-                    case UnequalZoneSymbolType.Non:
+                    case UnequalZoneSymbolType.None:
                         return element.FindResource("UnequalZoneHint") as DataTemplate;
 
                     default:

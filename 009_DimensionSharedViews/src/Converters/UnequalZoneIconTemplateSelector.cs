@@ -22,14 +22,13 @@ namespace DimensionSharedViews.Converters
                 return element.FindResource(symbolTypeString) as DataTemplate;
             }
 
-            // The fallback key is the literal "None", not derived from the enum, whose empty
-            // member is spelled Non.
+            // The fallback key is the literal "None".
             return element?.FindResource("None") as DataTemplate;
         }
     }
 
     /// <summary>
-    /// Shows the hint template for Non and the named icon for every other member.
+    /// Shows the hint template for None and the named icon for every other member.
     /// </summary>
     public class UnequalZoneDisplayTemplateSelector : DataTemplateSelector
     {
@@ -43,7 +42,7 @@ namespace DimensionSharedViews.Converters
 
                 switch (unequalZoneSymbolType)
                 {
-                    case UnequalZoneSymbolType.Non:
+                    case UnequalZoneSymbolType.None:
                         return element.FindResource("UnequalZoneHint") as DataTemplate;
 
                     default:

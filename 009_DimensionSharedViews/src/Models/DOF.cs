@@ -1,6 +1,6 @@
 namespace DimensionSharedViews.Models
 {
-    using MvvmBase.Base;
+    using Cannoli.v4_0.Base; using Cannoli.Interfaces.ViewModels;
     using System;
     using System.Windows;
 

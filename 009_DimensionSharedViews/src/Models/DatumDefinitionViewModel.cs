@@ -8,8 +8,8 @@ using System.Windows;
 using Garrolor.Metrology.Controls;
 using DimensionSharedViews.Helpers;
 using DimensionSharedViews.Services;
-using MvvmBase.Base;
-using MvvmBase.Commands;
+using Cannoli.v4_0.Base; using Cannoli.Interfaces.ViewModels;
+using Cannoli.v4_0.Commands;
 
 namespace DimensionSharedViews.Models
 {

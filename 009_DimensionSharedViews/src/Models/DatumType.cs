@@ -19,5 +19,10 @@ namespace DimensionSharedViews.Models
         /// Pattern datum
         /// </summary>
         Pattern = 2,
+
+        /// <summary>
+        /// Location datum: what a candidate of a type not listed here is shown as
+        /// </summary>
+        Location = 3,
     }
 }

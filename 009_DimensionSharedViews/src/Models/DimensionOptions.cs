@@ -78,6 +78,16 @@ namespace DimensionSharedViews.Models
         A = 1,
         AB = 2,
         ABC = 3,
+
+        // The same states under the names 063 uses: Datum_X is the first datum still to define,
+        // PrimaryX the last one defined.
+        Datum_A = None,
+        Datum_B = A,
+        Datum_C = AB,
+        Datum_All = ABC,
+        PrimaryA = A,
+        PrimaryB = AB,
+        PrimaryC = ABC,
     }
 
     [TypeConverter(typeof(LocalizedEnum.EnumDescriptionTypeConverter))]
@@ -228,7 +238,8 @@ namespace DimensionSharedViews.Models
         Diameter,
         Spherical,
         RadialArc,
-        PerpendicularToRadial
+        PerpendicularToRadial,
+        ZoneLessThan
     }
 
     public enum ZoneType

@@ -4,8 +4,8 @@ namespace DimensionSharedViews.Models
     using System.Collections.Generic;
     using System.Collections.ObjectModel;
     using System.Windows;
-    using MvvmBase.Base;
-    using MvvmBase.Commands;
+    using Cannoli.v4_0.Base; using Cannoli.Interfaces.ViewModels;
+    using Cannoli.v4_0.Commands;
     using PCDLRN;
     using GeometricToleranceTypeData = System.Tuple<string, string, System.Collections.Generic.List<ulong>, int>;
 
@@ -104,11 +104,13 @@ namespace DimensionSharedViews.Models
         public PerUnitEntity PerUnitEntity { get; set; }
     }
 
+#if false // A second SegmentType (CS0101); DimensionOptions.cs's, which the code uses, is built.
     public enum SegmentType
     {
         FeatureControlFrameSegment,
         PerUnitSegment,
     }
+#endif
 
     public class ToleranceSymbolViewItem : NotifyPropertyViewModel, IToleranceTyped
     {

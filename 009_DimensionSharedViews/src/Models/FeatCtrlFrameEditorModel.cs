@@ -1,7 +1,7 @@
 using System.Collections.ObjectModel;
 using System.Windows;
-using MvvmBase.Base;
-using MvvmBase.Commands;
+using Cannoli.v4_0.Base; using Cannoli.Interfaces.ViewModels;
+using Cannoli.v4_0.Commands;
 using PcDmisShared.ViewModels;
 
 namespace DimensionSharedViews.Models

@@ -5,10 +5,10 @@ namespace DimensionSharedViews.Models
     using System.Collections.ObjectModel;
     using System.Linq;
     using System.Windows;
-    using MvvmBase.Base;
-    using MvvmBase.Commands;
+    using Cannoli.v4_0.Base; using Cannoli.Interfaces.ViewModels;
+    using Cannoli.v4_0.Commands;
     using PCDLRN;
-    using RelayCommand = MvvmBase.Commands.RelayCommand;
+    using RelayCommand = Cannoli.v4_0.Commands.RelayCommand;
 
     /// <summary>
     /// Row view model for one feature control frame segment: a tolerance zone plus up to three
@@ -234,6 +234,7 @@ namespace DimensionSharedViews.Models
         }
     }
 
+#if false // A second SegmentDatumStates (CS0101); DimensionOptions.cs's is built, with the names its users take.
     public enum SegmentDatumStates
     {
         AllDefined,
@@ -244,4 +245,5 @@ namespace DimensionSharedViews.Models
         PartiallyPredefined,
         None
     }
+#endif
 }

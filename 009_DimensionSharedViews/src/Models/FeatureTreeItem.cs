@@ -9,7 +9,7 @@ namespace DimensionSharedViews.Models
     /// Tree node for feature selection. Selection changes are reported through the SelectedEvent
     /// and UnSelectedEvent callbacks.
     /// </summary>
-    public class FeatureTreeItem : MvvmBase.Base.NotifyPropertyObject
+    public class FeatureTreeItem : Cannoli.v4_0.Base.NotifyPropertyObject
     {
         private string _FeatureID;
         private int? _SelectedIndex;

@@ -1,6 +1,6 @@
 namespace DimensionSharedViews.Models
 {
-    using MvvmBase.Base;
+    using Cannoli.v4_0.Base; using Cannoli.Interfaces.ViewModels;
 
     /// <summary>
     /// Object carries the underlying item and raises no notification; only Content and IsMatched

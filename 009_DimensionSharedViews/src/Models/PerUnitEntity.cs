@@ -1,6 +1,6 @@
 namespace DimensionSharedViews.Models
 {
-    using MvvmBase.Base;
+    using Cannoli.v4_0.Base; using Cannoli.Interfaces.ViewModels;
     using PCDLRN;
     using System.Collections.Generic;
     using System.Windows;

@@ -2,7 +2,7 @@ using DimensionControls;
 using DimensionSharedViews.Helpers;
 using DimensionSharedViews.Models;
 using Garrolor.Metrology.Controls;
-using MvvmBase;
+using Cannoli.v5_0.Base.ViewModels.Dynamic; using Cannoli.v5_0.Interfaces;
 using System;
 using System.Collections.ObjectModel;
 using System.ComponentModel;

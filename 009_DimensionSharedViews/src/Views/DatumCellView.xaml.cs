@@ -7,8 +7,8 @@ using DimensionControls;
 using DimensionSharedViews.Helpers;
 using DimensionSharedViews.Models;
 using DimensionSharedViews.Views.XactMeasure;
-using MvvmBase;
-using MvvmBase.Commands;
+using Cannoli.v5_0.Base.ViewModels.Dynamic; using Cannoli.v5_0.Interfaces;
+using Cannoli.v4_0.Commands;
 
 namespace DimensionSharedViews.Views
 {
@@ -110,14 +110,14 @@ namespace DimensionSharedViews.Views
             Loaded += DatumCellView_Loaded;
             // Unregisters from the shared mediator so a view removed from the tree stops receiving
             // layout messages and is not held alive by the mediator.
-            Unloaded += (inSender,inArgs) => Mediator.Instance.UnRegisterObject(this);
+            Unloaded += (inSender,inArgs) => DynamicViewModelBase.Mediator.UnRegisterInstance(this);
         }
 
         private void DatumCellView_Loaded(object sender, RoutedEventArgs e)
         {
             // Registration happens on every Loaded, and Unloaded undoes it, so a view that is
             // reloaded registers again rather than twice over.
-            Mediator.Instance.Register(UpdateLayoutMessages.DatumCellView, inO =>
+            DynamicViewModelBase.Mediator.Register(UpdateLayoutMessages.DatumCellView, inO =>
             {
                 // Children are re-laid out before the grid itself, so the grid measures against
                 // their fresh sizes.
@@ -154,7 +154,7 @@ namespace DimensionSharedViews.Views
                 DatumNameGrid.Focus();
                 // Every loaded DatumCellView re-lays out on this message, which keeps sibling
                 // cells aligned when the shown editor changes size.
-                Mediator.Instance.NotifyColleagues(UpdateLayoutMessages.DatumCellView, null);
+                DynamicViewModelBase.Mediator.NotifyColleagues(UpdateLayoutMessages.DatumCellView, null);
             }
         }
         private void DatumCombo_OnIsVisibleChanged(object i_Sender, DependencyPropertyChangedEventArgs i_E)
@@ -170,7 +170,7 @@ namespace DimensionSharedViews.Views
             // Only the label becoming visible triggers the layout broadcast; hiding it does not.
             if ((bool)inE.NewValue)
             {
-                Mediator.Instance.NotifyColleagues(UpdateLayoutMessages.DatumCellView, null);
+                DynamicViewModelBase.Mediator.NotifyColleagues(UpdateLayoutMessages.DatumCellView, null);
             }
         }
         #endregion

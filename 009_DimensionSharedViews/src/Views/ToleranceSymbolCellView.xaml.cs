@@ -3,7 +3,7 @@ using System.Windows;
 using System.Windows.Controls;
 using System.Windows.Data;
 using DimensionSharedViews.Models;
-using MvvmBase;
+using Cannoli.v5_0.Base.ViewModels.Dynamic; using Cannoli.v5_0.Interfaces;
 
 namespace DimensionSharedViews.Views
 {
@@ -83,7 +83,7 @@ namespace DimensionSharedViews.Views
             if ((bool)i_E.NewValue && this.IsLoaded)
             {
                 ToleranceSymbolText.Focus();
-                Mediator.Instance.NotifyColleagues(UpdateLayoutMessages.ToleranceZoneCellView, null);
+                DynamicViewModelBase.Mediator.NotifyColleagues(UpdateLayoutMessages.ToleranceZoneCellView, null);
             }
         }
         #endregion

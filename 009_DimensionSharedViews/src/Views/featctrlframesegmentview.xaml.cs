@@ -1,7 +1,7 @@
 using DimensionControls;
 using DimensionSharedViews.Helpers;
 using DimensionSharedViews.Models;
-using MvvmBase;
+using Cannoli.v5_0.Base.ViewModels.Dynamic; using Cannoli.v5_0.Interfaces;
 using System.Windows;
 using System.Windows.Controls;
 

@@ -1,6 +1,6 @@
 using DimensionSharedViews.Helpers;
 using DimensionSharedViews.Models;
-using MvvmBase;
+using Cannoli.v5_0.Base.ViewModels.Dynamic; using Cannoli.v5_0.Interfaces;
 using PcDmisShared;
 
 using System.Windows;

@@ -1,7 +1,7 @@
 using DimensionControls;
 using DimensionSharedViews.Helpers;
 using DimensionSharedViews.Models;
-using MvvmBase;
+using Cannoli.v5_0.Base.ViewModels.Dynamic; using Cannoli.v5_0.Interfaces;
 using PcDmisShared.Properties;
 using System;
 using System.Collections.Generic;
@@ -51,7 +51,7 @@ namespace DimensionSharedViews.Views
 
         private void ToleranceZoneCellView_Unloaded(object sender, RoutedEventArgs e)
         {
-            Mediator.Instance.UnRegisterObject(this);
+            DynamicViewModelBase.Mediator.UnRegisterInstance(this);
         }
 
         /// <summary>
@@ -60,7 +60,7 @@ namespace DimensionSharedViews.Views
         /// </summary>
         private void ToleranceZoneCellView_Loaded(object sender, RoutedEventArgs e)
         {
-            Mediator.Instance.Register(UpdateLayoutMessages.ToleranceZoneCellView, (inO) =>
+            DynamicViewModelBase.Mediator.Register(UpdateLayoutMessages.ToleranceZoneCellView, (inO) =>
             {
                 // Children are relaid out first and the grid last, so the grid measures against
                 // sizes its children have already updated.
@@ -73,7 +73,7 @@ namespace DimensionSharedViews.Views
                 UpdateLayout(RootGrid);
             });
 
-            Mediator.Instance.NotifyColleagues(UpdateLayoutMessages.ToleranceZoneCellView, null);
+            DynamicViewModelBase.Mediator.NotifyColleagues(UpdateLayoutMessages.ToleranceZoneCellView, null);
         }
 
         private void UpdateLayout(UIElement inElement)
@@ -94,7 +94,7 @@ namespace DimensionSharedViews.Views
         {
             if (inE.NewValue.Equals(true) && this.IsLoaded)
             {
-                Mediator.Instance.NotifyColleagues(UpdateLayoutMessages.ToleranceZoneCellView, null);
+                DynamicViewModelBase.Mediator.NotifyColleagues(UpdateLayoutMessages.ToleranceZoneCellView, null);
             }
         }
 

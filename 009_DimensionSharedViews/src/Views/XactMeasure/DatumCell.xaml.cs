@@ -8,9 +8,8 @@ using System.Windows.Media;
 using System;
 using DimensionSharedViews.Helpers;
 using DimensionSharedViews.Models;
-using MvvmBase.Commands;
-using MvvmBase;
-using Mediator = MvvmBase.Mediator;
+using Cannoli.v4_0.Commands;
+using Cannoli.v5_0.Base.ViewModels.Dynamic; using Cannoli.v5_0.Interfaces;
 
 namespace DimensionSharedViews.Views.XactMeasure
 {
@@ -46,12 +45,12 @@ namespace DimensionSharedViews.Views.XactMeasure
             // Registration waits until Loaded, and Unloaded removes every mediator registration
             // this cell holds. A cell that is unloaded and then reloaded registers again.
             Loaded += DatumCell_Loaded;
-            Unloaded += (inSender, inArgs) => { Mediator.Instance.UnRegisterObject(this); };
+            Unloaded += (inSender, inArgs) => { DynamicViewModelBase.Mediator.UnRegisterInstance(this); };
         }
 
         private void DatumCell_Loaded(object sender, RoutedEventArgs e)
         {
-            Mediator.Instance.Register(UpdateLayoutMessages.DatumCell,
+            DynamicViewModelBase.Mediator.Register(UpdateLayoutMessages.DatumCell,
                 inO =>
                 {
                     // Each direct child of DatumGrid is re-measured first and the grid last, so
@@ -148,7 +147,7 @@ namespace DimensionSharedViews.Views.XactMeasure
             if ((bool)i_E.NewValue && IsLoaded)
             {
                 DatumNameGrid.Focus();
-                Mediator.Instance.NotifyColleagues(UpdateLayoutMessages.DatumCell, null);
+                DynamicViewModelBase.Mediator.NotifyColleagues(UpdateLayoutMessages.DatumCell, null);
             }
         }
         
@@ -167,7 +166,7 @@ namespace DimensionSharedViews.Views.XactMeasure
             // Any label turning visible makes every registered cell refresh its layout.
             if ((bool)inE.NewValue)
             {
-                Mediator.Instance.NotifyColleagues(UpdateLayoutMessages.DatumCell, null);
+                DynamicViewModelBase.Mediator.NotifyColleagues(UpdateLayoutMessages.DatumCell, null);
             }
         }
 

@@ -5,7 +5,6 @@ using System.Windows.Input;
 using System.Windows.Media;
 using DimensionSharedViews.Helpers;
 using DimensionSharedViews.Models;
-using Mediator = MvvmBase.Mediator;
 using System.Linq;
 
 namespace DimensionSharedViews.Views.XactMeasure

@@ -2,7 +2,7 @@ using System.Collections.ObjectModel;
 using System.Windows;
 using System.Windows.Controls;
 using DimensionSharedViews.Models;
-using MvvmBase;
+using Cannoli.v5_0.Base.ViewModels.Dynamic; using Cannoli.v5_0.Interfaces;
 
 namespace DimensionSharedViews.Views.XactMeasure
 {
@@ -44,7 +44,7 @@ namespace DimensionSharedViews.Views.XactMeasure
             if ((bool)i_E.NewValue && IsLoaded)
             {
                 ToleranceSymbolText.Focus();
-                Mediator.Instance.NotifyColleagues(UpdateLayoutMessages.ToleranceZoneCell, null);
+                DynamicViewModelBase.Mediator.NotifyColleagues(UpdateLayoutMessages.ToleranceZoneCell, null);
             }
         }
     }

@@ -4,7 +4,7 @@ using System.Windows;
 using System.Windows.Controls;
 using System.Windows.Media;
 using DimensionSharedViews.Models;
-using MvvmBase;
+using Cannoli.v5_0.Base.ViewModels.Dynamic; using Cannoli.v5_0.Interfaces;
 using Panel = System.Windows.Controls.Panel;
 
 namespace DimensionSharedViews.Views.XactMeasure
@@ -48,14 +48,14 @@ namespace DimensionSharedViews.Views.XactMeasure
 
         private void ToleranceZoneCell_Unloaded(object sender, RoutedEventArgs e)
         {
-            Mediator.Instance.UnRegisterObject(this);
+            DynamicViewModelBase.Mediator.UnRegisterInstance(this);
         }
 
         private void ToleranceZoneCell_Loaded(object sender, RoutedEventArgs e)
         {
             // Each loaded cell registers a handler that forces layout of every direct child of
             // RootGrid and then RootGrid itself.
-            Mediator.Instance.Register(UpdateLayoutMessages.ToleranceZoneCell,
+            DynamicViewModelBase.Mediator.Register(UpdateLayoutMessages.ToleranceZoneCell,
                 (inO) =>
                 {
                     for (int i = 0; i < VisualTreeHelper.GetChildrenCount(RootGrid); i++)
@@ -65,10 +65,10 @@ namespace DimensionSharedViews.Views.XactMeasure
                     }
 
                     UpdateLayout(RootGrid);
-                }, Options.None);
+                }, Options.Default);
             // Notifying right after registering makes the cells already loaded, and this one,
             // relayout now that a new cell is present.
-            Mediator.Instance.NotifyColleagues(UpdateLayoutMessages.ToleranceZoneCell, null);
+            DynamicViewModelBase.Mediator.NotifyColleagues(UpdateLayoutMessages.ToleranceZoneCell, null);
 
         }
 
@@ -102,7 +102,7 @@ namespace DimensionSharedViews.Views.XactMeasure
         {
             if (inE.NewValue.Equals(true) && IsLoaded)
             {
-                Mediator.Instance.NotifyColleagues(UpdateLayoutMessages.ToleranceZoneCell, null);
+                DynamicViewModelBase.Mediator.NotifyColleagues(UpdateLayoutMessages.ToleranceZoneCell, null);
             }
         }
     }
