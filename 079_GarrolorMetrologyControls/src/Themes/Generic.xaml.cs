@@ -5,15 +5,12 @@ namespace Garrolor.Metrology.Controls.Themes
 {
     /// <summary>
     /// The controls' default templates. The feature list's buttons and check boxes hand their events on to the
-    /// FeatureControl that holds them.
+    /// FeatureControl that holds them. The dictionary is loaded by its URI (the theme, FeatureControl,
+    /// PalletLayoutControl), which creates this class and connects the handlers; it has no constructor of its own, so
+    /// its markup loads once.
     /// </summary>
     public partial class Generic : ResourceDictionary
     {
-        public Generic()
-        {
-            InitializeComponent();
-        }
-
         private static FeatureControl Owner(object i_Sender)
         {
             DependencyObject element = i_Sender as DependencyObject;
