@@ -1,5 +1,5 @@
 using System;
-using MvvmBase.Base;
+using Cannoli.v4_0.Base; using Cannoli.Interfaces.ViewModels;
 using ExcelFormReport.Properties;
 
 namespace ExcelFormReport.Models

@@ -3,8 +3,8 @@ using ExcelFormReport.Models;
 using ExcelFormReport.Properties;
 using ExcelFormReport.Views.CustomFieldsWindow.Commands;
 using ExcelFormReport.Views.MainView;
-using MvvmBase.Base;
-using MvvmBase.Commands;
+using Cannoli.v4_0.Base; using Cannoli.Interfaces.ViewModels;
+using Cannoli.v4_0.Commands;
 using System.Linq;
 using System.Text.RegularExpressions;
 

@@ -2,8 +2,8 @@ using System.Windows;
 using System.Windows.Forms;
 using ExcelFormReport.Behaviors;
 using ExcelFormReport.Models;
-using MvvmBase.Base;
-using MvvmBase.Commands;
+using Cannoli.v4_0.Base; using Cannoli.Interfaces.ViewModels;
+using Cannoli.v4_0.Commands;
 
 namespace ExcelFormReport.Views.ReportSettingsWindow
 {

@@ -5,8 +5,8 @@ using System.Windows;
 using ExcelFormReport.Behaviors;
 using ExcelFormReport.Models;
 using ExcelFormReport.Views.ReportSettingsWindow.Commands;
-using MvvmBase.Base;
-using MvvmBase.Commands;
+using Cannoli.v4_0.Base; using Cannoli.Interfaces.ViewModels;
+using Cannoli.v4_0.Commands;
 
 namespace ExcelFormReport.Views.ReportSettingsWindow
 {

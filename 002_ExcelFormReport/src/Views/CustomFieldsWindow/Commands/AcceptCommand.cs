@@ -1,8 +1,8 @@
 using System;
 using ExcelFormReport.Models;
 using ExcelFormReport.Views.MainView;
-using MvvmBase.Base;
-using MvvmBase.Commands;
+using Cannoli.v4_0.Base; using Cannoli.Interfaces.ViewModels;
+using Cannoli.v4_0.Commands;
 
 namespace ExcelFormReport.Views.CustomFieldsWindow.Commands
 {

@@ -1,6 +1,6 @@
 using ExcelFormReport.Models;
-using MvvmBase.Base;
-using MvvmBase.Commands;
+using Cannoli.v4_0.Base; using Cannoli.Interfaces.ViewModels;
+using Cannoli.v4_0.Commands;
 
 namespace ExcelFormReport.Views.CustomFieldsWindow.Commands
 {

@@ -2,8 +2,8 @@ using ExcelFormReport.Behaviors;
 using ExcelFormReport.Models;
 using ExcelFormReport.Views.CustomFieldsWindow;
 using ExcelFormReport.Views.CustomFieldsWindow.Commands;
-using MvvmBase.Base;
-using MvvmBase.Commands;
+using Cannoli.v4_0.Base; using Cannoli.Interfaces.ViewModels;
+using Cannoli.v4_0.Commands;
 using System;
 using CytaVik.Toolkit;
 

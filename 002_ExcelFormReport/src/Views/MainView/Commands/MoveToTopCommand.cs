@@ -1,7 +1,7 @@
 using ExcelFormReport.Models;
 using ExcelFormReport.Views.MainView.Models;
-using MvvmBase.Base;
-using MvvmBase.Commands;
+using Cannoli.v4_0.Base; using Cannoli.Interfaces.ViewModels;
+using Cannoli.v4_0.Commands;
 using System;
 
 namespace ExcelFormReport.Views.MainView.Commands

@@ -1,6 +1,6 @@
 using ExcelFormReport.Views.RowColumnWiseSelectWindow;
-using MvvmBase.Base;
-using MvvmBase.Commands;
+using Cannoli.v4_0.Base; using Cannoli.Interfaces.ViewModels;
+using Cannoli.v4_0.Commands;
 using System.Collections.Generic;
 using System.Windows;
 using Telerik.Windows.Documents.Spreadsheet.Model;

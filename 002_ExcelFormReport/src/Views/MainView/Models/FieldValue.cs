@@ -4,7 +4,7 @@ using System.Collections.ObjectModel;
 using System.Linq;
 
 using ExcelFormReport.Models;
-using MvvmBase.Base;
+using Cannoli.v4_0.Base; using Cannoli.Interfaces.ViewModels;
 
 namespace ExcelFormReport.Views.MainView.Models
 {

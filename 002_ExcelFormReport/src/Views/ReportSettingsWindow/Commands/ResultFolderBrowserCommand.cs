@@ -1,6 +1,6 @@
-using MvvmBase.Base;
-using MvvmBase.Commands;
-using MvvmBase.Utils;
+using Cannoli.v4_0.Base; using Cannoli.Interfaces.ViewModels;
+using Cannoli.v4_0.Commands;
+using Cannoli.v4_0.Helpers;
 using System.Windows;
 using System.Windows.Forms;
 

@@ -1,7 +1,7 @@
 using System.Windows;
 using Microsoft.Win32;
-using MvvmBase.Base;
-using MvvmBase.Commands;
+using Cannoli.v4_0.Base; using Cannoli.Interfaces.ViewModels;
+using Cannoli.v4_0.Commands;
 using Resources = PcDmisShared.Properties.Resources;
 
 namespace ExcelViewer.Views.MainView.Commands

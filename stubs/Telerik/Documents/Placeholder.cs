@@ -1,0 +1,1 @@
+namespace Telerik.Windows.Documents.Spreadsheet.Model { }
