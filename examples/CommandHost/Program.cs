@@ -64,16 +64,35 @@ namespace CommandHost
                 HostExecutionManager machine = manager.PartProgram.Execution;
 
                 // The host asks every factory of the assembly for its creation infos.
-                foreach (Type type in LoadableTypes(assembly).Where(t => typeof(BaseCommandFactory).IsAssignableFrom(t) && !t.IsAbstract))
+                foreach (Type type in LoadableTypes(assembly).Where(IsFactory))
                 {
                     BaseCommandFactory factory = (BaseCommandFactory)Activator.CreateInstance(type);
-                    ICommandCreationInfo info = factory.CreationInfos.FirstOrDefault(i => i.CreationGUID == i_CreationGUID);
+                    ICommandCreationInfo info;
+                    try
+                    {
+                        info = factory.CreationInfos.FirstOrDefault(i => i.CreationGUID == i_CreationGUID);
+                    }
+                    catch (Exception e) when (IsLoadFailure(e))
+                    {
+                        Console.WriteLine("Can't create the commands of {0} here: {1}", type.FullName, e.Message);
+                        continue;
+                    }
                     if (info == null)
                     {
                         continue;
                     }
                     Console.WriteLine("Factory {0}: {1}", type.FullName, Describe(info));
-                    IToolkitCommand command = manager.Create(factory, i_CreationGUID);
+                    IToolkitCommand command;
+                    try
+                    {
+                        command = manager.Create(factory, i_CreationGUID);
+                    }
+                    catch (Exception e) when (IsLoadFailure(e))
+                    {
+                        // Under Mono a command that builds a WPF dialog can't be created (no WPF here).
+                        Console.WriteLine("Can't create the command \"{0}\" here: {1}", info.TypeDescription, e.Message);
+                        return 1;
+                    }
                     if (command == null)
                     {
                         Console.WriteLine("The factory made no command.");
@@ -183,6 +202,25 @@ namespace CommandHost
             {
                 return e.Types.Where(t => t != null);
             }
+        }
+
+        /// <summary>A command factory; a type that does not load here (one built on WPF under Mono) is skipped.</summary>
+        private static bool IsFactory(Type i_Type)
+        {
+            try
+            {
+                return typeof(BaseCommandFactory).IsAssignableFrom(i_Type) && !i_Type.IsAbstract;
+            }
+            catch (TypeLoadException)
+            {
+                return false;
+            }
+        }
+
+        /// <summary>A type or assembly that can't be loaded here (WPF under Mono).</summary>
+        private static bool IsLoadFailure(Exception e)
+        {
+            return e is TypeLoadException || e is FileNotFoundException || e is BadImageFormatException;
         }
 
         private static bool IsWpfDialog(IToolkitCommand i_Command)

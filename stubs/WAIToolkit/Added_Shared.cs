@@ -320,3 +320,16 @@ namespace CytaVik.Toolkit.Command.CreationInfo.PCDMIS
         public uint ToolbarMask { get; }
     }
 }
+
+namespace CytaVik.Toolkit.PartProgram
+{
+    public partial class CurrentSettings
+    {
+        /// <summary>A line for the host's debug log; the stand-in keeps the last one.</summary>
+        public string DebugMessage
+        {
+            get { return Get("DebugMessage") as string; }
+            set { Set("DebugMessage", value); }
+        }
+    }
+}

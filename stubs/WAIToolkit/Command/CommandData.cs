@@ -145,7 +145,11 @@ namespace CytaVik.Toolkit.Command.CommandData
 
         public IList<string> Options => m_Options.AsReadOnly();
 
-        public int SelectedIndex => m_SelectedIndex;
+        public int SelectedIndex
+        {
+            get { return m_SelectedIndex; }
+            set { m_SelectedIndex = value; }
+        }
 
         /// <summary>The selected text; a text that is not an option leaves the selection as it was.</summary>
         public string Selected

@@ -1,6 +1,5 @@
 using EquatorModeCommand.Views.MainView;
-using MvvmBase.Interfaces;
-using MvvmBase.Managers;
+using Cannoli.Interfaces;
 using System.ComponentModel;
 using System.Windows;
 using System.Windows.Controls;

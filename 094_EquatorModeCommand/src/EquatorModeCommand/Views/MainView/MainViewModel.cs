@@ -1,5 +1,6 @@
 using EquatorModeCommand.Views.MainView.Design;
-using MvvmBase.Base;
+using Cannoli.v4_0.Base;
+using Cannoli.Interfaces.ViewModels;
 using System.Collections.Generic;
 using System.Linq;
 using CytaVik.CustomCommands;
