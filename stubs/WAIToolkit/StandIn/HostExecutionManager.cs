@@ -75,7 +75,7 @@ namespace WAIToolkit.StandIn
         internal static bool Outside(double i_Figure, double i_Limit) => !double.IsNaN(i_Figure) && !double.IsNaN(i_Limit) && i_Figure > i_Limit;
     }
 
-    public class HostExecutionManager : ToolkitManager, IExecutionManager, IMoveMachine, IExecuteCustomCommand,
+    public partial class HostExecutionManager : ToolkitManager, IExecutionManager, IMoveMachine, IExecuteCustomCommand,
         IExecuteCustomCommandWithParameters, IExecutePassthruToController, ICheckCalibrationLimits, IExecuteDialog, IDisposable
     {
         private readonly IPartProgramManager m_PartProgramManager;

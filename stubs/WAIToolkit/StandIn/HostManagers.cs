@@ -76,7 +76,7 @@ namespace WAIToolkit.StandIn
         }
     }
 
-    public class HostPartProgramManager : ToolkitManager, IPartProgramManager
+    public partial class HostPartProgramManager : ToolkitManager, IPartProgramManager
     {
         private readonly HostCommandManager m_CommandManager;
 

@@ -20,6 +20,7 @@ using CytaVik.Toolkit.Xml.Xsd;
 using CytaVik.PCDMIS;
 using CytaVik.PCDMIS.Core;
 using Newtonsoft.Json;
+using CommandData = CytaVik.Toolkit.Command.CommandData;
 using MoveSet.Models;
 using MoveSet.Properties;
 

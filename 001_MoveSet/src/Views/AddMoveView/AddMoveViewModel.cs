@@ -3,7 +3,8 @@ namespace MoveSet.Views.AddMoveView
     using Base.MachineAccess;
     using Behaviors;
     using MainView;
-    using MvvmBase.Base;
+    using Cannoli.v4_0.Base;
+    using Cannoli.Interfaces.ViewModels;
     using CytaVik.CustomCommands;
     using CytaVik.Toolkit.Command;
     using CytaVik.Toolkit.Managers.Interfaces;

@@ -1,7 +1,8 @@
 using MoveSet.Behaviors;
 using MoveSet.Models;
-using MvvmBase.Base;
-using MvvmBase.Commands;
+using Cannoli.v4_0.Base;
+using Cannoli.Interfaces.ViewModels;
+using Cannoli.v4_0.Commands;
 using MoveSet.Views.MainView.Commands;
 using System;
 using System.Collections.Generic;
@@ -176,7 +177,7 @@ namespace MoveSet.Views.MainView
 
                 foreach (var item in moveList)
                 {
-                    if (item.Type == MoveEnum.Move)
+                    if (item.Type == MoveTypeEnum.Move)
                     {
                         item.DisplayPrecision = DisplayPrecision;
                         Moves.Add(moveSetTransform.transform(TransformModeEnum.CadToPart, item));

@@ -2,8 +2,9 @@ namespace MoveSet.Views.MainView.Commands
 {
     using System;
     using AddMoveView;
-    using MvvmBase.Base;
-    using MvvmBase.Commands;
+    using Cannoli.v4_0.Base;
+    using Cannoli.Interfaces.ViewModels;
+    using Cannoli.v4_0.Commands;
 
     public class AddMoveCommand : IAddMoveCommand
     {

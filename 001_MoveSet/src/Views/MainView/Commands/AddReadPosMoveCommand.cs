@@ -2,8 +2,9 @@ namespace MoveSet.Views.MainView.Commands
 {
     using Base.MachineAccess;
     using Models;
-    using MvvmBase.Base;
-    using MvvmBase.Commands;
+    using Cannoli.v4_0.Base;
+    using Cannoli.Interfaces.ViewModels;
+    using Cannoli.v4_0.Commands;
     using CytaVik.CustomCommands;
     using CytaVik.Toolkit.MathTools;
 

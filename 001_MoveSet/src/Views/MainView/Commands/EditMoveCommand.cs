@@ -3,8 +3,9 @@ namespace MoveSet.Views.MainView.Commands
     using System;
     using EditMoveView;
     using Models;
-    using MvvmBase.Base;
-    using MvvmBase.Commands;
+    using Cannoli.v4_0.Base;
+    using Cannoli.Interfaces.ViewModels;
+    using Cannoli.v4_0.Commands;
 
     public class EditMoveCommand : IEditMoveCommand
     {

@@ -1,8 +1,9 @@
 namespace MoveSet.Views.MainView.Commands
 {
     using Models;
-    using MvvmBase.Base;
-    using MvvmBase.Commands;
+    using Cannoli.v4_0.Base;
+    using Cannoli.Interfaces.ViewModels;
+    using Cannoli.v4_0.Commands;
 
     public class RemoveMoveCommand : IRemoveMoveCommand
     {

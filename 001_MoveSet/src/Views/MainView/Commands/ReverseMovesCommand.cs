@@ -4,8 +4,9 @@ namespace MoveSet.Views.MainView.Commands
     using System.Collections.Generic;
     using System.Linq;
     using Models;
-    using MvvmBase.Base;
-    using MvvmBase.Commands;
+    using Cannoli.v4_0.Base;
+    using Cannoli.Interfaces.ViewModels;
+    using Cannoli.v4_0.Commands;
 
     public class ReverseMovesCommand : IReverseMovesCommand
     {
