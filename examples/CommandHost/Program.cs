@@ -64,6 +64,7 @@ namespace CommandHost
                 HostExecutionManager machine = manager.PartProgram.Execution;
 
                 // The host asks every factory of the assembly for its creation infos.
+                bool unloadable = false;
                 foreach (Type type in LoadableTypes(assembly).Where(IsFactory))
                 {
                     BaseCommandFactory factory = (BaseCommandFactory)Activator.CreateInstance(type);
@@ -75,6 +76,7 @@ namespace CommandHost
                     catch (Exception e) when (IsLoadFailure(e))
                     {
                         Console.WriteLine("Can't create the commands of {0} here: {1}", type.FullName, e.Message);
+                        unloadable = true;
                         continue;
                     }
                     if (info == null)
@@ -101,7 +103,10 @@ namespace CommandHost
                     Console.WriteLine("Created {0} \"{1}\" ({2})", command.GetType().FullName, command.ID, command.Get("TypeDescription"));
                     return Host(command, input, machine, assemblyFolder);
                 }
-                Console.WriteLine("No factory in {0} registers creation GUID {1}.", assembly.GetName().Name, i_CreationGUID);
+                if (!unloadable)
+                {
+                    Console.WriteLine("No factory in {0} registers creation GUID {1}.", assembly.GetName().Name, i_CreationGUID);
+                }
                 return 1;
             }
         }
