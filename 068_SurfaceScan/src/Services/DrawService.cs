@@ -2,7 +2,7 @@ using System.Windows;
 using CytaVik.CustomCommands;
 using CytaVik.Toolkit.Command;
 using CytaVik.Toolkit.MathTools;
-using CytaVik.Toolkit.MathTools.Transform;
+using static CytaVik.Toolkit.MathTools.Transform;
 using static CytaVik.Toolkit.LiveImageView.ILiveImageViewManager;
 
 namespace SurfaceScan.Services
@@ -13,7 +13,7 @@ namespace SurfaceScan.Services
         /// Draws the region in machine coordinates. Width and height go through in routine units
         /// without conversion. Does nothing when there is no live image view.
         /// </summary>
-        public static void ShowTopographyROI(SurfaceScan ownerCommand,
+        public static void ShowTopographyROI(CytaVik.CustomCommands.SurfaceScan ownerCommand,
                                              Point3 ROIPoint,
                                              double roiWidthInRoutineUnit,
                                              double roiHeightInRoutineUnit)
@@ -34,7 +34,7 @@ namespace SurfaceScan.Services
         /// The order matters: the old region is cleared and CAD selection dropped before the new
         /// region is drawn.
         /// </summary>
-        public static void Redraw(SurfaceScan ownerCommand, Point3 ROIPoint, double roiWidthInRoutineUnit, double roiHeightInRoutineUnit)
+        public static void Redraw(CytaVik.CustomCommands.SurfaceScan ownerCommand, Point3 ROIPoint, double roiWidthInRoutineUnit, double roiHeightInRoutineUnit)
         {
             ClearTopographyROI(ownerCommand);
             UnselectAllCadElements(ownerCommand);
@@ -42,9 +42,9 @@ namespace SurfaceScan.Services
 
 
         }
-        public static void ClearTopographyROI(SurfaceScan ownerCommand) => ownerCommand.CommandManager.PartProgramManager.LiveImageViewManager.clearTopographyROI();
+        public static void ClearTopographyROI(CytaVik.CustomCommands.SurfaceScan ownerCommand) => ownerCommand.CommandManager.PartProgramManager.LiveImageViewManager.clearTopographyROI();
 
-        public static void UnselectAllCadElements(SurfaceScan ownerCommand)
+        public static void UnselectAllCadElements(CytaVik.CustomCommands.SurfaceScan ownerCommand)
         {
             ownerCommand.CommandManager.PartProgramManager.CADManager.CADElemsUnSelectAll(true);
 

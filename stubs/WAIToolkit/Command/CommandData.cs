@@ -41,11 +41,20 @@ namespace CytaVik.Toolkit.Command.CommandData
         public object Get(string i_Key)
         {
             object value;
-            return i_Key != null && m_Values.TryGetValue(i_Key, out value) ? value : null;
+            value = i_Key != null && m_Values.TryGetValue(i_Key, out value) ? value : null;
+            // An alias value is read through its command's getter.
+            return value is DictionaryAliasDelegate ? ((DictionaryAliasDelegate)value).Getter() : value;
         }
 
         public void Set(string i_Key, object i_Value)
         {
+            object current;
+            if (m_Values.TryGetValue(i_Key, out current) && current is DictionaryAliasDelegate && !(i_Value is DictionaryAliasDelegate))
+            {
+                // An alias value is written through its command's setter.
+                ((DictionaryAliasDelegate)current).Setter(i_Value);
+                return;
+            }
             m_Values[i_Key] = i_Value;
             foreach (CommandDataChangedDelegate listener in m_Listener.ToArray())
             {

@@ -8,7 +8,7 @@ using static CytaVik.Toolkit.MathTools.Transform;
 
 namespace WAIToolkit.StandIn
 {
-    public class HostAlignment : Command, IAlignment
+    public partial class HostAlignment : Command, IAlignment
     {
         public static readonly Guid StaticCreationGUID = new Guid("0b1f4c3e-6f55-4a0e-9d7e-3f1d2c7a9e03");
 

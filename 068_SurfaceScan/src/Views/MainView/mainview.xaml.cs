@@ -14,7 +14,7 @@ using CytaVik.Toolkit.Execution;
 using CytaVik.Toolkit.LiveImageView;
 using CytaVik.Toolkit.Managers;
 using CytaVik.Toolkit.MathTools;
-using CytaVik.Toolkit.MathTools.Transform;
+using static CytaVik.Toolkit.MathTools.Transform;
 using SurfaceScan.Behaviors;
 using SurfaceScan.Properties;
 using SurfaceScan.Services;
