@@ -1,5 +1,6 @@
-using MvvmBase.Base;
-using MvvmBase.Commands;
+using Cannoli.v4_0.Base;
+using Cannoli.Interfaces.ViewModels;
+using Cannoli.v4_0.Commands;
 using System;
 using System.Collections.Generic;
 using System.ComponentModel;
@@ -13,7 +14,7 @@ using CytaVik.Toolkit.Execution;
 using CytaVik.Toolkit.LiveImageView;
 using CytaVik.Toolkit.Managers;
 using CytaVik.Toolkit.MathTools;
-using CytaVik.Toolkit.MathTools.Transform;
+using static CytaVik.Toolkit.MathTools.Transform;
 using SurfaceScan.Behaviors;
 using SurfaceScan.Properties;
 using SurfaceScan.Services;
