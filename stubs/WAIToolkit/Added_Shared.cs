@@ -278,7 +278,7 @@ namespace CytaVik.Toolkit.Managers
     }
 }
 
-namespace CytaVik.Toolkit.Command.Optional
+namespace CytaVik.Toolkit.Command
 {
     /// <summary>A command whose WPF dialog is built on the Cannoli framework (the host sets up its resources).</summary>
     public partial interface ICommandDialogUsesCannoli

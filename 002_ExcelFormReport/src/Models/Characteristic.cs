@@ -1,7 +1,8 @@
 using SystemUtilities;
 using System;
 using System.Collections.Generic;
-using static ExcelFormReport.Models.PcdmisDataStructure;
+using ExcelFormReport.Models.PcdmisDataStructure;
+using DimensionTypeEnum = BriveLix.PcdmisDataStructure.DimensionTypeEnum;
 
 namespace ExcelFormReport.Models
 {
@@ -45,7 +46,7 @@ namespace ExcelFormReport.Models
         // Control-frame types are checked before the angle types, so they never reach
         // degree-minute-second formatting while this flag is on.
         if (UseControlFrameForRequirementOfFcfAndSizeType && (DimensionType == DimensionTypeEnum.FEATURE_CONTROL_FRAME || DimensionType == DimensionTypeEnum.ASME_SIZE_COMMAND || DimensionType == DimensionTypeEnum.ISO_SIZE_COMMAND
-          || DimensionType == DimensionTypeEnum.ASME_TOLERANCE_COMMAND || DimensionType == DimensionTypeEnum.ISO_TOLERANCE_COMMAND))
+          || DimensionType == DimensionTypeEnum.ASME_GEOTOL || DimensionType == DimensionTypeEnum.ISO_GEOTOL))
         {
           // An empty or null control frame falls back to nominal with tolerances.
           result = !string.IsNullOrEmpty(ControlFrameString) ? ControlFrameString : getNormalRequirement();

@@ -3,6 +3,7 @@ using System.Collections.Generic;
 using System.Linq;
 using System.Windows;
 using ExcelFormReport.Models.PcdmisDataStructure;
+using DimensionTypeEnum = BriveLix.PcdmisDataStructure.DimensionTypeEnum;
 
 namespace ExcelFormReport.Models
 {
@@ -153,8 +154,8 @@ namespace ExcelFormReport.Models
                 // location type. Axis "DRF" is required for the three tolerance-command types.
                 if (characteristic.DimensionType == DimensionTypeEnum.DIMENSION_TRUE_DIAM_LOCATION && characteristic.Axis == "TP"
                     || (characteristic.DimensionType == DimensionTypeEnum.FEATURE_CONTROL_FRAME
-                        || characteristic.DimensionType == DimensionTypeEnum.ASME_TOLERANCE_COMMAND
-                        || characteristic.DimensionType == DimensionTypeEnum.ISO_TOLERANCE_COMMAND) && characteristic.Axis == "DRF")
+                        || characteristic.DimensionType == DimensionTypeEnum.ASME_GEOTOL
+                        || characteristic.DimensionType == DimensionTypeEnum.ISO_GEOTOL) && characteristic.Axis == "DRF")
                 {
                     // The diametral zone is split evenly around nominal. For example, a TP
                     // tolerance of 0.2 gives -0.1 and +0.1 on each axis row.
@@ -354,8 +355,8 @@ namespace ExcelFormReport.Models
                     // features.
                     pcdId = dimensionCmdElement.DimensionID + "." + dimensionCmdElement.FeatureID + "." + dimensionCmdElement.Axis;
                     break;
-                case DimensionTypeEnum.ASME_TOLERANCE_COMMAND:
-                case DimensionTypeEnum.ISO_TOLERANCE_COMMAND:
+                case DimensionTypeEnum.ASME_GEOTOL:
+                case DimensionTypeEnum.ISO_GEOTOL:
                     // True position command have an axis as "DRF". However, it is not equal to TP. So, we need to change it.
                     string axis = dimensionCmdElement.Axis == "DRF" ? "TP" : dimensionCmdElement.Axis;
                     pcdId = dimensionCmdElement.DimensionID + "." + dimensionCmdElement.FeatureID + "." + axis;
@@ -517,8 +518,8 @@ namespace ExcelFormReport.Models
         {
             string type;
             if (dimensionElement.DimensionType == DimensionTypeEnum.FEATURE_CONTROL_FRAME
-                || dimensionElement.DimensionType == DimensionTypeEnum.ASME_TOLERANCE_COMMAND
-                || dimensionElement.DimensionType == DimensionTypeEnum.ISO_TOLERANCE_COMMAND)
+                || dimensionElement.DimensionType == DimensionTypeEnum.ASME_GEOTOL
+                || dimensionElement.DimensionType == DimensionTypeEnum.ISO_GEOTOL)
             {
                 // The type stays empty for "LOCATION" and for POSITION axes that are not listed.
                 type = "";

@@ -13,7 +13,7 @@ using Telerik.Windows.Documents.Spreadsheet.FormatProviders.TextBased.Txt;
 using Telerik.Windows.Documents.Spreadsheet.Model;
 using Telerik.Windows.Documents.Spreadsheet.Model.Shapes;
 using ExcelFormReport.Models.PcdmisDataStructure;
-using DimensionTypeEnum = ExcelFormReport.Models.PcdmisDataStructure.DimensionTypeEnum;
+using DimensionTypeEnum = BriveLix.PcdmisDataStructure.DimensionTypeEnum;
 
 namespace ExcelFormReport.Models
 {
@@ -946,7 +946,7 @@ namespace ExcelFormReport.Models
                             // Requirement value is the same as the ControlFrame string of the characteristic,
                             // the cell uses the Pcdmis font when the DimensionType of characteristic is 
                             // FEATURE_CONTROL_FRAME, ASME_SIZE_COMMAND, ISO_SIZE_COMMAND, 
-                            // ASME_TOLERANCE_COMMAND or ISO_TOLERANCE_COMMAND.
+                            // ASME_GEOTOL or ISO_GEOTOL.
                             //
                             if (UseControlFrameForRequirementOfFcfAndSizeType && 
                                 characteristic.Requirement == characteristic.ControlFrameString &&
@@ -954,8 +954,8 @@ namespace ExcelFormReport.Models
                                     characteristic.DimensionType == DimensionTypeEnum.FEATURE_CONTROL_FRAME ||
                                     characteristic.DimensionType == DimensionTypeEnum.ASME_SIZE_COMMAND ||
                                     characteristic.DimensionType == DimensionTypeEnum.ISO_SIZE_COMMAND ||
-                                    characteristic.DimensionType == DimensionTypeEnum.ASME_TOLERANCE_COMMAND ||
-                                    characteristic.DimensionType == DimensionTypeEnum.ISO_TOLERANCE_COMMAND))
+                                    characteristic.DimensionType == DimensionTypeEnum.ASME_GEOTOL ||
+                                    characteristic.DimensionType == DimensionTypeEnum.ISO_GEOTOL))
                             {
                                 // The font is switched only when the Requirement text is the
                                 // control-frame string. A plain Requirement text for these

@@ -1,4 +1,5 @@
 using System.Xml.Serialization;
+using BriveLix.PcdmisDataStructure;
 
 
 namespace ExcelFormReport.Models.PcdmisDataStructure

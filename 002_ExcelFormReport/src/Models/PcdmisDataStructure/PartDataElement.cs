@@ -1,5 +1,6 @@
 using System;
 using System.Xml.Serialization;
+using BriveLix.PcdmisDataStructure;
 
 namespace ExcelFormReport.Models.PcdmisDataStructure
 {

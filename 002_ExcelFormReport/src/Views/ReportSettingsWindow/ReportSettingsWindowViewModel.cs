@@ -54,7 +54,7 @@ namespace ExcelFormReport.Views.ReportSettingsWindow
                 {
                     // Each change of file type overwrites the user's control-frame choice: it
                     // becomes true for Xlsx and false for any other type.
-                    this.UseControlFrameForRequirementOfFcfAndSizeCommand = value == (int) OutputFileTypeEnum.Xlsx;
+                    this.UseControlFrameForRequirementOfFcfAndSizeCommand = value == (int) OutputFileTypeEnum.EXCEL;
                     // The sample name ends with the file type as an extension, so it must be
                     // refreshed.
                     RaisePropertyChanged(nameof(ExampleName));

@@ -1,1 +1,0 @@
-namespace Telerik.Windows.Documents.Spreadsheet.Model { }
