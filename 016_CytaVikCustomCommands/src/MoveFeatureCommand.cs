@@ -10,7 +10,7 @@ using CytaVik.Toolkit.Command.Optional;
 using CytaVik.Toolkit.Command.Dimensions;
 using CytaVik.Toolkit.Features;
 using CytaVik.Toolkit.MathTools;
-using CytaVik.Toolkit.MathTools.Transform;
+using static CytaVik.Toolkit.MathTools.Transform;
 using CytaVik.Toolkit.Editors;
 using CytaVik.Toolkit.Editors.Templates;
 using CytaVik.Toolkit.Execution;

@@ -1,12 +1,12 @@
 // Stand-in for the toolkit SDK's geometry: CytaVik.Toolkit.MathTools (Point3, ITransform),
-// CytaVik.Toolkit.MathTools.Transform (TransformOptions), CytaVik.Toolkit.Command.Alignments
+// (Transform and its TransformOptions: Added_Shared.cs), CytaVik.Toolkit.Command.Alignments
 // (IAlignment), CytaVik.Toolkit.Features (IFeature, IPoint), CytaVik.Toolkit.Command.Dimensions
 // (IDimension), CytaVik.Toolkit.Sensors (tips and probes). Only the members the parts call.
 using System.Collections.Generic;
 using CytaVik.Toolkit.Command;
 using CytaVik.Toolkit.Command.CommandData;
 using CytaVik.Toolkit.MathTools;
-using CytaVik.Toolkit.MathTools.Transform;
+using static CytaVik.Toolkit.MathTools.Transform;
 
 namespace CytaVik.Toolkit.MathTools
 {
@@ -60,14 +60,6 @@ namespace CytaVik.Toolkit.MathTools
     /// <summary>A coordinate transform held by a command.</summary>
     public partial interface ITransform
     {
-    }
-}
-
-namespace CytaVik.Toolkit.MathTools.Transform
-{
-    public enum TransformOptions
-    {
-        DEFAULT = 0,
     }
 }
 

@@ -15,7 +15,17 @@ namespace CytaVik.Toolkit.PartProgram
     public enum MEASUREMENT_UNITS
     {
         UNITS_MM = 0,
+        MM = UNITS_MM,
+        METRIC = UNITS_MM,
+        UNIT_MM = UNITS_MM,
+        MEASUREMENT_UNITS_MM = UNITS_MM,
+        MEASUREMENT_UNITS_MILLIMETER = UNITS_MM,
         UNITS_INCH = 1,
+        INCH = UNITS_INCH,
+        Inch = UNITS_INCH,
+        MINCH = UNITS_INCH,
+        UNIT_INCH = UNITS_INCH,
+        MEASUREMENT_UNITS_INCH = UNITS_INCH,
     }
 
     /// <summary>The host's part program as a command sees it.</summary>

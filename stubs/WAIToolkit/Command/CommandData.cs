@@ -74,13 +74,30 @@ namespace CytaVik.Toolkit.Command.CommandData
     public enum COORDS
     {
         NONE = 0,
+        COORDS_NONE = NONE,
+        AXIS_NONE = NONE,
+        NA = NONE,
         XYZ = 1,
+        COORDS_3D = XYZ,
+        COORDS_PART = 2,
+        COORDS_MODEL = 3,
+        Measured = 4,
+        WORK = 5,
     }
 
     public enum COORDTYPE
     {
         None = 0,
+        COORDTYPE_NONE = None,
+        TYPE_NONE = None,
+        NA = None,
         POINT = 1,
+        TYPE_POINT = POINT,
+        LOCATION = POINT,
+        TYPE_VECTOR = 2,
+        COORDTYPE_AXIS = 3,
+        CART = 4,
+        TemporaryCoordinates = 5,
     }
 
     /// <summary>

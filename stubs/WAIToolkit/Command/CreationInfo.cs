@@ -46,7 +46,18 @@ namespace CytaVik.Toolkit.Command.CreationInfo.PCDMIS
     {
         None = 0,
         e_DescendableType_None = None,
+        NONE = None,
+        Nothing = None,
         LEAF = 0x1,
+        SchemaAware = 0x2,
+        Inspection = 0x4,
+        Report = 0x8,
+        ManualParent = 0x10,
+        IsSelfDescendable = 0x20,
+        NO_VISIBLE_MENU = 0x40,
+        UserDefinedDimension = 0x80,
+        UserDefinedDimensionMaximum = 0x100,
+        UserDefinedDimensionQuality = 0x200,
     }
 
     /// <summary>Page(s) of the structure editor's colour tree. Two SDK spellings of the general page.</summary>
@@ -58,6 +69,16 @@ namespace CytaVik.Toolkit.Command.CreationInfo.PCDMIS
         DimensionPoints = 0x2,
         InMotion = 0x4,
         CMD_28 = 0x8,
+        Msc = 0x10,
+        Others = 0x20,
+        COLOR_TREE_USER_DEFINED_COMMANDS = 0x40,
+        PartProgramReportHeadline = 0x80,
+        Custom1 = 0x100,
+        ManualCommand = 0x200,
+        CallDlls = 0x400,
+        Features_Pre_Post = 0x800,
+        Results = 0x1000,
+        ToolkitBase = 0x2000,
     }
 
     /// <summary>Page(s) of the structure editor's rule tree. Three SDK spellings of the general page.</summary>
@@ -69,6 +90,19 @@ namespace CytaVik.Toolkit.Command.CreationInfo.PCDMIS
         GENERIC = Misc,
         DimensionPoints = 0x2,
         InMotion = 0x4,
+        Operation = 0x8,
+        RULE_TREE_ROOT_COMMANDS = 0x10,
+        Report = 0x20,
+        Reporting = Report,
+        Custom1 = 0x40,
+        Custom2 = 0x80,
+        Custom3 = 0x100,
+        Custom4 = 0x200,
+        Program = 0x400,
+        Manual = 0x800,
+        CallDlls = 0x1000,
+        MeasureFeature = 0x2000,
+        Revolutionary_Feature = 0x4000,
     }
 
     /// <summary>Where the host offers the command.</summary>
@@ -77,6 +111,14 @@ namespace CytaVik.Toolkit.Command.CreationInfo.PCDMIS
         Command = 0,
         MenuAndToolbar = 1,
         POPUP_MENU = 2,
+        GenericNew = 3,
+        NEW_COMMAND = 4,
+        UI = 5,
+        Measurement = 6,
+        Menu = 7,
+        Normal = 8,
+        SpecialCommand = 9,
+        ToolkitCommand = 10,
     }
 
     /// <summary>The creation info of a custom command of the measuring host.</summary>

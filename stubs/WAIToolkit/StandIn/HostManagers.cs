@@ -16,7 +16,7 @@ using CytaVik.Toolkit.PartProgram;
 namespace WAIToolkit.StandIn
 {
     /// <summary>The part program's commands in program order.</summary>
-    public class HostCommandManager : ToolkitManager, ICommandManager, IDisposable
+    public class HostCommandManager : ToolkitManager, ICommandManager, IToolkitManager, IDisposable
     {
         private readonly List<IToolkitCommand> m_Commands = new List<IToolkitCommand>();
 
