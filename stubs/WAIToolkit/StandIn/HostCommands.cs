@@ -11,7 +11,7 @@ using CytaVik.Toolkit.MathTools;
 
 namespace WAIToolkit.StandIn
 {
-    public class HostPoint : IPoint
+    public partial class HostPoint : IPoint
     {
         public HostPoint(Point3 i_Theo, Point3 i_Meas)
         {
