@@ -17,11 +17,6 @@ namespace CytaVik.Toolkit.MathTools
 {
     public partial class Point3
     {
-        /// <summary>A vector's components: the same numbers as X, Y and Z.</summary>
-        public double I { get { return X; } set { X = value; } }
-        public double J { get { return Y; } set { Y = value; } }
-        public double K { get { return Z; } set { Z = value; } }
-
         public double Dot(Point3 b) => X * b.X + Y * b.Y + Z * b.Z;
 
         public double DistanceTo(Point3 b) => (this - b).Norm();
