@@ -5,6 +5,8 @@
 using System;
 using System.Collections.Generic;
 using System.Linq;
+using CytaVik.Toolkit.Command;
+using CytaVik.Toolkit.Command.CommandData;
 using CytaVik.Toolkit.Features;
 using CytaVik.Toolkit.Managers;
 using CytaVik.Toolkit.MathTools;
@@ -95,15 +97,68 @@ namespace CytaVik.Toolkit
     {
         /// <summary>A new hit of the named kind ("CONTACT").</summary>
         IPoint CreateIPoint(string i_Type);
+
+        IToolkitMetaData CreateIMetaData(string i_Key, bool readOnly, bool userVisible);
     }
 
     public partial class ToolkitFactory
     {
         public IPoint CreateIPoint(string i_Type) => new HostContactPoint();
+
+        public IToolkitMetaData CreateIMetaData(string i_Key, bool readOnly, bool userVisible)
+            => new ToolkitMetaData(i_Key, readOnly, userVisible, false, COORDS.NONE, COORDTYPE.None, false, false, false);
+    }
+}
+
+namespace CytaVik.Toolkit.PartProgram
+{
+    public partial interface IPartProgramManager
+    {
+        /// <summary>The host's maths for this part program.</summary>
+        IMathToolsManager MathToolsManager { get; }
+    }
+}
+
+namespace CytaVik.Toolkit.Command
+{
+    /// <summary>A command that holds a roughness trace: its heights and the settings it was measured with.</summary>
+    public partial interface IRoughness : IToolkitCommand
+    {
+        SerializableList<double> MeasuredValues { get; }
+        double PointDistance { get; }
+        double LambdaC { get; }
+        double LambdaS { get; }
+        double Lt { get; }
+        double Ln { get; }
+        int NumberOfSections { get; }
+        int PreTravel { get; }
+        int PostTravel { get; }
+    }
+}
+
+namespace CytaVik.Toolkit.Features
+{
+    /// <summary>A DCC scan of the part program: its hits are its data points.</summary>
+    public partial interface IDCCScan : IFeature
+    {
+    }
+}
+
+namespace CytaVik.PCDMIS
+{
+    /// <summary>A command that can stand for a feature anywhere in the part program.</summary>
+    public partial interface IUseAsGlobalFeature
+    {
+    }
+
+    /// <summary>A command the reporting rules leave out.</summary>
+    public partial interface IEmptyRuleInReporting
+    {
     }
 }
 
 namespace CytaVik.Toolkit.ToolkitCmd { public static partial class NamespaceMarker { } }
+namespace CytaVik.Toolkit.Localization { public static partial class NamespaceMarker { } }
 
 namespace WAIToolkit.StandIn
 {
@@ -125,6 +180,13 @@ namespace WAIToolkit.StandIn
             get { return MeasCentroid; }
             set { MeasCentroid = value; }
         }
+    }
+
+    public partial class HostPartProgramManager
+    {
+        private HostMathToolsManager m_MathTools;
+
+        public IMathToolsManager MathToolsManager => m_MathTools ?? (m_MathTools = new HostMathToolsManager(this));
     }
 
     /// <summary>The host's maths for one part program.</summary>

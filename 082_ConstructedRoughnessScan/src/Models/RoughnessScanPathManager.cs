@@ -125,6 +125,24 @@ namespace ConstructedRoughnessScan.Models
             return scanNames;
         }
 
+        /// <summary>
+        /// Heights of the trace for evaluation: the back-and-forth points at the ends are dropped,
+        /// the middle Lt is kept, and the host's math tools give the heights above the best-fit
+        /// line, one every pointDistance along it.
+        /// </summary>
+        public List<double> calculateMeasuredValues(List<VectorPoint> points, double lt, double pointDistance)
+        {
+            if (points == null || points.Count < 2)
+                return new List<double>();
+
+            var validPoints = RoughnessMath.removeBackAndForthPointsOnTheEnds(points, OwnerCommand.isPartProgramInUnitInch());
+            var range = RoughnessMath.getStartEndPointIndexInLt(lt, validPoints.Item1);
+            int count = range.Item2 - range.Item1 + 1;
+
+            return RoughnessMath.generateZValuesForEvaluation(OwnerCommand.CommandManager.PartProgramManager.MathToolsManager,
+                validPoints.Item1.GetRange(range.Item1, count), validPoints.Item2.GetRange(range.Item1, count), null, lt, pointDistance, true);
+        }
+
 
         /// <summary>
         /// Returns null when a scan ID matches no earlier scan. An unknown source type yields an

@@ -9,7 +9,7 @@ namespace ConstructedRoughnessScan.Models
     /// Setting LambdaC, PreTravel, PostTravel or NumberOfSections recomputes Ln and Lt.
     /// </summary>
     [XmlRoot(ElementName = "RoughnessData")]
-    public class RoughnessSetting : MvvmBase.Base.NotifyPropertyViewModel
+    public class RoughnessSetting : Cannoli.v4_0.Base.NotifyPropertyViewModel
     {
         public RoughnessParameterSystemEnum RoughnessSystem
         {

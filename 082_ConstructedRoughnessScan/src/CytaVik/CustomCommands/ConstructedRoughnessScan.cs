@@ -477,7 +477,7 @@ namespace CytaVik.CustomCommands {
                 Tuple<bool, double> vsl = RoughnessMath.verifyScanLength(points[0].getPoint(), points[points.Count - 1].getPoint(), lt);
                 if (!vsl.Item1) {
                     String unit = isPartProgramInUnitInch() ? global::ConstructedRoughnessScan.Properties.Resources.UnitInch : global::ConstructedRoughnessScan.Properties.Resources.UnitMm;
-                    message = $"{vsl.Item2.ToString("0.00")}{unit} {global::ConstructedRoughnessScan.Properties.Resources.ShortLineWarning} ({lt}{unit}).";
+                    message = $"{vsl.Item2.ToString("0.00")}{unit} {(global::ConstructedRoughnessScan.Properties.Resources.ShortLineWarning)} ({lt}{unit}).";
                 }
             }
 
