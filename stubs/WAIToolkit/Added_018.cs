@@ -168,6 +168,14 @@ namespace WAIToolkit.StandIn
         public Point3 MeasVector { get; set; } = new Point3(0, 0, 1);
     }
 
+    /// <summary>A DCC scan of the part program: a feature whose hits are the scanned points.</summary>
+    public class HostScan : HostFeature, IDCCScan
+    {
+        public HostScan(ICommandManager i_Manager, string i_ID) : base(i_Manager, i_ID, new Point3(), null)
+        {
+        }
+    }
+
     public class HostContactPoint : IContactPoint
     {
         public Point3 TheoCentroid { get; set; } = new Point3();
