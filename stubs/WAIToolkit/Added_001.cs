@@ -110,7 +110,7 @@ namespace CytaVik.PCDMIS
     }
 }
 
-namespace CytaVik.Toolkit.Settings.UI.Optional
+namespace CytaVik.PCDMIS
 {
     /// <summary>A command that the clearance cube settings form offers (SupportedProbeTypes).</summary>
     public partial interface IClearanceCubeSupport
@@ -118,6 +118,7 @@ namespace CytaVik.Toolkit.Settings.UI.Optional
     }
 }
 
+namespace CytaVik.Toolkit.Settings.UI.Optional { public static partial class NamespaceMarker { } }
 namespace CytaVik.Toolkit.Draw { public static partial class NamespaceMarker { } }
 namespace CytaVik.Toolkit.Settings.UI.TransformManagement { public static partial class NamespaceMarker { } }
 namespace CytaVik.Toolkit.Xml.Validation { public static partial class NamespaceMarker { } }

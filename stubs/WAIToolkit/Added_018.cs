@@ -146,17 +146,205 @@ namespace CytaVik.Toolkit.Features
 
 namespace CytaVik.PCDMIS
 {
-    /// <summary>A command that can stand for a feature anywhere in the part program.</summary>
-    public partial interface IUseAsGlobalFeature
-    {
-    }
-
     /// <summary>A command the reporting rules leave out.</summary>
     public partial interface IEmptyRuleInReporting
     {
     }
 }
 
+namespace CytaVik.Toolkit.Command.Optional
+{
+    using CytaVik.Toolkit.Cad;
+
+    /// <summary>How the host frames a command's dialog.</summary>
+    public enum FormStyleEnum
+    {
+        Dialog,
+        Document,
+    }
+
+    /// <summary>What a single click on the CAD model selects while the dialog is open.</summary>
+    public enum SingleClickSelectionType
+    {
+        NoneSelectionType,
+        SmallHoleCenter,
+    }
+
+    public enum SnapToGridType
+    {
+        NoSnap,
+        Snap,
+    }
+
+    public delegate void ManualHitDelegate(Point3 i_Point, Point3 i_Vector);
+    public delegate SingleClickSelectionType SingleClickSelectionDelegate(Point3 i_Point, Point3 i_Vector, ICADObject i_CadObject);
+    public delegate void CADSelectedListDelegate(Point3 i_Point, Point3 i_Vector, List<ICADObject> i_CadObjects);
+
+    /// <summary>A command that can stand for a feature anywhere in the part program.</summary>
+    public partial interface IUseAsGlobalFeature
+    {
+    }
+
+    /// <summary>A command the host asks whether the loaded probe suits it.</summary>
+    public partial interface ICheckProbe
+    {
+    }
+
+    public partial class WPFToolkitForm
+    {
+        public FormStyleEnum FormStyle { get; set; }
+
+        public SnapToGridType SnapToGrid { get; set; }
+
+        /// <summary>The machine took a manual hit (machine coordinates).</summary>
+        public event ManualHitDelegate ManualHit;
+
+        /// <summary>A single click on the CAD model; the answer says what to snap to.</summary>
+        public event SingleClickSelectionDelegate SingleClickSelection;
+
+        /// <summary>Several CAD elements were selected; the middle one is the active one.</summary>
+        public event CADSelectedListDelegate CADSelectedList;
+    }
+}
+
+namespace CytaVik.Toolkit.Strategies
+{
+    using CytaVik.Toolkit.Sensors;
+
+    /// <summary>How a measurement is taken: a strategy's values by name and its common scan settings.</summary>
+    public partial interface IScanningStrategy : IDataDictionary
+    {
+        double PointDensity { get; set; }
+        double ScanSpeed { get; set; }
+        double PrehitDistance { get; set; }
+        double RetractDistance { get; set; }
+    }
+
+    /// <summary>The roughness sensor's trace strategy.</summary>
+    public partial interface IRoughnessScanningStrategy : IScanningStrategy
+    {
+        double StartPointOffset { get; set; }
+    }
+
+    /// <summary>The strategies of the part program's commands.</summary>
+    public partial interface IStrategyManager
+    {
+        /// <summary>The strategy of that name for the command and sensor.</summary>
+        IScanningStrategy GetStrategy(IToolkitCommand i_Command, ISensor i_Sensor, string i_Name);
+
+        /// <summary>Makes the strategy the command's selected one.</summary>
+        void SynchStrategy(IToolkitCommand i_Command, IScanningStrategy i_Strategy);
+
+        IScanningStrategy GetSelectedStrategy(IToolkitCommand i_Command);
+    }
+}
+
+namespace CytaVik.BaseToolkitStrategies
+{
+    using CytaVik.Toolkit.Strategies;
+
+    /// <summary>The names of the host's strategies.</summary>
+    public static partial class BaseToolkitStrategiesStrings
+    {
+        public const string ROUGHNESS_SCAN_STRATEGY = "RoughnessScanStrategy";
+        public const string LINEAR_OPEN_SCAN_STRATEGY = "LinearOpenScanStrategy";
+        public const string DEFINED_SCAN_STRATEGY = "DefinedScanStrategy";
+    }
+
+    public enum FilterTypeEnum
+    {
+        NO_FILTER = 0,
+    }
+
+    public enum BOUNDARYTYPE
+    {
+        BOUNDARYTYPE_NONE = 0,
+    }
+
+    /// <summary>A strategy: its values by name, the common scan settings among them.</summary>
+    public partial class ScanningStrategy : DataDictionary, IScanningStrategy
+    {
+        public ScanningStrategy(string i_Name)
+        {
+            Name = i_Name;
+        }
+
+        public string Name { get; }
+
+        public double PointDensity { get { return Value("PointDensity"); } set { Set("PointDensity", value); } }
+        public double ScanSpeed { get { return Value("ScanSpeed"); } set { Set("ScanSpeed", value); } }
+        public double PrehitDistance { get { return Value("PrehitDistance"); } set { Set("PrehitDistance", value); } }
+        public double RetractDistance { get { return Value("RetractDistance"); } set { Set("RetractDistance", value); } }
+
+        protected double Value(string i_Key) => Get(i_Key) is double d ? d : 0.0;
+    }
+
+    public partial class RoughnessScanStrategy : ScanningStrategy, IRoughnessScanningStrategy
+    {
+        public RoughnessScanStrategy() : base(BaseToolkitStrategiesStrings.ROUGHNESS_SCAN_STRATEGY)
+        {
+        }
+
+        public double StartPointOffset { get { return Value("StartPointOffset"); } set { Set("StartPointOffset", value); } }
+    }
+
+    /// <summary>A linear open scan: a line from the start along a direction.</summary>
+    public partial class LinearOpenScan : ScanningStrategy
+    {
+        public LinearOpenScan() : base(BaseToolkitStrategiesStrings.LINEAR_OPEN_SCAN_STRATEGY)
+        {
+        }
+
+        public bool OverrideScanSpeed { get; set; }
+        public List<IPoint> ControlPoints { get; set; }
+        public Point3 DirectionVector { get; set; }
+        public Point3 InitialVector { get; set; }
+        public Point3 EndVector { get; set; }
+        public BOUNDARYTYPE BoundaryType { get; set; }
+        public int Crossings { get; set; }
+    }
+
+    /// <summary>A scan along given path points.</summary>
+    public partial class DefinedScan : ScanningStrategy
+    {
+        public DefinedScan() : base(BaseToolkitStrategiesStrings.DEFINED_SCAN_STRATEGY)
+        {
+        }
+
+        public bool OverrideScanParameters { get; set; }
+        public bool ProbeCompensation { get; set; }
+        public double MoveSpeed { get; set; }
+        public List<IPoint> DefinedPathPoints { get; set; }
+    }
+}
+
+namespace CytaVik.Toolkit.Sensors
+{
+    /// <summary>The needle roughness sensor (BMT).</summary>
+    public partial interface IRoughnessSensor : ISensor
+    {
+    }
+
+    /// <summary>The chromatic white-light sensor (CWS).</summary>
+    public partial interface ICWSSensor : ISensor
+    {
+    }
+
+    /// <summary>A laser spot sensor.</summary>
+    public partial interface ILaserSpotSensor : ISensor
+    {
+    }
+}
+
+namespace CytaVik.PCDMIS
+{
+    /// <summary>A command whose laser spot parameters the host offers.</summary>
+    public partial interface ILaserSpotParameterSupport
+    {
+    }
+}
+
+namespace CytaVik.Toolkit.Common { public static partial class NamespaceMarker { } }
 namespace CytaVik.Toolkit.ToolkitCmd { public static partial class NamespaceMarker { } }
 namespace CytaVik.Toolkit.Localization { public static partial class NamespaceMarker { } }
 
@@ -283,5 +471,487 @@ namespace WAIToolkit.StandIn
             MeasLineVector = vector;
             return 0;
         }
+    }
+}
+
+// ---- 003: the roughness sensor, its tips and holds, rotary table, clearance planes, scan lines, and their host side.
+
+namespace CytaVik.Toolkit.MathTools
+{
+    public partial class Transform
+    {
+        /// <summary>The system at i_Origin whose Z axis is i_ZVector (see the three-argument form).</summary>
+        public Transform(Point3 i_ZVector, Point3 i_Origin) : this(i_ZVector, i_Origin, WorkPlanes.XY)
+        {
+        }
+
+        public Point3 TransformPointForward(Point3 i_Point) => TransformPointForward(TransformOptions.DEFAULT, i_Point);
+    }
+}
+
+namespace CytaVik.Toolkit.Command.Alignments
+{
+    /// <summary>The alignment's transforms in the SDK form that hands the result back as an out value.</summary>
+    public static partial class AlignmentOutExtensions
+    {
+        public static void TransformMachineToPart(this IAlignment i_Alignment, Transform.TransformOptions i_Options, Point3 i_Machine, out Point3 o_Part)
+        {
+            o_Part = new Point3();
+            i_Alignment.TransformMachineToPart(i_Options, i_Machine, ref o_Part);
+        }
+
+        public static void TransformPartToMachine(this IAlignment i_Alignment, Transform.TransformOptions i_Options, Point3 i_Part, out Point3 o_Machine)
+        {
+            o_Machine = new Point3();
+            i_Alignment.TransformPartToMachine(i_Options, i_Part, ref o_Machine);
+        }
+
+        public static void TransformCADToPart(this IAlignment i_Alignment, Transform.TransformOptions i_Options, Point3 i_Cad, out Point3 o_Part)
+        {
+            o_Part = new Point3();
+            i_Alignment.TransformCADToPart(i_Options, i_Cad, ref o_Part);
+        }
+
+        public static void TransformPartToCAD(this IAlignment i_Alignment, Transform.TransformOptions i_Options, Point3 i_Part, out Point3 o_Cad)
+        {
+            o_Cad = new Point3();
+            i_Alignment.TransformPartToCAD(i_Options, i_Part, ref o_Cad);
+        }
+    }
+}
+
+namespace CytaVik.Toolkit.Command
+{
+    public partial interface IToolkitCommand
+    {
+        void Set(string i_Key, object i_Value);
+        IToolkitCommand ParentCommand { get; set; }
+        IToolkitMetaData GetMetaData(string i_Key);
+    }
+
+    public abstract partial class Command
+    {
+        /// <summary>The command that owns this one as its child data, or null.</summary>
+        public IToolkitCommand ParentCommand { get; set; }
+    }
+
+    /// <summary>What the host is to create: a command type by its name.</summary>
+    public partial interface IObjectDescription
+    {
+        string TypeName { get; }
+    }
+
+    public partial interface ICommandManager
+    {
+        /// <summary>A new command of the described type (not yet in the part program), or null.</summary>
+        IToolkitCommand CreateCommand(IObjectDescription i_Description);
+    }
+}
+
+namespace CytaVik.Toolkit.Command.CommandData
+{
+    public partial interface IToolkitMetaData
+    {
+        /// <summary>Whether a copy of the command takes this value along.</summary>
+        bool CopyToNew { get; set; }
+    }
+
+    public partial class ToolkitMetaData
+    {
+        public bool CopyToNew { get; set; }
+    }
+
+    public partial class DataDictionary
+    {
+        public IToolkitMetaData GetMetaData(string i_Key) => i_Key != null && m_MetaData.TryGetValue(i_Key, out IToolkitMetaData data) ? data : null;
+    }
+}
+
+namespace CytaVik.Toolkit
+{
+    public partial interface IToolkitFactory
+    {
+        IPoint CreateIPoint(string i_Type, Point3 i_Theo, Point3 i_TheoVector);
+        IToolkitMetaData CreateIMetaData(string i_Key, bool readOnly, bool userVisible, bool distinctCopy);
+        IObjectDescription CreateIOD(string i_TypeName);
+    }
+
+    public partial class ToolkitFactory
+    {
+        public IPoint CreateIPoint(string i_Type, Point3 i_Theo, Point3 i_TheoVector)
+            => new HostContactPoint { TheoCentroid = i_Theo, MeasCentroid = new Point3(i_Theo), TheoVector = i_TheoVector, MeasVector = new Point3(i_TheoVector) };
+
+        public IToolkitMetaData CreateIMetaData(string i_Key, bool readOnly, bool userVisible, bool distinctCopy)
+            => new ToolkitMetaData(i_Key, readOnly, userVisible, distinctCopy, COORDS.NONE, COORDTYPE.None, false, false, false);
+
+        public IObjectDescription CreateIOD(string i_TypeName) => new HostObjectDescription(i_TypeName);
+    }
+}
+
+namespace CytaVik.Toolkit.Sensors
+{
+    public partial interface ISensorTip
+    {
+        double AngleA { get; }
+        double AngleB { get; }
+        int TipNumber { get; }
+    }
+
+    /// <summary>A tip of the roughness sensor: its direction and the direction it scans in (machine coordinates).</summary>
+    public partial interface IRoughnessTip : ISensorTip
+    {
+        Point3 ScanVector { get; }
+    }
+
+    public partial interface IRoughnessSensor
+    {
+        /// <summary>Where the needle is from the support pin, along and across the scan.</summary>
+        double PinToNeedleOffsetX { get; }
+        double PinToNeedleOffsetY { get; }
+
+        /// <summary>How far the needle can trace in one stroke.</summary>
+        double StrokeLength { get; }
+
+        /// <summary>
+        /// Wrist angles A, B, the rotary table angle and the table angle to turn to, that bring the tip's direction
+        /// and scan direction onto the given vectors within the tolerances (degrees); null when none fits. An angle
+        /// that is held keeps its present value.
+        /// </summary>
+        IList<double> GetTipAngles(int i_TipNumber, Point3 i_NormalVector, Point3 i_ScanVector, double i_ScanVectorTolerance,
+            double i_NormalVectorTolerance, bool i_UseRotaryTable, bool i_HoldA, bool i_HoldB, bool i_HoldRotaryTable);
+
+        /// <summary>The tip direction and scan direction the wrist can reach nearest to the given ones; null when none fits.</summary>
+        IList<Point3> GetRoundedTipVectors(int i_Count, Point3 i_NormalVector, Point3 i_ScanVector, double i_ScanVectorTolerance,
+            double i_NormalVectorTolerance, bool i_UseRotaryTable, bool i_HoldA, bool i_HoldB, bool i_HoldRotaryTable);
+    }
+
+    public partial interface ILaserSpotSensor
+    {
+        IEnumerable<int> FrequencyOptions { get; }
+    }
+}
+
+namespace CytaVik.Toolkit.Execution
+{
+    using CytaVik.Toolkit.Command.Optional;
+
+    public partial interface IExecutionManager
+    {
+        /// <summary>Executes a command now (a measured line: its scan).</summary>
+        void Execute(IExecute i_Command);
+
+        /// <summary>Points per millimetre of the scans.</summary>
+        double PointDensity { get; set; }
+    }
+
+    /// <summary>Turns the machine's rotary table: angles and their modes.</summary>
+    public partial interface IMoveMachineRotaryTable
+    {
+        void MoveMachineRotaryTable(List<double> i_Values, List<int> i_Modes, bool i_Relative);
+    }
+
+    /// <summary>Holds the roughness sensor's pin on the surface while it traces.</summary>
+    public partial interface IProbeHold
+    {
+        void ProbeHoldBegin(IPoint i_Target, double i_Speed, double i_Deflection, Action<IPoint> i_OnHit, IToolkitCommand i_Owner, bool i_SelfCentering);
+        void ProbeHoldEnd(IPoint i_Target, bool i_SelfCentering);
+    }
+}
+
+namespace CytaVik.Toolkit.PartProgram
+{
+    using CytaVik.Toolkit.Sensors;
+    using CytaVik.Toolkit.Strategies;
+
+    public partial interface IPartProgramManager
+    {
+        IStrategyManager StrategyManager { get; }
+
+        /// <summary>The tip in force at the command, or null.</summary>
+        ISensorTip GetTip(IToolkitCommand i_Command);
+
+        void InsertMoveClearancePlaneBefore(IToolkitCommand i_Before);
+
+        /// <summary>Inserts a tip command with these wrist angles and vectors before the command.</summary>
+        void InsertRoughnessTipBefore(double i_AngleA, double i_AngleB, Point3 i_NormalVector, Point3 i_ScanVector, IToolkitCommand i_Before);
+
+        void UpdateRoughnessTipCommand(IToolkitCommand i_TipCommand, double i_AngleA, double i_AngleB, Point3 i_NormalVector, Point3 i_ScanVector);
+    }
+
+    public partial class CurrentSettings
+    {
+        /// <summary>The machine's rotary table flags (64: a table is there).</summary>
+        public int HasRotaryTable => Get("HasRotaryTable") is int ? (int)Get("HasRotaryTable") : 0;
+
+        public double PrehitDistance => Get("PrehitDistance") is double ? (double)Get("PrehitDistance") : 2.0;
+
+        public double RetractDistance => Get("RetractDistance") is double ? (double)Get("RetractDistance") : 2.0;
+    }
+}
+
+namespace CytaVik.PCDMIS
+{
+    public static partial class PCDMISProbeTypes
+    {
+        public const int PT_ROUGHNESS = 0x80;
+        public const int PT_NONCONTACT_LASER_SPOT = 0x100;
+    }
+
+    /// <summary>A clearance-plane command.</summary>
+    public partial interface IClearancePlane
+    {
+        bool ClearancePlaneOn { get; }
+    }
+
+    /// <summary>A command that makes a tip the active one.</summary>
+    public partial interface ISetActiveTipCommand
+    {
+    }
+
+    public enum RotationTypeEnum
+    {
+        ROT_ABSOLUTE = 0,
+        ROT_RELATIVE = 1,
+    }
+
+    /// <summary>A rotary-table move command.</summary>
+    public partial interface IMoveRotaryTable : IToolkitCommand
+    {
+        string ReferenceFeatureId { get; set; }
+        RotationTypeEnum RotationTypeW { get; set; }
+        double OffsetAngleW { get; set; }
+    }
+}
+
+namespace CytaVik.Toolkit.Cad
+{
+    public enum CADFormType
+    {
+        None,
+        Plane,
+        Circle,
+        Cylinder,
+        Cone,
+    }
+
+    public partial interface ICADObject
+    {
+        CADFormType FormType { get; }
+    }
+
+    /// <summary>A circle of the CAD model.</summary>
+    public partial class CADCircle : ICADObject
+    {
+        public CADFormType FormType => CADFormType.Circle;
+        public Point3 Center { get; set; }
+        public Point3 Normal { get; set; }
+        public double Radius { get; set; }
+    }
+}
+
+namespace WAIToolkit.StandIn
+{
+    using CytaVik.BaseToolkitStrategies;
+    using CytaVik.PCDMIS;
+    using CytaVik.Toolkit.Command.Optional;
+    using CytaVik.Toolkit.Execution;
+    using CytaVik.Toolkit.Sensors;
+    using CytaVik.Toolkit.Strategies;
+
+    public class HostObjectDescription : IObjectDescription
+    {
+        public HostObjectDescription(string i_TypeName)
+        {
+            TypeName = i_TypeName;
+        }
+
+        public string TypeName { get; }
+    }
+
+    public partial class HostCommandManager
+    {
+        /// <summary>"ExecutingLine": a measured line that the machine scans; other types are not made here.</summary>
+        public IToolkitCommand CreateCommand(IObjectDescription i_Description)
+            => i_Description?.TypeName == "ExecutingLine" ? new HostMeasuredLine(this) : null;
+    }
+
+    /// <summary>A measured line: executing it has the machine scan it with the selected strategy's density.</summary>
+    public class HostMeasuredLine : HostFeature, IMeasuredLine, IExecute
+    {
+        public HostMeasuredLine(ICommandManager i_Manager) : base(i_Manager, string.Empty, new Point3(), null)
+        {
+        }
+
+        public Point3 TheoStartPoint { get; set; } = new Point3();
+        public Point3 TheoLineVector { get; set; } = new Point3(1, 0, 0);
+        public Point3 SurfaceVector { get; set; } = new Point3(0, 0, 1);
+        public double TheoLength { get; set; }
+
+        public void DoBeforeExecute()
+        {
+        }
+
+        public void DoExecute(IExecutionManager i_ExecutionManager) => ((HostExecutionManager)i_ExecutionManager).Scan(this);
+
+        public void DoAfterExecute()
+        {
+        }
+    }
+
+    /// <summary>The roughness sensor on the stand-in machine: its tips, and wrist angles from plain vector geometry.</summary>
+    public class HostRoughnessSensor : IRoughnessSensor
+    {
+        public List<ISensorTip> TipList { get; } = new List<ISensorTip>();
+        public ISensorTip ActiveTip { get; set; }
+        public IEnumerable<ISensorTip> Tips => TipList;
+        public double PinToNeedleOffsetX { get; set; }
+        public double PinToNeedleOffsetY { get; set; }
+        public double StrokeLength { get; set; } = 5.6;
+
+        /// <summary>The tip's direction at A = B = 0 is -Z; A turns about X, B about Z, the table about Z.</summary>
+        public IList<double> GetTipAngles(int i_TipNumber, Point3 i_NormalVector, Point3 i_ScanVector, double i_ScanVectorTolerance,
+            double i_NormalVectorTolerance, bool i_UseRotaryTable, bool i_HoldA, bool i_HoldB, bool i_HoldRotaryTable)
+        {
+            Point3 normal = new Point3(i_NormalVector);
+            if (normal.Normalize() == 0) return null;
+            double a = i_HoldA ? (ActiveTip?.AngleA ?? 0) : Math.Acos(Math.Max(-1, Math.Min(1, normal.Z))) * 180 / Math.PI;
+            double b = i_HoldB ? (ActiveTip?.AngleB ?? 0) : Math.Atan2(normal.X, -normal.Y) * 180 / Math.PI;
+            // The table turns the scan direction onto the tip's scan direction (the machine's X turned by B).
+            double table = 0;
+            if (!i_HoldRotaryTable && i_UseRotaryTable && i_ScanVector != null)
+            {
+                table = b - Math.Atan2(i_ScanVector.Y, i_ScanVector.X) * 180 / Math.PI;
+            }
+            return new List<double> { a, b, 0, table };
+        }
+
+        public IList<Point3> GetRoundedTipVectors(int i_Count, Point3 i_NormalVector, Point3 i_ScanVector, double i_ScanVectorTolerance,
+            double i_NormalVectorTolerance, bool i_UseRotaryTable, bool i_HoldA, bool i_HoldB, bool i_HoldRotaryTable)
+        {
+            Point3 normal = new Point3(i_NormalVector);
+            Point3 scan = new Point3(i_ScanVector);
+            if (normal.Normalize() == 0 || scan.Normalize() == 0) return null;
+            return new List<Point3> { normal, scan };
+        }
+    }
+
+    public class HostRoughnessTip : IRoughnessTip
+    {
+        public string ID { get; set; } = "T1A0B0";
+        public Point3 TipOrientation { get; set; } = new Point3(0, 0, -1);
+        public Point3 ScanVector { get; set; } = new Point3(1, 0, 0);
+        public double AngleA { get; set; }
+        public double AngleB { get; set; }
+        public int TipNumber { get; set; } = 1;
+    }
+
+    /// <summary>Each command's selected strategy; a strategy asked for by name is a new one of that kind.</summary>
+    public class HostStrategyManager : IStrategyManager
+    {
+        private readonly Dictionary<IToolkitCommand, IScanningStrategy> m_Selected = new Dictionary<IToolkitCommand, IScanningStrategy>();
+
+        public IScanningStrategy GetStrategy(IToolkitCommand i_Command, ISensor i_Sensor, string i_Name)
+        {
+            switch (i_Name)
+            {
+                case BaseToolkitStrategiesStrings.ROUGHNESS_SCAN_STRATEGY: return i_Sensor is IRoughnessSensor ? new RoughnessScanStrategy() : null;
+                case BaseToolkitStrategiesStrings.LINEAR_OPEN_SCAN_STRATEGY: return new LinearOpenScan();
+                case BaseToolkitStrategiesStrings.DEFINED_SCAN_STRATEGY: return new DefinedScan();
+                default: return null;
+            }
+        }
+
+        public void SynchStrategy(IToolkitCommand i_Command, IScanningStrategy i_Strategy) => m_Selected[i_Command] = i_Strategy;
+
+        public IScanningStrategy GetSelectedStrategy(IToolkitCommand i_Command) => m_Selected.TryGetValue(i_Command, out IScanningStrategy s) ? s : null;
+    }
+
+    public partial class HostPartProgramManager
+    {
+        public HostStrategyManager Strategies { get; } = new HostStrategyManager();
+
+        /// <summary>The tip in force; by default the sensor's active tip.</summary>
+        public ISensorTip Tip { get; set; }
+
+        /// <summary>Clearance-plane moves and tip commands inserted before commands, in order ("CLEARANCE", "TIP A B").</summary>
+        public List<string> Inserted { get; } = new List<string>();
+
+        public IStrategyManager StrategyManager => Strategies;
+
+        public ISensorTip GetTip(IToolkitCommand i_Command) => Tip ?? Sensor?.ActiveTip;
+
+        public void InsertMoveClearancePlaneBefore(IToolkitCommand i_Before) => Inserted.Add("CLEARANCE before " + i_Before?.ID);
+
+        public void InsertRoughnessTipBefore(double i_AngleA, double i_AngleB, Point3 i_NormalVector, Point3 i_ScanVector, IToolkitCommand i_Before)
+            => Inserted.Add(string.Format(System.Globalization.CultureInfo.InvariantCulture, "TIP A{0:0.##} B{1:0.##} before {2}", i_AngleA, i_AngleB, i_Before?.ID));
+
+        public void UpdateRoughnessTipCommand(IToolkitCommand i_TipCommand, double i_AngleA, double i_AngleB, Point3 i_NormalVector, Point3 i_ScanVector)
+            => Inserted.Add(string.Format(System.Globalization.CultureInfo.InvariantCulture, "TIP A{0:0.##} B{1:0.##} update {2}", i_AngleA, i_AngleB, i_TipCommand?.ID));
+    }
+
+    public partial class HostExecutionManager : IMoveMachineRotaryTable, IProbeHold
+    {
+        private readonly List<string> m_Actions = new List<string>();
+
+        /// <summary>The surface height above a point's plane, as the stand-in machine's scans measure it (flat: 0).</summary>
+        public Func<Point3, double> SurfaceHeight { get; set; } = p => 0.0;
+
+        /// <summary>Rotary-table turns and probe holds, in order ("TABLE angle", "HOLD BEGIN", "HOLD END").</summary>
+        public IList<string> Actions { get { lock (m_Lock) { return m_Actions.ToList(); } } }
+
+        public double PointDensity { get; set; } = 100.0;
+
+        public void Execute(IExecute i_Command)
+        {
+            WaitForAllObjectsToExecute();
+            i_Command.DoBeforeExecute();
+            i_Command.DoExecute(this);
+            i_Command.DoAfterExecute();
+        }
+
+        public void MoveMachineRotaryTable(List<double> i_Values, List<int> i_Modes, bool i_Relative)
+        {
+            lock (m_Lock) { m_Actions.Add(string.Format(System.Globalization.CultureInfo.InvariantCulture, "TABLE {0:0.###}", i_Values[0])); }
+        }
+
+        public void ProbeHoldBegin(IPoint i_Target, double i_Speed, double i_Deflection, Action<IPoint> i_OnHit, IToolkitCommand i_Owner, bool i_SelfCentering)
+        {
+            lock (m_Lock) { m_Actions.Add("HOLD BEGIN"); }
+            i_OnHit?.Invoke(i_Target);
+        }
+
+        public void ProbeHoldEnd(IPoint i_Target, bool i_SelfCentering)
+        {
+            lock (m_Lock) { m_Actions.Add("HOLD END"); }
+        }
+
+        /// <summary>Scans the line: points from its start along its direction over its length at the selected strategy's density.</summary>
+        internal void Scan(HostMeasuredLine i_Line)
+        {
+            double density = (PartProgramManager.StrategyManager.GetSelectedStrategy(i_Line) as IScanningStrategy)?.PointDensity ?? PointDensity;
+            Point3 direction = new Point3(i_Line.TheoLineVector);
+            direction.Normalize();
+            Point3 normal = new Point3(i_Line.SurfaceVector);
+            normal.Normalize();
+            int count = (int)Math.Round(i_Line.TheoLength * density) + 1;
+            i_Line.DataPoints.Clear();
+            for (int i = 0; i < count; i++)
+            {
+                Point3 onLine = i_Line.TheoStartPoint + (i / density) * direction;
+                Point3 measured = onLine + SurfaceHeight(onLine) * normal;
+                i_Line.DataPoints.Add(new HostPoint(onLine, measured) { TheoVector = new Point3(normal), MeasVector = new Point3(normal) });
+            }
+            lock (m_Lock) { m_Actions.Add("SCAN " + count); }
+        }
+    }
+}
+
+namespace WAIToolkit.StandIn
+{
+    public partial class HostTopographySensor
+    {
+        public double AngleA => 0.0;
+        public double AngleB => 0.0;
+        public int TipNumber => 1;
     }
 }

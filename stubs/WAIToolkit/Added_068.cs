@@ -266,7 +266,7 @@ namespace CytaVik.Toolkit.Utilities { public static partial class NamespaceMarke
 namespace WAIToolkit.StandIn
 {
     /// <summary>A topography sensor: 0.01 part units a pixel, a 6.4 x 4.8 field of view, settings the host sets.</summary>
-    public class HostTopographySensor : ITopographySensor, ISensorTip
+    public partial class HostTopographySensor : ITopographySensor, ISensorTip
     {
         public bool Active { get; set; } = true;
         public string ID => "TOPO1";

@@ -1,6 +1,6 @@
 namespace RoughnessScan.Models
 {
-    using MvvmBase.Base;
+    using Cannoli.v4_0.Base; using Cannoli.Interfaces.ViewModels;
     using System.Runtime.CompilerServices;
     using System.Xml.Serialization;
 

@@ -1,6 +1,6 @@
 namespace RoughnessScan.Models
 {
-    using MvvmBase.Base;
+    using Cannoli.v4_0.Base; using Cannoli.Interfaces.ViewModels;
     using RoughnessScan.Properties;
     using System;
     using System.Runtime.CompilerServices;

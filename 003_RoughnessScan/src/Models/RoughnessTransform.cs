@@ -1,7 +1,7 @@
 using CytaVik.Toolkit.Command.Alignments;
 using CytaVik.Toolkit.Common;
 using CytaVik.Toolkit.MathTools;
-using CytaVik.Toolkit.MathTools.Transform;
+using static CytaVik.Toolkit.MathTools.Transform;
 
 namespace RoughnessScan.Models
 {

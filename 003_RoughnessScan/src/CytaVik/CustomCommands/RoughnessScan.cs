@@ -1296,9 +1296,8 @@ namespace CytaVik.CustomCommands
                     lineDir, line.DataPoints, isPartProgramInUnitInch());
 
                 var startEndIndex = RoughnessMath.getStartEndPointIndexInLt(Lt, scanPoints);
-                // GetRange takes a start index and a count. The second item of the helper's result
-                // is therefore used as a count, not as an end index.
-                var scanPointsInRange = scanPoints.GetRange(startEndIndex.Item1, startEndIndex.Item2);
+                // The helper gives the first and the last index; GetRange takes a start and a count.
+                var scanPointsInRange = scanPoints.GetRange(startEndIndex.Item1, startEndIndex.Item2 - startEndIndex.Item1 + 1);
                 if (!verifyScanData(scanPointsInRange))
                 {
                     return false;

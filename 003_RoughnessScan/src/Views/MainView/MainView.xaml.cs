@@ -113,8 +113,8 @@ namespace RoughnessScan.Views.MainView
                 // point and scan line.
                 if (viewModel.ExecutionControl.AutoWrist && !viewModel.OwnerCommand.findSuitableTipAngle(axisOrDimension, startPoint, scanLineVector))
                 {
-                    MessageBox.Show(Resources.NoTipAngleFit,
-                                    Resources.RoughnessScanCommandDescription,
+                    MessageBox.Show(Properties.Resources.NoTipAngleFit,
+                                    Properties.Resources.RoughnessScanCommandDescription,
                                     MessageBoxButton.OK,
                                     MessageBoxImage.Exclamation);
                     return;
@@ -144,7 +144,7 @@ namespace RoughnessScan.Views.MainView
             }
             catch (Exception ex)
             {
-                MessageBox.Show(ex.Message, Resources.RoughnessScanCommandDescription, MessageBoxButton.OK, MessageBoxImage.Asterisk);
+                MessageBox.Show(ex.Message, Properties.Resources.RoughnessScanCommandDescription, MessageBoxButton.OK, MessageBoxImage.Asterisk);
             }
         }
 
@@ -489,14 +489,14 @@ namespace RoughnessScan.Views.MainView
             var itemsSourceProvider = RadMultiColumnComboBoxStandard.ItemsSourceProvider as GridViewItemsSourceProvider;
             if (itemsSourceProvider == null) return;
 
-            itemsSourceProvider.Columns[0].Header = "Rt, Rz " + (viewModel.IsInUnitInch ? "(" + Resources.UnitMicroInch + ")" : "(" + Resources.UnitMicron + ")");
-            itemsSourceProvider.Columns[1].Header = "Ra " + (viewModel.IsInUnitInch ? "(" + Resources.UnitMicroInch + ")" : "(" + Resources.UnitMicron + ")");
-            itemsSourceProvider.Columns[2].Header = "RSm " + (viewModel.IsInUnitInch ? "(" + Resources.UnitMicroInch + ")" : "(" + Resources.UnitMm + ")");
-            itemsSourceProvider.Columns[3].Header = "λc " + (viewModel.IsInUnitInch ? "(" + Resources.UnitInch + ")" : "(" + Resources.UnitMm + ")");
-            itemsSourceProvider.Columns[4].Header = "λs " + (viewModel.IsInUnitInch ? "(" + Resources.UnitMicroInch + ")" : "(" + Resources.UnitMicron + ")");
-            itemsSourceProvider.Columns[5].Header = "Ln " + (viewModel.IsInUnitInch ? "(" + Resources.UnitInch + ")" : "(" + Resources.UnitMm + ")");
-            itemsSourceProvider.Columns[6].Header = "Lt " + (viewModel.IsInUnitInch ? "(" + Resources.UnitInch + ")" : "(" + Resources.UnitMm + ")");
-            itemsSourceProvider.Columns[7].Header = Resources.PointDistance + " " + (viewModel.IsInUnitInch ? "(" + Resources.UnitMicroInch + ")" : "(" + Resources.UnitMicron + ")");
+            itemsSourceProvider.Columns[0].Header = "Rt, Rz " + (viewModel.IsInUnitInch ? "(" + Properties.Resources.UnitMicroInch + ")" : "(" + Properties.Resources.UnitMicron + ")");
+            itemsSourceProvider.Columns[1].Header = "Ra " + (viewModel.IsInUnitInch ? "(" + Properties.Resources.UnitMicroInch + ")" : "(" + Properties.Resources.UnitMicron + ")");
+            itemsSourceProvider.Columns[2].Header = "RSm " + (viewModel.IsInUnitInch ? "(" + Properties.Resources.UnitMicroInch + ")" : "(" + Properties.Resources.UnitMm + ")");
+            itemsSourceProvider.Columns[3].Header = "λc " + (viewModel.IsInUnitInch ? "(" + Properties.Resources.UnitInch + ")" : "(" + Properties.Resources.UnitMm + ")");
+            itemsSourceProvider.Columns[4].Header = "λs " + (viewModel.IsInUnitInch ? "(" + Properties.Resources.UnitMicroInch + ")" : "(" + Properties.Resources.UnitMicron + ")");
+            itemsSourceProvider.Columns[5].Header = "Ln " + (viewModel.IsInUnitInch ? "(" + Properties.Resources.UnitInch + ")" : "(" + Properties.Resources.UnitMm + ")");
+            itemsSourceProvider.Columns[6].Header = "Lt " + (viewModel.IsInUnitInch ? "(" + Properties.Resources.UnitInch + ")" : "(" + Properties.Resources.UnitMm + ")");
+            itemsSourceProvider.Columns[7].Header = Properties.Resources.PointDistance + " " + (viewModel.IsInUnitInch ? "(" + Properties.Resources.UnitMicroInch + ")" : "(" + Properties.Resources.UnitMicron + ")");
         }
 
         // clear the search text and close the drop down after a selection

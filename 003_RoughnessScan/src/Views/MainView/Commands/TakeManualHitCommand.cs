@@ -1,5 +1,5 @@
-using MvvmBase.Base;
-using MvvmBase.Commands;
+using Cannoli.v4_0.Base; using Cannoli.Interfaces.ViewModels;
+using Cannoli.v4_0.Commands;
 using RoughnessScan.Models;
 using CytaVik.Toolkit.Managers;
 using CytaVik.Toolkit.MathTools;

@@ -64,7 +64,7 @@ namespace RoughnessScan.Views.MainView.Validation
 					}
 					// The stroke range check runs only in PcDmisDcc mode; other modes accept any
 					// non-empty offset.
-					if (Parameter?.Data is MainViewModel mainViewModel && mainViewModel.ProbeMode == ProbeModeEnum.PcDmisDcc)
+					if (Parameter?.Data is MainViewModel mainViewModel && mainViewModel.ProbeMode == UserInterfaceModeEnum.BMT)
 					{
 						if (!double.TryParse(trimmedString, out var startPointOffset))
 						{
@@ -102,7 +102,7 @@ namespace RoughnessScan.Views.MainView.Validation
 						return new ValidationResult(false, Resources.ErrorEmptyValue);
 					}
 					var mainViewModel1 = Parameter?.Data as MainViewModel;
-					if (mainViewModel1 != null && mainViewModel1.ProbeMode == ProbeModeEnum.PcDmisDcc)
+					if (mainViewModel1 != null && mainViewModel1.ProbeMode == UserInterfaceModeEnum.BMT)
 					{
 						if (mainViewModel1.OwnerCommand.CommandManager.PartProgramManager.GetSensor(mainViewModel1.OwnerCommand) is IRoughnessSensor pcDmisSensor)
 						{
