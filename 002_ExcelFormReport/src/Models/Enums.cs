@@ -79,13 +79,6 @@ namespace ExcelFormReport.Models
         Columnwise
     }
 
-    public enum CellRangeDirectionEnum
-    {
-        Undecided,
-        Rowwise,
-        Columnwise
-    }
-
     /// <summary>
     /// Which characteristics the report holds: all (0), those in tolerance, those out of tolerance.
     /// </summary>
@@ -94,5 +87,14 @@ namespace ExcelFormReport.Models
         All = 0,
         InTolerance,
         OutOfTolerance
+    }
+
+    /// <summary>
+    /// Help topics of the main dialog's two tabs (the layout tab's is the dialog's first topic).
+    /// </summary>
+    public enum HelpTopics : uint
+    {
+        ExcelReportStatisticsFieldassignmentTab = 91037,
+        ExcelReportLayoutTab = 91039
     }
 }

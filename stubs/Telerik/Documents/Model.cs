@@ -93,7 +93,12 @@ namespace Telerik.Windows.Documents.Spreadsheet.Model
         IEnumerator IEnumerable.GetEnumerator() => GetEnumerator();
     }
 
-    public class Worksheet
+    public abstract class Sheet
+    {
+        public abstract string Name { get; }
+    }
+
+    public class Worksheet : Sheet
     {
         internal Worksheet(Workbook workbook, IXLWorksheet sheet)
         {
@@ -110,7 +115,7 @@ namespace Telerik.Windows.Documents.Spreadsheet.Model
 
         public Workbook Workbook { get; }
 
-        public string Name => XLWorksheet.Name;
+        public override string Name => XLWorksheet.Name;
 
         public Cells Cells { get; }
 
@@ -218,6 +223,10 @@ namespace Telerik.Windows.Documents.Spreadsheet.Model
             && index.ColumnIndex >= FromIndex.ColumnIndex && index.ColumnIndex <= ToIndex.ColumnIndex;
 
         public bool Contains(int rowIndex, int columnIndex) => Contains(new CellIndex(rowIndex, columnIndex));
+
+        public bool Contains(CellRange range) => range != null && Contains(range.FromIndex) && Contains(range.ToIndex);
+
+        public bool IsSingleCell => RowCount == 1 && ColumnCount == 1;
 
         public bool Equals(CellRange other) => !(other is null) && FromIndex == other.FromIndex && ToIndex == other.ToIndex;
 

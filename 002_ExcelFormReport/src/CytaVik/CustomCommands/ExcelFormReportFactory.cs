@@ -2,6 +2,7 @@ using System;
 using System.Reflection;
 using System.Runtime.InteropServices;
 using CytaVik.Toolkit.Command;
+using CreationInfo = CytaVik.Toolkit.Command.CreationInfo;
 
 [assembly: AssemblyTitle("ExcelFormReport")]
 [assembly: AssemblyDescription("")]

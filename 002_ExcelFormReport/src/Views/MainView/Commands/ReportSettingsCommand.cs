@@ -5,6 +5,8 @@ using Cannoli.v4_0.Commands;
 
 namespace ExcelFormReport.Views.MainView.Commands
 {
+    using ReportSettingsWindow = ExcelFormReport.Views.ReportSettingsWindow.ReportSettingsWindow;
+
     /// <summary>
     /// Opens the report settings dialog and, on OK, replaces the ReportSettings object.
     /// </summary>
