@@ -148,7 +148,14 @@ namespace Telerik.Windows.Documents.Spreadsheet.FormatProviders.OpenXml.Xlsx
 {
     public class XlsxFormatProvider : BinaryWorkbookFormatProviderBase
     {
-        public override Workbook Import(Stream input) => new Workbook(new XLWorkbook(input));
+        /// <summary>ClosedXML reads the package again when it saves, so the workbook keeps its own copy of the input.</summary>
+        public override Workbook Import(Stream input)
+        {
+            var copy = new MemoryStream();
+            input.CopyTo(copy);
+            copy.Position = 0;
+            return new Workbook(new XLWorkbook(copy));
+        }
 
         public override void Export(Workbook workbook, Stream output)
         {

@@ -1,0 +1,72 @@
+using System;
+using System.IO;
+using System.Linq;
+using ClosedXML.Excel;
+using ExcelViewer.Views.MainView;
+using ExcelViewer.Views.MainView.Commands;
+using Telerik.Windows.Documents.Spreadsheet.Model;
+using Xunit;
+
+namespace ExcelViewer.Tests
+{
+    /// <summary>
+    /// The viewer's view model as the host's SetFullFileName (through FullFileName, which calls openFile) and the close
+    /// button drive it. FullFileName's setter itself names WPF's MessageBox, which Mono can't load: followed.
+    /// </summary>
+    public class ViewerTests : IDisposable
+    {
+        private readonly string folder = Path.Combine(Path.GetTempPath(), "excelviewer-" + Guid.NewGuid().ToString("N"));
+        private readonly MainViewModel viewModel = new MainViewModel(new BrowseFileCommand(), new CloseExcelFileCommand());
+
+        public ViewerTests()
+        {
+            Directory.CreateDirectory(folder);
+        }
+
+        public void Dispose() => Directory.Delete(folder, true);
+
+        [Fact]
+        public void AWorkbookOpensWithEverySheetProtected()
+        {
+            string file = Path.Combine(folder, "Report.xlsm");
+            using (var workbook = new XLWorkbook())
+            {
+                workbook.Worksheets.Add("One").Cell(1, 1).Value = "LOC1";
+                workbook.Worksheets.Add("Two");
+                workbook.SaveAs(Path.Combine(folder, "Report.xlsx"));
+            }
+            File.Move(Path.Combine(folder, "Report.xlsx"), file);
+
+            viewModel.openFile(file);
+
+            Assert.Equal(new[] { "One", "Two" }, viewModel.Workbook.Worksheets.Select(sheet => sheet.Name));
+            Assert.All(viewModel.Workbook.Worksheets, sheet => Assert.True(sheet.IsProtected));
+            Assert.Equal("LOC1", viewModel.Workbook.Worksheets["One"].Cells[0, 0].GetValue().Value.GetValueAsString(CellValueFormat.GeneralFormat));
+        }
+
+        [Fact]
+        public void ACsvFileOpensAsOneProtectedSheetAndOtherFilesChangeNothing()
+        {
+            string csv = Path.Combine(folder, "run.csv");
+            File.WriteAllText(csv, "ID,Measured\r\n\"LOC,1\",10.012\r\n");
+            viewModel.openFile(csv);
+            Worksheet sheet = viewModel.Workbook.Worksheets.Single();
+            Assert.True(sheet.IsProtected);
+            Assert.Equal("LOC,1", sheet.Cells[1, 0].GetValue().Value.GetValueAsString(CellValueFormat.GeneralFormat));
+
+            Workbook shown = viewModel.Workbook;
+            viewModel.openFile(Path.Combine(folder, "notes.txt"));
+            Assert.Same(shown, viewModel.Workbook);
+        }
+
+        [Fact]
+        public void ClosingLeavesOneEmptyProtectedSheet()
+        {
+            viewModel.closeFile();
+
+            Worksheet sheet = viewModel.Workbook.Worksheets.Single();
+            Assert.True(sheet.IsProtected);
+            Assert.Equal("", sheet.Cells[0, 0].GetValue().Value.GetValueAsString(CellValueFormat.GeneralFormat));
+        }
+    }
+}
