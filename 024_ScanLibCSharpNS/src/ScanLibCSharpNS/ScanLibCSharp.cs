@@ -484,7 +484,7 @@ namespace ScanLibCSharpNS
         public int frameNumber;              ///< Multi-purpose. Counter for counting the frames. Also used as an erroneous frame, when divisible by 10000.
         public int timeStamp;              ///< Not used by the application (in microseconds).
         public long acqTimeStamp;              ///< Not used by the application (in microseconds).
-        public RingBufferStrategy ringBufferStrategy;       ///< Read-only parameter, which shows wich ring-buffer strategy is currently selected.
+        public CSBufferStrategy ringBufferStrategy;       ///< Read-only parameter, which shows wich ring-buffer strategy is currently selected.
         public CSFrameValidity validity;                   ///< Validation code. If code is 0, the frame is valid. Otherwise, another code is set (refer to constants in cscamera.h).
         public long creationTime;                 ///< A microsecond resolution timestamp depicting the UTC time at which the frame was created by the 3D sensor.
         public int exposureTime;                 ///< This is the duration in microseconds the sensor was exposing the image.
