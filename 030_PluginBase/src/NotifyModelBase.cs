@@ -1,6 +1,7 @@
 using System.Collections.Generic;
 using System.ComponentModel;
 using System.Runtime.CompilerServices;
+using RelayCommand = Cannoli.v5_0.Commands.RelayCommand<object>;
 
 namespace PluginBase
 {

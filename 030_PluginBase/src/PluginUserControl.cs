@@ -5,7 +5,7 @@ using System.Drawing;
 using System.Windows.Controls;
 using System.Windows.Media;
 using UserService;
-using static Cfg;
+using static PluginBase.Cfg;
 
 
 namespace PluginBase {
@@ -45,7 +45,7 @@ namespace PluginBase {
                 if (KV.Key.Item3 == PluginId) {
                     String Type = ControllerEnumToString[KV.Key.Item2];
                     string AccessGroup = AccessGroupEnumToString[KV.Key.Item5];
-                    bool enabled = KV.Key.Item4;
+                    int topPosition = KV.Key.Item4;
                     string header = KV.Value.Item1.Header;
                     string tooltip = KV.Value.Item1.Tooltip;
                     Func<string>? GetArgsMethod = KV.Value.Item2;
@@ -56,7 +56,7 @@ namespace PluginBase {
   
                     // A list is used, not a dictionary, so a repeated Item1 name adds a second
                     // entry instead of throwing.
-                    TopHeaders.Add(new KeyValuePair<string, IPluginContractInstance>(PluginEnumToString[KV.Key.Item1], new PluginContractInstance {Type = Type, TopPosition = enabled, Header = header, Tooltip = tooltip, Args = args, AccessGroup = AccessGroup, GetArgsMethod = GetArgsMethod }));
+                    TopHeaders.Add(new KeyValuePair<string, IPluginContractInstance>(PluginEnumToString[KV.Key.Item1], new PluginContractInstance {Type = Type, TopPosition = topPosition, Header = header, Tooltip = tooltip, Args = args, AccessGroup = AccessGroup, GetArgsMethod = GetArgsMethod }));
                 }
         }
 
