@@ -1,5 +1,6 @@
 using System;
 using System.Windows.Threading;
+using Cannoli;
 using Cannoli.v5_0;
 using Cannoli.v5_0.Base.ViewModels.Dynamic;
 using Cannoli.v5_0.Interfaces;

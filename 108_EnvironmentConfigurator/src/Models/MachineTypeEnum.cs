@@ -8,6 +8,7 @@ namespace EnvironmentConfigurator.Models
     {
         Tactile,
         TactileVision,
-        Portable
+        Portable,
+        None
     }
 }

@@ -3,7 +3,6 @@ using System.Windows;
 using Cannoli.v5_0.Base.Views;
 using Cannoli.v5_0.Interfaces;
 using Cannoli.v5_0;
-using Cannoli.v5_0.Extensions;
 
 namespace EnvironmentConfigurator.Views.InputFileNameWindow;
 

@@ -4,7 +4,6 @@ using System.Collections.Generic;
 using System.Collections.ObjectModel;
 using EnvironmentConfigurator.Core;
 using EnvironmentConfigurator.Services;
-using InteractionRequest;
 using Cannoli.v5_0.Base.Views;
 using Cannoli.v5_0;
 using Cannoli.v5_0.Commands;

@@ -12,9 +12,9 @@ namespace EnvironmentConfigurator.Views.MainView
 	public partial class MainView : WindowViewBase
 	{
 		/// <summary>
-		/// The base class is told not to show the window itself; the caller decides when.
+		/// The base class is not forced to create the view model at once; it loads it as the core settings say.
 		/// </summary>
-		public MainView() : base(autoDisplayView: false)
+		public MainView() : base(i_ForceViewModelCreation: false)
 		{
 			InitializeComponent();
 

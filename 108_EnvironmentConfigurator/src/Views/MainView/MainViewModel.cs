@@ -12,7 +12,7 @@ namespace EnvironmentConfigurator.Views.MainView
     using EnvironmentConfigurator.Services;
     using EnvironmentConfigurator.Views.InputFileNameWindow;
     using EnvironmentConfigurator.Views.MainView.Commands;
-    using Microsoft.Practices.ServiceLocation;
+    using CommonServiceLocator;
 
     public class MainViewModel : ViewModelBase
     {
