@@ -1,8 +1,8 @@
-namespace Cannoli.Launcher
+namespace Galvonia.Launcher
 {
-    using Cannoli.Launcher.Models;
-    using Cannoli.Launcher.Services;
-    using Cannoli.Launcher.Utilities;
+    using Galvonia.Launcher.Models;
+    using Galvonia.Launcher.Services;
+    using Galvonia.Launcher.Utilities;
     using Microsoft.Shell;
     using Microsoft.Win32;
     using NLog;
@@ -17,8 +17,8 @@ namespace Cannoli.Launcher
     using System.Windows;
     using Cannoli.UniversalSettings;
     using Cannoli.UniversalSettings.Interfaces;
-    using Cannoli.Launcher.Views;
-    using Cannoli.Launcher.Views.WhatsNewWindow;
+    using Galvonia.Launcher.Views;
+    using Galvonia.Launcher.Views.WhatsNewWindow;
 
     /// <summary>
     /// Interaction logic for App.xaml
@@ -133,8 +133,8 @@ RunTime Commands:
                 string culture = ConfigService.ConfigFile.GetElementValue<string>("Culture");
                 // Cached resource sets are released so strings are reloaded for the culture set
                 // below.
-                Cannoli.Launcher.Properties.Resources.ResourceManager.ReleaseAllResources();
-                Cannoli.Launcher.Properties.Resources.Culture = String.IsNullOrEmpty(culture)
+                Galvonia.Launcher.Properties.Resources.ResourceManager.ReleaseAllResources();
+                Galvonia.Launcher.Properties.Resources.Culture = String.IsNullOrEmpty(culture)
                     ? System.Threading.Thread.CurrentThread.CurrentUICulture
                     : new CultureInfo(culture);
 
@@ -169,7 +169,7 @@ RunTime Commands:
                 {
                     _mainWindow = new WhatsNewWindow();
                 }
-                else if (ConfigurationModel.Family == ConfigurationModel.Families.PCDMIS
+                else if (ConfigurationModel.Family == ConfigurationModel.ProductFamily.PCDMIS
                     && ConfigurationModel.CurrentMode != ConfigurationModel.Mode.WhatsNew
                    && ConfigurationModel.CurrentMode != ConfigurationModel.Mode.Busy)
                 {
@@ -192,7 +192,7 @@ RunTime Commands:
             // BypassHideWhatsNewFlag here.
             ParseRuntimeCommands(CommandLine.Args);
 
-            if (ConfigurationModel != null && ConfigurationModel.CurrentMode != ConfigurationModel.Mode.Unknown)
+            if (ConfigurationModel != null && ConfigurationModel.CurrentMode != ConfigurationModel.Mode.None)
             {
                 _logger.Trace("Showing window");
                 // The setting is read under the key ConfigKey + ".HideWhatsNew".
@@ -302,7 +302,7 @@ RunTime Commands:
                 RestoreExeProcess = false;
                 _mainWindow.Visibility = Visibility.Hidden;
                 ConfigurationModel.CloseMode = ConfigurationModel.CloseModes.Close;
-                ConfigurationModel.CurrentMode = wndContext.CurrentMode = ConfigurationModel.Mode.Unknown;
+                ConfigurationModel.CurrentMode = wndContext.CurrentMode = ConfigurationModel.Mode.None;
 
                 _mainWindow.Close();
                 return;
@@ -314,7 +314,7 @@ RunTime Commands:
                 RestoreExeProcess = false;
                 _mainWindow.Visibility = Visibility.Hidden;
 
-                ConfigurationModel.CurrentMode = wndContext.CurrentMode = ConfigurationModel.Mode.Unknown;
+                ConfigurationModel.CurrentMode = wndContext.CurrentMode = ConfigurationModel.Mode.None;
             }
             else if (i_Args.Contains("{showabout}"))
             {
@@ -450,8 +450,8 @@ RunTime Commands:
                         {
                             // DefaultDesktopOnly shows the prompt without an owner window, as the
                             // launcher window may be hidden or closed.
-                            if (MessageBox.Show(Cannoli.Launcher.Properties.Resources.PCDMIS_Running_Message,
-                                    Cannoli.Launcher.Properties.Resources.Different_Version_Title, MessageBoxButton.YesNo, MessageBoxImage.Question,
+                            if (MessageBox.Show(Galvonia.Launcher.Properties.Resources.PCDMIS_Running_Message,
+                                    Galvonia.Launcher.Properties.Resources.Different_Version_Title, MessageBoxButton.YesNo, MessageBoxImage.Question,
                                     MessageBoxResult.Yes, MessageBoxOptions.DefaultDesktopOnly) == MessageBoxResult.Yes)
                             {
                                 // Yes replaces the running instance with a fresh start; No closes
@@ -475,8 +475,8 @@ RunTime Commands:
                         processRunning.FocusProcess();
                         _mainWindow.Close();
 
-                        if (MessageBox.Show(Cannoli.Launcher.Properties.Resources.Different_Version_Message,
-                                Cannoli.Launcher.Properties.Resources.Different_Version_Title, MessageBoxButton.YesNo, MessageBoxImage.Question,
+                        if (MessageBox.Show(Galvonia.Launcher.Properties.Resources.Different_Version_Message,
+                                Galvonia.Launcher.Properties.Resources.Different_Version_Title, MessageBoxButton.YesNo, MessageBoxImage.Question,
                                 MessageBoxResult.Yes, MessageBoxOptions.DefaultDesktopOnly) == MessageBoxResult.Yes)
                         {
                             ClosePcdmis(processRunning);

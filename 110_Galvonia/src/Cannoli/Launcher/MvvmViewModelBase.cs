@@ -2,7 +2,7 @@ using System;
 using System.ComponentModel;
 using System.Linq.Expressions;
 
-namespace Cannoli.Launcher
+namespace Galvonia.Launcher
 {
     public class MvvmViewModelBase : INotifyPropertyChanged
     {

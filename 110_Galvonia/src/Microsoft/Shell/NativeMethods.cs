@@ -1,7 +1,7 @@
 namespace Microsoft.Shell
 {
     using System;
-    using Cannoli.Launcher;
+    using Galvonia.Launcher;
     using System.Diagnostics.CodeAnalysis;
     using System.Runtime.InteropServices;
     using System.ComponentModel;

@@ -1,6 +1,6 @@
 #pragma warning disable 1591
 
-namespace Cannoli.Launcher.Properties {
+namespace Galvonia.Launcher.Properties {
     [global::System.CodeDom.Compiler.GeneratedCodeAttribute("System.Resources.Tools.StronglyTypedResourceBuilder", "16.0.0.0")]
     [global::System.Diagnostics.DebuggerNonUserCodeAttribute()]
     [global::System.Runtime.CompilerServices.CompilerGeneratedAttribute()]
@@ -20,7 +20,7 @@ namespace Cannoli.Launcher.Properties {
         public static global::System.Resources.ResourceManager ResourceManager {
             get {
                 if (object.ReferenceEquals(resourceMan, null)) {
-                    global::System.Resources.ResourceManager temp = new global::System.Resources.ResourceManager("Cannoli.Launcher.Properties.Resources", typeof(Resources).Assembly);
+                    global::System.Resources.ResourceManager temp = new global::System.Resources.ResourceManager("Galvonia.Launcher.Properties.Resources", typeof(Resources).Assembly);
                     resourceMan = temp;
                 }
                 return resourceMan;
@@ -151,7 +151,7 @@ namespace Cannoli.Launcher.Properties {
     }
 }
 
-namespace Cannoli.Launcher.Properties {
+namespace Galvonia.Launcher.Properties {
     
     
     [global::System.Runtime.CompilerServices.CompilerGeneratedAttribute()]
@@ -168,7 +168,7 @@ namespace Cannoli.Launcher.Properties {
         }
     }
 }
-namespace Cannoli.Launcher.Utilities {
+namespace Galvonia.Launcher.Utilities {
     using System;
     using System.Collections.Generic;
     using System.ComponentModel;
@@ -182,7 +182,7 @@ namespace Cannoli.Launcher.Utilities {
     using System.Windows.Media.Imaging;
     using System.Xml.Linq;
     using System.Xml.XPath;
-    using Cannoli.Launcher.Models;
+    using Galvonia.Launcher.Models;
     using Microsoft.Expression.Interactivity.Core;
     using NLog;
 
@@ -444,13 +444,13 @@ namespace Cannoli.Launcher.Utilities {
                             ToReturn.Label = pair[1];
                             break;
                         case "x":
-                            ToReturn.X = Cannoli.Launcher.Utilities.TConverter.ChangeType<double>(pair[1]);
+                            ToReturn.X = Galvonia.Launcher.Utilities.TConverter.ChangeType<double>(pair[1]);
                             break;
                         case "y":
-                            ToReturn.Y = Cannoli.Launcher.Utilities.TConverter.ChangeType<double>(pair[1]);
+                            ToReturn.Y = Galvonia.Launcher.Utilities.TConverter.ChangeType<double>(pair[1]);
                             break;
                         case "brush":
-                            ToReturn.ColorBrush = new SolidColorBrush(Cannoli.Launcher.Utilities.TConverter.ChangeType<Color>(pair[1]));
+                            ToReturn.ColorBrush = new SolidColorBrush(Galvonia.Launcher.Utilities.TConverter.ChangeType<Color>(pair[1]));
                             break;
 
                     }
@@ -888,7 +888,7 @@ namespace Cannoli.Launcher.Utilities {
     }
 }
 
-namespace Cannoli.Launcher.Views {
+namespace Galvonia.Launcher.Views {
     
     
     /// <summary>

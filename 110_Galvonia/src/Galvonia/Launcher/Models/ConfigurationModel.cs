@@ -214,8 +214,9 @@ namespace Galvonia.Launcher.Models
                 Ping ping = new Ping();
                 byte[] buffer = new Byte[32];
                 PingOptions pingOpts = new PingOptions();
-                // A 32-byte echo with a one second timeout; any exception is treated as offline.
-                var reply = ping.Send("8.8.8.8", 1000, buffer, pingOpts);
+                // A 32-byte echo with a one second timeout to the configured InternetCheckAddress; any
+                // exception is treated as offline.
+                var reply = ping.Send(ConfigService.ConfigFile.GetElementValue<string>("InternetCheckAddress", "8.8.8.8"), 1000, buffer, pingOpts);
                 return reply?.Status == IPStatus.Success;
             }
             catch

@@ -20,7 +20,7 @@ namespace Galvonia.Launcher.Services
         /// Turns an exe path into a key by stripping colons, spaces and every non-word character,
         /// so "C:\A B\x.exe" becomes "CABxexe"; null or empty input returns the default key.
         /// </summary>
-        public static string GetApplicationKey(string i_ExeFullPath, string i_DefaultKey)
+        public static string GetApplicationKey(this string i_ExeFullPath, string i_DefaultKey)
         {
             if (String.IsNullOrEmpty(i_ExeFullPath))
                 return i_DefaultKey;
@@ -37,7 +37,7 @@ namespace Galvonia.Launcher.Services
             return (T)i_Input;
         }
 
-        public static Process GetProcess(object i_ProcessRunning)
+        public static Process GetProcess(this object i_ProcessRunning)
         {
             try
             {
@@ -53,7 +53,7 @@ namespace Galvonia.Launcher.Services
             }
         }
 
-        public static void FocusProcess(object i_ProcessRunning)
+        public static void FocusProcess(this object i_ProcessRunning)
         {
             var p = GetProcess(i_ProcessRunning);
 
@@ -62,7 +62,7 @@ namespace Galvonia.Launcher.Services
             Utilities.SwitchToThisWindow(p.MainWindowHandle, true);
         }
 
-        public static bool ApplicationIsActivated(object i_ProcessRunning)
+        public static bool ApplicationIsActivated(this object i_ProcessRunning)
         {
             var activatedHandle = GetForegroundWindow();
             if (activatedHandle == IntPtr.Zero)
@@ -82,7 +82,7 @@ namespace Galvonia.Launcher.Services
         /// Treats the running process as the same version only when its exe path is exactly equal
         /// to this command line's exe path, compared case-sensitively.
         /// </summary>
-        public static bool IsSameVersion(object i_ProcessRunning)
+        public static bool IsSameVersion(this object i_ProcessRunning)
         {
             var myExePath = Galvonia.Launcher.Utilities.CommandLine.GetExeFullPath();
             var exePath = CastByExample(i_ProcessRunning, new {Path = "", ID = (uint) 0}).Path;

@@ -3,7 +3,7 @@ using Galvonia.Launcher.Models;
 using Galvonia.Launcher.Services;
 using Microsoft.Expression.Interactivity.Core;
 using System.Windows.Input;
-using Galvonia.UniversalSettings;
+using Cannoli.UniversalSettings;
 
 namespace Galvonia.Launcher.Views.WhatsNewWindow
 {
