@@ -31,7 +31,9 @@ namespace ScanLibCSharpNS
 		Hdrx3 = 6,
 		Hdrx3_Dark = 7,
 		Hdrx6 = 8,
-		Hdrx6_Dark = 9
+		Hdrx6_Dark = 9,
+		Auto = 10,
+		UserDefined = 11
 	};
 
 	/// <summary>
@@ -198,7 +200,9 @@ namespace ScanLibCSharpNS
         MiuConnectFailed,
         SensorConnectFailed,
         SensorConnectSuccessful,
-        Unknown
+        Unknown,
+        Disconnected,
+        Error
     };
 
     /// <summary>
@@ -276,7 +280,8 @@ namespace ScanLibCSharpNS
     public enum CSPointFilter
 	{
 		Aoi,
-		Multiframe
+		Multiframe,
+		None
 	};
 
     /// <summary>
@@ -391,7 +396,8 @@ namespace ScanLibCSharpNS
 		DummyP = 1,		//!< Emulator, implemented by template pattern-based class hierarchy
 		DummyS = 2,		//!< - same as above but implemented by strategy pattern-based class hierarchy
 		ScanLibP = 3,	//!< The scan library, implemented by template pattern-based class hierarchy
-		ScanLibS = 4	//!< - same as above but implemented by strategy pattern-based class hierarchy
+		ScanLibS = 4,	//!< - same as above but implemented by strategy pattern-based class hierarchy
+		Miu = 5	//!< - a sensor behind a sensor controller (MIU)
 	};
 
 	/// <summary>
@@ -447,8 +453,11 @@ namespace ScanLibCSharpNS
 		HPL_Maestro,
 		HPL_Lite,
 		HPL_MLite,
+		DSL100,
+		HPL_10_10T,
+		HPL_10_10T_Lite,
 		/// <summary>
-		/// The members before Unknown take 0 to 8 by position, and Unknown is pinned to 0xA7 (167),
+		/// The members before Unknown take 0 to 11 by position, and Unknown is pinned to 0xA7 (167),
 		/// well clear of that range.
 		/// </summary>
 		Unknown = 0xA7
