@@ -81,3 +81,26 @@ public class CfgTests
         Assert.False(IsB5TestsoftCommand("AB"));
     }
 }
+
+public class NotifyModelBaseTests
+{
+    private class Model : NotifyModelBase
+    {
+        public System.Collections.Generic.List<System.ComponentModel.INotifyPropertyChanged> Loaded, Unloaded;
+        protected override void LoadSubViewModel(System.Collections.Generic.List<System.ComponentModel.INotifyPropertyChanged> subViewModels) => Loaded = subViewModels;
+        protected override void UnLoadSubViewModel(System.Collections.Generic.List<System.ComponentModel.INotifyPropertyChanged> subViewModels) => Unloaded = subViewModels;
+    }
+
+    [Fact]
+    public void LoadAndUnloadCommandsHandOnTheSubViewModels()
+    {
+        var model = new Model();
+        var subs = new System.Collections.Generic.List<System.ComponentModel.INotifyPropertyChanged> { new Model() };
+        model.RelayCommand_Load.Execute("not a list");
+        Assert.Null(model.Loaded);
+        model.RelayCommand_Load.Execute(subs);
+        model.RelayCommand_UnLoad.Execute(subs);
+        Assert.Same(subs, model.Loaded);
+        Assert.Same(subs, model.Unloaded);
+    }
+}
