@@ -5,6 +5,17 @@ using SmartRemoteProxy;
 using cliext;
 using cliext.impl;
 using Microsoft.VisualC.StlClr;
+using UserResponseType = SmartRemoteProxy.ServerConfigProxy.UserResponseType;
+using CameraCfgProxy = SmartRemoteProxy.CameraConfigProxy;
+using DatProxy = SmartRemoteProxy.DataProxy;
+using LightCfgProxy = SmartRemoteProxy.LightConfigProxy;
+using ObjectiveCfgProxy = SmartRemoteProxy.ObjectiveConfigProxy;
+using MeasurementCfgProxy = SmartRemoteProxy.MeasurementConfigProxy;
+using ScanDeviceCfgProxy = SmartRemoteProxy.ScanDeviceConfigProxy;
+using LiveParamProxy = SmartRemoteProxy.LiveParameterProxy;
+using MeasProcedureCfgProxy = SmartRemoteProxy.MeasProcedureConfigProxy;
+using PositioningStageCfgProxy = SmartRemoteProxy.PositioningStageConfigProxy;
+using CalibrationCfgProxy = SmartRemoteProxy.CalibrationConfigProxy;
 
 internal partial class Module1
 {
@@ -678,11 +689,11 @@ internal partial class Module1
 			_ = ProxyRef.Instance;
 			MeasurementCfgProxy measurementCfgProxy = ProxyRef.MeasurementCfgProxy;
 			measurementCfgProxy.ExecuteMeasurementProcedure();
-			// Both locals start at 0 and are filled through ref by GetCameraImageSize.
+			// Both locals start at 0 and are filled through out by GetCameraImageSize.
 			uint AOIWidth_p = default(uint);
 			uint AOIHeight_p = default(uint);
 			CameraCfgProxy cameraCfgProxy = ProxyRef.CameraCfgProxy;
-			cameraCfgProxy.GetCameraImageSize(ref AOIWidth_p, ref AOIHeight_p);
+			cameraCfgProxy.GetCameraImageSize(out AOIWidth_p, out AOIHeight_p);
 		}
 		catch (ProxyDataTransferException)
 		{
@@ -1452,7 +1463,7 @@ internal partial class Module1
 			int qualityMethod = 0;
 			_ = ProxyRef.Instance;
 			MeasurementCfgProxy measurementCfgProxy = ProxyRef.MeasurementCfgProxy;
-			measurementCfgProxy.GetUsedQualityMethod(ref qualityMethod);
+			measurementCfgProxy.GetUsedQualityMethod(out qualityMethod);
 			*(int*)pQualityMethodID_p = qualityMethod;
 		}
 		catch (ProxyDataTransferException)
@@ -1486,7 +1497,7 @@ internal partial class Module1
 			int value = 0;
 			_ = ProxyRef.Instance;
 			MeasurementCfgProxy measurementCfgProxy = ProxyRef.MeasurementCfgProxy;
-			measurementCfgProxy.GetUsedQualityMethod(ref value);
+			measurementCfgProxy.GetUsedQualityMethod(out value);
 			*(int*)rQualityMethodID_p = value;
 		}
 		catch (ProxyDataTransferException)

@@ -37,7 +37,6 @@ namespace WLISensor
         private readonly List<Socket> _dataSockets = new List<Socket>();
         private readonly Thread _thread;
         private volatile bool _stopped;
-        private readonly FileStream _portLock;
 
         /// <summary>Requests served, in order (request kind and value type).</summary>
         public List<string> Log { get; } = new List<string>();
@@ -47,10 +46,13 @@ namespace WLISensor
         public SensorServer(int port = 11000)
         {
             // The sensor's ports (control and the client's three data ports) are fixed: one sensor per machine at a
-            // time, so runs in other processes (other test assemblies) wait here.
-            _portLock = TakePortLock(port);
+            // time, so a run in another process (another test assembly) waits here until the port is free.
             _listener = new TcpListener(IPAddress.Loopback, port);
-            _listener.Start();
+            for (int i = 0; ; i++)
+            {
+                try { _listener.Start(); break; }
+                catch (SocketException e) when (e.SocketErrorCode == SocketError.AddressAlreadyInUse && i < 600) { Thread.Sleep(100); }
+            }
             _thread = new Thread(Serve) { IsBackground = true };
             _thread.Start();
         }
@@ -235,22 +237,11 @@ namespace WLISensor
             }
         }
 
-        private static FileStream TakePortLock(int port)
-        {
-            var path = Path.Combine(Path.GetTempPath(), "wlisensor-" + port + ".lock");
-            for (int i = 0; ; i++)
-            {
-                try { return new FileStream(path, FileMode.OpenOrCreate, FileAccess.ReadWrite, FileShare.None); }
-                catch (IOException) when (i < 600) { Thread.Sleep(100); }
-            }
-        }
-
         public void Dispose()
         {
             _stopped = true;
             _listener.Stop();
             CloseDataSockets();
-            _portLock.Dispose();
         }
     }
 }

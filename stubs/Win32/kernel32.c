@@ -192,3 +192,12 @@ int GetLocaleInfoA(int locale, int lctype, char *data, int cch)
     memcpy(data, text, need);
     return need;
 }
+
+/* SetEvent (096): here an event handle is the address of a 32-bit word that the waiter polls; setting the event
+   writes 1 there. A null handle fails (0), as an invalid handle does. */
+int SetEvent(int *event)
+{
+    if (!event) return 0;
+    __atomic_store_n(event, 1, __ATOMIC_SEQ_CST);
+    return 1;
+}
