@@ -1,5 +1,5 @@
 namespace WELDETRO.RENSATROService {
-    public partial class IWeldetro_Web_Serviceservice : System.Web.Services.Protocols.SoapHttpClientProtocol {
+    public partial class IQdas_Web_Serviceservice : System.Web.Services.Protocols.SoapHttpClientProtocol {
         
         /// <summary>
         /// The event is read once into the null test and again for the call. If the last handler is

@@ -4,7 +4,7 @@ namespace WELDETRO.RENSATROService {
     using System.Xml.Serialization;
     
     
-    public partial class IWeldetro_Web_Serviceservice {
+    public partial class IQdas_Web_Serviceservice {
         
         /// <summary>
         /// The SOAP action and the request and response namespaces must match the service exactly.

@@ -3,7 +3,7 @@ namespace WELDETRO.RENSATROService {
     using System.Web.Services.Protocols;
     
     
-    public partial class IWeldetro_Web_Serviceservice : System.Web.Services.Protocols.SoapHttpClientProtocol {
+    public partial class IQdas_Web_Serviceservice : System.Web.Services.Protocols.SoapHttpClientProtocol {
 
         /// <summary>
         /// This starts GetValueInfo without blocking; the outcome is reported through

@@ -4,7 +4,7 @@ namespace WELDETRO.RENSATROService {
     using System.Web.Services;
     
     
-    public partial class IWeldetro_Web_Serviceservice : System.Web.Services.Protocols.SoapHttpClientProtocol {
+    public partial class IQdas_Web_Serviceservice : System.Web.Services.Protocols.SoapHttpClientProtocol {
 
         /// <summary>
         /// Same completion pattern as the other operations: it is raised only when

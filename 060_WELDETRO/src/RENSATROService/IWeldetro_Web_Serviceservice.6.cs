@@ -6,47 +6,7 @@ namespace WELDETRO.RENSATROService {
     using System.Xml.Serialization;
     
     
-    [System.CodeDom.Compiler.GeneratedCodeAttribute("System.Web.Services", "4.7.2046.0")]
-    [System.Diagnostics.DebuggerStepThroughAttribute()]
-    [System.ComponentModel.DesignerCategoryAttribute("code")]
-    [System.Web.Services.WebServiceBindingAttribute(Name="IWeldetro_Web_Servicebinding", Namespace="http://tempuri.org/")]
-    public partial class IWeldetro_Web_Serviceservice : System.Web.Services.Protocols.SoapHttpClientProtocol {
-        
-        private System.Threading.SendOrPostCallback AddUserGroupFilterToQueryOperationCompleted;
-        
-        private System.Threading.SendOrPostCallback AddSortToQueryOperationCompleted;
-        
-        private System.Threading.SendOrPostCallback AddPartCharacteristicListToQueryOperationCompleted;
-        
-        private System.Threading.SendOrPostCallback SetQueryPropertyOperationCompleted;
-        
-        private System.Threading.SendOrPostCallback SaveQueryOperationCompleted;
-        
-        private System.Threading.SendOrPostCallback ExecuteQueryOperationCompleted;
-        
-        private System.Threading.SendOrPostCallback ExecuteQuery_ExtOperationCompleted;
-        
-        private System.Threading.SendOrPostCallback GetFirstPartQueryOperationCompleted;
-        
-        private System.Threading.SendOrPostCallback GetNextPartQueryOperationCompleted;
-        
-        private System.Threading.SendOrPostCallback SkipPartQueryOperationCompleted;
-        
-        private System.Threading.SendOrPostCallback GetFirstCharQueryOperationCompleted;
-        
-        private System.Threading.SendOrPostCallback GetNextCharQueryOperationCompleted;
-        
-        private System.Threading.SendOrPostCallback SkipCharQueryOperationCompleted;
-        
-        private System.Threading.SendOrPostCallback GetFirstValueQueryOperationCompleted;
-        
-        private System.Threading.SendOrPostCallback GetNextValueQueryOperationCompleted;
-        
-        private System.Threading.SendOrPostCallback SkipValueQueryOperationCompleted;
-        
-        private System.Threading.SendOrPostCallback FreeQueryOperationCompleted;
-        
-        private System.Threading.SendOrPostCallback GetFirstFilterNameOperationCompleted;
+    public partial class IQdas_Web_Serviceservice : System.Web.Services.Protocols.SoapHttpClientProtocol {
         
         public void AddUserGroupFilterToQueryAsync(int Handle, int QueryHandle, object userState) {
             if ((this.AddUserGroupFilterToQueryOperationCompleted == null)) {

@@ -6,47 +6,7 @@ namespace WELDETRO.RENSATROService {
     using System.ComponentModel;
     
     
-    [System.CodeDom.Compiler.GeneratedCodeAttribute("System.Web.Services", "4.7.2046.0")]
-    [System.Diagnostics.DebuggerStepThroughAttribute()]
-    [System.ComponentModel.DesignerCategoryAttribute("code")]
-    [System.Web.Services.WebServiceBindingAttribute(Name="IWeldetro_Web_Servicebinding", Namespace="http://tempuri.org/")]
-    public partial class IWeldetro_Web_Serviceservice : System.Web.Services.Protocols.SoapHttpClientProtocol {
-        
-        private System.Threading.SendOrPostCallback WebConnectOperationCompleted;
-        
-        private System.Threading.SendOrPostCallback WebConnectExtOperationCompleted;
-        
-        private System.Threading.SendOrPostCallback QuickWebConnectOperationCompleted;
-        
-        private System.Threading.SendOrPostCallback InterActiveWebConnectOperationCompleted;
-        
-        private System.Threading.SendOrPostCallback WebDisconnectOperationCompleted;
-        
-        private System.Threading.SendOrPostCallback ClientDisconnectOperationCompleted;
-        
-        private System.Threading.SendOrPostCallback OpenFileOperationCompleted;
-        
-        private System.Threading.SendOrPostCallback SaveToFileOperationCompleted;
-        
-        private System.Threading.SendOrPostCallback GetStatResultOperationCompleted;
-        
-        private System.Threading.SendOrPostCallback GetStatResultExOperationCompleted;
-        
-        private System.Threading.SendOrPostCallback GetSingleValueExOperationCompleted;
-        
-        private System.Threading.SendOrPostCallback EvaluateAllCharsOperationCompleted;
-        
-        private System.Threading.SendOrPostCallback EvaluateCharOperationCompleted;
-        
-        private System.Threading.SendOrPostCallback SaveToDBOperationCompleted;
-        
-        private System.Threading.SendOrPostCallback SaveChangesToDBOperationCompleted;
-        
-        private System.Threading.SendOrPostCallback SetModuleOperationCompleted;
-        
-        private System.Threading.SendOrPostCallback SetLanguageOperationCompleted;
-        
-        private System.Threading.SendOrPostCallback SetEvaluationStrategyOperationCompleted;
+    public partial class IQdas_Web_Serviceservice : System.Web.Services.Protocols.SoapHttpClientProtocol {
         
         [System.Web.Services.Protocols.SoapRpcMethodAttribute("urn:Weldetro_Web_ServiceIntf-IWeldetro_Web_Service#WebConnect", RequestNamespace="urn:Weldetro_Web_ServiceIntf-IWeldetro_Web_Service", ResponseNamespace="urn:Weldetro_Web_ServiceIntf-IWeldetro_Web_Service")]
         [return: System.Xml.Serialization.SoapElementAttribute("Result")]
