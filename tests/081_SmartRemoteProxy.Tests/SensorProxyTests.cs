@@ -40,6 +40,9 @@ namespace SmartRemoteProxy.Tests
                 procedures.SelectMeasurementProcedure(2);
                 procedures.GetMeasurementProcedureID(out uint procedure);
                 Assert.Equal(2u, procedure);
+                // Adding a procedure reads its id from the procedure answer (the stand-in answers 0).
+                procedures.AddMeasurementProcedure("Flatness", out int added);
+                Assert.Equal(0, added);
 
                 var live = new LiveParameterProxy();
                 live.GotoZpos(12.5);

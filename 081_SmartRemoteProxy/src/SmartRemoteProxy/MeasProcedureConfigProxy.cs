@@ -131,7 +131,7 @@ namespace SmartRemoteProxy
             SendRequestAndGetResponse();
             // ValueSet is unsigned and is cast to int here, so values above int.MaxValue come out
             // negative.
-            rMeasurementProcedureID_p = (int)m_WLIResponse.MeasConfResp.ValueSet;
+            rMeasurementProcedureID_p = (int)m_WLIResponse.MeasProcConfResp.ValueSet;
         }
     }
 }
