@@ -1,5 +1,5 @@
 using Newtonsoft.Json;
-using QIFExportLibrary.qif30;
+using qif30;
 using System;
 using System.Collections.Generic;
 using System.IO;
