@@ -32,5 +32,27 @@ namespace CommandHost.Tests
             Assert.Contains("machine: passthru \"SCLTMP\" -> [1.000000%]", text);
             Assert.Contains("machine: passthru \"WKPPAR ,2.31E-05, 21.5\" -> [OK%]", text);
         }
+
+        [Fact]
+        public void Run_NamesACommandWhoseWpfDialogCantBeBuiltHere()
+        {
+            string folder = AppDomain.CurrentDomain.BaseDirectory;
+            StringWriter output = new StringWriter();
+            TextWriter console = Console.Out;
+            Console.SetOut(output);
+            int result;
+            try
+            {
+                result = Program.Run(Path.Combine(folder, "EquatorModeCommand.dll"), new Guid("b3eee4c6-6498-493a-88af-028a207e239e"), null);
+            }
+            finally
+            {
+                Console.SetOut(console);
+            }
+
+            Assert.Equal(1, result);
+            Assert.Contains("Factory CytaVik.CustomCommands.EquatorModeCommandFactory", output.ToString());
+            Assert.Contains("Can't create the command \"Gauge mode\" here", output.ToString());
+        }
     }
 }
