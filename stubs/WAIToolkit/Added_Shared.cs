@@ -333,3 +333,11 @@ namespace CytaVik.Toolkit.PartProgram
         }
     }
 }
+
+namespace WAIToolkit.StandIn
+{
+    /// <summary>The machine belongs to its part program too (a command casts its execution manager to IToolkitManager).</summary>
+    public partial class HostExecutionManager : CytaVik.Toolkit.Managers.IToolkitManager
+    {
+    }
+}

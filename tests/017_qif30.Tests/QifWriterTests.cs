@@ -6,8 +6,12 @@ using Xunit;
 
 namespace QIFExportLibrary.Tests
 {
-    public class QifWriterTests
+    public class QifWriterTests : System.IDisposable
     {
+        private readonly string folder = Path.Combine(Path.GetTempPath(), "qif-" + Path.GetRandomFileName());
+
+        public void Dispose() => Directory.Delete(folder, true);
+
         private static readonly XNamespace Q = "http://qifstandards.org/xsd/qif3";
 
         // A design document: a circle (id 1), its diameter (id 2), a product section the writer leaves alone.
@@ -25,9 +29,8 @@ namespace QIFExportLibrary.Tests
   ""Characteristics"": [ { ""ID"": ""2"", ""MeasuredValue"": { ""Value"": 10.02, ""Status"": ""PASS"" } } ],
   ""PointSets"": [ { ""FeatureID"": ""1"", ""NominalPoints"": [ [5, 0, 0, 1, 0, 0] ], ""MeasuredPoints"": [ [5.01, 0, 0, 1, 0, 0, 0.5] ] } ] }";
 
-        private static string Folder()
+        private string Folder()
         {
-            string folder = Path.Combine(Path.GetTempPath(), "qif-" + Path.GetRandomFileName());
             Directory.CreateDirectory(folder);
             File.WriteAllText(Path.Combine(folder, "part.qif"), Mbd);
             return folder;
