@@ -41,11 +41,20 @@ namespace CytaVik.Toolkit.Command.CommandData
         public object Get(string i_Key)
         {
             object value;
-            return i_Key != null && m_Values.TryGetValue(i_Key, out value) ? value : null;
+            value = i_Key != null && m_Values.TryGetValue(i_Key, out value) ? value : null;
+            // An alias value is read through its command's getter.
+            return value is DictionaryAliasDelegate ? ((DictionaryAliasDelegate)value).Getter() : value;
         }
 
         public void Set(string i_Key, object i_Value)
         {
+            object current;
+            if (m_Values.TryGetValue(i_Key, out current) && current is DictionaryAliasDelegate && !(i_Value is DictionaryAliasDelegate))
+            {
+                // An alias value is written through its command's setter.
+                ((DictionaryAliasDelegate)current).Setter(i_Value);
+                return;
+            }
             m_Values[i_Key] = i_Value;
             foreach (CommandDataChangedDelegate listener in m_Listener.ToArray())
             {
@@ -74,13 +83,30 @@ namespace CytaVik.Toolkit.Command.CommandData
     public enum COORDS
     {
         NONE = 0,
+        COORDS_NONE = NONE,
+        AXIS_NONE = NONE,
+        NA = NONE,
         XYZ = 1,
+        COORDS_3D = XYZ,
+        COORDS_PART = 2,
+        COORDS_MODEL = 3,
+        Measured = 4,
+        WORK = 5,
     }
 
     public enum COORDTYPE
     {
         None = 0,
+        COORDTYPE_NONE = None,
+        TYPE_NONE = None,
+        NA = None,
         POINT = 1,
+        TYPE_POINT = POINT,
+        LOCATION = POINT,
+        TYPE_VECTOR = 2,
+        COORDTYPE_AXIS = 3,
+        CART = 4,
+        TemporaryCoordinates = 5,
     }
 
     /// <summary>
@@ -128,7 +154,11 @@ namespace CytaVik.Toolkit.Command.CommandData
 
         public IList<string> Options => m_Options.AsReadOnly();
 
-        public int SelectedIndex => m_SelectedIndex;
+        public int SelectedIndex
+        {
+            get { return m_SelectedIndex; }
+            set { m_SelectedIndex = value; }
+        }
 
         /// <summary>The selected text; a text that is not an option leaves the selection as it was.</summary>
         public string Selected
