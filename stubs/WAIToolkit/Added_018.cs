@@ -798,12 +798,12 @@ namespace WAIToolkit.StandIn
         }
     }
 
-    /// <summary>The roughness sensor on the stand-in machine: its tips, and wrist angles from plain vector geometry.</summary>
-    public class HostRoughnessSensor : IRoughnessSensor
+    /// <summary>
+    /// The needle roughness sensor on the stand-in machine (the machine's one sensor head, HostTopographySensor, in
+    /// this role): its pin-to-needle offsets and stroke, and wrist angles from plain vector geometry.
+    /// </summary>
+    public class HostRoughnessSensor : HostTopographySensor, IRoughnessSensor
     {
-        public List<ISensorTip> TipList { get; } = new List<ISensorTip>();
-        public ISensorTip ActiveTip { get; set; }
-        public IEnumerable<ISensorTip> Tips => TipList;
         public double PinToNeedleOffsetX { get; set; }
         public double PinToNeedleOffsetY { get; set; }
         public double StrokeLength { get; set; } = 5.6;
@@ -814,8 +814,8 @@ namespace WAIToolkit.StandIn
         {
             Point3 normal = new Point3(i_NormalVector);
             if (normal.Normalize() == 0) return null;
-            double a = i_HoldA ? (ActiveTip?.AngleA ?? 0) : Math.Acos(Math.Max(-1, Math.Min(1, normal.Z))) * 180 / Math.PI;
-            double b = i_HoldB ? (ActiveTip?.AngleB ?? 0) : Math.Atan2(normal.X, -normal.Y) * 180 / Math.PI;
+            double a = i_HoldA ? AngleA : Math.Acos(Math.Max(-1, Math.Min(1, normal.Z))) * 180 / Math.PI;
+            double b = i_HoldB ? AngleB : Math.Atan2(normal.X, -normal.Y) * 180 / Math.PI;
             // The table turns the scan direction onto the tip's scan direction (the machine's X turned by B).
             double table = 0;
             if (!i_HoldRotaryTable && i_UseRotaryTable && i_ScanVector != null)
@@ -950,8 +950,14 @@ namespace WAIToolkit.StandIn
 {
     public partial class HostTopographySensor
     {
-        public double AngleA => 0.0;
-        public double AngleB => 0.0;
-        public int TipNumber => 1;
+        /// <summary>The wrist angles of the sensor's one tip.</summary>
+        public double AngleA { get; set; }
+        public double AngleB { get; set; }
+        public int TipNumber { get; set; } = 1;
+    }
+
+    /// <summary>The CWS sensor on the stand-in machine (the machine's one sensor head in this role).</summary>
+    public class HostCWSSensor : HostTopographySensor, CytaVik.Toolkit.Sensors.ICWSSensor
+    {
     }
 }
