@@ -758,6 +758,20 @@ namespace WAIToolkit.StandIn
     using CytaVik.Toolkit.Sensors;
     using CytaVik.Toolkit.Strategies;
 
+    /// <summary>The host's rotary-table move command (type 153).</summary>
+    public class HostMoveRotaryTable : Command, IMoveRotaryTable
+    {
+        public static readonly Guid StaticCreationGUID = new Guid("0b1f4c3e-6f55-4a0e-9d7e-3f1d2c7a9e18");
+
+        public HostMoveRotaryTable(ICommandManager i_Manager) : base(StaticCreationGUID, Guid.NewGuid(), i_Manager, string.Empty)
+        {
+        }
+
+        public string ReferenceFeatureId { get; set; }
+        public RotationTypeEnum RotationTypeW { get; set; }
+        public double OffsetAngleW { get; set; }
+    }
+
     public class HostObjectDescription : IObjectDescription
     {
         public HostObjectDescription(string i_TypeName)
@@ -808,21 +822,24 @@ namespace WAIToolkit.StandIn
         public double PinToNeedleOffsetY { get; set; }
         public double StrokeLength { get; set; } = 5.6;
 
-        /// <summary>The tip's direction at A = B = 0 is -Z; A turns about X, B about Z, the table about Z.</summary>
+        /// <summary>
+        /// A tilts the tip from -Z toward the surface normal, B turns it about Z; the tip traces along its X axis
+        /// turned by B. The wrist alone fits when that direction is within the tolerance of the scan vector (seen from
+        /// above); else the rotary table, when allowed, turns the part by the rest (the third and fourth values).
+        /// </summary>
         public IList<double> GetTipAngles(int i_TipNumber, Point3 i_NormalVector, Point3 i_ScanVector, double i_ScanVectorTolerance,
             double i_NormalVectorTolerance, bool i_UseRotaryTable, bool i_HoldA, bool i_HoldB, bool i_HoldRotaryTable)
         {
             Point3 normal = new Point3(i_NormalVector);
-            if (normal.Normalize() == 0) return null;
+            if (normal.Normalize() == 0 || i_ScanVector == null) return null;
             double a = i_HoldA ? AngleA : Math.Acos(Math.Max(-1, Math.Min(1, normal.Z))) * 180 / Math.PI;
-            double b = i_HoldB ? AngleB : Math.Atan2(normal.X, -normal.Y) * 180 / Math.PI;
-            // The table turns the scan direction onto the tip's scan direction (the machine's X turned by B).
-            double table = 0;
-            if (!i_HoldRotaryTable && i_UseRotaryTable && i_ScanVector != null)
-            {
-                table = b - Math.Atan2(i_ScanVector.Y, i_ScanVector.X) * 180 / Math.PI;
-            }
-            return new List<double> { a, b, 0, table };
+            double scan = Math.Atan2(i_ScanVector.Y, i_ScanVector.X) * 180 / Math.PI;
+            double horizontal = Math.Sqrt(normal.X * normal.X + normal.Y * normal.Y);
+            double b = i_HoldB ? AngleB : horizontal < 1e-9 ? scan : Math.Atan2(normal.X, -normal.Y) * 180 / Math.PI;
+            double rest = Math.IEEERemainder(scan - b, 360.0);
+            if (Math.Abs(rest) <= i_ScanVectorTolerance) return new List<double> { a, b, 0, 0 };
+            if (!i_UseRotaryTable || i_HoldRotaryTable) return null;
+            return new List<double> { a, b, -rest, -rest };
         }
 
         public IList<Point3> GetRoundedTipVectors(int i_Count, Point3 i_NormalVector, Point3 i_ScanVector, double i_ScanVectorTolerance,

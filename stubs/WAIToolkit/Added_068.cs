@@ -395,6 +395,8 @@ namespace WAIToolkit.StandIn
                     return cloud;
                 case 151:
                     return new HostMoveClearancePlane(this);
+                case 153:
+                    return new HostMoveRotaryTable(this);
                 default:
                     throw new ArgumentException("The stand-in host makes no command of type " + i_Type);
             }

@@ -97,6 +97,29 @@ namespace RoughnessScan.Tests
         }
 
         [Fact]
+        public void AutoWristInsertsTheTableMoveAndTheTipCommandItNeeds()
+        {
+            using (var manager = new HostCommandManager())
+            {
+                manager.PartProgram.Sensor = new HostRoughnessSensor();
+                manager.PartProgram.Settings.Set("HasRotaryTable", 1);
+                var command = Create(manager);
+                command.AutoWrist = true;
+                command.UseClearancePlane = true;
+                // A wall facing -Y traced at 45 degrees: the wrist reaches the wall, the table turns the trace.
+                command.SupportPointVector = new Point3(0, -1, 0);
+                command.ScanLineVector = new Point3(1, 1, 0);
+
+                command.insertAutoWrist();
+
+                var table = manager.Commands.OfType<CytaVik.PCDMIS.IMoveRotaryTable>().Single();
+                Assert.Equal(-45, table.OffsetAngleW, 6);
+                Assert.Equal(CytaVik.PCDMIS.RotationTypeEnum.ROT_ABSOLUTE, table.RotationTypeW);
+                Assert.Equal(new[] { "CLEARANCE before RGH1", "TIP A90 B0 before RGH1", "CLEARANCE before RGH1" }, manager.PartProgram.Inserted.ToArray());
+            }
+        }
+
+        [Fact]
         public void RoughnessSettingsAreRegisteredOnce()
         {
             using (var manager = new HostCommandManager())
