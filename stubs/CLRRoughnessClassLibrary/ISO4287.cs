@@ -40,6 +40,8 @@ namespace CLRRoughnessClassLibrary
         public void evaluateProfile(List<double> profile, int sectionLength, int nsections, int pre, double pointDistance, ref STRISO4287CLR result)
         {
             if (result == null) result = new STRISO4287CLR();
+            foreach (var list in new[] { result.xai, result.xzi, result.xpi, result.xvi, result.xski, result.xkui, result.material, result.intersection })
+                list.Clear();
             nsections = Math.Max(0, Math.Min(nsections, sectionLength > 0 ? (profile.Count - pre) / sectionLength : 0));
             result.nle = nsections;
             if (nsections == 0) return;
@@ -102,8 +104,6 @@ namespace CLRRoughnessClassLibrary
 
             // Material-ratio curve over the evaluation length: the level that the given share of points reaches.
             var sorted = all.OrderByDescending(v => v).ToArray();
-            result.material.Clear();
-            result.intersection.Clear();
             for (int i = 0; i < AbbottLength; i++)
             {
                 double mr = 100.0 * i / (AbbottLength - 1);
