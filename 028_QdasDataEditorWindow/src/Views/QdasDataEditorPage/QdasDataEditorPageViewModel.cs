@@ -1,7 +1,7 @@
 using System.Collections.Generic;
 using System.Collections.ObjectModel;
 
-using MvvmBase.Base;
+using Cannoli.v4_0.Base; using Cannoli.Interfaces.ViewModels;
 
 using QdasDataEditorWindow.Views.QdasDataEditorPage.Models;
 

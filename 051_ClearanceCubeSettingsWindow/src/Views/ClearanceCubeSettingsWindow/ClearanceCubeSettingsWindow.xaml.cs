@@ -2,7 +2,7 @@ using System;
 using System.Windows.Controls;
 using System.Windows.Interop;
 using System.Windows;
-using MvvmBase.Base;
+using Cannoli.v4_0.Base; using Cannoli.Interfaces.ViewModels;
 
 namespace ClearanceCubeSettingsWindow.Views.ClearanceCubeSettingsWindow
 {

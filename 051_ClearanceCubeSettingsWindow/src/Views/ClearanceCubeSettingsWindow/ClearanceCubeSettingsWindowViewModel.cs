@@ -1,5 +1,5 @@
 using System.Collections.ObjectModel;
-using MvvmBase.Base;
+using Cannoli.v4_0.Base; using Cannoli.Interfaces.ViewModels;
 using ClearanceCubeSettingsWindow.Services;
 using ClearanceCubeSettingsWindow.Views.ClearanceCubeSettingsWindow.Models;
 using PcDmisShared;
