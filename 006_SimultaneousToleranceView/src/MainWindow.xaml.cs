@@ -1,4 +1,5 @@
 using System.Windows;
+using System.Windows.Controls;
 using SimultaneousToleranceView.Models;
 using SimultaneousToleranceView.Services;
 
@@ -25,6 +26,14 @@ namespace SimultaneousToleranceView
                 SimultaneousToleranceViewService.Instance.IsLoaded = true;
             };
             Unloaded += (sender, args) => SimultaneousToleranceViewService.Instance.IsLoaded = false;
+        }
+
+        /// <summary>
+        /// The list keeps its selected items in pick order; the model numbers them in that order.
+        /// </summary>
+        private void OnTolerancesSelectionChanged(object sender, SelectionChangedEventArgs e)
+        {
+            WindowModel.TolerancesSelectCommand.Execute(TolerancesList.SelectedItems);
         }
     }
 }

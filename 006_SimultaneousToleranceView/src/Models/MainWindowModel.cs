@@ -8,8 +8,8 @@ namespace SimultaneousToleranceView.Models
     using System.Collections.ObjectModel;
     using System.Linq;
     using DimensionSharedViews.Models;
-    using MvvmBase.Base;
-    using MvvmBase.Commands;
+    using Cannoli.v4_0.Base; using Cannoli.Interfaces.ViewModels;
+    using Cannoli.v4_0.Commands;
     using Services;
 
     #endregion
@@ -177,6 +177,9 @@ namespace SimultaneousToleranceView.Models
 				_ViewService.OnChangedSelection(_SelectedTolerances.Select(t => t.UniqueID).ToList());
 			});
 
+
+			// The search box's clear button passes the new text ("").
+			SearchedTextChangedCommand = new RelayCommand<string>(inText => SearchText = inText);
 
 			// The ID and the unique IDs are reported in selection order.
 			OkCommand = new RelayCommand(
