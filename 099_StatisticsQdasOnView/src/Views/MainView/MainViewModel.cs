@@ -1,8 +1,8 @@
 using StatisticsQdasOnView.Services;
 using StatisticsQdasOnView.Core;
 using StatisticsQdasOnView.Views.MainView.Commands;
-using MvvmBase.Base;
-using MvvmBase.Commands;
+using Cannoli.v4_0.Base; using Cannoli.Interfaces.ViewModels;
+using Cannoli.v4_0.Commands;
 using System.Collections.ObjectModel;
 using System.Runtime.CompilerServices;
 using System.ComponentModel;

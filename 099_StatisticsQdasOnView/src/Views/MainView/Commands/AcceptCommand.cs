@@ -1,6 +1,6 @@
 using StatisticsQdasOnView.Services;
-using MvvmBase.Base;
-using MvvmBase.Commands;
+using Cannoli.v4_0.Base; using Cannoli.Interfaces.ViewModels;
+using Cannoli.v4_0.Commands;
 using System.Runtime.CompilerServices;
 
 namespace StatisticsQdasOnView.Views.MainView.Commands
