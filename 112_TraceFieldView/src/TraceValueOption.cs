@@ -1,6 +1,6 @@
 using PcDmisShared;
 using System;
-using MvvmBase.Base;
+using Cannoli.v4_0.Base; using Cannoli.Interfaces.ViewModels;
 
 namespace TraceFieldView
 {

@@ -436,7 +436,7 @@ namespace TraceFieldView.Services
                 new AcceptCommand(),
                 new GotoValueSettingsWindowCommand());
             
-            return new MainView.MainView(MainViewModel);
+            return new Views.MainView.MainView(MainViewModel);
         }
 
         #endregion ----------- Virtual Functions -------------

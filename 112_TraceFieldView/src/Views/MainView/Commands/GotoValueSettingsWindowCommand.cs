@@ -1,7 +1,7 @@
 using TraceFieldView.Views.TraceValuleSettingsWindow;
 using TraceFieldView.Views.TraceValuleSettingsWindow.Commands;
-using MvvmBase.Base;
-using MvvmBase.Commands;
+using Cannoli.v4_0.Base; using Cannoli.Interfaces.ViewModels;
+using Cannoli.v4_0.Commands;
 
 namespace TraceFieldView.Views.MainView.Commands
 {
