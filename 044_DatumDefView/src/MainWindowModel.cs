@@ -1,6 +1,6 @@
 using DimensionSharedViews.Helpers;
 using DimensionSharedViews.Models;
-using MvvmBase.Base;
+using Cannoli.v4_0.Base; using Cannoli.Interfaces.ViewModels;
 using System.Diagnostics.CodeAnalysis;
 
 namespace DatumDefView
