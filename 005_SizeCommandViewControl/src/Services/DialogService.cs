@@ -1,3 +1,4 @@
+using Cannoli.v5_0.Base.ViewModels.Dynamic;
 using System;
 using System.Collections.Generic;
 using System.Linq;
@@ -334,14 +335,15 @@ namespace SizeCommandViewControl.Services
         {
             InvokeWithoutRaisingEvent(() =>
             {
-                // 0 selects the upper limit and 1 the lower. Any other value changes nothing.
+                // 0 selects the upper limit and 1 the lower. Any other value changes nothing. The
+                // signed text is split into the limit and its sign.
                 if (upperOrLower == 0)
                 {
-                    _SizePreviewViewModel.UpperLimit = tolerance;
+                    _SizePreviewViewModel.SetUpperLimit(tolerance);
                 }
                 else if (upperOrLower == 1)
                 {
-                    _SizePreviewViewModel.LowerLimit = tolerance;
+                    _SizePreviewViewModel.SetLowerLimit(tolerance);
                 }
             });        
         }
@@ -380,11 +382,11 @@ namespace SizeCommandViewControl.Services
             {
                 // The preview is updated through a Mediator message rather than by setting the
                 // preview view model directly.
-                Mediator.Instance.NotifyColleagues(Messages.UpdatePreviewUpperModidiers, arg);
+                DynamicViewModelBase.Mediator.NotifyColleagues(Messages.UpdatePreviewUpperModidiers, arg);
             }
             else if(upperOrLower == 1)
             {
-                Mediator.Instance.NotifyColleagues(Messages.UpdatePreviewLowerModidiers, arg);
+                DynamicViewModelBase.Mediator.NotifyColleagues(Messages.UpdatePreviewLowerModidiers, arg);
             }
         }
         public void UpdateModifierEditor(int upperOrLower, List<int> Modifiers, string potionLength, string betweenFrom, string betweenTo)
@@ -403,11 +405,11 @@ namespace SizeCommandViewControl.Services
                 arg.BetweenTo = betweenTo;
                 if (upperOrLower == 0)
                 {
-                    Mediator.Instance.NotifyColleagues(Messages.UpdateUpperModifierEditor, arg);
+                    DynamicViewModelBase.Mediator.NotifyColleagues(Messages.UpdateUpperModifierEditor, arg);
                 }
                 else if (upperOrLower == 1)
                 {
-                    Mediator.Instance.NotifyColleagues(Messages.UpdateLowerModifierEditor, arg);
+                    DynamicViewModelBase.Mediator.NotifyColleagues(Messages.UpdateLowerModifierEditor, arg);
                 }
             });
         }

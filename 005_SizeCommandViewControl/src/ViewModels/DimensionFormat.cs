@@ -24,7 +24,8 @@ namespace SizeCommandViewControl.ViewModels
 	public enum StandardType
 	{
 		ISO,
-		ASME
+		ASME,
+		PCDMIS
 	}
 	public enum ValidationResultType
 	{

@@ -1,3 +1,4 @@
+using Cannoli.v4_0.Commands;
 using SizeCommandViewControl.MvvmBase;
 using SizeCommandViewControl.Services;
 using System;

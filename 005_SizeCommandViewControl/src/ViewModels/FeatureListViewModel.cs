@@ -1,3 +1,4 @@
+using Cannoli.v5_0.Base.ViewModels.Dynamic;
 using SizeCommandViewControl.MvvmBase;
 using SizeCommandViewControl.Services;
 using System;
@@ -83,10 +84,10 @@ namespace SizeCommandViewControl.ViewModels
             DialogService.Instance.FeatureSelectedEvent.Invoke(FeatureID);
           // The mediator is notified after the value is stored, so the count of selected items
           // seen by the handler already includes this one.
-          Mediator.Instance.NotifyColleagues(Messages.FeatureSelected, this);
+          DynamicViewModelBase.Mediator.NotifyColleagues(Messages.FeatureSelected, this);
         }
         else
-          Mediator.Instance.NotifyColleagues(Messages.FeatureUnSelected, this);
+          DynamicViewModelBase.Mediator.NotifyColleagues(Messages.FeatureUnSelected, this);
       }
     }
   }
@@ -120,13 +121,13 @@ namespace SizeCommandViewControl.ViewModels
       FeatureList = new ObservableCollection<FeatureListItem>();
       // Registered once per instance and never removed here, so each constructed view model keeps
       // receiving mediator messages.
-      Mediator.Instance.Register(Messages.FeatureSelected, i_O =>
+      DynamicViewModelBase.Mediator.Register(Messages.FeatureSelected, i_O =>
       {
         FeatureListItem item = i_O as FeatureListItem;
         if (item != null)
           item.SelectedIndex = FeatureList.Count(i_item => i_item.IsSelected);
       });
-      Mediator.Instance.Register(Messages.FeatureUnSelected, i_O =>
+      DynamicViewModelBase.Mediator.Register(Messages.FeatureUnSelected, i_O =>
       {
         FeatureListItem selectedFeatureItem = i_O as FeatureListItem;
         if (selectedFeatureItem == null)
@@ -140,7 +141,7 @@ namespace SizeCommandViewControl.ViewModels
         // Cleared after the shift because the filter above compares against this item's old index.
         selectedFeatureItem.SelectedIndex = null;
       });
-      Mediator.Instance.Register(Messages.FeatureIDFiltered, i_O =>
+      DynamicViewModelBase.Mediator.Register(Messages.FeatureIDFiltered, i_O =>
       {
         string searchID = i_O as string;
         if (searchID == null)
@@ -154,7 +155,7 @@ namespace SizeCommandViewControl.ViewModels
           FeatureList.Add(featureListItem);
         }
       });
-      Mediator.Instance.Register(Messages.StandardChanged, i_O =>
+      DynamicViewModelBase.Mediator.Register(Messages.StandardChanged, i_O =>
       {
         // A direct cast, so the message payload must be a StandardType; any other payload throws.
         StandardType selectedStandard = (StandardType)i_O;

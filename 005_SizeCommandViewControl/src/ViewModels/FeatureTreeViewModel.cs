@@ -1,3 +1,4 @@
+using Cannoli.v5_0.Base.ViewModels.Dynamic;
 using SizeCommandViewControl.JsonModels;
 using SizeCommandViewControl.MvvmBase;
 using SizeCommandViewControl.Services;
@@ -108,10 +109,10 @@ namespace SizeCommandViewControl.ViewModels
             DialogService.Instance.FeatureSelectedEvent.Invoke(JsonConvert.SerializeObject(selectedFeature));
           // Raised after the host event, so the index is assigned only once the host call has
           // returned.
-          Mediator.Instance.NotifyColleagues(Messages.FeatureSelected, this);
+          DynamicViewModelBase.Mediator.NotifyColleagues(Messages.FeatureSelected, this);
         }
         else
-          Mediator.Instance.NotifyColleagues(Messages.FeatureUnSelected, this);
+          DynamicViewModelBase.Mediator.NotifyColleagues(Messages.FeatureUnSelected, this);
       }
     }
 
@@ -186,10 +187,10 @@ namespace SizeCommandViewControl.ViewModels
     {
       // Registration is kept apart from the constructor so that Dispose can undo it with
       // UnRegisterObject.
-      Mediator.Instance.Register(Messages.FeatureIDFiltered, OnFeatureIdFiltered);
-      Mediator.Instance.Register(Messages.StandardChanged, OnStandardChanged);
-      Mediator.Instance.Register(Messages.FeatureSelected, OnFeatureSelected);
-      Mediator.Instance.Register(Messages.FeatureUnSelected, OnFeatureUnSelected);
+      DynamicViewModelBase.Mediator.Register(Messages.FeatureIDFiltered, OnFeatureIdFiltered);
+      DynamicViewModelBase.Mediator.Register(Messages.StandardChanged, OnStandardChanged);
+      DynamicViewModelBase.Mediator.Register(Messages.FeatureSelected, OnFeatureSelected);
+      DynamicViewModelBase.Mediator.Register(Messages.FeatureUnSelected, OnFeatureUnSelected);
     }
 
     /// <summary>
@@ -205,7 +206,7 @@ namespace SizeCommandViewControl.ViewModels
       }
       FeatureList.Clear();
       // Unregisters all the mediator callbacks of this object
-      Mediator.Instance.UnRegisterObject(this);
+      DynamicViewModelBase.Mediator.UnRegisterInstance(this);
     }
 
     /// <summary>

@@ -1,3 +1,4 @@
+using Cannoli.v5_0.Base.ViewModels.Dynamic; using Cannoli.v5_0.Messaging;
 using System;
 using System.Windows;
 using SizeCommandViewControl.MvvmBase;
@@ -67,11 +68,11 @@ namespace SizeCommandViewControl.ViewModels
             // The mode message decides IsRange. Its setter then adds or removes SR for the lower
             // limit. The option passed here lets a mode change sent before this view model existed
             // still reach it.
-            Mediator.Instance.Register(Messages.ToleranceSpecificationModeChanged, (i_O) =>
+            DynamicViewModelBase.Mediator.Register(Messages.ToleranceSpecificationModeChanged, (i_O) =>
             {
                 var mode = (ToleranceSpecificationMode)i_O;
                 IsRange = mode == ToleranceSpecificationMode.SIZE_RANGE_MODE;
-            }, MvvmBase.Options.RecieveMissedNotifies);
+            }, Cannoli.v5_0.Interfaces.Options.RecieveMissedNotifies);
         }
         #endregion // constructors
 
@@ -675,13 +676,13 @@ namespace SizeCommandViewControl.ViewModels
         {
             if (IsUpper)
             {
-                if (!Mediator.Instance.IsKeyRegistered(Messages.UpdateUpperModifierEditor))
-                    Mediator.Instance.Register(Messages.UpdateUpperModifierEditor, UpdateUpperModifierEditor, MvvmBase.Options.RecieveMissedNotifies);
+                if (!DynamicViewModelBase.Mediator.IsKeyRegistered(Messages.UpdateUpperModifierEditor))
+                    DynamicViewModelBase.Mediator.Register(Messages.UpdateUpperModifierEditor, UpdateUpperModifierEditor, Cannoli.v5_0.Interfaces.Options.RecieveMissedNotifies);
             }
             else
             {
-                if (!Mediator.Instance.IsKeyRegistered(Messages.UpdateLowerModifierEditor))
-                    Mediator.Instance.Register(Messages.UpdateLowerModifierEditor, UpdateLowerModifierEditor, MvvmBase.Options.RecieveMissedNotifies);
+                if (!DynamicViewModelBase.Mediator.IsKeyRegistered(Messages.UpdateLowerModifierEditor))
+                    DynamicViewModelBase.Mediator.Register(Messages.UpdateLowerModifierEditor, UpdateLowerModifierEditor, Cannoli.v5_0.Interfaces.Options.RecieveMissedNotifies);
             }
         }
 
@@ -692,7 +693,7 @@ namespace SizeCommandViewControl.ViewModels
         /// </summary>
         public void OnUnLoaded()
         {
-            Mediator.Instance.UnRegisterObject(this);
+            DynamicViewModelBase.Mediator.UnRegisterInstance(this);
         }
 
         private void UpdateUpperModifierEditor(object i_Obj)
@@ -706,7 +707,7 @@ namespace SizeCommandViewControl.ViewModels
 
             // Clears the held message after handling it, so the replay of missed notifies does not
             // apply it a second time.
-            Mediator.Instance.EmptyHoldingPen(Messages.UpdateUpperModifierEditor);
+            DynamicViewModelBase.Mediator.EmptyHoldingPen(Messages.UpdateUpperModifierEditor);
         }
 
         private void UpdateLowerModifierEditor(object i_Obj)
@@ -717,7 +718,7 @@ namespace SizeCommandViewControl.ViewModels
             }
 
             // Same as the upper handler: the held lower message is cleared so it is not replayed.
-            Mediator.Instance.EmptyHoldingPen(Messages.UpdateLowerModifierEditor);
+            DynamicViewModelBase.Mediator.EmptyHoldingPen(Messages.UpdateLowerModifierEditor);
         }
 
         /// <summary>

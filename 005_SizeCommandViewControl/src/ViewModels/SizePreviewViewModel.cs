@@ -1,3 +1,4 @@
+using Cannoli.v5_0.Base.ViewModels.Dynamic;
 using PcDmisShared.Properties;
 using SizeCommandViewControl.Helpers;
 using SizeCommandViewControl.MvvmBase;
@@ -41,7 +42,7 @@ namespace SizeCommandViewControl.ViewModels
         {
             // Mediator handlers are registered once per instance and nothing here unregisters
             // them, so each instance keeps receiving mode and standard messages.
-            Mediator.Instance.Register(Messages.ToleranceSpecificationModeChanged, new Action<object>(i_O =>
+            DynamicViewModelBase.Mediator.Register(Messages.ToleranceSpecificationModeChanged, new Action<object>(i_O =>
             {
                 var mode = (ToleranceSpecificationMode)i_O;
                 // Exactly one of IsRange and IsToleranceCodeMode can be true; the deviation-limit
@@ -49,7 +50,7 @@ namespace SizeCommandViewControl.ViewModels
                 IsRange = (mode == ToleranceSpecificationMode.SIZE_RANGE_MODE);
                 IsToleranceCodeMode = (mode == ToleranceSpecificationMode.TOLERANCE_CODE_MODE);
             }));
-            Mediator.Instance.Register(Messages.StandardChanged, new Action<object>(i_O =>
+            DynamicViewModelBase.Mediator.Register(Messages.StandardChanged, new Action<object>(i_O =>
             {
                 var e = (StandardType)i_O;
                 // Any change of standard drops back to the deviation-limit layout whatever the
@@ -352,7 +353,7 @@ namespace SizeCommandViewControl.ViewModels
         /// <summary>
         /// Splits signed text into a magnitude and a sign. Null input changes nothing; non-numeric
         /// input clears the limit and the sign. Example: "-0.05" gives LowerLimit "0.05" with
-        /// SignType.Minus, and "0.05" gives SignType.None.
+        /// SignType.Minus, and "0.05" gives SignType.Empty.
         /// </summary>
         public void SetLowerLimit(string lowerLimit)
         {
@@ -368,12 +369,12 @@ namespace SizeCommandViewControl.ViewModels
             // The sign comes from the raw text because Math.Abs has already removed it from
             // LowerLimit.
             this.LowerSign = this.LowerLimit == null
-                ? SignType.None
+                ? SignType.Empty
                 : lowerLimit.StartsWith("+")
                     ? SignType.Plus
                     : lowerLimit.StartsWith("-")
                         ? SignType.Minus
-                        : SignType.None;
+                        : SignType.Empty;
         }
 
         /// <summary>
@@ -390,12 +391,12 @@ namespace SizeCommandViewControl.ViewModels
             this.UpperLimit = upperLimit.IsDouble() ? Math.Abs(upperLimit.ToDouble()).ToString(CultureInfo.InvariantCulture) : null;
 
             this.UpperSign = this.UpperLimit == null
-                ? SignType.None
+                ? SignType.Empty
                 : upperLimit.StartsWith("+")
                     ? SignType.Plus
                     : upperLimit.StartsWith("-")
                         ? SignType.Minus
-                        : SignType.None;
+                        : SignType.Empty;
         }
     }
 

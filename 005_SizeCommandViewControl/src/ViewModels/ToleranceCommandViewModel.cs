@@ -1,3 +1,5 @@
+using Cannoli.v4_0.Commands;
+using Cannoli.v5_0.Base.ViewModels.Dynamic;
 using System;
 using System.Collections.Generic;
 using System.Windows;
@@ -131,7 +133,7 @@ namespace SizeCommandViewControl.ViewModels
     /// Dialog-level settings for the size command. Each selection is reported to the host through
     /// DialogService, and OK and Cancel notify both the host event and the local handler.
     /// </summary>
-    public class ToleranceCommandViewModel : global::MvvmBase.Base.NotifyPropertyObject
+    public class ToleranceCommandViewModel : global::Cannoli.v4_0.Base.NotifyPropertyObject
     {
         public RelayCommand OkCommand { get; set; }
         public RelayCommand CancelCommand { get; set; }
@@ -207,7 +209,7 @@ namespace SizeCommandViewControl.ViewModels
                     RaisePropertyChanged(() => SearchID);
                     // The filter text is broadcast through the mediator on every change; it is not
                     // sent to the host dialog.
-                    Mediator.Instance.NotifyColleagues(Messages.FeatureIDFiltered, _SearchID);
+                    DynamicViewModelBase.Mediator.NotifyColleagues(Messages.FeatureIDFiltered, _SearchID);
                 }
             }
         }
@@ -281,7 +283,7 @@ namespace SizeCommandViewControl.ViewModels
                     this.RaisePropertyChanged(() => this.SelectedStandardType);
                     // Colleagues hear about the change before the host does; the preview view
                     // model resets its range and tolerance-code flags on this message.
-                    Mediator.Instance.NotifyColleagues(Messages.StandardChanged, _SelectedStandardType.Standard);
+                    DynamicViewModelBase.Mediator.NotifyColleagues(Messages.StandardChanged, _SelectedStandardType.Standard);
                     if (DialogService.Instance.StandardChangedEvent != null
                         && DialogService.Instance.IsRaiseEventNeeded)
                     {
@@ -371,7 +373,7 @@ namespace SizeCommandViewControl.ViewModels
             {
                 _SelectedToleranceSpecificationMode = value;
                 RaisePropertyChanged(() => SelectedToleranceSpecificationMode);
-                Mediator.Instance.NotifyColleagues(Messages.ToleranceSpecificationModeChanged, _SelectedToleranceSpecificationMode.Mode);
+                DynamicViewModelBase.Mediator.NotifyColleagues(Messages.ToleranceSpecificationModeChanged, _SelectedToleranceSpecificationMode.Mode);
                 if (DialogService.Instance.ToleranceSpecificationModeChangedEvent != null
                     && DialogService.Instance.IsRaiseEventNeeded)
                 {

@@ -1,3 +1,4 @@
+using Cannoli.v5_0.Base.ViewModels.Dynamic;
 using System.Windows;
 using System.Windows.Controls;
 using SizeCommandViewControl.MvvmBase;
@@ -20,15 +21,15 @@ namespace SizeCommandViewControl.Views
         {
             // Removes both handlers added on Loaded, so an unloaded view stops toggling panels.
             // Pairing with Loaded keeps repeated load cycles from registering twice.
-            Mediator.Instance.UnRegisterObject(this);
+            DynamicViewModelBase.Mediator.UnRegisterInstance(this);
         }
 
         private void SizeCommandEditorView_Loaded(object sender, RoutedEventArgs e)
         {
             // Options.Default is used, so an activation sent while this view is not loaded is not
             // replayed. Neither panel is toggled until a limit box gets focus.
-            Mediator.Instance.Register(Messages.LowerLimitActivated, ActiveLowerLimitControl, Options.Default);
-            Mediator.Instance.Register(Messages.UpperLimitActivated, ActiveUpperLimitControl, Options.Default);
+            DynamicViewModelBase.Mediator.Register(Messages.LowerLimitActivated, ActiveLowerLimitControl, Cannoli.v5_0.Interfaces.Options.Default);
+            DynamicViewModelBase.Mediator.Register(Messages.UpperLimitActivated, ActiveUpperLimitControl, Cannoli.v5_0.Interfaces.Options.Default);
         }
 
         /// <summary>

@@ -1,3 +1,4 @@
+using Cannoli.v5_0.Base.ViewModels.Dynamic; using Cannoli.v5_0.Messaging;
 using System;
 using System.Collections.Generic;
 using System.Windows;
@@ -82,17 +83,17 @@ namespace SizeCommandViewControl.Views
 
         private void SizeCommandPreviewView_Unloaded(object sender, RoutedEventArgs e)
         {
-            Mediator.Instance.UnRegisterObject(this);
+            DynamicViewModelBase.Mediator.UnRegisterInstance(this);
         }
 
         private void SizeCommandPreviewView_Loaded(object sender, RoutedEventArgs e)
         {
             // Registration happens on Loaded. RecieveMissedNotifies lets updates that were sent
             // before the view loaded still reach it.
-            Mediator.Instance.Register(Messages.UpdatePreviewUpperModidiers, UpdatePreviewUpperModidiers,
-                                       Options.RecieveMissedNotifies);
-            Mediator.Instance.Register(Messages.UpdatePreviewLowerModidiers, UpdatePreviewLowerModidiers,
-                                       Options.RecieveMissedNotifies);
+            DynamicViewModelBase.Mediator.Register(Messages.UpdatePreviewUpperModidiers, UpdatePreviewUpperModidiers,
+                                       Cannoli.v5_0.Interfaces.Options.RecieveMissedNotifies);
+            DynamicViewModelBase.Mediator.Register(Messages.UpdatePreviewLowerModidiers, UpdatePreviewLowerModidiers,
+                                       Cannoli.v5_0.Interfaces.Options.RecieveMissedNotifies);
         }
 
         private void UpdatePreviewLowerModidiers(object i_Obj)
@@ -105,7 +106,7 @@ namespace SizeCommandViewControl.Views
             UpdateModifierControl(arg, LowerModifiers);
             // Clears the held lower-limit update once it is drawn, so a later registration does
             // not replay it.
-            Mediator.Instance.EmptyHoldingPen(Messages.UpdatePreviewLowerModidiers);
+            DynamicViewModelBase.Mediator.EmptyHoldingPen(Messages.UpdatePreviewLowerModidiers);
         }
 
         public void UpdatePreviewUpperModidiers(object i_Obj)
@@ -118,7 +119,7 @@ namespace SizeCommandViewControl.Views
             UpdateModifierControl(arg, UpperModifers);
             // Clears the held upper-limit update once it is drawn, so a later registration does
             // not replay it.
-            Mediator.Instance.EmptyHoldingPen(Messages.UpdatePreviewUpperModidiers);
+            DynamicViewModelBase.Mediator.EmptyHoldingPen(Messages.UpdatePreviewUpperModidiers);
         }
 
         /// <summary>
@@ -163,12 +164,12 @@ namespace SizeCommandViewControl.Views
         private void LowerLimitTextBox_OnGotFocus(object i_Sender, RoutedEventArgs i_E)
         {
             // Shows the lower modifier editor in SizeCommandEditorView.
-            Mediator.Instance.NotifyColleagues(Messages.LowerLimitActivated, null);
+            DynamicViewModelBase.Mediator.NotifyColleagues(Messages.LowerLimitActivated, null);
         }
 
         private void UpperLimitTextBox_OnGotFocus(object i_Sender, RoutedEventArgs i_E)
         {
-            Mediator.Instance.NotifyColleagues(Messages.UpperLimitActivated, null);
+            DynamicViewModelBase.Mediator.NotifyColleagues(Messages.UpperLimitActivated, null);
         }
 
         /// <summary>

@@ -16,7 +16,7 @@ namespace Cannoli.v5_0.Messaging
     /// target was collected is dropped. Closures (compiler-generated targets) are held strongly,
     /// since nothing else refers to them.
     /// </summary>
-    public class Mediator : IMediator
+    public partial class Mediator : IMediator
     {
         private readonly object _sync = new object();
         private readonly List<Registration> _registrations = new List<Registration>();
