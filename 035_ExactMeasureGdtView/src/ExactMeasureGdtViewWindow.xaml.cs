@@ -1,5 +1,4 @@
 using System.Windows.Media.Animation;
-using ExactMeasureGdtView.ViewModel;
 using ExactMeasureGdtView.Views;
 
 namespace ExactMeasureGdtView

@@ -6,8 +6,8 @@ using DimensionSharedViews.Views.XactMeasure;
 using ExactMeasureGdtView.Models;
 using Garrolor.Metrology.Controls;
 using Core = Garrolor.Metrology.Controls.Core;
-using MvvmBase.Base;
-using MvvmBase.Commands;
+using Cannoli.v4_0.Base; using Cannoli.Interfaces.ViewModels;
+using Cannoli.v4_0.Commands;
 using System;
 using System.Collections.Generic;
 using System.Collections.ObjectModel;
@@ -515,51 +515,51 @@ namespace ExactMeasureGdtView
             Segment1NewDatum = new RelayCommand(AddSegment1Datum, () => _IsSegment1NewDatumEnable);
             var names = new Dictionary<BestFitAlgorithmType, string>
             {
-                {BestFitAlgorithmType.NO_FIT, "NO FIT" },
-                {BestFitAlgorithmType.LEAST_SQUARE, "LEAST_SQR"},
-                {BestFitAlgorithmType.VECTOR_LST_SQR, "VECTOR_LST_SQR"},
-                {BestFitAlgorithmType.MIN_MAX, "MIN_MAX"},
-                {BestFitAlgorithmType.VECTOR_MIN_MAX, "VECTOR_MIN_MAX"},
-                {BestFitAlgorithmType.OPTIMIZED, "OPTIMIZED"},
+                {BestFitAlgorithmType.NoFit, "NO FIT" },
+                {BestFitAlgorithmType.LeastSqr, "LEAST_SQR"},
+                {BestFitAlgorithmType.VectorLstSqr, "VECTOR_LST_SQR"},
+                {BestFitAlgorithmType.MinMax, "MIN_MAX"},
+                {BestFitAlgorithmType.VectorMinMax, "VECTOR_MIN_MAX"},
+                {BestFitAlgorithmType.Optimized, "OPTIMIZED"},
             };
             // All algorithms start matched. OnLine1ToleranceTypeChanged later narrows this list.
             BestFitAlgorithmTypes = new List<FilteringItem>()
             {
                 new FilteringItem
                 {
-                    Content = names[BestFitAlgorithmType.NO_FIT],
+                    Content = names[BestFitAlgorithmType.NoFit],
                     IsMatched = true,
-                    Object = BestFitAlgorithmType.NO_FIT,
+                    Object = BestFitAlgorithmType.NoFit,
                 },
                 new FilteringItem
                 {
-                    Content =names[BestFitAlgorithmType.LEAST_SQUARE],
+                    Content =names[BestFitAlgorithmType.LeastSqr],
                     IsMatched = true,
-                    Object = BestFitAlgorithmType.LEAST_SQUARE,
+                    Object = BestFitAlgorithmType.LeastSqr,
                 },
                 new FilteringItem
                 {
-                    Content =names[BestFitAlgorithmType.VECTOR_LST_SQR],
+                    Content =names[BestFitAlgorithmType.VectorLstSqr],
                     IsMatched = true,
-                    Object = BestFitAlgorithmType.VECTOR_LST_SQR
+                    Object = BestFitAlgorithmType.VectorLstSqr
                 },
                 new FilteringItem
                 {
-                    Content =names[BestFitAlgorithmType.MIN_MAX],
+                    Content =names[BestFitAlgorithmType.MinMax],
                     IsMatched = true,
-                    Object = BestFitAlgorithmType.MIN_MAX
+                    Object = BestFitAlgorithmType.MinMax
                 },
                 new FilteringItem
                 {
-                    Content =names[BestFitAlgorithmType.VECTOR_MIN_MAX],
+                    Content =names[BestFitAlgorithmType.VectorMinMax],
                     IsMatched = true,
-                    Object = BestFitAlgorithmType.VECTOR_MIN_MAX
+                    Object = BestFitAlgorithmType.VectorMinMax
                 },
                 new FilteringItem
                 {
-                    Content =names[BestFitAlgorithmType.OPTIMIZED],
+                    Content =names[BestFitAlgorithmType.Optimized],
                     IsMatched = true,
-                    Object = BestFitAlgorithmType.OPTIMIZED
+                    Object = BestFitAlgorithmType.Optimized
                 },
             };
 
@@ -742,7 +742,7 @@ namespace ExactMeasureGdtView
                 case "HasShape":
                     if (!PerUnitEntity.HasShape)
                     {
-                        PerUnitEntity.Shape = PerunitShapeType.NoShape;
+                        PerUnitEntity.Shape = PerunitShapeType.None;
                     }
                     break;
             }
@@ -879,12 +879,12 @@ namespace ExactMeasureGdtView
 
         public void UpdateSegment1DatumState()
         {
-            Segment1DatumState = Line1XactMeasureEntity.GetDatumState(ToleranceState);
+            Segment1DatumState = (Segment1DatumState)Line1XactMeasureEntity.GetDatumState(ToleranceState);
             UpdateSegment1NewDatumButtonStatus();
         }
         public void UpdateSegment2DatumState()
         {
-            Segment2DatumState = Line2XactMeasureEntity.GetDatumState(ToleranceState);
+            Segment2DatumState = (Segment2DatumState)Line2XactMeasureEntity.GetDatumState(ToleranceState);
             UpdateSegment2NewDatumButtonStatus();
         }
 
@@ -929,13 +929,13 @@ namespace ExactMeasureGdtView
             Line1XactMeasureEntity.AllDatums = ExactMeasureGdtViewService.Instance.GetDatums(0);
             Line2XactMeasureEntity.AllDatums = ExactMeasureGdtViewService.Instance.GetDatums(0);
             ExactMeasureGdtViewService.Instance.InvokeWithoutRaisingEvent(() => {
-                PerUnitEntity.Shape = PerunitShapeType.NoShape;
+                PerUnitEntity.Shape = PerunitShapeType.None;
                 new List<ToleranceSymbolType>
                  {
                     ToleranceSymbolType.Profile,
                     ToleranceSymbolType.Angularity,
                     ToleranceSymbolType.Circularity,
-                    ToleranceSymbolType.Circularrunout,
+                    ToleranceSymbolType.CircularRunout,
                     ToleranceSymbolType.Concentricity,
                     ToleranceSymbolType.Cylindricity,
                     ToleranceSymbolType.Flatness,
@@ -945,7 +945,7 @@ namespace ExactMeasureGdtView
                     ToleranceSymbolType.Roundness,
                     ToleranceSymbolType.SurfaceProfile,
                     ToleranceSymbolType.Datum,
-                    ToleranceSymbolType.Totalrunout,
+                    ToleranceSymbolType.TotalRunout,
                     ToleranceSymbolType.Symmetry
                 }.Select(i_Item => new ToleranceSymbolViewItem() { ToleranceSymbolType = i_Item, IsMatched = true }).ToList().ForEach(i_Type => Line1XactMeasureEntity.FeatCtrlFrameSegment.ToleranceSymbols.Add(i_Type));
                 // Index 0 is Profile, the first entry of the list above. The first segment offers
@@ -964,7 +964,7 @@ namespace ExactMeasureGdtView
                     ToleranceSymbolType.Profile,
                     ToleranceSymbolType.Angularity,
                     ToleranceSymbolType.Circularity,
-                    ToleranceSymbolType.Circularrunout,
+                    ToleranceSymbolType.CircularRunout,
                     ToleranceSymbolType.Concentricity,
                     ToleranceSymbolType.Cylindricity,
                     ToleranceSymbolType.Flatness,
@@ -974,7 +974,7 @@ namespace ExactMeasureGdtView
                     ToleranceSymbolType.Roundness,
                     ToleranceSymbolType.SurfaceProfile,
                     ToleranceSymbolType.Datum,
-                    ToleranceSymbolType.Totalrunout,
+                    ToleranceSymbolType.TotalRunout,
                     ToleranceSymbolType.Symmetry,
                     ToleranceSymbolType.Distance
                 }.Select(i_Item => new ToleranceSymbolViewItem() { ToleranceSymbolType = i_Item, IsMatched = true }).ToList().ForEach(i_Type => Line2XactMeasureEntity.FeatCtrlFrameSegment.ToleranceSymbols.Add(i_Type));
@@ -984,16 +984,16 @@ namespace ExactMeasureGdtView
                     DimensionSharedViews.Models.BoundarySymbolType.ProjectionZone,
                     DimensionSharedViews.Models.BoundarySymbolType.Freestatezone,
                     DimensionSharedViews.Models.BoundarySymbolType.Intersectedplanes,
-                    DimensionSharedViews.Models.BoundarySymbolType.None
+                    DimensionSharedViews.Models.BoundarySymbolType.NONE
                 }.ForEach(i_Type => Line2XactMeasureEntity.FeatCtrlFrameSegment.Zone.BoundarySymbols.Add(i_Type));
                 // The second segment's datums start with no boundary symbol, whereas the first
                 // segment's datums start with Intersectedplanes. In both cases the boundary itself
                 // is off.
-                Line2XactMeasureEntity.FeatCtrlFrameSegment.DatumA.BoundarySymbol = BoundarySymbolType.None;
+                Line2XactMeasureEntity.FeatCtrlFrameSegment.DatumA.BoundarySymbol = BoundarySymbolType.NONE;
                 Line2XactMeasureEntity.FeatCtrlFrameSegment.DatumA.HasBoundary = false;
-                Line2XactMeasureEntity.FeatCtrlFrameSegment.DatumB.BoundarySymbol = BoundarySymbolType.None;
+                Line2XactMeasureEntity.FeatCtrlFrameSegment.DatumB.BoundarySymbol = BoundarySymbolType.NONE;
                 Line2XactMeasureEntity.FeatCtrlFrameSegment.DatumB.HasBoundary = false;
-                Line2XactMeasureEntity.FeatCtrlFrameSegment.DatumC.BoundarySymbol = BoundarySymbolType.None;
+                Line2XactMeasureEntity.FeatCtrlFrameSegment.DatumC.BoundarySymbol = BoundarySymbolType.NONE;
                 Line2XactMeasureEntity.FeatCtrlFrameSegment.DatumC.HasBoundary = false;
                 Segment1DatumState = Segment1DatumState.None;
                 Segment2DatumState = Segment2DatumState.None;
@@ -1084,12 +1084,12 @@ namespace ExactMeasureGdtView
             {
                 BestFitAlgorithmTypes.ForEach(i_Item =>
                 {
-                    i_Item.IsMatched = i_Item.Object.Equals(BestFitAlgorithmType.NO_FIT)
-                    || i_Item.Object.Equals(BestFitAlgorithmType.LEAST_SQUARE)
-                    || i_Item.Object.Equals(BestFitAlgorithmType.VECTOR_LST_SQR)
-                    || i_Item.Object.Equals(BestFitAlgorithmType.MIN_MAX)
-                    || i_Item.Object.Equals(BestFitAlgorithmType.VECTOR_MIN_MAX)
-                    || i_Item.Object.Equals(BestFitAlgorithmType.OPTIMIZED);
+                    i_Item.IsMatched = i_Item.Object.Equals(BestFitAlgorithmType.NoFit)
+                    || i_Item.Object.Equals(BestFitAlgorithmType.LeastSqr)
+                    || i_Item.Object.Equals(BestFitAlgorithmType.VectorLstSqr)
+                    || i_Item.Object.Equals(BestFitAlgorithmType.MinMax)
+                    || i_Item.Object.Equals(BestFitAlgorithmType.VectorMinMax)
+                    || i_Item.Object.Equals(BestFitAlgorithmType.Optimized);
                 });
             }
             // A SurfaceProfile symbol with datum A offers every algorithm except OPTIMIZED.
@@ -1097,11 +1097,11 @@ namespace ExactMeasureGdtView
             {
                 BestFitAlgorithmTypes.ForEach(i_Item =>
                 {
-                    i_Item.IsMatched = i_Item.Object.Equals(BestFitAlgorithmType.NO_FIT)
-                    || i_Item.Object.Equals(BestFitAlgorithmType.LEAST_SQUARE)
-                    || i_Item.Object.Equals(BestFitAlgorithmType.VECTOR_LST_SQR)
-                    || i_Item.Object.Equals(BestFitAlgorithmType.MIN_MAX)
-                    || i_Item.Object.Equals(BestFitAlgorithmType.VECTOR_MIN_MAX);
+                    i_Item.IsMatched = i_Item.Object.Equals(BestFitAlgorithmType.NoFit)
+                    || i_Item.Object.Equals(BestFitAlgorithmType.LeastSqr)
+                    || i_Item.Object.Equals(BestFitAlgorithmType.VectorLstSqr)
+                    || i_Item.Object.Equals(BestFitAlgorithmType.MinMax)
+                    || i_Item.Object.Equals(BestFitAlgorithmType.VectorMinMax);
                 });
             }
         }
@@ -1155,8 +1155,8 @@ namespace ExactMeasureGdtView
         {
             HasAxesTab = Line1XactMeasureEntity.FeatCtrlFrameSegment.ToleranceSymbol is object &&
                          (HasAlignment ||
-                         PerpToCenterline != CheckBoxState.Hidden ||
-                         FitToDatum != CheckBoxState.Hidden ||
+                         PerpToCenterline != CheckBoxState.Invisible ||
+                         FitToDatum != CheckBoxState.Invisible ||
                          (Line1XactMeasureEntity.FeatCtrlFrameSegment.ToleranceSymbol.ToleranceSymbolType == ToleranceSymbolType.Datum && Segment1DatumState == Segment1DatumState.HasDatumA) ||
                          (Line1XactMeasureEntity.FeatCtrlFrameSegment.ToleranceSymbol.ToleranceSymbolType == ToleranceSymbolType.SurfaceProfile && Segment1DatumState == Segment1DatumState.HasDatumA)) ||
                          Nominals.Count > 0;
@@ -1205,7 +1205,7 @@ namespace ExactMeasureGdtView
             }
             if (moved)
             {
-                Segment2DatumState = Line2XactMeasureEntity.GetDatumState(ToleranceState);
+                Segment2DatumState = (Segment2DatumState)Line2XactMeasureEntity.GetDatumState(ToleranceState);
             }
 
         }
@@ -1251,7 +1251,7 @@ namespace ExactMeasureGdtView
             }
             if (bMoved)
             {
-                Segment1DatumState = Line1XactMeasureEntity.GetDatumState(ToleranceState);
+                Segment1DatumState = (Segment1DatumState)Line1XactMeasureEntity.GetDatumState(ToleranceState);
                 UpdateSegment1NewDatumButtonStatus();
             }
         }

@@ -54,7 +54,7 @@ namespace DimensionSharedViews.Helpers
         /// <param name="inFeatures">
         /// Target feature list
         /// </param>
-        public static void RefershDatumFeatureName(DatumViewItem inDatumViewItem, IEnumerable<DatumViewItem> inDefinedDatums, IEnumerable<ListItem> inFeatures)
+        public static void RefershDatumFeatureName(this DatumViewItem inDatumViewItem, IEnumerable<DatumViewItem> inDefinedDatums, IEnumerable<ListItem> inFeatures)
         {
             // Common datums are skipped, so their features keep their current names.
             if (inDatumViewItem == null) return;

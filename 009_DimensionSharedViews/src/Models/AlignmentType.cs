@@ -13,6 +13,8 @@ namespace DimensionSharedViews.Models
         [LocalizableDescription(nameof(Resources.DatumReferenceFrameAlignment), typeof(Resources))]
         DatumReferenceFrame,
         [LocalizableDescription(nameof(Resources.CurrentAlignment), typeof(Resources))]
-        CurrentAlignment
+        CurrentAlignment,
+        // 063's output alignment other than the datum reference frame.
+        FWD
     }
 }

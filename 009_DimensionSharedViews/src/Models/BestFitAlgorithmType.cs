@@ -11,5 +11,7 @@ namespace DimensionSharedViews.Models
         MinMax,
         VectorMinMax,
         Optimized,
+        // The fallback value of 035's algorithm converter.
+        BestFit,
     }
 }

@@ -41,7 +41,13 @@ namespace DimensionSharedViews.Models
         [LocalizedEnum.LocalizableDescription("Y", typeof(Resources))] PLANAR_Y,
         [LocalizedEnum.LocalizableDescription("Z", typeof(Resources))] PLANAR_Z,
         [LocalizedEnum.LocalizableDescription("RadialArc", typeof(Resources))] FCF_PLANAR_RADIAL_ARC,
-        [LocalizedEnum.LocalizableDescription("RightAngleToRadial", typeof(Resources))] PLANAR_RIGHT_ANGLE_TO_RADIAL
+        [LocalizedEnum.LocalizableDescription("RightAngleToRadial", typeof(Resources))] PLANAR_RIGHT_ANGLE_TO_RADIAL,
+        // The plane and radial choices of 063's planar zone dialog.
+        XY,
+        XZ,
+        YZ,
+        Three_D,
+        Radial,
     };
 
     /// <summary>
@@ -103,6 +109,9 @@ namespace DimensionSharedViews.Models
         Single,
         Composite,
         Perunit,
+        // 063's segment kinds: a lower segment of a composite frame, a tolerance segment.
+        Lower,
+        Tolerance,
     }
 
     /// <summary>
@@ -145,6 +154,8 @@ namespace DimensionSharedViews.Models
     {
         [LocalizedEnum.LocalizableDescription("NOMINAL_WITH_DEVIATIONS", typeof(Resources))] DEVIATION_LIMIT_MODE,
         [LocalizedEnum.LocalizableDescription("TOLERANCE_CODE", typeof(Resources))] TOLERANCE_CODE_MODE,
+        // 063: size at maximum material condition, without +/- tolerances.
+        Mmc,
     }
 
     public enum ToleranceSymbolType
@@ -169,13 +180,24 @@ namespace DimensionSharedViews.Models
         Size,
         X,
         Composite,
-        UnComposite
+        UnComposite,
+        // The symbols of 035's and 063's frame editors that this list lacked.
+        Profile,
+        Datum,
+        Distance,
+        Roundness,
+        CompositeToleranceStart,
+        CompositeToleranceNext,
+        CompositeToleranceBridged,
     }
 
     public enum TranslationSymbolType
     {
         Translation = 0x0001,
         None = 0x0000,
+        // 063's datum translation symbols: the ISO separator and a fixed datum.
+        Separator = 0x0002,
+        Fixed = 0x0003,
     }
 
     /// <summary>
@@ -208,6 +230,7 @@ namespace DimensionSharedViews.Models
         DatumCellView,
         ToleranceZoneCellView,
         Editor,
+        UpdateToleranceSymbolVisibility,
     }
 
     public enum ValidationResultType
@@ -245,6 +268,11 @@ namespace DimensionSharedViews.Models
     public enum ZoneType
     {
         Axis,
-        Vector
+        Vector,
+        // The planar and radial zones of 035's and 063's planar zone dialogs.
+        Planar,
+        Radial,
+        CompositePlanarZone,
+        PlanarZone = Planar,
     }
 }

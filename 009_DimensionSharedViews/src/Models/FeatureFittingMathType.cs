@@ -17,6 +17,11 @@ namespace DimensionSharedViews.Models
         LeastSquares,
 
         [LocalizableDescription(nameof(Resources.ConstrainedL2), typeof(Resources))]
-        ConstrainedL2
+        ConstrainedL2,
+
+        // 063's fitting choices.
+        Normal,
+        RegularB,
+        RegularC
     }
 }

@@ -14,6 +14,12 @@ namespace DimensionSharedViews.Models
         ISO,
 
         [LocalizableDescription(nameof(Resources.ASMEStandard), typeof(Resources))]
-        ASME
+        ASME,
+
+        // 063's standards (editions and the older frame editor).
+        Legacy,
+        GDT,
+        Asme2009,
+        Asme2018
     }
 }

@@ -17,6 +17,10 @@ namespace DimensionSharedViews.Models
         OpposedPoints,
 
         [LocalizableDescription(nameof(Resources.CircularElements), typeof(Resources))]
-        CircularElements
+        CircularElements,
+
+        // 063's size options: no indicator given (blank), maximum.
+        NoIndicatorSpecified,
+        Max
     }
 }

@@ -15,7 +15,7 @@ namespace DimensionSharedViews.Models
         /// </summary>
         /// <param name="i_ToleranceSymbolType"></param>
         /// <returns></returns>
-        public static ExectMeasureToleranceSymbolType ToExactToleranceType(ToleranceSymbolType i_ToleranceSymbolType)
+        public static ExectMeasureToleranceSymbolType ToExactToleranceType(this ToleranceSymbolType i_ToleranceSymbolType)
         {
             ExectMeasureToleranceSymbolType enumResult;
 

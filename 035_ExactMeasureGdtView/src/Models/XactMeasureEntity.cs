@@ -1,6 +1,6 @@
 using DimensionSharedViews.Models;
 using DimensionSharedViews.Helpers;
-using MvvmBase.Base;
+using Cannoli.v4_0.Base; using Cannoli.Interfaces.ViewModels;
 using System;
 using System.Collections.Generic;
 using System.Collections.ObjectModel;

@@ -1,6 +1,6 @@
 using DimensionSharedViews.Helpers;
 using DimensionSharedViews.Models;
-using MvvmBase.Commands;
+using Cannoli.v4_0.Commands;
 using System;
 using System.Windows;
 using System.Windows.Controls;
@@ -10,7 +10,7 @@ namespace ExactMeasureGdtView.Views
     /// <summary>
     /// PlanarZoneDirectionDialog View Model.
     /// </summary>
-    public class PlanarZoneDirectionViewModel : MvvmBase.Base.NotifyPropertyViewModel
+    public class PlanarZoneDirectionViewModel : Cannoli.v4_0.Base.NotifyPropertyViewModel
     {
         /// <summary>
         /// Constructor.
@@ -111,7 +111,7 @@ namespace ExactMeasureGdtView.Views
                     {
                         // If the axis is already X, Set reports no change, so the vector is left
                         // as it is.
-                        PlanarZoneAxis = PlanarZoneAxis.X;
+                        PlanarZoneAxis = PlanarZoneAxis.PLANAR_X;
                     }
                 }
             }
@@ -133,19 +133,19 @@ namespace ExactMeasureGdtView.Views
             I = J = K = "0.0";
             switch (PlanarZoneAxis)
             {
-                case PlanarZoneAxis.X:
+                case PlanarZoneAxis.PLANAR_X:
                     {
                         I = "1.0";
                         J = K = "0.0";
                         break;
                     }
-                case PlanarZoneAxis.Y:
+                case PlanarZoneAxis.PLANAR_Y:
                     {
                         J = "1.0";
                         I = K = "0.0";
                         break;
                     }
-                case PlanarZoneAxis.Z:
+                case PlanarZoneAxis.PLANAR_Z:
                     {
                         K = "1.0";
                         I = J = "0.0";

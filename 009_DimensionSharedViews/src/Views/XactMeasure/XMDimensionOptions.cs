@@ -18,17 +18,24 @@ namespace DimensionSharedViews.Views.XactMeasure
         Single,
         Multiple,
         Composite,
-        Perunit
+        Perunit,
+        // 035's states of its two-line frame editor.
+        Basic,
+        Standard
     }
 
     public enum Segment1DatumState
     {
-        Segment1DatAToAdd, Segment1DatBToAdd, Segment1DatCToAdd, Segment1ABC, Segment1A, Segment1AB, Segment1NoDatum
+        Segment1DatAToAdd, Segment1DatBToAdd, Segment1DatCToAdd, Segment1ABC, Segment1A, Segment1AB, Segment1NoDatum,
+        // The same states under the names 035 uses: HasDatumX is the datum slot to fill next.
+        HasDatumA = Segment1DatAToAdd, HasDatumB = Segment1DatBToAdd, HasDatumC = Segment1DatCToAdd, None = Segment1NoDatum
     }
 
     public enum Segment2DatumState
     {
-        Segment2DatAToAdd, Segment2DatBToAdd, Segment2DatCToAdd, Segment2ABC, Segment2A, Segment2AB, Segment2NoDatum
+        Segment2DatAToAdd, Segment2DatBToAdd, Segment2DatCToAdd, Segment2ABC, Segment2A, Segment2AB, Segment2NoDatum,
+        // The same states under the names 035 uses: HasDatumX is the datum slot to fill next.
+        HasDatumA = Segment2DatAToAdd, HasDatumB = Segment2DatBToAdd, HasDatumC = Segment2DatCToAdd, None = Segment2NoDatum
     }
 
     /// <summary>
