@@ -350,7 +350,7 @@ namespace GeometricToleranceView
             {
                 segment.Zone.HasProjection = inHasProjection;
                 segment.Zone.ProjectionValue = "";
-                segment.Zone.ProjectionSymbol = inIsProjection ? ProjectionSymbolType.Projection : ProjectionSymbolType.None;
+                segment.Zone.ProjectionSymbol = inIsProjection ? ProjectionSymbolType.Projected : ProjectionSymbolType.None;
                 if (inHasProjection)
                     segment.Zone.ProjectionValue = inProjectionLength;
             });
@@ -489,7 +489,7 @@ namespace GeometricToleranceView
             if (datum == null)
                 return;
             if (!Enum.IsDefined(typeof(BoundarySymbolType), inBoundary))
-                inBoundary = (int)BoundarySymbolType.None;
+                inBoundary = (int)BoundarySymbolType.NONE;
             datum.BoundarySymbol = (BoundarySymbolType)inBoundary;
         });
     }
@@ -742,7 +742,7 @@ namespace GeometricToleranceView
     {
         InvokeWithoutRaisingEvent(() =>
         {
-            MainWindowModel.OutputAlignment = isDrf ? AlignmentType.DRF : AlignmentType.FWD;
+            MainWindowModel.OutputAlignment = isDrf ? AlignmentType.DatumReferenceFrame : AlignmentType.FWD;
         });
     }
 
@@ -784,7 +784,7 @@ namespace GeometricToleranceView
             MainWindowModel.HasLocalSizeOption = true;
             if (!Enum.IsDefined(typeof(LocalSizeOption), val))
             {
-                MainWindowModel.LocalSizeOption = LocalSizeOption.None;
+                MainWindowModel.LocalSizeOption = LocalSizeOption.OFF;
                 return;
             }
 
@@ -948,7 +948,7 @@ namespace GeometricToleranceView
     {
         InvokeWithoutRaisingEvent(() =>
         {
-            MainWindowModel.ReportDatumSize = val ? OffOnType.ON : OffOnType.OFF;
+            MainWindowModel.ReportDatumSize = val ? OffOnType.On : OffOnType.Off;
         });
     }
 

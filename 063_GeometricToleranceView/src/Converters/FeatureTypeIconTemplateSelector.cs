@@ -1,4 +1,4 @@
-using Garrolor.Metrology.Controls.FeatureControl;
+using static Garrolor.Metrology.Controls.FeatureControl;
 using System.Windows;
 using System.Windows.Controls;
 

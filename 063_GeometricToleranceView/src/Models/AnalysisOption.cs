@@ -1,7 +1,7 @@
 using DimensionSharedViews.Helpers;
 using DimensionSharedViews.Models;
 using GeometricToleranceView;
-using MvvmBase.Base;
+using Cannoli.v4_0.Base; using Cannoli.Interfaces.ViewModels;
 using System;
 
 namespace GeometricToleranceView.Models

@@ -14,7 +14,7 @@ namespace GeometricToleranceView.Models
             this.Nominal = "10.00";
             this.PlusTol = "0.02";
             this.MinusTol = "0.02";
-            this.SizeSymbol = SizeSymbolType.Diameter;
+            this.SizeSymbol = SizeSymbolType.D;
             this.HasSymbol = true;
         }
     }

@@ -2,7 +2,7 @@ using DimensionSharedViews.Helpers;
 using DimensionSharedViews.Models;
 using DimensionSharedViews.Services;
 using GeometricToleranceView.Models;
-using MvvmBase.Commands;
+using Cannoli.v4_0.Commands;
 using System;
 using System.Collections.Generic;
 using System.Collections.ObjectModel;
@@ -530,8 +530,8 @@ namespace GeometricToleranceView.Services {
                         aType == ToleranceSymbolType.Angularity ||
                         aType == ToleranceSymbolType.Parallelism ||
                         aType == ToleranceSymbolType.Perpendicularity ||
-                        aType == ToleranceSymbolType.ProfileLine ||
-                        aType == ToleranceSymbolType.ProfileSurface ||
+                        aType == ToleranceSymbolType.LineProfile ||
+                        aType == ToleranceSymbolType.SurfaceProfile ||
                         aType == ToleranceSymbolType.Circularity ||
                         aType == ToleranceSymbolType.TotalRunout ||
                         aType == ToleranceSymbolType.CircularRunout ||
@@ -590,8 +590,8 @@ namespace GeometricToleranceView.Services {
                     aGroup = 3;
                     break;
 
-                case var type when type == ToleranceSymbolType.ProfileLine ||
-                                  type == ToleranceSymbolType.ProfileSurface:
+                case var type when type == ToleranceSymbolType.LineProfile ||
+                                  type == ToleranceSymbolType.SurfaceProfile:
 
                     aGroup = 4;
                     break;
@@ -776,9 +776,9 @@ namespace GeometricToleranceView.Services {
 
             // The zone boundary choice is limited to these three symbols.
             aSegment.Zone.BoundarySymbols = new ObservableCollection<BoundarySymbolType> {
-                BoundarySymbolType.CircleS,
-                BoundarySymbolType.CircleM,
-                BoundarySymbolType.None
+                BoundarySymbolType.RFS,
+                BoundarySymbolType.MMB,
+                BoundarySymbolType.NONE
             };
 
             // Each handler looks up the segment's index when it fires, so events follow the
@@ -1147,7 +1147,7 @@ namespace GeometricToleranceView.Services {
             Func<FeatCtrlFrameDatum, bool> IsDatumValidForCustomizedDrf = ( inItem ) => {
                 // A datum qualifies when it is None, has no boundary, has a None boundary, or has
                 // a boundary named "C".
-                return ( inItem.Datum == DatumViewItem.NoneDatum || !inItem.HasBoundary || inItem.BoundarySymbol == BoundarySymbolType.None
+                return ( inItem.Datum == DatumViewItem.NoneDatum || !inItem.HasBoundary || inItem.BoundarySymbol == BoundarySymbolType.NONE
                 || inItem.BoundarySymbol.ToString() == "C" );
             };
 

@@ -104,8 +104,8 @@ namespace GeometricToleranceView.Views
             hasPositiveBaseDimensionalSize = boundarySize > 0;
           }
 
-          var hasExclusiveTranslations = (d.HasASMETranslation && d.TranslationSymbol == TranslationSymbolType.T) ||
-                                         (d.HasISOTranslation && d.TranslationSymbol != TranslationSymbolType.T);
+          var hasExclusiveTranslations = (d.HasASMETranslation && d.TranslationSymbol == TranslationSymbolType.Translation) ||
+                                         (d.HasISOTranslation && d.TranslationSymbol != TranslationSymbolType.Translation);
 
           return hasPositiveBaseDimensionalSize || hasExclusiveTranslations;
         };

@@ -1,8 +1,7 @@
 using Garrolor.Metrology.Controls;
-using Garrolor.Metrology.Controls.FeatureControl;
-using MvvmBase.Base;
-using MvvmBase.Commands;
-using MvvmBase.Converters;
+using static Garrolor.Metrology.Controls.FeatureControl;
+using Cannoli.v4_0.Base; using Cannoli.Interfaces.ViewModels;
+using Cannoli.v4_0.Commands;
 using System;
 using System.Collections.Generic;
 using System.Collections.ObjectModel;
@@ -18,7 +17,7 @@ using GeometricToleranceView.Models;
 using System.ComponentModel;
 using GeometricToleranceView.Converters;
 using DimensionSharedViews.Services;
-using DimensionSharedViews.Converter;
+using DimensionSharedViews.Converters;
 
 namespace GeometricToleranceView.Views
 {
@@ -154,7 +153,7 @@ namespace GeometricToleranceView.Views
                     // reverse in any other mode.
                     if (this.StandardType == GeoTolStandardType.Legacy)
                     {
-                        SizeEditorModel.HasToleranceCode = value == ToleranceSpecificationModeType.Code;
+                        SizeEditorModel.HasToleranceCode = value == ToleranceSpecificationModeType.TOLERANCE_CODE_MODE;
                         SizeEditorModel.HasMinusPlusTol = !SizeEditorModel.HasToleranceCode;
 
                         var selectedFeatures = this.SelectedItems.OfType<FeatureViewItem>().ToList();
@@ -909,7 +908,7 @@ namespace GeometricToleranceView.Views
             
             // ASME marks translation with the T symbol and ISO with the separator symbol.
             Func<FeatCtrlFrameDatum, bool> isSymbolTranslation = (inDatum) => 
-                (inDatum.HasASMETranslation && inDatum.TranslationSymbol == TranslationSymbolType.T) ||
+                (inDatum.HasASMETranslation && inDatum.TranslationSymbol == TranslationSymbolType.Translation) ||
                     (inDatum.HasISOTranslation && inDatum.TranslationSymbol == TranslationSymbolType.Separator);
 
             // The datum state limits which datums are checked. PrimaryA checks only A, PrimaryB
@@ -987,7 +986,7 @@ namespace GeometricToleranceView.Views
                 // New segments may be created only when the segment service allows it and
                 // customized DRF is off.
                 FeatCtrlFrameEditorModel.IsAllowedToCreateSegment = ViewService.SegmentService.IsAllowedToCreateSegment && !FeatCtrlFrameEditorModel.IsCustomizedDrf;
-                MvvmBase.Mediator.Instance.NotifyColleagues(UpdateLayoutMessages.UpdateToleranceSymbolVisibility, null);
+                Cannoli.v5_0.Base.ViewModels.Dynamic.DynamicViewModelBase.Mediator.NotifyColleagues(UpdateLayoutMessages.UpdateToleranceSymbolVisibility, null);
             }
             else if (e.PropertyName == "IsAdvancedModifiers")
             {
@@ -1113,12 +1112,12 @@ namespace GeometricToleranceView.Views
                     selectedFeature.Type == IconEnum.TAPERCYL ||
                     selectedFeature.Type == IconEnum.SLOT)
                 {
-                    SizeEditorModel.SizeZoneSymbol = SizeZoneSymbol.Dia;
+                    SizeEditorModel.SizeZoneSymbol = SizeZoneSymbol.Diameter;
                 }
                 if (selectedFeature.Type == IconEnum.SHAREDPOINT ||
                    selectedFeature.Type == IconEnum.POINT)
                 {
-                    SizeEditorModel.SizeZoneSymbol = SizeZoneSymbol.SpherSymbol;
+                    SizeEditorModel.SizeZoneSymbol = SizeZoneSymbol.SphereDiameter;
                 }
 
                 // This counts every selected item, not only FeatureViewItems.

@@ -2,8 +2,8 @@ namespace GeometricToleranceView.Views
 {
   using DimensionSharedViews.Helpers;
   using DimensionSharedViews.Models;
-  using MvvmBase.Base;
-  using MvvmBase.Commands;
+  using Cannoli.v4_0.Base; using Cannoli.Interfaces.ViewModels;
+  using Cannoli.v4_0.Commands;
   using System;
   using System.Collections.Generic;
 
@@ -22,7 +22,7 @@ namespace GeometricToleranceView.Views
     public PlanarZoneDirectionViewModel()
     {
       this.OKCommand = new RelayCommand(
-        commandHandler: () =>
+        execute: () =>
         {
           if (GeometricToleranceViewService.Instance.OnPlanarZoneAxisDialogOk is not null)
           {
@@ -32,7 +32,7 @@ namespace GeometricToleranceView.Views
               GeometricToleranceViewService.Instance.OnPlanarZoneAxisDialogOk.RaiseEvent(inAxis, this.I, this.J, this.K);
           }
         },
-        canExecuteHandler: () =>
+        canExecute: () =>
         {
           // OK is enabled only while all three vector components parse as numbers.
           return this.I.IsDouble() && this.J.IsDouble() && this.K.IsDouble();
