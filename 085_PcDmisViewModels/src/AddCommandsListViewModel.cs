@@ -1,6 +1,5 @@
 using PcDmisShared;
 using PcDmisShared.Commands;
-using PcDmisShared.ExtensionMethods;
 using Presentation;
 using System;
 using System.Collections.ObjectModel;

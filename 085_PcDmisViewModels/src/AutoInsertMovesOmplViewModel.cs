@@ -1,6 +1,5 @@
 using PcDmisShared;
 using PcDmisShared.Commands;
-using PcDmisShared.ExtensionMethods;
 using Presentation;
 using System;
 
@@ -29,6 +28,16 @@ namespace PcDmisViewModels
         public virtual unsafe PcDmisPresentationLayerBase* getPresentationBase()
         {
             return (PcDmisPresentationLayerBase*)this.nativeLayer.GetPointer();
+        }
+
+        /// <summary>
+        /// Window-message hook that handles no messages; it always returns zero.
+        /// </summary>
+        public virtual IntPtr hwndSourceHook(int msg, IntPtr wParam, IntPtr lParam)
+        {
+            IntPtr result = new IntPtr(0);
+            GC.KeepAlive(this);
+            return result;
         }
 
         public virtual RelayCommand CancelCommand

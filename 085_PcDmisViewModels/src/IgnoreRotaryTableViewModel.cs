@@ -116,6 +116,16 @@ namespace PcDmisViewModels
             return result;
         }
 
+        /// <summary>
+        /// Window-message hook that handles no messages; it always returns zero.
+        /// </summary>
+        public virtual IntPtr hwndSourceHook(int msg, IntPtr wParam, IntPtr lParam)
+        {
+            IntPtr result = new IntPtr(0);
+            GC.KeepAlive(this);
+            return result;
+        }
+
         public RelayCommand OkCommand
         {
             get

@@ -3,7 +3,7 @@ namespace PcDmisViewModels
     using System;
     using System.Collections.ObjectModel;
     using Cannoli.v5_0.Base.ViewModels.Raw;
-    using Cannoli.v5_0.Raw;
+    using Cannoli.v5_0.Base.ViewModels.Raw;
     using PcDmisShared;
     using PcDmisShared.Commands;
     using Presentation;
@@ -47,6 +47,16 @@ namespace PcDmisViewModels
             // GetNativePointer skips the disposed check, so the result must not be used after this
             // view model is disposed.
             return (PcDmisPresentationLayerBase*)this.nativeLayer.GetNativePointer();
+        }
+
+        /// <summary>
+        /// Window-message hook that handles no messages; it always returns zero.
+        /// </summary>
+        public virtual IntPtr hwndSourceHook(int msg, IntPtr wParam, IntPtr lParam)
+        {
+            IntPtr result = new IntPtr(0);
+            GC.KeepAlive(this);
+            return result;
         }
         /// <summary>
         /// Gets command that is called when user clicks on the "Cancel" button
@@ -349,10 +359,12 @@ namespace PcDmisViewModels
                         {
                             this.param = value;
 
+#if NATIVE_HOST // left out: the parameters go to the host's native selection logic
                             if (this.parentViewModel != null)
                             {
                                 this.parentViewModel.updateParams(this);
                             }
+#endif
 
                             this.RaisePropertyChanged("Param");
                         }
@@ -462,6 +474,7 @@ namespace PcDmisViewModels
                     if (this.smart != value)
                     {
                         this.smart = value;
+#if NATIVE_HOST // left out: the parameters go to the host's native selection logic
                         if (this.parentViewModel != null)
                         {
                             if (this.Param != null)
@@ -469,6 +482,7 @@ namespace PcDmisViewModels
                                 this.parentViewModel.updateSmartParams(this);
                             }
                         }
+#endif
 
                         this.RaisePropertyChanged("Smart");
                     }

@@ -4,7 +4,7 @@ namespace PcDmisViewModels
     using System.Collections.Generic;
     using System.Collections.ObjectModel;
     using Cannoli.v5_0.Base.ViewModels.Raw;
-    using Cannoli.v5_0.Raw;
+    using Cannoli.v5_0.Base.ViewModels.Raw;
     using PcDmisShared;
     using PcDmisShared.Commands;
     using Presentation;
@@ -43,6 +43,16 @@ namespace PcDmisViewModels
             // The native pointer is cast to the shared presentation base type that the hook
             // interface expects. It must not be used after this view model is disposed.
             return (PcDmisPresentationLayerBase*)this.nativeLayer.GetMachineSetupPointer();
+        }
+
+        /// <summary>
+        /// Window-message hook that handles no messages; it always returns zero.
+        /// </summary>
+        public virtual IntPtr hwndSourceHook(int msg, IntPtr wParam, IntPtr lParam)
+        {
+            IntPtr result = new IntPtr(0);
+            GC.KeepAlive(this);
+            return result;
         }
 
         /// <summary>

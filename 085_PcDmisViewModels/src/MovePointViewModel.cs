@@ -2,7 +2,7 @@ namespace PcDmisViewModels
 {
     using System;
     using Cannoli.v5_0.Base.ViewModels.Raw;
-    using Cannoli.v5_0.Raw;
+    using Cannoli.v5_0.Base.ViewModels.Raw;
     using PcDmisShared;
     using PcDmisShared.Commands;
     using Presentation;
@@ -32,6 +32,16 @@ namespace PcDmisViewModels
             // GetNativePointer does not make the disposed check that op_MemberSelection makes. The
             // result must not be used once this view model is disposed.
             return (PcDmisPresentationLayerBase*)this.nativeLayer.GetNativePointer();
+        }
+
+        /// <summary>
+        /// Window-message hook that handles no messages; it always returns zero.
+        /// </summary>
+        public virtual IntPtr hwndSourceHook(int msg, IntPtr wParam, IntPtr lParam)
+        {
+            IntPtr result = new IntPtr(0);
+            GC.KeepAlive(this);
+            return result;
         }
 
         /// <summary>

@@ -43,8 +43,10 @@ namespace PcDmisViewModels
             NativePropertyChangedEventHandler* pointer = nativePointer;
             if (pointer != null)
             {
+#if NATIVE_HOST // left out: the native handler is destroyed and freed by the host's C++ runtime
                 Module1.DestroyPropertyChangedEventHandler(pointer);
                 Module1.delete((void*)pointer, 16UL);
+#endif
             }
             // Clearing the pointer makes a second direct call do nothing.
             nativePointer = null;

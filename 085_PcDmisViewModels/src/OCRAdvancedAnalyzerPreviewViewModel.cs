@@ -2,15 +2,10 @@ using System;
 using System.Collections.ObjectModel;
 using PcDmisShared;
 using PcDmisShared.Commands;
-using Cannoli.v5_0.Presentation.Managers;
 using Cannoli.v5_0.Base.ViewModels;
 using Cannoli.v5_0.Base.ViewModels.Raw;
-using Cannoli.v5_0.Presentation.Views;
-using MessageBox = Cannoli.v5_0.Presentation.Views.MessageBox;
 using ViewModelBase = PcDmisShared.ViewModelBase;
 using RelayCommand = PcDmisShared.Commands.RelayCommand;
-using PcDmisInterfaces;
-using PresentationLayer;
 
 namespace PcDmisViewModels
 {
@@ -56,7 +51,17 @@ namespace PcDmisViewModels
         /// </summary>
         public virtual unsafe Presentation.PcDmisPresentationLayerBase* getPresentationBase()
         {
-            return (Presentation.PcDmisPresentationLayerBase*)nativeLayer.get();
+            return (Presentation.PcDmisPresentationLayerBase*)nativeLayer.GetNativePointer();
+        }
+
+        /// <summary>
+        /// Window-message hook that handles no messages; it always returns zero.
+        /// </summary>
+        public virtual IntPtr hwndSourceHook(int msg, IntPtr wParam, IntPtr lParam)
+        {
+            IntPtr result = new IntPtr(0);
+            GC.KeepAlive(this);
+            return result;
         }
         private readonly OcrAdvancedAnalyzerNativeHandle nativeLayer;
 
@@ -178,7 +183,9 @@ namespace PcDmisViewModels
         /// </summary>
         public void resetComponents()
         {
+#if NATIVE_HOST // left out: the components come from the host's native analyzer
             getComponents();
+#endif
         }
 
         private void onCancel()

@@ -1,23 +1,13 @@
 using System;
 using System.Windows;
 using System.Windows.Forms;
-using Cannoli.v5_0.Base.Utility;
 using Cannoli.v5_0.Base.ViewModels;
 using Cannoli.v5_0.Base.ViewModels.Raw;
-using Cannoli.v5_0.Presentation.Managers;
-using Cannoli.v5_0.Presentation.Utility;
-using Cannoli.v5_0.Presentation.Views;
 using PcDmisShared;
 using PcDmisShared.Commands;
-using Trace = Cannoli.v5_0.Base.Utility.Trace;
-using Cannoli.Y;
-using Cannoli.v5_0.Base.Automation;
-using Cannoli.v5_0.Base.ViewModels.Extended;
-using MessageBox = Cannoli.v5_0.Presentation.Views.MessageBox;
 using ViewModelBase = PcDmisShared.ViewModelBase;
 using RelayCommand = PcDmisShared.Commands.RelayCommand;
 using System.Collections.ObjectModel;
-using PresentationLayer;
 
 namespace PcDmisViewModels
 {
@@ -57,34 +47,42 @@ namespace PcDmisViewModels
             /// </summary>
             private void onDone()
             {
+#if NATIVE_HOST // left out: canClose and the step requests are answered by the host's native OCR logic
                 if (parentViewModel != null && parentViewModel.canClose())
                 {
                     parentViewModel.applyFeaturesToCurrentDimension();
                 }
+#endif
             }
 
             private void onCancel()
             {
+#if NATIVE_HOST // left out: canClose and the step requests are answered by the host's native OCR logic
                 if (parentViewModel != null && parentViewModel.canClose())
                 {
                     parentViewModel.removeFeaturesFromCurrentSelection();
                 }
+#endif
             }
 
             private void onBack()
             {
+#if NATIVE_HOST // left out: canClose and the step requests are answered by the host's native OCR logic
                 if (parentViewModel != null && parentViewModel.canClose())
                 {
                     parentViewModel.backToPreviousStep();
                 }
+#endif
             }
 
             private void onSkip()
             {
+#if NATIVE_HOST // left out: canClose and the step requests are answered by the host's native OCR logic
                 if (parentViewModel != null && parentViewModel.canClose())
                 {
                     parentViewModel.skipToNextStep();
                 }
+#endif
             }
 
             public ParameterField(OCRWidgetViewModel mainViewModel)
@@ -285,6 +283,16 @@ namespace PcDmisViewModels
         public virtual unsafe Presentation.PcDmisPresentationLayerBase* getPresentationBase()
         {
             return (Presentation.PcDmisPresentationLayerBase*)nativeLayer.GetNativePointer();
+        }
+
+        /// <summary>
+        /// Window-message hook that handles no messages; it always returns zero.
+        /// </summary>
+        public virtual IntPtr hwndSourceHook(int msg, IntPtr wParam, IntPtr lParam)
+        {
+            IntPtr result = new IntPtr(0);
+            GC.KeepAlive(this);
+            return result;
         }
         private readonly OcrWidgetNativeHandle nativeLayer;
         

@@ -1,7 +1,6 @@
 namespace PcDmisViewModels
 {
-    using MvvmBase.Helper;
-    using MvvmBase.Messaging;
+    using Cannoli.v5_0.Helpers;
     using PcDmisShared;
     using PcDmisShared.Commands;
     using PcDmisShared.Properties;
@@ -824,7 +823,9 @@ namespace PcDmisViewModels
 
                 if (value)
                 {
+#if NATIVE_HOST // left out: the laser, WDI and probe-tip requests go to the host's native OVC logic
                     onWdiNumber();
+#endif
                 }
                 this.RaisePropertyChanged("IsWDIToggleButtonChecked");
             }
@@ -879,7 +880,9 @@ namespace PcDmisViewModels
 
                 if (value)
                 {
+#if NATIVE_HOST // left out: the laser, WDI and probe-tip requests go to the host's native OVC logic
                     onProbeTip();
+#endif
                 }
                 this.RaisePropertyChanged("IsProbeTipToggleButtonChecked");
             }
@@ -958,7 +961,9 @@ namespace PcDmisViewModels
 
                         this.GuideDynamicEnable = true;
                     }
+#if NATIVE_HOST // left out: the laser, WDI and probe-tip requests go to the host's native OVC logic
                     onLaserStartStop();
+#endif
                     this.RaisePropertyChanged("IsLaserToggleButtonChecked");
                 }
             }
@@ -1132,6 +1137,16 @@ namespace PcDmisViewModels
         public unsafe virtual Presentation.PcDmisPresentationLayerBase* getPresentationBase()
         {
             return (Presentation.PcDmisPresentationLayerBase*)nativeLayer.GetNativePointer();
+        }
+
+        /// <summary>
+        /// Window-message hook that handles no messages; it always returns zero.
+        /// </summary>
+        public virtual IntPtr hwndSourceHook(int msg, IntPtr wParam, IntPtr lParam)
+        {
+            IntPtr result = new IntPtr(0);
+            GC.KeepAlive(this);
+            return result;
         }
         #endregion
 

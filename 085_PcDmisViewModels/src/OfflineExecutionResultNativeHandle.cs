@@ -1,4 +1,3 @@
-using PresentationLayer;
 using System;
 
 namespace PcDmisViewModels

@@ -47,6 +47,16 @@ public class OptimizeAskForTipViewModel : ViewModelBase, IPcDmisViewModelWithHoo
 		return (PcDmisPresentationLayerBase*)nativeLayer.GetNativePointer();
 	}
 
+	/// <summary>
+	/// Window-message hook that handles no messages; it always returns zero.
+	/// </summary>
+	public virtual IntPtr hwndSourceHook(int msg, IntPtr wParam, IntPtr lParam)
+	{
+	    IntPtr result = new IntPtr(0);
+	    GC.KeepAlive(this);
+	    return result;
+	}
+
 	public virtual RelayCommand CancelCommand => cancelCommand;
 
 	public virtual RelayCommand OkCommand => okCommand;

@@ -118,6 +118,16 @@ namespace PcDmisViewModels
             // disposal.
             return (PcDmisPresentationLayerBase*)this.nativeLayer.GetNativePointer();
         }
+
+        /// <summary>
+        /// Window-message hook that handles no messages; it always returns zero.
+        /// </summary>
+        public virtual IntPtr hwndSourceHook(int msg, IntPtr wParam, IntPtr lParam)
+        {
+            IntPtr result = new IntPtr(0);
+            GC.KeepAlive(this);
+            return result;
+        }
         
         /// <summary>
         /// The setter replaces the collection without raising a change notification, so bindings

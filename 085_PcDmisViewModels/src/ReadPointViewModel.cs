@@ -1,16 +1,11 @@
 using Cannoli.v5_0.Base.ViewModels.Raw; // for NotifyPropertyObject
 using PcDmisShared;
 using PcDmisShared.Commands;
-using PcDmisShared.Captions;
-using PcDmisPresentationMapping;
 using Presentation;
-using PcDmisShared.PointView;
-using PcDmisShared.PropertyChangedObservers;
 using System;
 using System.Runtime.ExceptionServices;
 using PcDmisShared.Properties;
 using System.Windows.Interop;
-using PcDmisShared.Captions.PointView;
 
 namespace PcDmisViewModels
 {
@@ -68,6 +63,16 @@ namespace PcDmisViewModels
         public unsafe virtual PcDmisPresentationLayerBase* getPresentationBase()
         {
             return (PcDmisPresentationLayerBase*)this.nativeLayer.GetNativePointer();
+        }
+
+        /// <summary>
+        /// Window-message hook that handles no messages; it always returns zero.
+        /// </summary>
+        public virtual IntPtr hwndSourceHook(int msg, IntPtr wParam, IntPtr lParam)
+        {
+            IntPtr result = new IntPtr(0);
+            GC.KeepAlive(this);
+            return result;
         }
 
         #endregion

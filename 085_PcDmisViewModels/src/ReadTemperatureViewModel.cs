@@ -1,15 +1,10 @@
 using Presentation;
 using PcDmisShared;
 using PcDmisShared.Commands;
-using PcDmisPresentationMapping;
-using PcDmisShared.Captions;
-using PcDmisShared.ReadTemperatureView;
-using PcDmisShared.PropertyChangedObservers;
 using System;
 using System.Runtime.ExceptionServices;
 using PcDmisShared.Properties;
 using System.Windows.Interop;
-using PcDmisShared.Captions.ReadTemperatureView;
 using System.Windows;
 using System.Collections.ObjectModel;
 

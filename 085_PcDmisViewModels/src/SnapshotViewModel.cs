@@ -127,6 +127,16 @@ namespace PcDmisViewModels
         {
             return (PcDmisPresentationLayerBase*)this.nativeLayer.GetNativePointer();
         }
+
+        /// <summary>
+        /// Window-message hook that handles no messages; it always returns zero.
+        /// </summary>
+        public virtual IntPtr hwndSourceHook(int msg, IntPtr wParam, IntPtr lParam)
+        {
+            IntPtr result = new IntPtr(0);
+            GC.KeepAlive(this);
+            return result;
+        }
         public PcDmisShared.Commands.RelayCommand? OkCommand
         {
             get

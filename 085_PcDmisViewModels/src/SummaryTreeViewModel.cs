@@ -1,6 +1,6 @@
 using Cannoli.v5_0.Base.ViewModels.Raw;
 using Cannoli.v5_0.Interfaces;
-using MvvmBase.Helper;
+using Cannoli.v5_0.Helpers;
 using PcDmisShared.Commands;
 using PcDmisShared.Properties;
 using System;
@@ -353,6 +353,16 @@ namespace PcDmisViewModels
 		public unsafe virtual Presentation.PcDmisPresentationLayerBase* getPresentationBase()
 		{
 			return (Presentation.PcDmisPresentationLayerBase*)nativeLayer.GetNativePointer();
+		}
+
+		/// <summary>
+		/// Window-message hook that handles no messages; it always returns zero.
+		/// </summary>
+		public virtual IntPtr hwndSourceHook(int msg, IntPtr wParam, IntPtr lParam)
+		{
+		    IntPtr result = new IntPtr(0);
+		    GC.KeepAlive(this);
+		    return result;
 		}
 
 		public virtual RelayCommand CancelCommand
@@ -1464,7 +1474,11 @@ namespace PcDmisViewModels
 		{
 			// When execution starts, the pointer is always shown. When it stops, the pointer stays
 			// shown only if the host reports the execution as cancelled.
+#if NATIVE_HOST // left out: whether an execution was cancelled, and the reset, are the host's (native presentation logic)
 			bool isExecutionCancelled = ((!value) ? getIsExecutionCancelled() : value);
+#else
+			bool isExecutionCancelled = value;
+#endif
 			item.IsExecutingPointerOn = isExecutionCancelled;
 			item.IsExecutionModeOn = value;
 			item.IsDualArm = isDualArm;
@@ -2793,7 +2807,9 @@ namespace PcDmisViewModels
 
 		public void autoResetExecution()
 		{
+#if NATIVE_HOST // left out: whether an execution was cancelled, and the reset, are the host's (native presentation logic)
 			onResetSummary();
+#endif
 		}
 
 		public void setSelectBlock([MarshalAs(UnmanagedType.U1)] bool isBlock)
@@ -3535,17 +3551,21 @@ namespace PcDmisViewModels
 				}
 				// After any add or remove in a child list, a cancelled execution hides every
 				// executing pointer again.
+#if NATIVE_HOST // left out: whether an execution was cancelled, and the reset, are the host's (native presentation logic)
 				if (getIsExecutionCancelled())
 				{
 					resetExecutingPointer(summaryElements);
 				}
+#endif
 				break;
 			}
 			case NotifyCollectionChangedAction.Remove:
+#if NATIVE_HOST // left out: whether an execution was cancelled, and the reset, are the host's (native presentation logic)
 				if (getIsExecutionCancelled())
 				{
 					resetExecutingPointer(summaryElements);
 				}
+#endif
 				break;
 			}
 		}

@@ -44,6 +44,16 @@ namespace PcDmisViewModels
 			return (Presentation.PcDmisPresentationLayerBase*)this.nativeLayer.@get();
 		}
 
+		/// <summary>
+		/// Window-message hook that handles no messages; it always returns zero.
+		/// </summary>
+		public virtual IntPtr hwndSourceHook(int msg, IntPtr wParam, IntPtr lParam)
+		{
+		    IntPtr result = new IntPtr(0);
+		    GC.KeepAlive(this);
+		    return result;
+		}
+
 		public virtual bool ModalResult
 		{
 			[return: MarshalAs(UnmanagedType.U1)]

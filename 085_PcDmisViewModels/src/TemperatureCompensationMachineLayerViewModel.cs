@@ -4,8 +4,6 @@ using Presentation;
 using PcDmisShared.Extensions;
 using PcDmisShared.Commands;
 using PcDmisShared;
-using Microsoft.Practices.ServiceLocation;
-using PcDmisShared.Services;
 
 namespace PcDmisViewModels
 {
@@ -101,6 +99,16 @@ namespace PcDmisViewModels
         public unsafe virtual PcDmisPresentationLayerBase* getPresentationBase()
         {
             return (PcDmisPresentationLayerBase*)nativeLayer.GetPointer();
+        }
+
+        /// <summary>
+        /// Window-message hook that handles no messages; it always returns zero.
+        /// </summary>
+        public virtual IntPtr hwndSourceHook(int msg, IntPtr wParam, IntPtr lParam)
+        {
+            IntPtr result = new IntPtr(0);
+            GC.KeepAlive(this);
+            return result;
         }
 
         public virtual RelayCommand CancelCommand

@@ -1,6 +1,5 @@
 using System;
 using Presentation;
-using Microsoft.Practices.ServiceLocation;
 using System.Windows.Threading;
 using PcDmisShared.Extensions;
 using PcDmisShared;
@@ -61,6 +60,16 @@ namespace PcDmisViewModels
         public unsafe virtual PcDmisPresentationLayerBase* getPresentationBase()
         {
             return (PcDmisPresentationLayerBase*)nativeLayer.GetPointer();
+        }
+
+        /// <summary>
+        /// Window-message hook that handles no messages; it always returns zero.
+        /// </summary>
+        public virtual IntPtr hwndSourceHook(int msg, IntPtr wParam, IntPtr lParam)
+        {
+            IntPtr result = new IntPtr(0);
+            GC.KeepAlive(this);
+            return result;
         }
 
         public virtual RelayCommand CancelCommand

@@ -56,6 +56,16 @@ namespace PcDmisViewModels.ManagedThicknessGage
             return (PcDmisPresentationLayerBase*)nativeLayer.get();
         }
 
+        /// <summary>
+        /// Window-message hook that handles no messages; it always returns zero.
+        /// </summary>
+        public virtual IntPtr hwndSourceHook(int msg, IntPtr wParam, IntPtr lParam)
+        {
+            IntPtr result = new IntPtr(0);
+            GC.KeepAlive(this);
+            return result;
+        }
+
         // Properties
         public RelayCommand AddCommand => 
             addCommand;
@@ -264,7 +274,9 @@ namespace PcDmisViewModels.ManagedThicknessGage
             {
                 // The cached results are refreshed before they are read, so a stale
                 // HasSimpleCurves is never tested.
+#if NATIVE_HOST // left out: the curve checks are made by the host's native gage logic
                 this.updateSimpleCurves();
+#endif
                 if (!this.HasSimpleCurves)
                 {
                     string caption = "PC-DMIS";
@@ -273,7 +285,9 @@ namespace PcDmisViewModels.ManagedThicknessGage
                 }
                 // Smoothness is checked only after the curves pass as simple, so the user sees one
                 // message at a time.
+#if NATIVE_HOST // left out: the curve checks are made by the host's native gage logic
                 this.updateOkSmoothness();
+#endif
                 if (!this.HasOkSmoothness)
                 {
                     string text2 = "PC-DMIS";

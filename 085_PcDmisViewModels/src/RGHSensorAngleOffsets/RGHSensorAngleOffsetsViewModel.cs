@@ -1,10 +1,6 @@
 using Presentation;
 using PcDmisShared;
 using PcDmisShared.Commands;
-using PcDmisPresentationMapping;
-using PcDmisShared.Captions;
-using PcDmisShared.RGHSensorAngleOffsetsView;
-using PcDmisShared.PropertyChangedObservers;
 using System;
 using System.Runtime.ExceptionServices;
 using System.Windows.Interop;

@@ -1,7 +1,4 @@
 using PcDmisShared;
-using PcDmisShared.ShoppingCart;
-using PcDmisPresentationMapping;
-using PcDmisShared.PropertyChangedObservers;
 using System;
 using System.Windows.Interop;
 using System.ComponentModel;

@@ -40,6 +40,11 @@ namespace Cannoli.v5_0.Helpers
         }
 
         /// <summary>
+        /// The UI dispatcher that Initialize set (null before).
+        /// </summary>
+        public static Dispatcher? UIDispatcher => UiDispatcher;
+
+        /// <summary>
         /// A queue of actions which can be invoked once dispatcher is initialized
         /// </summary>
         private static readonly Queue<Action> _pendingBeginInvokes = new Queue<Action>();

@@ -118,6 +118,11 @@ namespace Cannoli.v5_0.Messaging
             return Task.WhenAll(deliveries);
         }
 
+        public Task TriggerColleagues<TMessage>(TMessage key, object args = null, bool keepIfMissed = true, [CallerMemberName] string caller = null, [CallerFilePath] string filePath = null, [CallerLineNumber] int line = 0)
+        {
+            return NotifyColleagues(key, args, keepIfMissed, caller, filePath, line);
+        }
+
         public void CreateChildRelationship(object parent, object child)
         {
             lock (_sync)
