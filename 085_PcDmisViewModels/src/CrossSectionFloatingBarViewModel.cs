@@ -101,7 +101,7 @@ namespace PcDmisViewModels
     /// Toolbar view model for cross sections; the view binds to its commands and setter-only
     /// properties.
     /// </summary>
-    public class CrossSectionFloatingBarViewModel : ViewModelBase, IPcDmisViewModelWithHook, IDisposable
+    public partial class CrossSectionFloatingBarViewModel : ViewModelBase, IPcDmisViewModelWithHook, IDisposable
     {
         readonly CrossSectionNativeContainer nativeLayer;
 

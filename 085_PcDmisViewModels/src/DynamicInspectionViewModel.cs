@@ -86,7 +86,7 @@ namespace PcDmisViewModels
     /// <summary>
     /// Modal view model for dynamic inspection; ModalResult tells the caller how the dialog closed.
     /// </summary>
-    public class DynamicInspectionViewModel : ViewModelBase, IPcDmisViewModelWithHook, IPcDmisModalViewModel, IDisposable
+    public partial class DynamicInspectionViewModel : ViewModelBase, IPcDmisViewModelWithHook, IPcDmisModalViewModel, IDisposable
     {
         readonly DynamicInspectionNativeContainer nativeLayer;
 
@@ -215,6 +215,11 @@ namespace PcDmisViewModels
             get
             {
                 return withAlignmentDependency;
+            }
+            [param: MarshalAs(UnmanagedType.U1)]
+            set
+            {
+                withAlignmentDependency = value;
             }
         }
         public bool MarkManualAlignmentFeatures

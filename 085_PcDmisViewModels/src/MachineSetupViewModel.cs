@@ -12,7 +12,7 @@ namespace PcDmisViewModels
     /// <summary>
     /// Main ViewModel used for display machine setup dialog box
     /// </summary>
-    public class MachineSetupViewModel : ViewModelBase, IPcDmisViewModelWithHook, IDisposable
+    public partial class MachineSetupViewModel : ViewModelBase, IPcDmisViewModelWithHook, IDisposable
     {
         private readonly MachineSetupNativeContainer nativeLayer;
         private readonly NativePropertyChangedContainer propertyChangedRegister;

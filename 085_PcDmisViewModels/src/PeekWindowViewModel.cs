@@ -93,7 +93,7 @@ namespace PcDmisViewModels
         }
     }
     
-    public class PeekWindowViewModel : ViewModelBase, IPcDmisViewModelWithHook, IDisposable
+    public partial class PeekWindowViewModel : ViewModelBase, IPcDmisViewModelWithHook, IDisposable
     {
         public virtual Action CloseWindow
         {

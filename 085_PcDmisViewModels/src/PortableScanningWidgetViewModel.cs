@@ -98,7 +98,7 @@ namespace PcDmisViewModels
         }
         #endregion
     }
-    public class PortableScanningWidgetViewModel : ViewModelBase, IPcDmisViewModelWithHook, IDisposable
+    public partial class PortableScanningWidgetViewModel : ViewModelBase, IPcDmisViewModelWithHook, IDisposable
     {
         public virtual Action CloseWindow
         {

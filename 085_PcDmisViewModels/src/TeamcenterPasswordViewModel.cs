@@ -10,7 +10,7 @@ namespace PcDmisViewModels
     /// Modal password prompt backed by native presentation logic; the window is closed through
     /// CloseWindow and the outcome is read from ModalResult.
     /// </summary>
-    public class TeamcenterPasswordViewModel : ViewModelBase, IPcDmisViewModelWithHook, IPcDmisModalViewModel, IDisposable
+    public partial class TeamcenterPasswordViewModel : ViewModelBase, IPcDmisViewModelWithHook, IPcDmisModalViewModel, IDisposable
     {
         private readonly unsafe TeamcenterPasswordNativeContainer nativeLayer;
 

@@ -10,7 +10,7 @@ using Cannoli.v5_0.Base.ViewModels.Raw;
 
 namespace PcDmisViewModels.OfflineExecutionTime;
 
-public class OfflineExecutionTimeViewModel : ViewModelBase, IPcDmisViewModelWithHook, IPcDmisModalViewModel, IDisposable
+public partial class OfflineExecutionTimeViewModel : ViewModelBase, IPcDmisViewModelWithHook, IPcDmisModalViewModel, IDisposable
 {
 	/// <summary>
 	/// One selectable row in the parameter-file list. The setters raise no change notification, so
@@ -122,7 +122,7 @@ public class OfflineExecutionTimeViewModel : ViewModelBase, IPcDmisViewModelWith
 	}
 
 	/// <summary>
-	/// Read-only; a null folder is replaced by the default resource text on first read.
+	/// A null folder is replaced by the default resource text on first read.
 	/// </summary>
 	public string ParameterFileFolder
 	{
@@ -134,6 +134,13 @@ public class OfflineExecutionTimeViewModel : ViewModelBase, IPcDmisViewModelWith
 			}
 			GC.KeepAlive(this);
 			return parameterFileFolder;
+		}
+		set
+		{
+			// Setting the folder lists its files, none of them ticked.
+			parameterFileFolder = value;
+			fillParameterFiles();
+			RaisePropertyChanged("ParameterFileFolder");
 		}
 	}
 

@@ -9,7 +9,6 @@ using System.Windows.Interactivity;
 using System.Windows.Media;
 using static System.Windows.Controls.ListViewItem;
 using PcDmisViewModels;
-using Btl.Controls.MyControls;
 
 namespace PcDmisViews.Behaviors
 {

@@ -1,6 +1,6 @@
-using PcDmisViewModels.AutoInsertMovesOmplResultsViewModel;
-using PcDmisViewModels.MSESelectionModeLabelViewModel;
-using PcDmisViewModels.OCRWidgetViewModel;
+using static PcDmisViewModels.AutoInsertMovesOmplResultsViewModel;
+using static PcDmisViewModels.MSESelectionModeLabelViewModel;
+using static PcDmisViewModels.OCRWidgetViewModel;
 using System.Windows;
 using System.Windows.Controls;
 

@@ -85,7 +85,9 @@ namespace PcDmisViews.Views
             finally
             {
                 //This is for total time record only
+#if NATIVE_HOST // left out: the time record is the host's
                 viewModel.onWindowLoaded();    
+#endif
             }
         }
 

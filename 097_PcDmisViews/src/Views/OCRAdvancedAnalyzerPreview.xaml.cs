@@ -156,7 +156,9 @@ namespace PcDmisViews.Views
                 }
 
                 OCRAdvancedAnalyzerPreviewViewModel viewModel = DataContext as OCRAdvancedAnalyzerPreviewViewModel;
+#if NATIVE_HOST // left out: processing, closing and clean-up are the host's native analyzer
                 viewModel.ProcessSelected();
+#endif
             }
         }
 
@@ -181,6 +183,7 @@ namespace PcDmisViews.Views
         {
             if (_viewModel != null && e != null)
             {
+#if NATIVE_HOST // left out: processing, closing and clean-up are the host's native analyzer
                 if (_viewModel.CanClose)
                 {
                     _viewModel.cleanUp();
@@ -189,6 +192,7 @@ namespace PcDmisViews.Views
                 {
                     e.Cancel = true;
                 }
+#endif
             }
         }
 

@@ -62,7 +62,9 @@ namespace PcDmisViews.Views
         /// </summary>
         private void Bw_DoWork(object sender, DoWorkEventArgs e)
         {
+#if NATIVE_HOST // left out: the file is processed by the host's native logic
             viewModel.processFile();
+#endif
         }
 
         private void OnWindowClosing(object sender, CancelEventArgs e)
@@ -71,7 +73,9 @@ namespace PcDmisViews.Views
             {
                 // DoWork never checks CancellationPending, so stopProcess is what halts
                 // processFile.
+#if NATIVE_HOST // left out: the file is processed by the host's native logic
                 viewModel.stopProcess();
+#endif
                 bw.CancelAsync();
                 bw.Dispose();
                 bw = null;

@@ -1,6 +1,5 @@
 using System.Windows;
 using PcDmisViewModels;
-using Cannoli.Client;
 using Microsoft.Practices.Unity;
 using System.Windows.Controls;
 

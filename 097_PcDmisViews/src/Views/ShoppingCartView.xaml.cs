@@ -7,19 +7,15 @@ using System.Linq;
 using System.Windows;
 using System.Windows.Controls;
 using PcDmisViewModels.ShoppingCart;
-using PcDmisViews.Bridge;
 using PcDmisViews.Services;
-using PcDmisShared.Bridge;
 
 using WFFolderBrowserDialog = System.Windows.Forms.FolderBrowserDialog;
 using WFMessageBox = System.Windows.Forms.MessageBox;
-using  PcDmisViews.AssemblyScreenshot;
 using System.Printing;
 using System.Windows.Automation;
 using System.Windows.Xps.Packaging;
 using PcDmisShared.Properties;
 using System.Windows.Forms;
-using Cannoli.Services.Content;
 using MessageBox = System.Windows.MessageBox;
 
 namespace PcDmisViews.Views

@@ -4,17 +4,13 @@ using System.Windows;
 using System.Windows.Controls;
 using System.Windows.Controls.Primitives;
 using PcDmisViewModels.ShoppingCart;
-using PcDmisViews.Bridge;
 using PcDmisViews.Services;
-using PcDmisShared.Bridge;
 
 using WFFolderBrowserDialog = System.Windows.Forms.FolderBrowserDialog;
 using WFMessageBox = System.Windows.Forms.MessageBox;
-using PcDmisViews.AssemblyScreenshot;
 using System.Printing;
 using System.Windows.Automation;
 using System.Windows.Xps.Packaging;
-using Cannoli.Services.Content;
 using PcDmisShared.Properties;
 
 using MessageBox = System.Windows.MessageBox;

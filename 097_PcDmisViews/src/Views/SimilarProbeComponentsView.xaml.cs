@@ -8,19 +8,15 @@ using System.Windows.Controls;
 using System.Windows.Controls.Primitives;
 using System.Windows.Data;
 using PcDmisViewModels.ShoppingCart;
-using PcDmisViews.Bridge;
 using PcDmisViews.Services;
-using PcDmisShared.Bridge;
 
 using WFFolderBrowserDialog = System.Windows.Forms.FolderBrowserDialog;
 using WFMessageBox = System.Windows.Forms.MessageBox;
-using  PcDmisViews.AssemblyScreenshot;
 using System.Printing;
 using System.Windows.Automation;
 using System.Windows.Xps.Packaging;
 using System.Runtime.InteropServices;
 using System.Xml.Linq;
-using Cannoli.Services.Content;
 using PcDmisShared.Properties;
 
 using MessageBox = System.Windows.MessageBox;
@@ -154,6 +150,7 @@ namespace PcDmisViews.Views
         /// </summary>
         private void getSimiarComponents()
         {
+#if NATIVE_HOST // left out: the part number, the components file and the selection are the host's (native presentation logic)
             var viewModel = (SimilarProbeComponentsViewModel)this.DataContext;
             
             var hxPartNumber = viewModel.getHxPartNumber();            
@@ -234,6 +231,7 @@ namespace PcDmisViews.Views
             // Without a match, the last section read would otherwise remain, so the list is
             // cleared.
             if (!isTouchProbe) { similarComponents.Clear(); }
+#endif
         }
 
         private void OK_Click(object sender, RoutedEventArgs e)
@@ -255,9 +253,11 @@ namespace PcDmisViews.Views
                 }
             }
 
+#if NATIVE_HOST // left out: the part number, the components file and the selection are the host's (native presentation logic)
             var viewModel = (SimilarProbeComponentsViewModel)this.DataContext;
             viewModel.saveComponentsSelectionToNativeLayer(selectedProbes);
             viewModel.onOk();
+#endif
         }
 
         public bool hasNoSimilarComponents()

@@ -1,10 +1,7 @@
-using Btl.MyControls.Helpers;
 using PcDmisViewModels;
 using System.Windows;
 using System.Windows.Input;
 using System.Windows.Threading;
-using PcDmisShared.Bridge;
-using PcDmisViewModels.Databind;
 
 namespace PcDmisViews.Views
 {

@@ -169,6 +169,7 @@ namespace PcDmisViews.Views
         /// </summary>
         private void ModeButton_Click(object sender, RoutedEventArgs e)
         {
+#if NATIVE_HOST // left out: whether editing is allowed is the host's answer (native presentation logic)
             var vm = DataContext as SummaryTreeViewModel;
             // Called before the null check, so a DataContext that is not a SummaryTreeViewModel
             // throws here.
@@ -215,6 +216,7 @@ namespace PcDmisViews.Views
                     ChangeMode();
                 }
             }
+#endif
         }
 
         private void Border_MouseEnter(object sender, MouseEventArgs e)

@@ -37,7 +37,9 @@ namespace PcDmisViews.Views
 
         private void RootWindowLoaded(object sender, RoutedEventArgs e)
         {
+#if NATIVE_HOST // left out: the loaded notice goes to the host's native logic
             _viewModel.onWindowLoaded();
+#endif
         }
     }
 }
