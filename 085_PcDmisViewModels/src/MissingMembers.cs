@@ -68,6 +68,13 @@ namespace PcDmisViewModels
             return next;
         }
 
+        /// <summary>Whether the item with this handle has children.</summary>
+        public bool hasChildItem(ulong hTreeItem)
+        {
+            SummaryTreeViewItem item = getItem(hTreeItem);
+            return item != null && item.ChildElements != null && item.ChildElements.Count > 0;
+        }
+
         /// <summary>Makes the item the only selected one and brings it into view.</summary>
         public bool selectItem(SummaryTreeViewItem item, bool usingDispatcher)
         {
@@ -186,21 +193,21 @@ namespace PcDmisViewModels
 
     public partial class OVCWindowViewModel
     {
-        private void onLaserOffGuide()
+        public void onLaserOffGuide()
         {
             IsGuideOn = false;
             IsGuideDynamic = false;
             IsGuideOff = true;
         }
 
-        private void onLaserOnGuide()
+        public void onLaserOnGuide()
         {
             IsGuideOff = false;
             IsGuideDynamic = false;
             IsGuideOn = true;
         }
 
-        private void onLaserDynamicGuide()
+        public void onLaserDynamicGuide()
         {
             IsGuideOff = false;
             IsGuideOn = false;

@@ -251,6 +251,7 @@ internal static partial class ViewFactoryInterop
 		return result;
 	}
 
+#if NATIVE_HOST // left out: takes or returns the host's native types (view-factory creator, CDialog, HBITMAP, HWND, ATL, std, SummaryView, OVCWindow, native tree items)
 	/// <summary>
 	/// Returns null when there is no view model. Otherwise it returns the handle the view model
 	/// keeps; ownership stays there.
@@ -264,7 +265,9 @@ internal static partial class ViewFactoryInterop
 		}
 		return (HBITMAP__*)(void*)ovcWindowViewModel.getBitMapImageOVC().ToPointer();
 	}
+#endif
 
+#if NATIVE_HOST // left out: takes or returns the host's native types (view-factory creator, CDialog, HBITMAP, HWND, ATL, std, SummaryView, OVCWindow, native tree items)
 	/// <summary>
 	/// Wraps a native bitmap in a frozen BitmapSource for the view. The WPF image is built from a
 	/// copy of the pixels, so the HBITMAP stays with the caller, who still has to release it.
@@ -287,6 +290,7 @@ internal static partial class ViewFactoryInterop
 			ovcWindowViewModel.setBitmapImage(bitmapSource);
 		}
 	}
+#endif
 
 	[return: MarshalAs(UnmanagedType.U1)]
 	internal static bool getLaserStatus(long ptr)
@@ -348,6 +352,7 @@ internal static partial class ViewFactoryInterop
 		}
 	}
 
+#if NATIVE_HOST // left out: takes or returns the host's native types (view-factory creator, CDialog, HBITMAP, HWND, ATL, std, SummaryView, OVCWindow, native tree items)
 	/// <summary>
 	/// Passes the bitmap on to the view model and always returns null. Callers get no previous
 	/// bitmap back from this call.
@@ -361,6 +366,7 @@ internal static partial class ViewFactoryInterop
 		}
 		return null;
 	}
+#endif
 
 	/// <summary>
 	/// Clears every merged dictionary of the current WPF application, not just this factory's
@@ -979,6 +985,7 @@ internal static partial class ViewFactoryInterop
 		return false;
 	}
 
+#if NATIVE_HOST // left out: takes or returns the host's native types (view-factory creator, CDialog, HBITMAP, HWND, ATL, std, SummaryView, OVCWindow, native tree items)
 	/// <summary>
 	/// Overloads taking a creator pointer ignore it and forward to the matching overload without
 	/// it.
@@ -987,162 +994,226 @@ internal static partial class ViewFactoryInterop
 	{
 		SetUpdateMachineCaption(_languageResourceISOString);
 	}
+#endif
 
+#if NATIVE_HOST // left out: takes or returns the host's native types (view-factory creator, CDialog, HBITMAP, HWND, ATL, std, SummaryView, OVCWindow, native tree items)
 	internal unsafe static void SetFont(PcDmisViewFactory.PcDmisViewFactoryCreator* creator)
 	{
 		SetFont();
 	}
+#endif
 
+#if NATIVE_HOST // left out: takes or returns the host's native types (view-factory creator, CDialog, HBITMAP, HWND, ATL, std, SummaryView, OVCWindow, native tree items)
 	internal unsafe static void UnSetFont(PcDmisViewFactory.PcDmisViewFactoryCreator* creator)
 	{
 		UnSetFont();
 	}
+#endif
 
+#if NATIVE_HOST // left out: takes or returns the host's native types (view-factory creator, CDialog, HBITMAP, HWND, ATL, std, SummaryView, OVCWindow, native tree items)
 	internal unsafe static void Unregister_Styles_From_Application(PcDmisViewFactory.PcDmisViewFactoryCreator* creator)
 	{
 		Unregister_Styles_From_Application();
 	}
+#endif
 
+#if NATIVE_HOST // left out: takes or returns the host's native types (view-factory creator, CDialog, HBITMAP, HWND, ATL, std, SummaryView, OVCWindow, native tree items)
 	internal unsafe static void SetDecimalToShow(PcDmisViewFactory.PcDmisViewFactoryCreator* creator, int numberDecimals)
 	{
 		SetDecimalToShow(numberDecimals);
 	}
+#endif
 
+#if NATIVE_HOST // left out: takes or returns the host's native types (view-factory creator, CDialog, HBITMAP, HWND, ATL, std, SummaryView, OVCWindow, native tree items)
 	internal unsafe static Presentation.PcDmisPresentationLayerBase* CreatePresentationView(PcDmisViewFactory.PcDmisViewFactoryCreator* creator, CDialog* dlg)
 	{
 		return CreatePresentationLayer(dlg);
 	}
+#endif
 
+#if NATIVE_HOST // left out: takes or returns the host's native types (view-factory creator, CDialog, HBITMAP, HWND, ATL, std, SummaryView, OVCWindow, native tree items)
 	internal unsafe static CDialog* CreateView(PcDmisViewFactory.PcDmisViewFactoryCreator* creator, Presentation.IMovePointPresentationLogic* context)
 	{
 		return CreateView(context);
 	}
+#endif
 
+#if NATIVE_HOST // left out: takes or returns the host's native types (view-factory creator, CDialog, HBITMAP, HWND, ATL, std, SummaryView, OVCWindow, native tree items)
 	internal unsafe static CDialog* CreateView(PcDmisViewFactory.PcDmisViewFactoryCreator* creator, Presentation.ITemperatureCompensationMachineLayerPresentationLogic* context)
 	{
 		return CreateView(context);
 	}
+#endif
 
+#if NATIVE_HOST // left out: takes or returns the host's native types (view-factory creator, CDialog, HBITMAP, HWND, ATL, std, SummaryView, OVCWindow, native tree items)
 	internal unsafe static CDialog* CreateView(PcDmisViewFactory.PcDmisViewFactoryCreator* creator, Presentation.IMachineSetupPresentationLogic* context)
 	{
 		return CreateView(context);
 	}
+#endif
 
+#if NATIVE_HOST // left out: takes or returns the host's native types (view-factory creator, CDialog, HBITMAP, HWND, ATL, std, SummaryView, OVCWindow, native tree items)
 	internal unsafe static CDialog* CreateView(PcDmisViewFactory.PcDmisViewFactoryCreator* creator, Presentation.IOptimizeAskForTipPresentationLogic* context)
 	{
 		return CreateView(context);
 	}
+#endif
 
+#if NATIVE_HOST // left out: takes or returns the host's native types (view-factory creator, CDialog, HBITMAP, HWND, ATL, std, SummaryView, OVCWindow, native tree items)
 	internal unsafe static CDialog* CreateView(PcDmisViewFactory.PcDmisViewFactoryCreator* creator, Presentation.ITemperatureCompensationExecutionLayerPresentationLogic* context)
 	{
 		return CreateView(context);
 	}
+#endif
 
+#if NATIVE_HOST // left out: takes or returns the host's native types (view-factory creator, CDialog, HBITMAP, HWND, ATL, std, SummaryView, OVCWindow, native tree items)
 	internal unsafe static CDialog* CreateView(PcDmisViewFactory.PcDmisViewFactoryCreator* creator, Presentation.ITemperatureCompensationRoutineLayerPresentationLogic* context)
 	{
 		return CreateView(context);
 	}
+#endif
 
+#if NATIVE_HOST // left out: takes or returns the host's native types (view-factory creator, CDialog, HBITMAP, HWND, ATL, std, SummaryView, OVCWindow, native tree items)
 	internal unsafe static CDialog* CreateView(PcDmisViewFactory.PcDmisViewFactoryCreator* creator, Presentation.IReadTemperaturePresentationLogic* context)
 	{
 		return CreateView(context);
 	}
+#endif
 
+#if NATIVE_HOST // left out: takes or returns the host's native types (view-factory creator, CDialog, HBITMAP, HWND, ATL, std, SummaryView, OVCWindow, native tree items)
 	internal unsafe static CDialog* CreateView(PcDmisViewFactory.PcDmisViewFactoryCreator* creator, Presentation.IMSESelectionModeLabelPresentationLogic* context)
 	{
 		return CreateView(context);
 	}
+#endif
 
+#if NATIVE_HOST // left out: takes or returns the host's native types (view-factory creator, CDialog, HBITMAP, HWND, ATL, std, SummaryView, OVCWindow, native tree items)
 	internal unsafe static CDialog* CreateView(PcDmisViewFactory.PcDmisViewFactoryCreator* creator, Presentation.IAssociateCadElementsPresentationLogic* context)
 	{
 		return CreateView(context);
 	}
+#endif
 
+#if NATIVE_HOST // left out: takes or returns the host's native types (view-factory creator, CDialog, HBITMAP, HWND, ATL, std, SummaryView, OVCWindow, native tree items)
 	internal unsafe static CDialog* CreateView(PcDmisViewFactory.PcDmisViewFactoryCreator* creator, Presentation.IAutoInsertMovesPresentationLogic* context)
 	{
 		return CreateView(context);
 	}
+#endif
 
+#if NATIVE_HOST // left out: takes or returns the host's native types (view-factory creator, CDialog, HBITMAP, HWND, ATL, std, SummaryView, OVCWindow, native tree items)
 	internal unsafe static CDialog* CreateView(PcDmisViewFactory.PcDmisViewFactoryCreator* creator, Presentation.IAutoInsertMovesOmplPresentationLogic* context)
 	{
 		return CreateView(context);
 	}
+#endif
 
+#if NATIVE_HOST // left out: takes or returns the host's native types (view-factory creator, CDialog, HBITMAP, HWND, ATL, std, SummaryView, OVCWindow, native tree items)
 	internal unsafe static CDialog* CreateView(PcDmisViewFactory.PcDmisViewFactoryCreator* creator, Presentation.IAutoInsertMovesOmplResultsPresentationLogic* context)
 	{
 		return CreateView(context);
 	}
+#endif
 
+#if NATIVE_HOST // left out: takes or returns the host's native types (view-factory creator, CDialog, HBITMAP, HWND, ATL, std, SummaryView, OVCWindow, native tree items)
 	internal unsafe static CDialog* CreateView(PcDmisViewFactory.PcDmisViewFactoryCreator* creator, Presentation.ITeamcenterPasswordPresentationLogic* context)
 	{
 		return CreateView(context);
 	}
+#endif
 
+#if NATIVE_HOST // left out: takes or returns the host's native types (view-factory creator, CDialog, HBITMAP, HWND, ATL, std, SummaryView, OVCWindow, native tree items)
 	internal unsafe static CDialog* CreateView(PcDmisViewFactory.PcDmisViewFactoryCreator* creator, Presentation.ITemperatureCompensationOriginPresentationLogic* context)
 	{
 		return CreateView(context);
 	}
+#endif
 
+#if NATIVE_HOST // left out: takes or returns the host's native types (view-factory creator, CDialog, HBITMAP, HWND, ATL, std, SummaryView, OVCWindow, native tree items)
 	internal unsafe static CDialog* CreateView(PcDmisViewFactory.PcDmisViewFactoryCreator* creator, Presentation.IOCRAdvancedAnalyzerPreviewPresentationLogic* context)
 	{
 		return CreateView(context);
 	}
+#endif
 
+#if NATIVE_HOST // left out: takes or returns the host's native types (view-factory creator, CDialog, HBITMAP, HWND, ATL, std, SummaryView, OVCWindow, native tree items)
 	internal unsafe static CDialog* CreateView(PcDmisViewFactory.PcDmisViewFactoryCreator* creator, Presentation.IAutoWristPresentationLogic* context)
 	{
 		return CreateView(context);
 	}
+#endif
 
+#if NATIVE_HOST // left out: takes or returns the host's native types (view-factory creator, CDialog, HBITMAP, HWND, ATL, std, SummaryView, OVCWindow, native tree items)
 	internal unsafe static CDialog* CreateView(PcDmisViewFactory.PcDmisViewFactoryCreator* creator, Presentation.ISnapshotPresentationLogic* context)
 	{
 		return CreateView(context);
 	}
+#endif
 
+#if NATIVE_HOST // left out: takes or returns the host's native types (view-factory creator, CDialog, HBITMAP, HWND, ATL, std, SummaryView, OVCWindow, native tree items)
 	internal unsafe static CDialog* CreateView(PcDmisViewFactory.PcDmisViewFactoryCreator* creator, Presentation.IRad2DPresentationLogic* context)
 	{
 		return CreateView(context);
 	}
+#endif
 
+#if NATIVE_HOST // left out: takes or returns the host's native types (view-factory creator, CDialog, HBITMAP, HWND, ATL, std, SummaryView, OVCWindow, native tree items)
 	internal unsafe static CDialog* CreateView(PcDmisViewFactory.PcDmisViewFactoryCreator* creator, Presentation.ICrossSectionFloatingBarPresentationLogic* context)
 	{
 		return CreateView(context);
 	}
+#endif
 
+#if NATIVE_HOST // left out: takes or returns the host's native types (view-factory creator, CDialog, HBITMAP, HWND, ATL, std, SummaryView, OVCWindow, native tree items)
 	internal unsafe static CDialog* CreateView(PcDmisViewFactory.PcDmisViewFactoryCreator* creator, Presentation.IPortableScanningWidgetPresentationLogic* context)
 	{
 		return CreateView(context);
 	}
+#endif
 
+#if NATIVE_HOST // left out: takes or returns the host's native types (view-factory creator, CDialog, HBITMAP, HWND, ATL, std, SummaryView, OVCWindow, native tree items)
 	internal unsafe static CDialog* CreateView(PcDmisViewFactory.PcDmisViewFactoryCreator* creator, Presentation.IShoppingCartPresentationLogic* context)
 	{
 		return CreateView(context);
 	}
+#endif
 
+#if NATIVE_HOST // left out: takes or returns the host's native types (view-factory creator, CDialog, HBITMAP, HWND, ATL, std, SummaryView, OVCWindow, native tree items)
 	internal unsafe static CDialog* CreateView(PcDmisViewFactory.PcDmisViewFactoryCreator* creator, Presentation.IOCRWidgetPresentationLogic* context)
 	{
 		return CreateView(context);
 	}
+#endif
 
+#if NATIVE_HOST // left out: takes or returns the host's native types (view-factory creator, CDialog, HBITMAP, HWND, ATL, std, SummaryView, OVCWindow, native tree items)
 	internal unsafe static CDialog* CreateView(PcDmisViewFactory.PcDmisViewFactoryCreator* creator, Presentation.IThicknessGagePresentationLogic* context)
 	{
 		return CreateView(context);
 	}
+#endif
 
+#if NATIVE_HOST // left out: takes or returns the host's native types (view-factory creator, CDialog, HBITMAP, HWND, ATL, std, SummaryView, OVCWindow, native tree items)
 	internal unsafe static CDialog* CreateView(PcDmisViewFactory.PcDmisViewFactoryCreator* creator, Presentation.IPeekWindowPresentationLogic* context)
 	{
 		return CreateView(context);
 	}
+#endif
 
+#if NATIVE_HOST // left out: takes or returns the host's native types (view-factory creator, CDialog, HBITMAP, HWND, ATL, std, SummaryView, OVCWindow, native tree items)
 	internal unsafe static CDialog* CreateView(PcDmisViewFactory.PcDmisViewFactoryCreator* creator, Presentation.IOVCWindowPresentationLogic* context)
 	{
 		return CreateView(context);
 	}
+#endif
 
+#if NATIVE_HOST // left out: takes or returns the host's native types (view-factory creator, CDialog, HBITMAP, HWND, ATL, std, SummaryView, OVCWindow, native tree items)
 	internal unsafe static CDialog* CreateView(PcDmisViewFactory.PcDmisViewFactoryCreator* creator, Presentation.IRGHSensorAngleOffsetsPresentationLogic* context)
 	{
 		return CreateView(context);
 	}
+#endif
 
+#if NATIVE_HOST // left out: takes or returns the host's native types (view-factory creator, CDialog, HBITMAP, HWND, ATL, std, SummaryView, OVCWindow, native tree items)
 	/// <summary>
 	/// Creates the summary tree inside the given native parent window and returns its window
 	/// handle, not a dialog.
@@ -1151,57 +1222,79 @@ internal static partial class ViewFactoryInterop
 	{
 		return CreateSummaryTreeView(parent, context);
 	}
+#endif
 
+#if NATIVE_HOST // left out: takes or returns the host's native types (view-factory creator, CDialog, HBITMAP, HWND, ATL, std, SummaryView, OVCWindow, native tree items)
 	internal unsafe static CDialog* CreateView(PcDmisViewFactory.PcDmisViewFactoryCreator* creator, Presentation.ISimilarProbeComponentsPresentationLogic* context)
 	{
 		return CreateView(context);
 	}
+#endif
 
+#if NATIVE_HOST // left out: takes or returns the host's native types (view-factory creator, CDialog, HBITMAP, HWND, ATL, std, SummaryView, OVCWindow, native tree items)
 	internal unsafe static CDialog* CreateView(PcDmisViewFactory.PcDmisViewFactoryCreator* creator, Presentation.IProgressPiePresentationLogic* context)
 	{
 		return CreateView(context);
 	}
+#endif
 
+#if NATIVE_HOST // left out: takes or returns the host's native types (view-factory creator, CDialog, HBITMAP, HWND, ATL, std, SummaryView, OVCWindow, native tree items)
 	internal unsafe static CDialog* CreateView(PcDmisViewFactory.PcDmisViewFactoryCreator* creator, Presentation.IAddCommandsListPresentationLogic* context)
 	{
 		return CreateView(context);
 	}
+#endif
 
+#if NATIVE_HOST // left out: takes or returns the host's native types (view-factory creator, CDialog, HBITMAP, HWND, ATL, std, SummaryView, OVCWindow, native tree items)
 	internal unsafe static CDialog* CreateView(PcDmisViewFactory.PcDmisViewFactoryCreator* creator, Presentation.IReadPointPresentationLogic* context)
 	{
 		return CreateView(context);
 	}
+#endif
 
+#if NATIVE_HOST // left out: takes or returns the host's native types (view-factory creator, CDialog, HBITMAP, HWND, ATL, std, SummaryView, OVCWindow, native tree items)
 	internal unsafe static CDialog* CreateView(PcDmisViewFactory.PcDmisViewFactoryCreator* creator, Presentation.IFileHeaderPresentationLogic* context)
 	{
 		return CreateView(context);
 	}
+#endif
 
+#if NATIVE_HOST // left out: takes or returns the host's native types (view-factory creator, CDialog, HBITMAP, HWND, ATL, std, SummaryView, OVCWindow, native tree items)
 	internal unsafe static CDialog* CreateView(PcDmisViewFactory.PcDmisViewFactoryCreator* creator, Presentation.IPrefixSuffixPresentationLogic* context)
 	{
 		return CreateView(context);
 	}
+#endif
 
+#if NATIVE_HOST // left out: takes or returns the host's native types (view-factory creator, CDialog, HBITMAP, HWND, ATL, std, SummaryView, OVCWindow, native tree items)
 	internal unsafe static CDialog* CreateView(PcDmisViewFactory.PcDmisViewFactoryCreator* creator, Presentation.IIgnoreRotaryTablePresentationLogic* context)
 	{
 		return CreateView(context);
 	}
+#endif
 
+#if NATIVE_HOST // left out: takes or returns the host's native types (view-factory creator, CDialog, HBITMAP, HWND, ATL, std, SummaryView, OVCWindow, native tree items)
 	internal unsafe static CDialog* CreateView(PcDmisViewFactory.PcDmisViewFactoryCreator* creator, Presentation.IDynamicInspectionPresentationLogic* context)
 	{
 		return CreateView(context);
 	}
+#endif
 
+#if NATIVE_HOST // left out: takes or returns the host's native types (view-factory creator, CDialog, HBITMAP, HWND, ATL, std, SummaryView, OVCWindow, native tree items)
 	internal unsafe static CDialog* CreateView(PcDmisViewFactory.PcDmisViewFactoryCreator* creator, Presentation.IOfflineExecutionTimePresentationLogic* context)
 	{
 		return CreateView(context);
 	}
+#endif
 
+#if NATIVE_HOST // left out: takes or returns the host's native types (view-factory creator, CDialog, HBITMAP, HWND, ATL, std, SummaryView, OVCWindow, native tree items)
 	internal unsafe static CDialog* CreateView(PcDmisViewFactory.PcDmisViewFactoryCreator* creator, Presentation.IOfflineExecutionTimeResultPresentationLogic* context)
 	{
 		return CreateView(context);
 	}
+#endif
 
+#if NATIVE_HOST // left out: takes or returns the host's native types (view-factory creator, CDialog, HBITMAP, HWND, ATL, std, SummaryView, OVCWindow, native tree items)
 	/// <summary>
 	/// Overloads taking a SummaryView pointer ignore it and use only ptr, the handle to the tree
 	/// view model.
@@ -1210,311 +1303,429 @@ internal static partial class ViewFactoryInterop
 	{
 		return addTreeViewItem(ptr, addedItems);
 	}
+#endif
 
+#if NATIVE_HOST // left out: takes or returns the host's native types (view-factory creator, CDialog, HBITMAP, HWND, ATL, std, SummaryView, OVCWindow, native tree items)
 	internal unsafe static ulong addChildTreeViewItem(SummaryViewHelper.summaryViewModel.SummaryView* view, long ptr, Presentation.SummaryTreeViewItem* addedItems)
 	{
 		return addChildTreeViewItem(ptr, addedItems);
 	}
+#endif
 
+#if NATIVE_HOST // left out: takes or returns the host's native types (view-factory creator, CDialog, HBITMAP, HWND, ATL, std, SummaryView, OVCWindow, native tree items)
 	internal unsafe static void setAllCommandsLoadStatus(SummaryViewHelper.summaryViewModel.SummaryView* view, long ptr, [MarshalAs(UnmanagedType.U1)] bool val)
 	{
 		setAllCommandsLoadStatus(ptr, val);
 	}
+#endif
 
+#if NATIVE_HOST // left out: takes or returns the host's native types (view-factory creator, CDialog, HBITMAP, HWND, ATL, std, SummaryView, OVCWindow, native tree items)
 	internal unsafe static void setPartProgramExecutionSummaryView(SummaryViewHelper.summaryViewModel.SummaryView* view, long ptr, [MarshalAs(UnmanagedType.U1)] bool val)
 	{
 		setPartProgramExecutionSummaryView(ptr, val);
 	}
+#endif
 
+#if NATIVE_HOST // left out: takes or returns the host's native types (view-factory creator, CDialog, HBITMAP, HWND, ATL, std, SummaryView, OVCWindow, native tree items)
 	[return: MarshalAs(UnmanagedType.U1)]
 	internal unsafe static bool getPartProgramExecutionSummaryView(SummaryViewHelper.summaryViewModel.SummaryView* view, long ptr)
 	{
 		return getPartProgramExecutionSummaryView(ptr);
 	}
+#endif
 
+#if NATIVE_HOST // left out: takes or returns the host's native types (view-factory creator, CDialog, HBITMAP, HWND, ATL, std, SummaryView, OVCWindow, native tree items)
 	internal unsafe static void autoResetExecution(SummaryViewHelper.summaryViewModel.SummaryView* view, long ptr)
 	{
 		autoResetExecution(ptr);
 	}
+#endif
 
+#if NATIVE_HOST // left out: takes or returns the host's native types (view-factory creator, CDialog, HBITMAP, HWND, ATL, std, SummaryView, OVCWindow, native tree items)
 	[return: MarshalAs(UnmanagedType.U1)]
 	internal unsafe static bool deleteTreeViewItem(SummaryViewHelper.summaryViewModel.SummaryView* view, long ptr, ulong hItem)
 	{
 		return deleteTreeViewItem(ptr, hItem);
 	}
+#endif
 
+#if NATIVE_HOST // left out: takes or returns the host's native types (view-factory creator, CDialog, HBITMAP, HWND, ATL, std, SummaryView, OVCWindow, native tree items)
 	[return: MarshalAs(UnmanagedType.U1)]
 	internal unsafe static bool setItemData(SummaryViewHelper.summaryViewModel.SummaryView* view, long ptr, ulong hItem, ulong itemData)
 	{
 		return setItemData(ptr, hItem, itemData);
 	}
+#endif
 
+#if NATIVE_HOST // left out: takes or returns the host's native types (view-factory creator, CDialog, HBITMAP, HWND, ATL, std, SummaryView, OVCWindow, native tree items)
 	internal unsafe static ulong getItemData(SummaryViewHelper.summaryViewModel.SummaryView* view, long ptr, ulong hItem)
 	{
 		return getItemData(ptr, hItem);
 	}
+#endif
 
+#if NATIVE_HOST // left out: takes or returns the host's native types (view-factory creator, CDialog, HBITMAP, HWND, ATL, std, SummaryView, OVCWindow, native tree items)
 	internal unsafe static ulong getParentItem(SummaryViewHelper.summaryViewModel.SummaryView* view, long ptr, ulong hItem)
 	{
 		return getParentItem(ptr, hItem);
 	}
+#endif
 
+#if NATIVE_HOST // left out: takes or returns the host's native types (view-factory creator, CDialog, HBITMAP, HWND, ATL, std, SummaryView, OVCWindow, native tree items)
 	internal unsafe static ulong getPrevSiblingItem(SummaryViewHelper.summaryViewModel.SummaryView* view, long ptr, ulong hItem)
 	{
 		return getPrevSiblingItem(ptr, hItem);
 	}
+#endif
 
+#if NATIVE_HOST // left out: takes or returns the host's native types (view-factory creator, CDialog, HBITMAP, HWND, ATL, std, SummaryView, OVCWindow, native tree items)
 	internal unsafe static ulong getNextSiblingItem(SummaryViewHelper.summaryViewModel.SummaryView* view, long ptr, ulong hItem)
 	{
 		return getNextSiblingItem(ptr, hItem);
 	}
+#endif
 
+#if NATIVE_HOST // left out: takes or returns the host's native types (view-factory creator, CDialog, HBITMAP, HWND, ATL, std, SummaryView, OVCWindow, native tree items)
 	internal unsafe static ulong getChildItem(SummaryViewHelper.summaryViewModel.SummaryView* view, long ptr, ulong hItem)
 	{
 		return getChildItem(ptr, hItem);
 	}
+#endif
 
+#if NATIVE_HOST // left out: takes or returns the host's native types (view-factory creator, CDialog, HBITMAP, HWND, ATL, std, SummaryView, OVCWindow, native tree items)
 	[return: MarshalAs(UnmanagedType.U1)]
 	internal unsafe static bool hasChildItem(SummaryViewHelper.summaryViewModel.SummaryView* view, long ptr, ulong hItem)
 	{
 		return hasChildItem(ptr, hItem);
 	}
+#endif
 
+#if NATIVE_HOST // left out: takes or returns the host's native types (view-factory creator, CDialog, HBITMAP, HWND, ATL, std, SummaryView, OVCWindow, native tree items)
 	internal unsafe static ulong getRootItem(SummaryViewHelper.summaryViewModel.SummaryView* view, long ptr)
 	{
 		return getRootItem(ptr);
 	}
+#endif
 
+#if NATIVE_HOST // left out: takes or returns the host's native types (view-factory creator, CDialog, HBITMAP, HWND, ATL, std, SummaryView, OVCWindow, native tree items)
 	internal unsafe static ulong getNextVisibleItem(SummaryViewHelper.summaryViewModel.SummaryView* view, long ptr, ulong hItem)
 	{
 		return getNextVisibleItem(ptr, hItem);
 	}
+#endif
 
+#if NATIVE_HOST // left out: takes or returns the host's native types (view-factory creator, CDialog, HBITMAP, HWND, ATL, std, SummaryView, OVCWindow, native tree items)
 	internal unsafe static ulong getPrevVisibleItem(SummaryViewHelper.summaryViewModel.SummaryView* view, long ptr, ulong hItem)
 	{
 		return getPrevVisibleItem(ptr, hItem);
 	}
+#endif
 
+#if NATIVE_HOST // left out: takes or returns the host's native types (view-factory creator, CDialog, HBITMAP, HWND, ATL, std, SummaryView, OVCWindow, native tree items)
 	internal unsafe static void expand(SummaryViewHelper.summaryViewModel.SummaryView* view, long ptr, [MarshalAs(UnmanagedType.U1)] bool collapse, ulong hItem)
 	{
 		expand(ptr, collapse, hItem);
 	}
+#endif
 
+#if NATIVE_HOST // left out: takes or returns the host's native types (view-factory creator, CDialog, HBITMAP, HWND, ATL, std, SummaryView, OVCWindow, native tree items)
 	internal unsafe static void setLoopedItemStatus(SummaryViewHelper.summaryViewModel.SummaryView* view, long ptr, [MarshalAs(UnmanagedType.U1)] bool collapse, ulong hItem)
 	{
 		setLoopedItemStatus(ptr, collapse, hItem);
 	}
+#endif
 
+#if NATIVE_HOST // left out: takes or returns the host's native types (view-factory creator, CDialog, HBITMAP, HWND, ATL, std, SummaryView, OVCWindow, native tree items)
 	internal unsafe static ulong getSelectedItem(SummaryViewHelper.summaryViewModel.SummaryView* view, long ptr)
 	{
 		return getSelectedItem(ptr);
 	}
+#endif
 
+#if NATIVE_HOST // left out: takes or returns the host's native types (view-factory creator, CDialog, HBITMAP, HWND, ATL, std, SummaryView, OVCWindow, native tree items)
 	[return: MarshalAs(UnmanagedType.U1)]
 	internal unsafe static bool selectItem(SummaryViewHelper.summaryViewModel.SummaryView* view, long ptr, ulong hItem)
 	{
 		return selectItem(ptr, hItem);
 	}
+#endif
 
+#if NATIVE_HOST // left out: takes or returns the host's native types (view-factory creator, CDialog, HBITMAP, HWND, ATL, std, SummaryView, OVCWindow, native tree items)
 	internal unsafe static void updateExecutionStatus(SummaryViewHelper.summaryViewModel.SummaryView* view, long ptr, ulong hItem, int status)
 	{
 		updateExecutionStatus(ptr, hItem, status);
 	}
+#endif
 
+#if NATIVE_HOST // left out: takes or returns the host's native types (view-factory creator, CDialog, HBITMAP, HWND, ATL, std, SummaryView, OVCWindow, native tree items)
 	internal unsafe static void setMarkStatus(SummaryViewHelper.summaryViewModel.SummaryView* view, long ptr, ulong hItem, [MarshalAs(UnmanagedType.U1)] bool status, [MarshalAs(UnmanagedType.U1)] bool forSelectedList)
 	{
 		setMarkStatus(ptr, hItem, status, forSelectedList);
 	}
+#endif
 
+#if NATIVE_HOST // left out: takes or returns the host's native types (view-factory creator, CDialog, HBITMAP, HWND, ATL, std, SummaryView, OVCWindow, native tree items)
 	internal unsafe static void deleteAllSummaryViewItems(SummaryViewHelper.summaryViewModel.SummaryView* view, long ptr)
 	{
 		deleteAllSummaryViewItems(ptr);
 	}
+#endif
 
+#if NATIVE_HOST // left out: takes or returns the host's native types (view-factory creator, CDialog, HBITMAP, HWND, ATL, std, SummaryView, OVCWindow, native tree items)
 	internal unsafe static ulong getOnDroppedItem(SummaryViewHelper.summaryViewModel.SummaryView* view, long ptr)
 	{
 		return getOnDroppedItem(ptr);
 	}
+#endif
 
+#if NATIVE_HOST // left out: takes or returns the host's native types (view-factory creator, CDialog, HBITMAP, HWND, ATL, std, SummaryView, OVCWindow, native tree items)
 	internal unsafe static void setPeekWindowStatus(SummaryViewHelper.summaryViewModel.SummaryView* view, long ptr, [MarshalAs(UnmanagedType.U1)] bool status)
 	{
 		setPeekWindowStatus(ptr, status);
 	}
+#endif
 
+#if NATIVE_HOST // left out: takes or returns the host's native types (view-factory creator, CDialog, HBITMAP, HWND, ATL, std, SummaryView, OVCWindow, native tree items)
 	internal unsafe static void getSelectedItemsList(SummaryViewHelper.summaryViewModel.SummaryView* view, long ptr, std.UInt64Vector* selectedItems)
 	{
 		getSelectedItemsList(ptr, selectedItems);
 	}
+#endif
 
+#if NATIVE_HOST // left out: takes or returns the host's native types (view-factory creator, CDialog, HBITMAP, HWND, ATL, std, SummaryView, OVCWindow, native tree items)
 	internal unsafe static ulong getSelectedItemAtIndex(SummaryViewHelper.summaryViewModel.SummaryView* view, long ptr, int index)
 	{
 		return getSelectedItemAtIndex(ptr, index);
 	}
+#endif
 
+#if NATIVE_HOST // left out: takes or returns the host's native types (view-factory creator, CDialog, HBITMAP, HWND, ATL, std, SummaryView, OVCWindow, native tree items)
 	[return: MarshalAs(UnmanagedType.U1)]
 	internal unsafe static bool getCommandSelectedStatus(SummaryViewHelper.summaryViewModel.SummaryView* view, long ptr, ulong hItem)
 	{
 		return getCommandSelectedStatus(ptr, hItem);
 	}
+#endif
 
+#if NATIVE_HOST // left out: takes or returns the host's native types (view-factory creator, CDialog, HBITMAP, HWND, ATL, std, SummaryView, OVCWindow, native tree items)
 	internal unsafe static void addToSelectedItemsList(SummaryViewHelper.summaryViewModel.SummaryView* view, long ptr, ulong hItem, [MarshalAs(UnmanagedType.U1)] bool addAtTheEnd, [MarshalAs(UnmanagedType.U1)] bool bringToView)
 	{
 		addToSelectedItemsList(ptr, hItem, addAtTheEnd, bringToView);
 	}
+#endif
 
+#if NATIVE_HOST // left out: takes or returns the host's native types (view-factory creator, CDialog, HBITMAP, HWND, ATL, std, SummaryView, OVCWindow, native tree items)
 	[return: MarshalAs(UnmanagedType.U1)]
 	internal unsafe static bool selectItemByUIDispatcher(SummaryViewHelper.summaryViewModel.SummaryView* view, long ptr, ulong hItem)
 	{
 		return selectItemByUIDispatcher(ptr, hItem);
 	}
+#endif
 
+#if NATIVE_HOST // left out: takes or returns the host's native types (view-factory creator, CDialog, HBITMAP, HWND, ATL, std, SummaryView, OVCWindow, native tree items)
 	[return: MarshalAs(UnmanagedType.U1)]
 	internal unsafe static bool deleteTreeViewItemFromPathOptimize(SummaryViewHelper.summaryViewModel.SummaryView* view, long ptr, ulong hItem)
 	{
 		return deleteTreeViewItemFromPathOptimize(ptr, hItem);
 	}
+#endif
 
+#if NATIVE_HOST // left out: takes or returns the host's native types (view-factory creator, CDialog, HBITMAP, HWND, ATL, std, SummaryView, OVCWindow, native tree items)
 	internal unsafe static void removeFromSelectedTreeViewItems(SummaryViewHelper.summaryViewModel.SummaryView* view, long ptr, int index)
 	{
 		removeFromSelectedTreeViewItems(ptr, index);
 	}
+#endif
 
+#if NATIVE_HOST // left out: takes or returns the host's native types (view-factory creator, CDialog, HBITMAP, HWND, ATL, std, SummaryView, OVCWindow, native tree items)
 	internal unsafe static void removeSelectedTreeViewItems(SummaryViewHelper.summaryViewModel.SummaryView* view, long ptr)
 	{
 		removeSelectedTreeViewItems(ptr);
 	}
+#endif
 
+#if NATIVE_HOST // left out: takes or returns the host's native types (view-factory creator, CDialog, HBITMAP, HWND, ATL, std, SummaryView, OVCWindow, native tree items)
 	internal unsafe static void updateGraphElement(SummaryViewHelper.summaryViewModel.SummaryView* view, long ptr, ulong hItem, [MarshalAs(UnmanagedType.U1)] bool isVisible)
 	{
 		updateGraphElement(ptr, hItem, isVisible);
 	}
+#endif
 
+#if NATIVE_HOST // left out: takes or returns the host's native types (view-factory creator, CDialog, HBITMAP, HWND, ATL, std, SummaryView, OVCWindow, native tree items)
 	internal unsafe static ulong getHoveredItem(SummaryViewHelper.summaryViewModel.SummaryView* view, long ptr)
 	{
 		return getHoveredItem(ptr);
 	}
+#endif
 
+#if NATIVE_HOST // left out: takes or returns the host's native types (view-factory creator, CDialog, HBITMAP, HWND, ATL, std, SummaryView, OVCWindow, native tree items)
 	[return: MarshalAs(UnmanagedType.U1)]
 	internal unsafe static bool getItemState(SummaryViewHelper.summaryViewModel.SummaryView* view, long ptr, ulong hItem)
 	{
 		return getItemState(ptr, hItem);
 	}
+#endif
 
+#if NATIVE_HOST // left out: takes or returns the host's native types (view-factory creator, CDialog, HBITMAP, HWND, ATL, std, SummaryView, OVCWindow, native tree items)
 	internal unsafe static void updateModeIcon(SummaryViewHelper.summaryViewModel.SummaryView* view, long ptr, ulong hItem)
 	{
 		updateModeIcon(ptr, hItem);
 	}
+#endif
 
+#if NATIVE_HOST // left out: takes or returns the host's native types (view-factory creator, CDialog, HBITMAP, HWND, ATL, std, SummaryView, OVCWindow, native tree items)
 	internal unsafe static void setSelectBlock(SummaryViewHelper.summaryViewModel.SummaryView* view, long ptr, [MarshalAs(UnmanagedType.U1)] bool status)
 	{
 		setSelectBlock(ptr, status);
 	}
+#endif
 
+#if NATIVE_HOST // left out: takes or returns the host's native types (view-factory creator, CDialog, HBITMAP, HWND, ATL, std, SummaryView, OVCWindow, native tree items)
 	internal unsafe static void setPartProgramInSummaryMode(SummaryViewHelper.summaryViewModel.SummaryView* view, long ptr, [MarshalAs(UnmanagedType.U1)] bool val)
 	{
 		setPartProgramInSummaryMode(ptr, val);
 	}
+#endif
 
+#if NATIVE_HOST // left out: takes or returns the host's native types (view-factory creator, CDialog, HBITMAP, HWND, ATL, std, SummaryView, OVCWindow, native tree items)
 	internal unsafe static void setIgnoreSelectItem(SummaryViewHelper.summaryViewModel.SummaryView* view, long ptr, [MarshalAs(UnmanagedType.U1)] bool status)
 	{
 		setIgnoreSelectItem(ptr, status);
 	}
+#endif
 
+#if NATIVE_HOST // left out: takes or returns the host's native types (view-factory creator, CDialog, HBITMAP, HWND, ATL, std, SummaryView, OVCWindow, native tree items)
 	internal unsafe static void releaseSummaryTreeViewModel(SummaryViewHelper.summaryViewModel.SummaryView* view, long ptr)
 	{
 		releaseSummaryTreeViewModel(ptr);
 	}
+#endif
 
+#if NATIVE_HOST // left out: takes or returns the host's native types (view-factory creator, CDialog, HBITMAP, HWND, ATL, std, SummaryView, OVCWindow, native tree items)
 	internal unsafe static void setIgnoreBringToView(SummaryViewHelper.summaryViewModel.SummaryView* view, long ptr, [MarshalAs(UnmanagedType.U1)] bool status)
 	{
 		setIgnoreBringToView(ptr, status);
 	}
+#endif
 
+#if NATIVE_HOST // left out: takes or returns the host's native types (view-factory creator, CDialog, HBITMAP, HWND, ATL, std, SummaryView, OVCWindow, native tree items)
 	internal unsafe static void updatePeekWindowStatus(SummaryViewHelper.summaryViewModel.SummaryView* view, long ptr)
 	{
 		updatePeekWindowStatus(ptr);
 	}
+#endif
 
+#if NATIVE_HOST // left out: takes or returns the host's native types (view-factory creator, CDialog, HBITMAP, HWND, ATL, std, SummaryView, OVCWindow, native tree items)
 	internal unsafe static void handleTextCompositionEvent(SummaryViewHelper.summaryViewModel.SummaryView* view, long ptr, std.NarrowString* character)
 	{
 		handleTextCompositionEvent(ptr, character);
 	}
+#endif
 
+#if NATIVE_HOST // left out: takes or returns the host's native types (view-factory creator, CDialog, HBITMAP, HWND, ATL, std, SummaryView, OVCWindow, native tree items)
 	[return: MarshalAs(UnmanagedType.U1)]
 	internal unsafe static bool isSearchTextBoxKeyBoardFocused(SummaryViewHelper.summaryViewModel.SummaryView* view, long ptr)
 	{
 		return isSearchTextBoxKeyBoardFocused(ptr);
 	}
+#endif
 
+#if NATIVE_HOST // left out: takes or returns the host's native types (view-factory creator, CDialog, HBITMAP, HWND, ATL, std, SummaryView, OVCWindow, native tree items)
 	[return: MarshalAs(UnmanagedType.U1)]
 	internal unsafe static bool isSearchOrFilterActive(SummaryViewHelper.summaryViewModel.SummaryView* view, long ptr, [MarshalAs(UnmanagedType.U1)] bool clearSearchOrFilter)
 	{
 		return isSearchOrFilterActive(ptr, clearSearchOrFilter);
 	}
+#endif
 
+#if NATIVE_HOST // left out: takes or returns the host's native types (view-factory creator, CDialog, HBITMAP, HWND, ATL, std, SummaryView, OVCWindow, native tree items)
 	internal unsafe static void handleLeftAndRightArrowForSearch(SummaryViewHelper.summaryViewModel.SummaryView* view, long ptr)
 	{
 		handleLeftAndRightArrowForSearch(ptr);
 	}
+#endif
 
+#if NATIVE_HOST // left out: takes or returns the host's native types (view-factory creator, CDialog, HBITMAP, HWND, ATL, std, SummaryView, OVCWindow, native tree items)
 	internal unsafe static void saveTreeviewItemsBeforeExecution(SummaryViewHelper.summaryViewModel.SummaryView* view, long ptr)
 	{
 		saveTreeviewItemsBeforeExecution(ptr);
 	}
+#endif
 
+#if NATIVE_HOST // left out: takes or returns the host's native types (view-factory creator, CDialog, HBITMAP, HWND, ATL, std, SummaryView, OVCWindow, native tree items)
 	internal unsafe static void closeContextMenuIfOpened(SummaryViewHelper.summaryViewModel.SummaryView* view, long ptr)
 	{
 		closeContextMenuIfOpened(ptr);
 	}
+#endif
 
+#if NATIVE_HOST // left out: takes or returns the host's native types (view-factory creator, CDialog, HBITMAP, HWND, ATL, std, SummaryView, OVCWindow, native tree items)
 	internal unsafe static void updateItemForegroundColor(SummaryViewHelper.summaryViewModel.SummaryView* view, long ptr, ulong hItem, int isOutOfTolerance)
 	{
 		updateItemForegroundColor(ptr, hItem, isOutOfTolerance);
 	}
+#endif
 
+#if NATIVE_HOST // left out: takes or returns the host's native types (view-factory creator, CDialog, HBITMAP, HWND, ATL, std, SummaryView, OVCWindow, native tree items)
 	internal unsafe static void getCommandChildrenList(SummaryViewHelper.summaryViewModel.SummaryView* view, long ptr, std.UInt64Vector* commandChildrenList, ulong hItem)
 	{
 		getCommandChildrenList(ptr, commandChildrenList, hItem);
 	}
+#endif
 
+#if NATIVE_HOST // left out: takes or returns the host's native types (view-factory creator, CDialog, HBITMAP, HWND, ATL, std, SummaryView, OVCWindow, native tree items)
 	internal unsafe static void updateShowHideOnContextMenu(SummaryViewHelper.summaryViewModel.SummaryView* view, long ptr)
 	{
 		updateShowHideOnContextMenu(ptr);
 	}
+#endif
 
+#if NATIVE_HOST // left out: takes or returns the host's native types (view-factory creator, CDialog, HBITMAP, HWND, ATL, std, SummaryView, OVCWindow, native tree items)
 	[return: MarshalAs(UnmanagedType.U1)]
 	internal unsafe static bool isParentTreeView(SummaryViewHelper.summaryViewModel.SummaryView* view, long ptr, ulong hItem)
 	{
 		return isParentTreeView(ptr, hItem);
 	}
+#endif
 
+#if NATIVE_HOST // left out: takes or returns the host's native types (view-factory creator, CDialog, HBITMAP, HWND, ATL, std, SummaryView, OVCWindow, native tree items)
 	internal unsafe static void setDragState(SummaryViewHelper.summaryViewModel.SummaryView* view, long ptr, [MarshalAs(UnmanagedType.U1)] bool val)
 	{
 		setDragState(ptr, val);
 	}
+#endif
 
+#if NATIVE_HOST // left out: takes or returns the host's native types (view-factory creator, CDialog, HBITMAP, HWND, ATL, std, SummaryView, OVCWindow, native tree items)
 	[return: MarshalAs(UnmanagedType.U1)]
 	internal unsafe static bool getDragState(SummaryViewHelper.summaryViewModel.SummaryView* view, long ptr)
 	{
 		return getDragState(ptr);
 	}
+#endif
 
+#if NATIVE_HOST // left out: takes or returns the host's native types (view-factory creator, CDialog, HBITMAP, HWND, ATL, std, SummaryView, OVCWindow, native tree items)
 	internal unsafe static void onPageUp(SummaryViewHelper.summaryViewModel.SummaryView* view, long ptr)
 	{
 		onPageUp(ptr);
 	}
+#endif
 
+#if NATIVE_HOST // left out: takes or returns the host's native types (view-factory creator, CDialog, HBITMAP, HWND, ATL, std, SummaryView, OVCWindow, native tree items)
 	internal unsafe static void onPageDown(SummaryViewHelper.summaryViewModel.SummaryView* view, long ptr)
 	{
 		onPageDown(ptr);
 	}
+#endif
 
+#if NATIVE_HOST // left out: takes or returns the host's native types (view-factory creator, CDialog, HBITMAP, HWND, ATL, std, SummaryView, OVCWindow, native tree items)
 	[return: MarshalAs(UnmanagedType.U1)]
 	internal unsafe static bool areItemsAvailable(SummaryViewHelper.summaryViewModel.SummaryView* view, long ptr)
 	{
 		return areItemsAvailable(ptr);
 	}
+#endif
 
+#if NATIVE_HOST // left out: takes or returns the host's native types (view-factory creator, CDialog, HBITMAP, HWND, ATL, std, SummaryView, OVCWindow, native tree items)
 	/// <summary>
 	/// Overloads taking an OVCWindow pointer ignore it and use only ptr, the handle to the camera
 	/// view model.
@@ -1523,131 +1734,181 @@ internal static partial class ViewFactoryInterop
 	{
 		return swapHBitMap(ptr, hBitMap);
 	}
+#endif
 
+#if NATIVE_HOST // left out: takes or returns the host's native types (view-factory creator, CDialog, HBITMAP, HWND, ATL, std, SummaryView, OVCWindow, native tree items)
 	internal unsafe static void setHBitMap(OVCWindowHelper.ovcWindowViewModel.OVCWindow* window, long ptr, HBITMAP__* hBitMap, [MarshalAs(UnmanagedType.U1)] bool isExecuting)
 	{
 		setHBitMap(ptr, hBitMap, isExecuting);
 	}
+#endif
 
+#if NATIVE_HOST // left out: takes or returns the host's native types (view-factory creator, CDialog, HBITMAP, HWND, ATL, std, SummaryView, OVCWindow, native tree items)
 	internal unsafe static void setLaserStatus(OVCWindowHelper.ovcWindowViewModel.OVCWindow* window, long ptr, [MarshalAs(UnmanagedType.U1)] bool value)
 	{
 		setLaserStatus(ptr, value);
 	}
+#endif
 
+#if NATIVE_HOST // left out: takes or returns the host's native types (view-factory creator, CDialog, HBITMAP, HWND, ATL, std, SummaryView, OVCWindow, native tree items)
 	internal unsafe static void setGuideStatus(OVCWindowHelper.ovcWindowViewModel.OVCWindow* window, long ptr, int value)
 	{
 		setGuideStatus(ptr, value);
 	}
+#endif
 
+#if NATIVE_HOST // left out: takes or returns the host's native types (view-factory creator, CDialog, HBITMAP, HWND, ATL, std, SummaryView, OVCWindow, native tree items)
 	internal unsafe static int getGuideStatus(OVCWindowHelper.ovcWindowViewModel.OVCWindow* window, long ptr)
 	{
 		return getGuideStatus(ptr);
 	}
+#endif
 
+#if NATIVE_HOST // left out: takes or returns the host's native types (view-factory creator, CDialog, HBITMAP, HWND, ATL, std, SummaryView, OVCWindow, native tree items)
 	[return: MarshalAs(UnmanagedType.U1)]
 	internal unsafe static bool getLaserStatus(OVCWindowHelper.ovcWindowViewModel.OVCWindow* window, long ptr)
 	{
 		return getLaserStatus(ptr);
 	}
+#endif
 
+#if NATIVE_HOST // left out: takes or returns the host's native types (view-factory creator, CDialog, HBITMAP, HWND, ATL, std, SummaryView, OVCWindow, native tree items)
 	internal unsafe static void setTheAngleForRotation(OVCWindowHelper.ovcWindowViewModel.OVCWindow* window, long ptr, double angle)
 	{
 		setTheAngleForRotation(ptr, angle);
 	}
+#endif
 
+#if NATIVE_HOST // left out: takes or returns the host's native types (view-factory creator, CDialog, HBITMAP, HWND, ATL, std, SummaryView, OVCWindow, native tree items)
 	internal unsafe static void setWdiStatus(OVCWindowHelper.ovcWindowViewModel.OVCWindow* window, long ptr, [MarshalAs(UnmanagedType.U1)] bool wdiVisibility)
 	{
 		setWdiStatus(ptr, wdiVisibility);
 	}
+#endif
 
+#if NATIVE_HOST // left out: takes or returns the host's native types (view-factory creator, CDialog, HBITMAP, HWND, ATL, std, SummaryView, OVCWindow, native tree items)
 	internal unsafe static void setWdiNumber(OVCWindowHelper.ovcWindowViewModel.OVCWindow* window, long ptr, double number)
 	{
 		setWdiNumber(ptr, number);
 	}
+#endif
 
+#if NATIVE_HOST // left out: takes or returns the host's native types (view-factory creator, CDialog, HBITMAP, HWND, ATL, std, SummaryView, OVCWindow, native tree items)
 	internal unsafe static double getWdiNumber(OVCWindowHelper.ovcWindowViewModel.OVCWindow* window, long ptr)
 	{
 		return getWdiNumber(ptr);
 	}
+#endif
 
+#if NATIVE_HOST // left out: takes or returns the host's native types (view-factory creator, CDialog, HBITMAP, HWND, ATL, std, SummaryView, OVCWindow, native tree items)
 	[return: MarshalAs(UnmanagedType.U1)]
 	internal unsafe static bool getWdiStatus(OVCWindowHelper.ovcWindowViewModel.OVCWindow* window, long ptr)
 	{
 		return getWdiStatus(ptr);
 	}
+#endif
 
+#if NATIVE_HOST // left out: takes or returns the host's native types (view-factory creator, CDialog, HBITMAP, HWND, ATL, std, SummaryView, OVCWindow, native tree items)
 	[return: MarshalAs(UnmanagedType.U1)]
 	internal unsafe static bool getAngleVisibility(OVCWindowHelper.ovcWindowViewModel.OVCWindow* window, long ptr)
 	{
 		return getAngleVisibility(ptr);
 	}
+#endif
 
+#if NATIVE_HOST // left out: takes or returns the host's native types (view-factory creator, CDialog, HBITMAP, HWND, ATL, std, SummaryView, OVCWindow, native tree items)
 	internal unsafe static void setAngleVisibility(OVCWindowHelper.ovcWindowViewModel.OVCWindow* window, long ptr, [MarshalAs(UnmanagedType.U1)] bool angleVisibility)
 	{
 		setAngleVisibility(ptr, angleVisibility);
 	}
+#endif
 
+#if NATIVE_HOST // left out: takes or returns the host's native types (view-factory creator, CDialog, HBITMAP, HWND, ATL, std, SummaryView, OVCWindow, native tree items)
 	internal unsafe static void setProbeTipVisibility(OVCWindowHelper.ovcWindowViewModel.OVCWindow* window, long ptr, [MarshalAs(UnmanagedType.U1)] bool tipVisibility)
 	{
 		setProbeTipVisibility(ptr, tipVisibility);
 	}
+#endif
 
+#if NATIVE_HOST // left out: takes or returns the host's native types (view-factory creator, CDialog, HBITMAP, HWND, ATL, std, SummaryView, OVCWindow, native tree items)
 	[return: MarshalAs(UnmanagedType.U1)]
 	internal unsafe static bool getProbeTipVisibility(OVCWindowHelper.ovcWindowViewModel.OVCWindow* window, long ptr)
 	{
 		return getProbeTipVisibility(ptr);
 	}
+#endif
 
+#if NATIVE_HOST // left out: takes or returns the host's native types (view-factory creator, CDialog, HBITMAP, HWND, ATL, std, SummaryView, OVCWindow, native tree items)
 	internal unsafe static void setMessageBoxControlsVisibility(OVCWindowHelper.ovcWindowViewModel.OVCWindow* window, long ptr, [MarshalAs(UnmanagedType.U1)] bool controlsVisibility)
 	{
 		setMessageBoxControlsVisibility(ptr, controlsVisibility);
 	}
+#endif
 
+#if NATIVE_HOST // left out: takes or returns the host's native types (view-factory creator, CDialog, HBITMAP, HWND, ATL, std, SummaryView, OVCWindow, native tree items)
 	internal unsafe static void setSnapShotParams(OVCWindowHelper.ovcWindowViewModel.OVCWindow* window, long ptr, [MarshalAs(UnmanagedType.U1)] bool value)
 	{
 		setSnapShotParams(ptr, value);
 	}
+#endif
 
+#if NATIVE_HOST // left out: takes or returns the host's native types (view-factory creator, CDialog, HBITMAP, HWND, ATL, std, SummaryView, OVCWindow, native tree items)
 	internal unsafe static void setFontSize(OVCWindowHelper.ovcWindowViewModel.OVCWindow* window, long ptr, double fontSize)
 	{
 		setFontSize(ptr, fontSize);
 	}
+#endif
 
+#if NATIVE_HOST // left out: takes or returns the host's native types (view-factory creator, CDialog, HBITMAP, HWND, ATL, std, SummaryView, OVCWindow, native tree items)
 	internal unsafe static double getFontSize(OVCWindowHelper.ovcWindowViewModel.OVCWindow* window, long ptr)
 	{
 		return getFontSize(ptr);
 	}
+#endif
 
+#if NATIVE_HOST // left out: takes or returns the host's native types (view-factory creator, CDialog, HBITMAP, HWND, ATL, std, SummaryView, OVCWindow, native tree items)
 	internal unsafe static void toggleWindowState(OVCWindowHelper.ovcWindowViewModel.OVCWindow* window, long ptr, [MarshalAs(UnmanagedType.U1)] bool fullScreen)
 	{
 		toggleWindowState(ptr, fullScreen);
 	}
+#endif
 
+#if NATIVE_HOST // left out: takes or returns the host's native types (view-factory creator, CDialog, HBITMAP, HWND, ATL, std, SummaryView, OVCWindow, native tree items)
 	internal unsafe static void setExecutionVisibility(OVCWindowHelper.ovcWindowViewModel.OVCWindow* window, long ptr, [MarshalAs(UnmanagedType.U1)] bool executionVisibility)
 	{
 		setExecutionVisibility(ptr, executionVisibility);
 	}
+#endif
 
+#if NATIVE_HOST // left out: takes or returns the host's native types (view-factory creator, CDialog, HBITMAP, HWND, ATL, std, SummaryView, OVCWindow, native tree items)
 	internal unsafe static double getRotationAngle(OVCWindowHelper.ovcWindowViewModel.OVCWindow* window, long ptr)
 	{
 		return getRotationAngle(ptr);
 	}
+#endif
 
+#if NATIVE_HOST // left out: takes or returns the host's native types (view-factory creator, CDialog, HBITMAP, HWND, ATL, std, SummaryView, OVCWindow, native tree items)
 	internal unsafe static HBITMAP__* getHBitMap(OVCWindowHelper.ovcWindowViewModel.OVCWindow* window, long ptr)
 	{
 		return getHBitMap(ptr);
 	}
+#endif
 
+#if NATIVE_HOST // left out: takes or returns the host's native types (view-factory creator, CDialog, HBITMAP, HWND, ATL, std, SummaryView, OVCWindow, native tree items)
 	internal unsafe static void getAcquistionParams(OVCWindowHelper.ovcWindowViewModel.OVCWindow* window, long ptr, bool* laserState, int* laserGuide, double* rotationAngle, bool* wdiVisibility, bool* angleVisibility, bool* tipVisibility)
 	{
 		getAcquistionParams(ptr, laserState, laserGuide, rotationAngle, wdiVisibility, angleVisibility, tipVisibility);
 	}
+#endif
 
+#if NATIVE_HOST // left out: takes or returns the host's native types (view-factory creator, CDialog, HBITMAP, HWND, ATL, std, SummaryView, OVCWindow, native tree items)
 	internal unsafe static void setAcquisitionParams(OVCWindowHelper.ovcWindowViewModel.OVCWindow* window, long ptr, [MarshalAs(UnmanagedType.U1)] bool laserState, int laserGuide, double rotationAngle, [MarshalAs(UnmanagedType.U1)] bool wdiVisibility, [MarshalAs(UnmanagedType.U1)] bool angleVisibility, [MarshalAs(UnmanagedType.U1)] bool tipVisibility)
 	{
 		setAcquisitionParams(ptr, laserState, laserGuide, rotationAngle, wdiVisibility, angleVisibility, tipVisibility);
 	}
+#endif
 
+#if NATIVE_HOST // left out: takes or returns the host's native types (view-factory creator, CDialog, HBITMAP, HWND, ATL, std, SummaryView, OVCWindow, native tree items)
 	/// <summary>
 	/// Automation overloads ignore the automation pointer and forward the dialog and the item id.
 	/// </summary>
@@ -1656,67 +1917,90 @@ internal static partial class ViewFactoryInterop
 	{
 		return isDialogSupported(i_Dialog);
 	}
+#endif
 
+#if NATIVE_HOST // left out: takes or returns the host's native types (view-factory creator, CDialog, HBITMAP, HWND, ATL, std, SummaryView, OVCWindow, native tree items)
 	[return: MarshalAs(UnmanagedType.U1)]
 	internal unsafe static bool invokeItem(DialogManagedAutomationHelper.DialogManagedAutomation* automation, CDialog* i_Dialog, ulong i_CompatibilityItemID)
 	{
 		return invokeItem(i_Dialog, i_CompatibilityItemID);
 	}
+#endif
 
+#if NATIVE_HOST // left out: takes or returns the host's native types (view-factory creator, CDialog, HBITMAP, HWND, ATL, std, SummaryView, OVCWindow, native tree items)
 	[return: MarshalAs(UnmanagedType.U1)]
 	internal unsafe static bool isItemEnabled(DialogManagedAutomationHelper.DialogManagedAutomation* automation, CDialog* i_Dialog, ulong i_CompatibilityItemID)
 	{
 		return isItemEnabled(i_Dialog, i_CompatibilityItemID);
 	}
+#endif
 
+#if NATIVE_HOST // left out: takes or returns the host's native types (view-factory creator, CDialog, HBITMAP, HWND, ATL, std, SummaryView, OVCWindow, native tree items)
 	[return: MarshalAs(UnmanagedType.U1)]
 	internal unsafe static bool isItemVisible(DialogManagedAutomationHelper.DialogManagedAutomation* automation, CDialog* i_Dialog, ulong i_CompatibilityItemID)
 	{
 		return isItemVisible(i_Dialog, i_CompatibilityItemID);
 	}
+#endif
 
+#if NATIVE_HOST // left out: takes or returns the host's native types (view-factory creator, CDialog, HBITMAP, HWND, ATL, std, SummaryView, OVCWindow, native tree items)
 	[return: MarshalAs(UnmanagedType.U1)]
 	internal unsafe static bool setIntValue(DialogManagedAutomationHelper.DialogManagedAutomation* automation, CDialog* i_Dialog, ulong i_CompatibilityItemID, int i_Value)
 	{
 		return setIntValue(i_Dialog, i_CompatibilityItemID, i_Value);
 	}
+#endif
 
+#if NATIVE_HOST // left out: takes or returns the host's native types (view-factory creator, CDialog, HBITMAP, HWND, ATL, std, SummaryView, OVCWindow, native tree items)
 	internal unsafe static int getIntValue(DialogManagedAutomationHelper.DialogManagedAutomation* automation, CDialog* i_Dialog, ulong i_CompatibilityItemID)
 	{
 		return getIntValue(i_Dialog, i_CompatibilityItemID);
 	}
+#endif
 
+#if NATIVE_HOST // left out: takes or returns the host's native types (view-factory creator, CDialog, HBITMAP, HWND, ATL, std, SummaryView, OVCWindow, native tree items)
 	[return: MarshalAs(UnmanagedType.U1)]
 	internal unsafe static bool setUIntValue(DialogManagedAutomationHelper.DialogManagedAutomation* automation, CDialog* i_Dialog, ulong i_CompatibilityItemID, uint i_Value)
 	{
 		return setUIntValue(i_Dialog, i_CompatibilityItemID, i_Value);
 	}
+#endif
 
+#if NATIVE_HOST // left out: takes or returns the host's native types (view-factory creator, CDialog, HBITMAP, HWND, ATL, std, SummaryView, OVCWindow, native tree items)
 	internal unsafe static uint getUIntValue(DialogManagedAutomationHelper.DialogManagedAutomation* automation, CDialog* i_Dialog, ulong i_CompatibilityItemID)
 	{
 		return getUIntValue(i_Dialog, i_CompatibilityItemID);
 	}
+#endif
 
+#if NATIVE_HOST // left out: takes or returns the host's native types (view-factory creator, CDialog, HBITMAP, HWND, ATL, std, SummaryView, OVCWindow, native tree items)
 	[return: MarshalAs(UnmanagedType.U1)]
 	internal unsafe static bool setDoubleValue(DialogManagedAutomationHelper.DialogManagedAutomation* automation, CDialog* i_Dialog, ulong i_CompatibilityItemID, double i_Value)
 	{
 		return setDoubleValue(i_Dialog, i_CompatibilityItemID, i_Value);
 	}
+#endif
 
+#if NATIVE_HOST // left out: takes or returns the host's native types (view-factory creator, CDialog, HBITMAP, HWND, ATL, std, SummaryView, OVCWindow, native tree items)
 	internal unsafe static double getDoubleValue(DialogManagedAutomationHelper.DialogManagedAutomation* automation, CDialog* i_Dialog, ulong i_CompatibilityItemID)
 	{
 		return getDoubleValue(i_Dialog, i_CompatibilityItemID);
 	}
+#endif
 
+#if NATIVE_HOST // left out: takes or returns the host's native types (view-factory creator, CDialog, HBITMAP, HWND, ATL, std, SummaryView, OVCWindow, native tree items)
 	[return: MarshalAs(UnmanagedType.U1)]
 	internal unsafe static bool setBoolValue(DialogManagedAutomationHelper.DialogManagedAutomation* automation, CDialog* i_Dialog, ulong i_CompatibilityItemID, [MarshalAs(UnmanagedType.U1)] bool i_Value)
 	{
 		return setBoolValue(i_Dialog, i_CompatibilityItemID, i_Value);
 	}
+#endif
 
+#if NATIVE_HOST // left out: takes or returns the host's native types (view-factory creator, CDialog, HBITMAP, HWND, ATL, std, SummaryView, OVCWindow, native tree items)
 	[return: MarshalAs(UnmanagedType.U1)]
 	internal unsafe static bool getBoolValue(DialogManagedAutomationHelper.DialogManagedAutomation* automation, CDialog* i_Dialog, ulong i_CompatibilityItemID)
 	{
 		return getBoolValue(i_Dialog, i_CompatibilityItemID);
 	}
+#endif
 }
