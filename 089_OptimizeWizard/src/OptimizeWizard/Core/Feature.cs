@@ -1,6 +1,5 @@
 using Cannoli.v5_0.Base.ViewModels.Simple;
 using Cannoli.v5_0.Commands;
-using Cannoli.v5_0.Delegates;
 using Cannoli.v5_0.Interfaces;
 using Cannoli.v5_0.Interfaces.Commands;
 

@@ -1,5 +1,4 @@
 using System.Collections.ObjectModel;
-using Cannoli.v5_0.Common;
 using Cannoli.v5_0.Helpers;
 using Cannoli.v5_0.Interfaces.Commands;
 

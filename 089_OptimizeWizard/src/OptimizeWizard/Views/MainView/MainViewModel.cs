@@ -8,10 +8,8 @@ using OptimizeWizard.Views.OptimizingView;
 using OptimizeWizard.Services;
 using Cannoli.Services.Services;
 using Cannoli.v5_0.Unity;
-using Cannoli.v5_0.Common.Model;
 using Cannoli.v5_0.Interfaces;
 using PcDmisShared.Commands;
-using PcDmisShared.Enums;
 using System.Windows.Media.Animation;
 using System.Windows.Controls.Primitives;
 

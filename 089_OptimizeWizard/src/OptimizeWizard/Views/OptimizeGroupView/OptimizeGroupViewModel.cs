@@ -1,5 +1,4 @@
 using Cannoli.Services.Services;
-using Cannoli.v5_0.Common.Model;
 using Cannoli.v5_0.Interfaces;
 using Cannoli.v5_0.Unity;
 using OptimizeWizard.Core;

@@ -7,6 +7,7 @@ namespace Garrolor.Workflow.Control.Enums
   {
     Left = 0,
     Center = 1,
-    Right = 2
+    Right = 2,
+    Bottom = 3
   };
 }
