@@ -98,7 +98,7 @@ namespace PcDmisViewModels
         }
         #endregion
     }
-    public class PortableScanningWidgetViewModel : ViewModelBase, IPcDmisViewModelWithHook, IDisposable
+    public partial class PortableScanningWidgetViewModel : ViewModelBase, IPcDmisViewModelWithHook, IDisposable
     {
         public virtual Action CloseWindow
         {
@@ -117,6 +117,16 @@ namespace PcDmisViewModels
             // Reinterprets the presentation-logic pointer as the shared base type without checking
             // disposal.
             return (PcDmisPresentationLayerBase*)this.nativeLayer.GetNativePointer();
+        }
+
+        /// <summary>
+        /// Window-message hook that handles no messages; it always returns zero.
+        /// </summary>
+        public virtual IntPtr hwndSourceHook(int msg, IntPtr wParam, IntPtr lParam)
+        {
+            IntPtr result = new IntPtr(0);
+            GC.KeepAlive(this);
+            return result;
         }
         
         /// <summary>

@@ -10,7 +10,7 @@ namespace PcDmisViewModels
     /// Modal password prompt backed by native presentation logic; the window is closed through
     /// CloseWindow and the outcome is read from ModalResult.
     /// </summary>
-    public class TeamcenterPasswordViewModel : ViewModelBase, IPcDmisViewModelWithHook, IPcDmisModalViewModel, IDisposable
+    public partial class TeamcenterPasswordViewModel : ViewModelBase, IPcDmisViewModelWithHook, IPcDmisModalViewModel, IDisposable
     {
         private readonly unsafe TeamcenterPasswordNativeContainer nativeLayer;
 
@@ -50,6 +50,16 @@ namespace PcDmisViewModels
         public unsafe virtual PcDmisPresentationLayerBase* getPresentationBase()
         {
             return (PcDmisPresentationLayerBase*)nativeLayer.GetPointer();
+        }
+
+        /// <summary>
+        /// Window-message hook that handles no messages; it always returns zero.
+        /// </summary>
+        public virtual IntPtr hwndSourceHook(int msg, IntPtr wParam, IntPtr lParam)
+        {
+            IntPtr result = new IntPtr(0);
+            GC.KeepAlive(this);
+            return result;
         }
 
         public virtual RelayCommand CancelCommand

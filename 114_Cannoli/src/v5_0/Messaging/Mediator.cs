@@ -16,7 +16,7 @@ namespace Cannoli.v5_0.Messaging
     /// target was collected is dropped. Closures (compiler-generated targets) are held strongly,
     /// since nothing else refers to them.
     /// </summary>
-    public class Mediator : IMediator
+    public partial class Mediator : IMediator
     {
         private readonly object _sync = new object();
         private readonly List<Registration> _registrations = new List<Registration>();
@@ -116,6 +116,11 @@ namespace Cannoli.v5_0.Messaging
             }
 
             return Task.WhenAll(deliveries);
+        }
+
+        public Task TriggerColleagues<TMessage>(TMessage key, object args = null, bool keepIfMissed = true, [CallerMemberName] string caller = null, [CallerFilePath] string filePath = null, [CallerLineNumber] int line = 0)
+        {
+            return NotifyColleagues(key, args, keepIfMissed, caller, filePath, line);
         }
 
         public void CreateChildRelationship(object parent, object child)
