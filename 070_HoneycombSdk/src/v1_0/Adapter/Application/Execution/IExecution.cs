@@ -22,6 +22,12 @@ namespace Honeycomb.Sdk.v1_0.Adapter.Application.Execution
       ErrorExecution = 3,
       ExecutionNotStarted = 4,
       ManualRemeasure = 5,
+      Executed = 6,
+      FailedNotSupported = 7,
+      /// <summary>
+      /// A run that ended without error or cancel.
+      /// </summary>
+      SuccessExecute = EndExecution,
    }
 
    public interface IDimension
