@@ -99,7 +99,7 @@ namespace Honeycomb.Core
             }
         }
 
-        public static void InitializePermisionBasedTabs(IHoneycombContainer i_Container, Action<ITabView> i_ViewConstructorAction)
+        public static void InitializePermisionBasedTabs(this IHoneycombContainer i_Container, Action<ITabView> i_ViewConstructorAction)
         {
             // Nothing is constructed unless at least one adapter is a view adapter.
             if (null == i_Container.Adapters || !i_Container.Adapters.Any() || !i_Container.Adapters.OfType<IAdapterView>().Any())

@@ -4,6 +4,7 @@ using System.Collections.Generic;
 using System.Linq;
 using System.Text;
 using System.Text.RegularExpressions;
+using Honeycomb.Sdk.v1_0;
 using Honeycomb.Sdk.v1_0.Adapter.Notification;
 
 namespace Honeycomb.Core.Notification

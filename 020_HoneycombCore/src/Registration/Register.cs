@@ -3,7 +3,6 @@ using System.Collections.Generic;
 using System.IO;
 using System.Linq;
 using System.Reflection;
-using Honeycomb.Core.Model;
 using Honeycomb.Core.UnityLazy;
 using Honeycomb.Sdk.v1_0;
 using Honeycomb.Sdk.v1_0.Adapter.Application.Progress;
