@@ -3,7 +3,6 @@ using System.Linq;
 using Cannoli.Base;
 using Cannoli.Commands;
 using Cannoli.Services.Services;
-using Cannoli.Services.Services.WindowManager;
 using Honeycomb.Sdk.v1_0.Adapter.Application;
 
 namespace Honeycomb.Shared.Views.MultipleServiceResolutionWindow
