@@ -7,7 +7,6 @@ using Cannoli.v5_0.Base.Utilities;
 using CyteTix.Models.SortableCollectionComponent;
 using Honeycomb.Sdk.v1_0.Adapter.Service;
 using Honeycomb.Sdk.v1_0.Adapter.Service.Nodes;
-using Honeycomb.Sdk.v1_0.Adapter.Utility.Extensions;
 using Honeycomb.Sdk.v1_2.Adapter.Service.Nodes;
 
 namespace CyteTix.Models

@@ -206,7 +206,7 @@ namespace CyteTix.Services
                 {
                     // Registration failures are shown to the user but not rethrown, so Initialize
                     // still completes.
-                    Core.AutoRegister(i_Container, i_CompositionAction, baseDirectory, "Adapter.*.dll");
+                    Honeycomb.Core.Core.AutoRegister(i_Container, i_CompositionAction, baseDirectory, "Adapter.*.dll");
                 }
             }
             catch (Exception repositoryException)

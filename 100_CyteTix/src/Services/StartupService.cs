@@ -21,6 +21,10 @@ using NLog;
 using HostApplication = Honeycomb.Sdk.v1_2.HostApplication;
 using UnityBootstrap = Cannoli.UnityBootstrap;
 using IoC = Cannoli.IoC;
+using Cannoli.v5_0.Logging;
+using ILogger = Cannoli.v5_0.Interfaces.ILogger;
+using LogLevel = NLog.LogLevel;
+using MessageBox = Cannoli.Services.Services.MessageBox;
 
 namespace CyteTix.Services
 {

@@ -16,10 +16,9 @@ using CyteTix.Extensions;
 using CyteTix.Interfaces.WebInterfaces;
 using CyteTix.Models.WebModels;
 using CyteTix.Services.WebServices;
-using HeadlineSlideshowControl;
+using Adapter.Service.Discover.Models;
 using HtmlAgilityPack;
 using NLog;
-using File = CyteTix.Models.WebModels.File;
 
 namespace CyteTix.Services
 {

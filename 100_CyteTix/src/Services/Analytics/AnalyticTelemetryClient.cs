@@ -132,6 +132,36 @@ namespace CyteTix.Services.Analytics
             }
         }
 
+        /// <summary>
+        /// The asynchronous form of DependencyOperation: the operation is stopped when the action's
+        /// task ends, also when it throws.
+        /// </summary>
+        public async Task DependencyOperationAsync(Func<Task> i_Action, string i_Message, string i_OperationId, string i_ParentOperationId)
+        {
+            var currentLongRunningOperation = _client.StartOperation<DependencyTelemetry>(i_Message, i_OperationId, i_ParentOperationId);
+            try
+            {
+                await i_Action.Invoke();
+            }
+            finally
+            {
+                _client.StopOperation(currentLongRunningOperation);
+            }
+        }
+
+        public async Task<T> DependencyOperationAsync<T>(Func<Task<T>> i_Action, string i_Message, string i_OperationId, string i_ParentOperationId)
+        {
+            var currentLongRunningOperation = _client.StartOperation<DependencyTelemetry>(i_Message, i_OperationId, i_ParentOperationId);
+            try
+            {
+                return await i_Action.Invoke();
+            }
+            finally
+            {
+                _client.StopOperation(currentLongRunningOperation);
+            }
+        }
+
         public void Flush()
         {
             _client.Flush();

@@ -1,6 +1,7 @@
 using System;
 using System.Reflection;
 using Cannoli.v5_0.Unity;
+using IoC = Cannoli.IoC;
 using Honeycomb.Sdk.v1_2.Analytics;
 using Microsoft.ApplicationInsights.Extensibility;
 using Microsoft.Practices.Unity;

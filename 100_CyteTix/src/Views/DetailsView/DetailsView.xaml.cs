@@ -241,7 +241,7 @@ namespace CyteTix.Views.DetailsView
         {
             // The handler body runs synchronously through the dispatcher of the calling thread, so
             // DetailsViews is fully rebuilt before the sorting below reads it.
-            Dispatcher.CurrentDispatcher.Invoke(() =>
+            System.Windows.Threading.Dispatcher.CurrentDispatcher.Invoke(() =>
             {
                 CopyIdToClipboardCommand.RaiseCanExecuteChanged();
                 EnterEditModeCommand.RaiseCanExecuteChanged();
@@ -377,7 +377,7 @@ namespace CyteTix.Views.DetailsView
             {
                 // The thumbnail update is passed no image here, and the node's cached thumbnail is
                 // reloaded only after that update succeeds.
-                await parentService.UpdateThumbnail(_container.SecurityTokens, i_Obj.Current);
+                await parentService.UpdateThumbnail(_container.SecurityTokens, i_Obj.Current, null);
                 await i_Obj.RefreshThumbnail();
             }
             catch (Exception e)

@@ -1,4 +1,5 @@
 using Cannoli.v5_0.Base.Views;
+using ViewBase = Cannoli.v5_0.Base.Views.ViewBase;
 using Honeycomb.Sdk.v1_0.Adapter.Service;
 using System;
 using System.CodeDom.Compiler;

@@ -10,7 +10,6 @@ using Honeycomb.Sdk.v1_1.Adapter.View.Embedded;
 using Honeycomb.Sdk.v1_2.Adapter.Service;
 using CyteTix.Core;
 using CyteTix.Enums;
-using CyteTix.Infrastructure.Services;
 using CyteTix.Interfaces;
 using CyteTix.Models;
 using CyteTix.Properties;

@@ -1,4 +1,5 @@
 using Cannoli.v5_0.Base.Views;
+using ViewBase = Cannoli.v5_0.Base.Views.ViewBase;
 using CyteTix.Core;
 using CyteTix.ViewModels;
 using System;

@@ -1,5 +1,5 @@
-using HeadlineSlideshowControl;
-using CyteTix.Annotations;
+using Adapter.Service.Discover.Models;
+using JetBrains.Annotations;
 using CyteTix.Core;
 using CyteTix.Enums;
 using CyteTix.Extensions;
@@ -347,7 +347,7 @@ namespace CyteTix.Views.LinksView
             }
             // 19742: About the Promotion banner; the URL must be localized.
 
-            var currentCulture = NewsLanguageType == NewsLanguageTypes.System ? CultureInfo.CurrentCulture : Cannoli.Services.Services.LanguageService.CurrentLanguage.CultureInfo;
+            var currentCulture = NewsLanguageType == NewsLanguageTypes.Locale ? CultureInfo.CurrentCulture : Cannoli.Services.Services.LanguageService.CurrentLanguage.CultureInfo;
             // May replace the chosen culture with one that is valid for this URL.
             currentCulture = WorldMapLanguageService.GetValidCultureInfo(i_Obj, currentCulture);
             var cleanedUrl = i_Obj.DeTokenize(currentCulture);

@@ -1,6 +1,7 @@
 using System;
 using System.Windows.Controls;
 using Cannoli.v5_0.Base.Views;
+using ViewBase = Cannoli.v5_0.Base.Views.ViewBase;
 
 namespace CyteTix.Views.StartTabsView
 {

@@ -10,7 +10,9 @@ namespace Cannoli.Interfaces.Enums
 		/// enum and the newer one by value.
 		/// </summary>
 		Loaded,
-		Unloaded
+		Unloaded,
+		// A view stopped by its host: set through a view's State, it unloads the view model.
+		Stopped
 
 		// Add here anymore as needed for your framework
 	}

@@ -2,6 +2,7 @@ using System;
 using System.Threading.Tasks;
 using System.Windows;
 using Cannoli.Services.MessageBox;
+using Cannoli.Services.MessageBox.Types;
 using Cannoli.v5_0.Commands;
 using Cannoli.v5_0.Interfaces.Commands;
 using Cannoli.v5_0.Interfaces.ViewModels;

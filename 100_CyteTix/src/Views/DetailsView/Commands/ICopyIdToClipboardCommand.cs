@@ -8,7 +8,7 @@ namespace CyteTix.Views.DetailsView.Commands
 	/// <summary>
 	/// Registered as transient, so every resolve gives a new command instance.
 	/// </summary>
-	[Unity(Type = UnityType.Transient)]
+	[Unity(Type = UnityType.Interface, Lifetime = UnityLifetime.Transient)]
 	public interface ICopyIdToClipboardCommand
 	{
 		DetailsViewModel ViewModel { get; set; }

@@ -8,7 +8,7 @@ namespace CyteTix.Views.DetailsView.Commands
 	/// <summary>
 	/// Transient: each resolve gives a separate command instance.
 	/// </summary>
-	[Unity(Type = UnityType.Transient)]
+	[Unity(Type = UnityType.Interface, Lifetime = UnityLifetime.Transient)]
 	public interface IDeleteProductCommand
 	{
 		DetailsViewModel ViewModel { get; set; }

@@ -8,7 +8,7 @@ namespace CyteTix.Views.DetailsView.Commands
 	/// <summary>
 	/// Transient, so a view model needs its own wired instance.
 	/// </summary>
-	[Unity(Type = UnityType.Transient)]
+	[Unity(Type = UnityType.Interface, Lifetime = UnityLifetime.Transient)]
 	public interface IEnterEditModeCommand
 	{
 		DetailsViewModel ViewModel { get; set; }

@@ -9,7 +9,7 @@ namespace CyteTix.Views.DetailsView.Commands
 	/// <summary>
 	/// Transient; the thumbnail target node is passed as the command parameter.
 	/// </summary>
-	[Unity(Type = UnityType.Transient)]
+	[Unity(Type = UnityType.Interface, Lifetime = UnityLifetime.Transient)]
 	public interface ISetThumbnailCommand
 	{
 		DetailsViewModel ViewModel { get; set; }

@@ -8,7 +8,7 @@ namespace CyteTix.Views.DetailsView.Commands
 	/// <summary>
 	/// Transient; the new node name is passed as the string parameter.
 	/// </summary>
-	[Unity(Type = UnityType.Transient)]
+	[Unity(Type = UnityType.Interface, Lifetime = UnityLifetime.Transient)]
 	public interface IUpdateNodeNameCommand
 	{
 		DetailsViewModel ViewModel { get; set; }

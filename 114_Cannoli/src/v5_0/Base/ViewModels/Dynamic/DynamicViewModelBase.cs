@@ -26,7 +26,7 @@ namespace Cannoli.v5_0.Base.ViewModels.Dynamic
     /// </summary>
     [Serializable]
     [DataContract]
-    public abstract class DynamicViewModelBase : DynamicObject, INotifyPropertyChanged, ISupportDependsUpon, IViewModel, IDisposable
+    public abstract partial class DynamicViewModelBase : DynamicObject, INotifyPropertyChanged, ISupportDependsUpon, IViewModel, IDisposable
     {
         protected const string ExecutePrefix = "Execute_";
 
@@ -55,8 +55,8 @@ namespace Cannoli.v5_0.Base.ViewModels.Dynamic
 
         static DynamicViewModelBase()
         {
-            var processor = new Thread(ProcessQueue) { IsBackground = true, Name = "DynamicViewModelBase notifications" };
-            processor.Start();
+            _processor = new Thread(ProcessQueue) { IsBackground = true, Name = "DynamicViewModelBase notifications" };
+            _processor.Start();
         }
 
         protected DynamicViewModelBase()
