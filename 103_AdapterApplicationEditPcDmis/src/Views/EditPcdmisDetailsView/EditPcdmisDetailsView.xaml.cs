@@ -7,7 +7,7 @@ namespace Adapter.Application.Edit.PcDmis.Views.EditPcdmisDetailsView
     /// <summary>
     /// XAML code behind for the <see cref="EditPcdmisDetailsView"/> class.
     /// </summary>
-    public partial class EditPcdmisDetailsView
+    public partial class EditPcdmisDetailsView : Honeycomb.Sdk.v1_0.Adapter.View.IView
     {
         #region Constructor
         /// <summary>
