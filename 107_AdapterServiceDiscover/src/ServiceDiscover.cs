@@ -187,7 +187,7 @@ namespace Adapter.Service.Discover
                         // image arrives.
                         using (var webClient = new WebClient())
                         {
-                            using (var stream = new MemoryStream(webClient.DownloadData(discoveryRoutineNode.Data)))
+                            using (var stream = new MemoryStream(webClient.DownloadData((string)discoveryRoutineNode.Data)))
                             {
                                 var bitmapImage = new System.Windows.Media.Imaging.BitmapImage();
                                 bitmapImage.BeginInit();
@@ -211,7 +211,7 @@ namespace Adapter.Service.Discover
                         if (data == null) return Task.FromResult(false);
                         using (var webClient = new WebClient())
                         {
-                            using (var stream = new MemoryStream(webClient.DownloadData(discoveryNode.Data)))
+                            using (var stream = new MemoryStream(webClient.DownloadData((string)discoveryNode.Data)))
                             {
                                 var bitmapImage = new System.Windows.Media.Imaging.BitmapImage();
                                 bitmapImage.BeginInit();

@@ -24,7 +24,10 @@ namespace CyteTix.Services
 {
 	public class WebContentService
 	{
-		private const string CyvavoDbLiveUrl = "http://webupdater.cyvavo.com/v2/db.live";
+		/// <summary>
+		/// The news feeds' server: the setting FeedsServer, by default the update server.
+		/// </summary>
+		private static string CyvavoDbLiveUrl => Settings.Get("FeedsServer", "http://webupdater.cyvavo.com/v2/db.live");
 		private const string FeedsDoc = "Feeds_v3.json";
 		private FeedRoot _feeds;
 

@@ -29,11 +29,16 @@ namespace Adapter.Service.Discover.Services
 
 		}
 
+		/// <summary>
+		/// The discover feeds' server: the setting DiscoverServer, by default the update server.
+		/// </summary>
+		public static string DiscoverServer => Cannoli.UniversalSettings.Settings.Get("Settings", "DiscoverServer", "http://webupdater.example/v2/discover");
+
 		public static bool IsOnline()
 		{
 			if (System.Net.NetworkInformation.NetworkInterface.GetIsNetworkAvailable())
 			{
-				var request = (System.Net.HttpWebRequest)System.Net.WebRequest.Create("http://webupdater.example/v2/discover/_OnlineCheck.json");
+				var request = (System.Net.HttpWebRequest)System.Net.WebRequest.Create(DiscoverServer + "/_OnlineCheck.json");
 				request.Timeout = 15000;
 				request.Method = "HEAD";
 
@@ -67,7 +72,7 @@ namespace Adapter.Service.Discover.Services
 			const string RemoteCatalogFile = "DiscoverFeeds.json";
 			var remoteServer = new DefaultRemoteServer
 			{
-				Server = "http://webupdater.example/v2/discover"
+				Server = DiscoverServer
 			};
 			var remoteFilename = "/" + userAgent + "/" + RemoteCatalogFile;
 			var ioService = new IoService(i_HttpService);
@@ -215,7 +220,7 @@ namespace Adapter.Service.Discover.Services
 			const string RemoteCatalogFile = "DiscoverRoutines.json";
 			var remoteServer = new DefaultRemoteServer
 			{
-				Server = "http://webupdater.example/v2/discover"
+				Server = DiscoverServer
 			};
 			var remoteFilename = "/" + userAgent + "/" + RemoteCatalogFile;
 			var ioService = new IoService(i_HttpService);

@@ -2,6 +2,7 @@ using Honeycomb.Sdk.v1_0.Adapter.View;
 using Adapter.Service.Discover.Models;
 using Cannoli.v4_0.Base;
 using Cannoli.v5_0.Base.Views;
+using ViewBase = Cannoli.v5_0.Base.Views.ViewBase;
 using Cannoli.v5_0.Commands;
 using System.Diagnostics;
 
