@@ -2,7 +2,6 @@ using System;
 using System.Windows;
 using Cannoli.v5_0.Base.Views;
 using Cannoli.v5_0.Interfaces.Enums;
-using Cannoli.v5_0.Interfaces.Extendables;
 using Honeycomb.Sdk.v1_0.Adapter.View;
 
 namespace Adapter.Service.Favorites.Views.FavoritesDetailsScopeView
