@@ -1,7 +1,6 @@
 namespace Adapter.Service.Recent.Embedded {
 	using System;
 	using Adapter.Service.Recent.Properties;
-	using Honeycomb.Sdk.v1_0.Adapter.Host;
 	using Honeycomb.Sdk.v1_0.Adapter.View.Embedded;
 
 	public class EmbeddedRecentViewContentButton : IEmbeddedContentViewButton {

@@ -18,11 +18,8 @@ using Honeycomb.Sdk.v1_0.Adapter.Service;
 using Honeycomb.Sdk.v1_0.Adapter.Service.Nodes;
 using Honeycomb.Sdk.v1_1.Adapter.Service.Nodes;
 using Microsoft.Practices.ObjectBuilder2;
-using static Honeycomb.Sdk.v1_0.Adapter.FrameworkEnums;
 using Honeycomb.Sdk.v1_0.Adapter.Security;
-using Honeycomb.Sdk.v1_0.Adapter.Loggers;
 using NLog;
-using Honeycomb.Sdk.v1_1.Adapter.Messages;
 
 namespace Adapter.Service.Recent.Models
 {

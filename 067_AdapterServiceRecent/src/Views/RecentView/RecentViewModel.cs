@@ -1,5 +1,4 @@
 using Adapter.Service.Recent.Models;
-using Adapter.Service.Recent.Utility;
 using Adapter.Service.Recent.Views.RecentView.Commands;
 using Cannoli.UniversalSettings;
 using Cannoli.v5_0.Base.ViewModels.Dynamic;
@@ -269,7 +268,7 @@ namespace Adapter.Service.Recent.Views.RecentView
                     _container.Services.OfType<ServiceAdapterServiceRecent>()
                         .FirstOrDefault();
 
-                await _mediator.NotifyColleagues(MessageSecurity.SecurityItemModelsChanged, serviceImages);
+                await Mediator.NotifyColleagues(MessageSecurity.SecurityItemModelsChanged, serviceImages);
             });
         }
 

@@ -14,7 +14,7 @@ namespace Adapter.Service.Recent.Views.RecentView.Design
             RecentExecutedFiles = new RecentExecutedFiles
             {
                 RecentExecutedItems =
-                    new SortableCollectionComponent.SortableObservableCollection<RecentExecutedItem>
+                    new Models.SortableCollectionComponent.SortableObservableCollection<RecentExecutedItem>
                     {
                         new RecentExecutedItem
                         {
