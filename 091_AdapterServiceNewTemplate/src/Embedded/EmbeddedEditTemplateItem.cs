@@ -3,8 +3,6 @@ using System.Collections.Generic;
 using System.Linq;
 using Adapter.Service.NewTemplate.Models;
 using Cannoli.v5_0.Commands;
-using Cannoli.v5_0.Interfaces.Base;
-using Cannoli.v5_0.Services.Logging;
 using Honeycomb.Sdk.v1_0.Adapter.Application.Progress;
 using Honeycomb.Sdk.v1_0.Adapter.Service.Nodes;
 using Honeycomb.Sdk.v1_1.Adapter.View.Embedded;

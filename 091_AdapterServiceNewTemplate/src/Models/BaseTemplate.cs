@@ -75,11 +75,11 @@ namespace Adapter.Service.NewTemplate.Models
             {
                 switch (item)
                 {
-                    case MeasureUnitType.e_MeasureUnitTypeInch:
+                    case MeasureUnitType.INCH:
                         AvailableMeasUnit.Add(new UnitItem() { Item = item, Text = Properties.Resources.NewTemplate_Inches });
                         break;
 
-                    case MeasureUnitType.e_MeasureUnitTypeMillimeter:
+                    case MeasureUnitType.MM:
                         AvailableMeasUnit.Add(new UnitItem() { Item = item, Text = Properties.Resources.NewTemplate_mm });
                         break;
                 }
@@ -89,11 +89,11 @@ namespace Adapter.Service.NewTemplate.Models
             {
                 switch (item)
                 {
-                    case GDTStandardType.e_GDTStandardISO:
+                    case GDTStandardType.ISO:
                         AvailableStandard.Add(new GDTStandardItem() { Item = item, Text = Properties.Resources.NewTemplate_ISO });
                         break;
 
-                    case GDTStandardType.e_GDTStandardASME:
+                    case GDTStandardType.ASME:
                         AvailableStandard.Add(new GDTStandardItem() { Item = item, Text = Properties.Resources.NewTemplate_ASME });
                         break;
                 }

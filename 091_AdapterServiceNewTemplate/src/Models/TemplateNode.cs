@@ -6,6 +6,7 @@ using System.Threading.Tasks;
 using System.Xml.Serialization;
 using Cannoli.v5_0.Commands;
 using Honeycomb.Sdk.v1_0;
+using Honeycomb.Sdk.v1_0.Adapter.Application;
 using Honeycomb.Sdk.v1_0.Adapter.Application.Progress;
 using Honeycomb.Sdk.v1_0.Adapter.Security;
 using Honeycomb.Sdk.v1_0.Adapter.Service;
@@ -453,7 +454,7 @@ namespace Adapter.Service.NewTemplate.Models
             {
                 switch (l_measUnit)
                 {
-                    case MeasureUnitType.Inches:
+                    case MeasureUnitType.INCH:
                         AvailableMeasUnit.Add(new UnitItem()
                         { Item = l_measUnit, Text = Properties.Resources.NewTemplate_Inches });
                         break;
@@ -565,7 +566,7 @@ namespace Adapter.Service.NewTemplate.Models
                     // Any unit other than these two leaves the source path empty.
                     switch (MeasureUnit)
                     {
-                        case MeasureUnitType.Inches:
+                        case MeasureUnitType.INCH:
                             l_measurementTemplatePath = Path.Combine(l_nodeTemplateFileDir, "Inches", RoutineInches);
                             break;
                         case MeasureUnitType.MM:

@@ -101,7 +101,7 @@ namespace Adapter.Service.NewTemplate.Models
                 {
                     UID = "NewMmTemplate",
                     Name = Properties.Resources.Templates_Init_Blank_Template,
-                    MeasureUnit = MeasureUnitType.Millimeters,
+                    MeasureUnit = MeasureUnitType.MM,
                     Data = AdapterIcon,
                     Description = Properties.Resources.Templates_Init_Blank_Template_Description,
                     ParentService = _parentService
@@ -360,12 +360,12 @@ namespace Adapter.Service.NewTemplate.Models
                         // dialog.
                         switch (templateViewModel.SelectedTemplateNode.MeasureUnit)
                         {
-                            case MeasureUnitType.Inches:
+                            case MeasureUnitType.INCH:
                                 mmSelectedRoutineDir = Path.Combine(templateDirectory, "Inches");
                                 selectedRoutinePath = Path.Combine(mmSelectedRoutineDir, i_SelectedNode.Name);
                                 templateViewModel.SelectedTemplateNode.RoutineInches = i_SelectedNode.Name;
                                 break;
-                            case MeasureUnitType.Millimeters:
+                            case MeasureUnitType.MM:
                                 mmSelectedRoutineDir = Path.Combine(templateDirectory, "MM");
                                 selectedRoutinePath = Path.Combine(mmSelectedRoutineDir, i_SelectedNode.Name);
                                 templateViewModel.SelectedTemplateNode.RoutineMillimeters = i_SelectedNode.Name;

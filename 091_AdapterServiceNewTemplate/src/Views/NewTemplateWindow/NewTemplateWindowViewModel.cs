@@ -3,7 +3,6 @@ using Cannoli.Commands;
 using Cannoli.Services;
 using Cannoli.Services.MessageBox.Types;
 using Cannoli.v5_0.Base.ViewModels.Simple;
-using Cannoli.v5_0.Messages.Progress;
 using System.IO;
 
 using CannoliSettings = Cannoli.UniversalSettings;
@@ -81,7 +80,7 @@ namespace Adapter.Service.NewTemplate.Views.NewTemplateWindow
                         // Answering No returns early, which leaves the window open with no
                         // DialogResult set, so the user can rename and try again.
                         if (messageBoxService.ShowYesNo(string.Format(Properties.Resources.NewTemplate_TargetFile_0_AlreadyExists_IsOkToOverwriteIt_Message, 
-                            SelectedTemplateNode.Name), null, DialogIcons.Question) == Cannoli.Services.MessageBox.Types.DialogResults.NO)
+                            SelectedTemplateNode.Name), null, DialogIcons.Question) == Cannoli.Services.MessageBox.Types.DialogResults.No)
                             return;
                     }
                 }

@@ -8,7 +8,7 @@ namespace Adapter.Service.NewTemplate.Views.EmbeddedTemplateDetailsView.Commands
     /// <summary>
     ///     Defines the <see cref="ISelectFolderCommand" />
     /// </summary>
-    [Unity(Type = UnityType.Singleton)]
+    [Unity(Type = UnityType.Interface)]
     public interface ISelectFolderCommand
     {
         /// <summary>
