@@ -13,6 +13,7 @@ using System.Windows.Media;
 using System.Windows.Media.Imaging;
 using Adapter.Service.FolderExplorer.Embedded;
 using Adapter.Service.FolderExplorer.Enums;
+using Adapter.Service.FolderExplorer.Extensions;
 using Adapter.Service.FolderExplorer.Helpers;
 using Adapter.Service.FolderExplorer.Models;
 using Adapter.Service.FolderExplorer.Properties;

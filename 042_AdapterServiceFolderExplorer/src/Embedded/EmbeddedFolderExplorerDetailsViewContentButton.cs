@@ -2,7 +2,6 @@ using Honeycomb.Sdk.v1_0.Adapter.Application.Progress;
 using Honeycomb.Sdk.v1_0.Adapter.View;
 using Honeycomb.Sdk.v1_0.Adapter.View.Embedded;
 using System;
-using Honeycomb.Sdk.v1_0.Adapter.View.Events;
 
 namespace Adapter.Service.FolderExplorer.Embedded
 {

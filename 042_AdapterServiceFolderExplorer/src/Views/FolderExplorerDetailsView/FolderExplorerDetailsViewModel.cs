@@ -40,6 +40,7 @@ namespace Adapter.Service.FolderExplorer.Views.FolderExplorerDetailsView
       public readonly int Right;
       public readonly int Bottom;
     }
+    private static readonly NLog.Logger _logger = NLog.LogManager.GetCurrentClassLogger();
     private PreviewHost _previewHostObj = null;
     private readonly ITelemetryClient _telemetryClient;
 

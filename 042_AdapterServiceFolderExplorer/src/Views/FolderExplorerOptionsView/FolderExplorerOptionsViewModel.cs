@@ -27,6 +27,8 @@ namespace Adapter.Service.FolderExplorer.Views.FolderExplorerOptionsView
 	/// </summary>
 	public class FolderExplorerOptionsViewModel : DynamicStatusViewModelBase, ICanValidate, INotifyDataErrorInfo
 	{
+		private static readonly NLog.Logger _logger = NLog.LogManager.GetCurrentClassLogger();
+
 		#region EventHandler
 
 		/// <summary>

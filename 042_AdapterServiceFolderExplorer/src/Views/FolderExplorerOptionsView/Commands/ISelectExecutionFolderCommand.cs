@@ -7,7 +7,7 @@ namespace Adapter.Service.FolderExplorer.Views.FolderExplorerOptionsView.Command
 	/// <summary>
 	/// Registered with Unity as a type, so the container resolves the implementation.
 	/// </summary>
-	[Unity(default(UnityBehavior), default(UnityType), default(UnityLifetime), Type = UnityType.Type)]
+	[Unity(default(UnityBehavior), default(UnityType), default(UnityLifetime), Type = UnityType.Interface)]
 	public interface ISelectExecutionFolderCommand
 	{
 		FolderExplorerOptionsViewModel ViewModel { get; set; }

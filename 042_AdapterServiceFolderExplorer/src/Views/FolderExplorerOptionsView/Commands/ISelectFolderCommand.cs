@@ -7,7 +7,7 @@ namespace Adapter.Service.FolderExplorer.Views.FolderExplorerOptionsView.Command
 	/// <summary>
 	/// Same Unity registration as the execution folder command.
 	/// </summary>
-	[Unity(default(UnityBehavior), default(UnityType), default(UnityLifetime), Type = UnityType.Type)]
+	[Unity(default(UnityBehavior), default(UnityType), default(UnityLifetime), Type = UnityType.Interface)]
 	public interface ISelectFolderCommand
 	{
 		FolderExplorerOptionsViewModel ViewModel { get; set; }

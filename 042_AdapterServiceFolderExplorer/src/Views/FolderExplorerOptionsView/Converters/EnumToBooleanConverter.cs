@@ -22,7 +22,7 @@ namespace Adapter.Service.FolderExplorer.Views.FolderExplorerOptionsView.Convert
 			{
 				switch (enumVal)
 				{
-					case FolderExplorerFolderType.Default:
+					case FolderExplorerFolderType.AdapterFolder:
 						return true;
 					case FolderExplorerFolderType.CustomFolder:
 						return false;

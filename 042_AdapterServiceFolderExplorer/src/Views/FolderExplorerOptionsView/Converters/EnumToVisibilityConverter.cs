@@ -23,7 +23,7 @@ namespace Adapter.Service.FolderExplorer.Views.FolderExplorerOptionsView.Convert
 			{
 				switch (enumVal)
 				{
-					case FolderExplorerFolderType.Default:
+					case FolderExplorerFolderType.AdapterFolder:
 						return Visibility.Collapsed;
 					case FolderExplorerFolderType.CustomFolder:
 						return Visibility.Visible;

@@ -36,3 +36,27 @@ namespace Honeycomb.Sdk.v1_0.Adapter.Service.Nodes
         string Name { get; set; }
     }
 }
+
+namespace Honeycomb.Sdk.v1_0.Adapter.Service.Nodes
+{
+    /// <summary>
+    /// A document that belongs to a measurement routine (a report, a drawing...).
+    /// </summary>
+    public interface IFileRoutineDocument : IFile
+    {
+    }
+
+    /// <summary>
+    /// A file of no kind the host knows, offered by a service as it is.
+    /// </summary>
+    public interface IFileGenericDocument : IFile
+    {
+    }
+
+    /// <summary>
+    /// Another file that goes with a routine (auxiliary input and output files).
+    /// </summary>
+    public interface IFileOther : IFile
+    {
+    }
+}
