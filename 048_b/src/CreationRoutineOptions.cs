@@ -18,8 +18,8 @@ public class CreationRoutineOptions
 		this.cadFileName = "";
 		this.templateFileName = "";
 		this.probeFileName = "";
-		this.measureUnits = MeasureUnitType.Inch;
-		this.gdtStandard = GDTStandardType.GDT2009;
+		this.measureUnits = MeasureUnitType.INCH;
+		this.gdtStandard = GDTStandardType.ASME;
 		// A null list is accepted and leaves every default in place; if the same option type
 		// appears twice, the later one wins.
 		if (i_RoutineCreateOption != null)
@@ -60,9 +60,9 @@ public class CreationRoutineOptions
     {
         get
         {
-            // Inch maps to PCDUNITS.MM and every other unit maps to PCDUNITS.INCH, so any new
+            // MM maps to PCDUNITS.MM and every other unit maps to PCDUNITS.INCH, so any new
             // MeasureUnitType value also yields INCH.
-            return (this.measureUnits == MeasureUnitType.Inch) ? PCDUNITS.MM : PCDUNITS.INCH;
+            return (this.measureUnits == MeasureUnitType.MM) ? PCDUNITS.MM : PCDUNITS.INCH;
         }
     }
 
@@ -70,8 +70,8 @@ public class CreationRoutineOptions
     {
         get
         {
-            // GDT2009 gives 1 and every other standard gives 0.
-            return (this.gdtStandard == GDTStandardType.GDT2009) ? 1 : 0;
+            // ASME (Y14.5-2009) gives 1 and every other standard gives 0.
+            return (this.gdtStandard == GDTStandardType.ASME) ? 1 : 0;
         }
     }
 
