@@ -1,9 +1,11 @@
 // Stand-in for legacy Unity 4's container-extension API (Microsoft.Practices.Unity UnityContainerExtension,
-// AddNewExtension, ObjectBuilder's UnityBuildStage and ObjectBuilder2's strategy and policy lists), as
-// 020_HoneycombCore's LazySupportExtension calls it. The served Unity 5 container resolves IEnumerable<T>,
-// Lazy<T> and IEnumerable<Lazy<T>> itself, so strategies and policies added here are only kept in the lists.
+// AddNewExtension, ObjectBuilder's UnityBuildStage and ObjectBuilder2's strategies, build-plan policies and
+// builder context), as 020_HoneycombCore's LazySupportExtension uses it. An extension's strategies run, in
+// stage order, before the served Unity 5 container is asked; a build-plan policy set for a type (or its open
+// generic type) builds that type. What they build is their own code's work.
 using System;
 using System.Collections.Generic;
+using System.Linq;
 using Microsoft.Practices.ObjectBuilder2;
 using Microsoft.Practices.Unity.ObjectBuilder;
 
@@ -42,8 +44,60 @@ namespace Microsoft.Practices.Unity
     {
         public static IUnityContainer AddNewExtension<TExtension>(this IUnityContainer container) where TExtension : UnityContainerExtension, new()
         {
-            new TExtension().InitializeExtension(new ExtensionContext(container));
+            var context = new ExtensionContext(container);
+            new TExtension().InitializeExtension(context);
+            (container as UnityContainer)?.AddExtensionContext(context);
             return container;
+        }
+    }
+
+    public partial class UnityContainer
+    {
+        private readonly List<ExtensionContext> _extensionContexts = new List<ExtensionContext>();
+
+        internal void AddExtensionContext(ExtensionContext i_Context) => _extensionContexts.Add(i_Context);
+
+        private bool ResolveThroughExtensions(Type i_Type, string i_Name, out object i_Built)
+        {
+            i_Built = null;
+            foreach (var extension in _extensionContexts)
+            {
+                var context = new BuilderContext(this, new NamedTypeBuildKey(i_Type, i_Name));
+                foreach (var strategy in extension.Strategies.Strategies.OrderBy(i_S => i_S.Key).Select(i_S => i_S.Value))
+                {
+                    strategy.PreBuildUp(context);
+                    if (context.BuildComplete)
+                    {
+                        i_Built = context.Existing;
+                        return true;
+                    }
+                }
+
+                var policy = extension.Policies.Get<IBuildPlanPolicy>(i_Type)
+                             ?? (i_Type.IsGenericType ? extension.Policies.Get<IBuildPlanPolicy>(i_Type.GetGenericTypeDefinition()) : null);
+                if (policy != null)
+                {
+                    policy.BuildUp(context);
+                    i_Built = context.Existing;
+                    return true;
+                }
+            }
+
+            return false;
+        }
+
+        private class BuilderContext : IBuilderContext
+        {
+            public BuilderContext(IUnityContainer i_Container, NamedTypeBuildKey i_BuildKey)
+            {
+                Container = i_Container;
+                BuildKey = i_BuildKey;
+            }
+
+            public IUnityContainer Container { get; }
+            public NamedTypeBuildKey BuildKey { get; }
+            public object Existing { get; set; }
+            public bool BuildComplete { get; set; }
         }
     }
 }
@@ -65,20 +119,48 @@ namespace Microsoft.Practices.Unity.ObjectBuilder
 
 namespace Microsoft.Practices.ObjectBuilder2
 {
+    public class NamedTypeBuildKey
+    {
+        public NamedTypeBuildKey(Type i_Type, string i_Name)
+        {
+            Type = i_Type;
+            Name = i_Name;
+        }
+
+        public Type Type { get; }
+        public string Name { get; }
+    }
+
+    /// <summary>
+    /// What a strategy or policy builds for: the key asked for, and the object built so far.
+    /// </summary>
+    public interface IBuilderContext
+    {
+        Microsoft.Practices.Unity.IUnityContainer Container { get; }
+        NamedTypeBuildKey BuildKey { get; }
+        object Existing { get; set; }
+        bool BuildComplete { get; set; }
+    }
+
     public interface IBuilderPolicy
     {
     }
 
     public interface IBuildPlanPolicy : IBuilderPolicy
     {
+        void BuildUp(IBuilderContext context);
     }
 
     public interface IBuilderStrategy
     {
+        void PreBuildUp(IBuilderContext context);
     }
 
     public abstract class BuilderStrategy : IBuilderStrategy
     {
+        public virtual void PreBuildUp(IBuilderContext context)
+        {
+        }
     }
 
     public class StagedStrategyChain<TStageEnum>

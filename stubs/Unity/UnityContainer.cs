@@ -15,7 +15,7 @@ namespace Microsoft.Practices.Unity
         IEnumerable<ContainerRegistration> Registrations { get; }
     }
 
-    public class UnityContainer : IUnityContainer
+    public partial class UnityContainer : IUnityContainer
     {
         private readonly global::Unity.IUnityContainer _inner = new global::Unity.UnityContainer();
 
@@ -39,6 +39,7 @@ namespace Microsoft.Practices.Unity
 
         public object Resolve(Type t, string name)
         {
+            if (ResolveThroughExtensions(t, name, out var built)) return built;
             try
             {
                 return _inner.Resolve(t, name);
