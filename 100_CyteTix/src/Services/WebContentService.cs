@@ -177,6 +177,8 @@ namespace CyteTix.Services
 		}
 		private string RootRelativeUrl( string i_Url, string i_HostUrl)
 		{
+			// A missing url stays missing, so the article without it is dropped.
+			if ( i_Url == null ) return null;
 			if (false == Uri.TryCreate( i_Url , UriKind.Absolute , out _)) //url is rel not absolute
 			{
 				var feedUrl = new Uri( i_HostUrl );
