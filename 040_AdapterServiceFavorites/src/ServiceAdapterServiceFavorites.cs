@@ -45,6 +45,7 @@ namespace Adapter.Service.Favorites
         IEmbeddedTileItems,
         IServiceRequestExecution,
         IEventChannelPublisher,
+        IEventObject,
         IHomeElementLabel,
         IHomeElementContentCRUDableService,
         IHomeElementStartContentCRUDableService
