@@ -41,7 +41,7 @@ namespace Honeycomb.Tests
                 try { context = await _listener.GetContextAsync(); }
                 catch (Exception) { return; }
 
-                var path = Uri.UnescapeDataString(context.Request.Url.AbsolutePath);
+                var path = Uri.UnescapeDataString(context.Request.Url.AbsolutePath).Replace("//", "/");
                 lock (Requests) Requests.Add(context.Request.HttpMethod + " " + path);
                 if (_pages.TryGetValue(path, out var content))
                 {

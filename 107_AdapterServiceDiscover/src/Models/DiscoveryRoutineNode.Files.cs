@@ -25,8 +25,10 @@ namespace Adapter.Service.Discover.Models
                 return false;
             }
 
-            var localFullFilename = Path.Combine(LocalPath, new FileInfo(new Uri(FileName).LocalPath).Name);
-            var server = new DefaultRemoteServer();
+            var uri = new Uri(FileName);
+            var localFullFilename = Path.Combine(LocalPath, new FileInfo(uri.LocalPath).Name);
+            // The existence check asks the server's port, so it is the file's own.
+            var server = new DefaultRemoteServer { Port = uri.Port };
             var service = new Services.WebServices.HttpService();
             if (!await service.RemoteFileExist(server, FileName))
             {
