@@ -1,0 +1,55 @@
+using System;
+using System.Collections.Generic;
+using System.IO;
+using System.Linq;
+using System.Reflection;
+using System.Runtime.Serialization;
+using System.Threading.Tasks;
+using Adapter.Service.FolderExplorer.Enums;
+using Adapter.Service.FolderExplorer.Models;
+using Cannoli.UniversalSettings;
+using Honeycomb.Sdk.v1_0.Adapter.Security;
+using Honeycomb.Sdk.v1_0.Adapter.Service.Nodes;
+using Honeycomb.Sdk.v1_0.Adapter.View;
+using Honeycomb.Tests;
+using Xunit;
+
+namespace Adapter.Service.FolderExplorer.Tests
+{
+    public class FolderExplorerTests
+    {
+        public FolderExplorerTests()
+        {
+            Settings.Intialize(new MemorySettingsProvider { Name = "Settings" });
+        }
+
+        /// <summary>
+        /// The service as the loader builds it, but without its embedded views (WPF controls, which
+        /// Mono cannot create) and without its settings service (a Cannoli SimpleModelBase, whose
+        /// type initializer needs WPF's Application): what its permissions use of it.
+        /// </summary>
+        private static ServiceFolderExplorer Service()
+        {
+            var service = (ServiceFolderExplorer)FormatterServices.GetUninitializedObject(typeof(ServiceFolderExplorer));
+            typeof(ServiceFolderExplorer).GetField("_container", BindingFlags.NonPublic | BindingFlags.Instance).SetValue(service, new TestContainer());
+            return service;
+        }
+
+        [Fact]
+        public void Products_cannot_be_created_changed_or_deleted_and_calibration_follows_its_setting()
+        {
+            var service = Service();
+            var tokens = new List<ISecurityToken>();
+
+            Assert.False(service.IsAllowableActivity(tokens, PermissionFactory<Create, IProduct>.Get()));
+            Assert.False(service.IsAllowableActivity(tokens, PermissionFactory<Update, IProduct>.Get()));
+            Assert.False(service.IsAllowableActivity(tokens, PermissionFactory<Delete, IProduct>.Get()));
+            Assert.True(service.IsAllowableActivity(tokens, PermissionFactory<Read, IProduct>.Get()));
+
+            Settings.Set("FolderExplorer.CalibrateAccess", CalibrateAccess.None);
+            Assert.False(service.IsAllowableActivity(tokens, PermissionFactory<ICanCalibrate>.Get()));
+            Settings.Set("FolderExplorer.CalibrateAccess", CalibrateAccess.User);
+            Assert.True(service.IsAllowableActivity(tokens, PermissionFactory<ICanCalibrate>.Get()));
+        }
+    }
+}
