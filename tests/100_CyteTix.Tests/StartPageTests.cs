@@ -24,6 +24,27 @@ namespace CyteTix.Tests
         }
 
         [Fact]
+        public void The_view_models_shared_services_are_registered_from_their_Unity_attributes()
+        {
+            // The start page's types that Mono can load (its views need WPF), as Bootstrap.AutoRegister
+            // hands them on from StartPage.dll.
+            var unity = new Microsoft.Practices.Unity.UnityContainer();
+            var types = new[]
+            {
+                typeof(CyteTix.ViewModels.IActiveTabViewModel), typeof(CyteTix.ViewModels.ActiveTabViewModel),
+                typeof(CyteTix.Interfaces.WebInterfaces.IHttpService), typeof(HttpService),
+                typeof(CyteTix.Interfaces.INavigationManager), typeof(CyteTix.Views.DetailsView.DetailsViewModel),
+            };
+
+            Cannoli.UnityBootstrap.Bootstrap.RegisterUnityTypes(unity, System.Linq.Enumerable.Select(types, i_T => new Cannoli.UnityBootstrap.TypeContainer(i_T, "StartPage.dll")), false);
+
+            var activeTab = Microsoft.Practices.Unity.UnityContainerExtensions.Resolve<CyteTix.ViewModels.IActiveTabViewModel>(unity);
+            Assert.Same(activeTab, Microsoft.Practices.Unity.UnityContainerExtensions.Resolve<CyteTix.ViewModels.IActiveTabViewModel>(unity));
+            Assert.IsType<HttpService>(Microsoft.Practices.Unity.UnityContainerExtensions.Resolve<CyteTix.Interfaces.WebInterfaces.IHttpService>(unity));
+            Assert.Contains(unity.Registrations, i_R => i_R.RegisteredType == typeof(CyteTix.Interfaces.INavigationManager) && i_R.MappedToType == typeof(CyteTix.Views.DetailsView.DetailsViewModel));
+        }
+
+        [Fact]
         public void A_folder_becomes_a_file_url_with_unsafe_characters_escaped()
         {
             Assert.Equal("file:///C:/Program%20Files/Host%231/AdaptersRepository", HoneycombLoaderService.FilePathToFileUrl("C:/Program Files/Host#1/AdaptersRepository"));

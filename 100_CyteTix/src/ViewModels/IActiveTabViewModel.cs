@@ -1,3 +1,4 @@
+using Cannoli.UnityBootstrap;
 using Honeycomb.Sdk.v1_2.Adapter.Home;
 
 namespace CyteTix.ViewModels
@@ -7,6 +8,7 @@ namespace CyteTix.ViewModels
 /// </summary>
 public delegate void ActiveServiceUpdatedEvent(object i_Sender, IHomeElementContent i_ActiveServiceUpdated);
 
+[Unity(Type = UnityType.Interface)]
 public interface IActiveTabViewModel
 {
 event ActiveServiceUpdatedEvent ActiveElementUpdated;

@@ -1,9 +1,11 @@
 using System.Net;
 using System.Threading;
 using System.Threading.Tasks;
+using Cannoli.UnityBootstrap;
 
 namespace CyteTix.Interfaces.WebInterfaces
 {
+    [Unity(Type = UnityType.Interface)]
     public interface IHttpService
     {
         /// <summary>

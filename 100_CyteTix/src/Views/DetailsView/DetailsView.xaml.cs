@@ -49,6 +49,7 @@ namespace CyteTix.Views.DetailsView
     /// <summary>
     ///     Contains the viewmodel implementation for the details view.
     /// </summary>
+    [Cannoli.UnityBootstrap.Unity(Type = Cannoli.UnityBootstrap.UnityType.Class)]
     public class DetailsViewModel : SimpleStateViewModelBase, INavigationManager
     {
         /// <summary>
