@@ -5,10 +5,8 @@ using System.Linq;
 using System.Threading;
 using System.Threading.Tasks;
 using NLog;
-using Cannoli.v5_0.Base.Services;
 using Cannoli.v5_0.Base.Views;
 using Cannoli.v5_0.Interfaces.Enums;
-using Cannoli.v5_0.Interfaces.Services;
 using Honeycomb.Sdk.v1_0.Adapter;
 using Honeycomb.Sdk.v1_0.Adapter.Application.EventPublishers;
 using Honeycomb.Sdk.v1_0.Adapter.Application.Execution;
@@ -47,6 +45,7 @@ namespace Adapter.Service.Favorites
         IEmbeddedTileItems,
         IServiceRequestExecution,
         IEventChannelPublisher,
+        IEventObject,
         IHomeElementLabel,
         IHomeElementContentCRUDableService,
         IHomeElementStartContentCRUDableService

@@ -16,16 +16,18 @@ using CyteTix.Extensions;
 using CyteTix.Interfaces.WebInterfaces;
 using CyteTix.Models.WebModels;
 using CyteTix.Services.WebServices;
-using HeadlineSlideshowControl;
+using Adapter.Service.Discover.Models;
 using HtmlAgilityPack;
 using NLog;
-using File = CyteTix.Models.WebModels.File;
 
 namespace CyteTix.Services
 {
 	public class WebContentService
 	{
-		private const string CyvavoDbLiveUrl = "http://webupdater.cyvavo.com/v2/db.live";
+		/// <summary>
+		/// The news feeds' server: the setting FeedsServer, by default the update server.
+		/// </summary>
+		private static string CyvavoDbLiveUrl => Settings.Get("FeedsServer", "http://webupdater.cyvavo.com/v2/db.live");
 		private const string FeedsDoc = "Feeds_v3.json";
 		private FeedRoot _feeds;
 
@@ -175,6 +177,8 @@ namespace CyteTix.Services
 		}
 		private string RootRelativeUrl( string i_Url, string i_HostUrl)
 		{
+			// A missing url stays missing, so the article without it is dropped.
+			if ( i_Url == null ) return null;
 			if (false == Uri.TryCreate( i_Url , UriKind.Absolute , out _)) //url is rel not absolute
 			{
 				var feedUrl = new Uri( i_HostUrl );
