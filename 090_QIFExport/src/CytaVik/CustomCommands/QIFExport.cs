@@ -1,4 +1,4 @@
-using QIFExport.Models;
+using ExcelFormReport.Models;
 using QIFExport.Properties;
 using QIFExport.Services;
 using System;
@@ -16,7 +16,7 @@ using CytaVik.Toolkit.Editors;
 using CytaVik.Toolkit.Editors.Templates;
 using CytaVik.Toolkit.Execution;
 using CytaVik.Toolkit.Managers;
-using static QIFExport.Models.EnumFileName;
+using static ExcelFormReport.Models.EnumFileName;
 namespace CytaVik.CustomCommands
 {
     /// <summary>
