@@ -37,6 +37,38 @@ namespace PcDmisViews.Tests
         }
 
         [Fact]
+        public void DynamicInspectionFilesGiveTheMiniRoutinesAndTheirNames()
+        {
+            string dir = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString());
+            Directory.CreateDirectory(dir);
+            try
+            {
+                string routineFile = Path.Combine(dir, "routine.xml");
+                File.WriteAllText(routineFile,
+                    "<FeatureBasedMeasurement><EntireRoutine Time=\"120\" TimeUpdatable=\"1\" />" +
+                    "<MiniRoutine ID=\"MR1\" Time=\"30\"><Feature ID=\"CIR1\" Marked=\"1\" />" +
+                    "<Group ID=\"GRP1\"><Dimension ID=\"LOC1\" /></Group></MiniRoutine></FeatureBasedMeasurement>");
+                var routine = FeatureBasedMeasurement.XmlDeserialize(routineFile);
+                Assert.Equal("120", routine.EntireRoutine.Time);
+                MiniRoutine mini = Assert.Single(routine.MiniRoutineList);
+                Assert.Equal("CIR1", Assert.IsType<FeatureElement>(mini.CommandDataList[0]).ID);
+                var group = Assert.IsType<GroupElement>(mini.CommandDataList[1]);
+                Assert.Equal("LOC1", Assert.IsType<DimensionElement>(Assert.Single(group.CommandDataList)).ID);
+
+                string settingsFile = Path.Combine(dir, "settings.xml");
+                var settings = new DynamicInspectionSettings();
+                settings.MiniRoutineKeys.Add(new MiniRoutineItem { PartName = "BLOCK", MiniRoutineName = "MR1" });
+                settings.XMLSerialize(settingsFile);
+                Assert.Equal("MR1", new DynamicInspectionSettings().GetMiniRoutineName(settingsFile, "BLOCK"));
+                Assert.Equal("", new DynamicInspectionSettings().GetMiniRoutineName(settingsFile, "OTHER"));
+            }
+            finally
+            {
+                Directory.Delete(dir, true);
+            }
+        }
+
+        [Fact]
         public void CommandTypesGiveTheirImageAndColour()
         {
             // A constructed slot (505), a flatness (symbol 0x2301) of an ISO tolerance command (1303), an unknown type.
