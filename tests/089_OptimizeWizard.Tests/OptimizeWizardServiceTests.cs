@@ -1,5 +1,6 @@
 using System.Collections.Generic;
 using OptimizeWizard.Services;
+using OptimizeWizard.Views.OptimizeGroupView;
 using Xunit;
 
 namespace OptimizeWizard.Tests
@@ -47,6 +48,19 @@ namespace OptimizeWizard.Tests
             Service.getFeatureOrderingViewModel().FilterAngle = 7;
 
             Assert.Equal(new[] { "angle 7", "sort " + Service.getFeatureOrderingViewModel().SortFeatures, "tipC 90" }, calls);
+            // The group dialog, accepted, hands every group's status back.
+            List<bool> statuses = null;
+            Service.GroupsStatusChangedEvent = v => statuses = v;
+            var groups = new OptimizeGroupViewModel();
+            groups.GroupListNames = new System.Collections.ObjectModel.ObservableCollection<OptimizeGroupViewModel.GroupListDataElement>
+            {
+                new OptimizeGroupViewModel.GroupListDataElement { Name = "GRP1", Status = true },
+                new OptimizeGroupViewModel.GroupListDataElement { Name = "GRP2" },
+            };
+            groups.GroupListNames[1].Status = true;
+            groups.GroupListNames[0].Status = false;
+            groups.DoWhenOk();
+            Assert.Equal(new[] { false, true }, statuses);
         }
 
         [Fact]
