@@ -13,15 +13,18 @@ namespace PcDmisViewModels
 
     public partial class SummaryTreeViewModel
     {
-        /// <summary>The item with this handle, searched in the list in use (loaded or temporary); null when none.</summary>
+        /// <summary>
+        /// The item with this handle in the tree, else (while the commands still load) in the temporary
+        /// list; null when none.
+        /// </summary>
         public SummaryTreeViewItem getItem(ulong hTreeItem)
         {
             SummaryTreeViewItem item = null;
-            if (haveAllCommandsLoaded == true)
+            if (summaryElements != null)
             {
                 getItem(summaryElements, ref item, hTreeItem);
             }
-            else if (tempSummaryElements != null)
+            if (item == null && tempSummaryElements != null)
             {
                 item = getItemFromTempSummaryElements(hTreeItem);
             }
