@@ -114,10 +114,14 @@ namespace PcDmisViewModels
             summaryElements.Add(item);
         }
 
-        /// <summary>After every temporary item has moved into the tree, the temporary list is emptied.</summary>
+        /// <summary>
+        /// After every temporary item has moved into the tree, the temporary list is emptied (each handle
+        /// is then held once) and the tree counts as loaded.
+        /// </summary>
         private void postLoadingSummaryViewItems(Task loadTask)
         {
             tempSummaryElements.Clear();
+            IsSummaryElementsLoaded = true;
         }
 
         private void expandOrCollapseCommand(List<object> args)
