@@ -101,7 +101,7 @@ namespace PcDmisViewModels
     /// Toolbar view model for cross sections; the view binds to its commands and setter-only
     /// properties.
     /// </summary>
-    public class CrossSectionFloatingBarViewModel : ViewModelBase, IPcDmisViewModelWithHook, IDisposable
+    public partial class CrossSectionFloatingBarViewModel : ViewModelBase, IPcDmisViewModelWithHook, IDisposable
     {
         readonly CrossSectionNativeContainer nativeLayer;
 
@@ -142,6 +142,16 @@ namespace PcDmisViewModels
             // Unchecked cast of the native pointer to its base type; no disposal check happens
             // here.
             Presentation.PcDmisPresentationLayerBase* result = (Presentation.PcDmisPresentationLayerBase*)nativeLayer.GetCrossSectionPointer();
+            return result;
+        }
+
+        /// <summary>
+        /// Window-message hook that handles no messages; it always returns zero.
+        /// </summary>
+        public virtual IntPtr hwndSourceHook(int msg, IntPtr wParam, IntPtr lParam)
+        {
+            IntPtr result = new IntPtr(0);
+            GC.KeepAlive(this);
             return result;
         }
 
