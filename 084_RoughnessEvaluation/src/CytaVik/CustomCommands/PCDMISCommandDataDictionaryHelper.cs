@@ -82,7 +82,7 @@ namespace CytaVik.CustomCommands
             // callers should not read this in tight loops.
             get
             {
-                return new ResourceManager("RoughnessEvaluation.Properties.Resources", Assembly.Load("RoughnessEvaluation"));
+                return new ResourceManager("RougnnessEvaluation.Properties.Resources", Assembly.Load("RoughnessEvaluation"));
             }
         }
         #endregion

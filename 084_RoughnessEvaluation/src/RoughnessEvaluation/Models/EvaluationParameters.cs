@@ -1,5 +1,5 @@
 using RougnnessEvaluation.Properties;
-using MvvmBase.Base;
+using Cannoli.v4_0.Base; using Cannoli.Interfaces.ViewModels;
 
 namespace RoughnessEvaluation.Models
 {

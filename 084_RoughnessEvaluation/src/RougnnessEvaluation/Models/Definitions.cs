@@ -1,5 +1,5 @@
 using System.Collections.Generic;
-using MvvmBase.Base;
+using Cannoli.v4_0.Base; using Cannoli.Interfaces.ViewModels;
 using RougnnessEvaluation.Models.Enums;
 using RougnnessEvaluation.Properties;
 

@@ -1,6 +1,6 @@
 using CLRRoughnessClassLibrary.Base;
 using CLRRoughnessClassLibrary.Geometry;
-using MvvmBase.Base;
+using Cannoli.v4_0.Base; using Cannoli.Interfaces.ViewModels;
 using RoughnessClassLibrary.Geometry;
 using RougnnessEvaluation.Models.Enums;
 using System;

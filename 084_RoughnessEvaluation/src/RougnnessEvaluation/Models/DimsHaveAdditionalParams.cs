@@ -1,4 +1,4 @@
-using MvvmBase.Base;
+using Cannoli.v4_0.Base; using Cannoli.Interfaces.ViewModels;
 using RougnnessEvaluation.Models.Enums;
 using System.Collections.Generic;
 

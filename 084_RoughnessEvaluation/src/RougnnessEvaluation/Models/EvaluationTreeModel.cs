@@ -1,4 +1,4 @@
-using MvvmBase.Base;
+using Cannoli.v4_0.Base; using Cannoli.Interfaces.ViewModels;
 using System.Windows;
 
 namespace RougnnessEvaluation.Models

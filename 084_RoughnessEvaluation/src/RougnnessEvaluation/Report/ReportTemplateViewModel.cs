@@ -1,5 +1,5 @@
 using InteractiveDataDisplay.WPF;
-using MvvmBase.Base;
+using Cannoli.v4_0.Base; using Cannoli.Interfaces.ViewModels;
 using RougnnessEvaluation.Models;
 using System;
 using System.Collections.Generic;

@@ -1,7 +1,7 @@
 using RougnnessEvaluation.Models;
 using RougnnessEvaluation.Properties;
 using RoughnessEvaluation.Models;
-using RoughnessEvaluation.Services;
+using PcDmisViews.Services;
 using System;
 using System.Collections.Generic;
 using System.Globalization;

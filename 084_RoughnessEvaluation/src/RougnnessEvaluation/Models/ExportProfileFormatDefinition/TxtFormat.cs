@@ -1,4 +1,4 @@
-using MvvmBase.Base;
+using Cannoli.v4_0.Base; using Cannoli.Interfaces.ViewModels;
 
 namespace RougnnessEvaluation.Models.ExportProfileFormatDefinition
 {

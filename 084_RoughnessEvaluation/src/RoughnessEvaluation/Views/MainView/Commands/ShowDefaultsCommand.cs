@@ -1,5 +1,5 @@
-using MvvmBase.Base;
-using MvvmBase.Commands;
+using Cannoli.v4_0.Base; using Cannoli.Interfaces.ViewModels;
+using Cannoli.v4_0.Commands;
 
 namespace RoughnessEvaluation.Views.MainView.Commands {
     /// <summary>
