@@ -443,7 +443,12 @@ namespace WAIToolkit.StandIn
 
         public void InsertBefore(IToolkitCommand i_Command, IToolkitCommand i_Before) => m_CommandManager.Insert(Math.Max(0, m_CommandManager.IndexOf(i_Before)), i_Command);
 
-        public void InsertAfter(IToolkitCommand i_Command, IToolkitCommand i_After) => m_CommandManager.Insert(m_CommandManager.IndexOf(i_After) + 1, i_Command);
+        public void InsertAfter(IToolkitCommand i_Command, IToolkitCommand i_After)
+        {
+            // After a command that is not in the program (an internal command chain) the command is linked, not placed.
+            if (i_After != null && m_CommandManager.IndexOf(i_After) < 0) return;
+            m_CommandManager.Insert(m_CommandManager.IndexOf(i_After) + 1, i_Command);
+        }
 
         public void setInsertionPointAfter(IToolkitCommand i_Command) => Cursor = i_Command;
 

@@ -189,6 +189,7 @@ namespace RoughnessEvaluation.Tests
                 Assert.Equal(1, command.CommandsContainer[0].Get("REPORT_DIMENSION"));
                 Assert.Same(command.CommandsContainer[1], command.Get("Ra"));
                 Assert.Same(command.CommandsContainer[3], command.Get(""));
+                Assert.Equal(2, manager.Commands.Count);
 
                 command.DoBeforeSerialization();
 
