@@ -14,6 +14,10 @@ using Command = CytaVik.CustomCommands.RoughnessEvaluation;
 
 namespace RoughnessEvaluation.Tests
 {
+    /// <summary>
+    /// The command's evaluation of the roughness trace it refers to, its internal dimensions and its profile export.
+    /// The dialog, the charts and the PDF report need WPF and are followed through the code.
+    /// </summary>
     public class RoughnessEvaluationTests : IDisposable
     {
         private readonly string m_Folder = Path.Combine(Path.GetTempPath(), "roughness-evaluation-" + Guid.NewGuid());
@@ -106,7 +110,7 @@ namespace RoughnessEvaluation.Tests
             manager.PartProgram.Settings.Set("PartProgramName", "Block.prg");
             AddTrace(manager);
             var command = create(manager);
-            command.ReferenceName = "scn1".ToUpper();
+            command.ReferenceName = "SCN1";
             foreach (var name in dimensions)
             {
                 command.saveDimensionInfoToCommand(new DimensionDefinition(name, true, 0, 0, 0, 0) { Unit = RougnnessEvaluation.Properties.Resources.UnitMicron });
