@@ -93,7 +93,7 @@ namespace PcDmisViewModels
         }
     }
     
-    public class PeekWindowViewModel : ViewModelBase, IPcDmisViewModelWithHook, IDisposable
+    public partial class PeekWindowViewModel : ViewModelBase, IPcDmisViewModelWithHook, IDisposable
     {
         public virtual Action CloseWindow
         {
@@ -112,6 +112,16 @@ namespace PcDmisViewModels
             // The presentation-logic pointer is reinterpreted as the shared base type; no disposed
             // check is made.
             return (PcDmisPresentationLayerBase*)this.nativeLayer.GetNativePointer();
+        }
+
+        /// <summary>
+        /// Window-message hook that handles no messages; it always returns zero.
+        /// </summary>
+        public virtual IntPtr hwndSourceHook(int msg, IntPtr wParam, IntPtr lParam)
+        {
+            IntPtr result = new IntPtr(0);
+            GC.KeepAlive(this);
+            return result;
         }
         
         public virtual PcDmisShared.Commands.RelayCommand CancelCommand
