@@ -143,7 +143,7 @@ namespace WAIToolkit.StandIn
     }
 
     /// <summary>The CAD view: keeps every graphic until its command's graphics are cleared.</summary>
-    public class HostGraphicsManager : IGraphicsManager
+    public partial class HostGraphicsManager : IGraphicsManager
     {
         private readonly List<DrawnGraphic> m_Graphics = new List<DrawnGraphic>();
         private DrawParams m_Params = new DrawParams();

@@ -254,6 +254,7 @@ namespace CytaVik.BaseToolkitStrategies
     public enum FilterTypeEnum
     {
         NO_FILTER = 0,
+        RC = 1,
     }
 
     public enum BOUNDARYTYPE
@@ -296,7 +297,7 @@ namespace CytaVik.BaseToolkitStrategies
         }
 
         public bool OverrideScanSpeed { get; set; }
-        public List<IPoint> ControlPoints { get; set; }
+        public List<ControlPoint> ControlPoints { get; set; }
         public Point3 DirectionVector { get; set; }
         public Point3 InitialVector { get; set; }
         public Point3 EndVector { get; set; }
@@ -364,7 +365,7 @@ namespace WAIToolkit.StandIn
         }
     }
 
-    public class HostContactPoint : IContactPoint
+    public partial class HostContactPoint : IContactPoint
     {
         public Point3 TheoCentroid { get; set; } = new Point3();
         public Point3 MeasCentroid { get; set; } = new Point3();
@@ -386,7 +387,7 @@ namespace WAIToolkit.StandIn
     }
 
     /// <summary>The host's maths for one part program.</summary>
-    public class HostMathToolsManager : IPCDMISMathToolsManager
+    public partial class HostMathToolsManager : IPCDMISMathToolsManager
     {
         public HostMathToolsManager(IPartProgramManager i_PartProgramManager)
         {
@@ -571,14 +572,14 @@ namespace CytaVik.Toolkit
 {
     public partial interface IToolkitFactory
     {
-        IPoint CreateIPoint(string i_Type, Point3 i_Theo, Point3 i_TheoVector);
+        IContactPoint CreateIPoint(string i_Type, Point3 i_Theo, Point3 i_TheoVector);
         IToolkitMetaData CreateIMetaData(string i_Key, bool readOnly, bool userVisible, bool distinctCopy);
         IObjectDescription CreateIOD(string i_TypeName);
     }
 
     public partial class ToolkitFactory
     {
-        public IPoint CreateIPoint(string i_Type, Point3 i_Theo, Point3 i_TheoVector)
+        public IContactPoint CreateIPoint(string i_Type, Point3 i_Theo, Point3 i_TheoVector)
             => new HostContactPoint { TheoCentroid = i_Theo, MeasCentroid = new Point3(i_Theo), TheoVector = i_TheoVector, MeasVector = new Point3(i_TheoVector) };
 
         public IToolkitMetaData CreateIMetaData(string i_Key, bool readOnly, bool userVisible, bool distinctCopy)
@@ -790,7 +791,7 @@ namespace WAIToolkit.StandIn
     }
 
     /// <summary>A measured line: executing it has the machine scan it with the selected strategy's density.</summary>
-    public class HostMeasuredLine : HostFeature, IMeasuredLine, IExecute
+    public partial class HostMeasuredLine : HostFeature, IMeasuredLine, IExecute
     {
         public HostMeasuredLine(ICommandManager i_Manager) : base(i_Manager, string.Empty, new Point3(), null)
         {
@@ -873,6 +874,7 @@ namespace WAIToolkit.StandIn
             {
                 case BaseToolkitStrategiesStrings.ROUGHNESS_SCAN_STRATEGY: return i_Sensor is IRoughnessSensor ? new RoughnessScanStrategy() : null;
                 case BaseToolkitStrategiesStrings.LINEAR_OPEN_SCAN_STRATEGY: return new LinearOpenScan();
+                case BaseToolkitStrategiesStrings.LINEAR_CLOSED_SCAN_STRATEGY: return new LinearClosedScan();
                 case BaseToolkitStrategiesStrings.DEFINED_SCAN_STRATEGY: return new DefinedScan();
                 default: return null;
             }
@@ -945,6 +947,11 @@ namespace WAIToolkit.StandIn
         /// <summary>Scans the line: points from its start along its direction over its length at the selected strategy's density.</summary>
         internal void Scan(HostMeasuredLine i_Line)
         {
+            if (PartProgramManager.StrategyManager.GetSelectedStrategy(i_Line) is DefinedScan defined && defined.DefinedPathPoints != null)
+            {
+                ScanPath(i_Line, defined.DefinedPathPoints);
+                return;
+            }
             double density = (PartProgramManager.StrategyManager.GetSelectedStrategy(i_Line) as IScanningStrategy)?.PointDensity ?? PointDensity;
             Point3 direction = new Point3(i_Line.TheoLineVector);
             direction.Normalize();

@@ -115,7 +115,7 @@ namespace CytaVik.Toolkit.Cad
 
     public partial interface ICADManager
     {
-        void CADElemsUnSelectAll(bool i_Redraw);
+        void CADElemsUnSelectAll(bool fAllParts);
     }
 }
 
@@ -376,10 +376,10 @@ namespace WAIToolkit.StandIn
         }
     }
 
-    public class HostCADManager : ICADManager
+    public partial class HostCADManager : ICADManager
     {
         public int UnselectCount { get; private set; }
-        public void CADElemsUnSelectAll(bool i_Redraw) => ++UnselectCount;
+        public void CADElemsUnSelectAll(bool fAllParts) => ++UnselectCount;
     }
 
     public partial class HostCommandManager : IPCDMISCommandManager

@@ -1,4 +1,5 @@
-using MvvmBase.Base;
+using Cannoli.v4_0.Base;
+using Cannoli.Interfaces.ViewModels;
 
 namespace BladeScanRT.Models
 {

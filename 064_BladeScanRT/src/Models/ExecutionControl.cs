@@ -1,6 +1,7 @@
 namespace BladeScanRT.Models
 {
-    using MvvmBase.Base;
+    using Cannoli.v4_0.Base;
+    using Cannoli.Interfaces.ViewModels;
 
     /// <summary>
     /// Clearance-move settings with change notification through the MvvmBase property store.

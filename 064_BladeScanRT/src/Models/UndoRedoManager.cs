@@ -2,6 +2,7 @@ namespace BladeScanRT.Models {
     using System;
     using System.Collections.Generic;
     using System.Linq;
+    using BladeScanRT.Controls.BladeNominalsSectionViewCtrl.UndoRedo;
     using Point = CytaVik.CustomCommands.Blade.BladeSectionPoint;
     using Section = CytaVik.CustomCommands.Blade.BladeSection;
     using Sections = CytaVik.CustomCommands.Blade.BladeSections;

@@ -37,7 +37,7 @@ namespace BladeScanRT.Services
                 var bladeSectionDataList = new SerializableList<BladeSectionData>();
                 BladeSectionData bladeSectionData = null;
                 // Transformation to PartProgram
-                var trans = ownerCommand.GetCadToPartTransform();
+                var trans = ownerCommand.getCadToPartTransform();
 
                 // Stays empty when the file has no UNITS line, so the unit check below passes for
                 // either command unit.

@@ -42,7 +42,7 @@ namespace BladeScanRT.Controls.BladeNominalsSectionViewCtrl {
             this.removePointsToolStripMenuItem = new System.Windows.Forms.ToolStripMenuItem();
             this.btnOperationClose = new System.Windows.Forms.Button();
             this.btnOperationOK = new System.Windows.Forms.Button();
-            this.MySectionViewBox = new RentedorApps.SectionDisplay.SectionViewBox();
+            this.MySectionViewBox = new SectionViewBox();
             this.contextMenuStrip.SuspendLayout();
             ((System.ComponentModel.ISupportInitialize)(this.MySectionViewBox)).BeginInit();
             this.SuspendLayout();
@@ -225,7 +225,7 @@ namespace BladeScanRT.Controls.BladeNominalsSectionViewCtrl {
             this.MySectionViewBox.NoseEndType = 0;
             this.MySectionViewBox.NosePointIndex1 = 1;
             this.MySectionViewBox.NosePointIndex2 = 1;
-            this.MySectionViewBox.OperationMode = RentedorApps.SectionDisplay.OperationModeEnum.Normal;
+            this.MySectionViewBox.OperationMode = OperationModeEnum.Normal;
             this.MySectionViewBox.PointRadius = 0.5D;
             this.MySectionViewBox.PointSizeRadius = 1D;
             this.MySectionViewBox.ResequencePointIndecies = ((System.Collections.Generic.List<int>)(resources.GetObject("MySectionViewBox.ResequencePointIndecies")));
@@ -245,8 +245,8 @@ namespace BladeScanRT.Controls.BladeNominalsSectionViewCtrl {
             this.MySectionViewBox.TailPointIndex2 = 1;
             this.MySectionViewBox.VectorLengthInPixel = 12;
             this.MySectionViewBox.ZoomWindowLineWidth = 0.75D;
-            this.MySectionViewBox.StartPointSelectionChanged += new RentedorApps.SectionDisplay.SectionViewBox.StartPointSelectionChangedEventHandler(this.MySectionViewBox_StartPointSelectionChanged);
-            this.MySectionViewBox.ResequenceControlPointsSelectionChanged += new RentedorApps.SectionDisplay.SectionViewBox.ResequenceControlPointsSelectionChangedEventHandler(this.MySectionViewBox_ResequenceControlPointsSelectionChanged);
+            this.MySectionViewBox.StartPointSelectionChanged += new SectionViewBox.StartPointSelectionChangedEventHandler(this.MySectionViewBox_StartPointSelectionChanged);
+            this.MySectionViewBox.ResequenceControlPointsSelectionChanged += new SectionViewBox.ResequenceControlPointsSelectionChangedEventHandler(this.MySectionViewBox_ResequenceControlPointsSelectionChanged);
             // 
             // SectionViewWinFormCtrl
             // 
@@ -268,7 +268,7 @@ namespace BladeScanRT.Controls.BladeNominalsSectionViewCtrl {
         private System.Windows.Forms.ContextMenuStrip contextMenuStrip;
         private System.Windows.Forms.ToolStripMenuItem showVectorToolStripMenuItem;
         private System.Windows.Forms.ToolStripMenuItem showPathlineToolStripMenuItem;
-        public RentedorApps.SectionDisplay.SectionViewBox MySectionViewBox;
+        public SectionViewBox MySectionViewBox;
         private System.Windows.Forms.ToolStripSeparator toolStripMenuItem1;
         private System.Windows.Forms.ToolStripMenuItem flipAllVectorsToolStripMenuItem;
         private System.Windows.Forms.ToolStripMenuItem flipVectorsToolStripMenuItem;

@@ -1,6 +1,5 @@
 using System;
 using System.Windows.Forms;
-using RentedorApps.SectionDisplay;
 using System.Drawing;
 using CytaVik.CustomCommands.Blade;
 

@@ -1,5 +1,4 @@
 using System.Windows;
-using SOLLETIXToolkit;
 using System.Windows.Controls;
 using System.Windows.Forms.Integration;
 using CytaVik.CustomCommands.Blade;
@@ -201,7 +200,7 @@ namespace BladeScanRT.Controls.BladeSectionViewCtrl {
         }
 
         private void initBladeSectionViewEvent() {
-            MySectionViewCtrl.MySectionView.CPZoneChanged += new SOLLETIXSectionViewBox.CPZoneChangeEventHandler( speedZoneChanged );
+            MySectionViewCtrl.MySectionView.CPZoneChanged += new WAISectionViewBox.CPZoneChangeEventHandler( speedZoneChanged );
             MySectionViewCtrl.MySectionView.MouseUp += new System.Windows.Forms.MouseEventHandler(MySectionView_MouseUp);
         }
 
@@ -214,7 +213,7 @@ namespace BladeScanRT.Controls.BladeSectionViewCtrl {
             }
         }
 
-        private void speedZoneChanged( object sender, SOLLETIXSectionViewBox.CPZoneChangedEventArgs e ) {
+        private void speedZoneChanged( object sender, WAISectionViewBox.CPZoneChangedEventArgs e ) {
             // The display reports its slow zone radius here; dividing by decelerateFactor gives
             // the exposed radius, the inverse of the multiply when the property is pushed back
             // down. Example: a reported radius of 40 becomes 20. Setting the property re-enters

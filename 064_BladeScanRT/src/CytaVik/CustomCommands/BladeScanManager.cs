@@ -995,7 +995,7 @@ namespace CytaVik.CustomCommands
         /// </summary>
         private void setupUndefinedScanStrategyForSingleSide(IExecutionManager inMgr, IMeasuredLine line, ref IScanningStrategy inScanStrategy, bool scanning4D)
         {
-            inScanStrategy.Set("FilterType", Toolkit.MathTools.FilterTypeEnum.RC);
+            inScanStrategy.Set("FilterType", FilterTypeEnum.RC);
             inScanStrategy.PointDensity = inMgr.PointDensity;
             inScanStrategy.ScanSpeed = inMgr.ScanSpeed;
             inScanStrategy.PrehitDistance = PrehitDistance;
@@ -1003,7 +1003,7 @@ namespace CytaVik.CustomCommands
             inScanStrategy.Scanning4D = scanning4D;
             if (inScanStrategy is LinearOpenScan)
             {
-                (inScanStrategy as LinearOpenScan).BoundaryType = (CytaVik.Toolkit.Execution.BOUNDARYTYPE)sectionData.BCType;
+                (inScanStrategy as LinearOpenScan).BoundaryType = (BOUNDARYTYPE)sectionData.BCType;
                 (inScanStrategy as LinearOpenScan).BoundaryValue = sectionData.BCRadius;
                 (inScanStrategy as LinearOpenScan).Crossings = sectionData.BCCrossingNumber;
                 (inScanStrategy as LinearOpenScan).ProbeCompensation = ProbeCompensation;
@@ -1109,7 +1109,7 @@ namespace CytaVik.CustomCommands
         /// </summary>
         private void setupUndefinedScanStrategyForBothSides(IExecutionManager inMgr, IMeasuredLine line, ref IScanningStrategy inScanStrategy, bool scanning4D)
         {
-            inScanStrategy.Set("FilterType", Toolkit.MathTools.FilterTypeEnum.RC);
+            inScanStrategy.Set("FilterType", FilterTypeEnum.RC);
             inScanStrategy.PointDensity = inMgr.PointDensity;
             inScanStrategy.ScanSpeed = inMgr.ScanSpeed;
             inScanStrategy.PrehitDistance = PrehitDistance;
@@ -1117,7 +1117,7 @@ namespace CytaVik.CustomCommands
             inScanStrategy.Scanning4D = scanning4D;
             if (inScanStrategy is LinearClosedScan)
             {
-                (inScanStrategy as LinearClosedScan).BoundaryType = (CytaVik.Toolkit.Execution.BOUNDARYTYPE)sectionData.BCType;
+                (inScanStrategy as LinearClosedScan).BoundaryType = (BOUNDARYTYPE)sectionData.BCType;
                 (inScanStrategy as LinearClosedScan).BoundaryValue = sectionData.BCRadius;
                 (inScanStrategy as LinearClosedScan).Crossings = sectionData.BCCrossingNumber;
                 (inScanStrategy as LinearClosedScan).ProbeCompensation = ProbeCompensation;

@@ -10,8 +10,9 @@ using BladeScanRT.Messages;
 using BladeScanRT.Models;
 using BladeScanRT.Services;
 using BladeScanRT.Views.EditNominalsView;
-using MvvmBase;
-using MvvmBase.Base;
+using DynamicViewModelBase = Cannoli.v5_0.Base.ViewModels.Dynamic.DynamicViewModelBase;
+using Cannoli.v4_0.Base;
+using Cannoli.Interfaces.ViewModels;
 using PcdmisSettings;
 using CytaVik.CustomCommands;
 using CytaVik.CustomCommands.Blade;
@@ -174,7 +175,7 @@ namespace BladeScanRT.Views.AddNewSectionsView
             var viewModel = (AddNewSectionsViewModel)DataContext;
             // Sends the current settings on close, so that listeners can keep them for the next
             // use.
-            Mediator.Instance.NotifyColleagues(AddNewSectionsViewMessages.ModelClose, viewModel.AddNewSectionsSettings);
+            DynamicViewModelBase.Mediator.NotifyColleagues(AddNewSectionsViewMessages.ModelClose, viewModel.AddNewSectionsSettings);
         }
 
         /// <summary>

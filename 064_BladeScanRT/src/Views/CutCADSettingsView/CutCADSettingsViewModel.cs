@@ -1,5 +1,6 @@
 using BladeScanRT.Behaviors;
-using MvvmBase.Base;
+using Cannoli.v4_0.Base;
+using Cannoli.Interfaces.ViewModels;
 using CytaVik.CustomCommands;
 using CytaVik.Toolkit.PartProgram;
 

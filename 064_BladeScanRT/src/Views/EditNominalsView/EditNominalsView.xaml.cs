@@ -2,7 +2,7 @@ using BladeScanRT.Controls.BladeNominalsSectionViewCtrl;
 using BladeScanRT.Messages;
 using BladeScanRT.Models;
 using BladeScanRT.Properties;
-using MvvmBase;
+using DynamicViewModelBase = Cannoli.v5_0.Base.ViewModels.Dynamic.DynamicViewModelBase;
 using System;
 using System.Collections.Generic;
 using System.ComponentModel;
@@ -103,7 +103,7 @@ namespace BladeScanRT.Views.EditNominalsView
             var viewModel = (EditNominalsViewModel) DataContext;
 
             viewModel.saveGlobalSettings();
-            Mediator.Instance.NotifyColleagues(EditNominalViewMessages.ModelClose,
+            DynamicViewModelBase.Mediator.NotifyColleagues(EditNominalViewMessages.ModelClose,
                 viewModel.dataPackage);
             viewModel.unregisterMediatorMessages();
         }

@@ -4,11 +4,10 @@ using BladeScanRT.Services;
 using BladeScanRT.Views.CutCADSettingsView;
 using BladeScanRT.Views.MainView;
 using BladeScanRT.Views.ToleranceCalculatorView;
-using CannoliService;
-using MvvmBase;
-using MvvmBase.Base;
-using MvvmBase.Commands;
-using MvvmBase.DAL;
+using DynamicViewModelBase = Cannoli.v5_0.Base.ViewModels.Dynamic.DynamicViewModelBase;
+using Cannoli.v4_0.Base;
+using Cannoli.Interfaces.ViewModels;
+using Cannoli.v4_0.Commands;
 using System;
 using System.Collections;
 using System.Collections.Generic;
@@ -368,12 +367,12 @@ namespace BladeScanRT.Views.EditNominalsView
         /// </summary>
         public void registerMediatorMessages()
         {
-            Mediator.Instance.Register(BladeScanRT.Messages.AddNewSectionsViewMessages.ModelClose, onAddNewSectionViewClosed);
+            DynamicViewModelBase.Mediator.Register(BladeScanRT.Messages.AddNewSectionsViewMessages.ModelClose, onAddNewSectionViewClosed);
         }
 
         public void unregisterMediatorMessages()
         {
-            Mediator.Instance.UnRegister(onAddNewSectionViewClosed);
+            DynamicViewModelBase.Mediator.UnRegister(onAddNewSectionViewClosed);
         }
 
         /// <summary>

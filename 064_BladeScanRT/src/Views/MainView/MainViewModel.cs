@@ -12,9 +12,11 @@ using BladeScanRT.Services;
 using BladeScanRT.Views.MainView.Commands;
 using Cannoli.UniversalSettings;
 using Cannoli.UniversalSettings.Interfaces;
-using MvvmBase;
-using MvvmBase.Base;
-using MvvmBase.Commands;
+using ColorTheme = Cannoli.Services.Models.Themes;
+using DynamicViewModelBase = Cannoli.v5_0.Base.ViewModels.Dynamic.DynamicViewModelBase;
+using Cannoli.v4_0.Base;
+using Cannoli.Interfaces.ViewModels;
+using Cannoli.v4_0.Commands;
 using CytaVik.CustomCommands;
 using CytaVik.CustomCommands.Blade;
 using CytaVik.Toolkit.Command.CommandData;
@@ -270,12 +272,12 @@ namespace BladeScanRT.Views.MainView
 
         public void registerMediatorMessages()
         {
-            Mediator.Instance.Register(EditNominalViewMessages.ModelClose, onEditNominalModelClosed);
+            DynamicViewModelBase.Mediator.Register(EditNominalViewMessages.ModelClose, onEditNominalModelClosed);
         }
 
         public void unregisterMediatorMessages()
         {
-            Mediator.Instance.UnRegister(onEditNominalModelClosed);
+            DynamicViewModelBase.Mediator.UnRegister(onEditNominalModelClosed);
         }
 
         public void checkInEditMode()

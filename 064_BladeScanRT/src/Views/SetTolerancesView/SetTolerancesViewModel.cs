@@ -1,10 +1,9 @@
-using MvvmBase.Base;
-using MvvmBase.Interface;
+using Cannoli.v4_0.Base;
+using Cannoli.Interfaces.ViewModels;
 using BladeScanRT.Behaviors;
 using CytaVik.CustomCommands;
 using System.Windows;
 using System.Windows.Input;
-using static MvvmBase.Command.RelayCommand;
 
 namespace BladeScanRT.Views.SetTolerancesView
 {

@@ -1,5 +1,5 @@
 using BladeScanRT.Views.AddNewSectionsView;
-using MvvmBase.Commands;
+using Cannoli.v4_0.Commands;
 using CytaVik.CustomCommands.Blade;
 
 namespace BladeScanRT.Views.EditNominalsView.Commands
@@ -29,7 +29,7 @@ namespace BladeScanRT.Views.EditNominalsView.Commands
             addNewSectionsViewModel.AddNewSectionsSettings.RadialZone = ViewModel.AddNewSectionsSettings.RadialZone;
             addNewSectionsViewModel.AddNewSectionsSettings.SkewAngle = ViewModel.AddNewSectionsSettings.SkewAngle;
             addNewSectionsViewModel.AddNewSectionsSettings.NosePosition = ViewModel.AddNewSectionsSettings.NosePosition;
-            var window = new AddNewSectionsView(addNewSectionsViewModel) { Owner = ViewModel.MyView };
+            var window = new AddNewSectionsView.AddNewSectionsView(addNewSectionsViewModel) { Owner = ViewModel.MyView };
             // The editor stays disabled while the modeless child window is open; the child holds
             // this view model to re-enable it.
             ViewModel.IsViewDisabled = true;
@@ -53,7 +53,7 @@ namespace BladeScanRT.Views.EditNominalsView.Commands
             return true;
         }
 
-        public IRelayCommand<object> Wire(MvvmBase.Base.IViewModel i_Vm)
+        public IRelayCommand<object> Wire(Cannoli.Interfaces.ViewModels.IViewModel i_Vm)
         {
             ViewModel = i_Vm as EditNominalsViewModel;
             return new RelayCommand<object>(ExecuteCommand, CanExecuteCommand);

@@ -1,6 +1,7 @@
 using BladeScanRT.Views.CutCADSettingsView;
-using MvvmBase.Base;
-using MvvmBase.Commands;
+using Cannoli.v4_0.Base;
+using Cannoli.Interfaces.ViewModels;
+using Cannoli.v4_0.Commands;
 using System.Windows;
 using CytaVik.CustomCommands.Blade;
 

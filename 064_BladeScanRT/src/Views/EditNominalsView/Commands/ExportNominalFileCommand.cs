@@ -1,7 +1,8 @@
 using BladeScanRT.Properties;
 using Microsoft.Win32;
-using MvvmBase.Base;
-using MvvmBase.Commands;
+using Cannoli.v4_0.Base;
+using Cannoli.Interfaces.ViewModels;
+using Cannoli.v4_0.Commands;
 using CytaVik.CustomCommands.Blade;
 using CytaVik.Toolkit.PartProgram;
 

@@ -1,5 +1,6 @@
-using MvvmBase.Base;
-using MvvmBase.Commands;
+using Cannoli.v4_0.Base;
+using Cannoli.Interfaces.ViewModels;
+using Cannoli.v4_0.Commands;
 using System.Linq;
 using CytaVik.CustomCommands.Blade;
 

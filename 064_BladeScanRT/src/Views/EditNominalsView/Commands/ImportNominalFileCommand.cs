@@ -1,7 +1,8 @@
 using BladeScanRT.Models;
 using Microsoft.Win32;
-using MvvmBase.Base;
-using MvvmBase.Commands;
+using Cannoli.v4_0.Base;
+using Cannoli.Interfaces.ViewModels;
+using Cannoli.v4_0.Commands;
 using CytaVik.CustomCommands.Blade;
 using System;
 using System.Windows;
@@ -30,7 +31,7 @@ namespace BladeScanRT.Views.EditNominalsView.Commands
                 nominals.readFromFile(filename);
 
                 // The import replaces the whole section list rather than adding to it.
-                ViewModel.Sections = nominals.Sections.toObservableCollection();
+                ViewModel.Sections = nominals.Sections.ToObservableCollection();
                 foreach (BladeSection section in ViewModel.Sections)
                 {
                     // Names are recorded only once, so names repeated in the file are not added

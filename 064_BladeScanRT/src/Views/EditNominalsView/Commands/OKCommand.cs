@@ -1,4 +1,4 @@
-using MvvmBase.Commands;
+using Cannoli.v4_0.Commands;
 using System;
 using System.IO;
 using CytaVik.CustomCommands.Blade;
@@ -51,7 +51,7 @@ namespace BladeScanRT.Views.EditNominalsView.Commands
             return ViewModel.Sections.Count > 0;
         }
 
-        public IRelayCommand<object> Wire(MvvmBase.Base.IViewModel i_Vm)
+        public IRelayCommand<object> Wire(Cannoli.Interfaces.ViewModels.IViewModel i_Vm)
         {
             ViewModel = i_Vm as EditNominalsViewModel;
             return new RelayCommand<object>(ExecuteCommand, CanExecuteCommand);

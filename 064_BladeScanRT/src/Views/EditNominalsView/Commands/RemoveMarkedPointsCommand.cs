@@ -1,4 +1,4 @@
-using MvvmBase.Commands;
+using Cannoli.v4_0.Commands;
 using System.Linq;
 
 namespace BladeScanRT.Views.EditNominalsView.Commands
@@ -30,7 +30,7 @@ namespace BladeScanRT.Views.EditNominalsView.Commands
            return ViewModel.SelectedSectionPoints?.Any(point => point.IsMarked == true) == true;
         }
 
-        public IRelayCommand<object> Wire(MvvmBase.Base.IViewModel i_Vm)
+        public IRelayCommand<object> Wire(Cannoli.Interfaces.ViewModels.IViewModel i_Vm)
         {
             ViewModel = i_Vm as EditNominalsViewModel;
             return new RelayCommand<object>(ExecuteCommand, CanExecuteCommand);

@@ -1,4 +1,4 @@
-using MvvmBase.Commands;
+using Cannoli.v4_0.Commands;
 using CytaVik.CustomCommands.Blade;
 
 namespace BladeScanRT.Views.EditNominalsView.Commands
@@ -58,7 +58,7 @@ namespace BladeScanRT.Views.EditNominalsView.Commands
             return true;
         }
 
-        public IRelayCommand<object> Wire(MvvmBase.Base.IViewModel i_Vm)
+        public IRelayCommand<object> Wire(Cannoli.Interfaces.ViewModels.IViewModel i_Vm)
         {
             ViewModel = i_Vm as EditNominalsViewModel;
             return new RelayCommand<object>(ExecuteCommand, CanExecuteCommand);

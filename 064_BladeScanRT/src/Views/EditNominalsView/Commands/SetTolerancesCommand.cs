@@ -1,6 +1,6 @@
 using BladeScanRT.Behaviors;
 using BladeScanRT.Views.SetTolerancesView;
-using MvvmBase.Commands;
+using Cannoli.v4_0.Commands;
 using System.Linq;
 using CytaVik.Toolkit;
 
@@ -21,7 +21,7 @@ namespace BladeScanRT.Views.EditNominalsView.Commands
             { 
                 HelpTopic = new HelpTopicClass { Topic = 91036u, HelpManager = ViewModel.HelpTopic.HelpManager ?? ToolkitFactory.GetInstance().CreateIPartProgramManager()?.HelpManager } 
             };
-            var window = new SetTolerancesView(setTolerancesViewModel) { Owner = ViewModel.MyView };
+            var window = new SetTolerancesView.SetTolerancesView(setTolerancesViewModel) { Owner = ViewModel.MyView };
 
             // Show the window
             var result = window.ShowDialog();
@@ -47,7 +47,7 @@ namespace BladeScanRT.Views.EditNominalsView.Commands
             return ViewModel.SelectedSectionPoints?.Any(point => point.IsMarked == true) == true;
         }
 
-        public IRelayCommand<object> Wire(MvvmBase.Base.IViewModel i_Vm)
+        public IRelayCommand<object> Wire(Cannoli.Interfaces.ViewModels.IViewModel i_Vm)
         {
             ViewModel = i_Vm as EditNominalsViewModel;
             return new RelayCommand<object>(ExecuteCommand, CanExecuteCommand);

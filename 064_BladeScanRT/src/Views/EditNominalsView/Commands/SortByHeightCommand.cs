@@ -1,4 +1,4 @@
-using MvvmBase.Commands;
+using Cannoli.v4_0.Commands;
 using System.Collections.Generic;
 using System.Linq;
 using System.Collections.ObjectModel;
@@ -44,7 +44,7 @@ namespace BladeScanRT.Views.EditNominalsView.Commands
             return ViewModel.Sections != null && ViewModel.Sections.Count > 0;
         }
 
-        public IRelayCommand<object> Wire(MvvmBase.Base.IViewModel i_Vm)
+        public IRelayCommand<object> Wire(Cannoli.Interfaces.ViewModels.IViewModel i_Vm)
         {
             ViewModel = i_Vm as EditNominalsViewModel;
             return new RelayCommand<object>(ExecuteCommand, CanExecuteCommand);

@@ -1,6 +1,7 @@
 namespace BladeScanRT.Views.MainView.Commands {
-  using MvvmBase.Commands;
-  using MvvmBase.Base;
+  using Cannoli.v4_0.Commands;
+  using Cannoli.v4_0.Base;
+  using Cannoli.Interfaces.ViewModels;
   /// <summary>
   /// Class <c>CopySectionParametersCommand</c> is a copy section data relay command wiring class
   /// for the main view model.

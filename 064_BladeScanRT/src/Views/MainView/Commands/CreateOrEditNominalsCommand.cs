@@ -2,8 +2,9 @@ namespace BladeScanRT.Views.MainView.Commands {
   using System.Collections.ObjectModel;
   using System.Windows;
   using CytaVik.Toolkit.Managers;
-  using MvvmBase.Commands;
-  using MvvmBase.Base;
+  using Cannoli.v4_0.Commands;
+  using Cannoli.v4_0.Base;
+  using Cannoli.Interfaces.ViewModels;
   using BladeScanRT.Views.EditNominalsView;
   using BladeScanRT.Properties;
   /// <summary>

@@ -1,7 +1,8 @@
 namespace BladeScanRT.Views.MainView.Commands {
 
-  using MvvmBase.Commands;
-  using MvvmBase.Base;
+  using Cannoli.v4_0.Commands;
+  using Cannoli.v4_0.Base;
+  using Cannoli.Interfaces.ViewModels;
 
   /// <summary>
   /// Class <c>ToggleCurrentSectionCommand</c> implements the <see cref="IToggleCurrentSectionCommand"/> interface.
