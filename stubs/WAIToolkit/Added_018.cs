@@ -947,11 +947,6 @@ namespace WAIToolkit.StandIn
         /// <summary>Scans the line: points from its start along its direction over its length at the selected strategy's density.</summary>
         internal void Scan(HostMeasuredLine i_Line)
         {
-            if (PartProgramManager.StrategyManager.GetSelectedStrategy(i_Line) is DefinedScan defined && defined.DefinedPathPoints != null)
-            {
-                ScanPath(i_Line, defined.DefinedPathPoints);
-                return;
-            }
             double density = (PartProgramManager.StrategyManager.GetSelectedStrategy(i_Line) as IScanningStrategy)?.PointDensity ?? PointDensity;
             Point3 direction = new Point3(i_Line.TheoLineVector);
             direction.Normalize();

@@ -1,8 +1,8 @@
 // Stand-in for the toolkit SDK members that 064 (BladeScanRT) calls: the blade section data of
 // CytaVik.Toolkit.MathTools (BladeSectionData, its target and control points, the split into convex and concave
 // flanks), the blade flank, the closed linear scan strategy and the zone members of the scan strategies, a hit's
-// tag and quality, the rotary-table and controller settings, and their host side (a CAD model cut by a plane, the
-// defined-path scan). Only the members the part calls.
+// tag and quality, the rotary-table and controller settings, and their host side (a CAD model cut by a
+// plane). Only the members the part calls.
 using System;
 using System.Collections.Generic;
 using CytaVik.Toolkit.Command;
@@ -603,22 +603,5 @@ namespace WAIToolkit.StandIn
         public bool IsAnalogProbe() => AnalogProbe;
 
         public bool MachineSupportsScan4Axis() => Scan4Axis;
-
-        /// <summary>A defined-path scan: a hit at each path point, off it along its vector by the surface height, with its tag.</summary>
-        internal void ScanPath(HostMeasuredLine i_Line, List<IPoint> i_Path)
-        {
-            i_Line.DataPoints.Clear();
-            foreach (IPoint target in i_Path)
-            {
-                Point3 normal = new Point3(target.TheoVector);
-                normal.Normalize();
-                Point3 measured = target.TheoCentroid + SurfaceHeight(target.TheoCentroid) * normal;
-                i_Line.DataPoints.Add(new HostPoint(new Point3(target.TheoCentroid), measured)
-                {
-                    TheoVector = new Point3(normal), MeasVector = new Point3(normal), Tag = target.Tag
-                });
-            }
-            lock (m_Lock) { m_Actions.Add("SCAN " + i_Path.Count); }
-        }
     }
 }

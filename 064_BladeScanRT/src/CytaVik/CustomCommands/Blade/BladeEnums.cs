@@ -3,15 +3,17 @@
 namespace CytaVik.CustomCommands.Blade
 {
     /// <summary>
-    /// How a nose or tail end is described, in the numbering of BladeSectionData's end types (BladeNoseTailEndType):
-    /// Closed (round) by one point, Half (partial, open) by two points of which only the first is the marker,
-    /// Spline (square) by two edge points. NONE: not known yet (before a CAD cut finds the ends).
+    /// How a nose or tail end is described, in the numbering of BladeSectionData's end types (BladeNoseTailEndType).
+    /// A round end is one point; the views name it Closed, Half or Spline. A partial (open) end and a square end are
+    /// two points. NONE: not known yet (before a CAD cut finds the ends).
     /// </summary>
     public enum SectionTypeEnum
     {
         Closed = 0,
-        Half = 1,
-        Spline = 2,
+        Half = Closed,
+        Spline = Closed,
+        Partial = 1,
+        Square = 2,
         NONE = 3
     }
 

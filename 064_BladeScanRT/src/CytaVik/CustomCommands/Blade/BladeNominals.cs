@@ -58,10 +58,10 @@ namespace CytaVik.CustomCommands.Blade
                 text.AppendLine(header.ToString());
                 text.AppendLine(endLine("NOSE", section.NoseEndType, section.NosePointIndex1, section.NosePointIndex2, section.NoseForceMCL));
                 text.AppendLine(endLine("TAIL", section.TailEndType, section.TailPointIndex1, section.TailPointIndex2, section.TailForceMCL));
-                text.AppendLine(string.Format(CultureInfo.InvariantCulture, "CHANGES {0} {1}", section.LEChange, section.TEChange));
+                text.AppendLine(string.Format(CultureInfo.InvariantCulture, "CHANGES {0:R} {1:R}", section.LEChange, section.TEChange));
                 foreach (var point in section.Points)
                 {
-                    text.AppendLine(string.Format(CultureInfo.InvariantCulture, "{0} {1} {2} {3} {4} {5} {6} {7}",
+                    text.AppendLine(string.Format(CultureInfo.InvariantCulture, "{0:R} {1:R} {2:R} {3:R} {4:R} {5:R} {6:R} {7:R}",
                         point.X, point.Y, point.Z, point.I, point.J, point.K, point.MTol, point.PTol));
                 }
             }
@@ -159,7 +159,7 @@ namespace CytaVik.CustomCommands.Blade
             {
                 index2 = Convert.ToInt32(tokens[2], CultureInfo.InvariantCulture);
                 string kind = tokens[3].ToUpperInvariant();
-                type = kind == "SQUARE" ? SectionTypeEnum.Spline : kind == "PARTIAL" ? SectionTypeEnum.Half : SectionTypeEnum.Closed;
+                type = kind == "SQUARE" ? SectionTypeEnum.Square : kind == "PARTIAL" ? SectionTypeEnum.Partial : SectionTypeEnum.Closed;
             }
             bool force = tokens[tokens.Length - 1].Equals("FORCE", StringComparison.InvariantCultureIgnoreCase) && tokens.Length != 2;
             if (nose)
@@ -191,10 +191,10 @@ namespace CytaVik.CustomCommands.Blade
             string line;
             switch (type)
             {
-                case SectionTypeEnum.Spline:
+                case SectionTypeEnum.Square:
                     line = string.Format(CultureInfo.InvariantCulture, "{0} {1} {2} SQUARE", keyWord, index1, index2);
                     break;
-                case SectionTypeEnum.Half:
+                case SectionTypeEnum.Partial:
                     line = string.Format(CultureInfo.InvariantCulture, "{0} {1} {2} PARTIAL", keyWord, index1, index2);
                     break;
                 default:
