@@ -164,3 +164,18 @@ int Win32StandIn_IsMainWindowVisible(intptr_t hwnd)
         if (windows[i].used && windows[i].visible) return 1;
     return 0;
 }
+
+/* GetWindowRect and ClipCursor (064's section viewers keep the cursor inside the viewer while it drags): the stand-in
+   desktop has no screen geometry of its windows, so a window's rectangle is empty, and the cursor is not confined. */
+typedef struct { int left, top, right, bottom; } rect_t;
+
+int GetWindowRect(intptr_t hwnd, rect_t *rect)
+{
+    if (rect) memset(rect, 0, sizeof(*rect));
+    return 1;
+}
+
+int ClipCursor(const rect_t *rect)
+{
+    return 1;
+}

@@ -72,6 +72,32 @@ namespace BladeScanRT.Tests
         }
 
         [Fact]
+        public void NominalsViewer_ZoomsToTheWindowDrawnWithBothButtons()
+        {
+            var view = new SectionViewWinFormCtrl();
+            Show(view, () =>
+            {
+                view.Section = Section();
+                SectionViewBox box = view.MySectionViewBox;
+                box.EnabledZoomWindow = true;   // as the nominal editor's SectionViewControl sets it
+                double before = box.MyScalePercentage;
+                mouse(box, "OnMouseDown", MouseButtons.Left, 100, 100);
+                mouse(box, "OnMouseDown", MouseButtons.Right, 100, 100);
+                Assert.True(box.ZoomWindowNow);
+                mouse(box, "OnMouseMove", MouseButtons.Left | MouseButtons.Right, 150, 130);
+                mouse(box, "OnMouseUp", MouseButtons.Right, 150, 130);
+                mouse(box, "OnMouseUp", MouseButtons.Left, 150, 130);
+                Assert.False(box.ZoomWindowNow);
+                // A 50 x 30 window in the 400 x 300 view: the scale grows by the tighter fit, 8 times.
+                Assert.Equal(before * 8, box.MyScalePercentage, 6);
+            });
+        }
+
+        private static void mouse(Control i_Control, string i_Handler, MouseButtons i_Buttons, int i_X, int i_Y)
+            => i_Control.GetType().GetMethod(i_Handler, System.Reflection.BindingFlags.Instance | System.Reflection.BindingFlags.NonPublic)
+                .Invoke(i_Control, new object[] { new MouseEventArgs(i_Buttons, 1, i_X, i_Y, 0) });
+
+        [Fact]
         public void SectionViewer_DrawsBothFlanksAndTheZonesAtNoseAndTail()
         {
             var view = new BladeSectionView();
