@@ -195,5 +195,39 @@ namespace BladeScanRT.Tests
                 Assert.Equal(1, manager.PartProgram.Execution.ProbeCompensation);
             }
         }
+
+        [Fact]
+        public void CadCut_MakesASectionOnTheSkewedPlaneWithNoseAndTailFound_AndItsVectorsOutward()
+        {
+            var cad = new HostCADManager();
+            for (int i = 0; i < 36; i++)
+            {
+                double a = i * Math.PI / 18;
+                // Every third profile vector points inward; the section's vectors are made to point outward.
+                double sense = i % 3 == 0 ? -1 : 1;
+                cad.BladeProfile.Add(new HostPoint(new Point3(20 * Math.Cos(a), 5 * Math.Sin(a), 0), null)
+                    { TheoVector = new Point3(sense * Math.Cos(a), sense * Math.Sin(a), 0) });
+            }
+            double skew = BladeMath.convertDegToRad(30);
+            var generator = new BladeSectionPointsGenerator(cad)
+            {
+                PlaneAncher = new Point3(0, 0, 10), PlaneVector = new Point3(Math.Sin(skew), 0, Math.Cos(skew)),
+                MinDistance = 3.0, RadialZone = 4.0, NosePointPosition = AxisEnum.XPlus, NoseEndType = SectionTypeEnum.NONE
+            };
+
+            BladeSectionPoints points = generator.generateAsync(System.Threading.CancellationToken.None).Result;
+            var section = new BladeSection("NoName", 10) { Points = points, RecordedNosePoint1 = generator.NosePoint, RecordedTailPoint1 = generator.TailPoint };
+            section.UpdateNoseTailPointIndex();
+            section.UnifyVectorsDirection();
+
+            Assert.All(points, p => Assert.Equal(10 - Math.Tan(skew) * p.X, p.Z, 9));
+            // Near nose and tail every point stays; elsewhere they are at least 3 apart (fewer than the 36).
+            Assert.InRange(points.Count, 12, 35);
+            Assert.Equal(20.0, section.NosePoint1.X, 9);
+            Assert.Equal(-20.0, section.TailPoint1.X, 9);
+            Assert.Equal(BladeSectionPoint.PointTypeEnum.Nose, section.NosePoint1.PointType);
+            Assert.All(points, p => Assert.True(p.X * p.I + p.Y * p.J > 0));
+            Assert.Equal(30.0, section.CalculateSkewAngle(), 6);
+        }
     }
 }
