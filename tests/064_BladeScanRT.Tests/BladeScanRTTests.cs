@@ -212,7 +212,7 @@ namespace BladeScanRT.Tests
             var generator = new BladeSectionPointsGenerator(cad)
             {
                 PlaneAncher = new Point3(0, 0, 10), PlaneVector = new Point3(Math.Sin(skew), 0, Math.Cos(skew)),
-                MinDistance = 3.0, RadialZone = 4.0, NosePointPosition = AxisEnum.XPlus, NoseEndType = SectionTypeEnum.NONE
+                MinDistance = 3.0, MaxDistance = 5.0, RadialZone = 4.0, NosePointPosition = AxisEnum.XPlus, NoseEndType = SectionTypeEnum.NONE
             };
 
             BladeSectionPoints points = generator.generateAsync(System.Threading.CancellationToken.None).Result;
@@ -221,8 +221,8 @@ namespace BladeScanRT.Tests
             section.UnifyVectorsDirection();
 
             Assert.All(points, p => Assert.Equal(10 - Math.Tan(skew) * p.X, p.Z, 9));
-            // Near nose and tail every point stays; elsewhere they are at least 3 apart (fewer than the 36).
-            Assert.InRange(points.Count, 12, 35);
+            // Near nose and tail every point stays; elsewhere they are 3 to 5 apart.
+            for (int i = 1; i < points.Count; i++) Assert.InRange(points[i].Center.DistanceTo(points[i - 1].Center), 0.1, 5.0);
             Assert.Equal(20.0, section.NosePoint1.X, 9);
             Assert.Equal(-20.0, section.TailPoint1.X, 9);
             Assert.Equal(BladeSectionPoint.PointTypeEnum.Nose, section.NosePoint1.PointType);

@@ -11,7 +11,8 @@ namespace CytaVik.CustomCommands.Blade
 
     /// <summary>
     /// Cuts the CAD model with a plane and makes the section's nominal points: the cut's points thinned to at least
-    /// MinDistance apart (within RadialZone of the nose or tail every point stays), and the nose and tail found
+    /// MinDistance apart (within RadialZone of the nose or tail every point stays) and filled in where two are more
+    /// than MaxDistance apart (when it is set), and the nose and tail found
     /// (nearest to the given ones, else the extreme point on the NosePointPosition side and the point farthest from it).
     /// </summary>
     public class BladeSectionPointsGenerator
@@ -59,6 +60,7 @@ namespace CytaVik.CustomCommands.Blade
                 bool nearEnd = point.Center.DistanceTo(nose.Center) <= RadialZone || point.Center.DistanceTo(tail.Center) <= RadialZone;
                 if (last == null || nearEnd || point == nose || point == tail || point.Center.DistanceTo(last.Center) >= MinDistance)
                 {
+                    if (last != null && MaxDistance > 0) fillIn(points, last, point);
                     points.Add(point);
                     last = point;
                 }
@@ -66,6 +68,18 @@ namespace CytaVik.CustomCommands.Blade
             NosePoint = nose;
             TailPoint = tail;
             return points;
+        }
+
+        /// <summary>Points on the straight run from one point to the next, at most MaxDistance apart.</summary>
+        private void fillIn(BladeSectionPoints points, BladeSectionPoint from, BladeSectionPoint to)
+        {
+            int steps = (int)Math.Ceiling(from.Center.DistanceTo(to.Center) / MaxDistance);
+            for (int k = 1; k < steps; k++)
+            {
+                double t = (double)k / steps;
+                points.Add(new BladeSectionPoint(from.X + t * (to.X - from.X), from.Y + t * (to.Y - from.Y), from.Z + t * (to.Z - from.Z),
+                    from.I + t * (to.I - from.I), from.J + t * (to.J - from.J), from.K + t * (to.K - from.K)));
+            }
         }
 
         private static BladeSectionPoint nearest(List<BladeSectionPoint> points, BladeSectionPoint to)
