@@ -155,24 +155,35 @@ namespace BladeScanRT.Tests
             }
         }
 
+        // A part program with a scanning probe (tip horizontal) and one rotary table, and the command with two sections.
+        private CytaVik.CustomCommands.BladeScanRT Scan(HostCommandManager i_Manager)
+        {
+            i_Manager.PartProgram.Sensor = new HostTopographySensor();
+            i_Manager.PartProgram.Tip = new HostRoughnessTip { TipOrientation = new Point3(1, 0, 0) };
+            i_Manager.PartProgram.Settings.Set("HasRotaryTable", 1);
+            var command = Create(i_Manager);
+            command.ImportNominalFile(NomFile("MM", Section("S1", 10), Section("S2", 30)));
+            return command;
+        }
+
+        // DoExecute checks the machine (4-axis scans, one rotary table; refusals go to a WPF message box) and runs
+        // execute; the message box can't load under Mono, so the run calls execute after the same checks.
+        private static void Execute(HostCommandManager i_Manager, CytaVik.CustomCommands.BladeScanRT i_Command)
+        {
+            Assert.True(i_Command.supportsScan4Axis(i_Manager.PartProgram.Execution));
+            i_Command.DoBeforeExecute();
+            typeof(CytaVik.CustomCommands.BladeScanRT).GetMethod("execute", System.Reflection.BindingFlags.Instance | System.Reflection.BindingFlags.NonPublic)
+                .Invoke(i_Command, new object[] { i_Manager.PartProgram.Execution });
+        }
+
         [Fact]
         public void Execute_ScansEachSelectedSectionIntoItsMeasuredLine_AndSplitsItIntoConvexAndConcaveLines()
         {
             using (var manager = new HostCommandManager())
             {
-                manager.PartProgram.Sensor = new HostTopographySensor();
-                manager.PartProgram.Tip = new HostRoughnessTip { TipOrientation = new Point3(1, 0, 0) };
-                manager.PartProgram.Settings.Set("HasRotaryTable", 1);
-                var command = Create(manager);
-                command.ImportNominalFile(NomFile("MM", Section("S1", 10), Section("S2", 30)));
+                var command = Scan(manager);
                 command.SectionData[1].Selected = false;
-
-                // DoExecute checks the machine (4-axis scans, one rotary table; refusals go to a WPF message box) and
-                // runs execute; the message box can't load under Mono, so the run calls execute after the same checks.
-                Assert.True(command.supportsScan4Axis(manager.PartProgram.Execution));
-                command.DoBeforeExecute();
-                typeof(CytaVik.CustomCommands.BladeScanRT).GetMethod("execute", System.Reflection.BindingFlags.Instance | System.Reflection.BindingFlags.NonPublic)
-                    .Invoke(command, new object[] { manager.PartProgram.Execution });
+                Execute(manager, command);
                 command.DoAfterExecute();
 
                 // The line runs nose to tail (40 long) at the first zone's point density (2 per mm).
@@ -193,6 +204,26 @@ namespace BladeScanRT.Tests
                 // The table turned before the clearance move and again before the section; probe compensation is back on.
                 Assert.Equal(2, manager.PartProgram.Execution.Actions.Count(a => a.StartsWith("TABLE")));
                 Assert.Equal(1, manager.PartProgram.Execution.ProbeCompensation);
+            }
+        }
+
+        [Fact]
+        public void AfterExecute_DropsHitsInTheAirWhenTheBladeSettingsSaySo_BeforeTheFlanksAreSplit()
+        {
+            using (var manager = new HostCommandManager())
+            {
+                var command = Scan(manager);
+                Execute(manager, command);
+                var line = (IMeasuredLine)command.Get("S2");
+                for (int i = 0; i < 11; i++) line.DataPoints[i].Quality = 9;
+                line.DataPoints[20].Quality = 5;
+                new BladeScanRT.Models.GlobalSettings { FilterScanPointsInAir = true }.serialize(Path.Combine(m_Folder, "BLADE", "BladeScanRT.Settings.xml"));
+
+                command.DoAfterExecute();
+
+                Assert.Equal(70, line.DataPoints.Count);
+                Assert.DoesNotContain(line.DataPoints, p => p.Quality == 9);
+                Assert.Equal(new[] { 35, 35 }, command.GetInternalCommands().Skip(2).Select(l => ((IMeasuredLine)l).DataPoints.Count));
             }
         }
 
