@@ -103,7 +103,6 @@ namespace CytaVik.Toolkit.PartProgram
     {
         public string PartProgramName => Get("PartProgramName") as string ?? string.Empty;
         public int StatsCount => Get("StatsCount") is int ? (int)Get("StatsCount") : 0;
-        public bool MinusTolsShowNegative => Get("MinusTolsShowNegative") is bool && (bool)Get("MinusTolsShowNegative");
     }
 }
 
