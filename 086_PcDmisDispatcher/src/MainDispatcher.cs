@@ -23,6 +23,7 @@ using CommonResources;
 using CruiserToPcDMis.Core;
 using PcDmisDispatcher.Error;
 using PcDmisDispatcher.Comments;
+using Comment = PcDmisDispatcher.Comments.Comment;
 using PcDmisDispatcher.Dimensions;
 using PcDmisDispatcher.ConstructedFeatures;
 using PcDmisDispatcher.GDT;

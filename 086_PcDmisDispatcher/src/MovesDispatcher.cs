@@ -50,7 +50,7 @@ public static class MovesDispatcher
         return instruction switch
 		{
             SdcMoveAbsolute a => CreateMovePoint(a.Destination.X, a.Destination.Y, a.Destination.Z),
-			SdcMoveToSafePosition => new Move() { Type = Enum.MoveType.MOVE_CLEARPOINT },
+			SdcMoveToSafePosition => new Move() { Type = MoveType.MOVE_CLEARPOINT },
 			_ => throw new Exception($"{instruction.GetType()} is not valid for a move.")
 		};
 	}
@@ -88,7 +88,7 @@ public static class MovesDispatcher
         {
             var exp = new Move()
             {
-                Type = Enum.MoveType.MOVE_POINT,
+                Type = MoveType.MOVE_POINT,
                 ExpressionX = x.HasValue ? x.Value.ToString(System.Globalization.CultureInfo.InvariantCulture) : null,
                 ExpressionY = y.HasValue ? y.Value.ToString(System.Globalization.CultureInfo.InvariantCulture) : null,
                 ExpressionZ = z.HasValue ? z.Value.ToString(System.Globalization.CultureInfo.InvariantCulture) : null,
@@ -108,7 +108,7 @@ public static class MovesDispatcher
         {
             return new Move()
             {
-                Type = Enum.MoveType.MOVE_POINT,
+                Type = MoveType.MOVE_POINT,
                 Point = new N.Point(currentX, currentY, currentZ) 
             };
         }

@@ -35,7 +35,7 @@ namespace PcDmisDispatcher.ConstructedFeatures
             set { measDiameter = value; }
         }
 
-        private InOutTypeEnum inOutType = PcDmisDispatcher.Enum.InOutTypeEnum.OUT;
+        private InOutTypeEnum inOutType = InOutTypeEnum.OUT;
         public InOutTypeEnum InOutType
         {
             get { return inOutType; }
@@ -74,7 +74,7 @@ namespace PcDmisDispatcher.ConstructedFeatures
         {
             theoDiameter = 0.0;
             measDiameter = 0.0;
-            inOutType = PcDmisDispatcher.Enum.InOutTypeEnum.OUT;
+            inOutType = InOutTypeEnum.OUT;
         }
         /// <summary>
         /// Fields are reset before reading so that anything FromPcdmisCommand leaves unread keeps
@@ -85,7 +85,7 @@ namespace PcDmisDispatcher.ConstructedFeatures
         {
             theoDiameter = 0.0;
             measDiameter = 0.0;
-            inOutType = PcDmisDispatcher.Enum.InOutTypeEnum.OUT;
+            inOutType = InOutTypeEnum.OUT;
             FromPcdmisCommand(cmd);
         }
 

@@ -63,14 +63,14 @@ namespace PcDmisDispatcher.ConstructedFeatures
             set { measLength = value; }
         }
 
-        private InOutTypeEnum inOutType = PcDmisDispatcher.Enum.InOutTypeEnum.OUT;
+        private InOutTypeEnum inOutType = InOutTypeEnum.OUT;
         public InOutTypeEnum InOutType
         {
             get { return inOutType; }
             set { inOutType = value; }
         }
 
-        private LengthAngleTypeEnum lengthAngleType = PcDmisDispatcher.Enum.LengthAngleTypeEnum.Length;
+        private LengthAngleTypeEnum lengthAngleType = LengthAngleTypeEnum.Length;
         public LengthAngleTypeEnum LengthAngleType
         {
             get { return lengthAngleType; }
@@ -136,8 +136,8 @@ namespace PcDmisDispatcher.ConstructedFeatures
             measDiameter1 = 0.0;
             measDiameter2 = 0.0;
             measLength = 0.0;
-            inOutType = PcDmisDispatcher.Enum.InOutTypeEnum.OUT;
-            lengthAngleType = PcDmisDispatcher.Enum.LengthAngleTypeEnum.Length;
+            inOutType = InOutTypeEnum.OUT;
+            lengthAngleType = LengthAngleTypeEnum.Length;
         }
 
         public override object Clone()

@@ -58,7 +58,7 @@ namespace PcDmisDispatcher.ConstructedFeatures
             set { this.measAngleVector = value; }
         }
 
-        public Enum.InOutTypeEnum InOutType
+        public InOutTypeEnum InOutType
         {
             get { return this.inOutType; }
             set { this.inOutType = value; }
@@ -135,7 +135,7 @@ namespace PcDmisDispatcher.ConstructedFeatures
         private double measMinorAxis = 0.0;
         private Interfaces.IVector angleVector;
         private Interfaces.IVector measAngleVector;
-        private Enum.InOutTypeEnum inOutType = Enum.InOutTypeEnum.OUT;
+        private InOutTypeEnum inOutType = InOutTypeEnum.OUT;
         #endregion ----- Variables -------
 
         #region ------- Inherited Methods ------
@@ -151,7 +151,7 @@ namespace PcDmisDispatcher.ConstructedFeatures
             measMinorAxis = 0.0;
             angleVector = new Features.Vector();
             measAngleVector = new Features.Vector();
-            inOutType = Enum.InOutTypeEnum.OUT;
+            inOutType = InOutTypeEnum.OUT;
         }
 
         public override object Clone()
@@ -239,7 +239,7 @@ namespace PcDmisDispatcher.ConstructedFeatures
                 out this.measMinorAxis);
             // The raw toggle number is cast directly to InOutTypeEnum, so the enum values have to
             // match the toggle numbers.
-            this.InOutType = (Enum.InOutTypeEnum)(cmd as ICommand).get_GetToggleValue(ENUM_FIELD_TYPES.FIELD_ENUM_INOUT, 0);
+            this.InOutType = (InOutTypeEnum)(cmd as ICommand).get_GetToggleValue(ENUM_FIELD_TYPES.FIELD_ENUM_INOUT, 0);
             double xNum = 0.0; double yNum = 0.0; double zNum = 0.0;
             // A vector is replaced only when all three components parse. If one fails, the
             // previous vector stays, though the out variables may already hold partial values.

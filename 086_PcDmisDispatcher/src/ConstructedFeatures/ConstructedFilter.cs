@@ -18,7 +18,7 @@ namespace PcDmisDispatcher.ConstructedFeatures
             get { return this.filterType; }
             set { this.filterType = value; }
         }
-        public Enum.LinearPolarTypeEnum ModeType
+        public LinearPolarTypeEnum ModeType
         {
             get { return this.modeType; }
             set { this.modeType = value; }
@@ -97,7 +97,7 @@ namespace PcDmisDispatcher.ConstructedFeatures
 
         #region -------- Variables --------
         private Enum.FilterFilterTypeEnum filterType = Enum.FilterFilterTypeEnum.Gaussian;
-        private Enum.LinearPolarTypeEnum modeType = Enum.LinearPolarTypeEnum.Polar;
+        private LinearPolarTypeEnum modeType = LinearPolarTypeEnum.Polar;
         private double filterWidth = 0.0;
         private bool skipNumber = false;
         private bool useFilter = false;
@@ -108,7 +108,7 @@ namespace PcDmisDispatcher.ConstructedFeatures
         private void initialize()
         {
             this.filterType = Enum.FilterFilterTypeEnum.Gaussian;
-            this.modeType = Enum.LinearPolarTypeEnum.Polar;
+            this.modeType = LinearPolarTypeEnum.Polar;
             this.filterWidth = 0.0;
             this.skipNumber = false;
             this.useFilter = false;
@@ -155,7 +155,7 @@ namespace PcDmisDispatcher.ConstructedFeatures
             // The raw toggle numbers are cast directly to the enums, so the enum values have to
             // match the toggle numbers.
             this.FilterType = (Enum.FilterFilterTypeEnum)(cmd as ICommand).get_GetToggleValue(ENUM_FIELD_TYPES.FIELD_ENUM_FLTR_TYPE, 0);
-            this.ModeType = (Enum.LinearPolarTypeEnum)(cmd as ICommand).get_GetToggleValue(ENUM_FIELD_TYPES.FIELD_ENUM_LINEAR_POLAR, 0);
+            this.ModeType = (LinearPolarTypeEnum)(cmd as ICommand).get_GetToggleValue(ENUM_FIELD_TYPES.FIELD_ENUM_LINEAR_POLAR, 0);
             // A width or cutoff that fails to parse is stored as 0.
             Double.TryParse((cmd as ICommand).GetText(ENUM_FIELD_TYPES.FIELD_FLTR_WIDTH, 0), NumberStyles.Float, CultureInfo.InvariantCulture,
                 out this.filterWidth);

@@ -35,7 +35,7 @@ public class AlignmentMethod : BaseMethod
     {
         // The raw toggle number is cast straight to the enum, so a value with no named member is
         // kept as an unnamed enum value.
-        Axis = (AlignmentMethodAxisTypeEnum)cmd.GetToggleValue[ENUM_FIELD_TYPES.ENUM_ALIGNMENT_AXIS_TYPE, 0];
+        Axis = (AlignmentMethodAxisTypeEnum)cmd.get_GetToggleValue(ENUM_FIELD_TYPES.ENUM_ALIGNMENT_AXIS_TYPE, 0);
         return true;
     }
 

@@ -68,13 +68,13 @@ public class BestFitMethod : BaseMethod
     {
         // Toggle value 2 means on and any other value means off, matching the 2 or 1 written back
         // in ToPcdmisCommand.
-        RemoveOutliers = cmd.GetToggleValue[ENUM_FIELD_TYPES.ENUM_OUTLIER_OPTION, 0] == 2 ? true : false;
+        RemoveOutliers = cmd.get_GetToggleValue(ENUM_FIELD_TYPES.ENUM_OUTLIER_OPTION, 0) == 2 ? true : false;
         // Invariant culture keeps the decimal point stable across locales; if parsing fails
         // TryParse sets the field to 0 and the failure is not reported.
         double.TryParse(cmd.GetText(ENUM_FIELD_TYPES.ENUM_BEST_FIT_STD_LIMIT, 0), NumberStyles.Any, CultureInfo.InvariantCulture, out outlierStdDevMultiplier);
-        UseFilter = cmd.GetToggleValue[ENUM_FIELD_TYPES.ENUM_FILTER_TOGGLE, 0] == 2 ? true : false;
+        UseFilter = cmd.get_GetToggleValue(ENUM_FIELD_TYPES.ENUM_FILTER_TOGGLE, 0) == 2 ? true : false;
         double.TryParse(cmd.GetText(ENUM_FIELD_TYPES.ENUM_WAVE_SPACING, 0), NumberStyles.Any, CultureInfo.InvariantCulture, out cutoffWavelength);
-        TwoDThreeDType = (TwoDThreeDTypeEnum)(cmd.GetToggleValue[ENUM_FIELD_TYPES.ENUM_CONSTRUCTED_FEATURE_TYPE, 0]);
+        TwoDThreeDType = (TwoDThreeDTypeEnum)(cmd.get_GetToggleValue(ENUM_FIELD_TYPES.ENUM_CONSTRUCTED_FEATURE_TYPE, 0));
         return true;
     }
 

@@ -31,7 +31,7 @@ public class CastMethod : BaseMethod
     public override bool FromPcdmisCommand(Command cmd)
     {
         // The toggle number is cast unchecked, so unknown values stay as unnamed enum values.
-        CurveType = (CurveTypeEnum)cmd.GetToggleValue[ENUM_FIELD_TYPES.ENUM_CONST_CURVE_TYPE, 0];
+        CurveType = (CurveTypeEnum)cmd.get_GetToggleValue(ENUM_FIELD_TYPES.ENUM_CONST_CURVE_TYPE, 0);
         return true;
     }
 

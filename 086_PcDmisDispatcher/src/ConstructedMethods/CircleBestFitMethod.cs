@@ -34,7 +34,7 @@ public class CircleBestFitMethod :  BestFitMethod
     public override bool FromPcdmisCommand(Command cmd)
     {
         base.FromPcdmisCommand(cmd);
-        BestFitMathType = (BesifitMathTypeEnum)cmd.GetToggleValue[ENUM_FIELD_TYPES.ENUM_BEST_FIT_MATH_TYPE, 0];
+        BestFitMathType = (BesifitMathTypeEnum)cmd.get_GetToggleValue(ENUM_FIELD_TYPES.ENUM_BEST_FIT_MATH_TYPE, 0);
         return true;
     }
 

@@ -57,15 +57,15 @@ public class CircleConeMethod : BaseMethod
     #endregion
     public override bool FromPcdmisCommand(Command cmd)
     {
-        CircularType = (ConstructedCircleCircularTypeEnum)cmd.GetToggleValue[ENUM_FIELD_TYPES.ENUM_CIRCULAR_TYPE, 0];
+        CircularType = (ConstructedCircleCircularTypeEnum)cmd.get_GetToggleValue(ENUM_FIELD_TYPES.ENUM_CIRCULAR_TYPE, 0);
         double.TryParse(cmd.GetText(ENUM_FIELD_TYPES.ENUM_CIRCLE_TRACE_VALUE, 0), NumberStyles.Any, CultureInfo.InvariantCulture, out traceValue);
         // The check uses the field just set; for other types RefPoint and RefVector keep their
         // earlier values.
         if (circularType == ConstructedCircleCircularTypeEnum.HEIGHT)
         {
-            RefPoint = (ConstructedCircleConeRefPointTypeEnum)cmd.GetToggleValue[ENUM_FIELD_TYPES.ENUM_CIRCLE_CONE_REF_POINT, 0];
+            RefPoint = (ConstructedCircleConeRefPointTypeEnum)cmd.get_GetToggleValue(ENUM_FIELD_TYPES.ENUM_CIRCLE_CONE_REF_POINT, 0);
             // The reference vector shares the alignment axis toggle field with AlignmentMethod.
-            RefVector = (ConstructedCircleConeRefVectorTypeEnum)cmd.GetToggleValue[ENUM_FIELD_TYPES.ENUM_ALIGNMENT_AXIS_TYPE, 0];
+            RefVector = (ConstructedCircleConeRefVectorTypeEnum)cmd.get_GetToggleValue(ENUM_FIELD_TYPES.ENUM_ALIGNMENT_AXIS_TYPE, 0);
         }
         return true;
     }

@@ -60,8 +60,8 @@ public class CircleCylinderMethod : BaseMethod
     {
         // CircularType is not read here, so it keeps its current value (HEIGHT by default)
         // although ToPcdmisCommand writes it.
-        RefPoint = (ConstructedCircleCylinderRefPointTypeEnum)cmd.GetToggleValue[ENUM_FIELD_TYPES.ENUM_CIRCLE_CONE_REF_POINT, 0];
-        RefVector = (ConstructedCircleCylinderRefVectorTypeEnum)cmd.GetToggleValue[ENUM_FIELD_TYPES.ENUM_ALIGNMENT_AXIS_TYPE, 0];
+        RefPoint = (ConstructedCircleCylinderRefPointTypeEnum)cmd.get_GetToggleValue(ENUM_FIELD_TYPES.ENUM_CIRCLE_CONE_REF_POINT, 0);
+        RefVector = (ConstructedCircleCylinderRefVectorTypeEnum)cmd.get_GetToggleValue(ENUM_FIELD_TYPES.ENUM_ALIGNMENT_AXIS_TYPE, 0);
         // The theoretical height uses the circle trace value field; if parsing fails it becomes 0.
         double.TryParse(cmd.GetText(ENUM_FIELD_TYPES.ENUM_CIRCLE_TRACE_VALUE, 0), NumberStyles.Any, CultureInfo.InvariantCulture, out theoHeight);
         return true;

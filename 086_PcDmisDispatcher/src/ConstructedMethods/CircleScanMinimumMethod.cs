@@ -4,8 +4,8 @@ using PCDLRN;
 
 using PcDmisDispatcher.Features;
 
-using static PcDmisDispatcher.Enum;
-using static PcDmisDispatcher.Interfaces;
+using PcDmisDispatcher.Enum;
+using PcDmisDispatcher.Interfaces;
 
 namespace PcDmisDispatcher.ConstructedMethods
 {

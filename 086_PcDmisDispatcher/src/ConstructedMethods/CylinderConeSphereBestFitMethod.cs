@@ -1,6 +1,6 @@
 using PCDLRN;
 
-using static PcDmisDispatcher.Enum;
+using PcDmisDispatcher.Enum;
 
 namespace PcDmisDispatcher.ConstructedMethods
 {

@@ -2,7 +2,7 @@ using System.Globalization;
 
 using PCDLRN;
 
-using static PcDmisDispatcher.Enum;
+using PcDmisDispatcher.Enum;
 
 namespace PcDmisDispatcher.ConstructedMethods
 {

@@ -1,5 +1,5 @@
 using PCDLRN;
-using static PcDmisDispatcher.Enum;
+using PcDmisDispatcher.Enum;
 
 namespace PcDmisDispatcher.ConstructedMethods
 {

@@ -27,7 +27,7 @@ namespace PcDmisDispatcher.Features
 
         private Interfaces.IVectorPoint theoHit;
         private Interfaces.IVectorPoint measHit;
-        private Enum.LearnModeEnum learnMode = Enum.LearnModeEnum.NORMAL;
+        private LearnModeEnum learnMode = LearnModeEnum.NORMAL;
         private bool useTheo = true;
         public Interfaces.IVectorPoint TheoHit
         {
@@ -51,7 +51,7 @@ namespace PcDmisDispatcher.Features
                 measHit = value;
             }
         }
-        public Enum.LearnModeEnum LearnMode 
+        public LearnModeEnum LearnMode 
         {
             get
             {
@@ -77,7 +77,7 @@ namespace PcDmisDispatcher.Features
         {
             theoHit = new VectorPoint();
             measHit = new VectorPoint();
-            learnMode = Enum.LearnModeEnum.NORMAL;
+            learnMode = LearnModeEnum.NORMAL;
             useTheo = true;
         }
         /// <summary>
@@ -95,7 +95,7 @@ namespace PcDmisDispatcher.Features
         public BasicHit(double theoX, double theoY, double theoZ,
             double theoI, double theoJ, double theoK,
             double measX, double measY, double measZ,
-            double measI, double measJ, double measK, Enum.LearnModeEnum learnMode, bool useTheo)
+            double measI, double measJ, double measK, LearnModeEnum learnMode, bool useTheo)
         {
             theoHit = new VectorPoint(theoX, theoY, theoZ, theoI, theoJ, theoK);
             measHit = new VectorPoint(measX, measY, measZ, measI, measJ, measK);
@@ -111,7 +111,7 @@ namespace PcDmisDispatcher.Features
             this.theoHit = (VectorPoint) theoHit.Clone();
             this.measHit = (VectorPoint) measHit.Clone();
         }
-        public BasicHit(VectorPoint theoHit, VectorPoint measHit, Enum.LearnModeEnum learnMode, bool useTheo)
+        public BasicHit(VectorPoint theoHit, VectorPoint measHit, LearnModeEnum learnMode, bool useTheo)
         {
             this.theoHit = (VectorPoint) theoHit.Clone();
             this.measHit = (VectorPoint) measHit.Clone();

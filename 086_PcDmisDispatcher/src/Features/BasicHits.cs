@@ -67,10 +67,10 @@ namespace PcDmisDispatcher.Features
             for (int i = 1; i <= numOfHits; i++)
             {
                 VectorPoint measHit;
-                // Measured (FDACT) and nominal (FDTHEO) data are both read in machine coordinates.
-                PCDLRN.PointData pt = feat.GetHit(i, PCDLRN.FHITDATA_TYPES.THHITS, PCDLRN.FDATA_DATASET.FDACT, PCDLRN.FDATA_COORDSYS.FDCMECS, "", PCDLRN.ENUM_PLANE_TYPE.PLANE_BASE);
+                // Measured (FDATA_MEAS) and nominal (FDATA_THEO) data are both read in machine coordinates.
+                PCDLRN.PointData pt = feat.GetHit(i, PCDLRN.FHITDATA_TYPES.FHITDATA_CENTROID, PCDLRN.FDATA_DATASET.FDATA_MEAS, PCDLRN.FDATA_COORDSYS.FDATA_MACHINE, "", PCDLRN.ENUM_PLANE_TYPE.PLANE_TOP);
                 measHit = new VectorPoint(new Point(pt.X, pt.Y, pt.Z), new Vector(pt.I, pt.J, pt.K));
-                pt = feat.GetHit(i, PCDLRN.FHITDATA_TYPES.THHITS, PCDLRN.FDATA_DATASET.FDTHEO, PCDLRN.FDATA_COORDSYS.FDCMECS, "", PCDLRN.ENUM_PLANE_TYPE.PLANE_BASE);
+                pt = feat.GetHit(i, PCDLRN.FHITDATA_TYPES.FHITDATA_CENTROID, PCDLRN.FDATA_DATASET.FDATA_THEO, PCDLRN.FDATA_COORDSYS.FDATA_MACHINE, "", PCDLRN.ENUM_PLANE_TYPE.PLANE_TOP);
                 VectorPoint theoHit = new VectorPoint(new Point(pt.X, pt.Y, pt.Z), new Vector(pt.I, pt.J, pt.K));
 
 
@@ -98,10 +98,10 @@ namespace PcDmisDispatcher.Features
             alignFeatureHits(numOfHits, cmd);
             for (int i = 1; i <= Count; i++)
             {
-                feat.SetHit(i, PCDLRN.FHITDATA_TYPES.FHITDATA_VECTOR, PCDLRN.FDATA_DATASET.FDTHEO, this[i - 1].TheoHit.Vector.I, this[i - 1].TheoHit.Vector.J, this[i - 1].TheoHit.Vector.K);
-                feat.SetHit(i, PCDLRN.FHITDATA_TYPES.THHITS, PCDLRN.FDATA_DATASET.FDTHEO, this[i - 1].TheoHit.Point.X, this[i - 1].TheoHit.Point.Y, this[i - 1].TheoHit.Point.Z);
-                feat.SetHit(i, PCDLRN.FHITDATA_TYPES.FHITDATA_VECTOR, PCDLRN.FDATA_DATASET.FDACT, this[i - 1].MeasHit.Vector.I, this[i - 1].MeasHit.Vector.J, this[i - 1].MeasHit.Vector.K);
-                feat.SetHit(i, PCDLRN.FHITDATA_TYPES.THHITS, PCDLRN.FDATA_DATASET.FDACT, this[i - 1].MeasHit.Point.X, this[i - 1].MeasHit.Point.Y, this[i - 1].MeasHit.Point.Z);
+                feat.SetHit(i, PCDLRN.FHITDATA_TYPES.FHITDATA_VECTOR, PCDLRN.FDATA_DATASET.FDATA_THEO, this[i - 1].TheoHit.Vector.I, this[i - 1].TheoHit.Vector.J, this[i - 1].TheoHit.Vector.K);
+                feat.SetHit(i, PCDLRN.FHITDATA_TYPES.FHITDATA_CENTROID, PCDLRN.FDATA_DATASET.FDATA_THEO, this[i - 1].TheoHit.Point.X, this[i - 1].TheoHit.Point.Y, this[i - 1].TheoHit.Point.Z);
+                feat.SetHit(i, PCDLRN.FHITDATA_TYPES.FHITDATA_VECTOR, PCDLRN.FDATA_DATASET.FDATA_MEAS, this[i - 1].MeasHit.Vector.I, this[i - 1].MeasHit.Vector.J, this[i - 1].MeasHit.Vector.K);
+                feat.SetHit(i, PCDLRN.FHITDATA_TYPES.FHITDATA_CENTROID, PCDLRN.FDATA_DATASET.FDATA_MEAS, this[i - 1].MeasHit.Point.X, this[i - 1].MeasHit.Point.Y, this[i - 1].MeasHit.Point.Z);
 
 
             }

@@ -207,14 +207,14 @@ namespace PcDmisDispatcher.Features
                 // Measured values are read before design values. If the design read fails, ID,
                 // UID, CoordinateType and MeasPoint have already been replaced, and the method
                 // returns false.
-                if (cur_cmd.GetPoint(FPOINT_TYPES.FP_POINT, FDATA_DATASET.FD_MEAS, ref x, ref y, ref z) &&
-                cur_cmd.GetVector(FVECTOR_TYPES.FP_FVEC, FDATA_DATASET.FD_MEAS, ref i, ref j, ref k))
+                if (cur_cmd.GetPoint(FPOINT_TYPES.FP_POINT, FDATA_DATASET.FDATA_MEAS, ref x, ref y, ref z) &&
+                cur_cmd.GetVector(FVECTOR_TYPES.FP_FVEC, FDATA_DATASET.FDATA_MEAS, ref i, ref j, ref k))
                     MeasPoint = new VectorPoint(x, y, z, i, j, k);
 
                 else throw new Exception("Failed to read PC-DMIS command");
 
-                if (cur_cmd.GetPoint(FPOINT_TYPES.FP_POINT, FDATA_DATASET.FD_DESIGN, ref x, ref y, ref z) &&
-                    cur_cmd.GetVector(FVECTOR_TYPES.FP_FVEC, FDATA_DATASET.FD_DESIGN, ref i, ref j, ref k))
+                if (cur_cmd.GetPoint(FPOINT_TYPES.FP_POINT, FDATA_DATASET.FDATA_THEO, ref x, ref y, ref z) &&
+                    cur_cmd.GetVector(FVECTOR_TYPES.FP_FVEC, FDATA_DATASET.FDATA_THEO, ref i, ref j, ref k))
                     TheoPoint = new VectorPoint(x, y, z, i, j, k);
 
                 else throw new Exception("Failed to read PC-DMIS command");

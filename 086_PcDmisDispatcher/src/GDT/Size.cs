@@ -66,7 +66,7 @@ namespace PcDmisDispatcher.GDT
         public List<SizeSymbol> LowerModifiers { get; set; }
 
 
-        public PCDLRN.ENUM_DIM_OUTPUTTYPE OutputType { get; set; } = PCDLRN.ENUM_DIM_OUTPUTTYPE.PCDLRN_DIMOT_BOTH;
+        public PCDLRN.ENUM_DIM_OUTPUTTYPE OutputType { get; set; } = PCDLRN.ENUM_DIM_OUTPUTTYPE.DIMOUTPUT_BOTH;
         public ToleranceSpecificationMode SpecificationMode { get; set; } = ToleranceSpecificationMode.Invalid;
         public LocalSizeOptionEnum LocalSizeOption { get; set; } = LocalSizeOptionEnum.CIRCULAR_ELEMENTS;
 

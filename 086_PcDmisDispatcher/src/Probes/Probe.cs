@@ -43,7 +43,7 @@ namespace PcDmisDispatcher.Probes
         public static void AddTips(PartProgram partProgram, string probeName, HashSet<Element> tips)
         {
             var probes = partProgram.Probes;
-            var probe = probes[probeName];
+            var probe = probes.Item(probeName);
             if (probe != null)
             {
                 foreach (var t in tips)

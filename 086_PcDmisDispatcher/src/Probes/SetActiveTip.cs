@@ -46,7 +46,7 @@ namespace PcDmisDispatcher.Probes
         public SetActiveTip(double? a, double? b, double? c)
         {
             SetAngles(a, b, c);
-            StarTipID = StarTipEnum.T1;
+            StarTipID = StarTipEnum.STARTIP_1;
             Diameter = 0.1;
         }
 
@@ -79,23 +79,23 @@ namespace PcDmisDispatcher.Probes
         /// </summary>
         public void FormatTipName(bool isIndexableHead = true)
         {
-            if (StarTipID == StarTipEnum.T1)
+            if (StarTipID == StarTipEnum.STARTIP_1)
             {
                 Name = isIndexableHead ? "T1" : "TIP1";
             }
-            else if (StarTipID == StarTipEnum.T2)
+            else if (StarTipID == StarTipEnum.STARTIP_2)
             {
                 Name = isIndexableHead ? "T2" : "TIP2";
             }
-            else if (StarTipID == StarTipEnum.T3)
+            else if (StarTipID == StarTipEnum.STARTIP_3)
             {
                 Name = isIndexableHead ? "T3" : "TIP3";
             }
-            else if (StarTipID == StarTipEnum.T4)
+            else if (StarTipID == StarTipEnum.STARTIP_4)
             {
                 Name = isIndexableHead ? "T4" : "TIP4";
             }
-            else if (StarTipID == StarTipEnum.T5)
+            else if (StarTipID == StarTipEnum.STARTIP_5)
             {
                 Name = isIndexableHead ? "T5" : "TIP5";
             }
@@ -149,23 +149,23 @@ namespace PcDmisDispatcher.Probes
 
             if (vector.CompareTo(presetVec) == 0)
             {
-                this.StarTipID = StarTipEnum.T1;
+                this.StarTipID = StarTipEnum.STARTIP_1;
             }
             else if (vector.CompareTo(tip1VecTmp) == 0)
             {
-                this.StarTipID = StarTipEnum.T2;
+                this.StarTipID = StarTipEnum.STARTIP_2;
             }
             else if (vector.CompareTo(tip2VecTmp) == 0)
             {
-                this.StarTipID = StarTipEnum.T3;
+                this.StarTipID = StarTipEnum.STARTIP_3;
             }
             else if (vector.CompareTo(tip3VecTmp) == 0)
             {
-                this.StarTipID = StarTipEnum.T4;
+                this.StarTipID = StarTipEnum.STARTIP_4;
             }
             else if (vector.CompareTo(tip4VecTmp) == 0)
             {
-                this.StarTipID = StarTipEnum.T5;
+                this.StarTipID = StarTipEnum.STARTIP_5;
             }
         }
 
@@ -173,23 +173,23 @@ namespace PcDmisDispatcher.Probes
         {
             if (tipId == 1)
             {
-                this.StarTipID = StarTipEnum.T1;
+                this.StarTipID = StarTipEnum.STARTIP_1;
             }
             else if (tipId == 2)
             {
-                this.StarTipID = StarTipEnum.T2;
+                this.StarTipID = StarTipEnum.STARTIP_2;
             }
             else if (tipId == 3)
             {
-                this.StarTipID = StarTipEnum.T3;
+                this.StarTipID = StarTipEnum.STARTIP_3;
             }
             else if (tipId == 4)
             {
-                this.StarTipID = StarTipEnum.T4;
+                this.StarTipID = StarTipEnum.STARTIP_4;
             }
             else if (tipId == 5)
             {
-                this.StarTipID = StarTipEnum.T5;
+                this.StarTipID = StarTipEnum.STARTIP_5;
             }
         }
 

@@ -655,8 +655,8 @@ namespace PcDmisDispatcher.Processors
                         var cir = featureToBeProcessed.Feature as SdcCircle;
                         if (cir != null)
                         {
-                            // Any sense other than External maps to IN.
-                            var inOutSense = cir.InOutSense.InOutSense == SdcEnum_InOutSense__SdcInOutSense.External ?
+                            // Any sense other than Outer maps to IN.
+                            var inOutSense = cir.InOutSense.InOutSense == SdcEnum_InOutSense__SdcInOutSense.Outer ?
                                 InOutTypeEnum.OUT : InOutTypeEnum.IN;
                             feat = ConstructedFeaturesDispatcher.CreateConstructedCircle(
                                 ConstructedCircleTypeEnum.CONST_BFRE_CIRCLE,
@@ -671,7 +671,7 @@ namespace PcDmisDispatcher.Processors
                             var el = featureToBeProcessed.Feature as SdcEllipse;
                             if (el != null)
                             {
-                                var inOutSense = el.InOutSense.InOutSense == SdcEnum_InOutSense__SdcInOutSense.External ?
+                                var inOutSense = el.InOutSense.InOutSense == SdcEnum_InOutSense__SdcInOutSense.Outer ?
                                     InOutTypeEnum.OUT : InOutTypeEnum.IN;
                                 feat = ConstructedFeaturesDispatcher.CreateConstructedEllipse(
                                     ConstructedEllipseTypeEnum.CONST_BFRE_ELLIPSE,
@@ -688,7 +688,7 @@ namespace PcDmisDispatcher.Processors
                                 if (cyl != null)
                                 {
                                     var pcdmisPoints = SharedUtilitiesHelper.GetNominalPointList(mpIds, Metil);
-                                    var inOutSense = cyl.InOutSense.InOutSense == SdcEnum_InOutSense__SdcInOutSense.External ?
+                                    var inOutSense = cyl.InOutSense.InOutSense == SdcEnum_InOutSense__SdcInOutSense.Outer ?
                                         InOutTypeEnum.OUT : InOutTypeEnum.IN;
                                     // When the nominal hits all lie in one plane, a cylinder
                                     // cannot be fitted. The feature is then built as a plain
@@ -720,7 +720,7 @@ namespace PcDmisDispatcher.Processors
                                     var sph = featureToBeProcessed.Feature as SdcSphere;
                                     if (sph != null)
                                     {
-                                        InOutTypeEnum inOutSense = sph.InOutSense.InOutSense == SdcEnum_InOutSense__SdcInOutSense.External ?
+                                        InOutTypeEnum inOutSense = sph.InOutSense.InOutSense == SdcEnum_InOutSense__SdcInOutSense.Outer ?
                                             InOutTypeEnum.OUT : InOutTypeEnum.IN;
                                         // A sphere has no direction, so a zero vector is passed.
                                         feat = ConstructedFeaturesDispatcher.CreateConstructedSphere(
@@ -735,7 +735,7 @@ namespace PcDmisDispatcher.Processors
                                         var width = featureToBeProcessed.Feature as SdcWidth;
                                         if (width != null)
                                         {
-                                            InOutTypeEnum inOutSense = width.InOutSense.InOutSense == SdcEnum_InOutSense__SdcInOutSense.External ?
+                                            InOutTypeEnum inOutSense = width.InOutSense.InOutSense == SdcEnum_InOutSense__SdcInOutSense.Outer ?
                                                 InOutTypeEnum.OUT : InOutTypeEnum.IN;
 
                                             // A width is built from other features that share its
@@ -759,7 +759,7 @@ namespace PcDmisDispatcher.Processors
                                             var cone = featureToBeProcessed.Feature as SdcCone;
                                             if (cone != null)
                                             {
-                                                var inOutSense = cone.InOutSense.InOutSense == SdcEnum_InOutSense__SdcInOutSense.External ?
+                                                var inOutSense = cone.InOutSense.InOutSense == SdcEnum_InOutSense__SdcInOutSense.Outer ?
                                                     InOutTypeEnum.OUT : InOutTypeEnum.IN;
                                                 // The size at the center is passed as the cone's
                                                 // size, and the second size is zero.
@@ -858,8 +858,8 @@ namespace PcDmisDispatcher.Processors
                 || symbol.ToleranceSymbol == SdcEnum_ToleranceSymbol__SdcToleranceSymbol.Circularity
                 || symbol.ToleranceSymbol == SdcEnum_ToleranceSymbol__SdcToleranceSymbol.Flatness
                 || symbol.ToleranceSymbol == SdcEnum_ToleranceSymbol__SdcToleranceSymbol.Cylindricity
-                || symbol.ToleranceSymbol == SdcEnum_ToleranceSymbol__SdcToleranceSymbol.Surface
-                || symbol.ToleranceSymbol == SdcEnum_ToleranceSymbol__SdcToleranceSymbol.ProfileofaSurface)
+                || symbol.ToleranceSymbol == SdcEnum_ToleranceSymbol__SdcToleranceSymbol.ProfileOfSurface
+                || symbol.ToleranceSymbol == SdcEnum_ToleranceSymbol__SdcToleranceSymbol.ProfileOfSurface)
             {
                 foreach (var featId in tolerancedFeatureIds)
                 {
@@ -882,11 +882,11 @@ namespace PcDmisDispatcher.Processors
                 // This runs only when at least one datum cell carries a modifier. For these
                 // symbols, size values come from size tolerances on the datum features and
                 // override the values set above.
-                if ((datumReferenceCells ?? new List<ISdcASMEDatumReferenceCell>()).Any(c => c.Modifier.GetValueOrDefault() != SdcEnum_Modifier__SdcASMEDatumReferenceCell.Undefined))
+                if ((datumReferenceCells ?? new List<ISdcASMEDatumReferenceCell>()).Any(c => c.Modifier.GetValueOrDefault() != SdcEnum_Modifier__SdcASMEDatumReferenceCell.RMB))
                 {
                     foreach (var datumCell in datumReferenceCells)
                     {
-                        if (datumCell.Modifier.GetValueOrDefault() != SdcEnum_Modifier__SdcASMEDatumReferenceCell.Undefined)
+                        if (datumCell.Modifier.GetValueOrDefault() != SdcEnum_Modifier__SdcASMEDatumReferenceCell.RMB)
                         {
                             foreach (var datumId in datumCell.DatumIds)
                             {

@@ -18,9 +18,9 @@ namespace PcDmisDispatcher.Processors
         {
             return modifier switch
             {
-                SdcEnum_MaterialModifier__SdcASMEToleranceSection.mMCSdcASMEToleranceModifier => "MMC",
-                SdcEnum_MaterialModifier__SdcASMEToleranceSection.lMCSdcASMEToleranceModifier => "LMC",
-                SdcEnum_MaterialModifier__SdcASMEToleranceSection.rFSSdcASMEToleranceModifier => "",
+                SdcEnum_MaterialModifier__SdcASMEToleranceSection.MMB => "MMC",
+                SdcEnum_MaterialModifier__SdcASMEToleranceSection.LMB => "LMC",
+                SdcEnum_MaterialModifier__SdcASMEToleranceSection.RMB => "",
                 _ => "",
             };
         }
@@ -33,9 +33,9 @@ namespace PcDmisDispatcher.Processors
         {
             return modifier switch
             {
-                SdcEnum_Modifier__SdcASMEDatumReferenceCell.mMCSdcASMEDatumReferenceCellModifier => "MMB",
-                SdcEnum_Modifier__SdcASMEDatumReferenceCell.lMCSdcASMEDatumReferenceCellModifier => "LMB",
-                SdcEnum_Modifier__SdcASMEDatumReferenceCell.rFSSdcASMEDatumReferenceCellModifier => "",
+                SdcEnum_Modifier__SdcASMEDatumReferenceCell.MMB => "MMB",
+                SdcEnum_Modifier__SdcASMEDatumReferenceCell.LMB => "LMB",
+                SdcEnum_Modifier__SdcASMEDatumReferenceCell.RMB => "",
                 _ => "",
             };  
         }
@@ -51,46 +51,46 @@ namespace PcDmisDispatcher.Processors
 
             switch (cruiserSymbol)
             {
-                case SdcEnum_ToleranceSymbol__SdcToleranceSymbol.angularitySdcToleranceSymbol:
+                case SdcEnum_ToleranceSymbol__SdcToleranceSymbol.Angularity:
                     type = ToleranceCommandSegmentType.Angularity;
                     break;
-                case SdcEnum_ToleranceSymbol__SdcToleranceSymbol.circularitySdcToleranceSymbol:
+                case SdcEnum_ToleranceSymbol__SdcToleranceSymbol.Circularity:
                     type= ToleranceCommandSegmentType.Circularity;
                     break;
-                case SdcEnum_ToleranceSymbol__SdcToleranceSymbol.circularRunoutSdcToleranceSymbol:
+                case SdcEnum_ToleranceSymbol__SdcToleranceSymbol.CircularRunout:
                     type = ToleranceCommandSegmentType.CircularRunout;
                     break;
-                case SdcEnum_ToleranceSymbol__SdcToleranceSymbol.concentricitySdcToleranceSymbol:
+                case SdcEnum_ToleranceSymbol__SdcToleranceSymbol.Concentricity:
                     type = ToleranceCommandSegmentType.Concentricity;
                     break;
-                case SdcEnum_ToleranceSymbol__SdcToleranceSymbol.cylindricitySdcToleranceSymbol:
+                case SdcEnum_ToleranceSymbol__SdcToleranceSymbol.Cylindricity:
                     type = ToleranceCommandSegmentType.Cylindricity;
                     break;
-                case SdcEnum_ToleranceSymbol__SdcToleranceSymbol.flatnessSdcToleranceSymbol:
+                case SdcEnum_ToleranceSymbol__SdcToleranceSymbol.Flatness:
                     type = ToleranceCommandSegmentType.Flatness;
                     break;
-                case SdcEnum_ToleranceSymbol__SdcToleranceSymbol.parallelismSdcToleranceSymbol:
+                case SdcEnum_ToleranceSymbol__SdcToleranceSymbol.Parallelism:
                     type = ToleranceCommandSegmentType.Parallelism;
                     break;
-                case SdcEnum_ToleranceSymbol__SdcToleranceSymbol.perpendicularitySdcToleranceSymbol:
+                case SdcEnum_ToleranceSymbol__SdcToleranceSymbol.Perpendicularity:
                     type = ToleranceCommandSegmentType.Perpendicularity;
                     break;
-                case SdcEnum_ToleranceSymbol__SdcToleranceSymbol.positionSdcToleranceSymbol:
+                case SdcEnum_ToleranceSymbol__SdcToleranceSymbol.Position:
                     type = ToleranceCommandSegmentType.Position;
                     break;
-                case SdcEnum_ToleranceSymbol__SdcToleranceSymbol.profileOfALineSdcToleranceSymbol:
+                case SdcEnum_ToleranceSymbol__SdcToleranceSymbol.ProfileOfLine:
                     type = ToleranceCommandSegmentType.ProfileOfALine;
                     break;
-                case SdcEnum_ToleranceSymbol__SdcToleranceSymbol.profileOfASurfaceSdcToleranceSymbol:
+                case SdcEnum_ToleranceSymbol__SdcToleranceSymbol.ProfileOfSurface:
                     type = ToleranceCommandSegmentType.ProfileOfASurface;
                     break;
-                case SdcEnum_ToleranceSymbol__SdcToleranceSymbol.straightnessSdcToleranceSymbol:
+                case SdcEnum_ToleranceSymbol__SdcToleranceSymbol.Straightness:
                     type = ToleranceCommandSegmentType.Straightness;
                     break;
-                case SdcEnum_ToleranceSymbol__SdcToleranceSymbol.symmetrySdcToleranceSymbol:
+                case SdcEnum_ToleranceSymbol__SdcToleranceSymbol.Symmetry:
                     type = ToleranceCommandSegmentType.Symmetry;
                     break;
-                case SdcEnum_ToleranceSymbol__SdcToleranceSymbol.totalRunoutSdcToleranceSymbol:
+                case SdcEnum_ToleranceSymbol__SdcToleranceSymbol.TotalRunout:
                     type = ToleranceCommandSegmentType.TotalRunout;
                     break;
                 default:
@@ -109,16 +109,16 @@ namespace PcDmisDispatcher.Processors
             ToleranceSegmentZoneShape type = ToleranceSegmentZoneShape.Undefined;
             switch (cruiserSymbol)
             {
-                case SdcEnum_ZoneShape__SdcASMEToleranceSection.zoneSdcASMEToleranceZoneShape:
+                case SdcEnum_ZoneShape__SdcASMEToleranceSection.Planar:
                     type = ToleranceSegmentZoneShape.Planar;
                     break;
-                case SdcEnum_ZoneShape__SdcASMEToleranceSection.dIASdcASMEToleranceZoneShape:
+                case SdcEnum_ZoneShape__SdcASMEToleranceSection.Diameter:
                     type = ToleranceSegmentZoneShape.Diameter;
                     break;
-                case SdcEnum_ZoneShape__SdcASMEToleranceSection.sPHERICALDIASdcASMEToleranceZoneShape:
+                case SdcEnum_ZoneShape__SdcASMEToleranceSection.SphericalDiameter:
                     type = ToleranceSegmentZoneShape.SphericalDiameter;
                     break;
-                case SdcEnum_ZoneShape__SdcASMEToleranceSection.rADARCSdcASMEToleranceZoneShape:
+                case SdcEnum_ZoneShape__SdcASMEToleranceSection.RadialArc:
                     type = ToleranceSegmentZoneShape.RadialArc;
                     break;
                 default:
@@ -146,13 +146,13 @@ namespace PcDmisDispatcher.Processors
             // start.
             switch (flatnessRegionShape)
             {
-                case SdcEnum_FlatnessRegionShape__SdcASMEToleranceSection.squareSdcASMEToleranceFlatnessRegionShape:
+                case SdcEnum_FlatnessRegionShape__SdcASMEToleranceSection.Square:
                     type=ToleranceSegmentFlatnessPerUnitShape.Square;
                     break;
-                case SdcEnum_FlatnessRegionShape__SdcASMEToleranceSection.rectangleSdcASMEToleranceFlatnessRegionShape:
+                case SdcEnum_FlatnessRegionShape__SdcASMEToleranceSection.Rectangle:
                     type= ToleranceSegmentFlatnessPerUnitShape.Rectangle;
                     break;
-                case SdcEnum_FlatnessRegionShape__SdcASMEToleranceSection.circleSdcASMEToleranceFlatnessRegionShape:
+                case SdcEnum_FlatnessRegionShape__SdcASMEToleranceSection.Circular:
                     // The schema's circle shape maps to Circular.
                     type = ToleranceSegmentFlatnessPerUnitShape.Circular;
                     break;

@@ -606,11 +606,11 @@ namespace PcDmisDispatcher.Scans
             _ = Double.TryParse(cmd.GetText(ENUM_FIELD_TYPES.FLD_BALLSIZE, 1), NumberStyles.Any, CultureInfo.InvariantCulture, out thickness);
             // The learn mode is read through convertToLearnMode, which depends on MethodType. This
             // line must therefore stay after the method type is parsed.
-            LearnMode = convertToLearnMode(cmd.GetToggleValue[ENUM_FIELD_TYPES.FLD_BALLCOMPMATH, 0]);
+            LearnMode = convertToLearnMode(cmd.get_GetToggleValue(ENUM_FIELD_TYPES.FLD_BALLCOMPMATH, 0));
             NomsMode = convertNomsMode(cmd.GetText(ENUM_FIELD_TYPES.FLD_BALLALIGN, 0));
             _ = Double.TryParse(cmd.GetText(ENUM_FIELD_TYPES.FLD_BALLFORM, 0), NumberStyles.Any, CultureInfo.InvariantCulture, out tolerance);
-            ShowDetails = cmd.GetToggleValue[ENUM_FIELD_TYPES.FLD_USEROPTS3, 0] == (Int32)STATUS_VALUES.CC_STATUS_ENABLED;
-            DisplayHits = cmd.GetToggleValue[ENUM_FIELD_TYPES.FLD_BALLGRAPHICON, 0] == (Int32)STATUS_VALUES.CC_STATUS_ENABLED;
+            ShowDetails = cmd.get_GetToggleValue(ENUM_FIELD_TYPES.FLD_USEROPTS3, 0) == (Int32)STATUS_VALUES.CC_STATUS_ENABLED;
+            DisplayHits = cmd.get_GetToggleValue(ENUM_FIELD_TYPES.FLD_BALLGRAPHICON, 0) == (Int32)STATUS_VALUES.CC_STATUS_ENABLED;
             // This parse uses the current culture, unlike the InvariantCulture parses around it.
             // On failure NumberHits becomes 0.
             _ = Int32.TryParse(cmd.GetText(ENUM_FIELD_TYPES.FLD_NOMINAL, 0), out numberHits);
@@ -618,9 +618,9 @@ namespace PcDmisDispatcher.Scans
             // Field 82 at value index 1 holds the increment. It is written back with the same cast
             // and index in ToPcdmisCommand.
             _ = Double.TryParse(cmd.GetText((ENUM_FIELD_TYPES)82, 1), NumberStyles.Any, CultureInfo.InvariantCulture, out increment);
-            AutoMove = cmd.GetToggleValue[ENUM_FIELD_TYPES.FLD_AUTOMOVE, 0] == (Int32)STATUS_VALUES.CC_STATUS_ENABLED;
+            AutoMove = cmd.get_GetToggleValue(ENUM_FIELD_TYPES.FLD_AUTOMOVE, 0) == (Int32)STATUS_VALUES.CC_STATUS_ENABLED;
             _ = Double.TryParse(cmd.GetText(ENUM_FIELD_TYPES.FLD_AUTOMOVEDIST, 0), NumberStyles.Any, CultureInfo.InvariantCulture, out autoMoveDistance);
-            ProbeCompensation = cmd.GetToggleValue[ENUM_FIELD_TYPES.FLD_ADJUSTPROBE, 0] == (Int32)STATUS_VALUES.CC_STATUS_ENABLED;
+            ProbeCompensation = cmd.get_GetToggleValue(ENUM_FIELD_TYPES.FLD_ADJUSTPROBE, 0) == (Int32)STATUS_VALUES.CC_STATUS_ENABLED;
 
             // x, y and z are reused for every vector and point below. Each TryParse overwrites
             // them, so a value left over from an earlier group can't leak into a later one.

@@ -61,7 +61,7 @@ namespace PcDmisDispatcher.SharedUtilities
         }
 
         /// <summary>
-        /// Language ids with no case here fall back to English_USA.
+        /// Language ids with no case here fall back to English (LANG_ENG).
         /// </summary>
         private void SetLanguageFromApplication()
         {
@@ -69,76 +69,76 @@ namespace PcDmisDispatcher.SharedUtilities
             // below.
             if (pcDmisApp is null)
             {
-                pcDmisBasedLanguageType = LanguageTypeEnum.English_USA;
+                pcDmisBasedLanguageType = LanguageTypeEnum.LANG_ENG;
             }
             switch (pcDmisApp.CurrentLanguage)
             {
                 case PCDLRN.Enum_Language_Type.LANGUAGE_TYPE_FRENCH:
-                    pcDmisBasedLanguageType = LanguageTypeEnum.French;
+                    pcDmisBasedLanguageType = LanguageTypeEnum.LANG_FRN;
                     break;
 
                 case PCDLRN.Enum_Language_Type.LANGUAGE_TYPE_ITALIAN_ITALY:
-                    pcDmisBasedLanguageType = LanguageTypeEnum.ItalianItaly;
+                    pcDmisBasedLanguageType = LanguageTypeEnum.LANG_ITA;
                     break;
 
                 case PCDLRN.Enum_Language_Type.LANGUAGE_TYPE_CHINESE_SIMPLIFIED:
-                    pcDmisBasedLanguageType = LanguageTypeEnum.ChineseSimplified;
+                    pcDmisBasedLanguageType = LanguageTypeEnum.LANG_CHN;
                     break;
 
                 case PCDLRN.Enum_Language_Type.LANGUAGE_TYPE_JAPANESE:
-                    pcDmisBasedLanguageType = LanguageTypeEnum.Japanese;
+                    pcDmisBasedLanguageType = LanguageTypeEnum.LANG_JPN;
                     break;
 
                 case PCDLRN.Enum_Language_Type.LANGUAGE_TYPE_ITALIAN_SWITZERLAND:
-                    pcDmisBasedLanguageType = LanguageTypeEnum.ItalianSwitzerland;
+                    pcDmisBasedLanguageType = LanguageTypeEnum.LANG_ITA;
                     break;
 
                 case PCDLRN.Enum_Language_Type.LANGUAGE_TYPE_SPANISH:
-                    pcDmisBasedLanguageType = LanguageTypeEnum.Spanish;
+                    pcDmisBasedLanguageType = LanguageTypeEnum.LANG_SPN;
                     break;
 
                 case PCDLRN.Enum_Language_Type.LANGUAGE_TYPE_RUSSIAN:
-                    pcDmisBasedLanguageType = LanguageTypeEnum.Russian;
+                    pcDmisBasedLanguageType = LanguageTypeEnum.LANG_RUS;
                     break;
 
                 case PCDLRN.Enum_Language_Type.LANGUAGE_TYPE_PORTUGUESE_BRAZIL:
-                    pcDmisBasedLanguageType = LanguageTypeEnum.PortugueseBrazil;
+                    pcDmisBasedLanguageType = LanguageTypeEnum.LANG_PRT;
                     break;
 
                 case PCDLRN.Enum_Language_Type.LANGUAGE_TYPE_GERMAN:
-                    pcDmisBasedLanguageType = LanguageTypeEnum.German;
+                    pcDmisBasedLanguageType = LanguageTypeEnum.LANG_GRM;
                     break;
 
                 case PCDLRN.Enum_Language_Type.LANGUAGE_TYPE_FRENCH_SWITZERLAND:
-                    pcDmisBasedLanguageType = LanguageTypeEnum.FrenchSwitzerland;
+                    pcDmisBasedLanguageType = LanguageTypeEnum.LANG_FRN;
                     break;
 
                 case PCDLRN.Enum_Language_Type.LANGUAGE_TYPE_FRENCH_CANADIAN:
-                    pcDmisBasedLanguageType = LanguageTypeEnum.FrenchCanadian;
+                    pcDmisBasedLanguageType = LanguageTypeEnum.LANG_FRN;
                     break;
 
                 case PCDLRN.Enum_Language_Type.LANGUAGE_TYPE_CHINESE_TRADITIONAL:
-                    pcDmisBasedLanguageType = LanguageTypeEnum.ChineseTraditional;
+                    pcDmisBasedLanguageType = LanguageTypeEnum.LANG_TWN;
                     break;
 
                 case PCDLRN.Enum_Language_Type.LANGUAGE_TYPE_SPANISH_MEXICO:
-                    pcDmisBasedLanguageType = LanguageTypeEnum.SpanishMexico;
+                    pcDmisBasedLanguageType = LanguageTypeEnum.LANG_SPN;
                     break;
 
                 case PCDLRN.Enum_Language_Type.LANGUAGE_TYPE_POLISH:
-                    pcDmisBasedLanguageType = LanguageTypeEnum.Polish;
+                    pcDmisBasedLanguageType = LanguageTypeEnum.LANG_POL;
                     break;
 
                 case PCDLRN.Enum_Language_Type.LANGUAGE_TYPE_KOREAN:
-                    pcDmisBasedLanguageType = LanguageTypeEnum.Korean;
+                    pcDmisBasedLanguageType = LanguageTypeEnum.LANG_KOR;
                     break;
 
                 case PCDLRN.Enum_Language_Type.LANGUAGE_TYPE_ITALIAN:
-                    pcDmisBasedLanguageType = LanguageTypeEnum.Italian;
+                    pcDmisBasedLanguageType = LanguageTypeEnum.LANG_ITA;
                     break;
 
                 default:
-                    pcDmisBasedLanguageType = LanguageTypeEnum.English_USA;
+                    pcDmisBasedLanguageType = LanguageTypeEnum.LANG_ENG;
                     break;
             }
         }
@@ -186,10 +186,10 @@ namespace PcDmisDispatcher.SharedUtilities
                                 {
                                     if (reader.ReadString().Equals("Light", StringComparison.CurrentCultureIgnoreCase))
                                     {
-                                        pcDmisBasedThemeType = ThemeTypeEnum.Light;
+                                        pcDmisBasedThemeType = ThemeTypeEnum.THEME_LIGHT;
                                     } else
                                     {
-                                        pcDmisBasedThemeType = ThemeTypeEnum.Dark;
+                                        pcDmisBasedThemeType = ThemeTypeEnum.THEME_DARK;
                                     }
                                 }
                             }

@@ -122,7 +122,8 @@ namespace PcdmisAutomationHelper.GeoTolCommands
     {
         DEVIATION_LIMIT_MODE,   // DEVIATION_LIMIT = 0
         TOLERANCE_CODE_MODE,    // TOLERANCE_CODE = 1
-        SIZE_RANGE_MODE         // SIZE_RANGE = 2
+        SIZE_RANGE_MODE,        // SIZE_RANGE = 2
+        Invalid = -1            // none set: the mode toggle is left as it is
     }
     public enum ToleranceZoneType
     {

@@ -274,9 +274,9 @@ namespace PcDmisDispatcher.Processors.Helpers
                             {
                                 if (tolerance is SdcASMEFeatureControlFrame sdcASMEFeatureControlFrame)
                                 {
-                                    if (sdcASMEFeatureControlFrame.Symbol.ToleranceSymbol == SdcEnum_ToleranceSymbol__SdcToleranceSymbol.CIRCULAR_RUNOUT ||
-                                        sdcASMEFeatureControlFrame.Symbol.ToleranceSymbol == SdcEnum_ToleranceSymbol__SdcToleranceSymbol.TOTAL_RUNOUT ||
-                                        sdcASMEFeatureControlFrame.Symbol.ToleranceSymbol == SdcEnum_ToleranceSymbol__SdcToleranceSymbol.CYLINDRICITY)
+                                    if (sdcASMEFeatureControlFrame.Symbol.ToleranceSymbol == SdcEnum_ToleranceSymbol__SdcToleranceSymbol.CircularRunout ||
+                                        sdcASMEFeatureControlFrame.Symbol.ToleranceSymbol == SdcEnum_ToleranceSymbol__SdcToleranceSymbol.TotalRunout ||
+                                        sdcASMEFeatureControlFrame.Symbol.ToleranceSymbol == SdcEnum_ToleranceSymbol__SdcToleranceSymbol.Cylindricity)
                                     {
                                         featureType = BasicScnMethodTypeEnum.Circle;
                                     }
