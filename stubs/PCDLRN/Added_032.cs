@@ -477,10 +477,11 @@ namespace PCDLRN
             return folder;
         }
 
-        /// <summary>A text from the host's settings; the stand-in host keeps none, so the default is given.</summary>
+        /// <summary>A text from the host's settings: one written through the automation (Registry), else the default.</summary>
         public string GetRegistryString(string Section, string Entry, string Default)
         {
-            return Default;
+            object v;
+            return registry.TryGetValue(Section + "\\" + Entry, out v) ? Convert.ToString(v, CultureInfo.InvariantCulture) : Default;
         }
     }
 

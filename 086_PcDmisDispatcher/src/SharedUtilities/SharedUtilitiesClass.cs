@@ -92,8 +92,12 @@ namespace PcDmisDispatcher.SharedUtilities {
         /// <returns>True, if a process with the given name is open; otherwise, False</returns>
         public bool IsProcessOpen(string name) {
             // Contains matches substrings, so any process whose name includes the given text
-            // counts as a match.
-            return Process.GetProcesses().Any(i_ClsProcess => i_ClsProcess.ProcessName.Contains(name));
+            // counts as a match. A process that ends while the list is read has no name any more
+            // (ProcessName throws) and does not count.
+            return Process.GetProcesses().Any(i_ClsProcess => {
+                try { return i_ClsProcess.ProcessName.Contains(name); }
+                catch (InvalidOperationException) { return false; }
+            });
         }
 
         /// <summary>

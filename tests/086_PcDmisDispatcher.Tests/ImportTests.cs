@@ -1,0 +1,96 @@
+using System;
+using System.Collections.Generic;
+using System.Diagnostics;
+using System.IO;
+using System.Linq;
+using CruiserToPcDMis.Core;
+using PCDLRN;
+using PcDmisDispatcher;
+using Xunit;
+
+// The PCDLRN stand-in is one in-process host shared by every test: no parallel runs.
+[assembly: CollectionBehavior(DisableTestParallelization = true)]
+
+namespace PcDmisDispatcher.Tests
+{
+    /// <summary>
+    /// The importer's part (nothing in the code base calls the dispatcher): it makes the dispatcher over a root
+    /// folder, points the settings at the plan's folder, hands it a MetIL routine and its analysis, then saves.
+    /// </summary>
+    public class ImportTests
+    {
+        static string TempDir()
+        {
+            string dir = Path.Combine(Path.GetTempPath(), "086_PcDmisDispatcher.Tests", Guid.NewGuid().ToString("N"));
+            Directory.CreateDirectory(dir);
+            return dir;
+        }
+
+        static string Data(string name)
+        {
+            return File.ReadAllText(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Data", name));
+        }
+
+        /// <summary>The dispatcher finds a running host by a process named PCDLRN: here a copy of sleep under that name.</summary>
+        static Process StartHostProcess(string dir)
+        {
+            string program = Path.Combine(dir, "PCDLRN");
+            File.Copy("/bin/sleep", program, true);
+            return Process.Start(new ProcessStartInfo(program, "60") { UseShellExecute = false });
+        }
+
+        [Fact]
+        public void PlanIsImportedIntoTheActiveProgramWhichIsSaved()
+        {
+            string dir = TempDir();
+            string prg = Path.Combine(dir, "Bracket.prg");
+            var app = new Application();
+            PartProgram part = app.PartPrograms.Add(prg, UNITTYPE.MM, "", "");
+            ApplicationSettings.ActivePathFolder = dir;
+            ApplicationSettings.ClientAsSoonAsPossible = false;
+            ApplicationSettings.ClientAutoClose = false;
+            Process host = StartHostProcess(dir);
+            try
+            {
+                var dispatcher = new MainDispatcher(new DirectoryInfo(dir));
+                Assert.True(dispatcher.ImportFromFile("Bracket.json", Data("Bracket.metil.json"), Data("Bracket.analysis.json")));
+
+                // AutoVectorPoint.CreateCommand adds its point under the negated OB_NORMAL_VECTOR; the safe position is a comment.
+                var vectorPoint = (OBTYPE)(-(int)OBTYPE.OB_NORMAL_VECTOR);
+                var types = part.Commands.Cast<Command>().Select(c => c.Type).ToList();
+                Assert.Equal(string.Join(",", OBTYPE.SET_COMMENT, OBTYPE.COMMAND_TYPE_MOVE_POINT, vectorPoint, OBTYPE.SET_COMMENT,
+                    OBTYPE.DATDEF_COMMAND, OBTYPE.SET_COMMENT), string.Join(",", types));
+                Command datum = part.Commands.Item(5);
+                Assert.Equal("A", datum.GetText(ENUM_FIELD_TYPES.ID, 0));
+                Assert.Equal("{11111111-1111-1111-1111-111111111111}", part.PartGuid);
+
+                dispatcher.SaveAndQuitPartProgram();
+                Assert.True(File.Exists(prg));
+                Assert.DoesNotContain(part, app.PartPrograms.Cast<PartProgram>());
+            }
+            finally
+            {
+                host.Kill();
+                host.WaitForExit();
+            }
+        }
+
+        [Fact]
+        public void HostStartedByTheDispatcherGetsItsStartOptionsBackOnDispose()
+        {
+            // No host process runs: the dispatcher starts the host itself and turns its start pages off.
+            var app = new Application();
+            app.WriteRegistryBool("Option", "ShowHomePage", true, true);
+            app.WriteRegistryBool("Option", "ShowStartupDialog", true, true);
+
+            var dispatcher = new MainDispatcher(new DirectoryInfo(TempDir()));
+            Assert.False(app.GetRegistryBool("Option", "ShowHomePage", true));
+            Assert.False(app.GetRegistryBool("Option", "ShowStartupDialog", true));
+
+            dispatcher.Dispose();
+            Assert.True(app.GetRegistryBool("Option", "ShowHomePage", false));
+            Assert.True(app.GetRegistryBool("Option", "ShowStartupDialog", false));
+            Assert.False(app.GetRegistryBool("SystemFiveDcc", "Enable Fixture Services", true));
+        }
+    }
+}
