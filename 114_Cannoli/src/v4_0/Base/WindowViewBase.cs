@@ -22,7 +22,7 @@ namespace Cannoli.v4_0.Base
 
         #region Interface Methods
 
-        public abstract Type GetViewModelType();
+        public abstract override Type GetViewModelType();
 
         public override Type GetIViewModelType()
         {

@@ -17,7 +17,12 @@ namespace Cannoli.v5_0.Base.Views {
 
         #region IView
         // This is used in ViewHelper Create within System
-        public abstract Type GetIViewModelType();
+        public virtual Type GetIViewModelType() => GetViewModelType();
+
+        /// <summary>
+        /// The view model type of this window, for windows that name it here rather than in GetIViewModelType.
+        /// </summary>
+        public virtual Type GetViewModelType() => null;
         #endregion IView
 
         #region Lazy
