@@ -457,12 +457,14 @@ namespace PCDLRN
     {
         /// <summary>
         /// What Type.GetTypeFromProgID gives for a ProgId of the host (Mono has no COM activation): the stand-in's
-        /// Application for "PCDLRN.Application", else the framework's answer.
+        /// Application for "PCDLRN.Application", its class of the name for another PCDLRN ProgId, else the framework's answer.
         /// </summary>
         public static Type GetTypeFromProgID(string progID)
         {
             if (string.Equals(progID, ProgId, StringComparison.OrdinalIgnoreCase)) return typeof(Application);
-            return Type.GetTypeFromProgID(progID);
+            // Another of the host's creatable objects (e.g. "PCDLRN.PointData"): the stand-in's class of that name.
+            Type own = progID.StartsWith("PCDLRN.", StringComparison.OrdinalIgnoreCase) ? typeof(Application).Assembly.GetType(progID, false, true) : null;
+            return own ?? Type.GetTypeFromProgID(progID);
         }
     }
 

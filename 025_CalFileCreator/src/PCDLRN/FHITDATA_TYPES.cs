@@ -18,5 +18,11 @@ namespace PCDLRN
         FHITDATA_VECTOR = 1,
         
         FHITDATA_BALLCENTER = 12,
+
+        // The final hit (ball centre) and the final hit compensated to the surface, which CalibrationFileCreator
+        // reads; their numbers here are the stand-in's (the host's are not in the code base).
+        FHITDATA_FINAL = 13,
+
+        FHITDATA_FINAL_SURFACE = 14,
     }
 }

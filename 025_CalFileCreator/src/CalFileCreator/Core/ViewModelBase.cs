@@ -6,6 +6,7 @@ using Cannoli.v5_0.Interfaces;
 using Cannoli.v5_0.Interfaces.ViewModels;
 using Cannoli.v5_0.Messaging;
 using Cannoli.v5_0;
+using Cannoli;
 
 namespace CalFileCreator.Core
 {
