@@ -31,6 +31,7 @@ using LoadProbe = CalypsoConverter.Models.LoadProbe;
 using RecallAlignment = CalypsoConverter.Models.RecallAlignment;
 using TipData = CalypsoConverter.Models.TipData;
 using WorkPlane = CalypsoConverter.Models.WorkPlane;
+using Strategy = CalypsoConverter.Models.Features.Strategy;
 
 
 namespace CalypsoConverter.Services
