@@ -1,5 +1,5 @@
 // Stand-in for the host automation members 093_QdasConfigurator uses (added for 093): the types PointData,
-// DimensionCmd, Comment and ModalCmd (only declared there and set to Nothing), a command's default property,
+// DimensionCmd, Comment and ModalCmd (only declared there and set to Nothing), a command's default property (a field's value),
 // a part program's serial and revision numbers and its statistics file export, and the application's hidden data
 // folder and registry numbers.
 using System;
@@ -17,10 +17,10 @@ namespace PCDLRN
 
     public partial class Command
     {
-        /// <summary>The command's default property: the text of a field (a toggle field holds its option number).</summary>
-        public string this[ENUM_FIELD_TYPES DataType, int TypeIndex]
+        /// <summary>The command's default property: a field's value as a VARIANT (see Variant in Added_049.cs).</summary>
+        public dynamic this[ENUM_FIELD_TYPES DataType, int TypeIndex]
         {
-            get { return GetText(DataType, TypeIndex); }
+            get { return Variant(GetText(DataType, TypeIndex)); }
         }
     }
 

@@ -167,7 +167,7 @@ namespace ExecutionTimeCalibrationTool.Models
             // 2 or 1 to match.
             this.UserDefinedTheos = cmd[ENUM_FIELD_TYPES.USER_DEFINED_THEOS] == 2;
 
-            int refIdCount = cmd.GetDataTypeCount[ENUM_FIELD_TYPES.REF_ID];
+            int refIdCount = cmd.get_GetDataTypeCount(ENUM_FIELD_TYPES.REF_ID);
 
             this.RefIds.Clear();
             // Command text indices are 1-based. Empty IDs are dropped, so RefIds can end up

@@ -65,10 +65,10 @@ namespace ExecutionTimeCalibrationTool.Models
 
             id = cmd.GetText(ENUM_FIELD_TYPES.ID, 0);
             // Any toggle value other than 2 reads as hidden.
-            showDetails = (int)cmd.GetToggleString(ENUM_FIELD_TYPES.SHOW_DETAILS, 0) == 2; // 1 : TO_HIDE, 2 : TO_SHOW
+            showDetails = Convert.ToInt32(cmd.GetToggleString(ENUM_FIELD_TYPES.SHOW_DETAILS, 0)) == 2; // 1 : TO_HIDE, 2 : TO_SHOW
             // Assumes the enum's numeric values equal the command's toggle indexes, and
             // toPcdmisCommand writes them back the same way.
-            executionControlType = (ExecutionControlTypeEnum)(int)cmd.GetToggleString(ENUM_FIELD_TYPES.MEASURE_ALL_FEATURES, 0);
+            executionControlType = (ExecutionControlTypeEnum)Convert.ToInt32(cmd.GetToggleString(ENUM_FIELD_TYPES.MEASURE_ALL_FEATURES, 0));
 
             return true;
 

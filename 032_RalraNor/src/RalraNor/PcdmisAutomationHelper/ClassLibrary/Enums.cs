@@ -394,11 +394,13 @@ namespace RalraNor.PcdmisAutomationHelper.ClassLibrary
     }
 
     /// <summary>
-    /// Where a trace field's value comes from, stored as its number; 0 is the list of value options.
+    /// Where a trace field's value comes from, stored as its number; 0 is the list of value options, 1 the
+    /// operator's choice among the options (049's TraceField compares the options only then).
     /// </summary>
     public enum TraceDataSourceEnum
     {
-        VALUE_OPTIONS = 0
+        VALUE_OPTIONS = 0,
+        OPERATOR_SELECTION = 1
     }
 
     /// <summary>

@@ -11,7 +11,7 @@ namespace RalraNor.PcdmisAutomationHelper.ClassLibrary
     public abstract class ControlPairsBase : FlowControl
     {
         internal Modes modeType;
-        internal Modes ModeType
+        protected internal Modes ModeType
         {
             get
             {

@@ -1,0 +1,7 @@
+// This tool's model classes are a fork of 032's class library (RalraNor.PcdmisAutomationHelper): the interfaces,
+// Element, AlignAction, BaseMethod, ControlPairsBase, ScanStrategy and the enums its files name from their missing
+// namespaces (Models.Interfaces, Constants, Utilities, Helpers...) are 032's, joined here; where a name is in both,
+// this tool's own class is the one meant.
+global using RalraNor.PcdmisAutomationHelper.Interfaces;
+global using RalraNor.PcdmisAutomationHelper.ClassLibrary;
+global using PcdmisAutomationHelper.GeoTolCommands;
