@@ -1,7 +1,7 @@
 // Stand-in for the host automation members 093_QdasConfigurator uses (added for 093): the types PointData,
 // DimensionCmd, Comment and ModalCmd (only declared there and set to Nothing), a command's default property (a field's value),
 // a part program's serial and revision numbers and its statistics file export, and the application's hidden data
-// folder and registry numbers.
+// folder and registry numbers (those written through the automation).
 using System;
 using System.Collections.Generic;
 using System.Globalization;
@@ -39,10 +39,11 @@ namespace PCDLRN
             return WithVersion ? Path.Combine(folder, VersionString) : folder;
         }
 
-        /// <summary>A number from the host's settings; the stand-in host keeps none, so the default is given.</summary>
+        /// <summary>A number from the host's settings: one written through the automation (Registry), else the default.</summary>
         public int GetRegistryInt(string Section, string Entry, int Default)
         {
-            return Default;
+            object v;
+            return registry.TryGetValue(Section + "\\" + Entry, out v) ? Convert.ToInt32(v, CultureInfo.InvariantCulture) : Default;
         }
     }
 
