@@ -78,7 +78,9 @@ namespace PcDmisDispatcher.Tests
         [Fact]
         public void HostStartedByTheDispatcherGetsItsStartOptionsBackOnDispose()
         {
-            // No host process runs: the dispatcher starts the host itself and turns its start pages off.
+            // No host process runs (another test's may still be ending): the dispatcher starts the host itself and
+            // turns its start pages off.
+            for (int i = 0; i < 240 && Process.GetProcessesByName("PCDLRN").Length > 0; i++) System.Threading.Thread.Sleep(500);
             var app = new Application();
             app.WriteRegistryBool("Option", "ShowHomePage", true, true);
             app.WriteRegistryBool("Option", "ShowStartupDialog", true, true);
