@@ -28,12 +28,6 @@ namespace PCDLRN
         /// <summary>The host's execution-time calibration: set while a timing routine runs (the stand-in keeps the flag).</summary>
         public bool ExecutionTimeCalibrationMode { get; set; }
 
-        /// <summary>Runs the whole part program and waits for its end (as Execute).</summary>
-        public bool EXECUTE()
-        {
-            return Execute();
-        }
-
         probe FindProbe(string ProbeFile)
         {
             string name = System.IO.Path.GetFileNameWithoutExtension(ProbeFile ?? "");

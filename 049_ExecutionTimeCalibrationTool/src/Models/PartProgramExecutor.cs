@@ -6,7 +6,7 @@ namespace ExecutionTimeCalibrationTool.Models
     public static class PartProgramExecutor
     {
         /// <summary>
-        /// Runs the blocking EXECUTE call on a thread-pool thread so the caller, such as a UI
+        /// Runs the blocking Execute call on a thread-pool thread so the caller, such as a UI
         /// thread, is not blocked while the program runs.
         /// </summary>
         public static async Task<bool> ExecuteAsync(PCDLRN.PartProgram partProgram)
@@ -23,7 +23,7 @@ namespace ExecutionTimeCalibrationTool.Models
         /// </summary>
         public static bool Execute(PCDLRN.PartProgram partProgram)
         {
-           return partProgram.EXECUTE() ;
+           return partProgram.Execute() ;
         }
     }
 }
