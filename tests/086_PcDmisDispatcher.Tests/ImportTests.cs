@@ -31,12 +31,21 @@ namespace PcDmisDispatcher.Tests
             return File.ReadAllText(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Data", name));
         }
 
-        /// <summary>The dispatcher finds a running host by a process named PCDLRN: here a copy of sleep under that name.</summary>
+        /// <summary>
+        /// The dispatcher finds a running host by a process whose name holds PCDLRN: here a copy of sleep under such a name
+        /// (not PCDLRN itself, which another part's test starts and watches).
+        /// </summary>
         static Process StartHostProcess(string dir)
         {
-            string program = Path.Combine(dir, "PCDLRN");
+            string program = Path.Combine(dir, "PCDLRN_086");
             File.Copy("/bin/sleep", program, true);
             return Process.Start(new ProcessStartInfo(program, "60") { UseShellExecute = false });
+        }
+
+        static bool HoldsHostName(Process p)
+        {
+            try { return p.ProcessName.Contains("PCDLRN"); }
+            catch (InvalidOperationException) { return false; }
         }
 
         [Fact]
@@ -65,7 +74,7 @@ namespace PcDmisDispatcher.Tests
                 Assert.Equal("{11111111-1111-1111-1111-111111111111}", part.PartGuid);
 
                 dispatcher.SaveAndQuitPartProgram();
-                Assert.True(File.Exists(prg));
+                Assert.Contains("COMMAND DATDEF_COMMAND", File.ReadAllText(prg));
                 Assert.DoesNotContain(part, app.PartPrograms.Cast<PartProgram>());
             }
             finally
@@ -80,7 +89,7 @@ namespace PcDmisDispatcher.Tests
         {
             // No host process runs (another test's may still be ending): the dispatcher starts the host itself and
             // turns its start pages off.
-            for (int i = 0; i < 240 && Process.GetProcessesByName("PCDLRN").Length > 0; i++) System.Threading.Thread.Sleep(500);
+            for (int i = 0; i < 240 && Process.GetProcesses().Any(HoldsHostName); i++) System.Threading.Thread.Sleep(500);
             var app = new Application();
             app.WriteRegistryBool("Option", "ShowHomePage", true, true);
             app.WriteRegistryBool("Option", "ShowStartupDialog", true, true);
