@@ -457,12 +457,14 @@ namespace PCDLRN
     {
         /// <summary>
         /// What Type.GetTypeFromProgID gives for a ProgId of the host (Mono has no COM activation): the stand-in's
-        /// Application for "PCDLRN.Application", else the framework's answer.
+        /// Application for "PCDLRN.Application", its class of the name for another PCDLRN ProgId, else the framework's answer.
         /// </summary>
         public static Type GetTypeFromProgID(string progID)
         {
             if (string.Equals(progID, ProgId, StringComparison.OrdinalIgnoreCase)) return typeof(Application);
-            return Type.GetTypeFromProgID(progID);
+            // Another of the host's creatable objects (e.g. "PCDLRN.PointData"): the stand-in's class of that name.
+            Type own = progID.StartsWith("PCDLRN.", StringComparison.OrdinalIgnoreCase) ? typeof(Application).Assembly.GetType(progID, false, true) : null;
+            return own ?? Type.GetTypeFromProgID(progID);
         }
     }
 
@@ -477,10 +479,11 @@ namespace PCDLRN
             return folder;
         }
 
-        /// <summary>A text from the host's settings; the stand-in host keeps none, so the default is given.</summary>
+        /// <summary>A text from the host's settings: one written through the automation (Registry), else the default.</summary>
         public string GetRegistryString(string Section, string Entry, string Default)
         {
-            return Default;
+            object v;
+            return registry.TryGetValue(Section + "\\" + Entry, out v) ? Convert.ToString(v, CultureInfo.InvariantCulture) : Default;
         }
     }
 

@@ -1,7 +1,7 @@
 // Stand-in for the host automation members 093_QdasConfigurator uses (added for 093): the types PointData,
-// DimensionCmd, Comment and ModalCmd (only declared there and set to Nothing), a command's default property,
+// DimensionCmd, Comment and ModalCmd (only declared there and set to Nothing), a command's default property (a field's value),
 // a part program's serial and revision numbers and its statistics file export, and the application's hidden data
-// folder and registry numbers.
+// folder and registry numbers (those written through the automation).
 using System;
 using System.Collections.Generic;
 using System.Globalization;
@@ -17,10 +17,10 @@ namespace PCDLRN
 
     public partial class Command
     {
-        /// <summary>The command's default property: the text of a field (a toggle field holds its option number).</summary>
-        public string this[ENUM_FIELD_TYPES DataType, int TypeIndex]
+        /// <summary>The command's default property: a field's value as a VARIANT (see Variant in Added_049.cs).</summary>
+        public dynamic this[ENUM_FIELD_TYPES DataType, int TypeIndex]
         {
-            get { return GetText(DataType, TypeIndex); }
+            get { return Variant(GetText(DataType, TypeIndex)); }
         }
     }
 
@@ -39,10 +39,11 @@ namespace PCDLRN
             return WithVersion ? Path.Combine(folder, VersionString) : folder;
         }
 
-        /// <summary>A number from the host's settings; the stand-in host keeps none, so the default is given.</summary>
+        /// <summary>A number from the host's settings: one written through the automation (Registry), else the default.</summary>
         public int GetRegistryInt(string Section, string Entry, int Default)
         {
-            return Default;
+            object v;
+            return registry.TryGetValue(Section + "\\" + Entry, out v) ? Convert.ToInt32(v, CultureInfo.InvariantCulture) : Default;
         }
     }
 
