@@ -80,3 +80,31 @@ namespace PCDLRN
         }
     }
 }
+
+namespace PCDLRN
+{
+    public partial class PartPrograms
+    {
+        /// <summary>
+        /// Makes a new routine at FileName (in millimetres) for the machine and probe, as the host starts one: it opens with
+        /// a load-probe command for the probe and a tip command for the probe's first tip. PartName empty: the file's name.
+        /// </summary>
+        public PartProgram CreateRoutine(string FileName, string PartName, string MachineName, string ProbeName)
+        {
+            PartProgram p = Add(FileName, UNITTYPE.MM, MachineName, ProbeName);
+            if (!string.IsNullOrEmpty(PartName)) p.PartName = PartName;
+            if (string.IsNullOrEmpty(ProbeName)) return p;
+            Command load = p.Commands.Add(OBTYPE.GET_PROBE_DATA, true);
+            load.LoadProbeCommand.FileName = System.IO.Path.GetFileNameWithoutExtension(ProbeName);
+            Tip first = p.Probes.Item(ProbeName).Tips.Item(1);
+            p.Commands.Add(OBTYPE.SET_ACTIVE_TIP, true).ID = first != null ? first.ID : "";
+            return p;
+        }
+    }
+
+    public partial class PartProgramSettings
+    {
+        /// <summary>1 when the wrist's angles are adjusted to the shank direction of the features (auto-positioning), else 0.</summary>
+        public int AutoAdjustPh9 { get; set; }
+    }
+}

@@ -84,7 +84,7 @@ namespace ExecutionTimeCalibrationTool.Models
         /// Returns false when cancelled before every element is added; commands already added stay
         /// in the program.
         /// </summary>
-        public static async Task<bool> BuildAsync(PartProgram prg, bool hideEditWindow, PartProgramTemplate template, MainView.MainViewModel mainViewModel, CancellationToken ct) {
+        public static async Task<bool> BuildAsync(PartProgram prg, bool hideEditWindow, PartProgramTemplate template, Views.MainView.MainViewModel mainViewModel, CancellationToken ct) {
             return await Task.Run(() => {
 
                 // Arbitrarily set PH9 settings for using shank-ijk autopos (in the hopes that users remember to re-set them back)

@@ -1,6 +1,8 @@
 // Namespaces of this tool that its files import while what they use from them is 032's (see From032.cs) or nothing.
 namespace ExecutionTimeCalibrationTool.Models.Interfaces { }
 namespace ExecutionTimeCalibrationTool.Constants { }
+// The view model base the main view model imports from Core is 074's Core.ViewModelBase.
+namespace ExecutionTimeCalibrationTool.Core { }
 namespace ExecutionTimeCalibrationTool.Utilities { }
 namespace ExecutionTimeCalibrationTool.Helpers { }
 namespace ExecutionTimeCalibrationTool.Misc { }
@@ -14,3 +16,5 @@ namespace PCDLRN.OpFields { }
 namespace QualityWorkbench.SupportingLibrary.Utility { }
 namespace QualityWorkbench.Cannoli.UnityBootstrap.ExceptionHandler { }
 namespace QualityWorkbench.Cannoli.Logger { }
+// Cannoli's extensions namespace, imported by the main view while nothing of it is used (114 has none).
+namespace Cannoli.v5_0.Base.Extensions { }
