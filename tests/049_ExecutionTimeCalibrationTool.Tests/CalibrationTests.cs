@@ -3,6 +3,7 @@ using System.IO;
 using System.Linq;
 using System.Threading;
 using ExecutionTimeCalibrationTool.Models;
+using ExecutionTimeCalibrationTool.Models.Toolkits;
 using ExecutionTimeCalibrationTool.Services;
 using Xunit;
 
@@ -12,8 +13,9 @@ using Xunit;
 namespace ExecutionTimeCalibrationTool.Tests
 {
     /// <summary>
-    /// What of the Calibrate job builds without 097's settings classes: the routine's template
-    /// (CalibrateRoutineTemplateBuilder.BuildAsync) and the probe files offered by the host's search order.
+    /// The Calibrate job's logic that loads without WPF: the routine's template (CalibrateRoutineTemplateBuilder.BuildAsync),
+    /// its commands built into a new routine (PartProgramBuilder.BuildAsync) and run, and the probe files offered by the
+    /// host's search order.
     /// </summary>
     public class CalibrationTests
     {
@@ -58,6 +60,60 @@ namespace ExecutionTimeCalibrationTool.Tests
 
             app.WriteRegistryInt("Option", "SearchOrder", 0x18, false);
             Assert.Equal(new[] { "SP25", "TP20" }, PcdmisAutomationService.GetProbeNames(app));
+        }
+
+        [Fact]
+        public void TheTemplateBecomesTheCommandsOfANewRoutineThatRunsInCalibrationMode()
+        {
+            Environment.SetEnvironmentVariable("PUBLIC", Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), "049_Tests", Guid.NewGuid().ToString("N"))).FullName);
+            var viewModel = new Views.MainView.MainViewModel();
+            viewModel.Settings.CalibrationWindowSettings.PreferUseShankIJK = true;
+            PartProgramTemplate template = CalibrateRoutineTemplateBuilder.BuildAsync(false, "MAIN", false, "", true, false,
+                50, 1, 2, 3, 4, new Vector { I = 0, J = 0, K = 1 }, viewModel.CalibrationFileFolder, CancellationToken.None).Result;
+            var app = new PCDLRN.Application();
+            string file = Path.Combine(Path.GetTempPath(), "049_Tests", Guid.NewGuid().ToString("N") + ".prg");
+            PCDLRN.PartProgram prg = app.PartPrograms.CreateRoutine(file, string.Empty, "CMM1", "MAIN");
+            PcdmisAutomationService.RemoveTipCommand(prg);
+
+            Assert.True(PartProgramBuilder.BuildAsync(prg, true, template, viewModel, CancellationToken.None).Result);
+
+            Assert.Equal(1, prg.PartProgramSettings.AutoAdjustPh9);
+            Assert.True(prg.EditWindow.Visible);
+            Assert.Equal(template.PartProgramElements.Count, viewModel.ProgressValue);
+            var commands = prg.Commands.Cast<PCDLRN.Command>().ToList();
+            Assert.Single(commands, c => c.Type == PCDLRN.OBTYPE.GET_PROBE_DATA && c.LoadProbeCommand.FileName == "MAIN");
+            Assert.Contains(commands, c => c.Type == PCDLRN.OBTYPE.CONTACT_SPHERE_FEATURE);
+            // 104's ExecutionAwait and 002's ExcelFormReport, added by their creation GUIDs.
+            Assert.Equal(template.PartProgramElements.Count(e => e is ExecutionAwait || e is ExcelFormReport),
+                commands.Count(c => c.Type == PCDLRN.OBTYPE.EXTERNAL_COMMAND));
+
+            PcdmisAutomationService.SetCalibrationMode(prg, true);
+            Assert.True(PartProgramExecutor.ExecuteAsync(prg).Result);
+            Assert.True(prg.ExecutionTimeCalibrationMode);
+            Assert.All(commands, c => Assert.True(c.Executed));
+        }
+
+        [Fact]
+        public void SpeedsArePercentsOfTheTopSpeedUnlessTheHostUsesAbsoluteSpeeds()
+        {
+            var app = new PCDLRN.Application();
+            app.WriteRegistryBool("Option", "AbsoluteSpeeds", false, false);
+            app.WriteRegistryString("Option", "TopSpeed", "500", false);
+
+            Assert.False(PcdmisAutomationService.UseAbsoluteSpeeds(app));
+            Assert.Equal(50, PcdmisAutomationService.ConvertToPercentageValue(250, PcdmisAutomationService.GetTopSpeed(app)));
+        }
+
+        [Fact]
+        public void TheChoicesOfTheWindowAreKeptInSettingsXml()
+        {
+            Environment.SetEnvironmentVariable("PUBLIC", Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), "049_Tests", Guid.NewGuid().ToString("N"))).FullName);
+            var first = new Views.MainView.MainViewModel { ResultFileName = "Timing", SelectedProbeName = "MAIN", UseToolChanger = true, SelectedProbeNameForToolChanger = "CHANGER", FastProbeOn = true };
+            first.saveSettings();
+
+            var again = new Views.MainView.MainViewModel();
+            Assert.Equal(("Timing", "MAIN", true, "CHANGER", true),
+                (again.ResultFileName, again.SelectedProbeName, again.UseToolChanger, again.SelectedProbeNameForToolChanger, again.FastProbeOn));
         }
     }
 }
