@@ -62,8 +62,8 @@ Friend NotInheritable Class BridgeRun
     ''' </summary>
     Public Function WaitAttached() As List(Of String)
         Dim seen As List(Of String) = Client.Until("UPDATEAB:0.0 0.0", 60)
-        seen.AddRange(Client.Until(NoHitsBanner))
-        seen.AddRange(Client.Until(NoHitsBanner))
+        seen.AddRange(Client.Until(NoHitsBanner, 60))
+        seen.AddRange(Client.Until(NoHitsBanner, 60))
         Return seen
     End Function
 
