@@ -17,8 +17,25 @@ namespace PcDmisDispatcher.Tests
     /// The importer's part (nothing in the code base calls the dispatcher): it makes the dispatcher over a root
     /// folder, points the settings at the plan's folder, hands it a MetIL routine and its analysis, then saves.
     /// </summary>
-    public class ImportTests
+    public class ImportTests : IDisposable
     {
+        // The machine-wide turn of the tests that run a host process under the host's name (101's bridge runs take
+        // the same port): a host process of one would be taken for the other's.
+        readonly System.Net.Sockets.TcpListener turn = TakeTurn();
+
+        static System.Net.Sockets.TcpListener TakeTurn()
+        {
+            DateTime deadline = DateTime.Now.AddMinutes(10);
+            while (true)
+            {
+                var listener = new System.Net.Sockets.TcpListener(System.Net.IPAddress.Loopback, 47101);
+                try { listener.Start(); return listener; }
+                catch (System.Net.Sockets.SocketException) when (DateTime.Now < deadline) { System.Threading.Thread.Sleep(250); }
+            }
+        }
+
+        public void Dispose() => turn.Stop();
+
         static string TempDir()
         {
             string dir = Path.Combine(Path.GetTempPath(), "086_PcDmisDispatcher.Tests", Guid.NewGuid().ToString("N"));

@@ -18,6 +18,7 @@ Friend NotInheritable Class BridgeRun
     Public ReadOnly Client As Client
     Private ReadOnly HostProcess, UtilityProcess, Bridge As Process
     Private ReadOnly BridgeLog As Task(Of String)
+    Private ReadOnly Turn As Net.Sockets.TcpListener = HostTurn.Take()
 
     Public Sub New(Optional ByVal operatorCommand As String = "")
         Dim here As String = AppDomain.CurrentDomain.BaseDirectory
@@ -88,5 +89,6 @@ Friend NotInheritable Class BridgeRun
             p.WaitForExit(5000)
         Next
         File.Delete(PartFile)
+        Turn.Stop()
     End Sub
 End Class
