@@ -251,7 +251,7 @@ namespace Services
          List<StrategyData> pointStrategies = new List<StrategyData>();
          foreach (var strat in allStrategies)
          {
-            if (strat.FeatureType == FeatureTypeEnum.PointStrategy)
+            if (strat.FeatureType == FeatureTypeEnum.Point)
             {
                pointStrategies.Add(strat);
             }

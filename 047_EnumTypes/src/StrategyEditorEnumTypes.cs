@@ -92,6 +92,34 @@ namespace EnumTypes
         Blob,
         Profile2D,
         NoManaged,
+        Calibrate,
+        ColumnSlot,
+        Curve,
+        Custom,
+        ExternalSensorSearch,
+        GlobalRotation,
+        Goto,
+        Laser,
+        Measure,
+        Oblong,
+        Oval,
+        Pattern,
+        Point,
+        Rectangle,
+        SensorSearch,
+        Simple,
+        Slot,
+        StructuredCylinder,
+        StructuredLight,
+        Thickness,
+        Torus,
+        Touch,
+        Vector,
+        XAxis,
+        YAxis,
+        ZAxis,
+        ZAxis1,
+        ZAxis2,
 
     };
     public enum MachineModeEnum
@@ -103,7 +131,9 @@ namespace EnumTypes
         /// <summary>
         /// Represents Manual, MachineMode for a DCC MH that consists of a Head and a Probe
         /// </summary>
-        Manual
+        Manual,
+        Config,
+        Still
     };
     /// <summary>
     /// Kept separate from MachineModeEnum even though both name DCC and manual; the spelling
@@ -147,7 +177,9 @@ namespace EnumTypes
         /// <summary>
         /// Represents a linear density Parameter Data Type
         /// </summary>
-        LinearDensity
+        LinearDensity,
+        Unknown,
+        UserVariable
     };
     /// <summary>
     /// MMtoInches names a conversion from millimetres to inches, where 25.4 mm is 1 inch, so 50.8
@@ -193,7 +225,9 @@ namespace EnumTypes
         /// <summary>
         /// Represents Length type (reference comparison) for a Parameter Rule
         /// </summary>
-        Length
+        Length,
+        PointSpacing,
+        SensorType
     };
     /// <summary>
     /// Members take their numeric values from their position, so a new parameter kind belongs at
@@ -322,7 +356,166 @@ namespace EnumTypes
         NominalPath,
         AutoWrist,
         Global,
-        ScanParameters
+        ScanParameters,
+        ALIGN,
+        ALIGNMENT,
+        AVOIDANCEMODE,
+        AdaptivePoints,
+        AdditionalPoints,
+        AdvanceDistance,
+        AdvanceSpeed,
+        AdvancedThreadPatternEnabled,
+        AllowedProbingDistance,
+        AllowedSamplingDeviation,
+        AlongFeature,
+        AlongPlaneVector,
+        ApproachDistance,
+        Attribute,
+        AutoPerimeterPathType,
+        AvoidanceType,
+        BLINDSPEED,
+        BestFitAlgorithm,
+        BetweenOffsetBetweenHeight,
+        BetweenOffsetBetweenUseHeight,
+        BiasPercent,
+        Bisector,
+        BoundaryProbingDirection,
+        BoundarySurfaceBoundary,
+        BoxSearchLength,
+        CENTERMODE,
+        CLOSEPOINT,
+        CLOSEPOINTTYPE,
+        CLOSEPOINTTYPEPLANECIRCLE,
+        CLOSEPOINTTYPESLOT,
+        ChooseDifferentStrategy,
+        ColumnSlotAcceleration,
+        ColumnSlotNumberOfHits,
+        ColumnSlotPointDensity,
+        ColumnSlotScanSpeed,
+        CornerDeviation,
+        CurrentStartingAngle,
+        DECELERATION,
+        DESCRIPTORMASTERS,
+        DistancePercent,
+        DistributionPointSetting,
+        DistributionRegion,
+        EnablePathMultiplier,
+        EndMeas,
+        EndPointOffsetReq,
+        EndingSpiralDepth,
+        Endpoints,
+        EndpointsInPerimeterPath,
+        ExtendedTravel,
+        Extent,
+        FILTERSIGMA,
+        FILTERTYPE,
+        FINISH,
+        FIT,
+        FeatureScanAccel,
+        FeatureScanSpeed,
+        FeatureScanTemplatePath,
+        FeatureScanTemplateRotation,
+        FeatureScanTemplateStandoff,
+        FeatureScanTemplateXOffset,
+        FeatureScanTemplateYOffset,
+        FeatureScanTemplateZOffset,
+        Fillets,
+        FitAlgorithm,
+        FrictionRetract,
+        FrictionRetractStep,
+        HorizontalMultiplier,
+        HowDeep,
+        InteriorScanLines,
+        IntermediatePointRotation,
+        LinearDensity,
+        MEASUREDIMENSIONS,
+        MEASUREDIRECTION,
+        MOVETYPE,
+        MaxConsecutiveCalculatorErrors,
+        MinSamplingInterval,
+        MinSamplingSpeed,
+        MinimumAngularSpacing,
+        Multiplier,
+        NORMALBASIS,
+        NomoreOrMore,
+        NumTactilePoints,
+        NumberOfInitialHits,
+        OVERTHROWDISTANCE,
+        OVERTRAVEL,
+        OnHitTriggerError,
+        OpenCavityPlaneProbeRadius,
+        PATCHFITMODE,
+        PERSPACING,
+        PadWidth,
+        Penetration,
+        Perimeter,
+        PerimeterPath,
+        PerimeterPathType,
+        PlaneProbeLength,
+        PrehitDistance,
+        ProbeAdditionalSecondaryHitsPlane,
+        ProbeBeginningPoints,
+        ProbeEndPoints,
+        ProbeFinishPath,
+        ProbeNearFar,
+        ProbePlane,
+        ProbeShift,
+        RADIUSBASIS,
+        RadialAngleIncrement,
+        RadialProbeLength,
+        Range,
+        RestartAtSafetyPlane,
+        RetreatDistance,
+        RetreatSpeed,
+        SCANTYPECIRCULAR,
+        SLOTPATH,
+        SLOTTYPE,
+        SamplingDistribution,
+        ScanAllThreadsInOneBand,
+        ScanLogScale,
+        ScanTravelLimit,
+        SearchPlaneBoundary,
+        SearchRadius,
+        SearchShape,
+        SearchSpeed,
+        Shape,
+        SpiralScanStep,
+        StandOff,
+        StartingSpiralDepth,
+        SurfaceDataType,
+        SurfacePacket,
+        TactipClearancePlane,
+        ThicknessBias,
+        ThreadDirection,
+        TouchForce,
+        TravelSafetyDistance,
+        TravelSpeed,
+        Use3DAxesOrXyz,
+        UseAngularDistributionArrows,
+        UseAngularDistributionHits,
+        UseAutoPerimeterPath,
+        UseDccAlignment,
+        UseDifferentStrategy,
+        UseEndPoint,
+        UseFeatureScanTemplate,
+        UseFrictionCorrections,
+        UseGlobalParameters,
+        UseLogScale,
+        UsePointDensity,
+        UseProbeShiftHits,
+        UseProbingPathLength,
+        UseSimpleApproachRetract,
+        UseSpeed,
+        UseStandardHits,
+        UseStepLength,
+        UseSurfaceData,
+        UseWorkPlaneProbeHitsOnly,
+        UserInput,
+        WhatAxisToSearch,
+        WhatAxisToUse,
+        WhichPoint,
+        XHits,
+        YHits
     };
     /// <summary>
     /// The order of these members is not the same as in SensorTypeEnum or MachineModeEnum, so their
@@ -343,7 +536,9 @@ namespace EnumTypes
         VisionManual,
         VisionDCC,
         LaserManual,
-        LaserDCC
+        LaserDCC,
+        Clearance,
+        Remeasure
     }
     public enum RuleTypeEnum
     {
@@ -378,7 +573,10 @@ namespace EnumTypes
         /// <summary>
         /// Represents Laser sensor type 
         /// </summary>
-        Laser
+        Laser,
+        Nothing,
+        RSPP,
+        SurfaceDistance
     };
     
 }

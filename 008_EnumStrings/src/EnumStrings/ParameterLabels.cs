@@ -25,150 +25,150 @@ public class ParameterLabels : TypeStrings<ParameterTypeEnum>
     {
         // Resource properties return text for the UI culture current when this runs, so the table
         // holds the language in effect when it is filled.
-        map[ParameterTypeEnum.VOID_DETECTION] = Resources.Void_Detection;
-        map[ParameterTypeEnum.SNAP_TYPE] = Resources.SnapType;
-        map[ParameterTypeEnum.MEASURE_ORDER] = Resources.Measure_Order;
-        map[ParameterTypeEnum.THICKNESS_TYPE] = Resources.Thickness_Type;
-        map[ParameterTypeEnum.THICKNESS] = Resources.Thickness;
-        map[ParameterTypeEnum.EDGE_THICKNESS_TYPE] = Resources.Edge_Thickness_Type;
-        map[ParameterTypeEnum.EDGE_THICKNESS] = Resources.Edge_Thickness;
-        map[ParameterTypeEnum.SPACER] = Resources.Spacer;
-        map[ParameterTypeEnum.PITCH] = Resources.Pitch;
-        map[ParameterTypeEnum.DEPTH] = Resources.Depth;
+        map[ParameterTypeEnum.VoidDetect] = Resources.Void_Detection;
+        map[ParameterTypeEnum.SnapType] = Resources.SnapType;
+        map[ParameterTypeEnum.MeasureOrder] = Resources.Measure_Order;
+        map[ParameterTypeEnum.ThicknessType] = Resources.Thickness_Type;
+        map[ParameterTypeEnum.Thickness] = Resources.Thickness;
+        map[ParameterTypeEnum.ThicknessTypeEdge] = Resources.Edge_Thickness_Type;
+        map[ParameterTypeEnum.ThicknessEdge] = Resources.Edge_Thickness;
+        map[ParameterTypeEnum.Spacer] = Resources.Spacer;
+        map[ParameterTypeEnum.Pitch] = Resources.Pitch;
+        map[ParameterTypeEnum.Depth] = Resources.Depth;
         // ARC_RADIUS is shown with the Corner_Radius text, not a resource named after the enum
         // value.
-        map[ParameterTypeEnum.ARC_RADIUS] = Resources.Corner_Radius;
-        map[ParameterTypeEnum.PATTERN_TYPE] = Resources.Pattern_Type;
-        map[ParameterTypeEnum.USE_BOUNDARY_OFFSET] = Resources.Use_Boundary_Offset;
-        map[ParameterTypeEnum.BOUNDARY_OFFSET] = Resources.Boundary_Offset;
-        map[ParameterTypeEnum.INDENT_MIN] = Resources.Indent;
+        map[ParameterTypeEnum.CornerRadius] = Resources.Corner_Radius;
+        map[ParameterTypeEnum.Pattern] = Resources.Pattern_Type;
+        map[ParameterTypeEnum.UseBoundaryOffset] = Resources.Use_Boundary_Offset;
+        map[ParameterTypeEnum.BoundaryOffset] = Resources.Boundary_Offset;
+        map[ParameterTypeEnum.Indent] = Resources.Indent;
         // INDENT_START uses the same Indent label as INDENT_MIN, so the two appear with identical
         // captions. Giving either its own caption means adding a new resource string, not editing
         // Indent, because editing Indent renames both.
-        map[ParameterTypeEnum.INDENT_START] = Resources.Indent;
-        map[ParameterTypeEnum.INDENT_END] = Resources.Indent_2;
-        map[ParameterTypeEnum.INDENT_MAX] = Resources.Indent_3;
-        map[ParameterTypeEnum.TOLERANCE] = Resources.Tolerance;
-        map[ParameterTypeEnum.SAMPLE_HITS] = Resources.SampleHits;
-        map[ParameterTypeEnum.ON_HIT_ERROR] = Resources.On_Hit_Error;
+        map[ParameterTypeEnum.Indent1] = Resources.Indent;
+        map[ParameterTypeEnum.Indent2] = Resources.Indent_2;
+        map[ParameterTypeEnum.Indent3] = Resources.Indent_3;
+        map[ParameterTypeEnum.Tolerance] = Resources.Tolerance;
+        map[ParameterTypeEnum.SampleHits] = Resources.SampleHits;
+        map[ParameterTypeEnum.OnHitError] = Resources.On_Hit_Error;
         // ON_HIT_TRIGGER_ERROR reuses the On_Hit_Error label, so it reads the same as ON_HIT_ERROR
         // in the editor. Changing that resource text renames both parameters at once.
-        map[ParameterTypeEnum.ON_HIT_TRIGGER_ERROR] = Resources.On_Hit_Error;
-        map[ParameterTypeEnum.INIT_SAMPLE_HITS] = Resources.Init_Sample_Hits;
-        map[ParameterTypeEnum.INCREMENT] = Resources.Increment;
-        map[ParameterTypeEnum.WIDTH] = Resources.Width;
-        map[ParameterTypeEnum.LENGTH] = Resources.Length;
-        map[ParameterTypeEnum.INNER_RADIUS] = Resources.Inner_Radius;
-        map[ParameterTypeEnum.OUTER_RADIUS] = Resources.Outer_Radius;
-        map[ParameterTypeEnum.HITS] = Resources.Hits;
-        map[ParameterTypeEnum.NOMINALS_MODE] = Resources.Nominals_Mode;
-        map[ParameterTypeEnum.FORM] = Resources.Form;
-        map[ParameterTypeEnum.FORM_TOLERANCE] = Resources.Form_Tolerance;
-        map[ParameterTypeEnum.SURFACE_TYPE] = Resources.Surface_Type;
-        map[ParameterTypeEnum.SCAN_PARAMETERS] = Resources.ScanParameters;
-        map[ParameterTypeEnum.OVERRIDE] = Resources.Override;
-        map[ParameterTypeEnum.POINT_DENSITY] = Resources.Point_Density;
-        map[ParameterTypeEnum.WAVELENGTH] = Resources.Wavelength;
-        map[ParameterTypeEnum.HITS_PER_ROW] = Resources.Hits_Per_Row;
-        map[ParameterTypeEnum.ROWS] = Resources.Rows;
-        map[ParameterTypeEnum.SCAN_SPEED] = Resources.Scan_Speed;
-        map[ParameterTypeEnum.ACCELERATION] = Resources.Acceleration;
-        map[ParameterTypeEnum.OFFSET_FORCE] = Resources.OffsetForce;
-        map[ParameterTypeEnum.FILTER] = Resources.Filter;
-        map[ParameterTypeEnum.OUTLIER] = Resources.Outlier;
+        map[ParameterTypeEnum.OnHitTriggerError] = Resources.On_Hit_Error;
+        map[ParameterTypeEnum.InitSampleHits] = Resources.Init_Sample_Hits;
+        map[ParameterTypeEnum.Increment] = Resources.Increment;
+        map[ParameterTypeEnum.Width] = Resources.Width;
+        map[ParameterTypeEnum.Length] = Resources.Length;
+        map[ParameterTypeEnum.InnerRadius] = Resources.Inner_Radius;
+        map[ParameterTypeEnum.OuterRadius] = Resources.Outer_Radius;
+        map[ParameterTypeEnum.Hits] = Resources.Hits;
+        map[ParameterTypeEnum.NominalsMode] = Resources.Nominals_Mode;
+        map[ParameterTypeEnum.Form] = Resources.Form;
+        map[ParameterTypeEnum.FormTolerance] = Resources.Form_Tolerance;
+        map[ParameterTypeEnum.SurfaceType] = Resources.Surface_Type;
+        map[ParameterTypeEnum.ScanParameters] = Resources.ScanParameters;
+        map[ParameterTypeEnum.Override] = Resources.Override;
+        map[ParameterTypeEnum.PointDensity] = Resources.Point_Density;
+        map[ParameterTypeEnum.Wavelength] = Resources.Wavelength;
+        map[ParameterTypeEnum.HitsPerRow] = Resources.Hits_Per_Row;
+        map[ParameterTypeEnum.Rows] = Resources.Rows;
+        map[ParameterTypeEnum.ScanSpeed] = Resources.Scan_Speed;
+        map[ParameterTypeEnum.Acceleration] = Resources.Acceleration;
+        map[ParameterTypeEnum.OffsetForce] = Resources.OffsetForce;
+        map[ParameterTypeEnum.Filter] = Resources.Filter;
+        map[ParameterTypeEnum.Outlier] = Resources.Outlier;
 
-        map[ParameterTypeEnum.PATH_TYPE] = Resources.Path_Type;
-        map[ParameterTypeEnum.DEFAULT_PATH] = Resources.Default_Path;
-        map[ParameterTypeEnum.PERIMETER_CAD_TOLERANCE] = Resources.Perimeter_Cad_Tolerance;
-        map[ParameterTypeEnum.PERIMETER_INCREMENT] = Resources.Perimeter_Increment;
-        map[ParameterTypeEnum.PERIMETER_BOUNDARY_TYPE] = Resources.Perimeter_Boundary_Type;
-        map[ParameterTypeEnum.PERIMETER_JUMP_HOLE_FLAG] = Resources.Perimeter_Jump_Hole_Flag;
-        map[ParameterTypeEnum.PERIMETER_JUMP_HOLE] = Resources.Perimeter_Jump_Hole;
-        map[ParameterTypeEnum.PRE_HIT_RETRACT] = Resources.Pre_Hit_Retract;
-        map[ParameterTypeEnum.PROBING_PERIOD] = Resources.Probing_Period;
-        map[ParameterTypeEnum.DIRECTION] = Resources.Direction;
-        map[ParameterTypeEnum.START_ANGLE] = Resources.StartAngle;
-        map[ParameterTypeEnum.END_ANGLE] = Resources.EndAngle;
+        map[ParameterTypeEnum.PathType] = Resources.Path_Type;
+        map[ParameterTypeEnum.DefaultPath] = Resources.Default_Path;
+        map[ParameterTypeEnum.PerimeterCadTolerance] = Resources.Perimeter_Cad_Tolerance;
+        map[ParameterTypeEnum.PerimeterIncrement] = Resources.Perimeter_Increment;
+        map[ParameterTypeEnum.PerimeterBoundaryType] = Resources.Perimeter_Boundary_Type;
+        map[ParameterTypeEnum.PerimeterJumpHoleFlag] = Resources.Perimeter_Jump_Hole_Flag;
+        map[ParameterTypeEnum.PerimeterJumpHole] = Resources.Perimeter_Jump_Hole;
+        map[ParameterTypeEnum.PrehitRetract] = Resources.Pre_Hit_Retract;
+        map[ParameterTypeEnum.ProbingPeriod] = Resources.Probing_Period;
+        map[ParameterTypeEnum.Direction] = Resources.Direction;
+        map[ParameterTypeEnum.StartAngle] = Resources.StartAngle;
+        map[ParameterTypeEnum.EndAngle] = Resources.EndAngle;
         // CIRCLE_HITS is shown with the Circular_Moves text, not a resource named after the enum
         // value.
-        map[ParameterTypeEnum.CIRCLE_HITS] = Resources.Circular_Moves;
-        map[ParameterTypeEnum.BEST_FIT_MATH_TYPE] = Resources.Best_Fit_Math_Type;
-        map[ParameterTypeEnum.IRREGULAR_PERIMETER_OFFSET] = Resources.Perimeter_Offset;
-        map[ParameterTypeEnum.USE_PIN] = Resources.Use_Pin;
+        map[ParameterTypeEnum.CircularMoves] = Resources.Circular_Moves;
+        map[ParameterTypeEnum.BestFitMathType] = Resources.Best_Fit_Math_Type;
+        map[ParameterTypeEnum.PerimeterOffset] = Resources.Perimeter_Offset;
+        map[ParameterTypeEnum.UsePin] = Resources.Use_Pin;
 
-        map[ParameterTypeEnum.FIND_HOLE] = Resources.Find_Hole;
-        map[ParameterTypeEnum.LOCATION] = Resources.Location;
-        map[ParameterTypeEnum.LOCATION_TOLERANCE] = Resources.Location_Tolerance;
+        map[ParameterTypeEnum.FindHole] = Resources.Find_Hole;
+        map[ParameterTypeEnum.Location] = Resources.Location;
+        map[ParameterTypeEnum.LocationTolerance] = Resources.Location_Tolerance;
 
-        map[ParameterTypeEnum.SCAN_TYPE] = Resources.Scan_Type;
-        map[ParameterTypeEnum.UNDULATIONS_PER_REVOLUTION] = Resources.Undulations_Per_Revolution;
-        map[ParameterTypeEnum.CONTROL_ELEMENT] = Resources.Control_Element;
-        map[ParameterTypeEnum.COMPENSATION] = Resources.Compensation;
-        map[ParameterTypeEnum.MEASURED_ANGLE] = Resources.Measured_Angle;
-        map[ParameterTypeEnum.SIZE] = Resources.Size;
-        map[ParameterTypeEnum.SIZE_TOLERANCE] = Resources.Size_Tolerance;
-        map[ParameterTypeEnum.MEASURE_WIDTH] = Resources.Measure_Width;
-        map[ParameterTypeEnum.HITS_PER_SIDE] = Resources.Hits_Per_Side;
-        map[ParameterTypeEnum.HITS_PER_LEVEL] = Resources.Hits_Per_Level;
-        map[ParameterTypeEnum.USE_THEORETICAL] = Resources.Use_Theoretical;
-        map[ParameterTypeEnum.ENDING_OFFSET] = Resources.Ending_Offset;
-        map[ParameterTypeEnum.LEVELS] = Resources.Levels;
-        map[ParameterTypeEnum.PRE_PROBE_CYLINDER] = Resources.Pre_Probe_Cylinder;
+        map[ParameterTypeEnum.ScanType] = Resources.Scan_Type;
+        map[ParameterTypeEnum.UndulationsPerRevolution] = Resources.Undulations_Per_Revolution;
+        map[ParameterTypeEnum.ControlElement] = Resources.Control_Element;
+        map[ParameterTypeEnum.Compensation] = Resources.Compensation;
+        map[ParameterTypeEnum.MeasuredAngle] = Resources.Measured_Angle;
+        map[ParameterTypeEnum.Size] = Resources.Size;
+        map[ParameterTypeEnum.SizeTolerance] = Resources.Size_Tolerance;
+        map[ParameterTypeEnum.MeasureWidth] = Resources.Measure_Width;
+        map[ParameterTypeEnum.HitsPerSide] = Resources.Hits_Per_Side;
+        map[ParameterTypeEnum.HitsPerLevel] = Resources.Hits_Per_Level;
+        map[ParameterTypeEnum.UseTheoretical] = Resources.Use_Theoretical;
+        map[ParameterTypeEnum.EndingOffset] = Resources.Ending_Offset;
+        map[ParameterTypeEnum.Levels] = Resources.Levels;
+        map[ParameterTypeEnum.PreProbeCylinder] = Resources.Pre_Probe_Cylinder;
 
-        map[ParameterTypeEnum.THREADED_HOLE] = Resources.Threaded_Hole;
-        map[ParameterTypeEnum.USE_GAGE_SCAN_FILTER] = Resources.Use_Gage_Scan_Filter;
+        map[ParameterTypeEnum.ThreadedHole] = Resources.Threaded_Hole;
+        map[ParameterTypeEnum.UseGageScanFilter] = Resources.Use_Gage_Scan_Filter;
 
         // NADIR is shown with the Find_Nadir text.
-        map[ParameterTypeEnum.NADIR] = Resources.Find_Nadir;
-        map[ParameterTypeEnum.NUM_OF_ROWS] = Resources.Number_of_Rows;
+        map[ParameterTypeEnum.FindNadir] = Resources.Find_Nadir;
+        map[ParameterTypeEnum.NumberRows] = Resources.Number_of_Rows;
 
-        map[ParameterTypeEnum.AVOIDANCE_MOVE]=Resources.Avoidance_Move;
-        map[ParameterTypeEnum.AVOIDANCE_MOVE_DIRECTION]=Resources.Avoidance_Move_Direction;
-        map[ParameterTypeEnum.AVOIDANCE_MOVE_DISTANCE_BEFORE]=Resources.Avoidance_Move_Distance_Before;
-        map[ParameterTypeEnum.AVOIDANCE_MOVE_DISTANCE_AFTER]=Resources.Avoidance_Move_Distance_After;
-        map[ParameterTypeEnum.READ_POSITION]=Resources.Read_Position;
+        map[ParameterTypeEnum.AvoidanceMove]=Resources.Avoidance_Move;
+        map[ParameterTypeEnum.AvoidanceMoveDirection]=Resources.Avoidance_Move_Direction;
+        map[ParameterTypeEnum.AvoidanceMoveDistanceBefore]=Resources.Avoidance_Move_Distance_Before;
+        map[ParameterTypeEnum.AvoidanceMoveDistanceAfter]=Resources.Avoidance_Move_Distance_After;
+        map[ParameterTypeEnum.ReadPosition]=Resources.Read_Position;
 
-        map[ParameterTypeEnum.SELECT_FIRST_POINT]=Resources.Select_First_Point;
-        map[ParameterTypeEnum.SELECT_LAST_POINT]=Resources.Select_Last_Point;
-        map[ParameterTypeEnum.SELECT_BY_TOTAL_HITS]=Resources.Select_By_Total_Hits;
-        map[ParameterTypeEnum.SELECT_EVERY_N_POINTS]=Resources.Select_Every_NPoints;
-        map[ParameterTypeEnum.SELECT_TOTAL_N_HITS]=Resources.Select_Total_NHits;
+        map[ParameterTypeEnum.SelectFirstPoint]=Resources.Select_First_Point;
+        map[ParameterTypeEnum.SelectLastPoint]=Resources.Select_Last_Point;
+        map[ParameterTypeEnum.SelectionByTotalHits]=Resources.Select_By_Total_Hits;
+        map[ParameterTypeEnum.SelectEveryNPoint]=Resources.Select_Every_NPoints;
+        map[ParameterTypeEnum.SelectTotalHitNumber]=Resources.Select_Total_NHits;
 
-        map[ParameterTypeEnum.USE_MIN_MAX_FIT]=Resources.Use_Min_Max_Fit;
-        map[ParameterTypeEnum.CLOCKWISE]=Resources.ClockWise;
+        map[ParameterTypeEnum.UseMinMaxFit]=Resources.Use_Min_Max_Fit;
+        map[ParameterTypeEnum.Clockwise]=Resources.ClockWise;
 
-        map[ParameterTypeEnum.PREHIT]=Resources.Prehit;
-        map[ParameterTypeEnum.RETRACT]=Resources.Retract;
-        map[ParameterTypeEnum.CHECK_DISTANCE]=Resources.CheckDistance;
-        map[ParameterTypeEnum.CENTERING_TYPE]=Resources.CenteringType;
-        map[ParameterTypeEnum.CUT_VECTOR_I]=Resources.CutVector_I;
-        map[ParameterTypeEnum.CUT_VECTOR_J]=Resources.CutVector_J;
-        map[ParameterTypeEnum.CUT_VECTOR_K]=Resources.CutVector_K;
+        map[ParameterTypeEnum.Prehit]=Resources.Prehit;
+        map[ParameterTypeEnum.Retract]=Resources.Retract;
+        map[ParameterTypeEnum.CheckDistance]=Resources.CheckDistance;
+        map[ParameterTypeEnum.CenteringType]=Resources.CenteringType;
+        map[ParameterTypeEnum.CutVectorI]=Resources.CutVector_I;
+        map[ParameterTypeEnum.CutVectorJ]=Resources.CutVector_J;
+        map[ParameterTypeEnum.CutVectorK]=Resources.CutVector_K;
 
-        map[ParameterTypeEnum.MODE]=Resources.Mode;
-        map[ParameterTypeEnum.FOUR_AXIS_SCANNING]=Resources.FourAxisScanning;
-        map[ParameterTypeEnum.PATH_DENSITY]=Resources.PathDensity;
-        map[ParameterTypeEnum.SELECT_CENTER]=Resources.SelectCenter;
-        map[ParameterTypeEnum.RINGS]=Resources.Rings;
-        map[ParameterTypeEnum.FIRST_DIAMETER]=Resources.FirstDiameter;
-        map[ParameterTypeEnum.FIRST_DIAMETER_OFFSET]=Resources.FirstDiameterOffset;
-        map[ParameterTypeEnum.SKIP_RINGS]=Resources.SkipRings;
-        map[ParameterTypeEnum.CURVE_TYPE]=Resources.CurveType;
-        map[ParameterTypeEnum.SMOOTHING_CORNER_RADIUS]=Resources.SmoothingCornerRadius;
+        map[ParameterTypeEnum.Mode]=Resources.Mode;
+        map[ParameterTypeEnum.FourAxisScanning]=Resources.FourAxisScanning;
+        map[ParameterTypeEnum.PathDensity]=Resources.PathDensity;
+        map[ParameterTypeEnum.SelectCenter]=Resources.SelectCenter;
+        map[ParameterTypeEnum.Rings]=Resources.Rings;
+        map[ParameterTypeEnum.FirstDiameter]=Resources.FirstDiameter;
+        map[ParameterTypeEnum.FirstDiameterOffset]=Resources.FirstDiameterOffset;
+        map[ParameterTypeEnum.SkipRings]=Resources.SkipRings;
+        map[ParameterTypeEnum.CurveType]=Resources.CurveType;
+        map[ParameterTypeEnum.SmoothingCornerRadius]=Resources.SmoothingCornerRadius;
 
-        map[ParameterTypeEnum.SHAPE_TYPE]=Resources.ShapeType;
-        map[ParameterTypeEnum.READ_FILE_PRIOR_TO_EXECUTION]=Resources.ReadFilePriorToExecution;
+        map[ParameterTypeEnum.ShapeTeachType]=Resources.ShapeType;
+        map[ParameterTypeEnum.ReadFilePriorToExecution]=Resources.ReadFilePriorToExecution;
         // The four-axis path type reuses the Path_Type label, so it reads the same as PATH_TYPE. A
         // separate caption needs a separate resource string.
-        map[ParameterTypeEnum.PATH_TYPE_4_AXIS]=Resources.Path_Type;
-        map[ParameterTypeEnum.SPHERE_CENTER_X]=Resources.SphereCenterX;
-        map[ParameterTypeEnum.SPHERE_CENTER_Y]=Resources.SphereCenterY;
-        map[ParameterTypeEnum.SPHERE_CENTER_Z]=Resources.SphereCenterZ;
+        map[ParameterTypeEnum.PathTypeExtended]=Resources.Path_Type;
+        map[ParameterTypeEnum.SphereCenterX]=Resources.SphereCenterX;
+        map[ParameterTypeEnum.SphereCenterY]=Resources.SphereCenterY;
+        map[ParameterTypeEnum.SphereCenterZ]=Resources.SphereCenterZ;
         // The four-axis wavelength reuses the Wavelength label, so it shows the same text as
         // WAVELENGTH.
-        map[ParameterTypeEnum.WAVELENGTH_4_AXIS]=Resources.Wavelength;
-        map[ParameterTypeEnum.NOMINAL_PATH]=Resources.NominalPath;
-        map[ParameterTypeEnum.AUTO_WRIST]=Resources.AutoWrist;
+        map[ParameterTypeEnum.WavelengthPlane]=Resources.Wavelength;
+        map[ParameterTypeEnum.NominalPath]=Resources.NominalPath;
+        map[ParameterTypeEnum.AutoWrist]=Resources.AutoWrist;
     }
 }
 }

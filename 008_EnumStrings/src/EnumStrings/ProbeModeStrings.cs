@@ -17,13 +17,13 @@ namespace EnumStrings
             switch (probeType)
             {
                 case "TTP":
-                    return inManual ? ProbeMachineMode.TTP_MANUAL : ProbeMachineMode.TTP_AUTO;
+                    return inManual ? ProbeMachineMode.TouchManual : ProbeMachineMode.TouchDCC;
                 case "ANALOG":
-                    return inManual ? ProbeMachineMode.ANALOG_MANUAL : ProbeMachineMode.ANALOG_AUTO;
+                    return inManual ? ProbeMachineMode.ScanManual : ProbeMachineMode.ScanDCC;
                 case "VISION":
-                    return inManual ? ProbeMachineMode.VISION_MANUAL : ProbeMachineMode.VISION_AUTO;
+                    return inManual ? ProbeMachineMode.VisionManual : ProbeMachineMode.VisionDCC;
                 case "LASER":
-                    return inManual ? ProbeMachineMode.LASER_MANUAL : ProbeMachineMode.LASER_AUTO;
+                    return inManual ? ProbeMachineMode.LaserManual : ProbeMachineMode.LaserDCC;
             }
             // Reached for any unlisted or null probe type.
             throw new ArgumentException("Invalid probe type");

@@ -13,7 +13,7 @@ namespace EnumStrings
             // case.
             map.Add(SensorTypeEnum.Analog, "ANALOG");
             map.Add(SensorTypeEnum.TTP, "TTP");
-            map.Add(SensorTypeEnum.Camera, "Camera");
+            map.Add(SensorTypeEnum.Vision, "Camera");
             map.Add(SensorTypeEnum.Laser, "Laser");
         }
 

@@ -105,33 +105,33 @@ namespace EnumStrings
         /// </summary>
         protected override void PopulateMap()
         {
-            map[EnumTypes.FeatureTypeEnum.VECTOR_POINT] =	Resources.Vector_Point;
-            map[EnumTypes.FeatureTypeEnum.SURFACE_POINT] =	Resources.Surface_Point;
-            map[EnumTypes.FeatureTypeEnum.EDGE_POINT] =	Resources.Edge_Point;
-            map[EnumTypes.FeatureTypeEnum.LINE] =	Resources.Line;
-            map[EnumTypes.FeatureTypeEnum.PLANE] =	Resources.Plane;
-            map[EnumTypes.FeatureTypeEnum.CIRCLE] =	Resources.Circle;
-            map[EnumTypes.FeatureTypeEnum.ELLIPSE] =	Resources.Ellipse;
-            map[EnumTypes.FeatureTypeEnum.SQUARE_SLOT] =	Resources.SquareSlot;
-            map[EnumTypes.FeatureTypeEnum.ROUND_SLOT] =	Resources.Round_Slot_Label;
-            map[EnumTypes.FeatureTypeEnum.NOTCH_SLOT] =	Resources.Notch_Slot_Label;
-            map[EnumTypes.FeatureTypeEnum.POLYGON] =	Resources.Polygon_Label;
-            map[EnumTypes.FeatureTypeEnum.CYLINDER] =	Resources.Cylinder_Label;
-            map[EnumTypes.FeatureTypeEnum.CONE] =	Resources.Cone_Label;
-            map[EnumTypes.FeatureTypeEnum.SPHERE] =	Resources.Sphere;
-            map[EnumTypes.FeatureTypeEnum.ANGLE_POINT] =	Resources.Angle_Point;
-            map[EnumTypes.FeatureTypeEnum.CORNER_POINT] =	Resources.Corner_Point;
-            map[EnumTypes.FeatureTypeEnum.HIGH_POINT] =	Resources.High_Point;
-            map[EnumTypes.FeatureTypeEnum.SCAN] =	Resources.Scan;
-            map[EnumTypes.FeatureTypeEnum.ALIGNMENT] =	Resources.Alignment;
-            map[EnumTypes.FeatureTypeEnum.BLOB] = Resources.Blob;
-            map[EnumTypes.FeatureTypeEnum.PROFILE_2D] = Resources.Profile2D;
-            map[EnumTypes.FeatureTypeEnum.CONSTRUCTED_FEATURE] = Resources.ConstructedFeature;
-            map[EnumTypes.FeatureTypeEnum.DATUM] = Resources.Datum;
-            map[EnumTypes.FeatureTypeEnum.DIMENSION] = Resources.Dimension;
-            map[EnumTypes.FeatureTypeEnum.WORK_PLANE] = Resources.WorkPlane;
-            map[EnumTypes.FeatureTypeEnum.COMMENT] = Resources.Comment;
-            map[EnumTypes.FeatureTypeEnum.NO_MANAGED] = Resources.NoManaged;
+            map[EnumTypes.FeatureTypeEnum.VectorPoint] =	Resources.Vector_Point;
+            map[EnumTypes.FeatureTypeEnum.SurfacePoint] =	Resources.Surface_Point;
+            map[EnumTypes.FeatureTypeEnum.EdgePoint] =	Resources.Edge_Point;
+            map[EnumTypes.FeatureTypeEnum.Line] =	Resources.Line;
+            map[EnumTypes.FeatureTypeEnum.Plane] =	Resources.Plane;
+            map[EnumTypes.FeatureTypeEnum.Circle] =	Resources.Circle;
+            map[EnumTypes.FeatureTypeEnum.Ellipse] =	Resources.Ellipse;
+            map[EnumTypes.FeatureTypeEnum.SquareSlot] =	Resources.SquareSlot;
+            map[EnumTypes.FeatureTypeEnum.RoundSlot] =	Resources.Round_Slot_Label;
+            map[EnumTypes.FeatureTypeEnum.NotchSlot] =	Resources.Notch_Slot_Label;
+            map[EnumTypes.FeatureTypeEnum.Polygon] =	Resources.Polygon_Label;
+            map[EnumTypes.FeatureTypeEnum.Cylinder] =	Resources.Cylinder_Label;
+            map[EnumTypes.FeatureTypeEnum.Cone] =	Resources.Cone_Label;
+            map[EnumTypes.FeatureTypeEnum.Sphere] =	Resources.Sphere;
+            map[EnumTypes.FeatureTypeEnum.AnglePoint] =	Resources.Angle_Point;
+            map[EnumTypes.FeatureTypeEnum.CornerPoint] =	Resources.Corner_Point;
+            map[EnumTypes.FeatureTypeEnum.HighPoint] =	Resources.High_Point;
+            map[EnumTypes.FeatureTypeEnum.ScanFeat] =	Resources.Scan;
+            map[EnumTypes.FeatureTypeEnum.Alignment] =	Resources.Alignment;
+            map[EnumTypes.FeatureTypeEnum.Blob] = Resources.Blob;
+            map[EnumTypes.FeatureTypeEnum.Profile2D] = Resources.Profile2D;
+            map[EnumTypes.FeatureTypeEnum.ConstructedFeature] = Resources.ConstructedFeature;
+            map[EnumTypes.FeatureTypeEnum.Datum] = Resources.Datum;
+            map[EnumTypes.FeatureTypeEnum.Dimension] = Resources.Dimension;
+            map[EnumTypes.FeatureTypeEnum.WorkPlane] = Resources.WorkPlane;
+            map[EnumTypes.FeatureTypeEnum.Comment] = Resources.Comment;
+            map[EnumTypes.FeatureTypeEnum.NoManaged] = Resources.NoManaged;
         }
     }
 
@@ -145,27 +145,27 @@ namespace EnumStrings
         public static readonly FeatureTypeStrings Instance = new FeatureTypeStrings();
         protected override void PopulateMap()
         {
-            map.Add(EnumTypes.FeatureTypeEnum.VECTOR_POINT, "VECTOR_POINT");
-            map.Add(EnumTypes.FeatureTypeEnum.LINE, "LINE");
-            map.Add(EnumTypes.FeatureTypeEnum.PLANE, "PLANE");
-            map.Add(EnumTypes.FeatureTypeEnum.CIRCLE, "CIRCLE");
-            map.Add(EnumTypes.FeatureTypeEnum.ELLIPSE, "ELLIPSE");
-            map.Add(EnumTypes.FeatureTypeEnum.SQUARE_SLOT, "SQUARE_SLOT");
-            map.Add(EnumTypes.FeatureTypeEnum.ROUND_SLOT, "ROUND_SLOT");
-            map.Add(EnumTypes.FeatureTypeEnum.NOTCH_SLOT, "NOTCH_SLOT");
-            map.Add(EnumTypes.FeatureTypeEnum.POLYGON, "POLYGON");
-            map.Add(EnumTypes.FeatureTypeEnum.CYLINDER, "CYLINDER");
-            map.Add(EnumTypes.FeatureTypeEnum.CONE, "CONE");
-            map.Add(EnumTypes.FeatureTypeEnum.SPHERE, "SPHERE");
-            map.Add(EnumTypes.FeatureTypeEnum.SURFACE_POINT, "SURFACE_POINT");
-            map.Add(EnumTypes.FeatureTypeEnum.EDGE_POINT, "EDGE_POINT");
-            map.Add(EnumTypes.FeatureTypeEnum.ANGLE_POINT, "ANGLE_POINT");
-            map.Add(EnumTypes.FeatureTypeEnum.CORNER_POINT, "CORNER_POINT");
-            map.Add(EnumTypes.FeatureTypeEnum.HIGH_POINT, "HIGH_POINT");
-            map.Add(EnumTypes.FeatureTypeEnum.SCAN, "SCAN");
-            map.Add(EnumTypes.FeatureTypeEnum.ALIGNMENT, "ALIGNMENT");
-            map.Add(EnumTypes.FeatureTypeEnum.BLOB, "BLOB");
-            map.Add(EnumTypes.FeatureTypeEnum.PROFILE_2D, "PROFILE_2D");
+            map.Add(EnumTypes.FeatureTypeEnum.VectorPoint, "VECTOR_POINT");
+            map.Add(EnumTypes.FeatureTypeEnum.Line, "LINE");
+            map.Add(EnumTypes.FeatureTypeEnum.Plane, "PLANE");
+            map.Add(EnumTypes.FeatureTypeEnum.Circle, "CIRCLE");
+            map.Add(EnumTypes.FeatureTypeEnum.Ellipse, "ELLIPSE");
+            map.Add(EnumTypes.FeatureTypeEnum.SquareSlot, "SQUARE_SLOT");
+            map.Add(EnumTypes.FeatureTypeEnum.RoundSlot, "ROUND_SLOT");
+            map.Add(EnumTypes.FeatureTypeEnum.NotchSlot, "NOTCH_SLOT");
+            map.Add(EnumTypes.FeatureTypeEnum.Polygon, "POLYGON");
+            map.Add(EnumTypes.FeatureTypeEnum.Cylinder, "CYLINDER");
+            map.Add(EnumTypes.FeatureTypeEnum.Cone, "CONE");
+            map.Add(EnumTypes.FeatureTypeEnum.Sphere, "SPHERE");
+            map.Add(EnumTypes.FeatureTypeEnum.SurfacePoint, "SURFACE_POINT");
+            map.Add(EnumTypes.FeatureTypeEnum.EdgePoint, "EDGE_POINT");
+            map.Add(EnumTypes.FeatureTypeEnum.AnglePoint, "ANGLE_POINT");
+            map.Add(EnumTypes.FeatureTypeEnum.CornerPoint, "CORNER_POINT");
+            map.Add(EnumTypes.FeatureTypeEnum.HighPoint, "HIGH_POINT");
+            map.Add(EnumTypes.FeatureTypeEnum.ScanFeat, "SCAN");
+            map.Add(EnumTypes.FeatureTypeEnum.Alignment, "ALIGNMENT");
+            map.Add(EnumTypes.FeatureTypeEnum.Blob, "BLOB");
+            map.Add(EnumTypes.FeatureTypeEnum.Profile2D, "PROFILE_2D");
         }
     }
 
@@ -297,13 +297,13 @@ namespace EnumStrings
         /// </summary>
         protected override void PopulateMap()
         {
-            map[EnumTypes.SensorTypeEnum.ANALOG] = Resources.SensorTypeLabels_PopulateMap_Analog;
-            map[EnumTypes.SensorTypeEnum.TOUCH_TRIGGER] = Resources.SensorTypeLabels_PopulateMap_Touch_Trigger;
+            map[EnumTypes.SensorTypeEnum.Analog] = Resources.SensorTypeLabels_PopulateMap_Analog;
+            map[EnumTypes.SensorTypeEnum.TTP] = Resources.SensorTypeLabels_PopulateMap_Touch_Trigger;
             // VISION gets a label only when vision is enabled, so Get(VISION) throws when it is
             // not.
             if (ArgumentListInfo.IsVisionEnabled())
             {
-                map[EnumTypes.SensorTypeEnum.VISION] = Resources.SensorTypeLabels_PopulateMap_Vision;
+                map[EnumTypes.SensorTypeEnum.Vision] = Resources.SensorTypeLabels_PopulateMap_Vision;
             }
         }
     }
@@ -332,12 +332,12 @@ namespace EnumStrings
 
         private void PopulateMap()
         {
-            map.Add("TTP", EnumTypes.SensorTypeEnum.TOUCH_TRIGGER);
-            map.Add("Analog", EnumTypes.SensorTypeEnum.ANALOG);
+            map.Add("TTP", EnumTypes.SensorTypeEnum.TTP);
+            map.Add("Analog", EnumTypes.SensorTypeEnum.Analog);
             // "Vision" is recognized only when vision is enabled at the time initialize runs.
             if (ArgumentListInfo.IsVisionEnabled())
             {
-                map.Add("Vision", EnumTypes.SensorTypeEnum.VISION);
+                map.Add("Vision", EnumTypes.SensorTypeEnum.Vision);
             }
         }
 
@@ -364,7 +364,7 @@ namespace EnumStrings
         protected override void PopulateMap()
         {
             map.Add(EnumTypes.MachineModeEnum.DCC, "DCC");
-            map.Add(EnumTypes.MachineModeEnum.MANUAL, "MANUAL");
+            map.Add(EnumTypes.MachineModeEnum.Manual, "MANUAL");
         }
     }
 
@@ -376,13 +376,13 @@ namespace EnumStrings
         public static readonly ParameterDataTypeStrings Instance = new ParameterDataTypeStrings();
         protected override void PopulateMap()
         {
-            map.Add(EnumTypes.ParameterDataType.INTEGER, "INTEGER");
-            map.Add(EnumTypes.ParameterDataType.DOUBLE, "DOUBLE");
-            map.Add(EnumTypes.ParameterDataType.BOOLEAN, "BOOLEAN");
+            map.Add(EnumTypes.ParameterDataType.Int, "INTEGER");
+            map.Add(EnumTypes.ParameterDataType.Double, "DOUBLE");
+            map.Add(EnumTypes.ParameterDataType.Bool, "BOOLEAN");
             // The ENUM data type is written as "TOGGLE", and Type("TOGGLE") gives back ENUM.
-            map.Add(EnumTypes.ParameterDataType.ENUM, "TOGGLE");
+            map.Add(EnumTypes.ParameterDataType.Toggle, "TOGGLE");
             // The command text contains a space, so it must be matched exactly, space included.
-            map.Add(EnumTypes.ParameterDataType.LINEAR_DENSITY, "LINEAR DENSITY");
+            map.Add(EnumTypes.ParameterDataType.LinearDensity, "LINEAR DENSITY");
         }
     }
 
@@ -397,7 +397,7 @@ namespace EnumStrings
         protected override void PopulateMap()
         {
             map[EnumTypes.MachineModeEnum.DCC] = Resources.MachineModeLabels_PopulateMap_DCC;
-            map[EnumTypes.MachineModeEnum.MANUAL] = Resources.MachineModeLabels_PopulateMap_Manual;
+            map[EnumTypes.MachineModeEnum.Manual] = Resources.MachineModeLabels_PopulateMap_Manual;
         }
 
     }

@@ -19,7 +19,7 @@ namespace ConfigServerBridge
         /// </summary>
         private static List<StrategyData> GenerateCircle(EnumTypes.MachineModeEnum machineMode, EnumTypes.SensorTypeEnum sensorType)
         {
-            if(sensorType == EnumTypes.SensorTypeEnum.Touch)
+            if(sensorType == EnumTypes.SensorTypeEnum.TTP)
             {
                 return GenerateTTPCircle(machineMode, sensorType);
             }
@@ -38,8 +38,8 @@ namespace ConfigServerBridge
             // The three flags are computed separately, so a sensor kind that is neither Touch nor
             // Scan takes the fallback in every ternary below.
             bool isManual = machineMode == EnumTypes.MachineModeEnum.Manual;
-            bool isTouch = sensorType == EnumTypes.SensorTypeEnum.Touch;
-            bool isScan = sensorType == EnumTypes.SensorTypeEnum.Scan;
+            bool isTouch = sensorType == EnumTypes.SensorTypeEnum.TTP;
+            bool isScan = sensorType == EnumTypes.SensorTypeEnum.Analog;
 
             // Only the Hits parameter takes this rule set.
             RuleDataSet ruleDataSetForHits = DummyStrategyHelper.CreateRuleDataSetForHits();
@@ -55,26 +55,26 @@ namespace ConfigServerBridge
                 UserName = CommonResources.Properties.Resources.TTP_User_Strategy_Label + "_" + ConfigServerInterface.DefaultStrategiesDataMap.MapDisplayName("TTP_STRATEGY"),
                 Parameters = new List<ParameterData>
                 {
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Use_Probing_Path_Length,         "FALSE",                            EnumTypes.ParameterDataType.Boolean,    false, false, false),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Additional_Points,               "0.0",                              EnumTypes.ParameterDataType.Double,     true,  false, true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Choose_Different_Strategy,       "NONE",                             EnumTypes.ParameterDataType.String,     false, false, true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.UseProbingPathLength,         "FALSE",                            EnumTypes.ParameterDataType.Bool,    false, false, false),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.AdditionalPoints,               "0.0",                              EnumTypes.ParameterDataType.Double,     true,  false, true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.ChooseDifferentStrategy,       "NONE",                             EnumTypes.ParameterDataType.String,     false, false, true),
 
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Use_Standard_Hits,               "TRUE",                             EnumTypes.ParameterDataType.Boolean,    false, true,  true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Use_WorkPlane_Probe_Hits_Only,   "FALSE",                            EnumTypes.ParameterDataType.Boolean,    false, false, true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Use_Angular_Distribution_Hits,   isManual && isTouch ? "TRUE" : "FALSE", EnumTypes.ParameterDataType.Boolean, false, isManual && isTouch, true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Fit_Algorithm,                   "NOMINALS",                         EnumTypes.ParameterDataType.String,     false, false, true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Best_Fit_Algorithm,              "LEAST_SQR",                        EnumTypes.ParameterDataType.String,     false, true,  true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Use_ProbeShift_Hits,             "FALSE",                            EnumTypes.ParameterDataType.Boolean,    false, false, true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Probe_Shift,                     "DISABLED",                         EnumTypes.ParameterDataType.String,     false, false, true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Hits,                 isManual && isTouch ? "5" : (isManual && isScan ? "7" : "4"), EnumTypes.ParameterDataType.Integer, false, true, true, isManual, ruleDataSetForHits),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.UseStandardHits,               "TRUE",                             EnumTypes.ParameterDataType.Bool,    false, true,  true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.UseWorkPlaneProbeHitsOnly,   "FALSE",                            EnumTypes.ParameterDataType.Bool,    false, false, true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.UseAngularDistributionHits,   isManual && isTouch ? "TRUE" : "FALSE", EnumTypes.ParameterDataType.Bool, false, isManual && isTouch, true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.FitAlgorithm,                   "NOMINALS",                         EnumTypes.ParameterDataType.String,     false, false, true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.BestFitAlgorithm,              "LEAST_SQR",                        EnumTypes.ParameterDataType.String,     false, true,  true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.UseProbeShiftHits,             "FALSE",                            EnumTypes.ParameterDataType.Bool,    false, false, true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.ProbeShift,                     "DISABLED",                         EnumTypes.ParameterDataType.String,     false, false, true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.Hits,                 isManual && isTouch ? "5" : (isManual && isScan ? "7" : "4"), EnumTypes.ParameterDataType.Int, false, true, true, isManual, ruleDataSetForHits),
                     new ParameterData(EnumTypes.ParameterTypeEnum.Extent,                   isManual && isScan  ? "5" : "2",                   EnumTypes.ParameterDataType.Double,     true,  true,  true),
                     new ParameterData(EnumTypes.ParameterTypeEnum.UseStepLength,            "0",                                       EnumTypes.ParameterDataType.Double,     true,  isManual && isTouch,      true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.TravelSafetyDistance,     isManual ? "0" : "3",                      EnumTypes.ParameterDataType.Integer,    false, true,       true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.TravelSafetyDistance,     isManual ? "0" : "3",                      EnumTypes.ParameterDataType.Int,    false, true,       true),
                     new ParameterData(EnumTypes.ParameterTypeEnum.Fillets,                  isManual ? "0.0" : "0.5",                  EnumTypes.ParameterDataType.Double,     true,  true,       true),
                     new ParameterData(EnumTypes.ParameterTypeEnum.Direction,                "CCW",                                     EnumTypes.ParameterDataType.String,     false, isManual, true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Use_Feature_Scan_Template,       "FALSE",                            EnumTypes.ParameterDataType.Boolean,    false, false, true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Feature_Scan_Template_Rotation,          "BOTH",                    EnumTypes.ParameterDataType.String,     false, isManual, true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Feature_Scan_Template_Path,              "ALONG FEATURE VECTOR",    EnumTypes.ParameterDataType.String,     false, false, true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.UseFeatureScanTemplate,       "FALSE",                            EnumTypes.ParameterDataType.Bool,    false, false, true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.FeatureScanTemplateRotation,          "BOTH",                    EnumTypes.ParameterDataType.String,     false, isManual, true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.FeatureScanTemplatePath,              "ALONG FEATURE VECTOR",    EnumTypes.ParameterDataType.String,     false, false, true),
                     new ParameterData(EnumTypes.ParameterTypeEnum.ScanSpeed,                               "10.0",                    EnumTypes.ParameterDataType.Double,     true,  isManual, true),
                     new ParameterData(EnumTypes.ParameterTypeEnum.TravelSpeed,                             "10.0",                    EnumTypes.ParameterDataType.Double,     true,  isManual, true),
                 }
@@ -109,45 +109,45 @@ namespace ConfigServerBridge
                 IsDefault = true,
                 Parameters = new List<ParameterData>
                 {
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Use_Probing_Path_Length,          "FALSE",        EnumTypes.ParameterDataType.Boolean,    false, false, false),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Additional_Points,                "0.0",          EnumTypes.ParameterDataType.Double,     true, false, true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Choose_Different_Strategy,        "NONE",         EnumTypes.ParameterDataType.String,     false, false, true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.UseProbingPathLength,          "FALSE",        EnumTypes.ParameterDataType.Bool,    false, false, false),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.AdditionalPoints,                "0.0",          EnumTypes.ParameterDataType.Double,     true, false, true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.ChooseDifferentStrategy,        "NONE",         EnumTypes.ParameterDataType.String,     false, false, true),
 
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Use_Standard_Hits,                isManual ? "TRUE" : "FALSE",        EnumTypes.ParameterDataType.Boolean,    false, isManual, true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Use_WorkPlane_Probe_Hits_Only,    "FALSE",        EnumTypes.ParameterDataType.Boolean,    false, false, true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Use_Angular_Distribution_Hits,    "TRUE",         EnumTypes.ParameterDataType.Boolean,    false,  true,  true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Fit_Algorithm,                    "NOMINALS",     EnumTypes.ParameterDataType.String,     false, false, true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Best_Fit_Algorithm,               "LEAST_SQR",    EnumTypes.ParameterDataType.String,     false, true,  true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Use_ProbeShift_Hits,              "FALSE",        EnumTypes.ParameterDataType.Boolean,    false, false,  true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Probe_Shift,                      "DISABLED",     EnumTypes.ParameterDataType.String,     false, false,  true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.UseStandardHits,                isManual ? "TRUE" : "FALSE",        EnumTypes.ParameterDataType.Bool,    false, isManual, true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.UseWorkPlaneProbeHitsOnly,    "FALSE",        EnumTypes.ParameterDataType.Bool,    false, false, true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.UseAngularDistributionHits,    "TRUE",         EnumTypes.ParameterDataType.Bool,    false,  true,  true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.FitAlgorithm,                    "NOMINALS",     EnumTypes.ParameterDataType.String,     false, false, true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.BestFitAlgorithm,               "LEAST_SQR",    EnumTypes.ParameterDataType.String,     false, true,  true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.UseProbeShiftHits,              "FALSE",        EnumTypes.ParameterDataType.Bool,    false, false,  true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.ProbeShift,                      "DISABLED",     EnumTypes.ParameterDataType.String,     false, false,  true),
                     new ParameterData(EnumTypes.ParameterTypeEnum.Extent,                           "2",            EnumTypes.ParameterDataType.Double,     true, true,  true),
                     new ParameterData(EnumTypes.ParameterTypeEnum.UseStepLength,                    "0",            EnumTypes.ParameterDataType.Double,     true, false,  true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.UsePointDensity,                  "FALSE",        EnumTypes.ParameterDataType.Boolean,    false, true,  true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.minSamplingInterval,              "0.1",          EnumTypes.ParameterDataType.Double,     true, true, true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.UseSpeed,                         "FALSE",        EnumTypes.ParameterDataType.Boolean,    false, true,  true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.minSamplingSpeed,                 "0.1",          EnumTypes.ParameterDataType.Double,     true, true,  true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Use_SimpleApproachRetract,        "TRUE",         EnumTypes.ParameterDataType.Boolean,    false, true,  true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Surface_Packet,                   "0.01",         EnumTypes.ParameterDataType.Double,     true, true,  true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Thread_Direction,                 "MACHINED",    EnumTypes.ParameterDataType.String,      false,  true,  true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.AdvancedThreadPatternEnabled,     "FALSE",        EnumTypes.ParameterDataType.Boolean,    false, false,  true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Use_End_Point,                    "FALSE",        EnumTypes.ParameterDataType.Boolean,    false, false,  true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Use_Angular_Distribution_Arrows,  "FALSE",        EnumTypes.ParameterDataType.Boolean,    false, false,  true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Distribution_Region,              "6",            EnumTypes.ParameterDataType.Double,     false, false, true, true, ruleDataSetForPointDensity),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Feature_Scan_Speed,               "10",           EnumTypes.ParameterDataType.Double,     true,  false, true, true, ruleDataSetForSpeed),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Feature_Scan_Accel,               "10",           EnumTypes.ParameterDataType.Double,     true,  false, true, true, ruleDataSetForAcceleration),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Allowed_Sampling_Deviation,       "0.076",        EnumTypes.ParameterDataType.Double,     false, false, true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Use_Surface_Data,                 "DEFINED",      EnumTypes.ParameterDataType.String,     false, false, true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Surface_Data_Type,                "3 SIGMA",      EnumTypes.ParameterDataType.String,     false, false, true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Sampling_Distribution,            "GAUSSIAN",     EnumTypes.ParameterDataType.String,     false, false, true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Adaptive_Points,                  "50",           EnumTypes.ParameterDataType.Double,     false, false, true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Use_Friction_Corrections,         "FALSE",        EnumTypes.ParameterDataType.Boolean,    false, false, true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Surface_Type,                     "CYLINDRICAL",  EnumTypes.ParameterDataType.String,     false, false, true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.UsePointDensity,                  "FALSE",        EnumTypes.ParameterDataType.Bool,    false, true,  true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.MinSamplingInterval,              "0.1",          EnumTypes.ParameterDataType.Double,     true, true, true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.UseSpeed,                         "FALSE",        EnumTypes.ParameterDataType.Bool,    false, true,  true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.MinSamplingSpeed,                 "0.1",          EnumTypes.ParameterDataType.Double,     true, true,  true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.UseSimpleApproachRetract,        "TRUE",         EnumTypes.ParameterDataType.Bool,    false, true,  true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.SurfacePacket,                   "0.01",         EnumTypes.ParameterDataType.Double,     true, true,  true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.ThreadDirection,                 "MACHINED",    EnumTypes.ParameterDataType.String,      false,  true,  true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.AdvancedThreadPatternEnabled,     "FALSE",        EnumTypes.ParameterDataType.Bool,    false, false,  true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.UseEndPoint,                    "FALSE",        EnumTypes.ParameterDataType.Bool,    false, false,  true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.UseAngularDistributionArrows,  "FALSE",        EnumTypes.ParameterDataType.Bool,    false, false,  true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.DistributionRegion,              "6",            EnumTypes.ParameterDataType.Double,     false, false, true, true, ruleDataSetForPointDensity),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.FeatureScanSpeed,               "10",           EnumTypes.ParameterDataType.Double,     true,  false, true, true, ruleDataSetForSpeed),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.FeatureScanAccel,               "10",           EnumTypes.ParameterDataType.Double,     true,  false, true, true, ruleDataSetForAcceleration),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.AllowedSamplingDeviation,       "0.076",        EnumTypes.ParameterDataType.Double,     false, false, true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.UseSurfaceData,                 "DEFINED",      EnumTypes.ParameterDataType.String,     false, false, true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.SurfaceDataType,                "3 SIGMA",      EnumTypes.ParameterDataType.String,     false, false, true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.SamplingDistribution,            "GAUSSIAN",     EnumTypes.ParameterDataType.String,     false, false, true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.AdaptivePoints,                  "50",           EnumTypes.ParameterDataType.Double,     false, false, true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.UseFrictionCorrections,         "FALSE",        EnumTypes.ParameterDataType.Bool,    false, false, true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.SurfaceType,                     "CYLINDRICAL",  EnumTypes.ParameterDataType.String,     false, false, true),
                     new ParameterData(EnumTypes.ParameterTypeEnum.FeatureScanTemplateStandoff,       "2.0",         EnumTypes.ParameterDataType.Double,     true,  false, true),
                     new ParameterData(EnumTypes.ParameterTypeEnum.FeatureScanTemplateXOffset,        "0.0",         EnumTypes.ParameterDataType.Double,     true,  false, true),
                     new ParameterData(EnumTypes.ParameterTypeEnum.FeatureScanTemplateYOffset,        "0.0",         EnumTypes.ParameterDataType.Double,     true,  false, true),
                     new ParameterData(EnumTypes.ParameterTypeEnum.FeatureScanTemplateZOffset,        "0.0",         EnumTypes.ParameterDataType.Double,     true,  false, true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Feature_Scan_Template_Rotation,        "BOTH",    EnumTypes.ParameterDataType.String,     false, true, true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Feature_Scan_Template_Path,            "ALONG FEATURE VECTOR",  EnumTypes.ParameterDataType.String,     false, false, true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.FeatureScanTemplateRotation,        "BOTH",    EnumTypes.ParameterDataType.String,     false, true, true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.FeatureScanTemplatePath,            "ALONG FEATURE VECTOR",  EnumTypes.ParameterDataType.String,     false, false, true),
                     new ParameterData(EnumTypes.ParameterTypeEnum.ScanSpeed,                             "10.0",    EnumTypes.ParameterDataType.Double,     true,  true, true),
                     new ParameterData(EnumTypes.ParameterTypeEnum.TravelSpeed,                           "10.0",    EnumTypes.ParameterDataType.Double,     true,  true, true),
                 }
@@ -187,7 +187,7 @@ namespace ConfigServerBridge
         /// </summary>
         private static List<StrategyData> GenerateCone(EnumTypes.MachineModeEnum machineMode, EnumTypes.SensorTypeEnum sensorType)
         {
-            if (sensorType == EnumTypes.SensorTypeEnum.Touch)
+            if (sensorType == EnumTypes.SensorTypeEnum.TTP)
             {
                 return GenerateTTPCone(machineMode, sensorType);
             }
@@ -217,24 +217,24 @@ namespace ConfigServerBridge
                 IsDefault = true,
                 Parameters = new List<ParameterData>
                 {
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Use_Probing_Path_Length,         "FALSE",            EnumTypes.ParameterDataType.Boolean,    false, false, false),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Additional_Points,               "0.0",              EnumTypes.ParameterDataType.Double,     true,  false, true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Choose_Different_Strategy,       "NONE",             EnumTypes.ParameterDataType.String,     false, false, true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.UseProbingPathLength,         "FALSE",            EnumTypes.ParameterDataType.Bool,    false, false, false),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.AdditionalPoints,               "0.0",              EnumTypes.ParameterDataType.Double,     true,  false, true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.ChooseDifferentStrategy,       "NONE",             EnumTypes.ParameterDataType.String,     false, false, true),
 
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Use_Standard_Hits,               "TRUE",             EnumTypes.ParameterDataType.Boolean,    false, true, true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Use_WorkPlane_Probe_Hits_Only,   "FALSE",            EnumTypes.ParameterDataType.Boolean,    false, false, true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Use_Angular_Distribution_Hits,   "TRUE",             EnumTypes.ParameterDataType.Boolean,    false, isManual, true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.HitsPerLevel,                    isManual ? "5" : "4",              EnumTypes.ParameterDataType.Integer,    false, true, true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.UseStandardHits,               "TRUE",             EnumTypes.ParameterDataType.Bool,    false, true, true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.UseWorkPlaneProbeHitsOnly,   "FALSE",            EnumTypes.ParameterDataType.Bool,    false, false, true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.UseAngularDistributionHits,   "TRUE",             EnumTypes.ParameterDataType.Bool,    false, isManual, true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.HitsPerLevel,                    isManual ? "5" : "4",              EnumTypes.ParameterDataType.Int,    false, true, true),
                     new ParameterData(EnumTypes.ParameterTypeEnum.Extent,                          "2",                EnumTypes.ParameterDataType.Double,     true,  true, true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Probe_Additional_Secondary_Hits_Plane, "2",          EnumTypes.ParameterDataType.Double,     true, true, true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Probe_Near_Far,                  isManual ? "5" : "2",              EnumTypes.ParameterDataType.Integer,    false, true,  true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.ProbeAdditionalSecondaryHitsPlane, "2",          EnumTypes.ParameterDataType.Double,     true, true, true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.ProbeNearFar,                  isManual ? "5" : "2",              EnumTypes.ParameterDataType.Int,    false, true,  true),
                     new ParameterData(EnumTypes.ParameterTypeEnum.UseStepLength,                   "0.0",              EnumTypes.ParameterDataType.Double,     true,  isManual, true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.TravelSafetyDistance,            "0",                EnumTypes.ParameterDataType.Integer,    false, isManual,       true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.TravelSafetyDistance,            "0",                EnumTypes.ParameterDataType.Int,    false, isManual,       true),
                     new ParameterData(EnumTypes.ParameterTypeEnum.Fillets,                         "0.0",              EnumTypes.ParameterDataType.Double,     true,  isManual, true),
 
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Use_Feature_Scan_Template,       "FALSE",            EnumTypes.ParameterDataType.Boolean,    false,  false, true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Feature_Scan_Template_Rotation,          "BOTH",    EnumTypes.ParameterDataType.String,     false, isManual, true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Feature_Scan_Template_Path,              "ALONG FEATURE VECTOR",    EnumTypes.ParameterDataType.String,     false, false, true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.UseFeatureScanTemplate,       "FALSE",            EnumTypes.ParameterDataType.Bool,    false,  false, true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.FeatureScanTemplateRotation,          "BOTH",    EnumTypes.ParameterDataType.String,     false, isManual, true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.FeatureScanTemplatePath,              "ALONG FEATURE VECTOR",    EnumTypes.ParameterDataType.String,     false, false, true),
                     new ParameterData(EnumTypes.ParameterTypeEnum.ScanSpeed,                              "10.0",    EnumTypes.ParameterDataType.Double,     true, isManual, true),
                     new ParameterData(EnumTypes.ParameterTypeEnum.TravelSpeed,                            "10.0",    EnumTypes.ParameterDataType.Double,     true, isManual, true),
 
@@ -263,37 +263,37 @@ namespace ConfigServerBridge
                 IsDefault = true,
                 Parameters = new List<ParameterData>
                 {
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Use_Probing_Path_Length,         "FALSE",  EnumTypes.ParameterDataType.Boolean,    false, false,  false),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Additional_Points,               "0.0",    EnumTypes.ParameterDataType.Double,     true,  false,  true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Choose_Different_Strategy,       "NONE",   EnumTypes.ParameterDataType.String,     false, false,  true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.UseProbingPathLength,         "FALSE",  EnumTypes.ParameterDataType.Bool,    false, false,  false),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.AdditionalPoints,               "0.0",    EnumTypes.ParameterDataType.Double,     true,  false,  true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.ChooseDifferentStrategy,       "NONE",   EnumTypes.ParameterDataType.String,     false, false,  true),
 
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Use_Standard_Hits,               "TRUE",     EnumTypes.ParameterDataType.Boolean,    false, true,  true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Use_WorkPlane_Probe_Hits_Only,   "FALSE", EnumTypes.ParameterDataType.Boolean,    false, false, true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Use_Angular_Distribution_Hits,   "TRUE",   EnumTypes.ParameterDataType.Boolean,    false, false, true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.UseStandardHits,               "TRUE",     EnumTypes.ParameterDataType.Bool,    false, true,  true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.UseWorkPlaneProbeHitsOnly,   "FALSE", EnumTypes.ParameterDataType.Bool,    false, false, true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.UseAngularDistributionHits,   "TRUE",   EnumTypes.ParameterDataType.Bool,    false, false, true),
                     new ParameterData(EnumTypes.ParameterTypeEnum.Direction,                       "CCW",   EnumTypes.ParameterDataType.String,     false, false, true),
                     new ParameterData(EnumTypes.ParameterTypeEnum.Extent,                          "2",      EnumTypes.ParameterDataType.Double,     true,  true,  true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Probe_Additional_Secondary_Hits_Plane, "2", EnumTypes.ParameterDataType.Double,     true,  true,  true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Probe_Near_Far,                  isManual? "5":"3",      EnumTypes.ParameterDataType.Integer,     false, true,  true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.UsePointDensity,                 "FALSE",  EnumTypes.ParameterDataType.Boolean,    false, true,  true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.minSamplingInterval,             "0.1",    EnumTypes.ParameterDataType.Double,     true,  true,  true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.UseSpeed,                        "FALSE",  EnumTypes.ParameterDataType.Boolean,    false, true,  true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.minSamplingSpeed,                "0.1",    EnumTypes.ParameterDataType.Double,     true,  true,  true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Use_SimpleApproachRetract,       "TRUE",    EnumTypes.ParameterDataType.Boolean,    false, true,  true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Surface_Packet,                  "0.01",     EnumTypes.ParameterDataType.Double,     true,  true,  true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Thread_Direction,                "MACHINED",EnumTypes.ParameterDataType.String,     false, true,  true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.AdvancedThreadPatternEnabled,    "FALSE",  EnumTypes.ParameterDataType.Boolean,    false, false, true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Use_End_Point,                   "FALSE",  EnumTypes.ParameterDataType.Boolean,    false, false,  true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Use_Angular_Distribution_Arrows, "FALSE",  EnumTypes.ParameterDataType.Boolean,    false, false,  true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Distribution_Region,             "6",      EnumTypes.ParameterDataType.Double,     false, false,  true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Feature_Scan_Speed,              "10",     EnumTypes.ParameterDataType.Double,     true,  false,  true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Feature_Scan_Accel,              "10",     EnumTypes.ParameterDataType.Double,     true,  false,  true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Allowed_Sampling_Deviation,      "0.076",  EnumTypes.ParameterDataType.Double,     false, false,  true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Use_Surface_Data,                "DEFINED",EnumTypes.ParameterDataType.String,     false, false,  true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Surface_Data_Type,               "3 SIGMA",EnumTypes.ParameterDataType.String,     false, false,  true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Sampling_Distribution,           "GAUSSIAN",EnumTypes.ParameterDataType.String,    false, false,  true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Adaptive_Points,                 "50",     EnumTypes.ParameterDataType.Double,     false, false, true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Feature_Scan_Template_Rotation,        "BOTH",  EnumTypes.ParameterDataType.String,     false, true,  true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Feature_Scan_Template_Path,            "ALONG FEATURE VECTOR",  EnumTypes.ParameterDataType.String,     false, false,  true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.ProbeAdditionalSecondaryHitsPlane, "2", EnumTypes.ParameterDataType.Double,     true,  true,  true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.ProbeNearFar,                  isManual? "5":"3",      EnumTypes.ParameterDataType.Int,     false, true,  true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.UsePointDensity,                 "FALSE",  EnumTypes.ParameterDataType.Bool,    false, true,  true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.MinSamplingInterval,             "0.1",    EnumTypes.ParameterDataType.Double,     true,  true,  true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.UseSpeed,                        "FALSE",  EnumTypes.ParameterDataType.Bool,    false, true,  true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.MinSamplingSpeed,                "0.1",    EnumTypes.ParameterDataType.Double,     true,  true,  true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.UseSimpleApproachRetract,       "TRUE",    EnumTypes.ParameterDataType.Bool,    false, true,  true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.SurfacePacket,                  "0.01",     EnumTypes.ParameterDataType.Double,     true,  true,  true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.ThreadDirection,                "MACHINED",EnumTypes.ParameterDataType.String,     false, true,  true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.AdvancedThreadPatternEnabled,    "FALSE",  EnumTypes.ParameterDataType.Bool,    false, false, true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.UseEndPoint,                   "FALSE",  EnumTypes.ParameterDataType.Bool,    false, false,  true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.UseAngularDistributionArrows, "FALSE",  EnumTypes.ParameterDataType.Bool,    false, false,  true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.DistributionRegion,             "6",      EnumTypes.ParameterDataType.Double,     false, false,  true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.FeatureScanSpeed,              "10",     EnumTypes.ParameterDataType.Double,     true,  false,  true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.FeatureScanAccel,              "10",     EnumTypes.ParameterDataType.Double,     true,  false,  true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.AllowedSamplingDeviation,      "0.076",  EnumTypes.ParameterDataType.Double,     false, false,  true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.UseSurfaceData,                "DEFINED",EnumTypes.ParameterDataType.String,     false, false,  true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.SurfaceDataType,               "3 SIGMA",EnumTypes.ParameterDataType.String,     false, false,  true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.SamplingDistribution,           "GAUSSIAN",EnumTypes.ParameterDataType.String,    false, false,  true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.AdaptivePoints,                 "50",     EnumTypes.ParameterDataType.Double,     false, false, true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.FeatureScanTemplateRotation,        "BOTH",  EnumTypes.ParameterDataType.String,     false, true,  true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.FeatureScanTemplatePath,            "ALONG FEATURE VECTOR",  EnumTypes.ParameterDataType.String,     false, false,  true),
                     new ParameterData(EnumTypes.ParameterTypeEnum.ScanSpeed,                              "10.0",    EnumTypes.ParameterDataType.Double,     true, true, true),
                     new ParameterData(EnumTypes.ParameterTypeEnum.TravelSpeed,                            "10.0",    EnumTypes.ParameterDataType.Double,     true, true, true),
                }
@@ -320,31 +320,31 @@ namespace ConfigServerBridge
                 IsDefault = false,
                 Parameters = new List<ParameterData>
                 {
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Use_Probing_Path_Length,         "FALSE", EnumTypes.ParameterDataType.Boolean, false, false,  false),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Additional_Points,               "0.0",   EnumTypes.ParameterDataType.Double,  true,  false,  true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Choose_Different_Strategy,       "NONE",  EnumTypes.ParameterDataType.String,  false, false,  true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.UseProbingPathLength,         "FALSE", EnumTypes.ParameterDataType.Bool, false, false,  false),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.AdditionalPoints,               "0.0",   EnumTypes.ParameterDataType.Double,  true,  false,  true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.ChooseDifferentStrategy,       "NONE",  EnumTypes.ParameterDataType.String,  false, false,  true),
 
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Use_Standard_Hits,               "FALSE",   EnumTypes.ParameterDataType.Boolean, false, false,  true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Use_WorkPlane_Probe_Hits_Only,   "FALSE",   EnumTypes.ParameterDataType.Boolean, false, false, true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Use_Angular_Distribution_Hits,   "FALSE",   EnumTypes.ParameterDataType.Boolean, false,  false, true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.UseStandardHits,               "FALSE",   EnumTypes.ParameterDataType.Bool, false, false,  true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.UseWorkPlaneProbeHitsOnly,   "FALSE",   EnumTypes.ParameterDataType.Bool, false, false, true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.UseAngularDistributionHits,   "FALSE",   EnumTypes.ParameterDataType.Bool, false,  false, true),
                     new ParameterData(EnumTypes.ParameterTypeEnum.Extent,                          "5",     EnumTypes.ParameterDataType.Double,  true,  false,  true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Probe_Additional_Secondary_Hits_Plane, "0", EnumTypes.ParameterDataType.Double,  true,  false,  true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Probe_Near_Far,                  isManual? "5":"3",      EnumTypes.ParameterDataType.Integer,  false, false,   true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Use_SimpleApproachRetract,       "FALSE",  EnumTypes.ParameterDataType.Boolean, false, false, true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Surface_Packet,                  "0.01",    EnumTypes.ParameterDataType.Double,  true, false, true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Thread_Direction,                "POLISHED" , EnumTypes.ParameterDataType.String,  false, false, true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Use_End_Point,                   "TRUE", EnumTypes.ParameterDataType.Boolean,     false, false, true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Use_Angular_Distribution_Arrows, "FALSE",  EnumTypes.ParameterDataType.Boolean,    false, false,  true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.ProbeAdditionalSecondaryHitsPlane, "0", EnumTypes.ParameterDataType.Double,  true,  false,  true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.ProbeNearFar,                  isManual? "5":"3",      EnumTypes.ParameterDataType.Int,  false, false,   true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.UseSimpleApproachRetract,       "FALSE",  EnumTypes.ParameterDataType.Bool, false, false, true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.SurfacePacket,                  "0.01",    EnumTypes.ParameterDataType.Double,  true, false, true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.ThreadDirection,                "POLISHED" , EnumTypes.ParameterDataType.String,  false, false, true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.UseEndPoint,                   "TRUE", EnumTypes.ParameterDataType.Bool,     false, false, true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.UseAngularDistributionArrows, "FALSE",  EnumTypes.ParameterDataType.Bool,    false, false,  true),
 
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Distribution_Region,             "6",      EnumTypes.ParameterDataType.Double,     false, false,  true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Feature_Scan_Speed,              "10",      EnumTypes.ParameterDataType.Double,     true,  false,  true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Feature_Scan_Accel,              "10",      EnumTypes.ParameterDataType.Double,     true,  false,  true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Allowed_Sampling_Deviation,      "0.076",   EnumTypes.ParameterDataType.Double,     false, false,  true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Sampling_Distribution,           "GAUSSIAN", EnumTypes.ParameterDataType.String,     false, false,  true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.DistributionRegion,             "6",      EnumTypes.ParameterDataType.Double,     false, false,  true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.FeatureScanSpeed,              "10",      EnumTypes.ParameterDataType.Double,     true,  false,  true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.FeatureScanAccel,              "10",      EnumTypes.ParameterDataType.Double,     true,  false,  true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.AllowedSamplingDeviation,      "0.076",   EnumTypes.ParameterDataType.Double,     false, false,  true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.SamplingDistribution,           "GAUSSIAN", EnumTypes.ParameterDataType.String,     false, false,  true),
                     new ParameterData(EnumTypes.ParameterTypeEnum.StandOff,                        "2.5",     EnumTypes.ParameterDataType.Double,     false, false,  true),
 
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Feature_Scan_Template_Rotation,        "BOTH",  EnumTypes.ParameterDataType.String,     false, false,  true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Feature_Scan_Template_Path,            "ALONG FEATURE VECTOR",  EnumTypes.ParameterDataType.String,     false, false,  true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.FeatureScanTemplateRotation,        "BOTH",  EnumTypes.ParameterDataType.String,     false, false,  true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.FeatureScanTemplatePath,            "ALONG FEATURE VECTOR",  EnumTypes.ParameterDataType.String,     false, false,  true),
                     new ParameterData(EnumTypes.ParameterTypeEnum.ScanSpeed,                              "10.0",    EnumTypes.ParameterDataType.Double,     true, false, true),
                     new ParameterData(EnumTypes.ParameterTypeEnum.TravelSpeed,                            "10.0",    EnumTypes.ParameterDataType.Double,     true, false, true),
                 }
@@ -386,7 +386,7 @@ namespace ConfigServerBridge
         /// </summary>
         private static List<StrategyData> GenerateCylinder(EnumTypes.MachineModeEnum machineMode, EnumTypes.SensorTypeEnum sensorType)
         {
-            if (sensorType == EnumTypes.SensorTypeEnum.Touch)
+            if (sensorType == EnumTypes.SensorTypeEnum.TTP)
             {
                 return GenerateTTPCylinder(machineMode, sensorType);
             }
@@ -404,7 +404,7 @@ namespace ConfigServerBridge
             // isTouch matters only for TravelSafetyDistance. It is 3 only for DCC with Touch;
             // every other combination gets 0.
             bool isManual = machineMode == EnumTypes.MachineModeEnum.Manual;
-            bool isTouch = sensorType == EnumTypes.SensorTypeEnum.Touch;
+            bool isTouch = sensorType == EnumTypes.SensorTypeEnum.TTP;
 
             // Only HitsPerLevel takes this rule set, and it is passed together with the isManual
             // flag.
@@ -422,36 +422,36 @@ namespace ConfigServerBridge
                 IsDefault = true,
                 Parameters = new List<ParameterData>
                 {
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Use_Probing_Path_Length,         "FALSE",            EnumTypes.ParameterDataType.Boolean,    false, false,       false),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Additional_Points,               "0.0",              EnumTypes.ParameterDataType.Double,     true,  false,       true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Choose_Different_Strategy,       "NONE",             EnumTypes.ParameterDataType.String,     false, false,       true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.UseProbingPathLength,         "FALSE",            EnumTypes.ParameterDataType.Bool,    false, false,       false),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.AdditionalPoints,               "0.0",              EnumTypes.ParameterDataType.Double,     true,  false,       true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.ChooseDifferentStrategy,       "NONE",             EnumTypes.ParameterDataType.String,     false, false,       true),
 
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Fit_Algorithm,                   "NOMINALS",         EnumTypes.ParameterDataType.String,     false, false,       true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.FitAlgorithm,                   "NOMINALS",         EnumTypes.ParameterDataType.String,     false, false,       true),
 
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Use_Standard_Hits,               "TRUE",             EnumTypes.ParameterDataType.Boolean,    false, true,        true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.UseStandardHits,               "TRUE",             EnumTypes.ParameterDataType.Bool,    false, true,        true),
 
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Use_WorkPlane_Probe_Hits_Only,   "FALSE",            EnumTypes.ParameterDataType.Boolean,    false, false,       true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Use_Angular_Distribution_Hits,   "TRUE",             EnumTypes.ParameterDataType.Boolean,    false, isManual,    true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Best_Fit_Algorithm,              "LEAST_SQR",        EnumTypes.ParameterDataType.String,     false, true,        true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.HitsPerLevel,             isManual? "5":"4" ,       EnumTypes.ParameterDataType.Integer,    false, true,        true, isManual, ruleDataSetForHitsPerLevel),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.UseWorkPlaneProbeHitsOnly,   "FALSE",            EnumTypes.ParameterDataType.Bool,    false, false,       true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.UseAngularDistributionHits,   "TRUE",             EnumTypes.ParameterDataType.Bool,    false, isManual,    true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.BestFitAlgorithm,              "LEAST_SQR",        EnumTypes.ParameterDataType.String,     false, true,        true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.HitsPerLevel,             isManual? "5":"4" ,       EnumTypes.ParameterDataType.Int,    false, true,        true, isManual, ruleDataSetForHitsPerLevel),
 
                     new ParameterData(EnumTypes.ParameterTypeEnum.Direction,                        "CCW",              EnumTypes.ParameterDataType.String,     false, isManual,        true),
 
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Probe_Plane,                      "TRUE",             EnumTypes.ParameterDataType.Boolean,    false, false,        true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.ProbePlane,                      "TRUE",             EnumTypes.ParameterDataType.Bool,    false, false,        true),
 
                     new ParameterData(EnumTypes.ParameterTypeEnum.Extent,                           "2",              EnumTypes.ParameterDataType.Double,    true,  true,        true),
 
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Probe_Additional_Secondary_Hits_Plane, isManual? "2":"0", EnumTypes.ParameterDataType.Double,    true,  true, true, true, true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Probe_Near_Far,                   isManual? "5":"2",  EnumTypes.ParameterDataType.Integer,    false, true,        true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.ProbeAdditionalSecondaryHitsPlane, isManual? "2":"0", EnumTypes.ParameterDataType.Double,    true,  true, true, true, true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.ProbeNearFar,                   isManual? "5":"2",  EnumTypes.ParameterDataType.Int,    false, true,        true),
 
                     new ParameterData(EnumTypes.ParameterTypeEnum.UseStepLength,             "0",                             EnumTypes.ParameterDataType.Double,     true, isManual,       true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.TravelSafetyDistance,      !isManual && isTouch? "3" : "0",  EnumTypes.ParameterDataType.Integer,    false, isManual,       true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.TravelSafetyDistance,      !isManual && isTouch? "3" : "0",  EnumTypes.ParameterDataType.Int,    false, isManual,       true),
                     new ParameterData(EnumTypes.ParameterTypeEnum.Fillets,                   "0.0",                           EnumTypes.ParameterDataType.Double,     true, isManual,       true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Probe_Shift,                     "DISABLED",         EnumTypes.ParameterDataType.String,     false, false,       true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.ProbeShift,                     "DISABLED",         EnumTypes.ParameterDataType.String,     false, false,       true),
 
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Use_Feature_Scan_Template,       "FALSE",            EnumTypes.ParameterDataType.Boolean,    false, false,       true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Feature_Scan_Template_Rotation,          "BOTH",    EnumTypes.ParameterDataType.String,     false, isManual, true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Feature_Scan_Template_Path,              "ALONG FEATURE VECTOR",    EnumTypes.ParameterDataType.String,     false, false, true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.UseFeatureScanTemplate,       "FALSE",            EnumTypes.ParameterDataType.Bool,    false, false,       true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.FeatureScanTemplateRotation,          "BOTH",    EnumTypes.ParameterDataType.String,     false, isManual, true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.FeatureScanTemplatePath,              "ALONG FEATURE VECTOR",    EnumTypes.ParameterDataType.String,     false, false, true),
                     new ParameterData(EnumTypes.ParameterTypeEnum.ScanSpeed,                              "10.0",    EnumTypes.ParameterDataType.Double,     true, isManual, true),
                     new ParameterData(EnumTypes.ParameterTypeEnum.TravelSpeed,                            "10.0",   EnumTypes.ParameterDataType.Double,     true, isManual, true),
 
@@ -481,43 +481,43 @@ namespace ConfigServerBridge
                 IsDefault = false,
                 Parameters = new List<ParameterData>
                 {
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Use_Probing_Path_Length,         "FALSE",            EnumTypes.ParameterDataType.Boolean,    false, false,       false),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Additional_Points,               "0.0",              EnumTypes.ParameterDataType.Double,     true,  false,       true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Choose_Different_Strategy,       "NONE",             EnumTypes.ParameterDataType.String,     false, false,       true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.UseProbingPathLength,         "FALSE",            EnumTypes.ParameterDataType.Bool,    false, false,       false),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.AdditionalPoints,               "0.0",              EnumTypes.ParameterDataType.Double,     true,  false,       true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.ChooseDifferentStrategy,       "NONE",             EnumTypes.ParameterDataType.String,     false, false,       true),
 
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Fit_Algorithm,                   "NOMINALS",         EnumTypes.ParameterDataType.String,     false, false,       true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.FitAlgorithm,                   "NOMINALS",         EnumTypes.ParameterDataType.String,     false, false,       true),
 
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Use_Standard_Hits,               "FALSE",            EnumTypes.ParameterDataType.Boolean,    false, false,       true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.UseStandardHits,               "FALSE",            EnumTypes.ParameterDataType.Bool,    false, false,       true),
 
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Use_WorkPlane_Probe_Hits_Only,   "FALSE",            EnumTypes.ParameterDataType.Boolean,    false, false,       true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Use_Angular_Distribution_Hits,   "FALSE",            EnumTypes.ParameterDataType.Boolean,    false, false,       true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Probe_Plane,                     "TRUE",             EnumTypes.ParameterDataType.Boolean,    false, false,       true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Best_Fit_Algorithm,              "LEAST_SQR",        EnumTypes.ParameterDataType.String,     false, false,       true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.UseWorkPlaneProbeHitsOnly,   "FALSE",            EnumTypes.ParameterDataType.Bool,    false, false,       true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.UseAngularDistributionHits,   "FALSE",            EnumTypes.ParameterDataType.Bool,    false, false,       true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.ProbePlane,                     "TRUE",             EnumTypes.ParameterDataType.Bool,    false, false,       true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.BestFitAlgorithm,              "LEAST_SQR",        EnumTypes.ParameterDataType.String,     false, false,       true),
 
                     new ParameterData(EnumTypes.ParameterTypeEnum.Direction,                       "CCW",              EnumTypes.ParameterDataType.String,     false, false,        true),
 
                     new ParameterData(EnumTypes.ParameterTypeEnum.Extent,                          "0",                EnumTypes.ParameterDataType.Double,     true,  true,        true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Probe_Additional_Secondary_Hits_Plane, "0",          EnumTypes.ParameterDataType.Double,     true,  true,        true, true, true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Probe_Near_Far,                  isManual ? "5":"3" ,         EnumTypes.ParameterDataType.Integer,    false, false,        true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.ProbeAdditionalSecondaryHitsPlane, "0",          EnumTypes.ParameterDataType.Double,     true,  true,        true, true, true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.ProbeNearFar,                  isManual ? "5":"3" ,         EnumTypes.ParameterDataType.Int,    false, false,        true),
                     new ParameterData(EnumTypes.ParameterTypeEnum.UseStepLength,                   "0",                EnumTypes.ParameterDataType.Double,     true,  false,       true),
 
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Use_SimpleApproachRetract,        "FALSE",        EnumTypes.ParameterDataType.Boolean,    false, false,       true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Surface_Packet,                   "0.01",         EnumTypes.ParameterDataType.Double,     true,  false,       true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Thread_Direction,                 "POLISHED",     EnumTypes.ParameterDataType.String,     false, false,       true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Use_End_Point,                    "TRUE",         EnumTypes.ParameterDataType.Boolean,    false, false,       true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Use_Angular_Distribution_Arrows,  "FALSE",        EnumTypes.ParameterDataType.Boolean,    false, false,       true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Distribution_Region,             "6",        EnumTypes.ParameterDataType.Double,    false, false,       true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Feature_Scan_Speed,              "10",    EnumTypes.ParameterDataType.Double,    true,  false,       true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Feature_Scan_Accel,              "10",    EnumTypes.ParameterDataType.Double,    true,  false,       true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Allowed_Sampling_Deviation,      "0.076", EnumTypes.ParameterDataType.Double,     false, false,       true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.UseSimpleApproachRetract,        "FALSE",        EnumTypes.ParameterDataType.Bool,    false, false,       true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.SurfacePacket,                   "0.01",         EnumTypes.ParameterDataType.Double,     true,  false,       true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.ThreadDirection,                 "POLISHED",     EnumTypes.ParameterDataType.String,     false, false,       true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.UseEndPoint,                    "TRUE",         EnumTypes.ParameterDataType.Bool,    false, false,       true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.UseAngularDistributionArrows,  "FALSE",        EnumTypes.ParameterDataType.Bool,    false, false,       true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.DistributionRegion,             "6",        EnumTypes.ParameterDataType.Double,    false, false,       true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.FeatureScanSpeed,              "10",    EnumTypes.ParameterDataType.Double,    true,  false,       true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.FeatureScanAccel,              "10",    EnumTypes.ParameterDataType.Double,    true,  false,       true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.AllowedSamplingDeviation,      "0.076", EnumTypes.ParameterDataType.Double,     false, false,       true),
 
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Perimeter,                        "FALSE",        EnumTypes.ParameterDataType.Boolean,    false, false,       true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Attribute,                        "FALSE",        EnumTypes.ParameterDataType.Boolean,    false, false,       true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Sampling_Distribution,       "GAUSSIAN",EnumTypes.ParameterDataType.String,     false, false,       true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.Perimeter,                        "FALSE",        EnumTypes.ParameterDataType.Bool,    false, false,       true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.Attribute,                        "FALSE",        EnumTypes.ParameterDataType.Bool,    false, false,       true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.SamplingDistribution,       "GAUSSIAN",EnumTypes.ParameterDataType.String,     false, false,       true),
                     new ParameterData(EnumTypes.ParameterTypeEnum.StandOff,                        "2.5",   EnumTypes.ParameterDataType.Double ,    false, false,       true),
 
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Feature_Scan_Template_Rotation,        "BOTH",    EnumTypes.ParameterDataType.String,     false, false, true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Feature_Scan_Template_Path,            "ALONG FEATURE VECTOR",    EnumTypes.ParameterDataType.String,     false, false, true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.FeatureScanTemplateRotation,        "BOTH",    EnumTypes.ParameterDataType.String,     false, false, true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.FeatureScanTemplatePath,            "ALONG FEATURE VECTOR",    EnumTypes.ParameterDataType.String,     false, false, true),
                     new ParameterData(EnumTypes.ParameterTypeEnum.ScanSpeed,                              "10.0",    EnumTypes.ParameterDataType.Double,     true, false, true),
                     new ParameterData(EnumTypes.ParameterTypeEnum.TravelSpeed,                            "10.0",   EnumTypes.ParameterDataType.Double,     true, false, true),
                 }
@@ -543,47 +543,47 @@ namespace ConfigServerBridge
                 IsDefault = false,
                 Parameters = new List<ParameterData>
                 {
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Use_Probing_Path_Length,         "FALSE",            EnumTypes.ParameterDataType.Boolean,    false, false,       false),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Additional_Points,               "0.0",              EnumTypes.ParameterDataType.Double,     true,  false,       true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Choose_Different_Strategy,       "NONE",             EnumTypes.ParameterDataType.String,     false, false,       true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.UseProbingPathLength,         "FALSE",            EnumTypes.ParameterDataType.Bool,    false, false,       false),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.AdditionalPoints,               "0.0",              EnumTypes.ParameterDataType.Double,     true,  false,       true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.ChooseDifferentStrategy,       "NONE",             EnumTypes.ParameterDataType.String,     false, false,       true),
 
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Fit_Algorithm,                   "NOMINALS",         EnumTypes.ParameterDataType.String,     false, false,       true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.FitAlgorithm,                   "NOMINALS",         EnumTypes.ParameterDataType.String,     false, false,       true),
 
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Use_Standard_Hits,               "FALSE",            EnumTypes.ParameterDataType.Boolean,    false, false,       true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.UseStandardHits,               "FALSE",            EnumTypes.ParameterDataType.Bool,    false, false,       true),
 
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Use_WorkPlane_Probe_Hits_Only,   "FALSE",            EnumTypes.ParameterDataType.Boolean,    false, false,       true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Use_Angular_Distribution_Hits,   "FALSE",            EnumTypes.ParameterDataType.Boolean,    false, false,       true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Probe_Plane,                     "TRUE",             EnumTypes.ParameterDataType.Boolean,    false, false,       true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Best_Fit_Algorithm,              "LEAST_SQR",        EnumTypes.ParameterDataType.String,     false, false,       true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.UseWorkPlaneProbeHitsOnly,   "FALSE",            EnumTypes.ParameterDataType.Bool,    false, false,       true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.UseAngularDistributionHits,   "FALSE",            EnumTypes.ParameterDataType.Bool,    false, false,       true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.ProbePlane,                     "TRUE",             EnumTypes.ParameterDataType.Bool,    false, false,       true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.BestFitAlgorithm,              "LEAST_SQR",        EnumTypes.ParameterDataType.String,     false, false,       true),
 
                     new ParameterData(EnumTypes.ParameterTypeEnum.Direction,                       "CCW",              EnumTypes.ParameterDataType.String,     false, false,        true),
 
                     new ParameterData(EnumTypes.ParameterTypeEnum.Extent,                          "0",                EnumTypes.ParameterDataType.Double,     true,  false,       true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Probe_Additional_Secondary_Hits_Plane, "0",          EnumTypes.ParameterDataType.Double,     true,  false,       true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.ProbeAdditionalSecondaryHitsPlane, "0",          EnumTypes.ParameterDataType.Double,     true,  false,       true),
                     new ParameterData(EnumTypes.ParameterTypeEnum.UseStepLength,                   "0",                EnumTypes.ParameterDataType.Double,     true,  false,       true),
 
-                    new ParameterData(EnumTypes.ParameterTypeEnum.UsePointDensity,                  "FALSE",        EnumTypes.ParameterDataType.Boolean,    false, false,       true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.minSamplingInterval,              "0.1",          EnumTypes.ParameterDataType.Double,     true,  false,       true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.UseSpeed,                         "FALSE",        EnumTypes.ParameterDataType.Boolean,    false, false,       true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.minSamplingSpeed,                 "0.1",          EnumTypes.ParameterDataType.Double,     true,  false,       true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Use_SimpleApproachRetract,        "FALSE",        EnumTypes.ParameterDataType.Boolean,    false, false,       true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Surface_Packet,                   "0.01",         EnumTypes.ParameterDataType.Double,     true,  false,       true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Thread_Direction,                 "POLISHED",     EnumTypes.ParameterDataType.String,     false, false,       true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.UsePointDensity,                  "FALSE",        EnumTypes.ParameterDataType.Bool,    false, false,       true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.MinSamplingInterval,              "0.1",          EnumTypes.ParameterDataType.Double,     true,  false,       true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.UseSpeed,                         "FALSE",        EnumTypes.ParameterDataType.Bool,    false, false,       true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.MinSamplingSpeed,                 "0.1",          EnumTypes.ParameterDataType.Double,     true,  false,       true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.UseSimpleApproachRetract,        "FALSE",        EnumTypes.ParameterDataType.Bool,    false, false,       true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.SurfacePacket,                   "0.01",         EnumTypes.ParameterDataType.Double,     true,  false,       true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.ThreadDirection,                 "POLISHED",     EnumTypes.ParameterDataType.String,     false, false,       true),
 
-                    new ParameterData(EnumTypes.ParameterTypeEnum.AdvancedThreadPatternEnabled,     "FALSE",        EnumTypes.ParameterDataType.Boolean,    false, false,       true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Use_End_Point,                    "TRUE",         EnumTypes.ParameterDataType.Boolean,    false, false,       true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Use_Angular_Distribution_Arrows,  "FALSE",        EnumTypes.ParameterDataType.Boolean,    false, false,       true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Distribution_Region,             "6" ,        EnumTypes.ParameterDataType.Double,    false, false,       true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Feature_Scan_Speed,              "10",    EnumTypes.ParameterDataType.Double,    true,  false,       true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Feature_Scan_Accel,              "10",    EnumTypes.ParameterDataType.Double,    true,  false,       true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Allowed_Sampling_Deviation,      "0.076", EnumTypes.ParameterDataType.Double,     false, false,       true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Use_Surface_Data,                "DEFINED",      EnumTypes.ParameterDataType.String,     false, false,       true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Surface_Data_Type,               "3 SIGMA",      EnumTypes.ParameterDataType.String,     false, false,       true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Sampling_Distribution,           "GAUSSIAN",     EnumTypes.ParameterDataType.String,     false, false,       true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Adaptive_Points,                 "50",    EnumTypes.ParameterDataType.Double,    false, false,       true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.AdvancedThreadPatternEnabled,     "FALSE",        EnumTypes.ParameterDataType.Bool,    false, false,       true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.UseEndPoint,                    "TRUE",         EnumTypes.ParameterDataType.Bool,    false, false,       true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.UseAngularDistributionArrows,  "FALSE",        EnumTypes.ParameterDataType.Bool,    false, false,       true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.DistributionRegion,             "6" ,        EnumTypes.ParameterDataType.Double,    false, false,       true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.FeatureScanSpeed,              "10",    EnumTypes.ParameterDataType.Double,    true,  false,       true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.FeatureScanAccel,              "10",    EnumTypes.ParameterDataType.Double,    true,  false,       true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.AllowedSamplingDeviation,      "0.076", EnumTypes.ParameterDataType.Double,     false, false,       true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.UseSurfaceData,                "DEFINED",      EnumTypes.ParameterDataType.String,     false, false,       true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.SurfaceDataType,               "3 SIGMA",      EnumTypes.ParameterDataType.String,     false, false,       true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.SamplingDistribution,           "GAUSSIAN",     EnumTypes.ParameterDataType.String,     false, false,       true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.AdaptivePoints,                 "50",    EnumTypes.ParameterDataType.Double,    false, false,       true),
 
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Feature_Scan_Template_Rotation,        "BOTH",  EnumTypes.ParameterDataType.String,     false, false,  true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Feature_Scan_Template_Path,            "ALONG FEATURE VECTOR",  EnumTypes.ParameterDataType.String,     false, false,  true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.FeatureScanTemplateRotation,        "BOTH",  EnumTypes.ParameterDataType.String,     false, false,  true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.FeatureScanTemplatePath,            "ALONG FEATURE VECTOR",  EnumTypes.ParameterDataType.String,     false, false,  true),
                     new ParameterData(EnumTypes.ParameterTypeEnum.ScanSpeed,                              "10.0",    EnumTypes.ParameterDataType.Double,     true, false, true),
                     new ParameterData(EnumTypes.ParameterTypeEnum.TravelSpeed,                            "10.0",    EnumTypes.ParameterDataType.Double,     true, false, true),
                 }
@@ -617,45 +617,45 @@ namespace ConfigServerBridge
                 IsDefault = true,
                 Parameters = new List<ParameterData>
                 {
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Use_Probing_Path_Length,         "FALSE",        EnumTypes.ParameterDataType.Boolean,    false, false,       false),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Additional_Points,               "0.0",          EnumTypes.ParameterDataType.Double,     true,  false,       true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Choose_Different_Strategy,       "NONE",         EnumTypes.ParameterDataType.String,     false, false,       true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.UseProbingPathLength,         "FALSE",        EnumTypes.ParameterDataType.Bool,    false, false,       false),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.AdditionalPoints,               "0.0",          EnumTypes.ParameterDataType.Double,     true,  false,       true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.ChooseDifferentStrategy,       "NONE",         EnumTypes.ParameterDataType.String,     false, false,       true),
 
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Fit_Algorithm,                   "NOMINALS",     EnumTypes.ParameterDataType.String,     false, false,       true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.FitAlgorithm,                   "NOMINALS",     EnumTypes.ParameterDataType.String,     false, false,       true),
 
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Use_Standard_Hits,               "TRUE",        EnumTypes.ParameterDataType.Boolean,    false, true,       true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Use_WorkPlane_Probe_Hits_Only,   "FALSE",        EnumTypes.ParameterDataType.Boolean,    false, false,       true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Use_Angular_Distribution_Hits,   "TRUE",         EnumTypes.ParameterDataType.Boolean,    false, false,       true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Best_Fit_Algorithm,              "LEAST_SQR",    EnumTypes.ParameterDataType.String,     false, true,        true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.UseStandardHits,               "TRUE",        EnumTypes.ParameterDataType.Bool,    false, true,       true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.UseWorkPlaneProbeHitsOnly,   "FALSE",        EnumTypes.ParameterDataType.Bool,    false, false,       true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.UseAngularDistributionHits,   "TRUE",         EnumTypes.ParameterDataType.Bool,    false, false,       true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.BestFitAlgorithm,              "LEAST_SQR",    EnumTypes.ParameterDataType.String,     false, true,        true),
                     new ParameterData(EnumTypes.ParameterTypeEnum.Direction,                       "CCW",          EnumTypes.ParameterDataType.String,     false, false,       true),
                     new ParameterData(EnumTypes.ParameterTypeEnum.Extent,                          "2",            EnumTypes.ParameterDataType.Double,     true,  true,        true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Probe_Additional_Secondary_Hits_Plane, "2",      EnumTypes.ParameterDataType.Double,     true,  true,        true, true, true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Probe_Near_Far,                  isManual? "5" : "3",     EnumTypes.ParameterDataType.Integer,    false, true,       true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.ProbeAdditionalSecondaryHitsPlane, "2",      EnumTypes.ParameterDataType.Double,     true,  true,        true, true, true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.ProbeNearFar,                  isManual? "5" : "3",     EnumTypes.ParameterDataType.Int,    false, true,       true),
                     new ParameterData(EnumTypes.ParameterTypeEnum.UseStepLength,                   "0",            EnumTypes.ParameterDataType.Double,     true,  false,       true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.UsePointDensity,                 "FALSE",        EnumTypes.ParameterDataType.Boolean,    false, true,        true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.minSamplingInterval,             "0.1",          EnumTypes.ParameterDataType.Double,     true,  true,        true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.UseSpeed,                        "FALSE",        EnumTypes.ParameterDataType.Boolean,    false, true,        true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.minSamplingSpeed,                "0.1",          EnumTypes.ParameterDataType.Double,     true,  true,        true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Use_SimpleApproachRetract,       "TRUE",         EnumTypes.ParameterDataType.Boolean,    false, true,        true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Surface_Packet,                  "0.01",         EnumTypes.ParameterDataType.Double,     true,  true,        true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Thread_Direction,                "MACHINED",     EnumTypes.ParameterDataType.String,     false, true,        true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.AdvancedThreadPatternEnabled,    "FALSE",        EnumTypes.ParameterDataType.Boolean,    false, false,       true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Use_End_Point,                   "FALSE",        EnumTypes.ParameterDataType.Boolean,    false, true,        true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Use_Angular_Distribution_Arrows, "FALSE",        EnumTypes.ParameterDataType.Boolean,    false, false,       true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.UsePointDensity,                 "FALSE",        EnumTypes.ParameterDataType.Bool,    false, true,        true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.MinSamplingInterval,             "0.1",          EnumTypes.ParameterDataType.Double,     true,  true,        true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.UseSpeed,                        "FALSE",        EnumTypes.ParameterDataType.Bool,    false, true,        true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.MinSamplingSpeed,                "0.1",          EnumTypes.ParameterDataType.Double,     true,  true,        true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.UseSimpleApproachRetract,       "TRUE",         EnumTypes.ParameterDataType.Bool,    false, true,        true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.SurfacePacket,                  "0.01",         EnumTypes.ParameterDataType.Double,     true,  true,        true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.ThreadDirection,                "MACHINED",     EnumTypes.ParameterDataType.String,     false, true,        true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.AdvancedThreadPatternEnabled,    "FALSE",        EnumTypes.ParameterDataType.Bool,    false, false,       true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.UseEndPoint,                   "FALSE",        EnumTypes.ParameterDataType.Bool,    false, true,        true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.UseAngularDistributionArrows, "FALSE",        EnumTypes.ParameterDataType.Bool,    false, false,       true),
 
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Distribution_Region,        "6",      EnumTypes.ParameterDataType.Double,    false, false,       true, true, ruleDataSetForPointDensity),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Feature_Scan_Speed,         "10",     EnumTypes.ParameterDataType.Double,    true,  false,       true, true, ruleDataSetForSpeed),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Feature_Scan_Accel,         "10",     EnumTypes.ParameterDataType.Double,    true,  false,       true, true, ruleDataSetForAcceleration),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.DistributionRegion,        "6",      EnumTypes.ParameterDataType.Double,    false, false,       true, true, ruleDataSetForPointDensity),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.FeatureScanSpeed,         "10",     EnumTypes.ParameterDataType.Double,    true,  false,       true, true, ruleDataSetForSpeed),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.FeatureScanAccel,         "10",     EnumTypes.ParameterDataType.Double,    true,  false,       true, true, ruleDataSetForAcceleration),
 
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Allowed_Sampling_Deviation,     "0.076",        EnumTypes.ParameterDataType.Double,     false, false,       true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Use_Surface_Data,               "DEFINED",        EnumTypes.ParameterDataType.String,     false, false,       true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Surface_Data_Type,              "3 SIGMA",        EnumTypes.ParameterDataType.String,     false, false,       true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Sampling_Distribution,          "GAUSSIAN",        EnumTypes.ParameterDataType.String,     false, false,       true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Adaptive_Points,                "50",        EnumTypes.ParameterDataType.Double,     false, false,       true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Use_Friction_Corrections,       "FALSE",        EnumTypes.ParameterDataType.Boolean,    false, false,       true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.AllowedSamplingDeviation,     "0.076",        EnumTypes.ParameterDataType.Double,     false, false,       true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.UseSurfaceData,               "DEFINED",        EnumTypes.ParameterDataType.String,     false, false,       true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.SurfaceDataType,              "3 SIGMA",        EnumTypes.ParameterDataType.String,     false, false,       true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.SamplingDistribution,          "GAUSSIAN",        EnumTypes.ParameterDataType.String,     false, false,       true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.AdaptivePoints,                "50",        EnumTypes.ParameterDataType.Double,     false, false,       true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.UseFrictionCorrections,       "FALSE",        EnumTypes.ParameterDataType.Bool,    false, false,       true),
 
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Feature_Scan_Template_Rotation,        "BOTH",  EnumTypes.ParameterDataType.String,     false, true,  true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Feature_Scan_Template_Path,            "ALONG FEATURE VECTOR",  EnumTypes.ParameterDataType.String,     false, false,  true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.FeatureScanTemplateRotation,        "BOTH",  EnumTypes.ParameterDataType.String,     false, true,  true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.FeatureScanTemplatePath,            "ALONG FEATURE VECTOR",  EnumTypes.ParameterDataType.String,     false, false,  true),
                     new ParameterData(EnumTypes.ParameterTypeEnum.ScanSpeed,                              "10.0",    EnumTypes.ParameterDataType.Double,     true, true, true),
                     new ParameterData(EnumTypes.ParameterTypeEnum.TravelSpeed,                            "10.0",    EnumTypes.ParameterDataType.Double,     true, true, true),
                 }
@@ -681,33 +681,33 @@ namespace ConfigServerBridge
                 IsDefault = false,
                 Parameters = new List<ParameterData>
                 {
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Use_Probing_Path_Length,         "FALSE",        EnumTypes.ParameterDataType.Boolean,    false, false,       false),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Additional_Points,               "0.0",          EnumTypes.ParameterDataType.Double,     true,  false,       true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Choose_Different_Strategy,       "NONE",         EnumTypes.ParameterDataType.String,     false, false,       true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.UseProbingPathLength,         "FALSE",        EnumTypes.ParameterDataType.Bool,    false, false,       false),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.AdditionalPoints,               "0.0",          EnumTypes.ParameterDataType.Double,     true,  false,       true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.ChooseDifferentStrategy,       "NONE",         EnumTypes.ParameterDataType.String,     false, false,       true),
 
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Fit_Algorithm,                   "NOMINALS",     EnumTypes.ParameterDataType.String,     false, false,       true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.FitAlgorithm,                   "NOMINALS",     EnumTypes.ParameterDataType.String,     false, false,       true),
 
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Use_Standard_Hits,               "FALSE",        EnumTypes.ParameterDataType.Boolean,    false, false,       true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.UseStandardHits,               "FALSE",        EnumTypes.ParameterDataType.Bool,    false, false,       true),
 
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Use_WorkPlane_Probe_Hits_Only,   "FALSE",        EnumTypes.ParameterDataType.Boolean,    false, false,       true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Use_Angular_Distribution_Hits,   "FALSE",        EnumTypes.ParameterDataType.Boolean,    false, false,       true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Probe_Plane,                     "TRUE",         EnumTypes.ParameterDataType.Boolean,    false, false,       true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Best_Fit_Algorithm,              "LEAST_SQR",    EnumTypes.ParameterDataType.String,     false, false,       true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.UseWorkPlaneProbeHitsOnly,   "FALSE",        EnumTypes.ParameterDataType.Bool,    false, false,       true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.UseAngularDistributionHits,   "FALSE",        EnumTypes.ParameterDataType.Bool,    false, false,       true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.ProbePlane,                     "TRUE",         EnumTypes.ParameterDataType.Bool,    false, false,       true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.BestFitAlgorithm,              "LEAST_SQR",    EnumTypes.ParameterDataType.String,     false, false,       true),
 
                     new ParameterData(EnumTypes.ParameterTypeEnum.Direction,                       "CCW",     EnumTypes.ParameterDataType.String,     false, false,       true),
                     new ParameterData(EnumTypes.ParameterTypeEnum.Extent,                          "0",       EnumTypes.ParameterDataType.Double,     true,  false,       true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Probe_Additional_Secondary_Hits_Plane, "0", EnumTypes.ParameterDataType.Double,     true,  false,       true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.ProbeAdditionalSecondaryHitsPlane, "0", EnumTypes.ParameterDataType.Double,     true,  false,       true),
                     new ParameterData(EnumTypes.ParameterTypeEnum.UseStepLength,                   "0",       EnumTypes.ParameterDataType.Double,     true,  false,       true),
 
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Distribution_Region,             "6" ,     EnumTypes.ParameterDataType.Double,    false, false,       true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Feature_Scan_Speed,              "10",    EnumTypes.ParameterDataType.Double,    true,  false,       true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Scan_All_Threads_In_One_Band,   "TRUE",        EnumTypes.ParameterDataType.Boolean,     false, false,       true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Sampling_Distribution,           "GAUSSIAN", EnumTypes.ParameterDataType.String,    false, false,       true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Adaptive_Points,              "50",    EnumTypes.ParameterDataType.Double,    false, false,       true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.DistributionRegion,             "6" ,     EnumTypes.ParameterDataType.Double,    false, false,       true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.FeatureScanSpeed,              "10",    EnumTypes.ParameterDataType.Double,    true,  false,       true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.ScanAllThreadsInOneBand,   "TRUE",        EnumTypes.ParameterDataType.Bool,     false, false,       true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.SamplingDistribution,           "GAUSSIAN", EnumTypes.ParameterDataType.String,    false, false,       true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.AdaptivePoints,              "50",    EnumTypes.ParameterDataType.Double,    false, false,       true),
 
 
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Feature_Scan_Template_Rotation,        "BOTH",  EnumTypes.ParameterDataType.String,     false, false,  true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Feature_Scan_Template_Path,            "ALONG FEATURE VECTOR",  EnumTypes.ParameterDataType.String,     false, false,  true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.FeatureScanTemplateRotation,        "BOTH",  EnumTypes.ParameterDataType.String,     false, false,  true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.FeatureScanTemplatePath,            "ALONG FEATURE VECTOR",  EnumTypes.ParameterDataType.String,     false, false,  true),
                     new ParameterData(EnumTypes.ParameterTypeEnum.ScanSpeed,                              "10.0",    EnumTypes.ParameterDataType.Double,     true, false, true),
                     new ParameterData(EnumTypes.ParameterTypeEnum.TravelSpeed,                            "10.0",    EnumTypes.ParameterDataType.Double,     true, false, true),
 
@@ -766,21 +766,21 @@ namespace ConfigServerBridge
                 IsDefault = true,
                 Parameters = new List<ParameterData>
                 {
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Use_Probing_Path_Length,         "FALSE",            EnumTypes.ParameterDataType.Boolean,    false, false,       false),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Additional_Points,               "0.0",              EnumTypes.ParameterDataType.Double,     true,  false,       true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Choose_Different_Strategy,       "NONE",             EnumTypes.ParameterDataType.String,     false, false,       true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.UseProbingPathLength,         "FALSE",            EnumTypes.ParameterDataType.Bool,    false, false,       false),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.AdditionalPoints,               "0.0",              EnumTypes.ParameterDataType.Double,     true,  false,       true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.ChooseDifferentStrategy,       "NONE",             EnumTypes.ParameterDataType.String,     false, false,       true),
 
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Use_Standard_Hits,               (machineMode == EnumTypes.MachineModeEnum.Manual && sensorType == EnumTypes.SensorTypeEnum.Scan) ? "FALSE" : "TRUE",             EnumTypes.ParameterDataType.Boolean,    false, true,        true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Use_WorkPlane_Probe_Hits_Only,   "FALSE",            EnumTypes.ParameterDataType.Boolean,    false, false,       true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Fit_Algorithm,                   "NOMINALS",         EnumTypes.ParameterDataType.String,     false, false,       true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Hits,                            isManual ? "7":"5"               ,EnumTypes.ParameterDataType.Integer,    false, true,        true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.UseStandardHits,               (machineMode == EnumTypes.MachineModeEnum.Manual && sensorType == EnumTypes.SensorTypeEnum.Analog) ? "FALSE" : "TRUE",             EnumTypes.ParameterDataType.Bool,    false, true,        true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.UseWorkPlaneProbeHitsOnly,   "FALSE",            EnumTypes.ParameterDataType.Bool,    false, false,       true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.FitAlgorithm,                   "NOMINALS",         EnumTypes.ParameterDataType.String,     false, false,       true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.Hits,                            isManual ? "7":"5"               ,EnumTypes.ParameterDataType.Int,    false, true,        true),
                     new ParameterData(EnumTypes.ParameterTypeEnum.Extent,                          "2",                EnumTypes.ParameterDataType.Double,     true,  true,        true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.TravelSafetyDistance,            isManual ? "0" : "3",              EnumTypes.ParameterDataType.Integer,    false, true,             true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.TravelSafetyDistance,            isManual ? "0" : "3",              EnumTypes.ParameterDataType.Int,    false, true,             true),
                     new ParameterData(EnumTypes.ParameterTypeEnum.Fillets,                         isManual ? "0.0" : "0.5",          EnumTypes.ParameterDataType.Double,     true,  true,         true),
 
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Use_Feature_Scan_Template,       "FALSE",            EnumTypes.ParameterDataType.Boolean,    false, false, true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Feature_Scan_Template_Rotation,    "BOTH",    EnumTypes.ParameterDataType.String,     false, isManual, true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Feature_Scan_Template_Path,        "ALONG FEATURE VECTOR",    EnumTypes.ParameterDataType.String,     false, false, true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.UseFeatureScanTemplate,       "FALSE",            EnumTypes.ParameterDataType.Bool,    false, false, true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.FeatureScanTemplateRotation,    "BOTH",    EnumTypes.ParameterDataType.String,     false, isManual, true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.FeatureScanTemplatePath,        "ALONG FEATURE VECTOR",    EnumTypes.ParameterDataType.String,     false, false, true),
                     new ParameterData(EnumTypes.ParameterTypeEnum.ScanSpeed,                         "10.0",    EnumTypes.ParameterDataType.Double,     true, isManual, true),
                     new ParameterData(EnumTypes.ParameterTypeEnum.TravelSpeed,                       "10.0",    EnumTypes.ParameterDataType.Double,     true, isManual, true),
                 }
@@ -797,7 +797,7 @@ namespace ConfigServerBridge
         /// </summary>
         private static List<StrategyData> GenerateLine(EnumTypes.MachineModeEnum machineMode, EnumTypes.SensorTypeEnum sensorType)
         {
-            if (sensorType == EnumTypes.SensorTypeEnum.Touch)
+            if (sensorType == EnumTypes.SensorTypeEnum.TTP)
             {
                 return GenerateTTPLine(machineMode, sensorType);
             }
@@ -815,9 +815,9 @@ namespace ConfigServerBridge
             bool isManual = machineMode == EnumTypes.MachineModeEnum.Manual;
             // Hits is 5 only for manual touch and 2 otherwise. TravelSafetyDistance is 0 only for
             // manual touch and 3 otherwise.
-            bool isTouch = sensorType == EnumTypes.SensorTypeEnum.Touch;
+            bool isTouch = sensorType == EnumTypes.SensorTypeEnum.TTP;
             // Manual scan turns standard hits off and widens Extent from 2 to 3.
-            bool isScan = sensorType == EnumTypes.SensorTypeEnum.Scan;
+            bool isScan = sensorType == EnumTypes.SensorTypeEnum.Analog;
 
             StrategyData strategyData = new StrategyData()
             {
@@ -830,26 +830,26 @@ namespace ConfigServerBridge
                 IsDefault = true,
                 Parameters = new List<ParameterData>
                 {
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Use_Probing_Path_Length,         "FALSE",            EnumTypes.ParameterDataType.Boolean,    false, false,       false),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Use_Different_Strategy,          "FALSE",            EnumTypes.ParameterDataType.Boolean,    false, false,       true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.UseProbingPathLength,         "FALSE",            EnumTypes.ParameterDataType.Bool,    false, false,       false),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.UseDifferentStrategy,          "FALSE",            EnumTypes.ParameterDataType.Bool,    false, false,       true),
 
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Additional_Points,               "0.0",              EnumTypes.ParameterDataType.Double,     true,  false,       true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Choose_Different_Strategy,       "NONE",             EnumTypes.ParameterDataType.String,     false, false,       true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.AdditionalPoints,               "0.0",              EnumTypes.ParameterDataType.Double,     true,  false,       true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.ChooseDifferentStrategy,       "NONE",             EnumTypes.ParameterDataType.String,     false, false,       true),
 
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Extended_Travel,                 "0.0",              EnumTypes.ParameterDataType.Double,     true,  false,       true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Which_Point,                     "NONE",             EnumTypes.ParameterDataType.String,     false, false,       true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.ExtendedTravel,                 "0.0",              EnumTypes.ParameterDataType.Double,     true,  false,       true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.WhichPoint,                     "NONE",             EnumTypes.ParameterDataType.String,     false, false,       true),
 
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Use_Standard_Hits,               isManual && isScan ? "FALSE" : "TRUE",             EnumTypes.ParameterDataType.Boolean,    false, true,        true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.UseStandardHits,               isManual && isScan ? "FALSE" : "TRUE",             EnumTypes.ParameterDataType.Bool,    false, true,        true),
 
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Hits,                            isManual && isTouch ? "5" : "2",             EnumTypes.ParameterDataType.Integer,    false, true,             true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.Hits,                            isManual && isTouch ? "5" : "2",             EnumTypes.ParameterDataType.Int,    false, true,             true),
                     new ParameterData(EnumTypes.ParameterTypeEnum.Extent,                          isManual && isScan ? "3" : "2",              EnumTypes.ParameterDataType.Double,     true,  true,             true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.TravelSafetyDistance,            isManual && isTouch ? "0" : "3",             EnumTypes.ParameterDataType.Integer,    false, true,             true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.TravelSafetyDistance,            isManual && isTouch ? "0" : "3",             EnumTypes.ParameterDataType.Int,    false, true,             true),
                     new ParameterData(EnumTypes.ParameterTypeEnum.Fillets,                         isManual ? "1.0" : "0.5",          EnumTypes.ParameterDataType.Double,     true,  true,         true),
                     new ParameterData(EnumTypes.ParameterTypeEnum.Range,                           "1.0",     EnumTypes.ParameterDataType.Double,     true,  true,        true),
                     new ParameterData(EnumTypes.ParameterTypeEnum.Tolerance,                       "1.0",      EnumTypes.ParameterDataType.Double,     true,  true,         true),
 
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Feature_Scan_Template_Rotation,        "BOTH",                EnumTypes.ParameterDataType.String,     false, isManual, true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Feature_Scan_Template_Path,            "ALONG FEATURE VECTOR",EnumTypes.ParameterDataType.String,     false, false,  true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.FeatureScanTemplateRotation,        "BOTH",                EnumTypes.ParameterDataType.String,     false, isManual, true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.FeatureScanTemplatePath,            "ALONG FEATURE VECTOR",EnumTypes.ParameterDataType.String,     false, false,  true),
                     new ParameterData(EnumTypes.ParameterTypeEnum.ScanSpeed,                              "10.0",    EnumTypes.ParameterDataType.Double,     true, isManual, true),
                     new ParameterData(EnumTypes.ParameterTypeEnum.TravelSpeed,                            "10.0",    EnumTypes.ParameterDataType.Double,     true, isManual, true),
                 }
@@ -878,38 +878,38 @@ namespace ConfigServerBridge
                 IsDefault = true,
                 Parameters = new List<ParameterData>
                 {
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Use_Probing_Path_Length,         "FALSE",            EnumTypes.ParameterDataType.Boolean,    false, false,       false),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Use_Different_Strategy,          "FALSE",            EnumTypes.ParameterDataType.Boolean,    false, false,       true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.UseProbingPathLength,         "FALSE",            EnumTypes.ParameterDataType.Bool,    false, false,       false),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.UseDifferentStrategy,          "FALSE",            EnumTypes.ParameterDataType.Bool,    false, false,       true),
 
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Additional_Points,               "0.0",              EnumTypes.ParameterDataType.Double,     true,  false,       true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Choose_Different_Strategy,       "NONE",             EnumTypes.ParameterDataType.String,     false, false,       true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.AdditionalPoints,               "0.0",              EnumTypes.ParameterDataType.Double,     true,  false,       true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.ChooseDifferentStrategy,       "NONE",             EnumTypes.ParameterDataType.String,     false, false,       true),
 
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Extended_Travel,                 "0.0",              EnumTypes.ParameterDataType.Double,     true,  false,       true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Which_Point,                     "NONE",             EnumTypes.ParameterDataType.String,     false, false,       true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.ExtendedTravel,                 "0.0",              EnumTypes.ParameterDataType.Double,     true,  false,       true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.WhichPoint,                     "NONE",             EnumTypes.ParameterDataType.String,     false, false,       true),
 
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Use_Standard_Hits,            isManual ? "TRUE" : "FALSE",    EnumTypes.ParameterDataType.Boolean,    false, isManual,        true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Fit_Algorithm,                   "NOMINALS",         EnumTypes.ParameterDataType.String,     false, false,           true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.UseStandardHits,            isManual ? "TRUE" : "FALSE",    EnumTypes.ParameterDataType.Bool,    false, isManual,        true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.FitAlgorithm,                   "NOMINALS",         EnumTypes.ParameterDataType.String,     false, false,           true),
 
                     new ParameterData(EnumTypes.ParameterTypeEnum.Extent,                    isManual ? "2" : "3",     EnumTypes.ParameterDataType.Double,     true,  true,            true),
 
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Use_SimpleApproachRetract,       "FALSE",            EnumTypes.ParameterDataType.Boolean,    false, isManual,    true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Surface_Packet,                  "0.01",             EnumTypes.ParameterDataType.Double,     true, isManual,     true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Thread_Direction,     isManual ? "MACHINED" : "POLISHED",    EnumTypes.ParameterDataType.String,     false, isManual,        true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.UseSimpleApproachRetract,       "FALSE",            EnumTypes.ParameterDataType.Bool,    false, isManual,    true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.SurfacePacket,                  "0.01",             EnumTypes.ParameterDataType.Double,     true, isManual,     true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.ThreadDirection,     isManual ? "MACHINED" : "POLISHED",    EnumTypes.ParameterDataType.String,     false, isManual,        true),
 
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Use_End_Point,        isManual ? "FALSE" : "TRUE",    EnumTypes.ParameterDataType.Boolean,    false, false,        true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.UseEndPoint,        isManual ? "FALSE" : "TRUE",    EnumTypes.ParameterDataType.Bool,    false, false,        true),
 
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Use_Angular_Distribution_Arrows, "FALSE",            EnumTypes.ParameterDataType.Boolean,    false, false,           true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.UseAngularDistributionArrows, "FALSE",            EnumTypes.ParameterDataType.Bool,    false, false,           true),
 
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Distribution_Region,             "6",                EnumTypes.ParameterDataType.Double,     false, false,           true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Feature_Scan_Speed,              "10",  EnumTypes.ParameterDataType.Double,     true, false,           true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Feature_Scan_Accel,              "10",  EnumTypes.ParameterDataType.Double,     true, false,           true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Allowed_Sampling_Deviation,      "0.076", EnumTypes.ParameterDataType.Double, false,  false,           true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.DistributionRegion,             "6",                EnumTypes.ParameterDataType.Double,     false, false,           true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.FeatureScanSpeed,              "10",  EnumTypes.ParameterDataType.Double,     true, false,           true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.FeatureScanAccel,              "10",  EnumTypes.ParameterDataType.Double,     true, false,           true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.AllowedSamplingDeviation,      "0.076", EnumTypes.ParameterDataType.Double, false,  false,           true),
 
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Sampling_Distribution,     "GAUSSIAN",    EnumTypes.ParameterDataType.String,   false, false,           true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.SamplingDistribution,     "GAUSSIAN",    EnumTypes.ParameterDataType.String,   false, false,           true),
                     new ParameterData(EnumTypes.ParameterTypeEnum.StandOff,                  "2.5",  EnumTypes.ParameterDataType.Double,   false, false,           true),
 
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Feature_Scan_Template_Rotation,        "BOTH",    EnumTypes.ParameterDataType.String,     false, isManual, true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Feature_Scan_Template_Path,            "ALONG FEATURE VECTOR",    EnumTypes.ParameterDataType.String,     false, false, true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.FeatureScanTemplateRotation,        "BOTH",    EnumTypes.ParameterDataType.String,     false, isManual, true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.FeatureScanTemplatePath,            "ALONG FEATURE VECTOR",    EnumTypes.ParameterDataType.String,     false, false, true),
                     new ParameterData(EnumTypes.ParameterTypeEnum.ScanSpeed,                              "10.0",    EnumTypes.ParameterDataType.Double,     true, isManual, true),
                     new ParameterData(EnumTypes.ParameterTypeEnum.TravelSpeed,                            "10.0",    EnumTypes.ParameterDataType.Double,     true, isManual, true),
                 }
@@ -947,7 +947,7 @@ namespace ConfigServerBridge
         /// </summary>
         private static List<StrategyData> GeneratePlane(EnumTypes.MachineModeEnum machineMode, EnumTypes.SensorTypeEnum sensorType, bool userDefinedOnly = false)
         {
-            if (sensorType == EnumTypes.SensorTypeEnum.Touch)
+            if (sensorType == EnumTypes.SensorTypeEnum.TTP)
             {
                 return GenerateTTPPlane(machineMode, sensorType, userDefinedOnly);
             }
@@ -965,7 +965,7 @@ namespace ConfigServerBridge
             // Manual raises X_Hits and Y_Hits from 2 to 3 each.
             bool isManual = machineMode == EnumTypes.MachineModeEnum.Manual;
             // Thickness_Bias is off only for manual scan.
-            bool isScan = sensorType == EnumTypes.SensorTypeEnum.Scan;
+            bool isScan = sensorType == EnumTypes.SensorTypeEnum.Analog;
 
             StrategyData strategyData = new StrategyData()
             {
@@ -978,20 +978,20 @@ namespace ConfigServerBridge
                 IsDefault = true,
                 Parameters = new List<ParameterData>
                 {
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Use_Probing_Path_Length,         "FALSE",            EnumTypes.ParameterDataType.Boolean,    false, false,       false),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Additional_Points,               "0.0",              EnumTypes.ParameterDataType.Double,     true,  false,       true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Choose_Different_Strategy,       "NONE",             EnumTypes.ParameterDataType.String,     false, false,       true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.UseProbingPathLength,         "FALSE",            EnumTypes.ParameterDataType.Bool,    false, false,       false),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.AdditionalPoints,               "0.0",              EnumTypes.ParameterDataType.Double,     true,  false,       true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.ChooseDifferentStrategy,       "NONE",             EnumTypes.ParameterDataType.String,     false, false,       true),
 
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Use_Standard_Hits,               "TRUE",             EnumTypes.ParameterDataType.Boolean,    false, true,        true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.UseStandardHits,               "TRUE",             EnumTypes.ParameterDataType.Bool,    false, true,        true),
                     new ParameterData(EnumTypes.ParameterTypeEnum.Shape,                           "SQUARE",      EnumTypes.ParameterDataType.String,     false, isManual,        true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.X_Hits,                          isManual ? "3" : "2",              EnumTypes.ParameterDataType.Integer,    false, true,             true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Y_Hits,                          isManual ? "3" : "2",              EnumTypes.ParameterDataType.Integer,    false, true,             true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.XHits,                          isManual ? "3" : "2",              EnumTypes.ParameterDataType.Int,    false, true,             true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.YHits,                          isManual ? "3" : "2",              EnumTypes.ParameterDataType.Int,    false, true,             true),
                     new ParameterData(EnumTypes.ParameterTypeEnum.Fillets,                         "0.0",              EnumTypes.ParameterDataType.Double,     true,  isManual,             true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Thickness_Bias,                  isManual && isScan ? "FALSE" : "TRUE",             EnumTypes.ParameterDataType.Boolean,    false, true,             true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Bias_Percent,                    "1",                EnumTypes.ParameterDataType.Double,     true,  true,             true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.ThicknessBias,                  isManual && isScan ? "FALSE" : "TRUE",             EnumTypes.ParameterDataType.Bool,    false, true,             true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.BiasPercent,                    "1",                EnumTypes.ParameterDataType.Double,     true,  true,             true),
 
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Feature_Scan_Template_Rotation,  "BOTH",      EnumTypes.ParameterDataType.String,     false, isManual,        true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Feature_Scan_Template_Path,      "ALONG FEATURE VECTOR",      EnumTypes.ParameterDataType.String,     false, false,        true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.FeatureScanTemplateRotation,  "BOTH",      EnumTypes.ParameterDataType.String,     false, isManual,        true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.FeatureScanTemplatePath,      "ALONG FEATURE VECTOR",      EnumTypes.ParameterDataType.String,     false, false,        true),
                     new ParameterData(EnumTypes.ParameterTypeEnum.ScanSpeed,                       "10.0",  EnumTypes.ParameterDataType.Double,     true, isManual, true),
                     new ParameterData(EnumTypes.ParameterTypeEnum.TravelSpeed,                     "10.0",  EnumTypes.ParameterDataType.Double,     true, isManual, true),
                 }
@@ -1007,7 +1007,7 @@ namespace ConfigServerBridge
         private static StrategyData CreateTTP_PlaneCircleStrategy(EnumTypes.MachineModeEnum machineMode, EnumTypes.SensorTypeEnum sensorType)
         {
             bool isManual = machineMode == EnumTypes.MachineModeEnum.Manual;
-            bool isTouch = sensorType == EnumTypes.SensorTypeEnum.Touch;
+            bool isTouch = sensorType == EnumTypes.SensorTypeEnum.TTP;
 
             StrategyData strategyData = new StrategyData()
             {
@@ -1020,39 +1020,39 @@ namespace ConfigServerBridge
                 IsDefault = false,
                 Parameters = new List<ParameterData>
                 {
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Use_Probing_Path_Length,         "FALSE",            EnumTypes.ParameterDataType.Boolean,    false, false,       false),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Additional_Points,               "0.0",              EnumTypes.ParameterDataType.Double,     true,  false,       true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Choose_Different_Strategy,       "NONE",             EnumTypes.ParameterDataType.String,     false, false,       true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.UseProbingPathLength,         "FALSE",            EnumTypes.ParameterDataType.Bool,    false, false,       false),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.AdditionalPoints,               "0.0",              EnumTypes.ParameterDataType.Double,     true,  false,       true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.ChooseDifferentStrategy,       "NONE",             EnumTypes.ParameterDataType.String,     false, false,       true),
 
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Use_Standard_Hits,               isManual && isTouch ? "TRUE" : "FALSE",             EnumTypes.ParameterDataType.Boolean,    false, false,       true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.UseStandardHits,               isManual && isTouch ? "TRUE" : "FALSE",             EnumTypes.ParameterDataType.Bool,    false, false,       true),
                     new ParameterData(EnumTypes.ParameterTypeEnum.Shape,                           isManual && isTouch ? "RADIAL": "SQUARE",      EnumTypes.ParameterDataType.String,     false, false,       true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Y_Hits,                          isManual && isTouch ? "1" : "3",   EnumTypes.ParameterDataType.Integer,    false, false,       true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.YHits,                          isManual && isTouch ? "1" : "3",   EnumTypes.ParameterDataType.Int,    false, false,       true),
                     new ParameterData(EnumTypes.ParameterTypeEnum.Fillets,                         "0.0",                             EnumTypes.ParameterDataType.Double,     true,  false,           true),
 
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Probe_Finish_Path,               "FALSE",            EnumTypes.ParameterDataType.Boolean,    false, false,           true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Radial_Angle_Increment,          "1",                EnumTypes.ParameterDataType.Integer,    false, false,           true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Friction_Retract,                "0",                EnumTypes.ParameterDataType.Double,     true,  false,           true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Friction_Retract_Step,           "0",                EnumTypes.ParameterDataType.Double,     true,  false,           true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Current_Starting_Angle,          "0",                EnumTypes.ParameterDataType.Integer,    false, false,           true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.ProbeFinishPath,               "FALSE",            EnumTypes.ParameterDataType.Bool,    false, false,           true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.RadialAngleIncrement,          "1",                EnumTypes.ParameterDataType.Int,    false, false,           true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.FrictionRetract,                "0",                EnumTypes.ParameterDataType.Double,     true,  false,           true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.FrictionRetractStep,           "0",                EnumTypes.ParameterDataType.Double,     true,  false,           true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.CurrentStartingAngle,          "0",                EnumTypes.ParameterDataType.Int,    false, false,           true),
 
                     new ParameterData(EnumTypes.ParameterTypeEnum.FeatureScanTemplateStandoff,     "2.0",              EnumTypes.ParameterDataType.Double,     true,  false,           true),
 
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Start_Angle,                     "0",                EnumTypes.ParameterDataType.Double,     false, false,           true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.End_Angle,                       "360",              EnumTypes.ParameterDataType.Double,     false, false,           true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.StartAngle,                     "0",                EnumTypes.ParameterDataType.Double,     false, false,           true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.EndAngle,                       "360",              EnumTypes.ParameterDataType.Double,     false, false,           true),
 
                     new ParameterData(EnumTypes.ParameterTypeEnum.Direction,                       "CCW",              EnumTypes.ParameterDataType.String,     false, false,           true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Use_Log_Scale,                   "FALSE",            EnumTypes.ParameterDataType.Boolean,    false, false,           true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.UseLogScale,                   "FALSE",            EnumTypes.ParameterDataType.Bool,    false, false,           true),
                     new ParameterData(EnumTypes.ParameterTypeEnum.ScanLogScale,                    isManual && isTouch ? "2":"1",          EnumTypes.ParameterDataType.Double,    true,  false,           true),
 
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Probe_Beginning_Points,          isManual && isTouch ? "TRUE":"FALSE",            EnumTypes.ParameterDataType.Boolean,    false, false,           true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Probe_End_Points,                isManual && isTouch ? "TRUE":"FALSE",            EnumTypes.ParameterDataType.Boolean,    false, false,           true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.ProbeBeginningPoints,          isManual && isTouch ? "TRUE":"FALSE",            EnumTypes.ParameterDataType.Bool,    false, false,           true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.ProbeEndPoints,                isManual && isTouch ? "TRUE":"FALSE",            EnumTypes.ParameterDataType.Bool,    false, false,           true),
 
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Restart_At_Safety_Plane,         "FALSE",            EnumTypes.ParameterDataType.Boolean,    false, false,           true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Starting_Spiral_Depth,           "0",                EnumTypes.ParameterDataType.Integer,    false, false,           true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Ending_Spiral_Depth,             "0",                EnumTypes.ParameterDataType.Integer,    false, false,           true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.RestartAtSafetyPlane,         "FALSE",            EnumTypes.ParameterDataType.Bool,    false, false,           true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.StartingSpiralDepth,           "0",                EnumTypes.ParameterDataType.Int,    false, false,           true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.EndingSpiralDepth,             "0",                EnumTypes.ParameterDataType.Int,    false, false,           true),
 
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Feature_Scan_Template_Rotation,        "BOTH",  EnumTypes.ParameterDataType.String,     false, false,  true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Feature_Scan_Template_Path,            "ALONG FEATURE VECTOR",  EnumTypes.ParameterDataType.String,     false, false,  true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.FeatureScanTemplateRotation,        "BOTH",  EnumTypes.ParameterDataType.String,     false, false,  true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.FeatureScanTemplatePath,            "ALONG FEATURE VECTOR",  EnumTypes.ParameterDataType.String,     false, false,  true),
                     new ParameterData(EnumTypes.ParameterTypeEnum.ScanSpeed,                              "10.0",    EnumTypes.ParameterDataType.Double,     true, false, true),
                     new ParameterData(EnumTypes.ParameterTypeEnum.TravelSpeed,                            "10.0",    EnumTypes.ParameterDataType.Double,     true, false, true),
 
@@ -1069,7 +1069,7 @@ namespace ConfigServerBridge
         private static StrategyData CreateTTP_FreeFormPlaneStrategy(EnumTypes.MachineModeEnum machineMode, EnumTypes.SensorTypeEnum sensorType)
         {
             bool isManual = machineMode == EnumTypes.MachineModeEnum.Manual;
-            bool isTouch = sensorType == EnumTypes.SensorTypeEnum.Touch;
+            bool isTouch = sensorType == EnumTypes.SensorTypeEnum.TTP;
 
             StrategyData strategyData = new StrategyData()
             {
@@ -1082,36 +1082,36 @@ namespace ConfigServerBridge
                 IsDefault = false,
                 Parameters = new List<ParameterData>
                 {
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Use_Probing_Path_Length,         "FALSE",            EnumTypes.ParameterDataType.Boolean,    false, false,       false),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Additional_Points,               "0.0",              EnumTypes.ParameterDataType.Double,     true,  false,       true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Choose_Different_Strategy,       "NONE",             EnumTypes.ParameterDataType.String,     false, false,       true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.UseProbingPathLength,         "FALSE",            EnumTypes.ParameterDataType.Bool,    false, false,       false),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.AdditionalPoints,               "0.0",              EnumTypes.ParameterDataType.Double,     true,  false,       true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.ChooseDifferentStrategy,       "NONE",             EnumTypes.ParameterDataType.String,     false, false,       true),
 
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Use_Standard_Hits,               "FALSE",            EnumTypes.ParameterDataType.Boolean,    false, false,       true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.UseStandardHits,               "FALSE",            EnumTypes.ParameterDataType.Bool,    false, false,       true),
                     new ParameterData(EnumTypes.ParameterTypeEnum.Shape,                           "SQUARE",      EnumTypes.ParameterDataType.String,     false, false,       true),
                     new ParameterData(EnumTypes.ParameterTypeEnum.Fillets,                         "0.0",     EnumTypes.ParameterDataType.Double,     true,  false,            true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Endpoints_in_Perimeter_Path,     "PERIMETER PATH",   EnumTypes.ParameterDataType.String,     false, false,            true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.EndpointsInPerimeterPath,     "PERIMETER PATH",   EnumTypes.ParameterDataType.String,     false, false,            true),
                     new ParameterData(EnumTypes.ParameterTypeEnum.PerimeterPathType,               "LINE",             EnumTypes.ParameterDataType.String,     false, false,            true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Use_Auto_Perimeter_Path,         "FALSE",            EnumTypes.ParameterDataType.Boolean,    false, false,            true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Auto_Perimeter_Path_Type,        "OPENED",           EnumTypes.ParameterDataType.String,     false, false,            true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Search_Plane_Boundary,           "0.01",             EnumTypes.ParameterDataType.Double,     true,  false,            true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Open_Cavity_Plane_Probe_Radius,  "2.54",             EnumTypes.ParameterDataType.Double,     true,  false,            true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Search_Radius,                   "2.54",             EnumTypes.ParameterDataType.Double,     true,  false,            true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Box_Search_Length,               "2.54",             EnumTypes.ParameterDataType.Double,     true,  false,            true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Boundary_Probing_Direction,      "OUTER ONLY",       EnumTypes.ParameterDataType.String,     false, false,            true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Use_Log_Scale,                   "TRUE",            EnumTypes.ParameterDataType.Boolean,    false, false,            true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.UseAutoPerimeterPath,         "FALSE",            EnumTypes.ParameterDataType.Bool,    false, false,            true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.AutoPerimeterPathType,        "OPENED",           EnumTypes.ParameterDataType.String,     false, false,            true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.SearchPlaneBoundary,           "0.01",             EnumTypes.ParameterDataType.Double,     true,  false,            true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.OpenCavityPlaneProbeRadius,  "2.54",             EnumTypes.ParameterDataType.Double,     true,  false,            true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.SearchRadius,                   "2.54",             EnumTypes.ParameterDataType.Double,     true,  false,            true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.BoxSearchLength,               "2.54",             EnumTypes.ParameterDataType.Double,     true,  false,            true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.BoundaryProbingDirection,      "OUTER ONLY",       EnumTypes.ParameterDataType.String,     false, false,            true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.UseLogScale,                   "TRUE",            EnumTypes.ParameterDataType.Bool,    false, false,            true),
                     new ParameterData(EnumTypes.ParameterTypeEnum.ScanLogScale,                    "1",                EnumTypes.ParameterDataType.Double,     true,  false,            true),
 
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Probe_Beginning_Points,          isManual && isTouch ? "TRUE" : "FALSE",            EnumTypes.ParameterDataType.Boolean,    false, false,            true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Probe_End_Points,                isManual && isTouch ? "TRUE" : "FALSE",            EnumTypes.ParameterDataType.Boolean,    false, false,            true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.ProbeBeginningPoints,          isManual && isTouch ? "TRUE" : "FALSE",            EnumTypes.ParameterDataType.Bool,    false, false,            true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.ProbeEndPoints,                isManual && isTouch ? "TRUE" : "FALSE",            EnumTypes.ParameterDataType.Bool,    false, false,            true),
 
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Restart_At_Safety_Plane,         "FALSE",            EnumTypes.ParameterDataType.Boolean,    false, false,            true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Starting_Spiral_Depth,           "0",                EnumTypes.ParameterDataType.Integer,    false, false,            true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Ending_Spiral_Depth,             "0",                EnumTypes.ParameterDataType.Integer,    false, false,            true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Interior_Scan_Lines,             "FALSE",            EnumTypes.ParameterDataType.Boolean,    false, false,            true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Distribution_Point_Setting,              "2.54",              EnumTypes.ParameterDataType.Double,    true, false,            true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.RestartAtSafetyPlane,         "FALSE",            EnumTypes.ParameterDataType.Bool,    false, false,            true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.StartingSpiralDepth,           "0",                EnumTypes.ParameterDataType.Int,    false, false,            true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.EndingSpiralDepth,             "0",                EnumTypes.ParameterDataType.Int,    false, false,            true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.InteriorScanLines,             "FALSE",            EnumTypes.ParameterDataType.Bool,    false, false,            true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.DistributionPointSetting,              "2.54",              EnumTypes.ParameterDataType.Double,    true, false,            true),
 
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Feature_Scan_Template_Rotation,        "BOTH",  EnumTypes.ParameterDataType.String,     false, false,  true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Feature_Scan_Template_Path,            "ALONG FEATURE VECTOR",  EnumTypes.ParameterDataType.String,     false, false,  true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.FeatureScanTemplateRotation,        "BOTH",  EnumTypes.ParameterDataType.String,     false, false,  true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.FeatureScanTemplatePath,            "ALONG FEATURE VECTOR",  EnumTypes.ParameterDataType.String,     false, false,  true),
                     new ParameterData(EnumTypes.ParameterTypeEnum.ScanSpeed,                              "10.0",    EnumTypes.ParameterDataType.Double,     true, false, true),
                     new ParameterData(EnumTypes.ParameterTypeEnum.TravelSpeed,                            "10.0",    EnumTypes.ParameterDataType.Double,     true, false, true),
 
@@ -1139,16 +1139,16 @@ namespace ConfigServerBridge
                 IsUserDefined = true,
                 Parameters = new List<ParameterData>
                 {
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Use_Probing_Path_Length,         "FALSE",     EnumTypes.ParameterDataType.Boolean,    false, false, false),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Additional_Points,               "0.0",       EnumTypes.ParameterDataType.Double,     true,  false, true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Choose_Different_Strategy,       "ACTUAL",    EnumTypes.ParameterDataType.String,     false, false, true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.UseProbingPathLength,         "FALSE",     EnumTypes.ParameterDataType.Bool,    false, false, false),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.AdditionalPoints,               "0.0",       EnumTypes.ParameterDataType.Double,     true,  false, true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.ChooseDifferentStrategy,       "ACTUAL",    EnumTypes.ParameterDataType.String,     false, false, true),
 
 
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Feature_Scan_Template_Rotation,  "BOTH",      EnumTypes.ParameterDataType.String,     false, false, true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Feature_Scan_Template_Path,      "ALONG FEATURE VECTOR",      EnumTypes.ParameterDataType.String,     false, false, true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.FeatureScanTemplateRotation,  "BOTH",      EnumTypes.ParameterDataType.String,     false, false, true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.FeatureScanTemplatePath,      "ALONG FEATURE VECTOR",      EnumTypes.ParameterDataType.String,     false, false, true),
                     new ParameterData(EnumTypes.ParameterTypeEnum.ScanSpeed,                       "10.0",   EnumTypes.ParameterDataType.Double,     true, false, true),
                     new ParameterData(EnumTypes.ParameterTypeEnum.TravelSpeed,                     "10.0",   EnumTypes.ParameterDataType.Double,     true, false, true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.User_Input,                       "",     EnumTypes.ParameterDataType.UserVariable, true, false, true){ IsHidden = true },
+                    new ParameterData(EnumTypes.ParameterTypeEnum.UserInput,                       "",     EnumTypes.ParameterDataType.UserVariable, true, false, true){ IsHidden = true },
                 }
             };
 
@@ -1171,46 +1171,46 @@ namespace ConfigServerBridge
                 IsDefault = true,
                 Parameters = new List<ParameterData>
                 {
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Use_Probing_Path_Length,         "FALSE",            EnumTypes.ParameterDataType.Boolean,    false, false, false),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Additional_Points,               "0.0",              EnumTypes.ParameterDataType.Double,     true,  false, true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Choose_Different_Strategy,       "NONE",             EnumTypes.ParameterDataType.String,     false, false, true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.UseProbingPathLength,         "FALSE",            EnumTypes.ParameterDataType.Bool,    false, false, false),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.AdditionalPoints,               "0.0",              EnumTypes.ParameterDataType.Double,     true,  false, true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.ChooseDifferentStrategy,       "NONE",             EnumTypes.ParameterDataType.String,     false, false, true),
 
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Use_Standard_Hits,               "TRUE",             EnumTypes.ParameterDataType.Boolean,    false, false, true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.UseStandardHits,               "TRUE",             EnumTypes.ParameterDataType.Bool,    false, false, true),
                     new ParameterData(EnumTypes.ParameterTypeEnum.Shape,                           "SQUARE",           EnumTypes.ParameterDataType.String,     false, false, true),
                     new ParameterData(EnumTypes.ParameterTypeEnum.Fillets,                         "0.0",              EnumTypes.ParameterDataType.Double,     true,  false, true),
 
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Use_SimpleApproachRetract,       "FALSE",            EnumTypes.ParameterDataType.Boolean,    false, true, true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Surface_Packet,                  "0.01",             EnumTypes.ParameterDataType.Double,     true, true, true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Thread_Direction,                "MACHINED",         EnumTypes.ParameterDataType.String,     false, true, true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.AdvancedThreadPatternEnabled,    "FALSE",            EnumTypes.ParameterDataType.Boolean,    false, false, true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Use_End_Point,                   "TRUE",            EnumTypes.ParameterDataType.Boolean,    false, false, true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Use_Angular_Distribution_Arrows, "FALSE",            EnumTypes.ParameterDataType.Boolean,    false, false, true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Distribution_Region,             "6",                EnumTypes.ParameterDataType.Double,     false, false, true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.UseSimpleApproachRetract,       "FALSE",            EnumTypes.ParameterDataType.Bool,    false, true, true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.SurfacePacket,                  "0.01",             EnumTypes.ParameterDataType.Double,     true, true, true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.ThreadDirection,                "MACHINED",         EnumTypes.ParameterDataType.String,     false, true, true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.AdvancedThreadPatternEnabled,    "FALSE",            EnumTypes.ParameterDataType.Bool,    false, false, true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.UseEndPoint,                   "TRUE",            EnumTypes.ParameterDataType.Bool,    false, false, true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.UseAngularDistributionArrows, "FALSE",            EnumTypes.ParameterDataType.Bool,    false, false, true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.DistributionRegion,             "6",                EnumTypes.ParameterDataType.Double,     false, false, true),
 
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Feature_Scan_Speed,              "10",               EnumTypes.ParameterDataType.Double,     true, false, true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Feature_Scan_Accel,              "10",               EnumTypes.ParameterDataType.Double,     true, false, true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Allowed_Sampling_Deviation,      "0.076",              EnumTypes.ParameterDataType.Double,     false, false, true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Surface_Data_Type,               "3 SIGMA",         EnumTypes.ParameterDataType.String,     false, false, true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Sampling_Distribution,           "GAUSSIAN",         EnumTypes.ParameterDataType.String,     false, false, true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Boundary_Surface_Boundary,       "2.5",              EnumTypes.ParameterDataType.String,     false, false, true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Perimeter_Path,                  "PERIMETER PATH",   EnumTypes.ParameterDataType.String,     false, true, true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.FeatureScanSpeed,              "10",               EnumTypes.ParameterDataType.Double,     true, false, true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.FeatureScanAccel,              "10",               EnumTypes.ParameterDataType.Double,     true, false, true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.AllowedSamplingDeviation,      "0.076",              EnumTypes.ParameterDataType.Double,     false, false, true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.SurfaceDataType,               "3 SIGMA",         EnumTypes.ParameterDataType.String,     false, false, true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.SamplingDistribution,           "GAUSSIAN",         EnumTypes.ParameterDataType.String,     false, false, true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.BoundarySurfaceBoundary,       "2.5",              EnumTypes.ParameterDataType.String,     false, false, true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.PerimeterPath,                  "PERIMETER PATH",   EnumTypes.ParameterDataType.String,     false, true, true),
                     new ParameterData(EnumTypes.ParameterTypeEnum.PerimeterPathType,               "LINE",             EnumTypes.ParameterDataType.String,     false, false, true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Use_Auto_Perimeter_Path,         "TRUE",             EnumTypes.ParameterDataType.Boolean,    false, false, true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Auto_Perimeter_Path_Type,        "CLOSED",           EnumTypes.ParameterDataType.String,     false, false, true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Search_Plane_Boundary,           "0.01",             EnumTypes.ParameterDataType.Double,     true, false, true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Open_Cavity_Plane_Probe_Radius,  "2.54",             EnumTypes.ParameterDataType.Double,     true, false, true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Search_Radius,                   "2.54",             EnumTypes.ParameterDataType.Double,     true, false, true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Box_Search_Length,               "2.54",             EnumTypes.ParameterDataType.Double,     true, false, true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Boundary_Probing_Direction,      "OUTER ONLY",       EnumTypes.ParameterDataType.String,     false, false, true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Use_Log_Scale,                   "TRUE",            EnumTypes.ParameterDataType.Boolean,    false, false, true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.UseAutoPerimeterPath,         "TRUE",             EnumTypes.ParameterDataType.Bool,    false, false, true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.AutoPerimeterPathType,        "CLOSED",           EnumTypes.ParameterDataType.String,     false, false, true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.SearchPlaneBoundary,           "0.01",             EnumTypes.ParameterDataType.Double,     true, false, true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.OpenCavityPlaneProbeRadius,  "2.54",             EnumTypes.ParameterDataType.Double,     true, false, true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.SearchRadius,                   "2.54",             EnumTypes.ParameterDataType.Double,     true, false, true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.BoxSearchLength,               "2.54",             EnumTypes.ParameterDataType.Double,     true, false, true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.BoundaryProbingDirection,      "OUTER ONLY",       EnumTypes.ParameterDataType.String,     false, false, true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.UseLogScale,                   "TRUE",            EnumTypes.ParameterDataType.Bool,    false, false, true),
                     new ParameterData(EnumTypes.ParameterTypeEnum.ScanLogScale,                    "1",                EnumTypes.ParameterDataType.Double,     true,  false, true),
 
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Interior_Scan_Lines,             "FALSE",            EnumTypes.ParameterDataType.Boolean,    false, false, true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Distribution_Point_Setting,      "2.54",             EnumTypes.ParameterDataType.Double,     true,  false, true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Spiral_Scan_Step,                "5",                EnumTypes.ParameterDataType.Double,     false, false, true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.InteriorScanLines,             "FALSE",            EnumTypes.ParameterDataType.Bool,    false, false, true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.DistributionPointSetting,      "2.54",             EnumTypes.ParameterDataType.Double,     true,  false, true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.SpiralScanStep,                "5",                EnumTypes.ParameterDataType.Double,     false, false, true),
 
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Feature_Scan_Template_Rotation,        "BOTH",  EnumTypes.ParameterDataType.String,     false, true,  true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Feature_Scan_Template_Path,            "ALONG FEATURE VECTOR",  EnumTypes.ParameterDataType.String,     false, false,  true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.FeatureScanTemplateRotation,        "BOTH",  EnumTypes.ParameterDataType.String,     false, true,  true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.FeatureScanTemplatePath,            "ALONG FEATURE VECTOR",  EnumTypes.ParameterDataType.String,     false, false,  true),
                     new ParameterData(EnumTypes.ParameterTypeEnum.ScanSpeed,                              "10.0",    EnumTypes.ParameterDataType.Double,     true, true, true),
                     new ParameterData(EnumTypes.ParameterTypeEnum.TravelSpeed,                            "10.0",    EnumTypes.ParameterDataType.Double,     true, true, true),
                 }
@@ -1226,7 +1226,7 @@ namespace ConfigServerBridge
         private static StrategyData CreateAdaptive_PlaneCircleScanStrategy(EnumTypes.MachineModeEnum machineMode, EnumTypes.SensorTypeEnum sensorType)
         {
             bool isManual = machineMode == EnumTypes.MachineModeEnum.Manual;
-            bool isTouch = sensorType == EnumTypes.SensorTypeEnum.Touch;
+            bool isTouch = sensorType == EnumTypes.SensorTypeEnum.TTP;
 
             StrategyData strategyData = new StrategyData()
             {
@@ -1239,43 +1239,43 @@ namespace ConfigServerBridge
                 IsDefault = false,
                 Parameters = new List<ParameterData>
                 {
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Use_Probing_Path_Length,         "FALSE",            EnumTypes.ParameterDataType.Boolean,    false, false, false),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Additional_Points,               "0.0",              EnumTypes.ParameterDataType.Double,     true,  false, true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Choose_Different_Strategy,       "NONE",             EnumTypes.ParameterDataType.String,     false, false, true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.UseProbingPathLength,         "FALSE",            EnumTypes.ParameterDataType.Bool,    false, false, false),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.AdditionalPoints,               "0.0",              EnumTypes.ParameterDataType.Double,     true,  false, true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.ChooseDifferentStrategy,       "NONE",             EnumTypes.ParameterDataType.String,     false, false, true),
 
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Use_Standard_Hits,               "FALSE",            EnumTypes.ParameterDataType.Boolean,    false, false, true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.UseStandardHits,               "FALSE",            EnumTypes.ParameterDataType.Bool,    false, false, true),
                     new ParameterData(EnumTypes.ParameterTypeEnum.Shape,                           "SQUARE",           EnumTypes.ParameterDataType.String,     false, false, true),
                     new ParameterData(EnumTypes.ParameterTypeEnum.Fillets,                         "0.0",              EnumTypes.ParameterDataType.Double,     true,  false, true),
 
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Use_SimpleApproachRetract,       "FALSE",            EnumTypes.ParameterDataType.Boolean,    false, false, true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Surface_Packet,                  "0.01",             EnumTypes.ParameterDataType.Double,     true, false, true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Thread_Direction,                "POLISHED",         EnumTypes.ParameterDataType.String,     false, false, true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Probe_Finish_Path,               "FALSE",            EnumTypes.ParameterDataType.Boolean,    false, false, true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.UseSimpleApproachRetract,       "FALSE",            EnumTypes.ParameterDataType.Bool,    false, false, true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.SurfacePacket,                  "0.01",             EnumTypes.ParameterDataType.Double,     true, false, true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.ThreadDirection,                "POLISHED",         EnumTypes.ParameterDataType.String,     false, false, true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.ProbeFinishPath,               "FALSE",            EnumTypes.ParameterDataType.Bool,    false, false, true),
 
-                    new ParameterData(EnumTypes.ParameterTypeEnum.AdvancedThreadPatternEnabled,    "FALSE",            EnumTypes.ParameterDataType.Boolean,    false, false, true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Use_End_Point,                   "TRUE",             EnumTypes.ParameterDataType.Boolean,    false, false, true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Use_Angular_Distribution_Arrows, "FALSE",            EnumTypes.ParameterDataType.Boolean,    false, false, true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Distribution_Region,             "6",                EnumTypes.ParameterDataType.Double,     false, false, true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Feature_Scan_Speed,              "10",               EnumTypes.ParameterDataType.Double,     true,  false, true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Feature_Scan_Accel,              "10",               EnumTypes.ParameterDataType.Double,     true,  false, true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Allowed_Sampling_Deviation,      "0.076",            EnumTypes.ParameterDataType.Double,     false, false, true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Surface_Data_Type,               "3 SIGMA",         EnumTypes.ParameterDataType.String,     false, false, true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Sampling_Distribution,           "GAUSSIAN",         EnumTypes.ParameterDataType.String,     false, false, true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Boundary_Surface_Boundary,       "2.5",              EnumTypes.ParameterDataType.String,     false, false, true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Radial_Angle_Increment,          "1",                EnumTypes.ParameterDataType.Integer,    false, false, true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Friction_Retract,                "0",                EnumTypes.ParameterDataType.Double,     true,  false, true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Friction_Retract_Step,           "0",                EnumTypes.ParameterDataType.Double,     true,  false, true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Current_Starting_Angle,          "0",                EnumTypes.ParameterDataType.Integer,    false, false, true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.AdvancedThreadPatternEnabled,    "FALSE",            EnumTypes.ParameterDataType.Bool,    false, false, true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.UseEndPoint,                   "TRUE",             EnumTypes.ParameterDataType.Bool,    false, false, true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.UseAngularDistributionArrows, "FALSE",            EnumTypes.ParameterDataType.Bool,    false, false, true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.DistributionRegion,             "6",                EnumTypes.ParameterDataType.Double,     false, false, true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.FeatureScanSpeed,              "10",               EnumTypes.ParameterDataType.Double,     true,  false, true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.FeatureScanAccel,              "10",               EnumTypes.ParameterDataType.Double,     true,  false, true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.AllowedSamplingDeviation,      "0.076",            EnumTypes.ParameterDataType.Double,     false, false, true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.SurfaceDataType,               "3 SIGMA",         EnumTypes.ParameterDataType.String,     false, false, true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.SamplingDistribution,           "GAUSSIAN",         EnumTypes.ParameterDataType.String,     false, false, true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.BoundarySurfaceBoundary,       "2.5",              EnumTypes.ParameterDataType.String,     false, false, true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.RadialAngleIncrement,          "1",                EnumTypes.ParameterDataType.Int,    false, false, true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.FrictionRetract,                "0",                EnumTypes.ParameterDataType.Double,     true,  false, true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.FrictionRetractStep,           "0",                EnumTypes.ParameterDataType.Double,     true,  false, true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.CurrentStartingAngle,          "0",                EnumTypes.ParameterDataType.Int,    false, false, true),
                     new ParameterData(EnumTypes.ParameterTypeEnum.FeatureScanTemplateStandoff,     "2.0",              EnumTypes.ParameterDataType.Double,     true,  false, true),
 
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Start_Angle,                     "0",                EnumTypes.ParameterDataType.Double,     false, false, true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.End_Angle,                       "360",              EnumTypes.ParameterDataType.Double,     false, false, true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.StartAngle,                     "0",                EnumTypes.ParameterDataType.Double,     false, false, true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.EndAngle,                       "360",              EnumTypes.ParameterDataType.Double,     false, false, true),
                     new ParameterData(EnumTypes.ParameterTypeEnum.Direction,                       "CCW",              EnumTypes.ParameterDataType.String,     false, false, true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Use_Log_Scale,                   "FALSE",            EnumTypes.ParameterDataType.Boolean,    false, false, true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.UseLogScale,                   "FALSE",            EnumTypes.ParameterDataType.Bool,    false, false, true),
                     new ParameterData(EnumTypes.ParameterTypeEnum.ScanLogScale,                    isManual && isTouch ? "2" : "1",            EnumTypes.ParameterDataType.Double,    true, false, true),
 
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Feature_Scan_Template_Rotation,        "BOTH",  EnumTypes.ParameterDataType.String,     false, false,  true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Feature_Scan_Template_Path,            "ALONG FEATURE VECTOR",  EnumTypes.ParameterDataType.String,     false, false,  true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.FeatureScanTemplateRotation,        "BOTH",  EnumTypes.ParameterDataType.String,     false, false,  true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.FeatureScanTemplatePath,            "ALONG FEATURE VECTOR",  EnumTypes.ParameterDataType.String,     false, false,  true),
                     new ParameterData(EnumTypes.ParameterTypeEnum.ScanSpeed,                              "10.0",    EnumTypes.ParameterDataType.Double,     true, false, true),
                     new ParameterData(EnumTypes.ParameterTypeEnum.TravelSpeed,                            "10.0",    EnumTypes.ParameterDataType.Double,     true, false, true),
 
@@ -1301,30 +1301,30 @@ namespace ConfigServerBridge
                 IsDefault = false,
                 Parameters = new List<ParameterData>
                 {
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Use_Probing_Path_Length,         "FALSE",            EnumTypes.ParameterDataType.Boolean,    false, false, false),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Additional_Points,               "0.0",              EnumTypes.ParameterDataType.Double,     true,  false, true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Choose_Different_Strategy,       "NONE",             EnumTypes.ParameterDataType.String,     false, false, true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.UseProbingPathLength,         "FALSE",            EnumTypes.ParameterDataType.Bool,    false, false, false),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.AdditionalPoints,               "0.0",              EnumTypes.ParameterDataType.Double,     true,  false, true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.ChooseDifferentStrategy,       "NONE",             EnumTypes.ParameterDataType.String,     false, false, true),
 
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Use_Standard_Hits,               "FALSE",            EnumTypes.ParameterDataType.Boolean,    false, false, true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.UseStandardHits,               "FALSE",            EnumTypes.ParameterDataType.Bool,    false, false, true),
                     new ParameterData(EnumTypes.ParameterTypeEnum.Shape,                           "SQUARE",           EnumTypes.ParameterDataType.String,     false, false, true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Y_Hits,                          "3",                EnumTypes.ParameterDataType.Integer,    false, false, true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.YHits,                          "3",                EnumTypes.ParameterDataType.Int,    false, false, true),
                     new ParameterData(EnumTypes.ParameterTypeEnum.Fillets,                         "0.0",              EnumTypes.ParameterDataType.Double,     true,  false, true),
 
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Use_SimpleApproachRetract,       "FALSE",            EnumTypes.ParameterDataType.Boolean,    false, false, true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Surface_Packet,                  "0.01",             EnumTypes.ParameterDataType.Double,     true, false, true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Thread_Direction,                "POLISHED",         EnumTypes.ParameterDataType.String,     false, false, true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Use_End_Point,                   "TRUE",             EnumTypes.ParameterDataType.Boolean,    false, false, true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Use_Angular_Distribution_Arrows, "FALSE",            EnumTypes.ParameterDataType.Boolean,    false, false, true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Distribution_Region,             "6",                EnumTypes.ParameterDataType.Double,     false, false, true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Feature_Scan_Speed,              "10",               EnumTypes.ParameterDataType.Double,     true,  false, true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Feature_Scan_Accel,              "10",               EnumTypes.ParameterDataType.Double,     true,  false, true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Allowed_Sampling_Deviation,      "0.076",            EnumTypes.ParameterDataType.Double,     false, false, true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Surface_Data_Type,               "3 SIGMA",         EnumTypes.ParameterDataType.String,     false, false, true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Sampling_Distribution,           "GAUSSIAN",         EnumTypes.ParameterDataType.String,     false, false, true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Boundary_Surface_Boundary,       "2.5",              EnumTypes.ParameterDataType.String,     false, false, true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.UseSimpleApproachRetract,       "FALSE",            EnumTypes.ParameterDataType.Bool,    false, false, true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.SurfacePacket,                  "0.01",             EnumTypes.ParameterDataType.Double,     true, false, true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.ThreadDirection,                "POLISHED",         EnumTypes.ParameterDataType.String,     false, false, true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.UseEndPoint,                   "TRUE",             EnumTypes.ParameterDataType.Bool,    false, false, true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.UseAngularDistributionArrows, "FALSE",            EnumTypes.ParameterDataType.Bool,    false, false, true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.DistributionRegion,             "6",                EnumTypes.ParameterDataType.Double,     false, false, true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.FeatureScanSpeed,              "10",               EnumTypes.ParameterDataType.Double,     true,  false, true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.FeatureScanAccel,              "10",               EnumTypes.ParameterDataType.Double,     true,  false, true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.AllowedSamplingDeviation,      "0.076",            EnumTypes.ParameterDataType.Double,     false, false, true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.SurfaceDataType,               "3 SIGMA",         EnumTypes.ParameterDataType.String,     false, false, true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.SamplingDistribution,           "GAUSSIAN",         EnumTypes.ParameterDataType.String,     false, false, true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.BoundarySurfaceBoundary,       "2.5",              EnumTypes.ParameterDataType.String,     false, false, true),
 
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Feature_Scan_Template_Rotation,        "BOTH",  EnumTypes.ParameterDataType.String,     false, false,  true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Feature_Scan_Template_Path,            "ALONG FEATURE VECTOR",  EnumTypes.ParameterDataType.String,     false, false,  true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.FeatureScanTemplateRotation,        "BOTH",  EnumTypes.ParameterDataType.String,     false, false,  true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.FeatureScanTemplatePath,            "ALONG FEATURE VECTOR",  EnumTypes.ParameterDataType.String,     false, false,  true),
                     new ParameterData(EnumTypes.ParameterTypeEnum.ScanSpeed,                              "10.0",    EnumTypes.ParameterDataType.Double,     true, false, true),
                     new ParameterData(EnumTypes.ParameterTypeEnum.TravelSpeed,                            "10.0",    EnumTypes.ParameterDataType.Double,     true, false, true),
 
@@ -1408,26 +1408,26 @@ namespace ConfigServerBridge
             {
                 MachineMode = EnumStrings.MachineModeStrings.Instance.String(machineMode),
                 SensorType = EnumStrings.SensorTypeStrings.Instance.String(sensorType),
-                FeatureType = EnumTypes.FeatureTypeEnum.PointToSurface,
+                FeatureType = EnumTypes.FeatureTypeEnum.SurfacePoint,
                 ProbingPathName = "TTP_STRATEGY",
                 DisplayProbingPathName = ConfigServerInterface.DefaultStrategiesDataMap.MapDisplayName("TTP_STRATEGY"),
                 UserName = CommonResources.Properties.Resources.TTP_User_Strategy_Label + "_" + ConfigServerInterface.DefaultStrategiesDataMap.MapDisplayName("TTP_STRATEGY"),
                 IsDefault = true,
                 Parameters = new List<ParameterData>
                 {
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Use_Probing_Path_Length,         "FALSE",            EnumTypes.ParameterDataType.Boolean,    false, false,       false),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Use_Different_Strategy,          "FALSE",            EnumTypes.ParameterDataType.Boolean,    false, false,       true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.UseProbingPathLength,         "FALSE",            EnumTypes.ParameterDataType.Bool,    false, false,       false),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.UseDifferentStrategy,          "FALSE",            EnumTypes.ParameterDataType.Bool,    false, false,       true),
 
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Additional_Points,               "0.0",              EnumTypes.ParameterDataType.Double,     true,  false,       true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Choose_Different_Strategy,       "NONE",             EnumTypes.ParameterDataType.String,     false, false,       true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.AdditionalPoints,               "0.0",              EnumTypes.ParameterDataType.Double,     true,  false,       true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.ChooseDifferentStrategy,       "NONE",             EnumTypes.ParameterDataType.String,     false, false,       true),
 
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Use_Standard_Hits,               "TRUE",             EnumTypes.ParameterDataType.Boolean,    false, true,        true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.UseStandardHits,               "TRUE",             EnumTypes.ParameterDataType.Bool,    false, true,        true),
 
-                    new ParameterData(EnumTypes.ParameterTypeEnum.TravelSafetyDistance,            "3",                EnumTypes.ParameterDataType.Integer,    false, true,             true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.TravelSafetyDistance,            "3",                EnumTypes.ParameterDataType.Int,    false, true,             true),
                     new ParameterData(EnumTypes.ParameterTypeEnum.Fillets,                         "0.5",              EnumTypes.ParameterDataType.Double,     true,  true,             true),
 
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Feature_Scan_Template_Rotation,  "BOTH",      EnumTypes.ParameterDataType.String,     false, isManual,        true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Feature_Scan_Template_Path,      "ALONG FEATURE VECTOR",      EnumTypes.ParameterDataType.String,     false, false,        true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.FeatureScanTemplateRotation,  "BOTH",      EnumTypes.ParameterDataType.String,     false, isManual,        true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.FeatureScanTemplatePath,      "ALONG FEATURE VECTOR",      EnumTypes.ParameterDataType.String,     false, false,        true),
                     new ParameterData(EnumTypes.ParameterTypeEnum.ScanSpeed,                       "10.0",  EnumTypes.ParameterDataType.Double,     true, isManual, true),
                     new ParameterData(EnumTypes.ParameterTypeEnum.TravelSpeed,                     "10.0",  EnumTypes.ParameterDataType.Double,     true, isManual, true),
 
@@ -1451,33 +1451,33 @@ namespace ConfigServerBridge
             {
                 MachineMode = EnumStrings.MachineModeStrings.Instance.String(machineMode),
                 SensorType = EnumStrings.SensorTypeStrings.Instance.String(sensorType),
-                FeatureType = EnumTypes.FeatureTypeEnum.PointToEdge,
+                FeatureType = EnumTypes.FeatureTypeEnum.EdgePoint,
                 ProbingPathName = "TTP_STRATEGY",
                 DisplayProbingPathName = ConfigServerInterface.DefaultStrategiesDataMap.MapDisplayName("TTP_STRATEGY"),
                 UserName = CommonResources.Properties.Resources.TTP_User_Strategy_Label + "_" + ConfigServerInterface.DefaultStrategiesDataMap.MapDisplayName("TTP_STRATEGY"),
                 IsDefault = true,
                 Parameters = new List<ParameterData>
                 {
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Use_Probing_Path_Length,         "FALSE",            EnumTypes.ParameterDataType.Boolean,    false, false,       false),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Use_Different_Strategy,          "FALSE",            EnumTypes.ParameterDataType.Boolean,    false, false,       true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.UseProbingPathLength,         "FALSE",            EnumTypes.ParameterDataType.Bool,    false, false,       false),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.UseDifferentStrategy,          "FALSE",            EnumTypes.ParameterDataType.Bool,    false, false,       true),
 
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Additional_Points,               "0.0",              EnumTypes.ParameterDataType.Double,     true,  false,       true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Choose_Different_Strategy,       "NONE",             EnumTypes.ParameterDataType.String,     false, false,       true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.AdditionalPoints,               "0.0",              EnumTypes.ParameterDataType.Double,     true,  false,       true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.ChooseDifferentStrategy,       "NONE",             EnumTypes.ParameterDataType.String,     false, false,       true),
 
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Extended_Travel,                 "0.0",              EnumTypes.ParameterDataType.Double,     true,  false,       true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Which_Point,                     "NONE",             EnumTypes.ParameterDataType.String,     false, false,       true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.ExtendedTravel,                 "0.0",              EnumTypes.ParameterDataType.Double,     true,  false,       true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.WhichPoint,                     "NONE",             EnumTypes.ParameterDataType.String,     false, false,       true),
 
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Use_Standard_Hits,               "TRUE",             EnumTypes.ParameterDataType.Boolean,    false, true,            true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Use_WorkPlane_Probe_Hits_Only,   "FALSE",            EnumTypes.ParameterDataType.Boolean,    false, false,           true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.UseStandardHits,               "TRUE",             EnumTypes.ParameterDataType.Bool,    false, true,            true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.UseWorkPlaneProbeHitsOnly,   "FALSE",            EnumTypes.ParameterDataType.Bool,    false, false,           true),
 
                     new ParameterData(EnumTypes.ParameterTypeEnum.Endpoints,                       "SURFACE",          EnumTypes.ParameterDataType.String,     false, true,            true),
                     new ParameterData(EnumTypes.ParameterTypeEnum.Extent,                          isManual ? "2.0" : "1.0",           EnumTypes.ParameterDataType.Double,     true,  true,            true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.TravelSafetyDistance,            isManual ? "1" : "5",               EnumTypes.ParameterDataType.Integer,    false, true,            true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.TravelSafetyDistance,            isManual ? "1" : "5",               EnumTypes.ParameterDataType.Int,    false, true,            true),
                     new ParameterData(EnumTypes.ParameterTypeEnum.Fillets,                         "0.5",              EnumTypes.ParameterDataType.Double,     true,  true,            true),
                     new ParameterData(EnumTypes.ParameterTypeEnum.Range,                           "1.0",              EnumTypes.ParameterDataType.Double,     true,  true,            true),
 
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Feature_Scan_Template_Rotation,  "BOTH",      EnumTypes.ParameterDataType.String,     false, isManual,        true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Feature_Scan_Template_Path,      "ALONG FEATURE VECTOR",      EnumTypes.ParameterDataType.String,     false, false,        true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.FeatureScanTemplateRotation,  "BOTH",      EnumTypes.ParameterDataType.String,     false, isManual,        true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.FeatureScanTemplatePath,      "ALONG FEATURE VECTOR",      EnumTypes.ParameterDataType.String,     false, false,        true),
                     new ParameterData(EnumTypes.ParameterTypeEnum.ScanSpeed,                       "10.0",  EnumTypes.ParameterDataType.Double,     true, isManual, true),
                     new ParameterData(EnumTypes.ParameterTypeEnum.TravelSpeed,                     "10.0",  EnumTypes.ParameterDataType.Double,     true, isManual, true),
 
@@ -1501,28 +1501,28 @@ namespace ConfigServerBridge
             {
                 MachineMode = EnumStrings.MachineModeStrings.Instance.String(machineMode),
                 SensorType = EnumStrings.SensorTypeStrings.Instance.String(sensorType),
-                FeatureType = EnumTypes.FeatureTypeEnum.PointToAngle,
+                FeatureType = EnumTypes.FeatureTypeEnum.AnglePoint,
                 ProbingPathName = "TTP_STRATEGY",
                 DisplayProbingPathName = ConfigServerInterface.DefaultStrategiesDataMap.MapDisplayName("TTP_STRATEGY"),
                 UserName = CommonResources.Properties.Resources.TTP_User_Strategy_Label + "_" + ConfigServerInterface.DefaultStrategiesDataMap.MapDisplayName("TTP_STRATEGY"),
                 IsDefault = true,
                 Parameters = new List<ParameterData>
                 {
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Use_Probing_Path_Length,         "FALSE",            EnumTypes.ParameterDataType.Boolean,    false, false,       false),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Use_Different_Strategy,          "FALSE",            EnumTypes.ParameterDataType.Boolean,    false, false,       true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.UseProbingPathLength,         "FALSE",            EnumTypes.ParameterDataType.Bool,    false, false,       false),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.UseDifferentStrategy,          "FALSE",            EnumTypes.ParameterDataType.Bool,    false, false,       true),
 
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Additional_Points,               "0.0",              EnumTypes.ParameterDataType.Double,     true,  false,       true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Choose_Different_Strategy,       "NONE",             EnumTypes.ParameterDataType.String,     false, false,       true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.AdditionalPoints,               "0.0",              EnumTypes.ParameterDataType.Double,     true,  false,       true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.ChooseDifferentStrategy,       "NONE",             EnumTypes.ParameterDataType.String,     false, false,       true),
 
-                    new ParameterData(EnumTypes.ParameterTypeEnum.TravelSafetyDistance,            "3",               EnumTypes.ParameterDataType.Integer,    false, true,            true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.TravelSafetyDistance,            "3",               EnumTypes.ParameterDataType.Int,    false, true,            true),
                     new ParameterData(EnumTypes.ParameterTypeEnum.Fillets,                         "0.5",              EnumTypes.ParameterDataType.Double,     true,  true,            true),
                     new ParameterData(EnumTypes.ParameterTypeEnum.Range,                           "1.0",              EnumTypes.ParameterDataType.Double,     true,  true,            true),
                     new ParameterData(EnumTypes.ParameterTypeEnum.Tolerance,                       "1.0",              EnumTypes.ParameterDataType.Double,     true,  true,            true),
 
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Use_WorkPlane_Probe_Hits_Only,   "FALSE",            EnumTypes.ParameterDataType.Boolean,    false, false,           true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.UseWorkPlaneProbeHitsOnly,   "FALSE",            EnumTypes.ParameterDataType.Bool,    false, false,           true),
 
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Feature_Scan_Template_Rotation,  "BOTH",      EnumTypes.ParameterDataType.String,     false, isManual,        true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Feature_Scan_Template_Path,      "ALONG FEATURE VECTOR",      EnumTypes.ParameterDataType.String,     false, false,        true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.FeatureScanTemplateRotation,  "BOTH",      EnumTypes.ParameterDataType.String,     false, isManual,        true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.FeatureScanTemplatePath,      "ALONG FEATURE VECTOR",      EnumTypes.ParameterDataType.String,     false, false,        true),
                     new ParameterData(EnumTypes.ParameterTypeEnum.ScanSpeed,                       "10.0",  EnumTypes.ParameterDataType.Double,     true, isManual, true),
                     new ParameterData(EnumTypes.ParameterTypeEnum.TravelSpeed,                     "10.0",  EnumTypes.ParameterDataType.Double,     true, isManual, true),
                 }
@@ -1544,26 +1544,26 @@ namespace ConfigServerBridge
             {
                 MachineMode = EnumStrings.MachineModeStrings.Instance.String(machineMode),
                 SensorType = EnumStrings.SensorTypeStrings.Instance.String(sensorType),
-                FeatureType = EnumTypes.FeatureTypeEnum.PointToIntersection,
+                FeatureType = EnumTypes.FeatureTypeEnum.CornerPoint,
                 ProbingPathName = "TTP_STRATEGY",
                 DisplayProbingPathName = ConfigServerInterface.DefaultStrategiesDataMap.MapDisplayName("TTP_STRATEGY"),
                 UserName = CommonResources.Properties.Resources.TTP_User_Strategy_Label + "_" + ConfigServerInterface.DefaultStrategiesDataMap.MapDisplayName("TTP_STRATEGY"),
                 IsDefault = true,
                 Parameters = new List<ParameterData>
                 {
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Use_Probing_Path_Length,         "FALSE",            EnumTypes.ParameterDataType.Boolean,    false, false,       false),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Additional_Points,               "0.0",              EnumTypes.ParameterDataType.Double,     true,  false,       true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Choose_Different_Strategy,       "NONE",             EnumTypes.ParameterDataType.String,     false, false,       true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.UseProbingPathLength,         "FALSE",            EnumTypes.ParameterDataType.Bool,    false, false,       false),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.AdditionalPoints,               "0.0",              EnumTypes.ParameterDataType.Double,     true,  false,       true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.ChooseDifferentStrategy,       "NONE",             EnumTypes.ParameterDataType.String,     false, false,       true),
 
                     new ParameterData(EnumTypes.ParameterTypeEnum.Fillets,                         "0.5",              EnumTypes.ParameterDataType.Double,     true,  true,            true),
                     new ParameterData(EnumTypes.ParameterTypeEnum.Range,                           "1.0",              EnumTypes.ParameterDataType.Double,     true,  true,            true),
                     new ParameterData(EnumTypes.ParameterTypeEnum.Tolerance,                       "1.0",              EnumTypes.ParameterDataType.Double,     true,  true,            true),
                     new ParameterData(EnumTypes.ParameterTypeEnum.Bisector,                        "1.0",              EnumTypes.ParameterDataType.Double,     true,  true,            true),
 
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Use_WorkPlane_Probe_Hits_Only,   "FALSE",            EnumTypes.ParameterDataType.Boolean,    false, false,           true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.UseWorkPlaneProbeHitsOnly,   "FALSE",            EnumTypes.ParameterDataType.Bool,    false, false,           true),
 
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Feature_Scan_Template_Rotation,  "BOTH",      EnumTypes.ParameterDataType.String,     false, isManual,        true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Feature_Scan_Template_Path,      "ALONG FEATURE VECTOR",      EnumTypes.ParameterDataType.String,     false, false,        true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.FeatureScanTemplateRotation,  "BOTH",      EnumTypes.ParameterDataType.String,     false, isManual,        true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.FeatureScanTemplatePath,      "ALONG FEATURE VECTOR",      EnumTypes.ParameterDataType.String,     false, false,        true),
                     new ParameterData(EnumTypes.ParameterTypeEnum.ScanSpeed,                       "10.0",  EnumTypes.ParameterDataType.Double,     true, isManual, true),
                     new ParameterData(EnumTypes.ParameterTypeEnum.TravelSpeed,                     "10.0",  EnumTypes.ParameterDataType.Double,     true, isManual, true),
 
@@ -1582,7 +1582,7 @@ namespace ConfigServerBridge
             // Only the manual branch attaches this rule set, on Length.
             RuleDataSet ruleDataSetForLength = DummyStrategyHelper.CreateRuleDataSetForLength();
             bool isManual = machineMode == EnumTypes.MachineModeEnum.Manual;
-            bool isTouch = sensorType == EnumTypes.SensorTypeEnum.Touch;
+            bool isTouch = sensorType == EnumTypes.SensorTypeEnum.TTP;
 
             // Manual gets TTP_STRATEGY for both sensor kinds. Touch uses larger approach, length
             // and distance values than scan: 5.0/10.0/0.05 against 0.5/1.5/0.1.
@@ -1592,26 +1592,26 @@ namespace ConfigServerBridge
                 {
                     MachineMode = EnumStrings.MachineModeStrings.Instance.String(machineMode),
                     SensorType = EnumStrings.SensorTypeStrings.Instance.String(sensorType),
-                    FeatureType = EnumTypes.FeatureTypeEnum.PointToPoint,
+                    FeatureType = EnumTypes.FeatureTypeEnum.HighPoint,
                     ProbingPathName = "TTP_STRATEGY",
                     DisplayProbingPathName = ConfigServerInterface.DefaultStrategiesDataMap.MapDisplayName("TTP_STRATEGY"),
                     UserName = CommonResources.Properties.Resources.TTP_User_Strategy_Label + "_" + ConfigServerInterface.DefaultStrategiesDataMap.MapDisplayName("TTP_STRATEGY"),
                     IsDefault = true,
                     Parameters = new List<ParameterData>
                     {
-                        new ParameterData(EnumTypes.ParameterTypeEnum.Use_Probing_Path_Length,         "FALSE",            EnumTypes.ParameterDataType.Boolean,    false, false,       false),
-                        new ParameterData(EnumTypes.ParameterTypeEnum.Use_Different_Strategy,          "FALSE",            EnumTypes.ParameterDataType.Boolean,    false, false,       true),
+                        new ParameterData(EnumTypes.ParameterTypeEnum.UseProbingPathLength,         "FALSE",            EnumTypes.ParameterDataType.Bool,    false, false,       false),
+                        new ParameterData(EnumTypes.ParameterTypeEnum.UseDifferentStrategy,          "FALSE",            EnumTypes.ParameterDataType.Bool,    false, false,       true),
 
-                        new ParameterData(EnumTypes.ParameterTypeEnum.Additional_Points,               "0.0",              EnumTypes.ParameterDataType.Double,     true,  false,       true),
-                        new ParameterData(EnumTypes.ParameterTypeEnum.Choose_Different_Strategy,       "NONE",             EnumTypes.ParameterDataType.String,     false, false,       true),
+                        new ParameterData(EnumTypes.ParameterTypeEnum.AdditionalPoints,               "0.0",              EnumTypes.ParameterDataType.Double,     true,  false,       true),
+                        new ParameterData(EnumTypes.ParameterTypeEnum.ChooseDifferentStrategy,       "NONE",             EnumTypes.ParameterDataType.String,     false, false,       true),
 
-                        new ParameterData(EnumTypes.ParameterTypeEnum.Along_Plane_Vector,              "1",                EnumTypes.ParameterDataType.Double,     true,  true,            true),
+                        new ParameterData(EnumTypes.ParameterTypeEnum.AlongPlaneVector,              "1",                EnumTypes.ParameterDataType.Double,     true,  true,            true),
                         new ParameterData(EnumTypes.ParameterTypeEnum.ApproachDistance,                isTouch ? "5.0" : "0.5",            EnumTypes.ParameterDataType.Double,     true,  true,            true),
                         new ParameterData(EnumTypes.ParameterTypeEnum.Length,                          isTouch ? "10.0" : "1.5",           EnumTypes.ParameterDataType.Double,     true,  true,            true, true, ruleDataSetForLength),
                         new ParameterData(EnumTypes.ParameterTypeEnum.Penetration,                     "0.0",              EnumTypes.ParameterDataType.Double,     true,  true,            true),
-                        new ParameterData(EnumTypes.ParameterTypeEnum.How_Deep,                        "5.0",              EnumTypes.ParameterDataType.Double,     true,  true,            true),
+                        new ParameterData(EnumTypes.ParameterTypeEnum.HowDeep,                        "5.0",              EnumTypes.ParameterDataType.Double,     true,  true,            true),
                         new ParameterData(EnumTypes.ParameterTypeEnum.DistancePercent,                 isTouch ? "0.05":"0.1",              EnumTypes.ParameterDataType.Double,     true,  true,            true),
-                        new ParameterData(EnumTypes.ParameterTypeEnum.Search_Shape,                    "Box",              EnumTypes.ParameterDataType.String,     false,  true,            true),
+                        new ParameterData(EnumTypes.ParameterTypeEnum.SearchShape,                    "Box",              EnumTypes.ParameterDataType.String,     false,  true,            true),
                     }
                 };
 
@@ -1626,18 +1626,18 @@ namespace ConfigServerBridge
                 {
                     MachineMode = EnumStrings.MachineModeStrings.Instance.String(machineMode),
                     SensorType = EnumStrings.SensorTypeStrings.Instance.String(sensorType),
-                    FeatureType = EnumTypes.FeatureTypeEnum.PointToPoint,
+                    FeatureType = EnumTypes.FeatureTypeEnum.HighPoint,
                     ProbingPathName = "TTP_BOX",
                     DisplayProbingPathName = ConfigServerInterface.DefaultStrategiesDataMap.MapDisplayName("TTP_BOX"),
                     UserName = CommonResources.Properties.Resources.TTP_User_Strategy_Label + "_" + ConfigServerInterface.DefaultStrategiesDataMap.MapDisplayName("TTP_BOX"),
                     IsDefault = true,
                     Parameters = new List<ParameterData>
                     {
-                        new ParameterData(EnumTypes.ParameterTypeEnum.Use_Probing_Path_Length,         "FALSE",            EnumTypes.ParameterDataType.Boolean,    false, false,       false),
-                        new ParameterData(EnumTypes.ParameterTypeEnum.Additional_Points,               "0.0",              EnumTypes.ParameterDataType.Double,     true,  false,       true),
-                        new ParameterData(EnumTypes.ParameterTypeEnum.Choose_Different_Strategy,       "NONE",             EnumTypes.ParameterDataType.String,     false, false,       true),
+                        new ParameterData(EnumTypes.ParameterTypeEnum.UseProbingPathLength,         "FALSE",            EnumTypes.ParameterDataType.Bool,    false, false,       false),
+                        new ParameterData(EnumTypes.ParameterTypeEnum.AdditionalPoints,               "0.0",              EnumTypes.ParameterDataType.Double,     true,  false,       true),
+                        new ParameterData(EnumTypes.ParameterTypeEnum.ChooseDifferentStrategy,       "NONE",             EnumTypes.ParameterDataType.String,     false, false,       true),
 
-                        new ParameterData(EnumTypes.ParameterTypeEnum.Along_Plane_Vector,              "1",                EnumTypes.ParameterDataType.Double,     true,  false,            true),
+                        new ParameterData(EnumTypes.ParameterTypeEnum.AlongPlaneVector,              "1",                EnumTypes.ParameterDataType.Double,     true,  false,            true),
                         new ParameterData(EnumTypes.ParameterTypeEnum.ApproachDistance,                "0.5",              EnumTypes.ParameterDataType.Double,     true,  false,            true),
                         new ParameterData(EnumTypes.ParameterTypeEnum.Length,                          "1.5",              EnumTypes.ParameterDataType.Double,     true,  false,            true),
                         new ParameterData(EnumTypes.ParameterTypeEnum.DistancePercent,                 "0.1",              EnumTypes.ParameterDataType.Double,     true,  false,            true),
@@ -1675,21 +1675,21 @@ namespace ConfigServerBridge
                     IsDefault = true,
                     Parameters = new List<ParameterData>
                     {
-                        new ParameterData(EnumTypes.ParameterTypeEnum.Use_Probing_Path_Length,         "FALSE",            EnumTypes.ParameterDataType.Boolean,    false, false,       false),
-                        new ParameterData(EnumTypes.ParameterTypeEnum.Additional_Points,               "0.0",              EnumTypes.ParameterDataType.Double,     true,  false,       true),
-                        new ParameterData(EnumTypes.ParameterTypeEnum.Choose_Different_Strategy,       "NONE",             EnumTypes.ParameterDataType.String,     false, false,       true),
+                        new ParameterData(EnumTypes.ParameterTypeEnum.UseProbingPathLength,         "FALSE",            EnumTypes.ParameterDataType.Bool,    false, false,       false),
+                        new ParameterData(EnumTypes.ParameterTypeEnum.AdditionalPoints,               "0.0",              EnumTypes.ParameterDataType.Double,     true,  false,       true),
+                        new ParameterData(EnumTypes.ParameterTypeEnum.ChooseDifferentStrategy,       "NONE",             EnumTypes.ParameterDataType.String,     false, false,       true),
 
-                        new ParameterData(EnumTypes.ParameterTypeEnum.Fit_Algorithm,                   "NOMINALS",         EnumTypes.ParameterDataType.String,     false, false,       true),
-                        new ParameterData(EnumTypes.ParameterTypeEnum.Use_WorkPlane_Probe_Hits_Only,   "FALSE",            EnumTypes.ParameterDataType.Boolean,    false, false,       true),
+                        new ParameterData(EnumTypes.ParameterTypeEnum.FitAlgorithm,                   "NOMINALS",         EnumTypes.ParameterDataType.String,     false, false,       true),
+                        new ParameterData(EnumTypes.ParameterTypeEnum.UseWorkPlaneProbeHitsOnly,   "FALSE",            EnumTypes.ParameterDataType.Bool,    false, false,       true),
                         new ParameterData(EnumTypes.ParameterTypeEnum.Multiplier,                      "0",                EnumTypes.ParameterDataType.Double,     true,  true,            true),
-                        new ParameterData(EnumTypes.ParameterTypeEnum.Corner_Deviation,                isManual ? "3" : "2",              EnumTypes.ParameterDataType.Integer,    false, true,            true),
+                        new ParameterData(EnumTypes.ParameterTypeEnum.CornerDeviation,                isManual ? "3" : "2",              EnumTypes.ParameterDataType.Int,    false, true,            true),
                         new ParameterData(EnumTypes.ParameterTypeEnum.Extent,                          "2",                EnumTypes.ParameterDataType.Double,     true,  true,            true),
-                        new ParameterData(EnumTypes.ParameterTypeEnum.TravelSafetyDistance,            isManual ? "0" : "3",              EnumTypes.ParameterDataType.Integer,    false, true,            true),
+                        new ParameterData(EnumTypes.ParameterTypeEnum.TravelSafetyDistance,            isManual ? "0" : "3",              EnumTypes.ParameterDataType.Int,    false, true,            true),
                         new ParameterData(EnumTypes.ParameterTypeEnum.Fillets,                         isManual ? "0.0" : "0.5",          EnumTypes.ParameterDataType.Double,     true,  true,            true),
-                        new ParameterData(EnumTypes.ParameterTypeEnum.Probe_Shift,                     "DISABLED",         EnumTypes.ParameterDataType.String,     false, false,           true),
-                        new ParameterData(EnumTypes.ParameterTypeEnum.Use_Feature_Scan_Template,       "FALSE",            EnumTypes.ParameterDataType.Boolean,    false, false,       true),
-                        new ParameterData(EnumTypes.ParameterTypeEnum.Feature_Scan_Template_Rotation,          "BOTH",    EnumTypes.ParameterDataType.String,     false, isManual, true),
-                        new ParameterData(EnumTypes.ParameterTypeEnum.Feature_Scan_Template_Path,              "ALONG FEATURE VECTOR",    EnumTypes.ParameterDataType.String,     false, false, true),
+                        new ParameterData(EnumTypes.ParameterTypeEnum.ProbeShift,                     "DISABLED",         EnumTypes.ParameterDataType.String,     false, false,           true),
+                        new ParameterData(EnumTypes.ParameterTypeEnum.UseFeatureScanTemplate,       "FALSE",            EnumTypes.ParameterDataType.Bool,    false, false,       true),
+                        new ParameterData(EnumTypes.ParameterTypeEnum.FeatureScanTemplateRotation,          "BOTH",    EnumTypes.ParameterDataType.String,     false, isManual, true),
+                        new ParameterData(EnumTypes.ParameterTypeEnum.FeatureScanTemplatePath,              "ALONG FEATURE VECTOR",    EnumTypes.ParameterDataType.String,     false, false, true),
                         new ParameterData(EnumTypes.ParameterTypeEnum.ScanSpeed,                              "10.0",    EnumTypes.ParameterDataType.Double,     true, isManual, true),
                         new ParameterData(EnumTypes.ParameterTypeEnum.TravelSpeed,                            "10.0",    EnumTypes.ParameterDataType.Double,     true, isManual, true),
 
@@ -1714,34 +1714,34 @@ namespace ConfigServerBridge
                 {
                     MachineMode = EnumStrings.MachineModeStrings.Instance.String(machineMode),
                     SensorType = EnumStrings.SensorTypeStrings.Instance.String(sensorType),
-                    FeatureType = EnumTypes.FeatureTypeEnum.Slot,
+                    FeatureType = EnumTypes.FeatureTypeEnum.RoundSlot,
                     ProbingPathName = "TTP_STRATEGY",
                     DisplayProbingPathName = ConfigServerInterface.DefaultStrategiesDataMap.MapDisplayName("TTP_STRATEGY"),
                     UserName = CommonResources.Properties.Resources.TTP_User_Strategy_Label + "_" + ConfigServerInterface.DefaultStrategiesDataMap.MapDisplayName("TTP_STRATEGY"),
                     IsDefault = true,
                     Parameters = new List<ParameterData>
                     {
-                        new ParameterData(EnumTypes.ParameterTypeEnum.Use_Probing_Path_Length,         "FALSE",            EnumTypes.ParameterDataType.Boolean,    false, false,       false),
-                        new ParameterData(EnumTypes.ParameterTypeEnum.Additional_Points,               "0.0",              EnumTypes.ParameterDataType.Double,     true,  false,       true),
-                        new ParameterData(EnumTypes.ParameterTypeEnum.Choose_Different_Strategy,       "NONE",             EnumTypes.ParameterDataType.String,     false, false,       true),
+                        new ParameterData(EnumTypes.ParameterTypeEnum.UseProbingPathLength,         "FALSE",            EnumTypes.ParameterDataType.Bool,    false, false,       false),
+                        new ParameterData(EnumTypes.ParameterTypeEnum.AdditionalPoints,               "0.0",              EnumTypes.ParameterDataType.Double,     true,  false,       true),
+                        new ParameterData(EnumTypes.ParameterTypeEnum.ChooseDifferentStrategy,       "NONE",             EnumTypes.ParameterDataType.String,     false, false,       true),
 
-                        new ParameterData(EnumTypes.ParameterTypeEnum.Fit_Algorithm,                   "NOMINALS",         EnumTypes.ParameterDataType.String,     false, false,       true),
+                        new ParameterData(EnumTypes.ParameterTypeEnum.FitAlgorithm,                   "NOMINALS",         EnumTypes.ParameterDataType.String,     false, false,       true),
 
-                        new ParameterData(EnumTypes.ParameterTypeEnum.Use_Standard_Hits,               "TRUE",            EnumTypes.ParameterDataType.Boolean,    false, true,       true),
-                        new ParameterData(EnumTypes.ParameterTypeEnum.Use_WorkPlane_Probe_Hits_Only,   "FALSE",            EnumTypes.ParameterDataType.Boolean,    false, false,       true),
+                        new ParameterData(EnumTypes.ParameterTypeEnum.UseStandardHits,               "TRUE",            EnumTypes.ParameterDataType.Bool,    false, true,       true),
+                        new ParameterData(EnumTypes.ParameterTypeEnum.UseWorkPlaneProbeHitsOnly,   "FALSE",            EnumTypes.ParameterDataType.Bool,    false, false,       true),
                         new ParameterData(EnumTypes.ParameterTypeEnum.ScanTravelLimit,                 isManual ? "165" : "150",              EnumTypes.ParameterDataType.Double,     false, true,       true),
-                        new ParameterData(EnumTypes.ParameterTypeEnum.Use_ProbeShift_Hits,             "FALSE",            EnumTypes.ParameterDataType.Boolean,    false, false,       true),
+                        new ParameterData(EnumTypes.ParameterTypeEnum.UseProbeShiftHits,             "FALSE",            EnumTypes.ParameterDataType.Bool,    false, false,       true),
 
-                        new ParameterData(EnumTypes.ParameterTypeEnum.Hits,                            isManual ? "8" : "6",              EnumTypes.ParameterDataType.Integer,    false, true,        true),
+                        new ParameterData(EnumTypes.ParameterTypeEnum.Hits,                            isManual ? "8" : "6",              EnumTypes.ParameterDataType.Int,    false, true,        true),
                         new ParameterData(EnumTypes.ParameterTypeEnum.Extent,                          "2",                EnumTypes.ParameterDataType.Double,     true,  true,            true),
 
-                        new ParameterData(EnumTypes.ParameterTypeEnum.TravelSafetyDistance,            isManual ? "0" : "3",               EnumTypes.ParameterDataType.Integer,    false, true,             true),
+                        new ParameterData(EnumTypes.ParameterTypeEnum.TravelSafetyDistance,            isManual ? "0" : "3",               EnumTypes.ParameterDataType.Int,    false, true,             true),
                         new ParameterData(EnumTypes.ParameterTypeEnum.Fillets,                         isManual ? "0.0" : "0.5",              EnumTypes.ParameterDataType.Double,     true,  true,        true),
 
-                        new ParameterData(EnumTypes.ParameterTypeEnum.Probe_Shift,                     "DISABLED",         EnumTypes.ParameterDataType.String,     false, false,       true),
-                        new ParameterData(EnumTypes.ParameterTypeEnum.Use_Feature_Scan_Template,       "FALSE",            EnumTypes.ParameterDataType.Boolean,    false, false,       true),
-                        new ParameterData(EnumTypes.ParameterTypeEnum.Feature_Scan_Template_Rotation,        "BOTH",    EnumTypes.ParameterDataType.String,     false, isManual, true),
-                        new ParameterData(EnumTypes.ParameterTypeEnum.Feature_Scan_Template_Path,            "ALONG FEATURE VECTOR",    EnumTypes.ParameterDataType.String,     false, false, true),
+                        new ParameterData(EnumTypes.ParameterTypeEnum.ProbeShift,                     "DISABLED",         EnumTypes.ParameterDataType.String,     false, false,       true),
+                        new ParameterData(EnumTypes.ParameterTypeEnum.UseFeatureScanTemplate,       "FALSE",            EnumTypes.ParameterDataType.Bool,    false, false,       true),
+                        new ParameterData(EnumTypes.ParameterTypeEnum.FeatureScanTemplateRotation,        "BOTH",    EnumTypes.ParameterDataType.String,     false, isManual, true),
+                        new ParameterData(EnumTypes.ParameterTypeEnum.FeatureScanTemplatePath,            "ALONG FEATURE VECTOR",    EnumTypes.ParameterDataType.String,     false, false, true),
                         new ParameterData(EnumTypes.ParameterTypeEnum.ScanSpeed,                              "10.0",    EnumTypes.ParameterDataType.Double,     true, isManual, true),
                         new ParameterData(EnumTypes.ParameterTypeEnum.TravelSpeed,                            "10.0",    EnumTypes.ParameterDataType.Double,     true, isManual, true),
                     }
@@ -1771,27 +1771,27 @@ namespace ConfigServerBridge
                     IsDefault = true,
                     Parameters = new List<ParameterData>
                     {
-                        new ParameterData(EnumTypes.ParameterTypeEnum.Use_Probing_Path_Length,         "FALSE",            EnumTypes.ParameterDataType.Boolean,    false, false,       false),
-                        new ParameterData(EnumTypes.ParameterTypeEnum.Additional_Points,               "0.0",              EnumTypes.ParameterDataType.Double,     true,  false,       true),
-                        new ParameterData(EnumTypes.ParameterTypeEnum.Choose_Different_Strategy,       "NONE",             EnumTypes.ParameterDataType.String,     false, false,       true),
+                        new ParameterData(EnumTypes.ParameterTypeEnum.UseProbingPathLength,         "FALSE",            EnumTypes.ParameterDataType.Bool,    false, false,       false),
+                        new ParameterData(EnumTypes.ParameterTypeEnum.AdditionalPoints,               "0.0",              EnumTypes.ParameterDataType.Double,     true,  false,       true),
+                        new ParameterData(EnumTypes.ParameterTypeEnum.ChooseDifferentStrategy,       "NONE",             EnumTypes.ParameterDataType.String,     false, false,       true),
 
-                        new ParameterData(EnumTypes.ParameterTypeEnum.Fit_Algorithm,                   "NOMINALS",         EnumTypes.ParameterDataType.String,     false, false,       true),
+                        new ParameterData(EnumTypes.ParameterTypeEnum.FitAlgorithm,                   "NOMINALS",         EnumTypes.ParameterDataType.String,     false, false,       true),
 
-                        new ParameterData(EnumTypes.ParameterTypeEnum.Use_WorkPlane_Probe_Hits_Only,   "FALSE",            EnumTypes.ParameterDataType.Boolean,    false, false,       true),
+                        new ParameterData(EnumTypes.ParameterTypeEnum.UseWorkPlaneProbeHitsOnly,   "FALSE",            EnumTypes.ParameterDataType.Bool,    false, false,       true),
 
-                        new ParameterData(EnumTypes.ParameterTypeEnum.Use_ProbeShift_Hits,             "FALSE",            EnumTypes.ParameterDataType.Boolean,    false, false,       true),
+                        new ParameterData(EnumTypes.ParameterTypeEnum.UseProbeShiftHits,             "FALSE",            EnumTypes.ParameterDataType.Bool,    false, false,       true),
                         new ParameterData(EnumTypes.ParameterTypeEnum.Multiplier,                      "0",              EnumTypes.ParameterDataType.Double,    true, true,        true),
 
                         new ParameterData(EnumTypes.ParameterTypeEnum.Extent,                          "2",                EnumTypes.ParameterDataType.Double,     true,  true,            true),
 
-                        new ParameterData(EnumTypes.ParameterTypeEnum.TravelSafetyDistance,           isManual ? "0":"3",              EnumTypes.ParameterDataType.Integer,    false, true,             true),
+                        new ParameterData(EnumTypes.ParameterTypeEnum.TravelSafetyDistance,           isManual ? "0":"3",              EnumTypes.ParameterDataType.Int,    false, true,             true),
                         new ParameterData(EnumTypes.ParameterTypeEnum.Fillets,                         isManual ? "0.0" : "0.5",              EnumTypes.ParameterDataType.Double,     true,  true,        true),
-                        new ParameterData(EnumTypes.ParameterTypeEnum.Enable_Path_Multiplier,          "FALSE",            EnumTypes.ParameterDataType.Boolean,    false, !isManual,   true),
+                        new ParameterData(EnumTypes.ParameterTypeEnum.EnablePathMultiplier,          "FALSE",            EnumTypes.ParameterDataType.Bool,    false, !isManual,   true),
 
-                        new ParameterData(EnumTypes.ParameterTypeEnum.Probe_Shift,                     "DISABLED",         EnumTypes.ParameterDataType.String,     false, false,       true),
-                        new ParameterData(EnumTypes.ParameterTypeEnum.Use_Feature_Scan_Template,       "FALSE",            EnumTypes.ParameterDataType.Boolean,    false, false,       true),
-                        new ParameterData(EnumTypes.ParameterTypeEnum.Feature_Scan_Template_Rotation,        "BOTH",    EnumTypes.ParameterDataType.String,     false, isManual, true),
-                        new ParameterData(EnumTypes.ParameterTypeEnum.Feature_Scan_Template_Path,            "ALONG FEATURE VECTOR",    EnumTypes.ParameterDataType.String,     false, false, true),
+                        new ParameterData(EnumTypes.ParameterTypeEnum.ProbeShift,                     "DISABLED",         EnumTypes.ParameterDataType.String,     false, false,       true),
+                        new ParameterData(EnumTypes.ParameterTypeEnum.UseFeatureScanTemplate,       "FALSE",            EnumTypes.ParameterDataType.Bool,    false, false,       true),
+                        new ParameterData(EnumTypes.ParameterTypeEnum.FeatureScanTemplateRotation,        "BOTH",    EnumTypes.ParameterDataType.String,     false, isManual, true),
+                        new ParameterData(EnumTypes.ParameterTypeEnum.FeatureScanTemplatePath,            "ALONG FEATURE VECTOR",    EnumTypes.ParameterDataType.String,     false, false, true),
                         new ParameterData(EnumTypes.ParameterTypeEnum.ScanSpeed,                              "10.0",    EnumTypes.ParameterDataType.Double,     true, isManual, true),
                         new ParameterData(EnumTypes.ParameterTypeEnum.TravelSpeed,                            "10.0",    EnumTypes.ParameterDataType.Double,     true, isManual, true),
                     }
@@ -1820,25 +1820,25 @@ namespace ConfigServerBridge
                     IsDefault = true,
                     Parameters = new List<ParameterData>
                     {
-                        new ParameterData(EnumTypes.ParameterTypeEnum.Use_Probing_Path_Length,         "FALSE",            EnumTypes.ParameterDataType.Boolean,    false, false,       false),
-                        new ParameterData(EnumTypes.ParameterTypeEnum.Additional_Points,               "0.0",              EnumTypes.ParameterDataType.Double,     true,  false,       true),
-                        new ParameterData(EnumTypes.ParameterTypeEnum.Choose_Different_Strategy,       "NONE",             EnumTypes.ParameterDataType.String,     false, false,       true),
+                        new ParameterData(EnumTypes.ParameterTypeEnum.UseProbingPathLength,         "FALSE",            EnumTypes.ParameterDataType.Bool,    false, false,       false),
+                        new ParameterData(EnumTypes.ParameterTypeEnum.AdditionalPoints,               "0.0",              EnumTypes.ParameterDataType.Double,     true,  false,       true),
+                        new ParameterData(EnumTypes.ParameterTypeEnum.ChooseDifferentStrategy,       "NONE",             EnumTypes.ParameterDataType.String,     false, false,       true),
 
-                        new ParameterData(EnumTypes.ParameterTypeEnum.Fit_Algorithm,                   "NOMINALS",         EnumTypes.ParameterDataType.String,     false, false,       true),
+                        new ParameterData(EnumTypes.ParameterTypeEnum.FitAlgorithm,                   "NOMINALS",         EnumTypes.ParameterDataType.String,     false, false,       true),
 
-                        new ParameterData(EnumTypes.ParameterTypeEnum.Use_WorkPlane_Probe_Hits_Only,   "FALSE",            EnumTypes.ParameterDataType.Boolean,    false, false,       true),
+                        new ParameterData(EnumTypes.ParameterTypeEnum.UseWorkPlaneProbeHitsOnly,   "FALSE",            EnumTypes.ParameterDataType.Bool,    false, false,       true),
 
                         new ParameterData(EnumTypes.ParameterTypeEnum.Multiplier,                      "0",                EnumTypes.ParameterDataType.Double,     true,  true,        true),
                         new ParameterData(EnumTypes.ParameterTypeEnum.Extent,                          "2",                EnumTypes.ParameterDataType.Double,     true,  true,            true),
 
-                        new ParameterData(EnumTypes.ParameterTypeEnum.TravelSafetyDistance,            isManual ? "0" : "3",               EnumTypes.ParameterDataType.Integer,    false, true,             true),
+                        new ParameterData(EnumTypes.ParameterTypeEnum.TravelSafetyDistance,            isManual ? "0" : "3",               EnumTypes.ParameterDataType.Int,    false, true,             true),
                         new ParameterData(EnumTypes.ParameterTypeEnum.Fillets,                         isManual?"0.0":"0.5",              EnumTypes.ParameterDataType.Double,     true,  true,        true),
                         new ParameterData(EnumTypes.ParameterTypeEnum.Range,                           isManual? "0.0":"1",              EnumTypes.ParameterDataType.Double,     true,  true,        true),
 
-                        new ParameterData(EnumTypes.ParameterTypeEnum.Probe_Shift,                     "DISABLED",            EnumTypes.ParameterDataType.String,     false, false,       true),
-                        new ParameterData(EnumTypes.ParameterTypeEnum.Use_Feature_Scan_Template,       "FALSE",            EnumTypes.ParameterDataType.Boolean,    false, false,       true),
-                        new ParameterData(EnumTypes.ParameterTypeEnum.Feature_Scan_Template_Rotation,        "BOTH",  EnumTypes.ParameterDataType.String,     false, isManual, true),
-                        new ParameterData(EnumTypes.ParameterTypeEnum.Feature_Scan_Template_Path,            "ALONG FEATURE VECTOR",  EnumTypes.ParameterDataType.String,     false, false, true),
+                        new ParameterData(EnumTypes.ParameterTypeEnum.ProbeShift,                     "DISABLED",            EnumTypes.ParameterDataType.String,     false, false,       true),
+                        new ParameterData(EnumTypes.ParameterTypeEnum.UseFeatureScanTemplate,       "FALSE",            EnumTypes.ParameterDataType.Bool,    false, false,       true),
+                        new ParameterData(EnumTypes.ParameterTypeEnum.FeatureScanTemplateRotation,        "BOTH",  EnumTypes.ParameterDataType.String,     false, isManual, true),
+                        new ParameterData(EnumTypes.ParameterTypeEnum.FeatureScanTemplatePath,            "ALONG FEATURE VECTOR",  EnumTypes.ParameterDataType.String,     false, false, true),
                         new ParameterData(EnumTypes.ParameterTypeEnum.ScanSpeed,                              "10.0",    EnumTypes.ParameterDataType.Double,     true, isManual, true),
                         new ParameterData(EnumTypes.ParameterTypeEnum.TravelSpeed,                            "10.0",    EnumTypes.ParameterDataType.Double,     true, isManual, true),
                     }
@@ -1868,19 +1868,19 @@ namespace ConfigServerBridge
                     IsDefault = true,
                     Parameters = new List<ParameterData>
                     {
-                        new ParameterData(EnumTypes.ParameterTypeEnum.Use_Probing_Path_Length,         "FALSE",            EnumTypes.ParameterDataType.Boolean,    false, false,       false),
-                        new ParameterData(EnumTypes.ParameterTypeEnum.Additional_Points,               "0.0",              EnumTypes.ParameterDataType.Double,     true,  false,       true),
-                        new ParameterData(EnumTypes.ParameterTypeEnum.Choose_Different_Strategy,       "NONE",             EnumTypes.ParameterDataType.String,     false, false,       true),
+                        new ParameterData(EnumTypes.ParameterTypeEnum.UseProbingPathLength,         "FALSE",            EnumTypes.ParameterDataType.Bool,    false, false,       false),
+                        new ParameterData(EnumTypes.ParameterTypeEnum.AdditionalPoints,               "0.0",              EnumTypes.ParameterDataType.Double,     true,  false,       true),
+                        new ParameterData(EnumTypes.ParameterTypeEnum.ChooseDifferentStrategy,       "NONE",             EnumTypes.ParameterDataType.String,     false, false,       true),
 
-                        new ParameterData(EnumTypes.ParameterTypeEnum.Use_Angular_Distribution_Hits,   "TRUE",             EnumTypes.ParameterDataType.Boolean,    false, isManual,       true),
+                        new ParameterData(EnumTypes.ParameterTypeEnum.UseAngularDistributionHits,   "TRUE",             EnumTypes.ParameterDataType.Bool,    false, isManual,       true),
 
-                        new ParameterData(EnumTypes.ParameterTypeEnum.Best_Fit_Algorithm,              "LEAST_SQR",        EnumTypes.ParameterDataType.String,     false, true,       true),
+                        new ParameterData(EnumTypes.ParameterTypeEnum.BestFitAlgorithm,              "LEAST_SQR",        EnumTypes.ParameterDataType.String,     false, true,       true),
 
-                        new ParameterData(EnumTypes.ParameterTypeEnum.Hits,                            isManual?"9":"5",                EnumTypes.ParameterDataType.Integer,    false, true,        true),
-                        new ParameterData(EnumTypes.ParameterTypeEnum.HorizontalMultiplier,            isManual ?"3":"2",                EnumTypes.ParameterDataType.Integer,    false, true,        true),
+                        new ParameterData(EnumTypes.ParameterTypeEnum.Hits,                            isManual?"9":"5",                EnumTypes.ParameterDataType.Int,    false, true,        true),
+                        new ParameterData(EnumTypes.ParameterTypeEnum.HorizontalMultiplier,            isManual ?"3":"2",                EnumTypes.ParameterDataType.Int,    false, true,        true),
 
-                        new ParameterData(EnumTypes.ParameterTypeEnum.Feature_Scan_Template_Rotation,        "BOTH",  EnumTypes.ParameterDataType.String,     false, isManual, true),
-                        new ParameterData(EnumTypes.ParameterTypeEnum.Feature_Scan_Template_Path,            "ALONG FEATURE VECTOR",  EnumTypes.ParameterDataType.String,     false, false, true),
+                        new ParameterData(EnumTypes.ParameterTypeEnum.FeatureScanTemplateRotation,        "BOTH",  EnumTypes.ParameterDataType.String,     false, isManual, true),
+                        new ParameterData(EnumTypes.ParameterTypeEnum.FeatureScanTemplatePath,            "ALONG FEATURE VECTOR",  EnumTypes.ParameterDataType.String,     false, false, true),
                         new ParameterData(EnumTypes.ParameterTypeEnum.ScanSpeed,                              "10.0",    EnumTypes.ParameterDataType.Double,     true, isManual, true),
                         new ParameterData(EnumTypes.ParameterTypeEnum.TravelSpeed,                            "10.0",    EnumTypes.ParameterDataType.Double,     true, isManual, true),
                     }
@@ -1893,7 +1893,7 @@ namespace ConfigServerBridge
         /// </summary>
         private static List<StrategyData> GenerateVectorPoint(EnumTypes.MachineModeEnum machineMode, EnumTypes.SensorTypeEnum sensorType)
         {
-            if(sensorType == EnumTypes.SensorTypeEnum.Touch)
+            if(sensorType == EnumTypes.SensorTypeEnum.TTP)
             {
                 return GenerateTTPVectorPoint(machineMode, sensorType);
             }
@@ -1915,21 +1915,21 @@ namespace ConfigServerBridge
             {
                 MachineMode = EnumStrings.MachineModeStrings.Instance.String(machineMode),
                 SensorType = EnumStrings.SensorTypeStrings.Instance.String(sensorType),
-                FeatureType = EnumTypes.FeatureTypeEnum.Point,
+                FeatureType = EnumTypes.FeatureTypeEnum.VectorPoint,
                 ProbingPathName = "TTP_STRATEGY",
                 DisplayProbingPathName = ConfigServerInterface.DefaultStrategiesDataMap.MapDisplayName("TTP_STRATEGY"),
                 UserName = CommonResources.Properties.Resources.TTP_User_Strategy_Label + "_" + ConfigServerInterface.DefaultStrategiesDataMap.MapDisplayName("TTP_STRATEGY"),
                 IsDefault = true,
                 Parameters = new List<ParameterData>
                 {
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Use_Probing_Path_Length,         "FALSE",            EnumTypes.ParameterDataType.Boolean,    false, false,       false),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Use_Different_Strategy,          "FALSE",            EnumTypes.ParameterDataType.Boolean,    false, false,       true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.UseProbingPathLength,         "FALSE",            EnumTypes.ParameterDataType.Bool,    false, false,       false),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.UseDifferentStrategy,          "FALSE",            EnumTypes.ParameterDataType.Bool,    false, false,       true),
 
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Additional_Points,               "0.0",              EnumTypes.ParameterDataType.Double,     true,  false,       true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Choose_Different_Strategy,       "NONE",             EnumTypes.ParameterDataType.String,     false, false,       true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.AdditionalPoints,               "0.0",              EnumTypes.ParameterDataType.Double,     true,  false,       true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.ChooseDifferentStrategy,       "NONE",             EnumTypes.ParameterDataType.String,     false, false,       true),
 
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Feature_Scan_Template_Rotation,  "BOTH",      EnumTypes.ParameterDataType.String,     false, isManual,        true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Feature_Scan_Template_Path,      "ALONG FEATURE VECTOR",      EnumTypes.ParameterDataType.String,     false, false,        true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.FeatureScanTemplateRotation,  "BOTH",      EnumTypes.ParameterDataType.String,     false, isManual,        true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.FeatureScanTemplatePath,      "ALONG FEATURE VECTOR",      EnumTypes.ParameterDataType.String,     false, false,        true),
                     new ParameterData(EnumTypes.ParameterTypeEnum.ScanSpeed,                       "10.0",  EnumTypes.ParameterDataType.Double,     true, isManual, true),
                     new ParameterData(EnumTypes.ParameterTypeEnum.TravelSpeed,                     "10.0",  EnumTypes.ParameterDataType.Double,     true, isManual, true),
                 }
@@ -1948,35 +1948,35 @@ namespace ConfigServerBridge
             {
                 MachineMode = EnumStrings.MachineModeStrings.Instance.String(machineMode),
                 SensorType = EnumStrings.SensorTypeStrings.Instance.String(sensorType),
-                FeatureType = EnumTypes.FeatureTypeEnum.Point,
+                FeatureType = EnumTypes.FeatureTypeEnum.VectorPoint,
                 ProbingPathName = "SELF_CENTERING_POINT",
                 DisplayProbingPathName = ConfigServerInterface.DefaultStrategiesDataMap.MapDisplayName("SELF_CENTERING_POINT"),
                 UserName = CommonResources.Properties.Resources.TTP_User_Strategy_Label + "_" + ConfigServerInterface.DefaultStrategiesDataMap.MapDisplayName("SELF_CENTERING_POINT"),
                 IsDefault = false,
                 Parameters = new List<ParameterData>
                 {
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Use_Probing_Path_Length,         "FALSE",            EnumTypes.ParameterDataType.Boolean,    false, false,       false),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Additional_Points,               "0.0",              EnumTypes.ParameterDataType.Double,     true,  false,       true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Choose_Different_Strategy,       "NONE",             EnumTypes.ParameterDataType.String,     false, false,       true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.UseProbingPathLength,         "FALSE",            EnumTypes.ParameterDataType.Bool,    false, false,       false),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.AdditionalPoints,               "0.0",              EnumTypes.ParameterDataType.Double,     true,  false,       true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.ChooseDifferentStrategy,       "NONE",             EnumTypes.ParameterDataType.String,     false, false,       true),
 
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Use_3D_Axes_Or_XYZ,                   "3D",         EnumTypes.ParameterDataType.String,     false, false,       true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.Use3DAxesOrXyz,                   "3D",         EnumTypes.ParameterDataType.String,     false, false,       true),
 
-                    new ParameterData(EnumTypes.ParameterTypeEnum.What_Axis_To_Search,             "1",                EnumTypes.ParameterDataType.Double,     false, false,       true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.What_Axis_To_Use,                "0",                EnumTypes.ParameterDataType.Double,     false, false,       true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.WhatAxisToSearch,             "1",                EnumTypes.ParameterDataType.Double,     false, false,       true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.WhatAxisToUse,                "0",                EnumTypes.ParameterDataType.Double,     false, false,       true),
 
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Number_of_Initial_Hits,          "0",                EnumTypes.ParameterDataType.Double,     false, false,       true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.NumberOfInitialHits,          "0",                EnumTypes.ParameterDataType.Double,     false, false,       true),
 
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Use_End_Point,                   "TRUE",             EnumTypes.ParameterDataType.Boolean,    false, false,       true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Use_Angular_Distribution_Arrows, "FALSE",            EnumTypes.ParameterDataType.Boolean,    false, false,       true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.UseEndPoint,                   "TRUE",             EnumTypes.ParameterDataType.Bool,    false, false,       true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.UseAngularDistributionArrows, "FALSE",            EnumTypes.ParameterDataType.Bool,    false, false,       true),
 
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Radial_Probe_Length,            "2.5",              EnumTypes.ParameterDataType.Double,     true,  false,       true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.RadialProbeLength,            "2.5",              EnumTypes.ParameterDataType.Double,     true,  false,       true),
 
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Plane_Probe_Length,              "2.5",              EnumTypes.ParameterDataType.Double,     true,  false,       true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.PlaneProbeLength,              "2.5",              EnumTypes.ParameterDataType.Double,     true,  false,       true),
 
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Allowed_Probing_Distance,        "0.0",              EnumTypes.ParameterDataType.Double,     true,  false,       true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.AllowedProbingDistance,        "0.0",              EnumTypes.ParameterDataType.Double,     true,  false,       true),
 
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Feature_Scan_Template_Rotation,  "BOTH",    EnumTypes.ParameterDataType.String,     false, isManual,        true),
-                    new ParameterData(EnumTypes.ParameterTypeEnum.Feature_Scan_Template_Path,      "ALONG FEATURE VECTOR",    EnumTypes.ParameterDataType.String,     false, false,        true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.FeatureScanTemplateRotation,  "BOTH",    EnumTypes.ParameterDataType.String,     false, isManual,        true),
+                    new ParameterData(EnumTypes.ParameterTypeEnum.FeatureScanTemplatePath,      "ALONG FEATURE VECTOR",    EnumTypes.ParameterDataType.String,     false, false,        true),
                     new ParameterData(EnumTypes.ParameterTypeEnum.ScanSpeed,                       "10.0",  EnumTypes.ParameterDataType.Double,     true, isManual, true),
                     new ParameterData(EnumTypes.ParameterTypeEnum.TravelSpeed,                     "10.0",  EnumTypes.ParameterDataType.Double,     true, isManual, true),
                 }
@@ -2019,8 +2019,8 @@ namespace ConfigServerBridge
 
             var manualMode = EnumTypes.MachineModeEnum.Manual;
             var dcc = EnumTypes.MachineModeEnum.DCC;
-            var touch = EnumTypes.SensorTypeEnum.Touch;
-            var scan = EnumTypes.SensorTypeEnum.Scan;
+            var touch = EnumTypes.SensorTypeEnum.TTP;
+            var scan = EnumTypes.SensorTypeEnum.Analog;
 
             // Each call builds fresh preset objects, so entries from different combinations are
             // separate instances.
@@ -2041,13 +2041,13 @@ namespace ConfigServerBridge
             // Feature types not listed here throw, so Generate throws for them too.
             switch (featureType)
             {
-                case EnumTypes.FeatureTypeEnum.Point: return GenerateVectorPoint(machineMode, sensorType);
-                case EnumTypes.FeatureTypeEnum.PointToSurface: return GenerateSurfacePoint(machineMode, sensorType);
-                case EnumTypes.FeatureTypeEnum.PointToEdge: return GenerateEdgePoint(machineMode, sensorType);
-                case EnumTypes.FeatureTypeEnum.PointToAngle: return GenerateAnglePoint(machineMode, sensorType);
-                case EnumTypes.FeatureTypeEnum.PointToIntersection: return GenerateCornerPoint(machineMode, sensorType);
+                case EnumTypes.FeatureTypeEnum.VectorPoint: return GenerateVectorPoint(machineMode, sensorType);
+                case EnumTypes.FeatureTypeEnum.SurfacePoint: return GenerateSurfacePoint(machineMode, sensorType);
+                case EnumTypes.FeatureTypeEnum.EdgePoint: return GenerateEdgePoint(machineMode, sensorType);
+                case EnumTypes.FeatureTypeEnum.AnglePoint: return GenerateAnglePoint(machineMode, sensorType);
+                case EnumTypes.FeatureTypeEnum.CornerPoint: return GenerateCornerPoint(machineMode, sensorType);
                 // This case can return an empty list (DCC with a non-touch sensor).
-                case EnumTypes.FeatureTypeEnum.PointToPoint: return GenerateHighPoint(machineMode, sensorType);
+                case EnumTypes.FeatureTypeEnum.HighPoint: return GenerateHighPoint(machineMode, sensorType);
 
                 case EnumTypes.FeatureTypeEnum.Line: return GenerateLine(machineMode, sensorType);
                 // Plane is the only feature type that honours userDefinedOnly. All others ignore
@@ -2055,7 +2055,7 @@ namespace ConfigServerBridge
                 case EnumTypes.FeatureTypeEnum.Plane: return GeneratePlane(machineMode, sensorType, userDefinedOnly);
                 case EnumTypes.FeatureTypeEnum.Circle: return GenerateCircle(machineMode, sensorType);
                 case EnumTypes.FeatureTypeEnum.Ellipse: return GenerateEllipse(machineMode, sensorType);
-                case EnumTypes.FeatureTypeEnum.Slot: return GenerateRoundSlot(machineMode, sensorType);
+                case EnumTypes.FeatureTypeEnum.RoundSlot: return GenerateRoundSlot(machineMode, sensorType);
                 case EnumTypes.FeatureTypeEnum.SquareSlot: return GenerateSquareSlot(machineMode, sensorType);
                 case EnumTypes.FeatureTypeEnum.NotchSlot: return GenerateNotchSlot(machineMode, sensorType);
                 case EnumTypes.FeatureTypeEnum.Polygon: return GeneratePolygon(machineMode, sensorType);

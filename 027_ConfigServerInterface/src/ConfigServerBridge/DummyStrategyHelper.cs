@@ -29,32 +29,32 @@ namespace ConfigServerBridge
                         // hit count uses Double, so only the result is compared as a number.
                         RecordItems = new List<RuleDataItem>
                         {
-                            new RuleDataItem(ParameterDataType.String, ParameterRuleTypeEnum.SensorType, ParameterRuleConversionType.STRING,"6"),
-                            new RuleDataItem(ParameterDataType.Double, ParameterRuleTypeEnum.Hits, ParameterRuleConversionType.Double,"4"),
+                            new RuleDataItem(ParameterDataType.String, ParameterRuleTypeEnum.SensorType, ParameterRuleConversionType.None,"6"),
+                            new RuleDataItem(ParameterDataType.Double, ParameterRuleTypeEnum.NumberOfHits, ParameterRuleConversionType.None,"4"),
                         }
                     },
                     new RuleDataRecord
                     {
                         RecordItems = new List<RuleDataItem>
                         {
-                            new RuleDataItem(ParameterDataType.String, ParameterRuleTypeEnum.SensorType, ParameterRuleConversionType.STRING,"15"),
-                            new RuleDataItem(ParameterDataType.Double, ParameterRuleTypeEnum.Hits, ParameterRuleConversionType.Double,"6"),
+                            new RuleDataItem(ParameterDataType.String, ParameterRuleTypeEnum.SensorType, ParameterRuleConversionType.None,"15"),
+                            new RuleDataItem(ParameterDataType.Double, ParameterRuleTypeEnum.NumberOfHits, ParameterRuleConversionType.None,"6"),
                         }
                     },
                     new RuleDataRecord
                     {
                         RecordItems = new List<RuleDataItem>
                         {
-                            new RuleDataItem(ParameterDataType.String, ParameterRuleTypeEnum.SensorType, ParameterRuleConversionType.STRING,"25"),
-                            new RuleDataItem(ParameterDataType.Double, ParameterRuleTypeEnum.Hits, ParameterRuleConversionType.Double,"10"),
+                            new RuleDataItem(ParameterDataType.String, ParameterRuleTypeEnum.SensorType, ParameterRuleConversionType.None,"25"),
+                            new RuleDataItem(ParameterDataType.Double, ParameterRuleTypeEnum.NumberOfHits, ParameterRuleConversionType.None,"10"),
                         }
                     },
                     new RuleDataRecord
                     {
                         RecordItems = new List<RuleDataItem>
                         {
-                            new RuleDataItem(ParameterDataType.String, ParameterRuleTypeEnum.SensorType, ParameterRuleConversionType.STRING,"50"),
-                            new RuleDataItem(ParameterDataType.Double, ParameterRuleTypeEnum.Hits, ParameterRuleConversionType.Double,"18"),
+                            new RuleDataItem(ParameterDataType.String, ParameterRuleTypeEnum.SensorType, ParameterRuleConversionType.None,"50"),
+                            new RuleDataItem(ParameterDataType.Double, ParameterRuleTypeEnum.NumberOfHits, ParameterRuleConversionType.None,"18"),
                         }
                     }
                 }
@@ -80,32 +80,32 @@ namespace ConfigServerBridge
                         // change the other.
                         RecordItems = new List<RuleDataItem>
                         {
-                            new RuleDataItem(ParameterDataType.String, ParameterRuleTypeEnum.SensorType, ParameterRuleConversionType.STRING,"6"),
-                            new RuleDataItem(ParameterDataType.Double, ParameterRuleTypeEnum.HitsPerLevel, ParameterRuleConversionType.Double,"4"),
+                            new RuleDataItem(ParameterDataType.String, ParameterRuleTypeEnum.SensorType, ParameterRuleConversionType.None,"6"),
+                            new RuleDataItem(ParameterDataType.Double, ParameterRuleTypeEnum.NumberOfHitsPerLevel, ParameterRuleConversionType.None,"4"),
                         }
                     },
                     new RuleDataRecord
                     {
                         RecordItems = new List<RuleDataItem>
                         {
-                            new RuleDataItem(ParameterDataType.String, ParameterRuleTypeEnum.SensorType, ParameterRuleConversionType.STRING,"15"),
-                            new RuleDataItem(ParameterDataType.Double, ParameterRuleTypeEnum.HitsPerLevel, ParameterRuleConversionType.Double,"6"),
+                            new RuleDataItem(ParameterDataType.String, ParameterRuleTypeEnum.SensorType, ParameterRuleConversionType.None,"15"),
+                            new RuleDataItem(ParameterDataType.Double, ParameterRuleTypeEnum.NumberOfHitsPerLevel, ParameterRuleConversionType.None,"6"),
                         }
                     },
                     new RuleDataRecord
                     {
                         RecordItems = new List<RuleDataItem>
                         {
-                            new RuleDataItem(ParameterDataType.String, ParameterRuleTypeEnum.SensorType, ParameterRuleConversionType.STRING,"25"),
-                            new RuleDataItem(ParameterDataType.Double, ParameterRuleTypeEnum.HitsPerLevel, ParameterRuleConversionType.Double,"10"),
+                            new RuleDataItem(ParameterDataType.String, ParameterRuleTypeEnum.SensorType, ParameterRuleConversionType.None,"25"),
+                            new RuleDataItem(ParameterDataType.Double, ParameterRuleTypeEnum.NumberOfHitsPerLevel, ParameterRuleConversionType.None,"10"),
                         }
                     },
                     new RuleDataRecord
                     {
                         RecordItems = new List<RuleDataItem>
                         {
-                            new RuleDataItem(ParameterDataType.String, ParameterRuleTypeEnum.SensorType, ParameterRuleConversionType.STRING,"50"),
-                            new RuleDataItem(ParameterDataType.Double, ParameterRuleTypeEnum.HitsPerLevel, ParameterRuleConversionType.Double,"18"),
+                            new RuleDataItem(ParameterDataType.String, ParameterRuleTypeEnum.SensorType, ParameterRuleConversionType.None,"50"),
+                            new RuleDataItem(ParameterDataType.Double, ParameterRuleTypeEnum.NumberOfHitsPerLevel, ParameterRuleConversionType.None,"18"),
                         }
                     }
                 }
@@ -131,32 +131,32 @@ namespace ConfigServerBridge
                         // conversion, so it is passed on as text and not converted to a number.
                         RecordItems = new List<RuleDataItem>
                         {
-                            new RuleDataItem(ParameterDataType.String, ParameterRuleTypeEnum.SensorType, ParameterRuleConversionType.STRING,"6"),
-                            new RuleDataItem(ParameterDataType.String, ParameterRuleTypeEnum.ScanSpeed, ParameterRuleConversionType.STRING,"10"),
+                            new RuleDataItem(ParameterDataType.String, ParameterRuleTypeEnum.SensorType, ParameterRuleConversionType.None,"6"),
+                            new RuleDataItem(ParameterDataType.String, ParameterRuleTypeEnum.ScanSpeed, ParameterRuleConversionType.None,"10"),
                         }
                     },
                     new RuleDataRecord
                     {
                         RecordItems = new List<RuleDataItem>
                         {
-                            new RuleDataItem(ParameterDataType.String, ParameterRuleTypeEnum.SensorType, ParameterRuleConversionType.STRING,"15"),
-                            new RuleDataItem(ParameterDataType.String, ParameterRuleTypeEnum.ScanSpeed, ParameterRuleConversionType.STRING,"12"),
+                            new RuleDataItem(ParameterDataType.String, ParameterRuleTypeEnum.SensorType, ParameterRuleConversionType.None,"15"),
+                            new RuleDataItem(ParameterDataType.String, ParameterRuleTypeEnum.ScanSpeed, ParameterRuleConversionType.None,"12"),
                         }
                     },
                     new RuleDataRecord
                     {
                         RecordItems = new List<RuleDataItem>
                         {
-                            new RuleDataItem(ParameterDataType.String, ParameterRuleTypeEnum.SensorType, ParameterRuleConversionType.STRING,"25"),
-                            new RuleDataItem(ParameterDataType.String, ParameterRuleTypeEnum.ScanSpeed, ParameterRuleConversionType.STRING,"14"),
+                            new RuleDataItem(ParameterDataType.String, ParameterRuleTypeEnum.SensorType, ParameterRuleConversionType.None,"25"),
+                            new RuleDataItem(ParameterDataType.String, ParameterRuleTypeEnum.ScanSpeed, ParameterRuleConversionType.None,"14"),
                         }
                     },
                     new RuleDataRecord
                     {
                         RecordItems = new List<RuleDataItem>
                         {
-                            new RuleDataItem(ParameterDataType.String, ParameterRuleTypeEnum.SensorType, ParameterRuleConversionType.STRING,"50"),
-                            new RuleDataItem(ParameterDataType.String, ParameterRuleTypeEnum.ScanSpeed, ParameterRuleConversionType.STRING,"16"),
+                            new RuleDataItem(ParameterDataType.String, ParameterRuleTypeEnum.SensorType, ParameterRuleConversionType.None,"50"),
+                            new RuleDataItem(ParameterDataType.String, ParameterRuleTypeEnum.ScanSpeed, ParameterRuleConversionType.None,"16"),
                         }
                     }
                 }
@@ -182,32 +182,32 @@ namespace ConfigServerBridge
                         // conversion, so it is parsed as a number when the rule is applied.
                         RecordItems = new List<RuleDataItem>
                         {
-                            new RuleDataItem(ParameterDataType.String, ParameterRuleTypeEnum.SensorType, ParameterRuleConversionType.STRING,"6"),
-                            new RuleDataItem(ParameterDataType.String, ParameterRuleTypeEnum.PointSpacing, ParameterRuleConversionType.Double,"6"),
+                            new RuleDataItem(ParameterDataType.String, ParameterRuleTypeEnum.SensorType, ParameterRuleConversionType.None,"6"),
+                            new RuleDataItem(ParameterDataType.String, ParameterRuleTypeEnum.PointSpacing, ParameterRuleConversionType.None,"6"),
                         }
                     },
                     new RuleDataRecord
                     {
                         RecordItems = new List<RuleDataItem>
                         {
-                            new RuleDataItem(ParameterDataType.String, ParameterRuleTypeEnum.SensorType, ParameterRuleConversionType.STRING,"15"),
-                            new RuleDataItem(ParameterDataType.String, ParameterRuleTypeEnum.PointSpacing, ParameterRuleConversionType.Double,"5"),
+                            new RuleDataItem(ParameterDataType.String, ParameterRuleTypeEnum.SensorType, ParameterRuleConversionType.None,"15"),
+                            new RuleDataItem(ParameterDataType.String, ParameterRuleTypeEnum.PointSpacing, ParameterRuleConversionType.None,"5"),
                         }
                     },
                     new RuleDataRecord
                     {
                         RecordItems = new List<RuleDataItem>
                         {
-                            new RuleDataItem(ParameterDataType.String, ParameterRuleTypeEnum.SensorType, ParameterRuleConversionType.STRING,"25"),
-                            new RuleDataItem(ParameterDataType.String, ParameterRuleTypeEnum.PointSpacing, ParameterRuleConversionType.Double,"4"),
+                            new RuleDataItem(ParameterDataType.String, ParameterRuleTypeEnum.SensorType, ParameterRuleConversionType.None,"25"),
+                            new RuleDataItem(ParameterDataType.String, ParameterRuleTypeEnum.PointSpacing, ParameterRuleConversionType.None,"4"),
                         }
                     },
                     new RuleDataRecord
                     {
                         RecordItems = new List<RuleDataItem>
                         {
-                            new RuleDataItem(ParameterDataType.String, ParameterRuleTypeEnum.SensorType, ParameterRuleConversionType.STRING,"50"),
-                            new RuleDataItem(ParameterDataType.String, ParameterRuleTypeEnum.PointSpacing, ParameterRuleConversionType.Double,"3"),
+                            new RuleDataItem(ParameterDataType.String, ParameterRuleTypeEnum.SensorType, ParameterRuleConversionType.None,"50"),
+                            new RuleDataItem(ParameterDataType.String, ParameterRuleTypeEnum.PointSpacing, ParameterRuleConversionType.None,"3"),
                         }
                     }
                 }
@@ -233,32 +233,32 @@ namespace ConfigServerBridge
                         // numbers are the same.
                         RecordItems = new List<RuleDataItem>
                         {
-                            new RuleDataItem(ParameterDataType.String, ParameterRuleTypeEnum.SensorType, ParameterRuleConversionType.STRING,"6"),
-                            new RuleDataItem(ParameterDataType.String, ParameterRuleTypeEnum.Acceleration, ParameterRuleConversionType.STRING,"10"),
+                            new RuleDataItem(ParameterDataType.String, ParameterRuleTypeEnum.SensorType, ParameterRuleConversionType.None,"6"),
+                            new RuleDataItem(ParameterDataType.String, ParameterRuleTypeEnum.Acceleration, ParameterRuleConversionType.None,"10"),
                         }
                     },
                     new RuleDataRecord
                     {
                         RecordItems = new List<RuleDataItem>
                         {
-                            new RuleDataItem(ParameterDataType.String, ParameterRuleTypeEnum.SensorType, ParameterRuleConversionType.STRING,"15"),
-                            new RuleDataItem(ParameterDataType.String, ParameterRuleTypeEnum.Acceleration, ParameterRuleConversionType.STRING,"12"),
+                            new RuleDataItem(ParameterDataType.String, ParameterRuleTypeEnum.SensorType, ParameterRuleConversionType.None,"15"),
+                            new RuleDataItem(ParameterDataType.String, ParameterRuleTypeEnum.Acceleration, ParameterRuleConversionType.None,"12"),
                         }
                     },
                     new RuleDataRecord
                     {
                         RecordItems = new List<RuleDataItem>
                         {
-                            new RuleDataItem(ParameterDataType.String, ParameterRuleTypeEnum.SensorType, ParameterRuleConversionType.STRING,"25"),
-                            new RuleDataItem(ParameterDataType.String, ParameterRuleTypeEnum.Acceleration, ParameterRuleConversionType.STRING,"14"),
+                            new RuleDataItem(ParameterDataType.String, ParameterRuleTypeEnum.SensorType, ParameterRuleConversionType.None,"25"),
+                            new RuleDataItem(ParameterDataType.String, ParameterRuleTypeEnum.Acceleration, ParameterRuleConversionType.None,"14"),
                         }
                     },
                     new RuleDataRecord
                     {
                         RecordItems = new List<RuleDataItem>
                         {
-                            new RuleDataItem(ParameterDataType.String, ParameterRuleTypeEnum.SensorType, ParameterRuleConversionType.STRING,"50"),
-                            new RuleDataItem(ParameterDataType.String, ParameterRuleTypeEnum.Acceleration, ParameterRuleConversionType.STRING,"16"),
+                            new RuleDataItem(ParameterDataType.String, ParameterRuleTypeEnum.SensorType, ParameterRuleConversionType.None,"50"),
+                            new RuleDataItem(ParameterDataType.String, ParameterRuleTypeEnum.Acceleration, ParameterRuleConversionType.None,"16"),
                         }
                     }
                 }
@@ -282,32 +282,32 @@ namespace ConfigServerBridge
                         // Stored as STRING, like speed and acceleration.
                         RecordItems = new List<RuleDataItem>
                         {
-                            new RuleDataItem(ParameterDataType.String, ParameterRuleTypeEnum.SensorType, ParameterRuleConversionType.STRING,"6"),
-                            new RuleDataItem(ParameterDataType.String, ParameterRuleTypeEnum.Length, ParameterRuleConversionType.STRING,"10"),
+                            new RuleDataItem(ParameterDataType.String, ParameterRuleTypeEnum.SensorType, ParameterRuleConversionType.None,"6"),
+                            new RuleDataItem(ParameterDataType.String, ParameterRuleTypeEnum.Length, ParameterRuleConversionType.None,"10"),
                         }
                     },
                     new RuleDataRecord
                     {
                         RecordItems = new List<RuleDataItem>
                         {
-                            new RuleDataItem(ParameterDataType.String, ParameterRuleTypeEnum.SensorType, ParameterRuleConversionType.STRING,"15"),
-                            new RuleDataItem(ParameterDataType.String, ParameterRuleTypeEnum.Length, ParameterRuleConversionType.STRING,"12"),
+                            new RuleDataItem(ParameterDataType.String, ParameterRuleTypeEnum.SensorType, ParameterRuleConversionType.None,"15"),
+                            new RuleDataItem(ParameterDataType.String, ParameterRuleTypeEnum.Length, ParameterRuleConversionType.None,"12"),
                         }
                     },
                     new RuleDataRecord
                     {
                         RecordItems = new List<RuleDataItem>
                         {
-                            new RuleDataItem(ParameterDataType.String, ParameterRuleTypeEnum.SensorType, ParameterRuleConversionType.STRING,"25"),
-                            new RuleDataItem(ParameterDataType.String, ParameterRuleTypeEnum.Length, ParameterRuleConversionType.STRING,"14"),
+                            new RuleDataItem(ParameterDataType.String, ParameterRuleTypeEnum.SensorType, ParameterRuleConversionType.None,"25"),
+                            new RuleDataItem(ParameterDataType.String, ParameterRuleTypeEnum.Length, ParameterRuleConversionType.None,"14"),
                         }
                     },
                     new RuleDataRecord
                     {
                         RecordItems = new List<RuleDataItem>
                         {
-                            new RuleDataItem(ParameterDataType.String, ParameterRuleTypeEnum.SensorType, ParameterRuleConversionType.STRING,"50"),
-                            new RuleDataItem(ParameterDataType.String, ParameterRuleTypeEnum.Length, ParameterRuleConversionType.STRING,"16"),
+                            new RuleDataItem(ParameterDataType.String, ParameterRuleTypeEnum.SensorType, ParameterRuleConversionType.None,"50"),
+                            new RuleDataItem(ParameterDataType.String, ParameterRuleTypeEnum.Length, ParameterRuleConversionType.None,"16"),
                         }
                     }
                 }

@@ -27,7 +27,7 @@ namespace ConfigServerInterface
 
                 // Compares against the enum names as text, because the strategy stores machine
                 // mode and sensor type as strings.
-                if (r.MachineMode == EnumTypes.MachineModeEnum.STILL.ToString())
+                if (r.MachineMode == EnumTypes.MachineModeEnum.Still.ToString())
                 {
                     if (r.SensorType == EnumTypes.SensorTypeEnum.RSPP.ToString())
                     {

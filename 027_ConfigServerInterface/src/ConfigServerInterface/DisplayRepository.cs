@@ -36,9 +36,9 @@ namespace ConfigServerInterface
         {
             StrategiesData strategiesData = new StrategiesData();
             strategiesData._allStrategies.AddRange(
-                ConfigServerBridge.DummyStrategyGenerator.Generate(EnumTypes.FeatureTypeEnum.CUSTOM, false));
+                ConfigServerBridge.DummyStrategyGenerator.Generate(EnumTypes.FeatureTypeEnum.Custom, false));
             strategiesData._allStrategies.AddRange(
-                ConfigServerBridge.DummyStrategyGenerator.Generate(EnumTypes.FeatureTypeEnum.COLUMN_SLOT,
+                ConfigServerBridge.DummyStrategyGenerator.Generate(EnumTypes.FeatureTypeEnum.ColumnSlot,
                     false));
             return strategiesData;
         }
@@ -93,9 +93,9 @@ namespace ConfigServerInterface
         {
             List<StrategyData> strategiesDataList = new List<StrategyData>();
             strategiesDataList.AddRange(
-                ConfigServerBridge.DummyStrategyGenerator.Generate(EnumTypes.FeatureTypeEnum.CUSTOM, false));
+                ConfigServerBridge.DummyStrategyGenerator.Generate(EnumTypes.FeatureTypeEnum.Custom, false));
             strategiesDataList.AddRange(
-                ConfigServerBridge.DummyStrategyGenerator.Generate(EnumTypes.FeatureTypeEnum.COLUMN_SLOT,
+                ConfigServerBridge.DummyStrategyGenerator.Generate(EnumTypes.FeatureTypeEnum.ColumnSlot,
                     false));
             return strategiesDataList;
         }

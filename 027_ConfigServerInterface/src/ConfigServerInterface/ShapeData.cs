@@ -9,7 +9,7 @@ namespace ConfigServerInterface
         public ShapeData()
         {
             SensorType = EnumTypes.SensorTypeEnum.RSPP;
-            FeatureType = EnumTypes.FeatureTypeEnum.LINEAR;
+            FeatureType = EnumTypes.FeatureTypeEnum.Line;
             Diameter = 0.0;
             Defined = false;
             Inches = false;

@@ -151,23 +151,23 @@ namespace ConfigServerInterface
             int indexOfPause = -1;
             foreach (ParameterData param in Parameters)
             {
-                if (param.Type == EnumTypes.ParameterTypeEnum.AVOIDANCE_TYPE)
+                if (param.Type == EnumTypes.ParameterTypeEnum.AvoidanceType)
                 {
                     indexOfPause = Parameters.IndexOf(param);
                 }
-                else if (param.Type == EnumTypes.ParameterTypeEnum.ALONG_FEATURE)
+                else if (param.Type == EnumTypes.ParameterTypeEnum.AlongFeature)
                 {
                     alongFeature = true;
                 }
-                else if (param.Type == EnumTypes.ParameterTypeEnum.AVOIDANCE_MOVE)
+                else if (param.Type == EnumTypes.ParameterTypeEnum.AvoidanceMove)
                 {
                     // replace the parameter
                     for (int i = 0; i < 2; i++)
                     {
                         bool parameterFound = false;
                         EnumTypes.ParameterTypeEnum paramToCheck = i == 0
-                            ? EnumTypes.ParameterTypeEnum.BETWEEN_OFFSET_BETWEEN_HEIGHT
-                            : EnumTypes.ParameterTypeEnum.BETWEEN_OFFSET_BETWEEN_USE_HEIGHT;
+                            ? EnumTypes.ParameterTypeEnum.BetweenOffsetBetweenHeight
+                            : EnumTypes.ParameterTypeEnum.BetweenOffsetBetweenUseHeight;
                         foreach (ParameterData param2 in Parameters)
                         {
                             if (param2.Type == paramToCheck)
@@ -180,7 +180,7 @@ namespace ConfigServerInterface
                         if (!parameterFound)
                         {
                             Parameters.Add(new ParameterData(paramToCheck, param.Value,
-                                EnumTypes.ParameterDataType.REAL, true, false));
+                                EnumTypes.ParameterDataType.Double, true, false));
                         }
                     }
 
@@ -196,8 +196,8 @@ namespace ConfigServerInterface
                 // indexOfPause was taken before any remove, so the insert position can be shifted
                 // by one when the move came earlier in the list.
                 Parameters.Insert(indexOfPause + 1, new ParameterData(
-                    EnumTypes.ParameterTypeEnum.ALONG_FEATURE, "ALONG FEATURE VECTOR",
-                    EnumTypes.ParameterDataType.STRING, false, false));
+                    EnumTypes.ParameterTypeEnum.AlongFeature, "ALONG FEATURE VECTOR",
+                    EnumTypes.ParameterDataType.String, false, false));
             }
         }
 
@@ -264,36 +264,36 @@ namespace ConfigServerInterface
                             // use, for the listed slot and cylinder parameters.
                             if (sp.RuleDataSet == null && !sp.SmartNoRule)
                             {
-                                if (FeatureType == EnumTypes.FeatureTypeEnum.COLUMN_SLOT &&
-                                    sp.Type == EnumTypes.ParameterTypeEnum.COLUMN_SLOT_NUMBER_OF_HITS)
+                                if (FeatureType == EnumTypes.FeatureTypeEnum.ColumnSlot &&
+                                    sp.Type == EnumTypes.ParameterTypeEnum.ColumnSlotNumberOfHits)
                                 {
                                     sp.RuleDataSet = ConfigServerBridge.DummyStrategyHelper
                                         .CreateRuleDataSetForHits();
                                 }
-                                else if (FeatureType == EnumTypes.FeatureTypeEnum.STRUCTURED_CYLINDER &&
+                                else if (FeatureType == EnumTypes.FeatureTypeEnum.StructuredCylinder &&
                                          sp.Type == EnumTypes.ParameterTypeEnum
                                              .STRUCTURED_CYLINDER_NUMBER_OF_HITS_PER_LEVEL)
                                 {
                                     sp.RuleDataSet = ConfigServerBridge.DummyStrategyHelper
                                         .CreateRuleDataSetForHitsPerLevel();
                                 }
-                                else if ((FeatureType == EnumTypes.FeatureTypeEnum.COLUMN_SLOT ||
-                                          FeatureType == EnumTypes.FeatureTypeEnum.STRUCTURED_CYLINDER) &&
-                                         sp.Type == EnumTypes.ParameterTypeEnum.COLUMN_SLOT_POINT_DENSITY)
+                                else if ((FeatureType == EnumTypes.FeatureTypeEnum.ColumnSlot ||
+                                          FeatureType == EnumTypes.FeatureTypeEnum.StructuredCylinder) &&
+                                         sp.Type == EnumTypes.ParameterTypeEnum.ColumnSlotPointDensity)
                                 {
                                     sp.RuleDataSet = ConfigServerBridge.DummyStrategyHelper
                                         .CreateRuleDataSetForPointDensity();
                                 }
-                                else if ((FeatureType == EnumTypes.FeatureTypeEnum.COLUMN_SLOT ||
-                                          FeatureType == EnumTypes.FeatureTypeEnum.STRUCTURED_CYLINDER) &&
-                                         sp.Type == EnumTypes.ParameterTypeEnum.COLUMN_SLOT_SCAN_SPEED)
+                                else if ((FeatureType == EnumTypes.FeatureTypeEnum.ColumnSlot ||
+                                          FeatureType == EnumTypes.FeatureTypeEnum.StructuredCylinder) &&
+                                         sp.Type == EnumTypes.ParameterTypeEnum.ColumnSlotScanSpeed)
                                 {
                                     sp.RuleDataSet = ConfigServerBridge.DummyStrategyHelper
                                         .CreateRuleDataSetForScanSpeed();
                                 }
-                                else if ((FeatureType == EnumTypes.FeatureTypeEnum.COLUMN_SLOT ||
-                                          FeatureType == EnumTypes.FeatureTypeEnum.STRUCTURED_CYLINDER) &&
-                                         sp.Type == EnumTypes.ParameterTypeEnum.COLUMN_SLOT_ACCELERATION)
+                                else if ((FeatureType == EnumTypes.FeatureTypeEnum.ColumnSlot ||
+                                          FeatureType == EnumTypes.FeatureTypeEnum.StructuredCylinder) &&
+                                         sp.Type == EnumTypes.ParameterTypeEnum.ColumnSlotAcceleration)
                                 {
                                     sp.RuleDataSet = ConfigServerBridge.DummyStrategyHelper
                                         .CreateRuleDataSetForAcceleration();
@@ -330,8 +330,8 @@ namespace ConfigServerInterface
         {
             List<ParameterData> missingParameters = new List<ParameterData>
             {
-                new ParameterData(EnumTypes.ParameterTypeEnum.USE_DCC_ALIGNMENT,
-                    "FALSE", EnumTypes.ParameterDataType.BOOLEAN, false, false, false)
+                new ParameterData(EnumTypes.ParameterTypeEnum.UseDccAlignment,
+                    "FALSE", EnumTypes.ParameterDataType.Bool, false, false, false)
             };
 
             foreach (ParameterData param in missingParameters)

@@ -41,41 +41,41 @@ namespace ConfigServerInterface
 
         public List<StrategyData> GetStrategyDatasVectorPoint()
         {
-            return DummyStrategyGenerator.Generate(EnumTypes.FeatureTypeEnum.POINTS_VECTOR, false);
+            return DummyStrategyGenerator.Generate(EnumTypes.FeatureTypeEnum.VectorPoint, false);
         }
         public List<StrategyData> GetStrategyDatasSurfacePoint()
         {
-            return DummyStrategyGenerator.Generate(EnumTypes.FeatureTypeEnum.POINTS_SURFACE, false);
+            return DummyStrategyGenerator.Generate(EnumTypes.FeatureTypeEnum.SurfacePoint, false);
         }
 
         public List<StrategyData> GetStrategyDatasEdgePoint()
         {
-            return DummyStrategyGenerator.Generate(EnumTypes.FeatureTypeEnum.POINTS_EDGE, false);
+            return DummyStrategyGenerator.Generate(EnumTypes.FeatureTypeEnum.EdgePoint, false);
         }
 
         public List<StrategyData> GetStrategyDatasAnglePoint()
         {
-            return DummyStrategyGenerator.Generate(EnumTypes.FeatureTypeEnum.POINTS_ANGLE, false);
+            return DummyStrategyGenerator.Generate(EnumTypes.FeatureTypeEnum.AnglePoint, false);
         }
 
         public List<StrategyData> GetStrategyDatasCornerPoint()
         {
-            return DummyStrategyGenerator.Generate(EnumTypes.FeatureTypeEnum.POINTS_CORNER, false);
+            return DummyStrategyGenerator.Generate(EnumTypes.FeatureTypeEnum.CornerPoint, false);
         }
 
         public List<StrategyData> GetStrategyDatasHighPoint()
         {
-            return DummyStrategyGenerator.Generate(EnumTypes.FeatureTypeEnum.HIGHPOINT, false);
+            return DummyStrategyGenerator.Generate(EnumTypes.FeatureTypeEnum.HighPoint, false);
         }
 
         public List<StrategyData> GetStrategyDatasLine()
         {
-            return DummyStrategyGenerator.Generate(EnumTypes.FeatureTypeEnum.LINE_AXIAL, false);
+            return DummyStrategyGenerator.Generate(EnumTypes.FeatureTypeEnum.Line, false);
         }
 
         public List<StrategyData> GetStrategyDatasPlane()
         {
-            return DummyStrategyGenerator.Generate(EnumTypes.FeatureTypeEnum.PLANE_AXIAL, false);
+            return DummyStrategyGenerator.Generate(EnumTypes.FeatureTypeEnum.Plane, false);
         }
 
         /// <summary>
@@ -84,52 +84,52 @@ namespace ConfigServerInterface
         /// </summary>
         public List<StrategyData> GetUserDefinedStrategyDatasPlane()
         {
-            return DummyStrategyGenerator.Generate(EnumTypes.FeatureTypeEnum.PLANE_AXIAL, true);
+            return DummyStrategyGenerator.Generate(EnumTypes.FeatureTypeEnum.Plane, true);
         }
 
         public List<StrategyData> GetStrategyDatasCircle()
         {
-            return DummyStrategyGenerator.Generate(EnumTypes.FeatureTypeEnum.CIRCLE_AXIAL, false);
+            return DummyStrategyGenerator.Generate(EnumTypes.FeatureTypeEnum.Circle, false);
         }
 
         public List<StrategyData> GetStrategyDatasEllipse()
         {
-            return DummyStrategyGenerator.Generate(EnumTypes.FeatureTypeEnum.ELLIPSE, false);
+            return DummyStrategyGenerator.Generate(EnumTypes.FeatureTypeEnum.Ellipse, false);
         }
 
         public List<StrategyData> GetStrategyDatasRoundSlot()
         {
-            return DummyStrategyGenerator.Generate(EnumTypes.FeatureTypeEnum.SLOTROUND, false);
+            return DummyStrategyGenerator.Generate(EnumTypes.FeatureTypeEnum.RoundSlot, false);
         }
 
         public List<StrategyData> GetStrategyDatasSquareSlot()
         {
-            return DummyStrategyGenerator.Generate(EnumTypes.FeatureTypeEnum.SLOTSQUARE, false);
+            return DummyStrategyGenerator.Generate(EnumTypes.FeatureTypeEnum.SquareSlot, false);
         }
 
         public List<StrategyData> GetStrategyDatasNotchSlot()
         {
-            return DummyStrategyGenerator.Generate(EnumTypes.FeatureTypeEnum.NOTCH, false);
+            return DummyStrategyGenerator.Generate(EnumTypes.FeatureTypeEnum.NotchSlot, false);
         }
 
         public List<StrategyData> GetStrategyDatasPolygon()
         {
-            return DummyStrategyGenerator.Generate(EnumTypes.FeatureTypeEnum.POLYGON, false);
+            return DummyStrategyGenerator.Generate(EnumTypes.FeatureTypeEnum.Polygon, false);
         }
 
         public List<StrategyData> GetStrategyDatasCylinder()
         {
-            return DummyStrategyGenerator.Generate(EnumTypes.FeatureTypeEnum.CYLINDER, false);
+            return DummyStrategyGenerator.Generate(EnumTypes.FeatureTypeEnum.Cylinder, false);
         }
 
         public List<StrategyData> GetStrategyDatasCone()
         {
-            return DummyStrategyGenerator.Generate(EnumTypes.FeatureTypeEnum.CONE, false);
+            return DummyStrategyGenerator.Generate(EnumTypes.FeatureTypeEnum.Cone, false);
         }
 
         public List<StrategyData> GetStrategyDatasSphere()
         {
-            return DummyStrategyGenerator.Generate(EnumTypes.FeatureTypeEnum.SPHERE, false);
+            return DummyStrategyGenerator.Generate(EnumTypes.FeatureTypeEnum.Sphere, false);
         }
     }
 }

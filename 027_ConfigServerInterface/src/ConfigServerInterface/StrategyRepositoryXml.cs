@@ -502,7 +502,7 @@ namespace ConfigServerInterface
                             }
                             else
                             {
-                                ParameterData hiddenIndex = new ParameterData(EnumTypes.ParameterTypeEnum.USEGLOBALPARAMETERS, "TRUE", EnumTypes.ParameterDataType.BOOL,false,currentStrategyData.Parameters[i].Editable,false,false,false);
+                                ParameterData hiddenIndex = new ParameterData(EnumTypes.ParameterTypeEnum.UseGlobalParameters, "TRUE", EnumTypes.ParameterDataType.Bool,false,currentStrategyData.Parameters[i].Editable,false,false,false);
                                 hiddenIndex.IsHidden = true;
                                 // Inserting at i + 1 shifts the list, so the next loop pass looks
                                 // at the new entry, whose name is not OVERRIDE.
@@ -519,7 +519,7 @@ namespace ConfigServerInterface
                             }
                             else
                             {
-                                ParameterData hiddenIndex = new ParameterData(EnumTypes.ParameterTypeEnum.USEGLOBALPARAMETERS, "FALSE", EnumTypes.ParameterDataType.BOOL,false, currentStrategyData.Parameters[i].Editable, false, false, false);
+                                ParameterData hiddenIndex = new ParameterData(EnumTypes.ParameterTypeEnum.UseGlobalParameters, "FALSE", EnumTypes.ParameterDataType.Bool,false, currentStrategyData.Parameters[i].Editable, false, false, false);
                                 hiddenIndex.IsHidden = true;
                                 currentStrategyData.Parameters.Insert(i + 1, hiddenIndex);
                             }
@@ -534,13 +534,13 @@ namespace ConfigServerInterface
                             }
                             else
                             {
-                                ParameterData hiddenIndex = new ParameterData(EnumTypes.ParameterTypeEnum.USEGLOBALPARAMETERS, "FALSE", EnumTypes.ParameterDataType.BOOL, false, currentStrategyData.Parameters[i].Editable, false, false, false);
+                                ParameterData hiddenIndex = new ParameterData(EnumTypes.ParameterTypeEnum.UseGlobalParameters, "FALSE", EnumTypes.ParameterDataType.Bool, false, currentStrategyData.Parameters[i].Editable, false, false, false);
                                 hiddenIndex.IsHidden = true;
                                 currentStrategyData.Parameters.Insert(i + 1, hiddenIndex);
                             }
                         }
-                        currentStrategyData.Parameters[i].Type = EnumTypes.ParameterTypeEnum.NOMORE_OR_MORE;
-                        currentStrategyData.Parameters[i].DataType = EnumTypes.ParameterDataType.BOOL;
+                        currentStrategyData.Parameters[i].Type = EnumTypes.ParameterTypeEnum.NomoreOrMore;
+                        currentStrategyData.Parameters[i].DataType = EnumTypes.ParameterDataType.Bool;
                     }
                 }
             }
@@ -682,7 +682,7 @@ namespace ConfigServerInterface
                         options.Add("4 SIGMA");
                         break;
 
-                    case EnumTypes.ParameterTypeEnum.SCANTYPE:
+                    case EnumTypes.ParameterTypeEnum.ScanType:
                         options.Add("PERIMETER PATH");
                         options.Add("FREEFORM PATH");
                         options.Add("TEACH PATH");
@@ -745,7 +745,7 @@ namespace ConfigServerInterface
                         options.Add("2.5");
                         break;
 
-                    case EnumTypes.ParameterTypeEnum.OVERRIDE:
+                    case EnumTypes.ParameterTypeEnum.Override:
                         options.Add("Auto");
                         options.Add("Global");
                         options.Add("Custom");

@@ -334,7 +334,7 @@ namespace ConfigServerBridge
                         (dataStrategy.SensorType == SelectedProbingPathStrategy.SensorType))
                     {
 
-                        if (MachineModeOptions.SelectedOption != EnumTypes.MachineModeEnum.MACHINE_MODE_DCC ||
+                        if (MachineModeOptions.SelectedOption != EnumTypes.MachineModeEnum.DCC ||
                             dataStrategy.ProbingPathName.Contains("TTP_STRATEGY") ||
                             dataStrategy.ProbingPathName.Contains("TTP_FREEFORM_PLANE") ||
                             dataStrategy.ProbingPathName.Contains("TTP_PLANE_CIRCLE") ||
@@ -370,7 +370,7 @@ namespace ConfigServerBridge
                             (Strategy.SensorType == SelectedProbingPathStrategy.SensorType))
                         {
 
-                            if (MachineModeOptions.SelectedOption != EnumTypes.MachineModeEnum.MACHINE_MODE_DCC ||
+                            if (MachineModeOptions.SelectedOption != EnumTypes.MachineModeEnum.DCC ||
                                 Strategy.ProbingPathName.Contains("TTP_STRATEGY") ||
                                 Strategy.ProbingPathName.Contains("TTP_FREEFORM_PLANE") ||
                                 Strategy.ProbingPathName.Contains("TTP_PLANE_CIRCLE") ||
@@ -576,7 +576,7 @@ namespace ConfigServerBridge
                     EnumStrings.MachineModeStrings.Instance.Type(Strategy.MachineMode) == MachineModeOptions.SelectedOption &&
                     EnumStrings.SensorTypeStrings.Instance.Type(Strategy.SensorType) == SensorOptions.SelectedOption)
                 {
-                    if (MachineModeOptions.SelectedOption != EnumTypes.MachineModeEnum.MACHINE_MODE_DCC ||
+                    if (MachineModeOptions.SelectedOption != EnumTypes.MachineModeEnum.DCC ||
                         Strategy.ProbingPathName.Contains("TTP_STRATEGY") ||
                         Strategy.ProbingPathName.Contains("TTP_FREEFORM_PLANE") ||
                         Strategy.ProbingPathName.Contains("TTP_PLANE_CIRCLE") ||
@@ -603,7 +603,7 @@ namespace ConfigServerBridge
                     EnumStrings.MachineModeStrings.Instance.Type(Strategy.MachineMode) == MachineModeOptions.SelectedOption &&
                     EnumStrings.SensorTypeStrings.Instance.Type(Strategy.SensorType) == SensorOptions.SelectedOption)
                 {
-                    if (MachineModeOptions.SelectedOption != EnumTypes.MachineModeEnum.MACHINE_MODE_DCC ||
+                    if (MachineModeOptions.SelectedOption != EnumTypes.MachineModeEnum.DCC ||
                         Strategy.ProbingPathName.Contains("TTP_STRATEGY") ||
                         Strategy.ProbingPathName.Contains("TTP_FREEFORM_PLANE") ||
                         Strategy.ProbingPathName.Contains("TTP_PLANE_CIRCLE") ||
@@ -640,7 +640,7 @@ namespace ConfigServerBridge
                     EnumStrings.MachineModeStrings.Instance.Type(Strategy.MachineMode) == MachineModeOptions.SelectedOption &&
                     EnumStrings.SensorTypeStrings.Instance.Type(Strategy.SensorType) == SensorOptions.SelectedOption)
                 {
-                    if (MachineModeOptions.SelectedOption != EnumTypes.MachineModeEnum.MACHINE_MODE_DCC ||
+                    if (MachineModeOptions.SelectedOption != EnumTypes.MachineModeEnum.DCC ||
                         Strategy.ProbingPathName.Contains("TTP_STRATEGY") ||
                         Strategy.ProbingPathName.Contains("TTP_FREEFORM_PLANE") ||
                         Strategy.ProbingPathName.Contains("TTP_PLANE_CIRCLE") ||
@@ -702,7 +702,7 @@ namespace ConfigServerBridge
                         (dataStrategy.SensorType == SelectedProbingPathStrategy.SensorType))
                     {
 
-                        if (MachineModeOptions.SelectedOption != EnumTypes.MachineModeEnum.MACHINE_MODE_DCC ||
+                        if (MachineModeOptions.SelectedOption != EnumTypes.MachineModeEnum.DCC ||
                             dataStrategy.ProbingPathName.Contains("TTP_STRATEGY") ||
                             dataStrategy.ProbingPathName.Contains("TTP_FREEFORM_PLANE") ||
                             dataStrategy.ProbingPathName.Contains("TTP_PLANE_CIRCLE") ||
@@ -730,7 +730,7 @@ namespace ConfigServerBridge
         private void CreateScanParameterData(ParameterData parameterData)
         {
             //logic for handling the global parameters and custom overrides
-            if ((parameterData.Name == "OVERRIDE") && (parameterData.Type == EnumTypes.ParameterTypeEnum.TYPE_BOOL))
+            if ((parameterData.Name == "OVERRIDE") && (parameterData.Type == EnumTypes.ParameterTypeEnum.NomoreOrMore))
             {
                 bool useGlobal = false;
                 //change the type and data type of the "override" prameter to be a enum properly represent it in the scan strategy view
@@ -743,8 +743,8 @@ namespace ConfigServerBridge
                         break;
                     }
                 }
-                parameterData.Type = EnumTypes.ParameterTypeEnum.TYPE_ENUM;
-                parameterData.DataType = EnumTypes.ParameterDataType.DATA_TYPE_ENUM;
+                parameterData.Type = EnumTypes.ParameterTypeEnum.Override;
+                parameterData.DataType = EnumTypes.ParameterDataType.Toggle;
 
                 //check value of global and changing the selected value of the override to display appropriately
                 bool useCustom = bool.Parse(parameterData.Value);

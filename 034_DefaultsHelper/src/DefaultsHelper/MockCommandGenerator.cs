@@ -24,14 +24,14 @@ namespace DefaultsHelper
         {
             return new List<StrategyData>()
             {
-            new StrategyData() { FeatureType = FeatureTypeEnum.TOUCH, SensorType = "TTP", MachineMode = "MANUAL",
-                Parameters =  new List<ParameterData>(){ CreateParameter(ParameterTypeEnum.BLINDSPEED, "1"), CreateParameter(ParameterTypeEnum.MAX_CONSECUTIVE_CALCULATOR_ERRORS , "6"), CreateParameter(ParameterTypeEnum.OVERTHROWDISTANCE , "2.3") },
+            new StrategyData() { FeatureType = FeatureTypeEnum.Touch, SensorType = "TTP", MachineMode = "MANUAL",
+                Parameters =  new List<ParameterData>(){ CreateParameter(ParameterTypeEnum.BLINDSPEED, "1"), CreateParameter(ParameterTypeEnum.MaxConsecutiveCalculatorErrors , "6"), CreateParameter(ParameterTypeEnum.OVERTHROWDISTANCE , "2.3") },
             },
-            new StrategyData() { FeatureType = FeatureTypeEnum.SIMPLE, SensorType = "TTP", MachineMode = "MANUAL",
-                Parameters = new List<ParameterData>() { CreateParameter(ParameterTypeEnum.BLINDSPEED, "1"), CreateParameter(ParameterTypeEnum.MAX_CONSECUTIVE_CALCULATOR_ERRORS, "7"), CreateParameter(ParameterTypeEnum.OVERTHROWDISTANCE, "2.3"), CreateParameter(ParameterTypeEnum.PAD_WIDTH, "1.2") },
+            new StrategyData() { FeatureType = FeatureTypeEnum.Simple, SensorType = "TTP", MachineMode = "MANUAL",
+                Parameters = new List<ParameterData>() { CreateParameter(ParameterTypeEnum.BLINDSPEED, "1"), CreateParameter(ParameterTypeEnum.MaxConsecutiveCalculatorErrors, "7"), CreateParameter(ParameterTypeEnum.OVERTHROWDISTANCE, "2.3"), CreateParameter(ParameterTypeEnum.PadWidth, "1.2") },
             },
-            new StrategyData() { FeatureType = FeatureTypeEnum.Z_AXIS, SensorType = "TTP", MachineMode = "DCC",
-                Parameters = new List<ParameterData>() { CreateParameter(ParameterTypeEnum.BLINDSPEED, "1"), CreateParameter(ParameterTypeEnum.MAX_CONSECUTIVE_CALCULATOR_ERRORS, "7"), CreateParameter(ParameterTypeEnum.OVERTHROWDISTANCE, "2.3"), CreateParameter(ParameterTypeEnum.PAD_WIDTH, "1.2") },
+            new StrategyData() { FeatureType = FeatureTypeEnum.ZAxis, SensorType = "TTP", MachineMode = "DCC",
+                Parameters = new List<ParameterData>() { CreateParameter(ParameterTypeEnum.BLINDSPEED, "1"), CreateParameter(ParameterTypeEnum.MaxConsecutiveCalculatorErrors, "7"), CreateParameter(ParameterTypeEnum.OVERTHROWDISTANCE, "2.3"), CreateParameter(ParameterTypeEnum.PadWidth, "1.2") },
             },
             };
         }

@@ -37,7 +37,7 @@ namespace DefaultsUtils
         public IEnumerable<FeatureTypeEnum> GetCommandTypes()
         {
             // check for special mode first
-            if ((probeMachineMode == ProbeMachineMode.CLEARANCE) || (probeMachineMode == ProbeMachineMode.REMEASURE))
+            if ((probeMachineMode == ProbeMachineMode.Clearance) || (probeMachineMode == ProbeMachineMode.Remeasure))
             {
                 return GetAllowedVisionCommandTypes();
             }
@@ -52,7 +52,7 @@ namespace DefaultsUtils
                 {
                     // LASER strategies are never offered in Config machine mode, even when their
                     // probe mode matches.
-                    if ((strategy.FeatureType == FeatureTypeEnum.LASER) && machineMode == MachineModeEnum.Config)
+                    if ((strategy.FeatureType == FeatureTypeEnum.Laser) && machineMode == MachineModeEnum.Config)
                     {
                         continue;
                     }
@@ -70,9 +70,9 @@ namespace DefaultsUtils
 
         public IEnumerable<FeatureTypeEnum> GetAllowedVisionCommandTypes()
         {
-            return (new HashSet<FeatureTypeEnum> { FeatureTypeEnum.EXTERNAL_SENSOR_SEARCH, FeatureTypeEnum.THICKNESS, FeatureTypeEnum.STRUCTURED_LIGHT, FeatureTypeEnum.CALIBRATE,
-                        FeatureTypeEnum.MEASURE, FeatureTypeEnum.X_AXIS, FeatureTypeEnum.Y_AXIS, FeatureTypeEnum.GOTO, FeatureTypeEnum.Z_AXIS1, FeatureTypeEnum.Z_AXIS2, 
-                        FeatureTypeEnum.SENSOR_SEARCH, FeatureTypeEnum.PATTERN });
+            return (new HashSet<FeatureTypeEnum> { FeatureTypeEnum.ExternalSensorSearch, FeatureTypeEnum.Thickness, FeatureTypeEnum.StructuredLight, FeatureTypeEnum.Calibrate,
+                        FeatureTypeEnum.Measure, FeatureTypeEnum.XAxis, FeatureTypeEnum.YAxis, FeatureTypeEnum.Goto, FeatureTypeEnum.ZAxis1, FeatureTypeEnum.ZAxis2, 
+                        FeatureTypeEnum.SensorSearch, FeatureTypeEnum.Pattern });
         }
 
         /// <summary>

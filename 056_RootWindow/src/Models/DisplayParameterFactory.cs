@@ -11,7 +11,7 @@ namespace Models
         {
             switch (data.DataType)
             {
-                case EnumTypes.ParameterDataType.Int32:
+                case EnumTypes.ParameterDataType.Int:
                     return new RootWindow.Models.IntParameter(data);
                 case EnumTypes.ParameterDataType.LinearDensity:
                     // Conversion decides if the value is shown with unit conversion; linear

@@ -26,11 +26,11 @@ namespace Models
             {
                 // Relies on the enum order: every sensor declared before SINGLE_POINT_SENSOR is
                 // always offered, and sensors after it never are.
-                if (singleOption < SensorTypeEnum.SINGLE_POINT_SENSOR)
+                if (singleOption < SensorTypeEnum.Laser)
                 {
                     sensorOptions.Options.Add(singleOption);
                 }
-                else if (singleOption == SensorTypeEnum.SINGLE_POINT_SENSOR && Core.ArgumentListInfo.IsVisionEnabled())
+                else if (singleOption == SensorTypeEnum.Laser && Core.ArgumentListInfo.IsVisionEnabled())
                 {
                     sensorOptions.Options.Add(singleOption);
                 }
@@ -56,11 +56,11 @@ namespace Models
                         Core.ArgumentListInfo.SensorType);
                 }
 
-                return SensorTypeEnum.VISION_PROBE_3D;
+                return SensorTypeEnum.Vision;
             }
             catch (FormatException)
             {
-                return SensorTypeEnum.VISION_PROBE_3D;
+                return SensorTypeEnum.Vision;
             }
         }
 
@@ -89,7 +89,7 @@ namespace Models
             }
             catch (FormatException)
             {
-                return MachineModeEnum.PHYSICAL_MODE;
+                return MachineModeEnum.DCC;
             }
         }
     }

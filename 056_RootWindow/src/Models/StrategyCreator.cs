@@ -13,7 +13,7 @@ namespace Models
         /// </summary>
         public static ObservableCollection<Strategy> CreateAvailableUnconsistentStrategiesListForSensor(SensorTypeEnum sensorType, FeatureTypeEnum type, ModeTypeEnum mode)
         {
-            if (sensorType == SensorTypeEnum.SURFACE_DISTANCE_SENSOR || sensorType == SensorTypeEnum.SINGLE_POINT_SENSOR)
+            if (sensorType == SensorTypeEnum.SurfaceDistance || sensorType == SensorTypeEnum.Laser)
             {
                 return new ObservableCollection<Strategy>()
                 {
@@ -44,9 +44,9 @@ namespace Models
         {
             // Only a touch trigger probe in physical mode gets feature-specific strategies.
             // TTP_STRATEGY is always the first entry, so index 0 is the plain default.
-            if (sensorType == SensorTypeEnum.TOUCH_TRIGGER_PROBE && mode == ModeTypeEnum.PHYSICAL_MODE_TYPE)
+            if (sensorType == SensorTypeEnum.TTP && mode == ModeTypeEnum.DCC)
             {
-                if (type == FeatureTypeEnum.SPHERE)
+                if (type == FeatureTypeEnum.Sphere)
                 {
                     return new ObservableCollection<Strategy>()
                     {
@@ -63,7 +63,7 @@ namespace Models
                     };
                 }
 
-                if (type == FeatureTypeEnum.PLANE)
+                if (type == FeatureTypeEnum.Plane)
                 {
                     return new ObservableCollection<Strategy>()
                     {
@@ -105,7 +105,7 @@ namespace Models
                     };
                 }
 
-                if (type == FeatureTypeEnum.CIRCLE)
+                if (type == FeatureTypeEnum.Circle)
                 {
                     return new ObservableCollection<Strategy>()
                     {
@@ -122,7 +122,7 @@ namespace Models
                     };
                 }
 
-                if (type == FeatureTypeEnum.LINE)
+                if (type == FeatureTypeEnum.Line)
                 {
                     return new ObservableCollection<Strategy>()
                     {
@@ -139,7 +139,7 @@ namespace Models
                     };
                 }
 
-                if (type == FeatureTypeEnum.CYLINDER)
+                if (type == FeatureTypeEnum.Cylinder)
                 {
                     return new ObservableCollection<Strategy>()
                     {
@@ -171,7 +171,7 @@ namespace Models
                     };
                 }
 
-                if (type == FeatureTypeEnum.CONE)
+                if (type == FeatureTypeEnum.Cone)
                 {
                     return new ObservableCollection<Strategy>()
                     {
@@ -202,7 +202,7 @@ namespace Models
 
             // In simulation mode the touch trigger probe is limited to TTP_STRATEGY, whatever the
             // feature.
-            if (sensorType == SensorTypeEnum.TOUCH_TRIGGER_PROBE && mode == ModeTypeEnum.SIMULATION_MODE_TYPE)
+            if (sensorType == SensorTypeEnum.TTP && mode == ModeTypeEnum.MANUAL)
             {
                 return new ObservableCollection<Strategy>()
                 {
@@ -214,7 +214,7 @@ namespace Models
                 };
             }
 
-            if (sensorType == SensorTypeEnum.SURFACE_DISTANCE_SENSOR || sensorType == SensorTypeEnum.SINGLE_POINT_SENSOR)
+            if (sensorType == SensorTypeEnum.SurfaceDistance || sensorType == SensorTypeEnum.Laser)
             {
                 return new ObservableCollection<Strategy>()
                 {
@@ -226,7 +226,7 @@ namespace Models
                 };
             }
 
-            if (sensorType == SensorTypeEnum.VISION_PROBE_3D)
+            if (sensorType == SensorTypeEnum.Vision)
             {
                 return new ObservableCollection<Strategy>()
                 {
@@ -248,7 +248,7 @@ namespace Models
         /// </summary>
         public static Strategy CreateInitialStrategyDefaultForSensorType(SensorTypeEnum type)
         {
-            if (type == SensorTypeEnum.VISION_PROBE_3D || type == SensorTypeEnum.TOUCH_TRIGGER_PROBE)
+            if (type == SensorTypeEnum.Vision || type == SensorTypeEnum.TTP)
             {
                 return new Strategy()
                 {
@@ -257,7 +257,7 @@ namespace Models
                 };
             }
 
-            if (type == SensorTypeEnum.SINGLE_POINT_SENSOR || type == SensorTypeEnum.SURFACE_DISTANCE_SENSOR)
+            if (type == SensorTypeEnum.Laser || type == SensorTypeEnum.SurfaceDistance)
             {
                 return new Strategy()
                 {

@@ -99,7 +99,7 @@ namespace ConfigServerBridge.OptimizeSensorWindow
             SensorTypeEnum type = SensorTypeEnum.Nothing;
             if (extendedType == "PT_CONTACT_ANALOGUE")
             {
-                type = SensorTypeEnum.Contact;
+                type = SensorTypeEnum.Analog;
             }
             else if (extendedType == "PT_NONCONTACT_VISION")
             {

@@ -73,7 +73,7 @@ namespace RootWindow.Models
             get 
             { 
                 if (_data.Smartable && _data.SmartNoRule 
-                    && _data.Type == ParameterTypeEnum.END_POINT_OFFSET_REQ)
+                    && _data.Type == ParameterTypeEnum.EndPointOffsetReq)
                 {
                     return Resources.EndingOffsetAutomaticallyOverridden; 
                 }

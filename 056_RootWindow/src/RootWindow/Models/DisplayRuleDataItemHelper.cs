@@ -26,7 +26,7 @@ namespace RootWindow.Models
         public static DisplayRuleDataRecord CreateDisplayRecord(RuleDataRecord _data, ObservableCollection<string> _list, RuleTypeEnum ruleType)
         {
             DisplayRuleDataRecord record = null;
-            if (ruleType == RuleTypeEnum.DYNAMIC_PARAMETER_RULES)
+            if (ruleType == RuleTypeEnum.ReferenceComparison)
             {
                 record = new DisplayRuleDataRecord();
                 RuleDataItem reference = _data.At(0);
@@ -46,25 +46,25 @@ namespace RootWindow.Models
                     {
                         switch (item.ParameterType)
                         {
-                            case ParameterRuleTypeEnum.NUMBER_OF_HITS:
+                            case ParameterRuleTypeEnum.NumberOfHits:
                                 _list.Add(CommonResources.Properties.Resources.NumberOfHits);
                                 break;
-                            case ParameterRuleTypeEnum.MAX_DIAMETER:
+                            case ParameterRuleTypeEnum.MaxDiameterValue:
                                 _list.Add(CommonResources.Properties.Resources.MaxDiameter);
                                 break;
-                            case ParameterRuleTypeEnum.HITS_PER_LEVEL:
+                            case ParameterRuleTypeEnum.NumberOfHitsPerLevel:
                                 _list.Add(CommonResources.Properties.Resources.Hits_Per_Level);
                                 break;
-                            case ParameterRuleTypeEnum.SCAN_SPEED:
+                            case ParameterRuleTypeEnum.ScanSpeed:
                                 _list.Add(CommonResources.Properties.Resources.Scan_Speed);
                                 break;
-                            case ParameterRuleTypeEnum.POINT_DENSITY:
+                            case ParameterRuleTypeEnum.PointDensity:
                                 _list.Add(CommonResources.Properties.Resources.Point_Density);
                                 break;
-                            case ParameterRuleTypeEnum.ACCELERATION:
+                            case ParameterRuleTypeEnum.Acceleration:
                                 _list.Add(CommonResources.Properties.Resources.Acceleration);
                                 break;
-                            case ParameterRuleTypeEnum.LENGTH:
+                            case ParameterRuleTypeEnum.Length:
                                 _list.Add(CommonResources.Properties.Resources.Length);
                                 break;
                         }
@@ -83,14 +83,14 @@ namespace RootWindow.Models
         {
             if (needConversion)
             {
-                if (record.ReferenceType == ParameterDataType.DOUBLE_TYPE
-                    && record.ReferenceConversionType == ParameterRuleConversionType.TO_INCHES)
+                if (record.ReferenceType == ParameterDataType.Double
+                    && record.ReferenceConversionType == ParameterRuleConversionType.MMtoInches)
                 {
                     record.ReferenceParameter = ConvertMMToINCHES(record.ReferenceParameter);
                 }
 
-                if (record.TargetType == ParameterDataType.DOUBLE_TYPE
-                    && record.TargetConversionType == ParameterRuleConversionType.TO_INCHES)
+                if (record.TargetType == ParameterDataType.Double
+                    && record.TargetConversionType == ParameterRuleConversionType.MMtoInches)
                 {
                     record.TargetParameter = ConvertMMToINCHES(record.TargetParameter);
                 }
@@ -123,14 +123,14 @@ namespace RootWindow.Models
         {
             if (needConversion)
             {
-                if (record.ReferenceType == ParameterDataType.DOUBLE_TYPE
-                    && record.ReferenceConversionType == ParameterRuleConversionType.TO_INCHES)
+                if (record.ReferenceType == ParameterDataType.Double
+                    && record.ReferenceConversionType == ParameterRuleConversionType.MMtoInches)
                 {
                     record.ReferenceParameter = ConvertINCHESToMM(record.ReferenceParameter);
                 }
 
-                if (record.TargetType == ParameterDataType.DOUBLE_TYPE
-                    && record.TargetConversionType == ParameterRuleConversionType.TO_INCHES)
+                if (record.TargetType == ParameterDataType.Double
+                    && record.TargetConversionType == ParameterRuleConversionType.MMtoInches)
                 {
                     record.TargetParameter = ConvertINCHESToMM(record.TargetParameter);
                 }

@@ -22,24 +22,24 @@ namespace ConfigServerBridge.FeatureDefaultEditorWindow.Design
             // default, which is enough to lay out one row per parameter in the designer.
             DisplayParameters = new ObservableCollection<DisplayParameter>()
             {
-                new IntParameter(new ConfigServerInterface.ParameterData(){Type = ParameterTypeEnum.NUM_TACTILE_POINTS}),
-                new DoubleParameter(new ConfigServerInterface.ParameterData(){Type = ParameterTypeEnum.MINIMUM_ANGULAR_SPACING}),
-                new DoubleParameter(new ConfigServerInterface.ParameterData(){Type = ParameterTypeEnum.LINEAR_DENSITY}),
-                new DoubleParameter(new ConfigServerInterface.ParameterData(){Type = ParameterTypeEnum.TOUCH_FORCE}),
-                new DoubleParameter(new ConfigServerInterface.ParameterData(){Type = ParameterTypeEnum.END_MEAS}),
-                new DoubleParameter(new ConfigServerInterface.ParameterData(){Type = ParameterTypeEnum.ACCELERATION}),
+                new IntParameter(new ConfigServerInterface.ParameterData(){Type = ParameterTypeEnum.NumTactilePoints}),
+                new DoubleParameter(new ConfigServerInterface.ParameterData(){Type = ParameterTypeEnum.MinimumAngularSpacing}),
+                new DoubleParameter(new ConfigServerInterface.ParameterData(){Type = ParameterTypeEnum.LinearDensity}),
+                new DoubleParameter(new ConfigServerInterface.ParameterData(){Type = ParameterTypeEnum.TouchForce}),
+                new DoubleParameter(new ConfigServerInterface.ParameterData(){Type = ParameterTypeEnum.EndMeas}),
+                new DoubleParameter(new ConfigServerInterface.ParameterData(){Type = ParameterTypeEnum.Acceleration}),
                 new DoubleParameter(new ConfigServerInterface.ParameterData(){Type = ParameterTypeEnum.DECELERATION}),
-                new DoubleParameter(new ConfigServerInterface.ParameterData(){Type = ParameterTypeEnum.SEARCH_SPEED}),
-                new DoubleParameter(new ConfigServerInterface.ParameterData(){Type = ParameterTypeEnum.RETREAT_DISTANCE}),
-                new DoubleParameter(new ConfigServerInterface.ParameterData(){Type = ParameterTypeEnum.RETREAT_SPEED}),
-                new DoubleParameter(new ConfigServerInterface.ParameterData(){Type = ParameterTypeEnum.SCAN_SPEED}),
-                new DoubleParameter(new ConfigServerInterface.ParameterData(){Type = ParameterTypeEnum.ADVANCE_DISTANCE}),
-                new DoubleParameter(new ConfigServerInterface.ParameterData(){Type = ParameterTypeEnum.ADVANCE_SPEED}),
+                new DoubleParameter(new ConfigServerInterface.ParameterData(){Type = ParameterTypeEnum.SearchSpeed}),
+                new DoubleParameter(new ConfigServerInterface.ParameterData(){Type = ParameterTypeEnum.RetreatDistance}),
+                new DoubleParameter(new ConfigServerInterface.ParameterData(){Type = ParameterTypeEnum.RetreatSpeed}),
+                new DoubleParameter(new ConfigServerInterface.ParameterData(){Type = ParameterTypeEnum.ScanSpeed}),
+                new DoubleParameter(new ConfigServerInterface.ParameterData(){Type = ParameterTypeEnum.AdvanceDistance}),
+                new DoubleParameter(new ConfigServerInterface.ParameterData(){Type = ParameterTypeEnum.AdvanceSpeed}),
                 new DoubleParameter(new ConfigServerInterface.ParameterData(){Type = ParameterTypeEnum.OVERTRAVEL}),
-                new DoubleParameter(new ConfigServerInterface.ParameterData(){Type = ParameterTypeEnum.TACTIP_CLEARANCE_PLANE}),
-                new DoubleParameter(new ConfigServerInterface.ParameterData(){Type = ParameterTypeEnum.INTERMEDIATE_POINT_ROTATION}),
-                new DoubleParameter(new ConfigServerInterface.ParameterData(){Type = ParameterTypeEnum.CHECK_DISTANCE}),
-                new DoubleParameter(new ConfigServerInterface.ParameterData(){Type = ParameterTypeEnum.PREHIT_DISTANCE})
+                new DoubleParameter(new ConfigServerInterface.ParameterData(){Type = ParameterTypeEnum.TactipClearancePlane}),
+                new DoubleParameter(new ConfigServerInterface.ParameterData(){Type = ParameterTypeEnum.IntermediatePointRotation}),
+                new DoubleParameter(new ConfigServerInterface.ParameterData(){Type = ParameterTypeEnum.CheckDistance}),
+                new DoubleParameter(new ConfigServerInterface.ParameterData(){Type = ParameterTypeEnum.PrehitDistance})
             };
             // Four sample sensor names so the sensor combo has rows to show in the designer.
             SensorTypes = new ObservableCollection<SensorType>()

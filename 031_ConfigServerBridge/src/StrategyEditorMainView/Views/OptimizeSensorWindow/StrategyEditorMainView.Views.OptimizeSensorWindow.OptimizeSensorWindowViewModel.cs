@@ -381,105 +381,105 @@ namespace StrategyEditorMainView.Views.OptimizeSensorWindow
             {
                 new FeatureTypeFilter()
                 {
-                    Type = FeatureTypeEnum.LINE,
+                    Type = FeatureTypeEnum.Line,
                     IsActive = false,
-                    Label = FeatureTypeLabels.Instance.Get(FeatureTypeEnum.LINE)
+                    Label = FeatureTypeLabels.Instance.Get(FeatureTypeEnum.Line)
                 },
                 new FeatureTypeFilter()
                 {
-                    Type = FeatureTypeEnum.POINT,
+                    Type = FeatureTypeEnum.Point,
                     IsActive = false,
-                    Label = FeatureTypeLabels.Instance.Get(FeatureTypeEnum.POINT)
+                    Label = FeatureTypeLabels.Instance.Get(FeatureTypeEnum.Point)
                 },
                 new FeatureTypeFilter()
                 {
-                    Type = FeatureTypeEnum.PLANE,
+                    Type = FeatureTypeEnum.Plane,
                     IsActive = false,
-                    Label = FeatureTypeLabels.Instance.Get(FeatureTypeEnum.PLANE)
+                    Label = FeatureTypeLabels.Instance.Get(FeatureTypeEnum.Plane)
                 },
                 new FeatureTypeFilter()
                 {
-                    Type = FeatureTypeEnum.CYLINDER,
+                    Type = FeatureTypeEnum.Cylinder,
                     IsActive = false,
-                    Label = FeatureTypeLabels.Instance.Get(FeatureTypeEnum.CYLINDER)
+                    Label = FeatureTypeLabels.Instance.Get(FeatureTypeEnum.Cylinder)
                 },
                 new FeatureTypeFilter()
                 {
-                    Type = FeatureTypeEnum.CIRCLE,
+                    Type = FeatureTypeEnum.Circle,
                     IsActive = false,
-                    Label = FeatureTypeLabels.Instance.Get(FeatureTypeEnum.CIRCLE)
+                    Label = FeatureTypeLabels.Instance.Get(FeatureTypeEnum.Circle)
                 },
                 new FeatureTypeFilter()
                 {
-                    Type = FeatureTypeEnum.SLOT,
+                    Type = FeatureTypeEnum.Slot,
                     IsActive = false,
-                    Label = FeatureTypeLabels.Instance.Get(FeatureTypeEnum.SLOT)
+                    Label = FeatureTypeLabels.Instance.Get(FeatureTypeEnum.Slot)
                 },
                 new FeatureTypeFilter()
                 {
-                    Type = FeatureTypeEnum.SPHERE,
+                    Type = FeatureTypeEnum.Sphere,
                     IsActive = false,
-                    Label = FeatureTypeLabels.Instance.Get(FeatureTypeEnum.SPHERE)
+                    Label = FeatureTypeLabels.Instance.Get(FeatureTypeEnum.Sphere)
                 },
                 new FeatureTypeFilter()
                 {
-                    Type = FeatureTypeEnum.CONE,
+                    Type = FeatureTypeEnum.Cone,
                     IsActive = false,
-                    Label = FeatureTypeLabels.Instance.Get(FeatureTypeEnum.CONE)
+                    Label = FeatureTypeLabels.Instance.Get(FeatureTypeEnum.Cone)
                 },
                 new FeatureTypeFilter()
                 {
-                    Type = FeatureTypeEnum.TORUS,
+                    Type = FeatureTypeEnum.Torus,
                     IsActive = false,
-                    Label = FeatureTypeLabels.Instance.Get(FeatureTypeEnum.TORUS)
+                    Label = FeatureTypeLabels.Instance.Get(FeatureTypeEnum.Torus)
                 },
                 new FeatureTypeFilter()
                 {
-                    Type = FeatureTypeEnum.ELLIPSE,
+                    Type = FeatureTypeEnum.Ellipse,
                     IsActive = false,
-                    Label = FeatureTypeLabels.Instance.Get(FeatureTypeEnum.ELLIPSE)
+                    Label = FeatureTypeLabels.Instance.Get(FeatureTypeEnum.Ellipse)
                 },
                 new FeatureTypeFilter()
                 {
-                    Type = FeatureTypeEnum.RECTANGLE,
+                    Type = FeatureTypeEnum.Rectangle,
                     IsActive = false,
-                    Label = FeatureTypeLabels.Instance.Get(FeatureTypeEnum.RECTANGLE)
+                    Label = FeatureTypeLabels.Instance.Get(FeatureTypeEnum.Rectangle)
                 },
                 new FeatureTypeFilter()
                 {
-                    Type = FeatureTypeEnum.OBLONG,
+                    Type = FeatureTypeEnum.Oblong,
                     IsActive = false,
-                    Label = FeatureTypeLabels.Instance.Get(FeatureTypeEnum.OBLONG)
+                    Label = FeatureTypeLabels.Instance.Get(FeatureTypeEnum.Oblong)
                 },
                 new FeatureTypeFilter()
                 {
-                    Type = FeatureTypeEnum.OVAL,
+                    Type = FeatureTypeEnum.Oval,
                     IsActive = false,
-                    Label = FeatureTypeLabels.Instance.Get(FeatureTypeEnum.OVAL)
+                    Label = FeatureTypeLabels.Instance.Get(FeatureTypeEnum.Oval)
                 },
                 new FeatureTypeFilter()
                 {
-                    Type = FeatureTypeEnum.BLOB,
+                    Type = FeatureTypeEnum.Blob,
                     IsActive = false,
-                    Label = FeatureTypeLabels.Instance.Get(FeatureTypeEnum.BLOB)
+                    Label = FeatureTypeLabels.Instance.Get(FeatureTypeEnum.Blob)
                 },
                 new FeatureTypeFilter()
                 {
-                    Type = FeatureTypeEnum.VECTOR,
+                    Type = FeatureTypeEnum.Vector,
                     IsActive = false,
-                    Label = FeatureTypeLabels.Instance.Get(FeatureTypeEnum.VECTOR)
+                    Label = FeatureTypeLabels.Instance.Get(FeatureTypeEnum.Vector)
                 },
                 new FeatureTypeFilter()
                 {
-                    Type = FeatureTypeEnum.GLOBAL_ROTATION,
+                    Type = FeatureTypeEnum.GlobalRotation,
                     IsActive = false,
-                    Label = FeatureTypeLabels.Instance.Get(FeatureTypeEnum.GLOBAL_ROTATION)
+                    Label = FeatureTypeLabels.Instance.Get(FeatureTypeEnum.GlobalRotation)
                 },
                 new FeatureTypeFilter()
                 {
-                    Type = FeatureTypeEnum.CURVE,
+                    Type = FeatureTypeEnum.Curve,
                     IsActive = false,
-                    Label = FeatureTypeLabels.Instance.Get(FeatureTypeEnum.CURVE)
+                    Label = FeatureTypeLabels.Instance.Get(FeatureTypeEnum.Curve)
                 },
             };
         }
@@ -600,7 +600,7 @@ namespace StrategyEditorMainView.Views.OptimizeSensorWindow
             }
             catch (FormatException)
             {
-                return ModeTypeEnum.AUTO;
+                return ModeTypeEnum.DCC;
             }
         }
 
@@ -738,7 +738,7 @@ namespace StrategyEditorMainView.Views.OptimizeSensorWindow
             }
 
             bool sensorModified = false;
-            FeatureTypeEnum currentFeatureType = FeatureTypeEnum.LINE;
+            FeatureTypeEnum currentFeatureType = FeatureTypeEnum.Line;
             ModeTypeEnum currentFeatureMode = this.GetDefaultModeStatus();
             foreach (var feature in this.Features)
             {
