@@ -515,7 +515,8 @@ namespace EnumTypes
         WhatAxisToUse,
         WhichPoint,
         XHits,
-        YHits
+        YHits,
+        StructuredCylinderNumberOfHitsPerLevel
     };
     /// <summary>
     /// The order of these members is not the same as in SensorTypeEnum or MachineModeEnum, so their

@@ -272,7 +272,7 @@ namespace ConfigServerInterface
                                 }
                                 else if (FeatureType == EnumTypes.FeatureTypeEnum.StructuredCylinder &&
                                          sp.Type == EnumTypes.ParameterTypeEnum
-                                             .STRUCTURED_CYLINDER_NUMBER_OF_HITS_PER_LEVEL)
+                                             .StructuredCylinderNumberOfHitsPerLevel)
                                 {
                                     sp.RuleDataSet = ConfigServerBridge.DummyStrategyHelper
                                         .CreateRuleDataSetForHitsPerLevel();
