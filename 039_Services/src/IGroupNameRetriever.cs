@@ -6,7 +6,7 @@ namespace Services
    /// SUCCESS means the ref argument now holds a usable name; FAILURE means the caller should not
    /// use it.
    /// </summary>
-   public enum GroupNameRetrievalStatus { SUCCESS, FAILURE }
+   public enum GroupNameRetrievalStatus { SUCCESS, FAILURE, Cancelled }
 
    public interface IGroupNameRetriever
    {

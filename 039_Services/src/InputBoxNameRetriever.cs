@@ -40,7 +40,7 @@ namespace Services
                return GroupNameRetrievalStatus.SUCCESS;
             }
          }
-         return GroupNameRetrievalStatus.FAILURE;
+         return GroupNameRetrievalStatus.Cancelled;
       }      
    }
 }

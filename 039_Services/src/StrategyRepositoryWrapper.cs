@@ -111,7 +111,7 @@ namespace Services
          }
          // Otherwise, get a new group name from the NameRetriever
          string groupName = "";
-         if (nameRetriever.GetNewGroupName(ref groupName) == GroupNameRetrievalStatus.FAILURE)
+         if (nameRetriever.GetNewGroupName(ref groupName) != GroupNameRetrievalStatus.SUCCESS)
          {
             return null;
          }
