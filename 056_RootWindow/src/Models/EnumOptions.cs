@@ -1,7 +1,6 @@
 using System.Collections.ObjectModel;
 using Cannoli;
 using Cannoli.v5_0.Base.Utilities;
-using Cannoli.v5_0.Base.ViewModels.Extensions;
 using Cannoli.v5_0.Base.ViewModels.Raw;
 using Cannoli.v5_0.Interfaces;
 

@@ -4,7 +4,6 @@ using System.Linq;
 using Cannoli;
 using Cannoli.v5_0.Base.Utilities;
 using Cannoli.v5_0.Base.ViewModels.Dynamic;
-using Cannoli.v5_0.Base.ViewModels.Extensions;
 using Cannoli.v5_0.Interfaces;
 using ConfigServerInterface;
 using Core;
