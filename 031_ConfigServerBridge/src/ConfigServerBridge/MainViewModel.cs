@@ -1,7 +1,7 @@
 using CommonResources.Properties;
 using ConfigServerBridge.Helpers;
-using ConfigServerBridge.Models;
-using ConfigServerBridge.Services;
+using Models;
+using Services;
 using ConfigServerInterface;
 using Core;
 using RootWindow.Models;

@@ -8,7 +8,6 @@ using CommonResources.Properties;
 using Models;
 using EnumTypes;
 using ConfigServerInterface;
-using ManualStrategy;
 using RootWindow.Models;
 
 namespace ConfigServerBridge.Design

@@ -11,11 +11,8 @@ using Core;
 using EnumStrings;
 using EnumTypes;
 using Models;
-using RelayCommand;
 using RootWindow;
 using RootWindow.Models;
-using StrategyEditorServices;
-using StrategyEditorServices.Models;
 namespace ConfigServerBridge.FeatureDefaultEditorWindow
 {
     /// <summary>

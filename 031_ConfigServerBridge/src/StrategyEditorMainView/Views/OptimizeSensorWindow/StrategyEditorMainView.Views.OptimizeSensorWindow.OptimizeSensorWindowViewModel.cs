@@ -2,12 +2,9 @@ namespace StrategyEditorMainView.Views.OptimizeSensorWindow
 {
     using Cannoli.Services;
     using Cannoli.UnityBootstrap;
-    using Cannoli.v5_0.Base.Services.Logging.Implementation;
-    using Cannoli.v5_0.Base.Services.SystemMessages;
     using Cannoli.v5_0.Base.Utilities;
-    using Cannoli.v5_0.Base.Utilities.Access;
     using Cannoli.v5_0.Base.ViewModels.Dynamic;
-    using Cannoli.v5_0.Base.ViewModels.Dynamic.Factories;
+    using Cannoli.v5_0.Commands;
     using Cannoli.v5_0.Interfaces.Commands;
     using ConfigServerBridge;
     using ConfigServerBridge.BaseExtensions;
@@ -15,7 +12,7 @@ namespace StrategyEditorMainView.Views.OptimizeSensorWindow
     using ConfigServerBridge.OptimizeSensorWindow;
     using EnumStrings;
     using EnumTypes;
-    using Microsoft.Practices.ServiceLocation;
+    using CommonServiceLocator;
     using PCDLRN;
     using System;
     using System.Collections.Generic;
@@ -371,6 +368,59 @@ namespace StrategyEditorMainView.Views.OptimizeSensorWindow
 
         private static object synkLock;
 
+        /// <summary>
+        /// Wires the commands to their handlers, registers the messages the features, filters and the sensor order
+        /// window send, and listens to the host's quick feature selection.
+        /// </summary>
+        public OptimizeSensorWindowViewModel()
+        {
+            this.InitFilters();
+
+            this.GroupSettingsOpenCommand = new RelayCommand<ConfigServerBridge.OptimizeSensorWindow.MeasurementStrategyGroup>(this.OnGroupSettingsOpenCommand);
+            this.ShowAllFeaturesCommand = new RelayCommand(this.OnShowAllFeaturesCommand);
+            this.ShowUnassignedFeaturesCommand = new RelayCommand(this.OnShowUnassignedFeaturesCommand);
+            this.OpenSensorOrderingWindowCommand = new RelayCommand(this.OnOpenSensorOderingWindowCommand);
+            this.SelectAllFeaturesCommand = new RelayCommand(this.OnSelectAllFeaturesCommand);
+            this.DeselectAllFeaturesCommand = new RelayCommand(this.OnDeselectAllFeaturesCommand);
+            this.DeleteFeaturesCommand = new RelayCommand(this.DeleteFeatures);
+            this.ApplySensorCommand = new RelayCommand<MeasurementSensorInfo>(this.ApplySensorCommandToSelectedFeatures);
+            this.ApplyStrategyCommand = new RelayCommand<Strategy>(this.ApplyStrategyToSelectedFeatures);
+            this.DoneCommand = new RelayCommand(() => Cannoli.Services.Services.WindowService.CloseWindow(typeof(OptimizeSensorWindow)));
+
+            Mediator.Register<string>("HighlightFeature", this.HighlightFeature);
+            Mediator.Register<string>("HighlightFeatureNoLabel", this.HighlightFeatureNoLabel);
+            Mediator.Register<string>("SensorComboReset", this.SensorComboReset);
+            Mediator.Register<string>("StrategiesComboReset", this.StrategiesComboReset);
+            Mediator.Register<string>("FilterFeaturesByType", this.FilterFeaturesByType);
+            Mediator.Register<string>("ReorderFeaturesBasedUponOrderedSensor", this.ReorderFeaturesBasedUponOrderedSensor);
+
+            if (!this.IsInDesignMode)
+            {
+                Application pcdApp = ClientApplicationHelper.GetPCDApp();
+                if (pcdApp != null)
+                {
+                    QuickFeatureSelectionEvent = pcdApp.ApplicationEvents;
+                }
+                if (QuickFeatureSelectionEvent != null)
+                {
+                    QuickFeatureSelectionEvent.OnQuickFeatureSelection += this.OnQuickFeatureSelection;
+                }
+            }
+        }
+
+        /// <summary>
+        /// The window is closing: stop listening to the host, write the mapping back to its file and end the watcher.
+        /// </summary>
+        public void CloseWindow()
+        {
+            if (QuickFeatureSelectionEvent != null)
+            {
+                QuickFeatureSelectionEvent.OnQuickFeatureSelection -= this.OnQuickFeatureSelection;
+            }
+            this.SaveSensorMapping();
+            this.terminateThread();
+        }
+
         #endregion Constructors
 
         #region Methods
@@ -594,7 +644,7 @@ namespace StrategyEditorMainView.Views.OptimizeSensorWindow
         {
             try
             {
-                // A mode value that is not numeric falls back to AUTO. Other conversion errors,
+                // A mode value that is not numeric falls back to DCC. Other conversion errors,
                 // such as an overflow, are not caught.
                 return (ModeTypeEnum)Convert.ToInt32(ArgumentListInfo.Mode);
             }

@@ -1,11 +1,11 @@
 namespace StrategyEditorMainView.Views.OrderSensorsWindow
 {
     using Cannoli.Services;
+    using Services = Cannoli.Services.Services;
     using Cannoli.v5_0.Base.ViewModels.Dynamic;
     using Cannoli.v5_0.Commands;
     using Cannoli.v5_0.Interfaces.Commands;
     using ConfigServerBridge.OptimizeSensorWindow;
-    using StrategyEditorCore.Helpers;
     using System.Collections.ObjectModel;
 
     /// <summary>

@@ -3,7 +3,6 @@ namespace StrategyEditorMainView.Views.ParameterRuleWindow
     using Cannoli.Services;
     using Cannoli.v5_0.Base.ViewModels.Dynamic;
     using Cannoli.v5_0.Base.Views;
-    using StrategyEditorCore.Helpers;
     using System;
     using System.Windows;
     using System.Windows.Input;

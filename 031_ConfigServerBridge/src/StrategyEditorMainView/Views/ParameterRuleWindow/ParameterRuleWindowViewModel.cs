@@ -1,6 +1,7 @@
 namespace StrategyEditorMainView.Views.ParameterRuleWindow
 {
     using Cannoli.Services;
+    using Services = Cannoli.Services.Services;
     using Cannoli.v5_0.Base.ViewModels.Dynamic;
     using Cannoli.v5_0.Commands;
     using Cannoli.v5_0.Interfaces.Commands;
