@@ -2,7 +2,7 @@ using System.Runtime.CompilerServices;
 using Cannoli.v5_0.Interfaces;
 using Cannoli.v5_0.Base.ViewModels.Dynamic;
 using ConfigServerInterface;
-using ConfigServerBridge.Models;
+using Models;
 
 namespace DefaultsDialog
 {

@@ -11,7 +11,7 @@ using Cannoli.v5_0.Base.Views;
 using Core;
 using ConfigServerInterface;
 using ConfigServerBridge;
-using ConfigServerBridge.Services;
+using Services;
 using ConfigServerBridge.Helpers;
 using DefaultsDialog;
 
@@ -22,7 +22,6 @@ namespace MvvmApplication1
         private DefaultsDialog.HelpLauncher _helpLauncher;
         private bool _needToCheckForClose;
         private Cannoli.v5_0.Interfaces.IMediator _instance;
-        private bool _contentLoaded;
 
         // The thread and the object it runs in.
         public System.Threading.Thread watcherThread { get; set; }

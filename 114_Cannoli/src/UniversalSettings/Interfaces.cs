@@ -9,7 +9,8 @@ namespace Cannoli.UniversalSettings.Interfaces
         User,
         Machine,
         Global,
-        Domain
+        Domain,
+        LocalMachine
     }
 
     /// <summary>

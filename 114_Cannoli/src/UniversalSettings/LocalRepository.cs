@@ -32,6 +32,7 @@ namespace Cannoli.UniversalSettings
             {
                 case Scope.Machine:
                 case Scope.Global:
+                case Scope.LocalMachine:
                     return Environment.SpecialFolder.CommonApplicationData;
                 case Scope.Domain:
                     return Environment.SpecialFolder.ApplicationData;

@@ -39,13 +39,9 @@ namespace ConfigServerBridge.FeatureDefaultEditorWindow
     /// </summary>
     public class FeatureDefaultEditorWindowViewModel : Core.ViewModelBase
     {
-        /// <summary>
-        /// These commands are public fields, not properties, so XAML bindings cannot reach them;
-        /// only CloseCommand is a property.
-        /// </summary>
-        public IRelayCommand SaveCommand;
-        public IRelayCommand CancelCommand;
-        public IRelayCommand SetAsDefaultStrategyCommand;
+        public IRelayCommand SaveCommand { get; set; }
+        public IRelayCommand CancelCommand { get; set; }
+        public IRelayCommand SetAsDefaultStrategyCommand { get; set; }
         public FeatureDefaultEditorWindowViewModel()
         {
             
