@@ -1,0 +1,44 @@
+using System;
+using EnumStrings;
+using EnumTypes;
+using Xunit;
+
+namespace EnumStrings.Tests
+{
+    public class EnumStringsTests
+    {
+        [Fact]
+        public void KeywordMapsGoBothWays()
+        {
+            Assert.Equal("VOID_DETECTION", ParameterStrings.Instance.String(ParameterTypeEnum.VoidDetect));
+            Assert.Equal(ParameterTypeEnum.VoidDetect, ParameterStrings.Instance.Type("VOID_DETECTION"));
+            Assert.Equal(ParameterTypeEnum.InitSampleHits, ParameterStrings.Instance.Type("INIT_SAMPLE_HITS"));
+            Assert.Equal("LINEAR DENSITY", ParameterDataTypeStrings.Instance.String(ParameterDataType.LinearDensity));
+            Assert.Equal(ParameterDataType.Toggle, ParameterDataTypeStrings.Instance.Type("TOGGLE"));
+            Assert.Equal(FeatureTypeEnum.ScanFeat, FeatureTypeStrings.Instance.Type("SCAN"));
+            Assert.Equal("ROUND_SLOT", FeatureTypeStrings.Instance.String(FeatureTypeEnum.RoundSlot));
+            Assert.Equal(MachineModeEnum.Manual, MachineModeStrings.Instance.Type("MANUAL"));
+            Assert.Equal("Camera", SensorTypeStrings.Instance.String(SensorTypeEnum.Vision));
+            Assert.Equal(SensorTypeEnum.Analog, SensorTypeStrings.Instance.Type("ANALOG"));
+        }
+
+        [Fact]
+        public void LabelsComeFromTheStringTable()
+        {
+            Assert.False(string.IsNullOrEmpty(FeatureTypeLabels.Instance.Get(FeatureTypeEnum.Circle)));
+            Assert.False(string.IsNullOrEmpty(ParameterLabels.Instance.Get(ParameterTypeEnum.Hits)));
+            Assert.False(string.IsNullOrEmpty(MachineModeLabels.Instance.Get(MachineModeEnum.DCC)));
+        }
+
+        [Fact]
+        public void ProbeModeFollowsProbeTypeAndMachineMode()
+        {
+            Assert.Equal(ProbeMachineMode.TouchManual, ProbeModeStrings.Mode("TTP", "manual"));
+            Assert.Equal(ProbeMachineMode.TouchDCC, ProbeModeStrings.Mode("TTP", "DCC"));
+            Assert.Equal(ProbeMachineMode.ScanDCC, ProbeModeStrings.Mode("ANALOG", null));
+            Assert.Equal(ProbeMachineMode.VisionManual, ProbeModeStrings.Mode("VISION", "MANUAL"));
+            Assert.Equal(ProbeMachineMode.LaserDCC, ProbeModeStrings.Mode("LASER", "DCC"));
+            Assert.Throws<ArgumentException>(() => ProbeModeStrings.Mode("ttp", "DCC"));
+        }
+    }
+}
