@@ -31,6 +31,21 @@ namespace EnumStrings.Tests
         }
 
         [Fact]
+        public void EveryParameterHasAKeywordAndALabel()
+        {
+            foreach (ParameterTypeEnum type in Enum.GetValues(typeof(ParameterTypeEnum)))
+            {
+                Assert.False(string.IsNullOrEmpty(ParameterStrings.Instance.String(type)), type.ToString());
+                Assert.False(string.IsNullOrEmpty(ParameterLabels.Instance.Get(type)), type.ToString());
+            }
+            foreach (FeatureTypeEnum type in Enum.GetValues(typeof(FeatureTypeEnum)))
+            {
+                Assert.False(string.IsNullOrEmpty(FeatureTypeLabels.Instance.Get(type)), type.ToString());
+            }
+            Assert.Equal(ParameterTypeEnum.UseProbingPathLength, ParameterStrings.Instance.Type("USE_PROBING_PATH_LENGTH"));
+        }
+
+        [Fact]
         public void ProbeModeFollowsProbeTypeAndMachineMode()
         {
             Assert.Equal(ProbeMachineMode.TouchManual, ProbeModeStrings.Mode("TTP", "manual"));

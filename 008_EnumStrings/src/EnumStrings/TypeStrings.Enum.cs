@@ -132,6 +132,34 @@ namespace EnumStrings
             map[EnumTypes.FeatureTypeEnum.WorkPlane] = Resources.WorkPlane;
             map[EnumTypes.FeatureTypeEnum.Comment] = Resources.Comment;
             map[EnumTypes.FeatureTypeEnum.NoManaged] = Resources.NoManaged;
+            map[EnumTypes.FeatureTypeEnum.Calibrate] = Resources.Calibrate_Feature;
+            map[EnumTypes.FeatureTypeEnum.ColumnSlot] = Resources.ColumnSlot_Feature;
+            map[EnumTypes.FeatureTypeEnum.Curve] = Resources.Curve_Feature;
+            map[EnumTypes.FeatureTypeEnum.Custom] = Resources.Custom_Feature;
+            map[EnumTypes.FeatureTypeEnum.ExternalSensorSearch] = Resources.ExternalSensorSearch_Feature;
+            map[EnumTypes.FeatureTypeEnum.GlobalRotation] = Resources.GlobalRotation_Feature;
+            map[EnumTypes.FeatureTypeEnum.Goto] = Resources.Goto_Feature;
+            map[EnumTypes.FeatureTypeEnum.Laser] = Resources.Laser_Feature;
+            map[EnumTypes.FeatureTypeEnum.Measure] = Resources.Measure_Feature;
+            map[EnumTypes.FeatureTypeEnum.Oblong] = Resources.Oblong_Feature;
+            map[EnumTypes.FeatureTypeEnum.Oval] = Resources.Oval_Feature;
+            map[EnumTypes.FeatureTypeEnum.Pattern] = Resources.Pattern_Feature;
+            map[EnumTypes.FeatureTypeEnum.Point] = Resources.Point_Feature;
+            map[EnumTypes.FeatureTypeEnum.Rectangle] = Resources.Rectangle_Feature;
+            map[EnumTypes.FeatureTypeEnum.SensorSearch] = Resources.SensorSearch_Feature;
+            map[EnumTypes.FeatureTypeEnum.Simple] = Resources.Simple_Feature;
+            map[EnumTypes.FeatureTypeEnum.Slot] = Resources.Slot_Feature;
+            map[EnumTypes.FeatureTypeEnum.StructuredCylinder] = Resources.StructuredCylinder_Feature;
+            map[EnumTypes.FeatureTypeEnum.StructuredLight] = Resources.StructuredLight_Feature;
+            map[EnumTypes.FeatureTypeEnum.Thickness] = Resources.Thickness_Feature;
+            map[EnumTypes.FeatureTypeEnum.Torus] = Resources.Torus_Feature;
+            map[EnumTypes.FeatureTypeEnum.Touch] = Resources.Touch_Feature;
+            map[EnumTypes.FeatureTypeEnum.Vector] = Resources.Vector_Feature;
+            map[EnumTypes.FeatureTypeEnum.XAxis] = Resources.XAxis_Feature;
+            map[EnumTypes.FeatureTypeEnum.YAxis] = Resources.YAxis_Feature;
+            map[EnumTypes.FeatureTypeEnum.ZAxis] = Resources.ZAxis_Feature;
+            map[EnumTypes.FeatureTypeEnum.ZAxis1] = Resources.ZAxis1_Feature;
+            map[EnumTypes.FeatureTypeEnum.ZAxis2] = Resources.ZAxis2_Feature;
         }
     }
 
