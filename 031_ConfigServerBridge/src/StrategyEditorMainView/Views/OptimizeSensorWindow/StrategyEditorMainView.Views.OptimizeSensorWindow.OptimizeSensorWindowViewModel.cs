@@ -394,17 +394,14 @@ namespace StrategyEditorMainView.Views.OptimizeSensorWindow
             Mediator.Register<string>("FilterFeaturesByType", this.FilterFeaturesByType);
             Mediator.Register<string>("ReorderFeaturesBasedUponOrderedSensor", this.ReorderFeaturesBasedUponOrderedSensor);
 
-            if (!this.IsInDesignMode)
+            Application pcdApp = ClientApplicationHelper.GetPCDApp();
+            if (pcdApp != null)
             {
-                Application pcdApp = ClientApplicationHelper.GetPCDApp();
-                if (pcdApp != null)
-                {
-                    QuickFeatureSelectionEvent = pcdApp.ApplicationEvents;
-                }
-                if (QuickFeatureSelectionEvent != null)
-                {
-                    QuickFeatureSelectionEvent.OnQuickFeatureSelection += this.OnQuickFeatureSelection;
-                }
+                QuickFeatureSelectionEvent = pcdApp.ApplicationEvents;
+            }
+            if (QuickFeatureSelectionEvent != null)
+            {
+                QuickFeatureSelectionEvent.OnQuickFeatureSelection += this.OnQuickFeatureSelection;
             }
         }
 
