@@ -51,6 +51,7 @@ namespace ConfigServerBridge.Tests
         private OptimizeSensorWindowViewModel Loaded()
         {
             var vm = Retry(() => new OptimizeSensorWindowViewModel());
+            Pump();
             ConfigServerBridge.OptimizeSensorWindow.SensorMapping.SetFileFullPath(Path.Combine(_dir, "Block.prg"));
             string file = ConfigServerBridge.OptimizeSensorWindow.SensorMapping.GetFileFullPath();
             vm.SensorToFeatureMapping = BaseExtensions.StringExtensions.ToObject<ConfigServerBridge.OptimizeSensorWindow.SensorMapping>(File.ReadAllText(file));
@@ -59,14 +60,17 @@ namespace ConfigServerBridge.Tests
             vm.DisplayedFeatures = new System.Collections.ObjectModel.ObservableCollection<ConfigServerBridge.OptimizeSensorWindow.Feature>(vm.Features);
             vm.AllFeatureCount = vm.Features.Count;
             vm.UpdateOrderedSensorCount();
+            Pump();
             return vm;
         }
 
-        private static void Until(Func<bool> condition)
+        /// <summary>
+        /// Lets the messages sent so far arrive: with no UI dispatcher (Mono's lacks what Cannoli's needs) the mediator
+        /// delivers them on the thread pool.
+        /// </summary>
+        private static void Pump()
         {
-            for (int i = 0; i < 100 && !condition(); i++)
-                Thread.Sleep(20);
-            Assert.True(condition());
+            Thread.Sleep(300);
         }
 
         [Fact]
@@ -84,19 +88,23 @@ namespace ConfigServerBridge.Tests
 
             // A type filter switched on shows only its type.
             vm.FeatureTypeFilters.Single(f => f.Type == FeatureTypeEnum.Circle).IsActive = true;
-            Until(() => vm.DisplayedFeatures.Count == 2);
+            Pump();
             Assert.Equal(new[] { "CIR1", "CIR2" }, vm.DisplayedFeatures.Select(f => f.Name).OrderBy(n => n));
 
             // The selected feature is deleted; a sensor applied to a selection moves it.
             vm.Features.Single(f => f.Name == "PLN1").IsSelected = true;
+            Pump();
             vm.DeleteFeatures();
             Assert.DoesNotContain(vm.Features, f => f.Name == "PLN1");
             var camera = vm.Features.Single(f => f.Name == "CIR2").Sensor;
             vm.Features.Single(f => f.Name == "SPH1").IsSelected = true;
+            Pump();
             vm.ApplySensorCommandToSelectedFeatures(camera);
+            Pump();
             Assert.Equal("CAM1", vm.Features.Single(f => f.Name == "SPH1").Sensor.Name);
 
             // Closing writes the mapping back beside the part program.
+            Pump();
             vm.CloseWindow();
             var reread = Loaded();
             Assert.Equal(new[] { "CIR1", "CIR2", "SPH1" }, reread.Features.Select(f => f.Name));
@@ -110,6 +118,7 @@ namespace ConfigServerBridge.Tests
             vm.OrderedSensors.Move(1, 0);
             vm.ReorderFeaturesBasedUponOrderedSensor(vm.OrderedSensors);
             Assert.Equal(new[] { "CIR2", "CIR1", "PLN1" }, vm.Features.Select(f => f.Name));
+            vm.CloseWindow();
         }
     }
 }
