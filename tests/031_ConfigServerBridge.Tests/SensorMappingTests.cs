@@ -115,8 +115,14 @@ namespace ConfigServerBridge.Tests
         public void SensorOrderReordersTheFeatures()
         {
             var vm = Loaded();
-            vm.OrderedSensors.Move(1, 0);
-            vm.ReorderFeaturesBasedUponOrderedSensor(vm.OrderedSensors);
+            // The order window gets the mapping's sensors (its SetSensors message), moves one and is saved: when it
+            // unloads it sends the order back.
+            var order = new global::StrategyEditorMainView.Views.OrderSensorsWindow.OrderSensorsWindowViewModel();
+            order.SetSensors(vm.OrderedSensors);
+            order.MoveSensorDownCommand.Execute(vm.OrderedSensors[0]);
+            order.SaveOrder = true;
+            order.UnLoad();
+            Pump();
             Assert.Equal(new[] { "CIR2", "CIR1", "PLN1" }, vm.Features.Select(f => f.Name));
             vm.CloseWindow();
         }
