@@ -1,7 +1,7 @@
 using System;
 using System.IO;
 using System.Linq;
-using System.Threading;
+using Cannoli.v5_0.Base.ViewModels.Dynamic;
 using Core;
 using EnumTypes;
 using StrategyEditorMainView.Views.OptimizeSensorWindow;
@@ -12,6 +12,12 @@ namespace ConfigServerBridge.Tests
     /// <summary>The sensor-mapping editor's view model on the example mapping (031_ConfigServerBridge/example).</summary>
     public class SensorMappingTests : IDisposable
     {
+        private static readonly string[] Messages =
+        {
+            "HighlightFeature", "HighlightFeatureNoLabel", "SensorComboReset", "StrategiesComboReset",
+            "FilterFeaturesByType", "ReorderFeaturesBasedUponOrderedSensor",
+        };
+
         private readonly string _dir;
 
         public SensorMappingTests()
@@ -22,6 +28,8 @@ namespace ConfigServerBridge.Tests
             // As the host starts the editor: SensorMappingFile: names the part program, the mapping lies beside it.
             ArgumentListInfo.SensorMappingFile = "SensorMappingFile:" + Path.Combine(_dir, "Block.prg");
             ArgumentListInfo.Mode = "Mode:0";
+            // The host's application events, as InitializeSensorMapping takes them from the running host (the host is
+            // found by ProgID, which Mono lacks, so here they are handed in directly).
             OptimizeSensorWindowViewModel.QuickFeatureSelectionEvent = new PCDLRN.Application().ApplicationEvents;
         }
 
@@ -31,27 +39,18 @@ namespace ConfigServerBridge.Tests
         }
 
         /// <summary>
-        /// Looking for the host lists the processes by name; Mono reads a name when it is asked for, so a process that
-        /// ends meanwhile throws there (Windows takes the names with the list). Such a look-up is tried again.
-        /// </summary>
-        private static T Retry<T>(Func<T> f)
-        {
-            for (int i = 0; ; i++)
-            {
-                try { return f(); }
-                catch (InvalidOperationException) when (i < 20) { }
-            }
-        }
-
-        /// <summary>
         /// The view model with the mapping beside the part program, as its Load gives it (Load itself hands the list
-        /// to WPF's BindingOperations, which Mono lacks): the file read into SensorToFeatureMapping, its sensors and
-        /// features listed.
+        /// to WPF's BindingOperations, which Mono lacks). Its constructor registers the messages sent to it; without
+        /// a UI dispatcher (Mono's lacks what Cannoli's needs) the mediator would deliver them on the thread pool, in
+        /// parallel with the test, so they are unregistered here and their handlers called in turn, as the UI thread
+        /// calls them.
         /// </summary>
         private OptimizeSensorWindowViewModel Loaded()
         {
-            var vm = Retry(() => new OptimizeSensorWindowViewModel());
-            Pump();
+            var vm = new OptimizeSensorWindowViewModel();
+            Assert.All(Messages, m => Assert.True(DynamicViewModelBase.Mediator.IsKeyRegistered(m), m));
+            DynamicViewModelBase.Mediator.UnRegisterInstance(vm);
+
             ConfigServerBridge.OptimizeSensorWindow.SensorMapping.SetFileFullPath(Path.Combine(_dir, "Block.prg"));
             string file = ConfigServerBridge.OptimizeSensorWindow.SensorMapping.GetFileFullPath();
             vm.SensorToFeatureMapping = BaseExtensions.StringExtensions.ToObject<ConfigServerBridge.OptimizeSensorWindow.SensorMapping>(File.ReadAllText(file));
@@ -60,17 +59,7 @@ namespace ConfigServerBridge.Tests
             vm.DisplayedFeatures = new System.Collections.ObjectModel.ObservableCollection<ConfigServerBridge.OptimizeSensorWindow.Feature>(vm.Features);
             vm.AllFeatureCount = vm.Features.Count;
             vm.UpdateOrderedSensorCount();
-            Pump();
             return vm;
-        }
-
-        /// <summary>
-        /// Lets the messages sent so far arrive: with no UI dispatcher (Mono's lacks what Cannoli's needs) the mediator
-        /// delivers them on the thread pool.
-        /// </summary>
-        private static void Pump()
-        {
-            Thread.Sleep(300);
         }
 
         [Fact]
@@ -86,43 +75,40 @@ namespace ConfigServerBridge.Tests
             Assert.Equal("T1A0B0", vm.Features.Single(f => f.Name == "SPH1").Sensor.Name);
             Assert.Equal(4, vm.AllFeatureCount);
 
-            // A type filter switched on shows only its type.
-            vm.FeatureTypeFilters.Single(f => f.Type == FeatureTypeEnum.Circle).IsActive = true;
-            Pump();
+            // A type filter switched on (its FilterFeaturesByType message) shows only its type.
+            var circles = vm.FeatureTypeFilters.Single(f => f.Type == FeatureTypeEnum.Circle);
+            circles.IsActive = true;
+            vm.FilterFeaturesByType(circles);
             Assert.Equal(new[] { "CIR1", "CIR2" }, vm.DisplayedFeatures.Select(f => f.Name).OrderBy(n => n));
 
             // The selected feature is deleted; a sensor applied to a selection moves it.
             vm.Features.Single(f => f.Name == "PLN1").IsSelected = true;
-            Pump();
             vm.DeleteFeatures();
             Assert.DoesNotContain(vm.Features, f => f.Name == "PLN1");
             var camera = vm.Features.Single(f => f.Name == "CIR2").Sensor;
             vm.Features.Single(f => f.Name == "SPH1").IsSelected = true;
-            Pump();
             vm.ApplySensorCommandToSelectedFeatures(camera);
-            Pump();
             Assert.Equal("CAM1", vm.Features.Single(f => f.Name == "SPH1").Sensor.Name);
 
             // Closing writes the mapping back beside the part program.
-            Pump();
             vm.CloseWindow();
             var reread = Loaded();
             Assert.Equal(new[] { "CIR1", "CIR2", "SPH1" }, reread.Features.Select(f => f.Name));
             Assert.Equal("CAM1", reread.Features.Single(f => f.Name == "SPH1").Sensor.Name);
+            reread.CloseWindow();
         }
 
         [Fact]
         public void SensorOrderReordersTheFeatures()
         {
             var vm = Loaded();
-            // The order window gets the mapping's sensors (its SetSensors message), moves one and is saved: when it
-            // unloads it sends the order back.
+            // The order window gets the mapping's sensors (its SetSensors message) and moves one; saved, it sends the
+            // order back (ReorderFeaturesBasedUponOrderedSensor).
             var order = new global::StrategyEditorMainView.Views.OrderSensorsWindow.OrderSensorsWindowViewModel();
+            DynamicViewModelBase.Mediator.UnRegisterInstance(order);
             order.SetSensors(vm.OrderedSensors);
             order.MoveSensorDownCommand.Execute(vm.OrderedSensors[0]);
-            order.SaveOrder = true;
-            order.UnLoad();
-            Pump();
+            vm.ReorderFeaturesBasedUponOrderedSensor(order.Sensors);
             Assert.Equal(new[] { "CIR2", "CIR1", "PLN1" }, vm.Features.Select(f => f.Name));
             vm.CloseWindow();
         }

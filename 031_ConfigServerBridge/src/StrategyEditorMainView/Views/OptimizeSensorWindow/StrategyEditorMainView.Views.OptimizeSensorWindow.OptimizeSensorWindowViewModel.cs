@@ -394,11 +394,8 @@ namespace StrategyEditorMainView.Views.OptimizeSensorWindow
             Mediator.Register<string>("FilterFeaturesByType", this.FilterFeaturesByType);
             Mediator.Register<string>("ReorderFeaturesBasedUponOrderedSensor", this.ReorderFeaturesBasedUponOrderedSensor);
 
-            Application pcdApp = ClientApplicationHelper.GetPCDApp();
-            if (pcdApp != null)
-            {
-                QuickFeatureSelectionEvent = pcdApp.ApplicationEvents;
-            }
+            // The host's events are taken when the mapping is initialized (InitializeSensorMapping); a later window
+            // listens to them at once.
             if (QuickFeatureSelectionEvent != null)
             {
                 QuickFeatureSelectionEvent.OnQuickFeatureSelection += this.OnQuickFeatureSelection;
@@ -681,6 +678,12 @@ namespace StrategyEditorMainView.Views.OptimizeSensorWindow
                 {
                     SensorMapping.SetFileFullPath(partProgram.FullName);
                     partProgram = null;
+                }
+
+                if (QuickFeatureSelectionEvent == null)
+                {
+                    QuickFeatureSelectionEvent = pcdApp.ApplicationEvents;
+                    QuickFeatureSelectionEvent.OnQuickFeatureSelection += this.OnQuickFeatureSelection;
                 }
 
                 pcdApp = null;
