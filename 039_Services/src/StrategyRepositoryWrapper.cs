@@ -111,7 +111,7 @@ namespace Services
          }
          // Otherwise, get a new group name from the NameRetriever
          string groupName = "";
-         if (nameRetriever.GetNewGroupName(ref groupName) == GroupNameRetrievalStatus.FAILURE)
+         if (nameRetriever.GetNewGroupName(ref groupName) != GroupNameRetrievalStatus.SUCCESS)
          {
             return null;
          }
@@ -251,7 +251,7 @@ namespace Services
          List<StrategyData> pointStrategies = new List<StrategyData>();
          foreach (var strat in allStrategies)
          {
-            if (strat.FeatureType == FeatureTypeEnum.PointStrategy)
+            if (strat.FeatureType == FeatureTypeEnum.Point)
             {
                pointStrategies.Add(strat);
             }

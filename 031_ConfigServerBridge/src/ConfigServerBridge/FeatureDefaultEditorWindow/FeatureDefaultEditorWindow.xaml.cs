@@ -11,11 +11,8 @@ using Core;
 using EnumStrings;
 using EnumTypes;
 using Models;
-using RelayCommand;
 using RootWindow;
 using RootWindow.Models;
-using StrategyEditorServices;
-using StrategyEditorServices.Models;
 namespace ConfigServerBridge.FeatureDefaultEditorWindow
 {
     /// <summary>
@@ -42,13 +39,9 @@ namespace ConfigServerBridge.FeatureDefaultEditorWindow
     /// </summary>
     public class FeatureDefaultEditorWindowViewModel : Core.ViewModelBase
     {
-        /// <summary>
-        /// These commands are public fields, not properties, so XAML bindings cannot reach them;
-        /// only CloseCommand is a property.
-        /// </summary>
-        public IRelayCommand SaveCommand;
-        public IRelayCommand CancelCommand;
-        public IRelayCommand SetAsDefaultStrategyCommand;
+        public IRelayCommand SaveCommand { get; set; }
+        public IRelayCommand CancelCommand { get; set; }
+        public IRelayCommand SetAsDefaultStrategyCommand { get; set; }
         public FeatureDefaultEditorWindowViewModel()
         {
             

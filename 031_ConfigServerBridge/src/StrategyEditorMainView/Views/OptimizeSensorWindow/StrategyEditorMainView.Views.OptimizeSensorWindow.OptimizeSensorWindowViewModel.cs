@@ -2,12 +2,9 @@ namespace StrategyEditorMainView.Views.OptimizeSensorWindow
 {
     using Cannoli.Services;
     using Cannoli.UnityBootstrap;
-    using Cannoli.v5_0.Base.Services.Logging.Implementation;
-    using Cannoli.v5_0.Base.Services.SystemMessages;
     using Cannoli.v5_0.Base.Utilities;
-    using Cannoli.v5_0.Base.Utilities.Access;
     using Cannoli.v5_0.Base.ViewModels.Dynamic;
-    using Cannoli.v5_0.Base.ViewModels.Dynamic.Factories;
+    using Cannoli.v5_0.Commands;
     using Cannoli.v5_0.Interfaces.Commands;
     using ConfigServerBridge;
     using ConfigServerBridge.BaseExtensions;
@@ -15,7 +12,7 @@ namespace StrategyEditorMainView.Views.OptimizeSensorWindow
     using ConfigServerBridge.OptimizeSensorWindow;
     using EnumStrings;
     using EnumTypes;
-    using Microsoft.Practices.ServiceLocation;
+    using CommonServiceLocator;
     using PCDLRN;
     using System;
     using System.Collections.Generic;
@@ -371,6 +368,53 @@ namespace StrategyEditorMainView.Views.OptimizeSensorWindow
 
         private static object synkLock;
 
+        /// <summary>
+        /// Wires the commands to their handlers, registers the messages the features, filters and the sensor order
+        /// window send, and listens to the host's quick feature selection.
+        /// </summary>
+        public OptimizeSensorWindowViewModel()
+        {
+            this.InitFilters();
+
+            this.GroupSettingsOpenCommand = new RelayCommand<ConfigServerBridge.OptimizeSensorWindow.MeasurementStrategyGroup>(this.OnGroupSettingsOpenCommand);
+            this.ShowAllFeaturesCommand = new RelayCommand(this.OnShowAllFeaturesCommand);
+            this.ShowUnassignedFeaturesCommand = new RelayCommand(this.OnShowUnassignedFeaturesCommand);
+            this.OpenSensorOrderingWindowCommand = new RelayCommand(this.OnOpenSensorOderingWindowCommand);
+            this.SelectAllFeaturesCommand = new RelayCommand(this.OnSelectAllFeaturesCommand);
+            this.DeselectAllFeaturesCommand = new RelayCommand(this.OnDeselectAllFeaturesCommand);
+            this.DeleteFeaturesCommand = new RelayCommand(this.DeleteFeatures);
+            this.ApplySensorCommand = new RelayCommand<MeasurementSensorInfo>(this.ApplySensorCommandToSelectedFeatures);
+            this.ApplyStrategyCommand = new RelayCommand<Strategy>(this.ApplyStrategyToSelectedFeatures);
+            this.DoneCommand = new RelayCommand(() => Cannoli.Services.Services.WindowService.CloseWindow(typeof(OptimizeSensorWindow)));
+
+            Mediator.Register<string>("HighlightFeature", this.HighlightFeature);
+            Mediator.Register<string>("HighlightFeatureNoLabel", this.HighlightFeatureNoLabel);
+            Mediator.Register<string>("SensorComboReset", this.SensorComboReset);
+            Mediator.Register<string>("StrategiesComboReset", this.StrategiesComboReset);
+            Mediator.Register<string>("FilterFeaturesByType", this.FilterFeaturesByType);
+            Mediator.Register<string>("ReorderFeaturesBasedUponOrderedSensor", this.ReorderFeaturesBasedUponOrderedSensor);
+
+            // The host's events are taken when the mapping is initialized (InitializeSensorMapping); a later window
+            // listens to them at once.
+            if (QuickFeatureSelectionEvent != null)
+            {
+                QuickFeatureSelectionEvent.OnQuickFeatureSelection += this.OnQuickFeatureSelection;
+            }
+        }
+
+        /// <summary>
+        /// The window is closing: stop listening to the host, write the mapping back to its file and end the watcher.
+        /// </summary>
+        public void CloseWindow()
+        {
+            if (QuickFeatureSelectionEvent != null)
+            {
+                QuickFeatureSelectionEvent.OnQuickFeatureSelection -= this.OnQuickFeatureSelection;
+            }
+            this.SaveSensorMapping();
+            this.terminateThread();
+        }
+
         #endregion Constructors
 
         #region Methods
@@ -381,105 +425,105 @@ namespace StrategyEditorMainView.Views.OptimizeSensorWindow
             {
                 new FeatureTypeFilter()
                 {
-                    Type = FeatureTypeEnum.LINE,
+                    Type = FeatureTypeEnum.Line,
                     IsActive = false,
-                    Label = FeatureTypeLabels.Instance.Get(FeatureTypeEnum.LINE)
+                    Label = FeatureTypeLabels.Instance.Get(FeatureTypeEnum.Line)
                 },
                 new FeatureTypeFilter()
                 {
-                    Type = FeatureTypeEnum.POINT,
+                    Type = FeatureTypeEnum.Point,
                     IsActive = false,
-                    Label = FeatureTypeLabels.Instance.Get(FeatureTypeEnum.POINT)
+                    Label = FeatureTypeLabels.Instance.Get(FeatureTypeEnum.Point)
                 },
                 new FeatureTypeFilter()
                 {
-                    Type = FeatureTypeEnum.PLANE,
+                    Type = FeatureTypeEnum.Plane,
                     IsActive = false,
-                    Label = FeatureTypeLabels.Instance.Get(FeatureTypeEnum.PLANE)
+                    Label = FeatureTypeLabels.Instance.Get(FeatureTypeEnum.Plane)
                 },
                 new FeatureTypeFilter()
                 {
-                    Type = FeatureTypeEnum.CYLINDER,
+                    Type = FeatureTypeEnum.Cylinder,
                     IsActive = false,
-                    Label = FeatureTypeLabels.Instance.Get(FeatureTypeEnum.CYLINDER)
+                    Label = FeatureTypeLabels.Instance.Get(FeatureTypeEnum.Cylinder)
                 },
                 new FeatureTypeFilter()
                 {
-                    Type = FeatureTypeEnum.CIRCLE,
+                    Type = FeatureTypeEnum.Circle,
                     IsActive = false,
-                    Label = FeatureTypeLabels.Instance.Get(FeatureTypeEnum.CIRCLE)
+                    Label = FeatureTypeLabels.Instance.Get(FeatureTypeEnum.Circle)
                 },
                 new FeatureTypeFilter()
                 {
-                    Type = FeatureTypeEnum.SLOT,
+                    Type = FeatureTypeEnum.Slot,
                     IsActive = false,
-                    Label = FeatureTypeLabels.Instance.Get(FeatureTypeEnum.SLOT)
+                    Label = FeatureTypeLabels.Instance.Get(FeatureTypeEnum.Slot)
                 },
                 new FeatureTypeFilter()
                 {
-                    Type = FeatureTypeEnum.SPHERE,
+                    Type = FeatureTypeEnum.Sphere,
                     IsActive = false,
-                    Label = FeatureTypeLabels.Instance.Get(FeatureTypeEnum.SPHERE)
+                    Label = FeatureTypeLabels.Instance.Get(FeatureTypeEnum.Sphere)
                 },
                 new FeatureTypeFilter()
                 {
-                    Type = FeatureTypeEnum.CONE,
+                    Type = FeatureTypeEnum.Cone,
                     IsActive = false,
-                    Label = FeatureTypeLabels.Instance.Get(FeatureTypeEnum.CONE)
+                    Label = FeatureTypeLabels.Instance.Get(FeatureTypeEnum.Cone)
                 },
                 new FeatureTypeFilter()
                 {
-                    Type = FeatureTypeEnum.TORUS,
+                    Type = FeatureTypeEnum.Torus,
                     IsActive = false,
-                    Label = FeatureTypeLabels.Instance.Get(FeatureTypeEnum.TORUS)
+                    Label = FeatureTypeLabels.Instance.Get(FeatureTypeEnum.Torus)
                 },
                 new FeatureTypeFilter()
                 {
-                    Type = FeatureTypeEnum.ELLIPSE,
+                    Type = FeatureTypeEnum.Ellipse,
                     IsActive = false,
-                    Label = FeatureTypeLabels.Instance.Get(FeatureTypeEnum.ELLIPSE)
+                    Label = FeatureTypeLabels.Instance.Get(FeatureTypeEnum.Ellipse)
                 },
                 new FeatureTypeFilter()
                 {
-                    Type = FeatureTypeEnum.RECTANGLE,
+                    Type = FeatureTypeEnum.Rectangle,
                     IsActive = false,
-                    Label = FeatureTypeLabels.Instance.Get(FeatureTypeEnum.RECTANGLE)
+                    Label = FeatureTypeLabels.Instance.Get(FeatureTypeEnum.Rectangle)
                 },
                 new FeatureTypeFilter()
                 {
-                    Type = FeatureTypeEnum.OBLONG,
+                    Type = FeatureTypeEnum.Oblong,
                     IsActive = false,
-                    Label = FeatureTypeLabels.Instance.Get(FeatureTypeEnum.OBLONG)
+                    Label = FeatureTypeLabels.Instance.Get(FeatureTypeEnum.Oblong)
                 },
                 new FeatureTypeFilter()
                 {
-                    Type = FeatureTypeEnum.OVAL,
+                    Type = FeatureTypeEnum.Oval,
                     IsActive = false,
-                    Label = FeatureTypeLabels.Instance.Get(FeatureTypeEnum.OVAL)
+                    Label = FeatureTypeLabels.Instance.Get(FeatureTypeEnum.Oval)
                 },
                 new FeatureTypeFilter()
                 {
-                    Type = FeatureTypeEnum.BLOB,
+                    Type = FeatureTypeEnum.Blob,
                     IsActive = false,
-                    Label = FeatureTypeLabels.Instance.Get(FeatureTypeEnum.BLOB)
+                    Label = FeatureTypeLabels.Instance.Get(FeatureTypeEnum.Blob)
                 },
                 new FeatureTypeFilter()
                 {
-                    Type = FeatureTypeEnum.VECTOR,
+                    Type = FeatureTypeEnum.Vector,
                     IsActive = false,
-                    Label = FeatureTypeLabels.Instance.Get(FeatureTypeEnum.VECTOR)
+                    Label = FeatureTypeLabels.Instance.Get(FeatureTypeEnum.Vector)
                 },
                 new FeatureTypeFilter()
                 {
-                    Type = FeatureTypeEnum.GLOBAL_ROTATION,
+                    Type = FeatureTypeEnum.GlobalRotation,
                     IsActive = false,
-                    Label = FeatureTypeLabels.Instance.Get(FeatureTypeEnum.GLOBAL_ROTATION)
+                    Label = FeatureTypeLabels.Instance.Get(FeatureTypeEnum.GlobalRotation)
                 },
                 new FeatureTypeFilter()
                 {
-                    Type = FeatureTypeEnum.CURVE,
+                    Type = FeatureTypeEnum.Curve,
                     IsActive = false,
-                    Label = FeatureTypeLabels.Instance.Get(FeatureTypeEnum.CURVE)
+                    Label = FeatureTypeLabels.Instance.Get(FeatureTypeEnum.Curve)
                 },
             };
         }
@@ -594,13 +638,13 @@ namespace StrategyEditorMainView.Views.OptimizeSensorWindow
         {
             try
             {
-                // A mode value that is not numeric falls back to AUTO. Other conversion errors,
+                // A mode value that is not numeric falls back to DCC. Other conversion errors,
                 // such as an overflow, are not caught.
                 return (ModeTypeEnum)Convert.ToInt32(ArgumentListInfo.Mode);
             }
             catch (FormatException)
             {
-                return ModeTypeEnum.AUTO;
+                return ModeTypeEnum.DCC;
             }
         }
 
@@ -634,6 +678,12 @@ namespace StrategyEditorMainView.Views.OptimizeSensorWindow
                 {
                     SensorMapping.SetFileFullPath(partProgram.FullName);
                     partProgram = null;
+                }
+
+                if (QuickFeatureSelectionEvent == null)
+                {
+                    QuickFeatureSelectionEvent = pcdApp.ApplicationEvents;
+                    QuickFeatureSelectionEvent.OnQuickFeatureSelection += this.OnQuickFeatureSelection;
                 }
 
                 pcdApp = null;
@@ -738,7 +788,7 @@ namespace StrategyEditorMainView.Views.OptimizeSensorWindow
             }
 
             bool sensorModified = false;
-            FeatureTypeEnum currentFeatureType = FeatureTypeEnum.LINE;
+            FeatureTypeEnum currentFeatureType = FeatureTypeEnum.Line;
             ModeTypeEnum currentFeatureMode = this.GetDefaultModeStatus();
             foreach (var feature in this.Features)
             {
