@@ -79,7 +79,7 @@ namespace Telerik.Windows.Documents.Spreadsheet.FormatProviders
 
         public void Export(Workbook workbook, Stream output)
         {
-            IXLWorksheet sheet = workbook.ActiveWorksheet.XLWorksheetOf();
+            IXLWorksheet sheet = workbook.ActiveWorksheet.XLWorksheet;
             var writer = new StreamWriter(output, new UTF8Encoding(false), 4096, true);
             IXLCell last = sheet.LastCellUsed();
             if (last != null)
@@ -137,11 +137,6 @@ namespace Telerik.Windows.Documents.Spreadsheet.FormatProviders
             }
         }
     }
-
-    internal static class WorksheetAccess
-    {
-        public static IXLWorksheet XLWorksheetOf(this Worksheet worksheet) => worksheet.XLWorksheet;
-    }
 }
 
 namespace Telerik.Windows.Documents.Spreadsheet.FormatProviders.OpenXml.Xlsx
@@ -161,10 +156,10 @@ namespace Telerik.Windows.Documents.Spreadsheet.FormatProviders.OpenXml.Xlsx
         {
             foreach (Worksheet sheet in workbook.Worksheets)
             {
-                sheet.XLWorksheetOf().TabActive = sheet == workbook.ActiveWorksheet;
-                sheet.XLWorksheetOf().TabSelected = sheet == workbook.ActiveWorksheet;
+                sheet.XLWorksheet.TabActive = sheet == workbook.ActiveWorksheet;
+                sheet.XLWorksheet.TabSelected = sheet == workbook.ActiveWorksheet;
             }
-            workbook.XLWorkbookOf().SaveAs(output);
+            workbook.XLWorkbook.SaveAs(output);
         }
     }
 }

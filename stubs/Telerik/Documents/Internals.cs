@@ -1,14 +1,4 @@
-// Stand-in for Telerik Document Processing: the stand-in's own access from the providers to the ClosedXML objects.
-using ClosedXML.Excel;
-
-namespace Telerik.Windows.Documents.Spreadsheet.FormatProviders
-{
-    internal static class WorkbookAccess
-    {
-        public static XLWorkbook XLWorkbookOf(this Telerik.Windows.Documents.Spreadsheet.Model.Workbook workbook) => workbook.XLWorkbook;
-    }
-}
-
+// Stand-in for Telerik Document Processing: the cell layout box and the namespaces the callers import.
 namespace Telerik.Windows.Documents.Spreadsheet.Layout
 {
     /// <summary>A cell's box in a sheet's layout, in pixels.</summary>
