@@ -6,7 +6,10 @@
 // The device's parameters are a store: a set request keeps its values under (request kind, value type), a get
 // request answers them in the response fields of the same name ("XSet" for a request's "X"). A get of a value
 // that no one set, and a data request with no result, answer ErrResp with NotSetError; GET_ERROR answers ErrResp
-// with the code and its text. Results of a measurement (DataResponse) are given by the caller (SetResult).
+// with the code and its text. Results of a measurement (DataResponse) are given by the caller (SetResult); a started
+// measurement ends with the result-ready signal, one byte on the measurement data link (DataPort + 1).
+// The camera's area of interest is a parameter like the others, the whole image on a fresh sensor; the image size the
+// camera gives is that of its area of interest.
 using System;
 using System.Collections;
 using System.Collections.Generic;
@@ -25,6 +28,7 @@ namespace WLISensor
     {
         public const uint NotSetError = 0x2001;
         public const uint UnknownRequestError = 0x2002;
+        public const uint ImageWidth = 1280, ImageHeight = 1024;
 
         public static readonly Dictionary<uint, string> ErrorTexts = new Dictionary<uint, string>
         {
@@ -45,6 +49,11 @@ namespace WLISensor
 
         public SensorServer(int port = 11000)
         {
+            _store[AoiKey] = new CameraConfigRequest
+            {
+                TypeOfValue = CameraConfigRequest.Types.ValueType.AoiParameter,
+                AOIParametersMsg = new AOIParameters { AOIWIDTH = ImageWidth, AOIHEIGHT = ImageHeight }
+            };
             // The sensor's ports (control and the client's three data ports) are fixed: one sensor per machine at a
             // time, so a run in another process (another test assembly) waits here until the port is free.
             _listener = new TcpListener(IPAddress.Loopback, port);
@@ -64,6 +73,8 @@ namespace WLISensor
         }
 
         private static string Key(WLIRequest.RequestOneofCase kind, object type) => kind + "/" + type;
+
+        private static readonly string AoiKey = Key(WLIRequest.RequestOneofCase.CConfReq, CameraConfigRequest.Types.ValueType.AoiParameter);
 
         private void Serve()
         {
@@ -96,6 +107,8 @@ namespace WLISensor
                 // CLOSE and EXIT end the session: the data connections close after the answer.
                 if (response.ServerConfResp?.Closed == true)
                     CloseDataSockets();
+                if (request.MeasConfReq?.TypeOfValue == MeasurementConfigRequest.Types.ValueType.StartMeasure)
+                    lock (_dataSockets) _dataSockets[1].Send(new byte[1]);
             }
         }
 
@@ -125,6 +138,11 @@ namespace WLISensor
                     answer = (IMessage)Activator.CreateInstance(respField.MessageType.ClrType);
                     if (typeField != null)
                         CopyField(reqMsg, typeField, answer, Field(answer.Descriptor, typeField.Name));
+                }
+                else if (key == Key(WLIRequest.RequestOneofCase.CConfReq, CameraConfigRequest.Types.ValueType.ImgSize))
+                {
+                    var aoi = ((CameraConfigRequest)_store[AoiKey]).AOIParametersMsg;
+                    answer = new CameraConfigResponse { ImgSizeMsg = new ImgSize { COLUMNS = aoi.AOIWIDTH, ROWS = aoi.AOIHEIGHT } };
                 }
                 else if (_store.TryGetValue(key, out var stored))
                 {

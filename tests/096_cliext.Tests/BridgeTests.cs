@@ -1,39 +1,48 @@
-using System.Collections.Generic;
-using smartVIS3DRemote;
+using System.Diagnostics;
+using System.Threading.Tasks;
+using WLIRemote;
 using WLISensor;
 using Xunit;
 
 namespace cliext.Tests
 {
-    // The test plays the native host: it opens the session (no bridge function connects) and calls the flat
-    // functions, reading their status codes.
     public class BridgeTests
     {
+        // The native host (Caller, in a process of its own) opens a session on the sensor, sets and reads values and
+        // the area of interest, measures, receives the result-ready signal and the result, and closes. The process
+        // must end by itself with 0: a fault on the data threads (result-ready, close) ends it otherwise.
         [Fact]
-        public unsafe void FlatFunctions_ReturnStatusCodes()
+        public async Task HostSession_SetsMeasuresAndCloses()
         {
             using (var sensor = new SensorServer())
             {
-                Assert.True(ProxyRef.Instance.ServerCfgProxy.InitializeSmartRemoteProxy("127.0.0.1", "cell.cfg", null, null));
-                Assert.True(Module1.IsServerConfigInitialized());
+                var result = new DataResponse { DataFieldsWidth = 2, DataFieldsHeight = 1 };
+                result.HeightData.Add(new[] { 1.5f, 2.5f });
+                sensor.SetResult(DataRequest.Types.ValueType.GetMeasurementResultData, result);
 
-                Assert.Equal(0, Module1.SetLuminousIntensity(42));
-                ProxyRef.LightCfgProxy.GetLuminousIntensity(out uint intensity);
-                Assert.Equal(42u, intensity);
-
-                // The sensor has no AOI limits set: its error code comes back, its message is kept in the error map.
-                uint a, b, c, d, e, f, g, h;
-                Assert.Equal((int)SensorServer.NotSetError, Module1.GetAoiIncrementsAndLimits(&a, &b, &c, &d, &e, &f, &g, &h));
-                Assert.Contains(SensorServer.ErrorTexts[SensorServer.NotSetError], ((IDictionary<uint, string>)ProxyRef.Instance.ErrorMap)[SensorServer.NotSetError]);
-
-                // A null output pointer is refused before the sensor is asked.
-                Assert.Equal(805335050, Module1.GetAoi(&a, &b, null, &d));
-
-                Assert.Equal(0, Module1.DeInitServerConfig());
-                Assert.False(Module1.IsServerConfigInitialized());
-
-                // The link is gone: the transport status.
-                Assert.Equal(-16777216, Module1.SetCameraGain(3));
+                var info = new ProcessStartInfo("mono", "\"" + typeof(Caller).Assembly.Location + "\"")
+                    { UseShellExecute = false, RedirectStandardOutput = true, RedirectStandardError = true };
+                using (var caller = Process.Start(info))
+                {
+                    var errors = caller.StandardError.ReadToEndAsync();
+                    string output = caller.StandardOutput.ReadToEnd();
+                    Assert.True(caller.WaitForExit(60000));
+                    Assert.True(caller.ExitCode == 0, output + await errors);
+                    Assert.Equal(new[]
+                    {
+                        "open True True",
+                        "light 0 42",
+                        "quality 0 0 2",
+                        "aoi 0 0 0 1280 1024",
+                        "aoi 0 0 16 8 640 480",
+                        "limits 8193 Received Error response from server : " + SensorServer.ErrorTexts[SensorServer.NotSetError] + " (CConfReq/AoiSettings)",
+                        "null 805335050",
+                        "measure 0",
+                        "result 1 1.5 2.5",
+                        "close 0 False",
+                        "gain -16777216",
+                    }, output.TrimEnd().Split('\n'));
+                }
             }
         }
     }

@@ -14,7 +14,7 @@ using Microsoft.VisualC.StlClr;
 
 internal partial class Module1
 {
-	[DllImport("kernel32.dll")]
+	[DllImport("kernel32")]
 	internal unsafe static extern int SetEvent(void* hEvent);
 
 	private static int Outcome(Action call)
