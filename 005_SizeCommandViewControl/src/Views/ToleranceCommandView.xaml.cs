@@ -21,6 +21,7 @@ namespace SizeCommandViewControl.Views
         public ToleranceCommandView(ToleranceCommandViewModel inWindowModel)
         {
             WindowModel = inWindowModel;
+            DataContext = inWindowModel;
             // Hooked before InitializeComponent so the handler is in place however early the
             // window is unloaded.
             Unloaded += new RoutedEventHandler(ToleranceCommandView_Unloaded);

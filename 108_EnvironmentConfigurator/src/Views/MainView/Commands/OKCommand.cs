@@ -22,9 +22,9 @@ namespace EnvironmentConfigurator.Views.MainView.Commands
                 fileDlg.Filter = LanguageManager.Instance["EnvironmentFile"] + "(*.json)|*.json";
                 if (fileDlg.ShowDialog() == System.Windows.Forms.DialogResult.OK)
                 {
-                    // Here FileName gets the full path from the dialog, unlike OpenFileCommand,
-                    // which keeps only the bare name.
-                    ViewModel.FileName = fileDlg.FileName;
+                    // Only the bare name is kept, as the other commands keep it: SaveFile writes
+                    // <name>.json into the environment folder, whichever folder the dialog showed.
+                    ViewModel.FileName = System.IO.Path.GetFileNameWithoutExtension(fileDlg.FileName);
                     ViewModel.SaveFile();
                 }
             }
