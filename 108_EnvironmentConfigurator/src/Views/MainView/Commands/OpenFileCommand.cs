@@ -27,9 +27,9 @@ namespace EnvironmentConfigurator.Views.MainView.Commands
                 ofd.CheckFileExists = true;
                 if (ofd.ShowDialog() == System.Windows.Forms.DialogResult.OK)
                 {
-                    // Only the file name is kept and the folder chosen in the dialog is dropped,
-                    // so OpenFile must resolve it against its own directory.
-                    fileName = Path.GetFileName(ofd.FileName);
+                    // Only the bare name is kept and the folder chosen in the dialog is dropped:
+                    // OpenFile reads <name>.json from its own directory.
+                    fileName = Path.GetFileNameWithoutExtension(ofd.FileName);
                 }
             }
             else
