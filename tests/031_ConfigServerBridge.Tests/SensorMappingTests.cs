@@ -75,6 +75,12 @@ namespace ConfigServerBridge.Tests
             Assert.Equal("T1A0B0", vm.Features.Single(f => f.Name == "SPH1").Sensor.Name);
             Assert.Equal(4, vm.AllFeatureCount);
 
+            // The search box narrows the list by name (no type filter on: every type); its clear button widens it again.
+            vm.SearchFilter = "1";
+            Assert.Equal(new[] { "CIR1", "PLN1", "SPH1" }, vm.DisplayedFeatures.Select(f => f.Name).OrderBy(n => n));
+            vm.ClearSearchCommand.Execute(null);
+            Assert.Equal(4, vm.DisplayedFeatures.Count);
+
             // A type filter switched on (its FilterFeaturesByType message) shows only its type.
             var circles = vm.FeatureTypeFilters.Single(f => f.Type == FeatureTypeEnum.Circle);
             circles.IsActive = true;
@@ -95,6 +101,7 @@ namespace ConfigServerBridge.Tests
             var reread = Loaded();
             Assert.Equal(new[] { "CIR1", "CIR2", "SPH1" }, reread.Features.Select(f => f.Name));
             Assert.Equal("CAM1", reread.Features.Single(f => f.Name == "SPH1").Sensor.Name);
+            Assert.Equal(FeatureTypeEnum.Sphere, reread.Features.Single(f => f.Name == "SPH1").Type);
             reread.CloseWindow();
         }
 

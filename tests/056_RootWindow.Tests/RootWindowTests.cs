@@ -1,5 +1,6 @@
 using System;
 using System.Globalization;
+using System.IO;
 using System.Linq;
 using System.Threading;
 using ConfigServerBridge.OptimizeSensorWindow;
@@ -29,10 +30,45 @@ namespace RootWindow.Tests
             Assert.IsType<BoolParameter>(DisplayParameterFactory.Create(Parameter(ParameterDataType.Bool, false)));
             Assert.IsType<ToggleParameter>(DisplayParameterFactory.Create(new ParameterData(ParameterTypeEnum.Override, "Auto", ParameterDataType.Toggle, false, true)));
             Assert.Null(DisplayParameterFactory.Create(Parameter(ParameterDataType.Unknown, false)));
-            Assert.Throws<ArgumentException>(() => DisplayParameterFactory.Create(Parameter(ParameterDataType.String, false)));
+            Assert.IsType<StringParameter>(DisplayParameterFactory.Create(Parameter(ParameterDataType.String, false)));
 
             var hits = (IntParameter)DisplayParameterFactory.Create(Parameter(ParameterDataType.Int, false));
             Assert.Equal(ParameterLabels(), hits.Label);
+        }
+
+        [Fact]
+        public void FactoryDefaultStrategiesShowTheirParametersAndAnEditedValueIsSaved()
+        {
+            // The editor's data folder (DataPath:) and settings (Version:); the factory defaults come from 027.
+            string dir = Path.Combine(Path.GetTempPath(), "i29-056-" + Guid.NewGuid().ToString("N")) + Path.DirectorySeparatorChar;
+            Directory.CreateDirectory(dir);
+            Environment.SetEnvironmentVariable("PCDMIS_SETTINGS_DIR", Path.Combine(dir, "settings"));
+            ArgumentListInfo.PathXmlData = "DataPath:" + dir;
+            ArgumentListInfo.Version = "Version:test";
+            try
+            {
+                var repo = new StrategyRepositoryXml();
+                var data = repo.GetStrategies("Factory Defaults");
+                // As MainViewModel.CreateDisplayParameters shows a strategy: each parameter not hidden gets a display.
+                Assert.Equal(new[] { "DCC/ANALOG", "DCC/TTP", "MANUAL/ANALOG", "MANUAL/TTP" },
+                    data._allStrategies.Select(s => s.MachineMode + "/" + s.SensorType).Distinct().OrderBy(k => k));
+                Assert.All(data._allStrategies.SelectMany(s => s.Parameters).Where(p => !p.IsHidden),
+                    p => Assert.NotNull(DisplayParameterFactory.Create(p)));
+
+                var strategy = data._allStrategies.First(s => s.Parameters.Any(p => p.Type == ParameterTypeEnum.Direction));
+                var direction = (StringParameter)DisplayParameterFactory.Create(strategy.Parameters.First(p => p.Type == ParameterTypeEnum.Direction));
+                Assert.Equal("CCW", direction.Value);
+                direction.Value = "CW";
+                Assert.True(strategy.IsModified);
+
+                repo.SaveStrategies(data, "Mine");
+                var reread = repo.GetStrategiesList("Mine")[data._allStrategies.IndexOf(strategy)];
+                Assert.Equal("CW", reread.Parameters.First(p => p.Type == ParameterTypeEnum.Direction).Value);
+            }
+            finally
+            {
+                Directory.Delete(dir, true);
+            }
         }
 
         private static string ParameterLabels()

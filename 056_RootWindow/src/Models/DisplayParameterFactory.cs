@@ -38,6 +38,8 @@ namespace Models
                     return new RootWindow.Models.BoolParameter(data);
                 case EnumTypes.ParameterDataType.Toggle:
                     return new RootWindow.Models.ToggleParameter(data);
+                case EnumTypes.ParameterDataType.String:
+                    return new RootWindow.Models.StringParameter(data);
                 case EnumTypes.ParameterDataType.Unknown:
                     return null;
                 default:

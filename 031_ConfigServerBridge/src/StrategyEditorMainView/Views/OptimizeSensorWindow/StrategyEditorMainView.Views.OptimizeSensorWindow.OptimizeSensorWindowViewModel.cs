@@ -355,6 +355,7 @@ namespace StrategyEditorMainView.Views.OptimizeSensorWindow
         public IRelayCommand OpenSensorOrderingWindowCommand { get; set; }
         public IRelayCommand SelectAllFeaturesCommand { get; set; }
         public IRelayCommand DeselectAllFeaturesCommand { get; set; }
+        public IRelayCommand ClearSearchCommand { get; set; }
 
         #endregion Commands
 
@@ -382,6 +383,7 @@ namespace StrategyEditorMainView.Views.OptimizeSensorWindow
             this.OpenSensorOrderingWindowCommand = new RelayCommand(this.OnOpenSensorOderingWindowCommand);
             this.SelectAllFeaturesCommand = new RelayCommand(this.OnSelectAllFeaturesCommand);
             this.DeselectAllFeaturesCommand = new RelayCommand(this.OnDeselectAllFeaturesCommand);
+            this.ClearSearchCommand = new RelayCommand(() => this.SearchFilter = string.Empty);
             this.DeleteFeaturesCommand = new RelayCommand(this.DeleteFeatures);
             this.ApplySensorCommand = new RelayCommand<MeasurementSensorInfo>(this.ApplySensorCommandToSelectedFeatures);
             this.ApplyStrategyCommand = new RelayCommand<Strategy>(this.ApplyStrategyToSelectedFeatures);
@@ -621,7 +623,7 @@ namespace StrategyEditorMainView.Views.OptimizeSensorWindow
                 Feature feature = new Feature
                 {
                     Name = featureName,
-                    Type = (FeatureTypeEnum)featureType,
+                    TypeInt = featureType,
                     Mode = this.GetDefaultModeStatus()
                 };
 
@@ -923,9 +925,9 @@ namespace StrategyEditorMainView.Views.OptimizeSensorWindow
         }
 
         /// <summary>
-        /// A feature is shown when it matches the search text, its type filter is active, and its
-        /// assignment state matches the current view. Features that are hidden are unselected, so
-        /// later commands never act on features that cannot be seen.
+        /// A feature is shown when it matches the search text, its type filter is active (or no type
+        /// filter is), and its assignment state matches the current view. Features that are hidden are
+        /// unselected, so later commands never act on features that cannot be seen.
         /// </summary>
         public void FilterFeaturesByName(string value)
         {
@@ -941,7 +943,7 @@ namespace StrategyEditorMainView.Views.OptimizeSensorWindow
                 if (null != feature)
                 {
                     if (FilterName(feature) > -1
-                        && IsFilterOn(feature.Type)
+                        && (IsFilterOn(feature.Type) || !IsFilteringActive())
                         && feature.IsAssigned == !this.ShowUnassignedOnly)
                         this.DisplayedFeatures.Add(feature);
                     else if (feature.IsSelected)
