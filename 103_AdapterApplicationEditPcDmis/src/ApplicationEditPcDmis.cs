@@ -31,6 +31,7 @@ namespace Adapter.Application.Edit.PcDmis
     /// </summary>
     public class ApplicationEditPcDmis
         : IAdapterApplication
+        , IApplicationBasic
         , IApplicationDefaultItemLocations
         , IEmbeddedTileItems
         , IAdapterView
