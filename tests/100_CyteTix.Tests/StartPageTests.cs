@@ -1,7 +1,14 @@
 using System;
+using System.Collections.Generic;
+using System.IO;
+using System.Linq;
+using System.Reflection;
+using System.Runtime.Serialization;
 using Cannoli.UniversalSettings;
 using CyteTix.Services;
 using CyteTix.Services.WebServices;
+using Honeycomb.Sdk.v1_0;
+using Honeycomb.Sdk.v1_2.Adapter.Home;
 using Honeycomb.Tests;
 using Xunit;
 
@@ -75,6 +82,46 @@ namespace CyteTix.Tests
                 Assert.Equal(server.Url + "/news/probe", article.Link);
                 Assert.Equal(server.Url + "/img/probe.png", article.Image);
             }
+        }
+
+        [Fact]
+        public void The_start_page_finds_each_adapter_it_names_among_the_built_adapters_by_the_role_it_shows_it_in()
+        {
+            // The adapters as the loader finds them (each IAdapter class of the Adapter.*.dll files), made
+            // without their constructors: their views and settings services need WPF, which Mono lacks (and
+            // whose types make Mono's IsAssignableFrom throw on the classes that name them).
+            var container = new Honeycomb.Core.HoneycombContainer();
+            foreach (var file in Directory.GetFiles(AppDomain.CurrentDomain.BaseDirectory, "Adapter.*.dll", SearchOption.AllDirectories))
+            {
+                Type[] types;
+                try { types = Assembly.LoadFile(file).GetTypes(); }
+                catch (ReflectionTypeLoadException e) { types = e.Types.Where(i_T => i_T != null).ToArray(); }
+                foreach (var type in types.Where(i_T => !i_T.IsInterface && !i_T.IsAbstract && i_T.GetInterfaces().Contains(typeof(IAdapter))))
+                    container.Adapters.Add((IAdapter)FormatterServices.GetUninitializedObject(type));
+            }
+            var activeTab = new CyteTix.ViewModels.ActiveTabViewModel();
+            var shown = new List<IHomeElementContent>();
+            activeTab.ActiveElementUpdated += (i_Sender, i_Element) => shown.Add(i_Element);
+            var startTabs = new CyteTix.Views.StartTabsView.StartTabsViewModel(container, activeTab, null, null, null);
+
+            startTabs.Load();
+            foreach (var tab in startTabs.StartTabs)
+                activeTab.ActiveElement = tab;
+
+            Assert.Equal(new[] { "AdapterStartHome", "AdapterServiceNewTemplate", "AdapterServiceRecent", "AdapterServiceFavorites", "AdapterServiceFolderExplorer", "AdapterServiceDiscover" }, startTabs.StartTabs.Select(i_T => i_T.Identity));
+            Assert.Equal(startTabs.StartTabs, shown);
+
+            // An adapter's tab shows the browser of its content service (HomeElementDataTemplateSelector), which
+            // reads it (folder explorer: Read, then GetNodes, which Mono cannot run: it names 077's MessageBoxService
+            // and reads the folders of its settings service, a Cannoli SimpleModelBase).
+            Assert.All(startTabs.StartTabs.Skip(1), i_T => Assert.IsAssignableFrom<IHomeElementContentCRUDableService>(i_T));
+
+            var start = new CyteTix.Views.StartView.StartViewModel(container, null, null);
+            start.Load();
+            Assert.Equal(new[] { "AdapterServiceRecent", "AdapterServiceFavorites" }, start.StartPageElements.Select(i_E => i_E.Identity));
+
+            // 103's open tile and details open with the first IApplicationBasic adapter.
+            Assert.Equal("EditApplicationEditPcDmis", container.Adapters.OfType<Honeycomb.Sdk.v1_0.Adapter.Application.IApplicationBasic>().Single().Identity);
         }
     }
 }

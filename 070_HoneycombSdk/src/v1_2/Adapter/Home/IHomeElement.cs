@@ -10,9 +10,9 @@ namespace Honeycomb.Sdk.v1_2.Adapter.Home
     }
 
     /// <summary>
-    /// A home element with content of its own (a tab).
+    /// A home element with content of its own (a tab, listed by its label).
     /// </summary>
-    public interface IHomeElementContent : IHomeElement
+    public interface IHomeElementContent : IHomeElementLabel
     {
     }
 }

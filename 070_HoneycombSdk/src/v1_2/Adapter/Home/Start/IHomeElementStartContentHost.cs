@@ -3,9 +3,10 @@ using Honeycomb.Sdk.v1_2.Adapter.Home;
 namespace Honeycomb.Sdk.v1_2.Adapter.Home.Start
 {
     /// <summary>
-    /// The home element that hosts the start contents of the other elements (the Home tab).
+    /// The home element that hosts the start contents of the other elements (the Home tab, whose
+    /// content is the start view).
     /// </summary>
-    public interface IHomeElementStartContentHost : IHomeElement
+    public interface IHomeElementStartContentHost : IHomeElementContent
     {
     }
 }
