@@ -21,10 +21,12 @@ namespace LanreFen.A2M.API.Tests
 {
     public class MetrologyComponentTests
     {
+        // The bus delivers on its own thread: a look while it adds to a list may meet the list changing.
         private static void WaitFor(Func<bool> condition)
         {
+            bool Holds() { try { return condition(); } catch (InvalidOperationException) { return false; } }
             var until = DateTime.Now.AddSeconds(5);
-            while (!condition() && DateTime.Now < until) Thread.Sleep(10);
+            while (!Holds() && DateTime.Now < until) Thread.Sleep(10);
             Assert.True(condition());
         }
 
