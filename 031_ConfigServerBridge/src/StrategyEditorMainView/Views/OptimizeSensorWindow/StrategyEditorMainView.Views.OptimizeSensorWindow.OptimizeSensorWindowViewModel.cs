@@ -938,12 +938,14 @@ namespace StrategyEditorMainView.Views.OptimizeSensorWindow
 
             ResetVisibleFeatures();
 
+            bool isFilterOn = this.IsFilteringActive();
+
             foreach (var feature in this.Features)
             {
                 if (null != feature)
                 {
                     if (FilterName(feature) > -1
-                        && (IsFilterOn(feature.Type) || !IsFilteringActive())
+                        && (!isFilterOn || IsFilterOn(feature.Type))
                         && feature.IsAssigned == !this.ShowUnassignedOnly)
                         this.DisplayedFeatures.Add(feature);
                     else if (feature.IsSelected)
