@@ -214,8 +214,9 @@ namespace SmartRemoteProxy
                 }
                 catch (SocketException sockExc)
                 {
-                    // A receive timeout is a valid situation, throw other exceptions.
-                    if (sockExc.ErrorCode != (int) System.Net.Sockets.SocketError.TimedOut)
+                    // A receive timeout is a valid situation, and so is the error of a receive that
+                    // CloseDataThread ends; throw other exceptions.
+                    if (sockExc.ErrorCode != (int) System.Net.Sockets.SocketError.TimedOut && !m_dataThreadAbort)
                     {
                         // Timeouts keep the loop running. Any other socket error ends the data
                         // thread.

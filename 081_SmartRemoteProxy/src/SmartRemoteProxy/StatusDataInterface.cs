@@ -182,7 +182,7 @@ namespace SmartRemoteProxy
                 {
                     if (exp.ErrorCode != (int)SocketError.TimedOut)
                     {
-                        if (exp.ErrorCode == (int)SocketError.ConnectionAborted)
+                        if (exp.ErrorCode == (int)SocketError.ConnectionAborted || m_dataThreadAbort)
                         {
                             m_dataThreadAbort = true;
                         }

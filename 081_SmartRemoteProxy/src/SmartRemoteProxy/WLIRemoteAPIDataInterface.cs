@@ -211,7 +211,7 @@ namespace SmartRemoteProxy
                     }
                     catch(SocketException exp)
                     {
-                        if (exp.ErrorCode == (int)SocketError.TimedOut)
+                        if (exp.ErrorCode == (int)SocketError.TimedOut || m_dataThreadAbort)
                         {
                             connexionIsClosed = true;
                         }
