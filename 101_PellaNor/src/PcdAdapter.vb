@@ -507,8 +507,8 @@ Public Class PcdAdapter
                     bugger = ex.Message()
                 End Try
             End If
+            inLoop = False
         End If
-        inLoop = False
     End Sub
     Private Shared Function fformat(ByVal d As Double) As String
         Dim sTmp As String
