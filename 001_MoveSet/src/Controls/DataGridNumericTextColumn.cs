@@ -63,13 +63,15 @@ namespace MoveSet.Controls
                 return;
             }
 
-            // If the text does not parse, the last character is dropped. Example: "1.2." becomes
-            // "1.2". Assigning Text raises TextChanged again, and that second pass is checked the
-            // same way.
+            // If the text does not parse, the character just typed (before the caret) is dropped.
+            // Example: "1.2." becomes "1.2". Assigning Text raises TextChanged again, and that
+            // second pass is checked the same way.
             if (!isDataValid(data))
             {
                 e.Handled = true;
-                try_text.Text = data.Remove(data.Length - 1);
+                int pos = try_text.CaretIndex > 0 ? try_text.CaretIndex - 1 : data.Length - 1;
+                try_text.Text = data.Remove(pos, 1);
+                try_text.CaretIndex = pos;
             }
         }
 
