@@ -66,12 +66,12 @@ namespace MoveSet.Views.AddMoveView
                 DisplayPrecision = viewModel.DisplayPrecision
             };
 
-            // With no selection or an empty list the move is appended and becomes item 0.
+            // With no selection or an empty list the move is appended and becomes the selection.
             // Otherwise it goes in just after the selected move.
             if (mainViewModel.SelectedIndex == -1 || mainViewModel.Moves.Count == 0)
             {
                 mainViewModel.Moves.Add(move);
-                mainViewModel.SelectedIndex = 0;
+                mainViewModel.SelectedIndex = mainViewModel.Moves.Count - 1;
             }
             else
             {
