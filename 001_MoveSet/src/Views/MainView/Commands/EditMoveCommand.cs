@@ -13,8 +13,13 @@ namespace MoveSet.Views.MainView.Commands
 
         public void ExecuteCommand(object i_obj)
         {
-            // Throws when SelectedIndex is -1 or out of range. CanExecuteCommand always returns
-            // true, so nothing guards against this.
+            // CanExecuteCommand always returns true, so a missing or out-of-range selection
+            // is ignored here.
+            if (ViewModel.SelectedIndex < 0 || ViewModel.SelectedIndex >= ViewModel.Moves.Count)
+            {
+                return;
+            }
+
             Move oldMove = ViewModel.Moves[ViewModel.SelectedIndex];
 
             EditMoveViewModel editMoveViewModel = new EditMoveViewModel(ViewModel.OwnerCommand)
