@@ -26,8 +26,8 @@ namespace MoveSet.Views.MainView.Commands
 
             ViewModel.Moves = moves.ToObservableCollection();
             // The selection is mirrored to the same move. Example: index 1 of 5 becomes 3. If
-            // nothing was selected (-1), the result is Count, which is past the end.
-            ViewModel.SelectedIndex = ViewModel.Moves.Count - 1 - saveSelectedIndex;
+            // nothing was selected (-1), nothing stays selected.
+            ViewModel.SelectedIndex = saveSelectedIndex < 0 ? -1 : ViewModel.Moves.Count - 1 - saveSelectedIndex;
 
             ViewModel.drawMovePathLine();
         }
