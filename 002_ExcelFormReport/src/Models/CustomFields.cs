@@ -94,11 +94,13 @@ namespace ExcelFormReport.Models
       try
       {
         XmlSerializer serializer = new XmlSerializer(typeof(CustomFieldsSet));
-        StreamReader sr = new StreamReader(fileName);
-        var result = serializer.Deserialize(sr);
-        sr.Dispose();
-        sr.Close();
-        return (CustomFieldsSet)result;
+        using (StreamReader sr = new StreamReader(fileName))
+        {
+          var result = serializer.Deserialize(sr);
+          sr.Dispose();
+          sr.Close();
+          return (CustomFieldsSet)result;
+        }
       }
       catch (Exception)
       {
