@@ -45,8 +45,9 @@ namespace ExcelFormReport.Tests
 
         public void Dispose() => Directory.Delete(folder, true);
 
-        /// <summary>Template: part name in B1, a characteristic row (ID, nominal, measured) from row 3, counts in E1.</summary>
-        private string Template(string name = "Report.xlsx")
+        /// <summary>Template: part name in B1, a characteristic row (ID, nominal, measured) from row 3, counts in E1; for a
+        /// loop report also the row's PcdId and a second run's measured value; a footer holds "Signed" in A4.</summary>
+        private string Template(string name = "Report.xlsx", Dictionary<string, List<int>> ignore = null, Dictionary<string, CellRange> footer = null, bool multiRun = false)
         {
             string template = Path.Combine(folder, name);
             using (var workbook = new XLWorkbook())
@@ -54,6 +55,7 @@ namespace ExcelFormReport.Tests
                 var sheet = workbook.Worksheets.Add("Sheet1");
                 sheet.Cell(1, 1).Value = "Part";
                 sheet.Cell(2, 1).Value = "ID";
+                if (footer != null) sheet.Cell(4, 1).Value = "Signed";
                 workbook.SaveAs(template);
             }
             var mappings = new CellMappings();
@@ -62,21 +64,27 @@ namespace ExcelFormReport.Tests
             mappings.RegisterItem("Sheet1", new CellIndex(2, 0), new DragDropItem("DimensionId", "Dimension", "ID"));
             mappings.RegisterItem("Sheet1", new CellIndex(2, 1), new DragDropItem("NominalValue", "Dimension", "Nominal"));
             mappings.RegisterItem("Sheet1", new CellIndex(2, 2), new DragDropItem("MeasuredValue", "Dimension", "Measured"));
+            if (multiRun)
+            {
+                mappings.RegisterItem("Sheet1", new CellIndex(2, 3), new DragDropItem("UniquePcdId", "Dimension", "PCD ID"));
+                mappings.RegisterItem("Sheet1", new CellIndex(2, 4), new DragDropItem("MeasuredValue", "Dimension", "Measured"));
+            }
             FileService.CreateTemplateLayoutFile(template, mappings, new Dictionary<string, List<CellRange>>(),
-                new Dictionary<string, CellRange> { { "Sheet1", new CellRange(2, 0, 2, 2) } },
-                new Dictionary<string, List<int>>(), new Dictionary<string, CellRange>());
+                new Dictionary<string, CellRange> { { "Sheet1", new CellRange(2, 0, 2, multiRun ? 4 : 2) } },
+                ignore ?? new Dictionary<string, List<int>>(), footer ?? new Dictionary<string, CellRange>());
             return template;
         }
 
-        private ExcelDocumentManager Fill(string source, string template, bool append, ReportDimensionEnum dimensions = ReportDimensionEnum.All)
+        private ExcelDocumentManager Fill(string source, string template, bool append, ReportDimensionEnum dimensions = ReportDimensionEnum.All,
+            string stats = null, Dictionary<string, Tuple<bool, Dictionary<string, string>>> selection = null)
         {
             var manager = new ExcelDocumentManager(source, FileService.GetLayoutFileName(template), Path.Combine(folder, "none.xml"), null, append)
             {
                 ProgramDataPath = folder,
                 ReportDimension = dimensions,
             };
-            Assert.Equal(AppendMultipleRunErrorCode.None, manager.FillCellsWithPcdmisCommandData(statistics,
-                new Dictionary<string, Tuple<bool, Dictionary<string, string>>>(), new Dictionary<string, string>(), false));
+            Assert.Equal(AppendMultipleRunErrorCode.None, manager.FillCellsWithPcdmisCommandData(stats ?? statistics,
+                selection ?? new Dictionary<string, Tuple<bool, Dictionary<string, string>>>(), new Dictionary<string, string>(), false));
             return manager;
         }
 
@@ -127,6 +135,41 @@ namespace ExcelFormReport.Tests
 
             List<string[]> rows = Rows(report);
             Assert.Equal(new[] { "LOC1", "LOC1", "LOC2", "LOC1", "LOC1", "LOC2" }, rows.Skip(2).Select(row => row[0]));
+        }
+
+        [Fact]
+        public void TheFooterGoesBelowTheWrittenRowsAndTheIgnoredRowsBetweenThem()
+        {
+            string template = Template(ignore: new Dictionary<string, List<int>> { { "Sheet1", new List<int> { 4, 5 } } },
+                footer: new Dictionary<string, CellRange> { { "Sheet1", new CellRange(3, 0, 3, 1) } });
+            string report = Path.Combine(folder, "out.xlsx");
+            Fill(template, template, false).Export(report, OutputFileTypeEnum.EXCEL);
+
+            Assert.Equal(new[] { "LOC1", "LOC1", "", "", "LOC2", "", "Signed" }, Rows(report).Skip(2).Select(row => row[0]));
+        }
+
+        /// <summary>Statistics of loop runs, D1 to D3 in each run.</summary>
+        private string Runs(params int[] runs)
+        {
+            string file = Path.Combine(folder, runs.Length + "runs.xml");
+            File.WriteAllText(file, "<ExecutionTransaction DateTime=\"0\"><PartData PartName=\"P\" />" + string.Concat(
+                from run in runs from dim in new[] { 1, 2, 3 }
+                select $"<DimensionCmd DimensionID=\"D{dim}[{run}]\" Type=\"1002\" Axis=\"X\" Nominal=\"{dim}\" Measured=\"{dim}.{run}\" />") + "</ExecutionTransaction>");
+            return file;
+        }
+
+        [Fact]
+        public void AnAppendedLoopRunFillsTheRowsOfTheCharacteristicsReportedInTheFirstRun()
+        {
+            string template = Template(multiRun: true);
+            string report = Path.Combine(folder, "out.xlsx");
+            var selection = new Dictionary<string, Tuple<bool, Dictionary<string, string>>> { { "D2[1].X", Tuple.Create(false, new Dictionary<string, string>()) } };
+            Fill(template, template, false, stats: Runs(1), selection: selection).Export(report, OutputFileTypeEnum.EXCEL);
+            Fill(report, template, true, stats: Runs(1, 2), selection: selection).Export(report, OutputFileTypeEnum.EXCEL);
+
+            List<string[]> rows = Rows(report);
+            Assert.Equal(new[] { "D1[1]", "1", "1.1", "D1[1].X", "1.2" }, rows[2]);
+            Assert.Equal(new[] { "D3[1]", "3", "3.1", "D3[1].X", "3.2" }, rows[3]);
         }
 
         [Fact]

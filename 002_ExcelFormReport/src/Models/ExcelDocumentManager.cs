@@ -98,13 +98,13 @@ namespace ExcelFormReport.Models
             {
                 case ".xlsx":
                 {
-                    using Stream input = new FileStream(excelFile, FileMode.Open);
+                    using Stream input = new FileStream(excelFile, FileMode.Open, FileAccess.Read);
                     currentWorkbook = new XlsxFormatProvider().Import(input);
                 }
                     break;
                 case ".xlsm":
                 {
-                    using Stream input = new FileStream(excelFile, FileMode.Open);
+                    using Stream input = new FileStream(excelFile, FileMode.Open, FileAccess.Read);
                     currentWorkbook = new XlsmFormatProvider().Import(input);
                 }
                     break;
@@ -1156,7 +1156,7 @@ namespace ExcelFormReport.Models
                     {
                         case SheetOrientationEnum.Columnwise:
                             // Open-layout, Footer-table in bottom right corner
-                            footerStartRow = Convert.ToInt32(dataSet.StartRow) + summaryInfo.CharacteristicCountAll + 1;
+                            footerStartRow = nextDataIndex(dataSet, Convert.ToInt32(dataSet.StartRow), summaryInfo.CharacteristicCountAll) + 1;
                             footerStartColumn = Convert.ToInt32(footerTableInfo.StartColumn);
                             footerEndRow =  footerStartRow + footerTableRowCount;
                             footerEndColumn = Convert.ToInt32(footerTableInfo.EndColumn);
@@ -1166,7 +1166,7 @@ namespace ExcelFormReport.Models
                             footerStartRow = Convert.ToInt32(footerTableInfo.StartRow);
                             // In the Rowwise layout the footer moves to the right of the written
                             // characteristic columns in the same way, keeping its template rows.
-                            footerStartColumn = Convert.ToInt32(dataSet.StartColumn) + summaryInfo.CharacteristicCountAll + 1;
+                            footerStartColumn = nextDataIndex(dataSet, Convert.ToInt32(dataSet.StartColumn), summaryInfo.CharacteristicCountAll) + 1;
                             footerEndRow =  Convert.ToInt32(footerTableInfo.EndRow);
                             footerEndColumn = footerStartColumn + footerTableColumnCount;
                             break;
@@ -1533,7 +1533,10 @@ namespace ExcelFormReport.Models
                 var avgChar =
                     (int)Math.Floor((double)(characteristics.Count * (alreadySetMeasurementValueNum - 1) / alreadySetMeasurementValueNum));
                 var tailChar = characteristics.Count - avgChar;
+                // The report's rows follow the first run's reported characteristics.
+                var firstRun = characteristics.Take(tailChar).ToList();
                 characteristics = characteristics.Skip(Math.Max(0, characteristics.Count() - tailChar)).ToList();
+                characteristics = characteristics.Where((characteristic, i) => isReportedCharacteristic(firstRun[i])).ToList();
             }
 
             // The loop has no normal exit. It ends by a return on a missing PcdId column, an empty
@@ -1620,7 +1623,9 @@ namespace ExcelFormReport.Models
                 // rows or columns, not by the PcdId read from the sheet. This relies on the
                 // trimmed list being in the same order as the rows already present in the report.
                 if (mightBeAppendMode) { 
-                    matchedCharacteristic = characteristics[nowCharacteristicSetIndex];
+                    matchedCharacteristic = nowCharacteristicSetIndex < characteristics.Count
+                        ? characteristics[nowCharacteristicSetIndex]
+                        : null;
                 }
                 else
                 {
@@ -1815,7 +1820,7 @@ namespace ExcelFormReport.Models
                 foreach (var layoutWorkSheet in TemplateLayout.WorkSheets)
                 {
                     // Check out the worksheet has or not has multi-run feature.
-                    bool isMultipleRun = layoutWorkSheet.DataSet.ContainsMultipleRunItems();
+                    bool isMultipleRun = layoutWorkSheet.DataSet?.ContainsMultipleRunItems() == true;
 
                     var summaryInfo = new SummaryInfo();
                     if (isMultipleRun)
@@ -1932,6 +1937,30 @@ namespace ExcelFormReport.Models
             {
                 return string.Empty;
             }
+        }
+
+        private static int nextDataIndex(LayoutDataSet dataSet, int start, int count)
+        {
+            var index = start;
+            for (var i = 0; i < count; i++)
+            {
+                index++;
+                while (dataSet.IgnoreList.Contains(index))
+                {
+                    index++;
+                }
+            }
+            return index;
+        }
+
+        private bool isReportedCharacteristic(Characteristic characteristic)
+        {
+            if (!characteristic.IsSelected) return false;
+            if (ReportDimension == ReportDimensionEnum.OutOfTolerance)
+                return Math.Abs(characteristic.OutOfTolerance) >= Epsilon;
+            if (ReportDimension == ReportDimensionEnum.InTolerance)
+                return Math.Abs(characteristic.OutOfTolerance) <= Epsilon;
+            return true;
         }
 
         /// <summary>
