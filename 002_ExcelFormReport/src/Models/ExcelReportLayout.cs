@@ -40,8 +40,9 @@ namespace ExcelFormReport.Models
                         }
                     }
 
-                    // Assumes every loaded worksheet has a DataSet; a sheet saved only with
-                    // headers or multi-run ranges would need one here.
+                    // A sheet saved only with headers or multi-run ranges has no DataSet and
+                    // contributes no data cells here.
+                    if (worksheet.DataSet != null)
                     foreach (LayoutData dataInfo in worksheet.DataSet.DataList)
                     {
                         CellIndex cellIndex = new CellIndex(dataInfo.Row, dataInfo.Column);
@@ -56,6 +57,7 @@ namespace ExcelFormReport.Models
                         }
                     }
 
+                    if (worksheet.MultiRunDataSetList != null)
                     foreach (LayoutDataSet multiRunDataSet in worksheet.MultiRunDataSetList)
                     {
                         foreach (LayoutData multiRunDataInfo in multiRunDataSet.DataList)
@@ -121,7 +123,7 @@ namespace ExcelFormReport.Models
                 foreach (LayoutWorkSheet worksheet in WorkSheets)
                 {
                     LayoutDataSet dataSet = worksheet.DataSet;
-                    if (dataSet.StartRow != null && dataSet.EndRow != null && dataSet.StartColumn != null && dataSet.EndColumn != null)
+                    if (dataSet != null && dataSet.StartRow != null && dataSet.EndRow != null && dataSet.StartColumn != null && dataSet.EndColumn != null)
                     {
                         CellRange range = new CellRange(Convert.ToInt32(dataSet.StartRow), Convert.ToInt32(dataSet.StartColumn), Convert.ToInt32(dataSet.EndRow), Convert.ToInt32(dataSet.EndColumn));
                         // Add throws if two worksheets share a name, since each sheet name maps to
