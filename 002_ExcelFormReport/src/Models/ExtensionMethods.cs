@@ -137,8 +137,17 @@ namespace ExcelFormReport.Models
             if (row != null)
             {
                 var presenter = GetVisualChild<System.Windows.Controls.Primitives.DataGridCellsPresenter>(row);
-                // Assumes the row template contains a DataGridCellsPresenter; if none is found,
+                // Until the row's template is applied no DataGridCellsPresenter is found, and
                 // presenter is null here.
+                if (presenter == null)
+                {
+                    row.ApplyTemplate();
+                    presenter = GetVisualChild<System.Windows.Controls.Primitives.DataGridCellsPresenter>(row);
+                    if (presenter == null)
+                    {
+                        return null;
+                    }
+                }
                 var cell = (DataGridCell)(object)presenter.ItemContainerGenerator.ContainerFromIndex(columnIndex);
                 if (cell == null)
                 {
