@@ -1,5 +1,6 @@
 using System;
 using System.Collections.Generic;
+using System.Globalization;
 using System.IO;
 using System.Linq;
 using ClosedXML.Excel;
@@ -197,6 +198,21 @@ namespace ExcelFormReport.Tests
             CellMapping sheet = designer.ItemMappings.Find(mapping => mapping.WorkSheetName == "Sheet1");
             Assert.Equal("MeasuredValue", sheet[new CellIndex(2, 2)].Key);
             Assert.Equal(5, sheet.Count);
+        }
+
+        [Fact]
+        public void ABonusWrittenWithADotIsReadTheSameOnAMachineWithCommaDecimals()
+        {
+            CultureInfo culture = CultureInfo.CurrentCulture;
+            CultureInfo.CurrentCulture = new CultureInfo("de-DE");
+            try
+            {
+                Assert.Equal(0.25, new ExcelFormReport.Models.PcdmisDataStructure.DimensionCommandElement { BonusValue = "0.25" }.Bonus);
+            }
+            finally
+            {
+                CultureInfo.CurrentCulture = culture;
+            }
         }
     }
 }

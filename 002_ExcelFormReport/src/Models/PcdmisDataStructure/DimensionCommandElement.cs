@@ -1,3 +1,4 @@
+using System.Globalization;
 using System.Xml.Serialization;
 using BriveLix.PcdmisDataStructure;
 
@@ -189,7 +190,7 @@ namespace ExcelFormReport.Models.PcdmisDataStructure
                 }
                 else
                 {
-                    return Bonus.ToString();
+                    return Bonus.Value.ToString(CultureInfo.InvariantCulture);
                 }
             }
 
@@ -198,9 +199,8 @@ namespace ExcelFormReport.Models.PcdmisDataStructure
                 double bonusValue;
                 double? result;
                 // Missing or unparsable text gives null rather than an error. Both directions use
-                // the current culture, so 0.25 is written as "0.25" or "0,25" depending on the
-                // machine.
-                if (!double.TryParse(value, out bonusValue))
+                // the invariant culture, so 0.25 is written as "0.25" on every machine.
+                if (!double.TryParse(value, NumberStyles.Float, CultureInfo.InvariantCulture, out bonusValue))
                 {
                     result = null;
                 }
