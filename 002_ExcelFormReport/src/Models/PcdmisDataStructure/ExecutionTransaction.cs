@@ -18,7 +18,7 @@ namespace ExcelFormReport.Models.PcdmisDataStructure
         {
             get
             {
-                return Datetime.Ticks.ToString();
+                return Datetime.ToFileTime().ToString();
             }
 
             set
