@@ -93,7 +93,14 @@ namespace ExcelFormReport.Models
                 TextReader reader = new StreamReader(fileName);
                 object obj = deserializer.Deserialize(reader);
                 reader.Close();
-                return (ReportSettings)obj;
+                ReportSettings settings = (ReportSettings)obj;
+                // The serializer appends the saved options after the constructor defaults; drop those defaults.
+                int defaultCount = new ReportSettings().FileNameOptions.Count;
+                if (settings.FileNameOptions.Count > defaultCount)
+                {
+                    settings.FileNameOptions.RemoveRange(0, defaultCount);
+                }
+                return settings;
             }
             catch (Exception) 
             {
