@@ -34,7 +34,7 @@ namespace ExcelFormReport.Views.MainView.Commands
             Int32 index = ViewModel.MainWindow.DataGridCustomField.SelectedIndex;
             
             // if its already at the bottom return
-            if (index == ViewModel.UserDefinedCharacteristics.Count - 1)
+            if (index < 0 || index == ViewModel.UserDefinedCharacteristics.Count - 1)
                 return;
 
             // Deselect the old row before the collection changes, because the row at this index
