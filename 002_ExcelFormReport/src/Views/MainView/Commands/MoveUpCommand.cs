@@ -34,7 +34,7 @@ namespace ExcelFormReport.Views.MainView.Commands
             Int32 index = ViewModel.MainWindow.DataGridCustomField.SelectedIndex;
 
             // if its already at the top return
-            if (index == 0)
+            if (index <= 0)
                 return;
 
             // Deselect the old row before the collection changes, because the row at this index
