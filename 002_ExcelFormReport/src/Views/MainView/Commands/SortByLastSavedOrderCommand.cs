@@ -30,6 +30,10 @@ namespace ExcelFormReport.Views.MainView.Commands
                 // The index in SortedCharacteristicPcdIds equals the grid row only because of the
                 // sort just above. An id that isn't found gives -1.
                 int findIndex = ViewModel.OwnerCommand.SortedCharacteristicPcdIds.FindIndex(((string pcdId) => pcdId == item.PCDID));
+                if (findIndex < 0)
+                {
+                    continue;
+                }
                 var row = ViewModel.MainWindow.DataGridCustomField.GetRow(findIndex);
                 row.IsSelected = true;
                         
