@@ -261,18 +261,45 @@ namespace ExcelFormReport.Views.MainView.Controls
             // Columns declared in XAML are in place by now, so this count marks where the custom
             // columns begin.
             this.fixedColumnCount = this.Columns.Count;
-            // Only the collection present at initialization is watched. A collection assigned
-            // later gets no handler.
-            if (this.CustomizedColumnsHeaders != null)
-            {
-                this.CustomizedColumnsHeaders.CollectionChanged += new System.Collections.Specialized.NotifyCollectionChangedEventHandler(this.CustomizedColumnsHeaders_CollectionChanged);
-            }
+            // Columns for headers already present are built here. The collection handler is
+            // attached in OnPropertyChanged whenever a collection is assigned.
+            this.rebuildCustomizedColumns();
             // Drag and drop is wired here, so row reordering works with no extra setup in XAML.
             this.MouseMove += new System.Windows.Input.MouseEventHandler(onMouseMove);
             this.DragEnter += new DragEventHandler(onCheckDropTarget);
             this.DragLeave += new DragEventHandler(onCheckDropTarget);
             this.DragOver += new DragEventHandler(onCheckDropTarget);
             this.Drop += new DragEventHandler(onDrop);
+        }
+
+        protected override void OnPropertyChanged(DependencyPropertyChangedEventArgs e)
+        {
+            base.OnPropertyChanged(e);
+            if (e.Property == CustomizedColumnsHeadersProperty)
+            {
+                if (e.OldValue is ObservableCollection<string> oldHeaders)
+                {
+                    oldHeaders.CollectionChanged -= this.CustomizedColumnsHeaders_CollectionChanged;
+                }
+                if (e.NewValue is ObservableCollection<string> newHeaders)
+                {
+                    newHeaders.CollectionChanged += this.CustomizedColumnsHeaders_CollectionChanged;
+                }
+                if (this.IsInitialized)
+                {
+                    this.rebuildCustomizedColumns();
+                }
+            }
+        }
+
+        private void rebuildCustomizedColumns()
+        {
+            var headers = this.CustomizedColumnsHeaders;
+            this.CustomizedColumnsHeaders_CollectionChanged(headers, new System.Collections.Specialized.NotifyCollectionChangedEventArgs(System.Collections.Specialized.NotifyCollectionChangedAction.Reset));
+            if (headers != null && headers.Count > 0 && this.CustomizedColumnsSource != null)
+            {
+                this.CustomizedColumnsHeaders_CollectionChanged(headers, new System.Collections.Specialized.NotifyCollectionChangedEventArgs(System.Collections.Specialized.NotifyCollectionChangedAction.Add, headers.ToList()));
+            }
         }
 
         /// <summary>
