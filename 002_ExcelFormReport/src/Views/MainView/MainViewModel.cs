@@ -279,7 +279,7 @@ namespace ExcelFormReport.Views.MainView
         /// <summary>
         /// Resets the editor for reuse. A null template name marks no file as opened, and a null
         /// Workbook makes the getter hand out empty workbooks. MultiRunRanges and
-        /// NonDataAreaIndices are not cleared here.
+        /// NonDataAreaIndices are cleared here as well.
         /// </summary>
         public void InitializeData()
         {
@@ -291,6 +291,8 @@ namespace ExcelFormReport.Views.MainView
             CellMappings.Clear();
             DataAreaCellRanges.Clear();
             FooterTableAreaCellRanges.Clear();
+            MultiRunRanges.Clear();
+            NonDataAreaIndices.Clear();
             UserDefinedCharacteristics.Clear();
             FileService.CreateVisibleFileStructure(OwnerCommand.ProductVisibleDataPath);
             ExcelFileList = FileService.GetFiles(FileService.GetTemplateFolder(OwnerCommand.ProductVisibleDataPath), "xlsx|xlsm").ToObservableCollection();
