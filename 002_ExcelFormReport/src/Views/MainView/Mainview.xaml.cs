@@ -166,6 +166,11 @@ namespace ExcelFormReport.Views.MainView
             {
                 foreach (var cellRange in cellRanges)
                 {
+                    if (cellRange.RowCount > viewModel.MaxLimitOfSelection || cellRange.ColumnCount > viewModel.MaxLimitOfSelection)
+                    {
+                        continue;
+                    }
+
                     var fromRowIndex = Math.Min(cellRange.FromIndex.RowIndex, cellRange.ToIndex.RowIndex);
                     var toRowIndex = Math.Max(cellRange.FromIndex.RowIndex, cellRange.ToIndex.RowIndex);
                     var fromColumnIndex = Math.Min(cellRange.FromIndex.ColumnIndex, cellRange.ToIndex.ColumnIndex);
