@@ -189,6 +189,20 @@ namespace ExcelFormReport.Tests
         }
 
         [Fact]
+        public void SortingByAnOrderThatLacksSomeCharacteristicsKeepsThemAfterTheListedOnes()
+        {
+            var grid = new ExcelFormReport.Views.MainView.Models.UserDefinedCharacteristicCollection();
+            foreach (string id in new[] { "A", "B", "C" })
+            {
+                grid.Add(new ExcelFormReport.Views.MainView.Models.UserDefinedCharacteristic { PCDID = id });
+            }
+
+            grid.SortByPcdIds(new List<string> { "C", "A" });
+
+            Assert.Equal(new[] { "C", "A", "B" }, grid.Select(item => item.PCDID));
+        }
+
+        [Fact]
         public void TheLayoutFileGivesBackTheDesignersAreasAndMappings()
         {
             string template = Template();

@@ -165,6 +165,14 @@ namespace ExcelFormReport.Views.MainView.Models
                 }
             }
 
+            foreach (var charItem in this)
+            {
+                if (!sortedItems.Contains(charItem))
+                {
+                    unsortedItems.Add(charItem);
+                }
+            }
+
             // Rebuilt with Clear and Add, so observers see a Reset and then one Add for each item.
             this.Clear();
             foreach (var charItem in sortedItems)
