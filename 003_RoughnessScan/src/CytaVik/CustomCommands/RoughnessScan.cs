@@ -53,6 +53,8 @@ namespace CytaVik.CustomCommands
 
         private CWSScanModeEnum cwsScanMode = CWSScanModeEnum.DEFINEDSCAN;
 
+        private bool m_ExecuteFailed = false;
+
         private const int DefinedPathPointNumber = 6;
 
         public const string SurfaceTypeToggleKey = "SurfaceTypeToggle";
@@ -619,6 +621,7 @@ namespace CytaVik.CustomCommands
 
         public void DoExecute(IExecutionManager executionManager)
         {
+            m_ExecuteFailed = false;
             try
             {
                 updatePcdmisStatusBarHitsMessage(0);
@@ -656,12 +659,19 @@ namespace CytaVik.CustomCommands
             catch (Exception e)
             {
                 updatePcdmisStatusBarMessage(string.Format(Properties.Resources.FailedToMeasureRoughness, ID) + " - " + e.Message);
+                m_ExecuteFailed = true;
                 sendDebugMessage("RoughnessScan: ERROR - " + e.Message);
             }
         }
 
         public void DoAfterExecute()
         {
+            if (m_ExecuteFailed)
+            {
+                sendDebugMessage("RoughnessScan: Scan Results is canceled.");
+                return;
+            }
+
             try
             {
                 sendDebugMessage("RoughnessScan: Updating Scan Results...");
