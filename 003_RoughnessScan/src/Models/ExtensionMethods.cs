@@ -7,20 +7,22 @@ namespace RoughnessScan.Models
 	public static class ExtensionMethods
 	{
 		/// <summary>
-		/// Returns the signed unit axis for the largest component, or null when any two components
-		/// are equal, where no single axis dominates.
+		/// Returns the signed unit axis for the largest component, or null when the two largest
+		/// magnitudes are equal, where no single axis dominates.
 		/// </summary>
 		public static Point3 GetClosestAxisVector(this Point3 vector)
 		{
-			// The product goes to zero whenever any pair matches, e.g. (0.6, 0.6, 0.1).
-			if (System.Math.Abs(vector.I - vector.J) * System.Math.Abs(vector.J - vector.K) * System.Math.Abs(vector.K - vector.I)
-			    < RoughnessMath.DoublePrecision)
+			double maxValue = System.Math.Max(System.Math.Abs(vector.I), System.Math.Abs(vector.J));
+			maxValue = System.Math.Max(maxValue, System.Math.Abs(vector.K));
+
+			// More than one component at the largest magnitude means a tie, e.g. (0.6, -0.6, 0.1).
+			int maxCount = (maxValue - System.Math.Abs(vector.I) < RoughnessMath.DoublePrecision ? 1 : 0)
+			    + (maxValue - System.Math.Abs(vector.J) < RoughnessMath.DoublePrecision ? 1 : 0)
+			    + (maxValue - System.Math.Abs(vector.K) < RoughnessMath.DoublePrecision ? 1 : 0);
+			if (maxCount > 1)
 			{
 				return null;
 			}
-
-			double maxValue = System.Math.Max(System.Math.Abs(vector.I), System.Math.Abs(vector.J));
-			maxValue = System.Math.Max(maxValue, System.Math.Abs(vector.K));
 			// Casting truncates, so only the largest component becomes ±1, e.g. (0.2, -0.9, 0.1)
 			// gives (0, -1, 0).
 			return new Point3((int)(vector.I / maxValue), (int)(vector.J / maxValue), (int)(vector.K / maxValue));
