@@ -133,14 +133,14 @@ namespace RoughnessScan.Services
                             Lt = 0.019,
                             PointDistance = 20.0,
                         });
-                    // MinRaInMicro (0.08) is below the previous row's MaxRaInMicro (0.8). This Ra
-                    // range overlaps the row above, unlike the Rt/Rz ranges.
+                    // MinRaInMicro (0.8) equals the previous row's MaxRaInMicro (0.8). This Ra
+                    // range adjoins the row above, like the Rt/Rz ranges.
                     t_Standard.ParameterSetInEnglishSystem.RoughnessSettings.Add(
                         new RoughnessSetting(RoughnessParameterSystemEnum.English)
                         {
                             MinRtRzInMicro = 4.0,
                             MaxRtRzInMicro = 20,
-                            MinRaInMicro = 0.08,
+                            MinRaInMicro = 0.8,
                             MaxRaInMicro = 4.0,
                             MinRSm = 1600,
                             MaxRSm = 5000,
