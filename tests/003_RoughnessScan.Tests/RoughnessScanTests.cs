@@ -120,6 +120,40 @@ namespace RoughnessScan.Tests
         }
 
         [Fact]
+        public void DialogRestoresTheStoredStandardAndSavesItBack()
+        {
+            using (var manager = new HostCommandManager())
+            {
+                manager.PartProgram.Sensor = new HostRoughnessSensor();
+                var command = Create(manager);
+                command.SelectedIndexOfStandard = 1;
+                var viewModel = new RoughnessScan.Views.MainView.MainViewModel(command);
+
+                Assert.Same(viewModel.ParameterSet.RoughnessSettings[1], viewModel.SelectedRoughnessSetting);
+                viewModel.saveToCommand();
+                Assert.Equal(1, command.SelectedIndexOfStandard);
+            }
+        }
+
+        [Fact]
+        public void RoundingASmallHoleKeepsTheWallPointsOnItsRadius()
+        {
+            using (var manager = new HostCommandManager())
+            {
+                manager.PartProgram.Sensor = new HostRoughnessSensor();
+                var command = Create(manager);
+                command.SurfaceTypeToggle.SelectedIndex = 1;
+                command.SmallHoleDiameter = 4;
+                var viewModel = new RoughnessScan.Views.MainView.MainViewModel(command);
+
+                viewModel.roundBoundaryItems();
+
+                // The hole's centre is the support point (10, 20, 5); the direction point is on the wall toward +Y.
+                Assert.Equal(new Point3(10, 22, 5), viewModel.BoundaryPoints[viewModel.DirectionPointIndex].getPoint());
+            }
+        }
+
+        [Fact]
         public void RoughnessSettingsAreRegisteredOnce()
         {
             using (var manager = new HostCommandManager())

@@ -454,8 +454,8 @@ namespace RoughnessScan.Views.MainView
             UseCartCoordinates = true;
             SnapOn = true;
             IsInUnitInch = command.isPartProgramInUnitInch();
-            readFromCommand();
             LookupTable = LookupTableService.CreateLookupTable(LookupTableService.RoughnessStandardEnum.ISO_4288);
+            readFromCommand();
             // The registry keys are set up after everything has been read from the command.
             OwnerCommand.initializeRegistryKeys();
         }
@@ -1568,6 +1568,9 @@ namespace RoughnessScan.Views.MainView
             var supportItem = (VectorPoint) BoundaryPoints[SupportPointIndex].Clone();
             var directionItem = (VectorPoint) BoundaryPoints[DirectionPointIndex].Clone();
             var startItem = (VectorPoint) BoundaryPoints[StartPointIndex].Clone();
+            supportItem.convertToCartesian();
+            directionItem.convertToCartesian();
+            startItem.convertToCartesian();
             // The current scan length is kept, so rounding only turns the points, except for the
             // start-to-direction distance on a small hole.
             var scanLength = startItem.getPoint().DistanceTo(directionItem.getPoint());
@@ -1603,21 +1606,21 @@ namespace RoughnessScan.Views.MainView
                 case SurfaceTypeEnum.SmallHole:
                 {
                     supportItem.copyVector(normalVector);
-                    var supportToDirectionTransform = new Transform(startItem.getVector(), startItem.getPoint(),
+                    var supportToDirectionTransform = new Transform(supportItem.getVector(), supportItem.getPoint(),
                                                                     Transform.WorkPlanes.XY);
                     var startPointVector = directionItem.getPoint() - supportItem.getPoint();
                     startPointVector.Normalize();
                     supportToDirectionTransform.Rotate(startPointVector, Transform.WorkPlanes.XY);
                     startItem.copyPoint(
                         supportToDirectionTransform.TransformPointBack(
-                            new Point3(SmallHoleDiameter,
+                            new Point3(SmallHoleDiameter / 2.0,
                                        0, -1 * (sensorTipInfo.calculateSelfCenteringDepth(SmallHoleDiameter) +
                                                 sensorTipInfo.SensorStrokeLength - StartPointOffset))));
                     startItem.copyVector(supportToDirectionTransform.TransformPointBack(
                                              Transform.TransformOptions.Rotation, new Point3(-1, 0, 0)));
                     directionItem.copyPoint(
                         supportToDirectionTransform.TransformPointBack(
-                            new Point3(SmallHoleDiameter,
+                            new Point3(SmallHoleDiameter / 2.0,
                                        0, 0)));
                     directionItem.copyVector(supportToDirectionTransform.TransformPointBack(
                                                  Transform.TransformOptions.Rotation, new Point3(-1, 0, 0)));
@@ -1625,6 +1628,13 @@ namespace RoughnessScan.Views.MainView
                 }
                 default:
                     throw new ArgumentOutOfRangeException();
+            }
+
+            if (!UseCartCoordinates)
+            {
+                supportItem.convertToPolar();
+                directionItem.convertToPolar();
+                startItem.convertToPolar();
             }
 
             supportItem.PropertyChanged += BoundaryItem_PropertyChanged;
@@ -1668,13 +1678,17 @@ namespace RoughnessScan.Views.MainView
         {
             BoundaryPoints[StartPointIndex].copyPoint(new Point3());
             BoundaryPoints[StartPointIndex].copyVector(new Point3());
-            BoundaryPoints[SupportPointIndex].copyPoint(new Point3());
-            BoundaryPoints[SupportPointIndex].copyVector(new Point3());
+            if (ProbeMode == UserInterfaceModeEnum.BMT)
+            {
+                BoundaryPoints[SupportPointIndex].copyPoint(new Point3());
+                BoundaryPoints[SupportPointIndex].copyVector(new Point3());
+            }
             BoundaryPoints[DirectionPointIndex].copyPoint(new Point3());
             BoundaryPoints[DirectionPointIndex].copyVector(new Point3());
             if (!UseCartCoordinates)
             {
-                BoundaryPoints[SupportPointIndex].convertToPolar();
+                if (ProbeMode == UserInterfaceModeEnum.BMT)
+                    BoundaryPoints[SupportPointIndex].convertToPolar();
                 BoundaryPoints[StartPointIndex].convertToPolar();
                 BoundaryPoints[DirectionPointIndex].convertToPolar();
             }
