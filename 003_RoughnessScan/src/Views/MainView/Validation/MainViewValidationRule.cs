@@ -106,9 +106,9 @@ namespace RoughnessScan.Views.MainView.Validation
 					{
 						if (mainViewModel1.OwnerCommand.CommandManager.PartProgramManager.GetSensor(mainViewModel1.OwnerCommand) is IRoughnessSensor pcDmisSensor)
 						{
-							// Uses the view model's stored Lt rather than the value just typed,
+							// Uses the value just typed rather than the view model's stored Lt,
 							// with a 1e-6 tolerance so equal lengths pass.
-							if (mainViewModel1.RoughnessMeasurementSetting.Lt - pcDmisSensor.StrokeLength > 1e-6)
+							if (traversingLengthInput - pcDmisSensor.StrokeLength > 1e-6)
 							{
 								int displayPrecision = mainViewModel1.OwnerCommand.CommandManager.PartProgramManager.CurrentSettings.DisplayPrecision;
 								string strokeLength = pcDmisSensor.StrokeLength.ToFormattedString(displayPrecision);
