@@ -59,5 +59,22 @@ namespace SizeCommandViewControl.Tests
             Assert.Null(preview.LowerLimit);
             Assert.Equal(SignType.Empty, preview.LowerSign);
         }
+
+        [Fact]
+        public void ResetChecksAutoAloneAndOkSendsIt()
+        {
+            var sent = new List<List<int>>();
+            DialogService.Instance.DimensionInfoChangedEvent = formats => sent.Add(formats);
+            var edit = new DimensionInfoEditViewModel();
+            edit.IsMeasuredChecked = true;
+
+            edit.ResetCommand.Execute(null);
+            edit.OkCommand.Execute(null);
+
+            Assert.True(edit.IsAutoChecked);
+            Assert.Null(edit.MeasuredIndex);
+            Assert.Equal(new[] { (int)DimensionInfoFormatType.Auto }, sent[sent.Count - 1]);
+            DialogService.Instance.DimensionInfoChangedEvent = null;
+        }
     }
 }

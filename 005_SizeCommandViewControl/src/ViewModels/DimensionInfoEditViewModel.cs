@@ -33,7 +33,14 @@ namespace SizeCommandViewControl.ViewModels
                     {
                         _TempFormats.Clear();
                         _TempFormats.Add(DimensionInfoFormatType.Auto);
-                        PopulateFormats(_TempFormats);
+                        foreach (var formatType in (DimensionInfoFormatType[])typeof(DimensionInfoFormatType).GetEnumValues())
+                        {
+                            if (formatType != DimensionInfoFormatType.Auto)
+                            {
+                                GetIsCheckSetter(formatType)(false);
+                            }
+                        }
+                        UpdateIndexes(_TempFormats);
                     }
                     else
                     {
