@@ -103,6 +103,11 @@ namespace SizeCommandViewControl.ViewModels
     private string _SearchID = "";
 
     /// <summary>
+    /// The last standard received, or null if none has been received yet
+    /// </summary>
+    private StandardType? _Standard;
+
+    /// <summary>
     /// Property to hold all the available features.
     /// </summary>
     public List<FeatureListItem> AvailableFeatures { get; set; }
@@ -125,7 +130,7 @@ namespace SizeCommandViewControl.ViewModels
       {
         FeatureListItem item = i_O as FeatureListItem;
         if (item != null)
-          item.SelectedIndex = FeatureList.Count(i_item => i_item.IsSelected);
+          item.SelectedIndex = AvailableFeatures.Count(i_item => i_item.IsSelected);
       });
       DynamicViewModelBase.Mediator.Register(Messages.FeatureUnSelected, i_O =>
       {
@@ -134,7 +139,7 @@ namespace SizeCommandViewControl.ViewModels
           return;
         // Closes the gap left by the removed pick: with picks 1, 2, 3 and 2 unselected, item 3
         // becomes 2, so numbering stays contiguous from 1.
-        foreach (FeatureListItem item in FeatureList.Where(i_Item => i_Item.IsSelected && i_Item.SelectedIndex > selectedFeatureItem.SelectedIndex))
+        foreach (FeatureListItem item in AvailableFeatures.Where(i_Item => i_Item.IsSelected && i_Item.SelectedIndex > selectedFeatureItem.SelectedIndex))
         {
           item.SelectedIndex = item.SelectedIndex - 1;
         }
@@ -150,7 +155,7 @@ namespace SizeCommandViewControl.ViewModels
         FeatureList.Clear();
         // Case-insensitive substring match; an empty search string matches every feature, so the
         // full list shows until a filter is typed.
-        foreach (var featureListItem in AvailableFeatures.Where(i_Feat => i_Feat.FeatureID.ToLower().Contains(_SearchID.ToLower())))
+        foreach (var featureListItem in AvailableFeatures.Where(i_Feat => !(_Standard == StandardType.PCDMIS && i_Feat.FeatureType == FeatureType.F_SPHERE)).Where(i_Feat => i_Feat.FeatureID.ToLower().Contains(_SearchID.ToLower())))
         {
           FeatureList.Add(featureListItem);
         }
@@ -159,6 +164,7 @@ namespace SizeCommandViewControl.ViewModels
       {
         // A direct cast, so the message payload must be a StandardType; any other payload throws.
         StandardType selectedStandard = (StandardType)i_O;
+        _Standard = selectedStandard;
         switch (selectedStandard)
         {
           case StandardType.PCDMIS:
