@@ -255,9 +255,9 @@ namespace SizeCommandViewControl.ViewModels
         UpdateIsMatch(i_SearchId, featureTreeItem, i_MatchFunc);
       }
 
-      // An item stays visible if it matches itself or one of its direct children matches; a deeper
-      // match alone does not keep it visible.
-      i_Item.IsMatch = i_Item.Children.Any(i_Itme2 => i_MatchFunc.Invoke(i_SearchId, i_Itme2)) || i_MatchFunc.Invoke(i_SearchId, i_Item);
+      // An item stays visible if it matches itself or one of its children is visible, so a deeper
+      // match also keeps it visible.
+      i_Item.IsMatch = i_Item.Children.Any(i_Itme2 => i_Itme2.IsMatch) || i_MatchFunc.Invoke(i_SearchId, i_Item);
     }
 
     /// <summary>
