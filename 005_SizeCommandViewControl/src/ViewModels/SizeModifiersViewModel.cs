@@ -630,6 +630,8 @@ namespace SizeCommandViewControl.ViewModels
                         // IsSRChecked keeps its old state.
                         if (DialogService.Instance.ModifierChangedEvent != null && DialogService.Instance.IsRaiseEventNeeded)
                         {
+                            // The setter below reports the add itself when it ticks SR.
+                            if (IsUpper || _IsSRChecked)
                             DialogService.Instance.ModifierChangedEvent(new ModifierChangedArg()
                             {
                                 AddOrRemove = AddRemoveType.Add,
@@ -648,6 +650,8 @@ namespace SizeCommandViewControl.ViewModels
                     {
                         if (DialogService.Instance.ModifierChangedEvent != null && DialogService.Instance.IsRaiseEventNeeded)
                         {
+                            // The setter below reports the removal itself when it clears SR.
+                            if (!_IsSRChecked)
                             DialogService.Instance.ModifierChangedEvent(new ModifierChangedArg()
                             {
                                 AddOrRemove = AddRemoveType.Remove,
