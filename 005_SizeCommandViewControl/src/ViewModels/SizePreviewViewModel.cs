@@ -275,6 +275,7 @@ namespace SizeCommandViewControl.ViewModels
                     // Leaving range mode restores the diameter mark from HasDiameter, not from
                     // SizeShape, so the two setters can disagree on a non-diameter shape.
                     ShowDiameter = !IsRange && HasDiameter;
+                    ShowSphere = !IsRange && SizeShape == SizeShape.Sphere;
                     this.RaisePropertyChanged(() => this.IsRange);
                 }
             }
