@@ -35,7 +35,7 @@ namespace Runner
                     var param = args.Skip(3).Select(p => lf.Deserialize(p)).ToArray();
                     var result = method.Invoke(instance, param);
 
-                    string resultString = JsonConvert.SerializeObject(new Result() { ValueType = result.GetType(), Value = JsonConvert.SerializeObject(result) });
+                    string resultString = JsonConvert.SerializeObject(new Result() { ValueType = result?.GetType(), Value = JsonConvert.SerializeObject(result) });
                     byte[] resultData = Encoding.UTF8.GetBytes(resultString);
                     stream.Write(resultData, 0, resultData.Length);
                     return 0;

@@ -11,6 +11,7 @@ public class Gauge
 {
     public double Deviation(double nominal, double measured) => measured - nominal;
     public double Fail(string reason) => throw new InvalidOperationException(reason);
+    public void Reset() { }
 }
 
 public class RunnerTests
@@ -52,6 +53,15 @@ public class RunnerTests
         Assert.Equal(0, exitCode);
         Assert.StartsWith("System.Double", (string)answer["ValueType"]);
         Assert.Equal(0.25, double.Parse((string)answer["Value"], System.Globalization.CultureInfo.InvariantCulture));
+    }
+
+    [Fact]
+    public void AVoidMethodSucceedsWithANullValue()
+    {
+        var (exitCode, answer) = Call("Reset");
+
+        Assert.Equal(0, exitCode);
+        Assert.Equal("null", (string)answer["Value"]);
     }
 
     [Fact]
