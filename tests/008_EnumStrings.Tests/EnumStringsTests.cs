@@ -31,6 +31,15 @@ namespace EnumStrings.Tests
         }
 
         [Fact]
+        public void OptionAndStrategyLabelsKeepTheirOwnMaps()
+        {
+            var options = ParameterToggleOptionsLabels.Instance;
+            var strategies = StrategyNameLabels.Instance;
+            Assert.Equal("0.8", options.Get("0.8"));
+            Assert.False(string.IsNullOrEmpty(strategies.Get("TTP_BOX")));
+        }
+
+        [Fact]
         public void EveryParameterHasAKeywordAndALabel()
         {
             foreach (ParameterTypeEnum type in Enum.GetValues(typeof(ParameterTypeEnum)))

@@ -50,17 +50,16 @@ namespace EnumStrings
     }
 
     /// <summary>
-    /// Base for one-way code-to-label lookups. The static map is shared per closed generic type, so
-    /// ParameterToggleOptionsLabels and StrategyNameLabels, both over string, use the same
-    /// dictionary.
+    /// Base for one-way code-to-label lookups. Each instance holds its own map, so
+    /// ParameterToggleOptionsLabels and StrategyNameLabels, both over string, keep separate
+    /// dictionaries.
     /// </summary>
     public abstract class TypeStrings<TType>
     {
         /// <summary>
-        /// Reassigned in each constructor. With two subclasses over one TType, the one built last
-        /// decides the contents.
+        /// Assigned in each constructor and owned by that instance alone.
         /// </summary>
-        protected static Dictionary<TType, string> map;
+        protected Dictionary<TType, string> map;
 
         protected abstract void PopulateMap();
 
@@ -75,8 +74,7 @@ namespace EnumStrings
         }
 
         /// <summary>
-        /// Refills only when the map is completely empty. A map holding another subclass's entries
-        /// is left as it is.
+        /// Refills only when the map is completely empty.
         /// </summary>
         private void PopulateEmptyMap()
         {
