@@ -75,9 +75,9 @@ namespace DimensionSharedViews.Behaviors
             }
 
             // A parent stays visible when it matches itself or any direct child does. Deeper
-            // matches surface only through the child's own match function, not through that
-            // child's IsMatch.
-            i_Item.IsMatch = i_Item.Children.Any(i_MatchFunc) || i_MatchFunc(i_Item);
+            // matches surface through the child's IsMatch, which already includes its own
+            // descendants.
+            i_Item.IsMatch = i_Item.Children.Any(i_Child => i_Child.IsMatch) || i_MatchFunc(i_Item);
         }
     }
 }
