@@ -33,10 +33,10 @@ namespace DimensionSharedViews.Converters
             switch (unequalZoneSymbolType)
             {
                 case DimensionSharedViews.Models.UnequalZoneSymbolType.UnequalZone:
-                    geoProperty = typeof(PcDmisShared.Properties.Resources).GetProperty(PcDmisShared.Properties.Resources.FcfEditorTipUnequalToleranceZone);
+                    geoProperty = typeof(PcDmisShared.Properties.Resources).GetProperty(nameof(PcDmisShared.Properties.Resources.FcfEditorTipUnequalToleranceZone));
                     break;
                 case DimensionSharedViews.Models.UnequalZoneSymbolType.Dynamic:
-                    geoProperty = typeof(PcDmisShared.Properties.Resources).GetProperty(PcDmisShared.Properties.Resources.DynamicProfileModifierTip);
+                    geoProperty = typeof(PcDmisShared.Properties.Resources).GetProperty(nameof(PcDmisShared.Properties.Resources.DynamicProfileModifierTip));
                     break;
                 default:
                     break;
