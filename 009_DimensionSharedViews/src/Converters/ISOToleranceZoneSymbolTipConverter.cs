@@ -27,16 +27,16 @@ namespace DimensionSharedViews.Converters
             }
 
             ParameterExpression odepPropInfoExpression = Expression.Parameter(typeof(DimensionSharedViews.Models.UnequalZoneSymbolType), "inSymbolType");
-            PropertyInfo geoProperty = typeof(PcDmisShared.Properties.Resources).GetProperty(PcDmisShared.Properties.Resources.None);
+            PropertyInfo geoProperty = typeof(PcDmisShared.Properties.Resources).GetProperty(nameof(PcDmisShared.Properties.Resources.None));
             // Only UnequalZone and Dynamic replace the initial lookup; None and any other member
             // keep it.
             switch (unequalZoneSymbolType)
             {
                 case DimensionSharedViews.Models.UnequalZoneSymbolType.UnequalZone:
-                    geoProperty = typeof(PcDmisShared.Properties.Resources).GetProperty(PcDmisShared.Properties.Resources.UnspecifiedToleranceZoneOffsetTip);
+                    geoProperty = typeof(PcDmisShared.Properties.Resources).GetProperty(nameof(PcDmisShared.Properties.Resources.UnspecifiedToleranceZoneOffsetTip));
                     break;
                 case DimensionSharedViews.Models.UnequalZoneSymbolType.Dynamic:
-                    geoProperty = typeof(PcDmisShared.Properties.Resources).GetProperty(PcDmisShared.Properties.Resources.SpecifiedToleranceZoneOffsetTip);
+                    geoProperty = typeof(PcDmisShared.Properties.Resources).GetProperty(nameof(PcDmisShared.Properties.Resources.SpecifiedToleranceZoneOffsetTip));
                     break;
                 default:
                     break;
