@@ -170,9 +170,8 @@ namespace DimensionSharedViews.Helpers
                 i_Item.Parent.Visibility = System.Windows.Visibility.Visible;
                 if (i_Item.Visibility == System.Windows.Visibility.Visible)
                     i_Item.Parent.ChildrenVisibility = System.Windows.Visibility.Visible;
-                // The tags are refreshed on the child, not on the parent whose visibility just
-                // changed.
-                UpdateFilter(i_Item);
+                // The tags are refreshed on the parent whose visibility just changed.
+                UpdateFilter(i_Item.Parent);
                 MakeParentVisible(i_Item.Parent as FeatureViewItem);
             }
         }
@@ -196,6 +195,8 @@ namespace DimensionSharedViews.Helpers
             {
                 if (inItem.Children != null)
                 {
+                    if (clearTags)
+                        inItem.Tags.Remove(Filter);
                     foreach (ListItem item in inItem.Children)
                     {
                         if (item.Visibility != System.Windows.Visibility.Visible || item.Tags.Contains(Filter))
