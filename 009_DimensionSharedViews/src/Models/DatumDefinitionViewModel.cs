@@ -205,7 +205,7 @@ namespace DimensionSharedViews.Models
 
         private FeatureViewItem IdToFeature(ulong uniqueId) =>
              ListItems.OfType<FeatureViewItem>().
-             FirstOrDefault(i => (i.UniqueID == uniqueId || i.Children.Any(child => ((FeatureViewItem)child).UniqueID == uniqueId)));
+             FirstOrDefault(i => (i.UniqueID == uniqueId || (i.Children != null && i.Children.Any(child => ((FeatureViewItem)child).UniqueID == uniqueId))));
 
         private bool isItemOrChildSelected(ListItem item) => (item.IsSelected ||
             (item.Children != null && item.Children.Any(child => child.IsSelected)));
@@ -377,7 +377,7 @@ namespace DimensionSharedViews.Models
                 // A general datum replaces both any datum with the same name and any datum already
                 // defined on the chosen feature.
                 var overlapDatumViewItem = Datums.FirstOrDefault(i_Datum => i_Datum.Name == DisplayedName);
-                var existingFeatureSpecificDatumViewItem = Datums.FirstOrDefault(i_Datum => i_Datum.FeatureUniqueIDs.Contains(selectedFeature.UniqueID));
+                var existingFeatureSpecificDatumViewItem = Datums.FirstOrDefault(i_Datum => i_Datum.FeatureUniqueIDs.Contains(selectedItemOrChildUniqueID(selectedFeature)));
                 RemoveDatum(overlapDatumViewItem);
                 RemoveDatum(existingFeatureSpecificDatumViewItem);
 
@@ -519,7 +519,7 @@ namespace DimensionSharedViews.Models
                 Name = _DisplayedName,
                 UniqueID = 0,
                 FeatureUniqueIDs = SelectedFeaturedDatums.OfType<FeaturedDatumViewItem>().
-                                                          SelectMany(f1 => f1.Features.Select(f2 => f2.UniqueID)).
+                                                          SelectMany(f1 => f1.DatumViewItem.FeatureUniqueIDs).
                                                           ToList(),
                 IsMatched = true,
                 DatumType = _DatumType
@@ -565,7 +565,7 @@ namespace DimensionSharedViews.Models
                 var featureUniqueId = i_DatumViewItem.FeatureUniqueIDs.FirstOrDefault();
                 var selectedFeature = ListItems.OfType<FeatureViewItem>().
                                                 FirstOrDefault(i => i.UniqueID == featureUniqueId ||
-                                                    i.Children.Any(s => ((FeatureViewItem)s).UniqueID == featureUniqueId));                
+                                                    (i.Children != null && i.Children.Any(s => ((FeatureViewItem)s).UniqueID == featureUniqueId)));                
                 FeaturedDatumViewItem featuredDatumViewItem =
                     new FeaturedDatumViewItem(i_DatumViewItem.Name,
                                               i_DatumViewItem.FeatureUniqueIDs.Select(IdToFeature),
