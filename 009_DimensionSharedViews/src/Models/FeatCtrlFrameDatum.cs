@@ -179,8 +179,8 @@ namespace DimensionSharedViews.Models
             }
             set
             {
-                // Turning the ASME option off clears the symbol to None, while turning ISO off
-                // below sets it to Translation instead.
+                // Turning the ASME option off clears the symbol to None, as turning ISO off
+                // below does too.
                 if (Set(value) && value == false && GetStandardType() == GeoTolStandardType.ASME)
                 {
                     TranslationSymbol = TranslationSymbolType.None;
@@ -202,7 +202,7 @@ namespace DimensionSharedViews.Models
             {
                 if (Set(value) && value == false && GetStandardType() == GeoTolStandardType.ISO)
                 {
-                    TranslationSymbol = TranslationSymbolType.Translation;
+                    TranslationSymbol = TranslationSymbolType.None;
                 }
             }
         }
