@@ -170,9 +170,9 @@ namespace DimensionSharedViews.Models
 
             if (hasSelected)
             {
-                // This takes the first matched candidate in list order, which may be a predefined
-                // one even though only non-predefined ones were counted above.
-                selectedDatum.Datum = selectedDatum.Candidates.FirstOrDefault(i_Item => i_Item.IsMatched);
+                // This takes the first matched candidate in list order that is not predefined,
+                // matching the ones counted above.
+                selectedDatum.Datum = selectedDatum.Candidates.FirstOrDefault(i_Item => !i_Item.IsPredefined() && i_Item.IsMatched);
             }
 
             return hasSelected;
