@@ -475,8 +475,11 @@ namespace DimensionSharedViews.Services
 
         private void SelectFeature(FeatureViewItem feature)
         {
-            // The selectability and duplicate checks of the ListItem overload are not repeated
-            // here.
+            // Only a selectable feature that is not yet selected is added. Children are not
+            // selected here.
+            if (!feature.IsSelectable || feature.IsSelected)
+                return;
+
             feature.IsSelected = true;
             feature.SelectedPosition = SelectedItems.Count + 1;
             SelectedItems.Add(feature);
