@@ -18,7 +18,7 @@ namespace Honeycomb.Shared
                                 {
                                     var valueToken = i_Task.Result;
                                     OnBeginBroadcast?.Invoke(valueToken);
-                                    _pendingEvents.Add(i_Channel, valueToken);
+                                    _pendingEvents[i_Channel] = valueToken;
                                     return System.Threading.Tasks.Task.CompletedTask;
                                 });
                     });
