@@ -171,7 +171,7 @@ namespace Honeycomb.Shared
                     return new Tuple<bool, T>(true, app.First());
                 }
 
-                return new Tuple<bool, T>(true, default(T));
+                return new Tuple<bool, T>(false, default(T));
             }
             catch (Exception e)
             {
