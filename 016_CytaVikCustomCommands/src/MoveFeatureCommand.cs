@@ -162,8 +162,9 @@ namespace CytaVik.CustomCommands
                             int numHits = feature.DataPoints.Count;
                             char[] delims = new char[] { '[', ']' };
                             // Takes the text between the brackets, so "Hit[3]" gives "3"; a term
-                            // without a bracket throws here.
-                            string index = terms[1].Split(delims)[1];
+                            // without a bracket gives an empty string.
+                            string[] hitParts = terms[1].Split(delims);
+                            string index = hitParts.Length > 1 ? hitParts[1] : string.Empty;
                             if (int.TryParse(index, out hitIndex))
                             {
                                 // Hit numbers typed by the user are 1-based; anything outside
@@ -177,18 +178,22 @@ namespace CytaVik.CustomCommands
                             {
                                 hitIndex = m_Dialog.CurrentHitIndex;
                             }
-                            HitIndex = hitIndex;
+                            HitIndex = hitIndex - 1;
                             // Rebuilds the ID text so it shows the hit actually kept after
                             // validation.
                             ReferenceCommandId = GetReferenceCommandId(feature, hitIndex, numHits);
+                        }
+                        else
+                        {
+                            HitIndex = command != null ? -1 : m_Dialog.CurrentHitIndex - 1;
                         }
                     }
                     else
                     {
                         ReferenceCommandGuid = m_Dialog.CurrentReferenceCommandGuid;
-                        HitIndex = m_Dialog.CurrentHitIndex;
+                        HitIndex = m_Dialog.CurrentHitIndex - 1;
                     }
-                    m_Dialog.CurrentHitIndex = HitIndex;
+                    m_Dialog.CurrentHitIndex = HitIndex + 1;
                     m_Dialog.CurrentReferenceCommandId = ReferenceCommandId;
                     m_Dialog.CurrentReferenceCommandGuid = ReferenceCommandGuid;
                 }
@@ -793,9 +798,9 @@ namespace CytaVik.CustomCommands
             {
                 max_dev = -1e+100;
                 max_index = i;
-                // The scan starts at i + 1, so slot i itself is only chosen when no later entry is
-                // larger; max_index starts at i for that case and for the last element.
-                for (int j = i + 1; j < deviations.Count; ++j)
+                // The scan starts at i, so slot i itself is compared with the later entries;
+                // max_index starts at i for that case and for the last element.
+                for (int j = i; j < deviations.Count; ++j)
                 {
                     if (max_dev < Math.Abs(deviations[j]))
                     {

@@ -95,6 +95,23 @@ namespace CytaVikCustomCommands.Tests
         }
 
         [Fact]
+        public void MoveTo_MovesToTheReferenceTypedIntoTheCommand()
+        {
+            MoveFeatureCommand command;
+            using (HostCommandManager manager = NewProgram(out command))
+            {
+                command.ReferenceCommandId = "CIR1.Hit";
+                command.ReferenceCommandId = "CIR1.Hit[3]";
+                command.DoExecute(manager.PartProgram.Execution);
+                command.ReferenceCommandId = "PLN1";
+                command.DoExecute(manager.PartProgram.Execution);
+                manager.PartProgram.Execution.WaitForAllObjectsToExecute();
+
+                Assert.Equal(new[] { new Point3(5, 20, 0), new Point3(5, 5, 0) }, manager.PartProgram.Execution.Requests.Select(r => r.Point));
+            }
+        }
+
+        [Fact]
         public void MoveTo_ATypedPolarPositionIsMovedToInCartesian()
         {
             MoveFeatureCommand command;
@@ -190,6 +207,7 @@ namespace CytaVikCustomCommands.Tests
         [InlineData("In & Out", 2, new[] { 1, 4 })]
         [InlineData("Out Of Tolerance", 2, new[] { 1, 3, 4 })]
         [InlineData("'n' Worst", 2, new[] { 4, 1 })]
+        [InlineData("'n' Worst", 3, new[] { 4, 1, 3 })]
         public void FilteredPoints_FollowTheFilter(string filter, int nWorst, int[] expectedHits)
         {
             MoveFeatureCommand command;
