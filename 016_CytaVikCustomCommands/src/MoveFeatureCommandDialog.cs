@@ -358,6 +358,7 @@ namespace CytaVik.CustomCommands
                 this.m_CurrentReferenceCommandGuid = i_command.ReferenceCommandGuid;
                 this.m_CurrentReferenceCommand = i_command.ReferenceCommand;
                 this.m_CurrentReferenceCommandId = i_command.ReferenceCommandId;
+                this.m_CurrentLocation = i_command.MoveLocation;
 
                 this.Cartesian = ( i_command.Cartesian.Selected == StringsTable.Cartesian );
 
@@ -746,7 +747,7 @@ namespace CytaVik.CustomCommands
             {
                 this.UpdateMoveLocation( this.m_CurrentLocation );
             } else {
-                this.UpdateMovePosition( this.GetCommandCentroid( this.m_CurrentReferenceCommand ) );
+                this.UpdateMovePosition( this.GetDisplayCentroid( this.m_CurrentReferenceCommand ) );
             }
         }
 
@@ -1053,7 +1054,7 @@ namespace CytaVik.CustomCommands
                     } 
                     else 
                     {
-                        this.UpdateMovePosition(this.GetCommandCentroid(data.Command));
+                        this.UpdateMovePosition(this.GetDisplayCentroid(data.Command));
                     }
 
                     // The filter and method groups follow whether the newly selected command is a
@@ -1120,6 +1121,18 @@ namespace CytaVik.CustomCommands
             }
 
             return null;
+        }
+
+        private Point3 GetDisplayCentroid( IToolkitCommand i_Command )
+        {
+            Point3 centroid = this.GetCommandCentroid(i_Command);
+            if (centroid != (Point3)null && !this.Cartesian)
+            {
+                Point3 polar = new Point3();
+                MoveFeatureCommandDialog.CartesianToPolar(centroid, polar);
+                return polar;
+            }
+            return centroid;
         }
 
         void UpdateMoveLocation( MoveFeatureCommand.Coordinates i_moveLocation )
