@@ -78,5 +78,23 @@ namespace QIFExportLibrary.Tests
             Assert.Equal("1", circle.Element(Q + "FeatureItemId").Attribute("xId").Value);
             Assert.Null(results.Descendants(Q + "MeasuredPointSets").SingleOrDefault()?.Element(Q + "MeasuredPointSet"));
         }
+
+        [Fact]
+        public void Write_ResultsOnly_AppendsARunWithPointSetsOfTwoOfItsFeatures()
+        {
+            string folder = Folder();
+            File.WriteAllText(Path.Combine(folder, "part.qif"), Mbd.Replace(@"<FeatureItems n=""1""><CircleFeatureItem id=""1""/>", @"<FeatureItems n=""3""><CircleFeatureItem id=""1""/><CircleFeatureItem id=""3""/><CircleFeatureItem id=""4""/>"));
+            string measured = Measured.Replace(@"""Features"": [", @"""Features"": [ { ""ID"": ""3"", ""Name"": ""CIR2"", ""MeasuredValue"": { ""X"": 4, ""Y"": 2, ""Z"": 3, ""K"": 1, ""D"": 8 } }, { ""ID"": ""4"", ""Name"": ""CIR3"", ""MeasuredValue"": { ""X"": 9, ""Y"": 2, ""Z"": 3, ""K"": 1, ""D"": 6 } },")
+                .Replace(@"""PointSets"": [", @"""PointSets"": [ { ""FeatureID"": ""3"", ""NominalPoints"": [ [4, 0, 0, 1, 0, 0] ], ""MeasuredPoints"": [ [4.01, 0, 0, 1, 0, 0, 0.5] ] },");
+            string result = Path.Combine(folder, "results.qif");
+            QifWriter writer = new QifWriter(Path.Combine(folder, "part.qif"), measured, QifOutputModeEnum.Results_Only);
+
+            writer.Write(result);
+            writer.Write(result);
+
+            XElement[] runs = XElement.Load(result).Descendants(Q + "MeasurementResults").ToArray();
+            Assert.Equal(2, runs.Length);
+            Assert.Equal(2, runs[1].Descendants(Q + "MeasuredPointSet").Count());
+        }
     }
 }

@@ -1055,16 +1055,18 @@ namespace QIFExportLibrary.Classes
                 foreach (var featMeas in qifDocument.Results.MeasurementResultsSet.MeasurementResults[0].MeasuredFeatures.FeatureMeasurement)
                 {
                     // A feature measurement belongs to this measured set when its point list
-                    // points at it; features without a point list are skipped only if they are not
-                    // shape measurements, so a shape measurement whose PointList is null throws.
-                    if (featMeas is ShapeFeatureMeasurementBaseType featMeasShape && featMeasShape.PointList.PointSetId.Any(item => item.Value == measPointSetId))
+                    // points at it; features that are not shape measurements or have no point list
+                    // are skipped.
+                    if (featMeas is ShapeFeatureMeasurementBaseType featMeasShape && featMeasShape.PointList?.PointSetId != null && featMeasShape.PointList.PointSetId.Any(item => item.Value == measPointSetId))
                     {
                         var measuredPointSetId = featMeasShape.PointList.PointSetId[0].Value;
                         var measuredPointSet = qifDocument.Results.MeasurementResultsSet.MeasurementResults[0].MeasuredPointSets.MeasuredPointSet.First(item => item.id == measuredPointSetId);
-                        // The key is the feature's design id from FeatureItemId.Value and the
-                        // value is the nominal id list stored on the measured set, the same form
-                        // createNominalPointSets produced.
-                        result.Add(featMeasShape.FeatureItemId.Value.ToString(), ((ListQIFReferenceFullType)measuredPointSet.Item7).Items[0].ToString());
+                        // The key is the feature's design id, from FeatureItemId.xId for external
+                        // references or FeatureItemId.Value otherwise, and the value is the nominal
+                        // id list stored on the measured set, the same form createNominalPointSets
+                        // produced.
+                        var featureDesignId = featMeasShape.FeatureItemId.xIdSpecified ? featMeasShape.FeatureItemId.xId : featMeasShape.FeatureItemId.Value;
+                        result.Add(featureDesignId.ToString(), ((ListQIFReferenceFullType)measuredPointSet.Item7).Items[0].ToString());
                     }
                 }
             }
