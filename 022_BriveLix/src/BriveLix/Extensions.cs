@@ -19,10 +19,10 @@ namespace BriveLix
         /// <returns>System.Array.</returns>
         static Array deepCopyArray(Array sourceArray)
         {
-            // An empty array copies to null, not to an empty array.
+            // An empty array copies to a new empty array.
             if (sourceArray.Length <= 0)
             {
-                return null;
+                return Array.CreateInstance(sourceArray.GetType().GetElementType(), 0);
             }
 
             Array targetArray = Array.CreateInstance(sourceArray.GetType().GetElementType(), sourceArray.Length);
@@ -50,7 +50,7 @@ namespace BriveLix
                 System.Collections.IList sourceList = sourceGeneric as System.Collections.IList;
                 if (sourceList != null && sourceList.Count <= 0)
                 {
-                    return null;
+                    return Activator.CreateInstance(sourceList.GetType());
                 }
 
                 // The copy is built with the parameterless constructor of the source's own type.
@@ -69,17 +69,17 @@ namespace BriveLix
                     System.Collections.IDictionary sourceDict = sourceGeneric as System.Collections.IDictionary;
                     if (sourceDict != null && sourceDict.Count <= 0)
                     {
-                        return null;
+                        return Activator.CreateInstance(sourceDict.GetType());
                     }
 
-                    // Dictionary entries are copied by reference; keys and values are not
+                    // Dictionary keys are copied by reference; values are
                     // deep-copied.
                     System.Collections.IDictionary targetSourceCollection = Activator.CreateInstance(sourceDict.GetType()) as System.Collections.IDictionary;
 
                     foreach (object key in sourceDict.Keys)
                     {
                         if (targetSourceCollection != null)
-                            targetSourceCollection[key] = sourceDict[key];
+                            targetSourceCollection[key] = DeepCopy(sourceDict[key]);
                     }
                     return targetSourceCollection;
                 }
