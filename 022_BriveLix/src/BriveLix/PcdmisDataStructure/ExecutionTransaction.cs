@@ -23,7 +23,7 @@ namespace BriveLix.PcdmisDataStructure
         {
             get
             {
-                return this.Datetime.Ticks.ToString();
+                return this.Datetime.ToFileTime().ToString();
             }
             set
             {
