@@ -101,6 +101,25 @@ public class QdasExportTests : IClassFixture<QdasFolder>
     }
 
     [Fact]
+    public void CounterGivesEachRunOfANumberedFileItsOwnFile()
+    {
+        string dataFile = q.Out("counter.QdasData.xml");
+        Directory.CreateDirectory(Path.GetDirectoryName(dataFile));
+        QdasExportService.CreateQdasDataFile(q.Cfg, q.Catalog, q.Settings, q.Predefined, "en-US", q.Stat, dataFile);
+        var data = classQdasData.XmlDeserializeQdasData(dataFile);
+        data.InterfaceSettings.DefaultFolder = q.Out("counter");
+        data.InterfaceSettings.FileNameSegment2 = data.InterfaceSettings.FileNameSegment3 = classQdasInterfaceSettings.EnumFileName.Empty;
+        data.InterfaceSettings.Use4DigitsCounter = true;
+        foreach (var c in data.CharacteristicsData.Cast<classCharacteristicData>().Skip(1)) c.FileNumber = "1";
+        data.XMLSerializeQdasData(dataFile);
+
+        QdasExportService.CreateQdasAsciiFile(dataFile, q.Stat, "", "", "", classQdasInterfaceSettings.EnumQdasFileType.DFQ);
+        QdasExportService.CreateQdasAsciiFile(dataFile, q.Stat, "", "", "", classQdasInterfaceSettings.EnumQdasFileType.DFQ);
+
+        Assert.Equal(2, Directory.GetFiles(q.Out("counter"), "*.dfq").Length);
+    }
+
+    [Fact]
     public void ReadsKeySettingsCatalogItemsAndStatisticsInfo()
     {
         var predefinedK2 = QdasExportService.QueryKeySettingsFromQdasCfgFile(q.Cfg, StatusFilterEnum.All, WhereFromFilterEnum.All,

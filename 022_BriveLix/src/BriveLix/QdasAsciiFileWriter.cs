@@ -204,7 +204,7 @@ namespace BriveLix
             // create directory if the folder isn't exist.
             string path = Path.GetDirectoryName(fileName);
             // A bare file name has no directory part, and then nothing is created.
-            if (!Directory.Exists(path) && path != null)
+            if (!string.IsNullOrEmpty(path) && !Directory.Exists(path))
                 Directory.CreateDirectory(path);
 
             // Each distinct file number becomes its own output file.
@@ -746,14 +746,14 @@ namespace BriveLix
                                 // because writeInlineValueData above handles supportedInlineValueKeys.
                                 if (supportedInlineValueKeys.Contains(keyName)) continue;
 
-                                // valueIndex counts every entry, including entry 0 and
-                                // non-executed ones. It therefore differs from the display indices
-                                // used in the description.
+                                // valueIndex counts entry 0 and the entries written, so it
+                                // matches the display indices used in the description.
                                 int valueIndex = 0;
                                 foreach (PcdQdas_ObjectLibrary.classCharacteristicData characteristicData in characteristicDataList)
                                 {
+                                    if (characteristicData != characteristicDataList[0] && !InterfaceSettings.IncludeUnmeasuredDimensions && !characteristicData.Executed) continue;
                                     // Only non-null values are written, but the index still
-                                    // advances, so positions stay aligned with the list.
+                                    // advances, so positions stay aligned with the display indices.
                                     if (characteristicData.GetPropertyValue(keyName) != null)
                                         writeKeyValueData(streamWriter, keyName, characteristicData, valueIndex, "");
                                     valueIndex++;
@@ -1191,14 +1191,26 @@ namespace BriveLix
                     if (path.Substring(path.Length - 1, 1) != "\\") path += separator;
 
                     // The counter takes the first number from 0001 to 9999 that is free for all of
-                    // .dfq, .dfd and .dfx. If every number is taken, no counter is added.
+                    // .dfq, .dfd and .dfx, with every file number appended. If every number is
+                    // taken, no counter is added.
+                    List<string> fileNumberList = CharacteristicDataList.GetFileNumberList();
                     for (var i = 1; i < 10000; i++)
                     {
                         string counter = i.ToString("0000");
-                        string pathDfq = path + counter + ".dfq";
-                        string pathDfd = path + counter + ".dfd";
-                        string pathDfx = path + counter + ".dfx";
-                        if (!File.Exists(pathDfq) && !File.Exists(pathDfd) && !File.Exists(pathDfx))
+                        bool isFree = true;
+                        foreach (string fileNumber in fileNumberList.Concat(new[] { "ALL" }))
+                        {
+                            string suffix = fileNumber == "ALL" ? "" : fileNumber;
+                            string pathDfq = path + counter + suffix + ".dfq";
+                            string pathDfd = path + counter + suffix + ".dfd";
+                            string pathDfx = path + counter + suffix + ".dfx";
+                            if (File.Exists(pathDfq) || File.Exists(pathDfd) || File.Exists(pathDfx))
+                            {
+                                isFree = false;
+                                break;
+                            }
+                        }
+                        if (isFree)
                         {
                             path += counter;
                             break;
