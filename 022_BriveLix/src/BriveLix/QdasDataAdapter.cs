@@ -23,7 +23,7 @@ namespace BriveLix
 
         private String formatDoubleAsString(double value, int decimalPlaces)
         {
-            return String.Format("{0:F" + decimalPlaces + "}", value);
+            return String.Format(CultureInfo.InvariantCulture, "{0:F" + decimalPlaces + "}", value);
         }
 
         /// <summary>
@@ -197,7 +197,7 @@ namespace BriveLix
                             updateDataToCharacteristicDataList(sb);
 
                             if (dimensionCmd.DimensionType == PcdmisDataStructure.DimensionTypeEnum.DIMENSION_PROFILE ||
-                                dimensionCmd.DimensionType == PcdmisDataStructure.DimensionTypeEnum.DIMENSION_PROFILE ||
+                                isGeotolProfileDimension(dimensionCmd) ||
                                 dimensionCmd.DimensionType == PcdmisDataStructure.DimensionTypeEnum.DIMENSION_PROFILE_LINE
                             )
                             {
