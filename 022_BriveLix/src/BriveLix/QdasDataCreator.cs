@@ -2714,6 +2714,12 @@ namespace BriveLix
                     }
                     break;
 
+                case "ROUNDNESS":
+                    {
+                        res = 102;
+                    }
+                    break;
+
                 case "CYLINDRICITY":
                     {
                         res = 103;
