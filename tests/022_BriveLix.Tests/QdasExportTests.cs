@@ -150,6 +150,17 @@ public class QdasExportTests : IClassFixture<QdasFolder>
     }
 
     [Fact]
+    public void CatalogFileEndingInASingleByteAccentedLetterIsParsed()
+    {
+        string folder = Path.Combine(q.Root, "latin1");
+        Directory.CreateDirectory(folder);
+        File.WriteAllBytes(Path.Combine(folder, "Mine.dfd"), File.ReadAllBytes(q.Catalog).Concat(new byte[] { 0x0D, 0x0A, (byte)'K', (byte)'4', (byte)'0', (byte)'6', (byte)'2', (byte)'/', (byte)'9', (byte)' ', 0xE9 }).ToArray());
+        QdasExportService.ParseCatalogFile("Mine.dfd", folder);
+
+        Assert.True(File.Exists(Path.Combine(folder, "Mine", "K4060.QdasCatalog.xml")));
+    }
+
+    [Fact]
     public void WrittenDfqParsesBackIntoPartAndCharacteristics()
     {
         string outFile = q.Out("parse");

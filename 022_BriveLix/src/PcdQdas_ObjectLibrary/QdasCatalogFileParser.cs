@@ -253,12 +253,10 @@ namespace PcdQdas_ObjectLibrary
                 }
             }
 
-            // Reaching the end inside a multibyte character throws rather than returning false;
-            // the caller does not catch this, so a truncated trailing character escapes from
-            // ReadFile.
+            // Reaching the end inside a multibyte character means the data is not valid UTF-8.
             if (charByteCounter > 1)
             {
-                throw new Exception("Unexpected");
+                return false;
             }
 
             return true;
