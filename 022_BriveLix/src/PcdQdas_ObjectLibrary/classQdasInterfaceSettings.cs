@@ -171,8 +171,7 @@ namespace PcdQdas_ObjectLibrary
 
         public object Clone()
         {
-            // Value copy of every setting except DefaultClassForProfileMeas and
-            // DefaultClassForProfileMaxMin, which fall back to 2 in the copy.
+            // Value copy of every setting.
             return new classQdasInterfaceSettings()
             {
                 Attribute = this.Attribute,
@@ -196,6 +195,8 @@ namespace PcdQdas_ObjectLibrary
                 ReportTolForAxesOfTruePosition = this.ReportTolForAxesOfTruePosition,
                 GroupPolarAxisForTruePosition = this.GroupPolarAxisForTruePosition,
                 IncludeUnmeasuredDimensions = this.IncludeUnmeasuredDimensions,
+                DefaultClassForProfileMeas = this.DefaultClassForProfileMeas,
+                DefaultClassForProfileMaxMin = this.DefaultClassForProfileMaxMin,
                 Encoding = this.Encoding
             };
         }
