@@ -131,9 +131,9 @@ namespace PcdQdas_ObjectLibrary
                 classQdasSubCatalog subCatalog = this.SubCatalog.Search(subCatalogNumber);
 
                 // if the subcatalog is found, the user is looking for the sub items.
-                if (subCatalog != null)
+                if (subCatalog != null && subCatalog.SubCatalogItems != null)
                 {
-                    // Throws NullReferenceException if the sub-catalog has no items, since
+                    // A sub-catalog with no items yields an empty collection, since
                     // SubCatalogItems stays null until ReadFile adds one.
                     foreach (string subitem in subCatalog.SubCatalogItems)
                     {
