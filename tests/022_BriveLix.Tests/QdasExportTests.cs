@@ -161,6 +161,15 @@ public class QdasExportTests : IClassFixture<QdasFolder>
     }
 
     [Fact]
+    public void InsertedCharacteristicWhosePredecessorIsGoneIsAppended()
+    {
+        var list = new CollectionCharacteristicsData { new classCharacteristicData { UID = "a", FileNumber = "1" } };
+        list.Insert(new classCharacteristicData { UID = "b", LastUID = "removed", FileNumber = "1" });
+
+        Assert.Equal(new[] { "a", "b" }, list.Select(c => c.UID));
+    }
+
+    [Fact]
     public void WrittenDfqParsesBackIntoPartAndCharacteristics()
     {
         string outFile = q.Out("parse");

@@ -324,8 +324,7 @@ namespace PcdQdas_ObjectLibrary
         {
             int locPos = -1 ;
             var locCounter = 0 ;
-            // If LastUID is set but no UID matches, the item is never added, yet renumbering still
-            // runs and 0 is returned.
+            // If LastUID is set but no UID matches, the item is appended and 0 is returned.
             if( charData.LastUID != null )
             {
                 while (locCounter < Count)
@@ -341,6 +340,8 @@ namespace PcdQdas_ObjectLibrary
                     }
                     locCounter ++ ;
                 }
+                if (locPos == -1)
+                    Add( charData );
             }
             else
                 Add( charData );
@@ -349,7 +350,7 @@ namespace PcdQdas_ObjectLibrary
             // positions.
             SortCmdCounter();
             SortOrderInFileByFileNumber( charData.FileNumber );
-            // Returns the insert index, or 0 when the item was appended or not placed.
+            // Returns the insert index, or 0 when the item was appended.
             return (locPos + 1);
         }
 
