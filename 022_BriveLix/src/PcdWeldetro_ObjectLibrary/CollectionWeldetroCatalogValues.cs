@@ -76,7 +76,7 @@ namespace PcdQdas_ObjectLibrary
                     case EnumWeldetroCatalogValuesSortFor.Kxxx4:
                         return String.Compare(x.Kxxx4, y.Kxxx4, StringComparison.Ordinal);
 
-                    // Kxxx5, Kxxx6 and unknown keys always return -1, which leaves the sort order
+                    // Unknown keys always return -1, which leaves the sort order
                     // undefined for them.
                     default:
                        
@@ -84,9 +84,9 @@ namespace PcdQdas_ObjectLibrary
                     // the keys can not be evaluated this way, because unit is..
                     //  sometimes text and sometimes number
                     case EnumWeldetroCatalogValuesSortFor.Kxxx5 :
-                         return -1;
+                         return 0;
                     case EnumWeldetroCatalogValuesSortFor.Kxxx6:
-                         return -1;
+                         return 0;
                 }
             }
             catch (Exception)
