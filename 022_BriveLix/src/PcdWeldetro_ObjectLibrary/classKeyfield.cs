@@ -65,7 +65,7 @@ namespace PcdQdas_ObjectLibrary
         }
 
         /// <summary>
-        /// Persistence is not a parameter and keeps its default of false, so Clone also loses it.
+        /// Persistence is not a parameter and keeps its default of false; Clone sets it separately.
         /// </summary>
         public classKeyField(string key, string customFieldName, string catalog, string fieldName, string fieldType, bool mandatory, string maxLength, string whereFrom, bool preDefined, bool status)
         {
@@ -86,12 +86,12 @@ namespace PcdQdas_ObjectLibrary
         #region IClonable, IComparable
         public object Clone()
         {
-            return new classKeyField(Key, CustomFieldName, Catalog, FieldName, FieldType, Mandatory, MaxLength, WhereFrom, PredefinedValue, Status);
+            return new classKeyField(Key, CustomFieldName, Catalog, FieldName, FieldType, Mandatory, MaxLength, WhereFrom, PredefinedValue, Status) { Persistence = Persistence };
         }
 
         /// <summary>
-        /// Only equality is expressed (0 or -1). Persistence is compared here, so a clone of an
-        /// object with Persistence set compares unequal to its source.
+        /// Only equality is expressed (0 or -1). Persistence is compared here, and Clone copies it,
+        /// so a clone compares equal to its source.
         /// </summary>
         public int CompareTo(object obj)
         {
