@@ -115,8 +115,8 @@ namespace PcdQdas_ObjectLibrary
         }
 
         /// <summary>
-        /// Any failure, such as a bad path or a serialization error, is swallowed, so the caller
-        /// cannot tell that nothing was written. If an exception occurs after the file is opened,
+        /// Any failure, such as a bad path or a serialization error, is passed on to the caller.
+        /// If an exception occurs after the file is opened,
         /// the writer is not closed.
         /// </summary>
         public void XMLSerializeDefinedFieldContents(string fileName)
@@ -133,7 +133,7 @@ namespace PcdQdas_ObjectLibrary
             }
             catch (Exception )
             {
-                return;
+                throw;
             }
         }
 
