@@ -93,6 +93,12 @@ public static class GenericHostConstants
         }
 
         var sourcePath = Path.Combine(AppContext.BaseDirectory, fileName);
+        var destinationDirectory = Path.GetDirectoryName(destinationPath);
+        if (!string.IsNullOrEmpty(destinationDirectory))
+        {
+            PathExtensions.CreateDirectory(destinationDirectory);
+        }
+
         CopyFile(sourcePath, destinationPath);
 
         return destinationPath;
