@@ -120,7 +120,9 @@ public static class ReflectionHelper
         while (type.BaseType != null)
         {
             type = type.BaseType;
-            propInfos.AddRange(type.GetProperties(BindingFlags.Instance | BindingFlags.NonPublic));
+            propInfos.AddRange(type.GetProperties(BindingFlags.Instance | BindingFlags.NonPublic)
+                .Where(prop => !propInfos.Any(known => known.Module == prop.Module && known.MetadataToken == prop.MetadataToken))
+                .ToArray());
         }
 
         return propInfos;
@@ -202,7 +204,9 @@ public static class ReflectionHelper
         while (type.BaseType != null)
         {
             type = type.BaseType;
-            fields.AddRange(type.GetFields(BindingFlags.Instance | BindingFlags.NonPublic));
+            fields.AddRange(type.GetFields(BindingFlags.Instance | BindingFlags.NonPublic)
+                .Where(field => !fields.Any(known => known.Module == field.Module && known.MetadataToken == field.MetadataToken))
+                .ToArray());
         }
 
         return fields;
