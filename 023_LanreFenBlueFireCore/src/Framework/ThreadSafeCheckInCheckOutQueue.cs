@@ -25,6 +25,8 @@ public class ThreadSafeCheckInCheckOutQueue<T> : IThreadSafeCheckInCheckOutColle
 
     private bool _isCleared;
 
+    private CancellationTokenSource _clearSource = new();
+
     /// <summary>
     ///     Constructor that initialized a Queue with a specified capacity, in this instance.
     ///     The capacity cannot be dynamically modified. Currently, upon construction the queue
@@ -112,15 +114,22 @@ public class ThreadSafeCheckInCheckOutQueue<T> : IThreadSafeCheckInCheckOutColle
     {
         while (!TryDequeue(out item))
         {
-            // After Clear a waiter gives up instead of blocking, until Put resets the flag.
-            if (_isCleared)
+            CancellationToken clearToken;
+            lock (_lockObject)
             {
-                return false;
+                // After Clear a waiter gives up instead of blocking, until Put resets the flag.
+                if (_isCleared)
+                {
+                    return false;
+                }
+
+                clearToken = _clearSource.Token;
             }
 
             try
             {
-                _availableItemAwaiter.Wait(token);
+                using var waitSource = CancellationTokenSource.CreateLinkedTokenSource(token, clearToken);
+                _availableItemAwaiter.Wait(waitSource.Token);
             }
             catch (OperationCanceledException)
             {
@@ -176,6 +185,8 @@ public class ThreadSafeCheckInCheckOutQueue<T> : IThreadSafeCheckInCheckOutColle
             // back.
             _fullStackAwaiter.Reset();
             _availableItemAwaiter.Reset();
+            _clearSource.Cancel();
+            _clearSource = new CancellationTokenSource();
         }
     }
 
