@@ -19,6 +19,8 @@ namespace LanreFen.BlueFire.Core.Logging
 
         public PerformanceBenchmark()
         {
+            _metricToType = new Dictionary<string, BenchmarkMetric>();
+            _performanceLoggers = new PerformanceLogger();
         }
 
         public PerformanceBenchmark(BenchmarkType benchmarkType, BfKey benchmarkRunId, int benchmarkId, string fileName, bool withValidation) : base(benchmarkType,
