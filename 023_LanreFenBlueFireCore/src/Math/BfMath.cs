@@ -598,10 +598,9 @@ namespace LanreFen.BlueFire.Core.Math
         [MethodImpl(MethodImplOptions.AggressiveInlining)]
         public static double Rms(this IEnumerable<Vector> vec)
         {
-            // Divides by n - 1, not n. A single element divides by zero, giving Infinity or NaN;
-            // an empty input gives Sqrt of 0 / -1, which is 0.
+            // Divides by n; an empty input gives 0.
             var points = vec.ToArray();
-            var res = Sqrt(points.Select(o => o.Length * o.Length).Sum() / (points.Length - 1));
+            var res = Sqrt(points.Select(o => o.Length * o.Length).Sum() / Max(points.Length, 1));
             return res;
         }
 
@@ -625,9 +624,9 @@ namespace LanreFen.BlueFire.Core.Math
         [MethodImpl(MethodImplOptions.AggressiveInlining)]
         public static double Rms(this IEnumerable<Point> vec)
         {
-            // Uses the same n - 1 divisor and single-element behaviour as the Vector overload.
+            // Uses the same n divisor and empty-input behaviour as the Vector overload.
             var points = vec.ToArray();
-            var res = Sqrt(points.Select(o => o.Length * o.Length).Sum() / (points.Length - 1));
+            var res = Sqrt(points.Select(o => o.Length * o.Length).Sum() / Max(points.Length, 1));
             return res;
         }
 
@@ -672,9 +671,9 @@ namespace LanreFen.BlueFire.Core.Math
         [MethodImpl(MethodImplOptions.AggressiveInlining)]
         public static double Rms(this IEnumerable<double> val)
         {
-            // The n - 1 divisor means [3, 4] gives sqrt(25 / 1) = 5.
+            // The n divisor means [3, 4] gives sqrt(25 / 2), about 3.536.
             var array = val.ToArray();
-            var res = Sqrt(array.Select(o => o * o).Sum() / (array.Length - 1));
+            var res = Sqrt(array.Select(o => o * o).Sum() / Max(array.Length, 1));
             return res;
         }
 
