@@ -135,6 +135,8 @@ namespace LanreFen.BlueFire.Core.Math.Bounding
 				{
 					rect = tempRect;
 				}
+
+				controlPointIndices[currentControlPt] = (controlPointIndices[currentControlPt] + 1) % _numPoints;
 			}
 			return rect;
 		}
@@ -200,7 +202,7 @@ namespace LanreFen.BlueFire.Core.Math.Bounding
 
 			return new BoundingRectangle2D
 			{
-				Center = temp[0],
+				Center = new Vector2D((temp[0].X + temp[2].X) * 0.5f, (temp[0].Y + temp[2].Y) * 0.5f),
 				EdgeA = e0,
 				EdgeB = e1,
 				AreaSquared = areaSquared
