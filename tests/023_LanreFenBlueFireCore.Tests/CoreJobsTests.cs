@@ -182,5 +182,14 @@ namespace LanreFen.BlueFire.Core.Tests
                 File.Delete(file);
             }
         }
+
+        [Fact]
+        public void MovingWindowFilter_MirrorsBothEndsAlike()
+        {
+            // Unit weights over 1 + 1 + 1 samples: the padded signal is 1, 1, 2, 3, 4, 4.
+            Assert.Equal(new List<double> { 4, 6, 9, 11 }, new Math.Filtering.MovingWindowFilter(2).Process(new List<double> { 1, 2, 3, 4 }, Math.Filtering.BoundaryOption.Mirror));
+            // A signal of exactly nR samples: 2, 1, 1, 2, 2, 1.
+            Assert.Equal(new List<double> { 8, 7 }, new Math.Filtering.MovingWindowFilter(4).Process(new List<double> { 1, 2 }, Math.Filtering.BoundaryOption.Mirror));
+        }
     }
 }

@@ -179,8 +179,8 @@ namespace LanreFen.BlueFire.Core.Math.Filtering
             
             var rangeL = originalData.GetRange(0, _nL);
             rangeL.Reverse();
-            // The right mirror starts one place before the end, so the last sample is not copied.
-            var rangeR = originalData.GetRange(originalData.Count - _nR - 1, _nR);
+            // The right mirror takes the last nR samples, matching the left side.
+            var rangeR = originalData.GetRange(originalData.Count - _nR, _nR);
             rangeR.Reverse();
 
             originalData.InsertRange(0, rangeL);
@@ -203,7 +203,7 @@ namespace LanreFen.BlueFire.Core.Math.Filtering
             
             var rangeL = originalData.GetRange(0, _nL);
             rangeL.Reverse();
-            var rangeR = originalData.GetRange(originalData.Count - _nR - 1, _nR);
+            var rangeR = originalData.GetRange(originalData.Count - _nR, _nR);
             rangeR.Reverse();
 
             originalData.InsertRange(0, rangeL);
