@@ -191,5 +191,12 @@ namespace LanreFen.BlueFire.Core.Tests
             // A signal of exactly nR samples: 2, 1, 1, 2, 2, 1.
             Assert.Equal(new List<double> { 8, 7 }, new Math.Filtering.MovingWindowFilter(4).Process(new List<double> { 1, 2 }, Math.Filtering.BoundaryOption.Mirror));
         }
+
+        [Fact]
+        public void JointSet_FormatsWithUnitsAndCopiesTheLastValues()
+        {
+            Assert.StartsWith("[1, 2]", new JointSet(1.0, 2.0).ToString(new JointTypeSet(Data.Machines.JointType.Linear, Data.Machines.JointType.Linear)));
+            Assert.Equal(new[] { 1.0, 5, 6 }, new JointSet(1.0, 2, 3).SetLast(2, new JointSet(4.0, 5, 6)).ToArray());
+        }
     }
 }

@@ -173,7 +173,7 @@ namespace LanreFen.BlueFire.Core.Math
             }
 
             var withDecimals = numDecimals != -1;
-            var numDecimalsStr = "0." + new string('#', numDecimals);
+            var numDecimalsStr = withDecimals ? "0." + new string('#', numDecimals) : string.Empty;
             var uiJoints = ConvertToUiUnits(jointTypes);
             
             string ToStr(int i)
@@ -381,7 +381,7 @@ namespace LanreFen.BlueFire.Core.Math
             if (count > Count)
                 return Resize(count);
             for (var i = Count - count; i < Count; i++)
-                this[i] = _inner[i];
+                this[i] = other[i];
             return this;
         }
 
