@@ -194,7 +194,7 @@ namespace LanreFen.BlueFire.Core.Math
         /// Prints one bracketed line per row. The last entry is written outside the inner loop to
         /// avoid a trailing comma, which means a matrix with zero columns would index column -1.
         /// </summary>
-        public string ToString()
+        public override string ToString()
         {
             var s = string.Empty;
             for (var i = 0; i < RowCount; ++i)
