@@ -15,14 +15,15 @@ namespace LanreFen.BlueFire.Core.Math.Meshing
             var planeThreshold = 10;
             var convexMesh = mesh;
             // Re-hulls the original mesh with a larger planeThreshold each time until the triangle
-            // count is at most maxTriangles. If the input is already small enough it is inflated
-            // without hulling.
-            while (convexMesh.FaceIndices.Count / 3 > maxTriangles)
+            // count is at most maxTriangles. The hull is always tried at least once; where it fails
+            // (a mesh smaller than the threshold), the last mesh is kept.
+            do
             {
-                ConvexHull.ConvexHull.Create(mesh.Points, out ConvexHull<Point, DefaultConvexFace<Point>> hull, planeThreshold);
+                if (!ConvexHull.ConvexHull.Create(mesh.Points, out ConvexHull<Point, DefaultConvexFace<Point>> hull, planeThreshold))
+                    break;
                 convexMesh = hull.ToMesh();
                 planeThreshold += 5;
-            }
+            } while (convexMesh.FaceIndices.Count / 3 > maxTriangles);
 
             // Pushes the vertices out by 4% of the smallest vertex distance from the centroid.
             return new InflationMesh(convexMesh).Inflate(0.04);
