@@ -229,7 +229,7 @@ namespace LanreFen.BlueFire.Core.Math
             _z = z * invLength;
         }
 
-        public string ToString()
+        public override string ToString()
         {
             return $"[{_x}, {_y}, {_z}]";
         }
@@ -341,7 +341,7 @@ namespace LanreFen.BlueFire.Core.Math
 
         public double AngleTo(NormalVector b)
         {
-            // The dot product is not clamped. Rounding slightly past ±1 makes Acos return NaN.
+            // BfMath.Acos clamps to [-1, 1], so rounding slightly past ±1 cannot give NaN.
             return BfMath.Acos(this * b);
         }
 
@@ -509,11 +509,11 @@ namespace LanreFen.BlueFire.Core.Math
         }
 
         /// <summary>
-        /// Computes a - b, the same as the other overload, not b - a.
+        /// Computes b - a, with the scalar on the left.
         /// </summary>
         public static Vector operator -(double b, NormalVector a)
         {
-            return new Vector(a._x - b, a._y - b, a._z - b);
+            return new Vector(b - a._x, b - a._y, b - a._z);
         }
 
         public static NormalVector operator -(NormalVector a)
