@@ -18,6 +18,8 @@ namespace LanreFen.BlueFire.Core.Math
             _minValues = min.ToFloatArray();
             _maxValues = max.ToFloatArray();
             _values = values.ToFloatArray();
+            for (var i = 0; i < _values.Length; i++)
+                _values[i] = (_values[i] - _minValues[i]) / (_maxValues[i] - _minValues[i]);
         }
 
         /// <summary>
@@ -28,6 +30,8 @@ namespace LanreFen.BlueFire.Core.Math
             _values = values.ToFloatArray();
             _minValues = other._minValues;
             _maxValues = other._maxValues;
+            for (var i = 0; i < _values.Length; i++)
+                _values[i] = (_values[i] - _minValues[i]) / (_maxValues[i] - _minValues[i]);
         }
 
         /// <summary>
