@@ -265,9 +265,9 @@ namespace LanreFen.BlueFire.Core.Math
             }
 
             var planeNormal = axis1.CrossP(axis2);
-            // Signed and scaled by |axis1 x axis2|, which is below 1 unless the axes are
-            // perpendicular.
-            return ((p1 - p2) * planeNormal);
+            // CrossP renormalizes, so this is the projection onto the unit common normal; Abs
+            // makes it the unsigned distance.
+            return BfMath.Abs((p1 - p2) * planeNormal);
         }
 
         public bool IsInFrontOfPlane(NormalVector normal, Point ptOnPlane)
@@ -750,7 +750,7 @@ namespace LanreFen.BlueFire.Core.Math
             return this;
         }
 
-        public string ToString()
+        public override string ToString()
         {
             return string.Format("[{0}, {1}, {2}]", _x, _y, _z);
         }
