@@ -47,14 +47,14 @@ namespace LanreFen.BlueFire.Core.Math
         }
 
         /// <summary>
-        /// Atan of r/z divides by z; at z = 0 this gives ±π/2 when r is nonzero, and NaN when r is
+        /// Atan2 of r and z; at z = 0 this gives ±π/2 when r is nonzero, and 0 when r is
         /// also zero.
         /// </summary>
         public SphericVector ToSphericVector()
         {
             return new SphericVector(
                             BfMath.Sqrt(_r * _r + _z * _z),
-                            BfMath.Atan(_r / _z),
+                            BfMath.Atan2(_r, _z),
                             _phi);
         }
 
