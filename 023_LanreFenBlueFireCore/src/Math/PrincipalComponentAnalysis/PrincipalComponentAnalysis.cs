@@ -127,14 +127,16 @@ namespace LanreFen.BlueFire.Core.Math.PrincipalComponentAnalysis
             GenericVector eigenValues;
             Matrix eigenVectors;
 
-            // Columns of the eigenvector matrix are the axes. Their order follows the
-            // decomposition, so the X axis is the first column, not necessarily the largest
-            // eigenvalue.
+            // Columns of the eigenvector matrix are the axes. They are rotated cyclically so the
+            // X axis is the column with the largest eigenvalue.
             MathFactory.GetMatrixOperations(cov).GetEigenDecomposition(out eigenValues, out eigenVectors);
 
-            NormalVector n1 = new NormalVector(eigenVectors[0, 0], eigenVectors[1, 0], eigenVectors[2, 0]);
-            NormalVector n2 = new NormalVector(eigenVectors[0, 1], eigenVectors[1, 1], eigenVectors[2, 1]);
-            NormalVector n3 = new NormalVector(eigenVectors[0, 2], eigenVectors[1, 2], eigenVectors[2, 2]);
+            int c1 = BfMath.MaxIndex(eigenValues.GetDataArray().ToList());
+            int c2 = (c1 + 1) % 3;
+            int c3 = (c1 + 2) % 3;
+            NormalVector n1 = new NormalVector(eigenVectors[0, c1], eigenVectors[1, c1], eigenVectors[2, c1]);
+            NormalVector n2 = new NormalVector(eigenVectors[0, c2], eigenVectors[1, c2], eigenVectors[2, c2]);
+            NormalVector n3 = new NormalVector(eigenVectors[0, c3], eigenVectors[1, c3], eigenVectors[2, c3]);
 
             // Seeded with opposite extremes so the first point replaces both bounds.
             Vector min = new Vector(double.MaxValue, double.MaxValue, double.MaxValue);
