@@ -111,12 +111,12 @@ namespace LanreFen.BlueFire.Core.Math
             {
                 // vp is the length of the vector part, sin(angle/2) for a unit quaternion.
                 var vp = BfMath.Sqrt(X * X + Y * Y + Z * Z);
-                // Below this threshold the division by vp is skipped because vp is close to zero.
+                // Below this threshold vp is close to zero; Atan2 still gives the angle.
                 if (vp <= 1e-06)
                     return (2.0 * BfMath.Atan2(vp, W));
-                // Beyond the threshold the angle is divided by vp, so the two branches do not
-                // measure the same quantity.
-                return (2.0 * BfMath.Atan2(vp, W) / vp);
+                // Beyond the threshold the same formula applies, so both branches measure the
+                // rotation angle.
+                return (2.0 * BfMath.Atan2(vp, W));
             }
         }
 
