@@ -198,5 +198,18 @@ namespace LanreFen.BlueFire.Core.Tests
             Assert.StartsWith("[1, 2]", new JointSet(1.0, 2.0).ToString(new JointTypeSet(Data.Machines.JointType.Linear, Data.Machines.JointType.Linear)));
             Assert.Equal(new[] { 1.0, 5, 6 }, new JointSet(1.0, 2, 3).SetLast(2, new JointSet(4.0, 5, 6)).ToArray());
         }
+
+        [Fact]
+        public void Segment_ClosestPointStaysOnTheSegment()
+        {
+            var segment = new Segment(new Point(0, 0, 0), new Point(1, 0, 0));
+            // The lines meet closest beyond End; the other segment's Start is then the nearest point.
+            Near(0, segment.ComputeClosestPoint(new Segment(new Point(3, -1, 1), new Point(5, 1, 1)), out var distance).DistanceToPoint(new Point(1, 0, 0)));
+            Near(System.Math.Sqrt(6), distance);
+
+            // A collinear segment before Start.
+            Near(0, segment.ComputeClosestPoint(new Segment(new Point(-3, 0, 0), new Point(-2, 0, 0)), out distance).DistanceToPoint(new Point(0, 0, 0)));
+            Near(2, distance);
+        }
     }
 }

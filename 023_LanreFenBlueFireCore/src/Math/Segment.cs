@@ -138,11 +138,12 @@ namespace LanreFen.BlueFire.Core.Math
             // The Vector-by-Vector product is a dot product, so each ratio is a scalar parameter
             // along its own segment.
             var firstRatio = -(segment.LengthSquare * Vector - product * segment.Vector) * constant;
-            // GetPointByRatio clamps each ratio separately to the endpoints, so the result is not
-            // a jointly optimised pair once either ratio leaves [0, 1].
+            // GetPointByRatio clamps the ratio to the endpoints, so the pair is then refined by
+            // projecting onto the other segment and back.
             var p = GetPointByRatio(firstRatio);
             var secondRatio = (LengthSquare * segment.Vector - product * Vector) * constant;
-            var q = segment.GetPointByRatio(secondRatio);
+            var q = segment.ProjectOnSegment(p);
+            p = ProjectOnSegment(q);
             distance = (p - q).Length;
             return p;
         }
@@ -169,7 +170,7 @@ namespace LanreFen.BlueFire.Core.Math
             // When the segments do not overlap, interSeg is the gap between them, so its length is
             // the distance.
             distance = intersect ? 0.0 : interSeg.Length;
-            return interSeg.Start;
+            return ProjectOnSegment(interSeg.Start);
         }
 
         public Point ComputeClosestPointForParallel(Segment segment, out double distance)
@@ -453,17 +454,16 @@ namespace LanreFen.BlueFire.Core.Math
             var s = obj as Segment;
             if (s == null) return false;
 
-            // Endpoint order is ignored. However, GetHashCode depends on order, so a segment and
-            // its flip are equal but can hash differently.
+            // Endpoint order is ignored. GetHashCode is order-independent as well, so a segment and
+            // its flip hash the same.
             return (Start == s.Start && End == s.End) || (Start == s.End && End == s.Start);
         }
 
         public override int GetHashCode()
         {
             var hashCode = 1753160635;
-            // Combines the endpoint hashes in a fixed order.
-            hashCode = hashCode * -1521134295 + Start.GetHashCode();
-            hashCode = hashCode * -1521134295 + End.GetHashCode();
+            // Combines the endpoint hashes independently of their order.
+            hashCode = hashCode * -1521134295 + (Start.GetHashCode() ^ End.GetHashCode());
             return hashCode;
         }
 
