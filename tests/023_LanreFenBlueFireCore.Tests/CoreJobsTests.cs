@@ -211,5 +211,22 @@ namespace LanreFen.BlueFire.Core.Tests
             Near(0, segment.ComputeClosestPoint(new Segment(new Point(-3, 0, 0), new Point(-2, 0, 0)), out distance).DistanceToPoint(new Point(0, 0, 0)));
             Near(2, distance);
         }
+
+        private class Unreachable : ISolvable
+        {
+            // Residuals x0 - 3 and x0 - 5 cannot both be zero.
+            public void GetSystemSize(out int nEq, out int nVar) { nEq = 2; nVar = 1; }
+            public void SetPerturbation(GenericVector dx) { dx[0] = 1e-7; }
+            public void Evaluate(GenericVector rhs, GenericVector x) { rhs[0] = x[0] - 3; rhs[1] = x[0] - 5; }
+            public void Evaluate(GenericVector rhs, GenericVector nullSpaceOptimization, GenericVector x) => Evaluate(rhs, x);
+        }
+
+        [Fact]
+        public void GaussNewtonSolver_ReportsAnUnreachedAcceptance()
+        {
+            var solver = MathFactory.GetQuasiGausNewtonSolver(new Unreachable(), new SolverSettings(), null);
+            Assert.False((bool)solver.Solve(new GenericVector(0.0), CancellationToken.None));
+            Near(4, solver.Result[0], 1e-6);
+        }
     }
 }

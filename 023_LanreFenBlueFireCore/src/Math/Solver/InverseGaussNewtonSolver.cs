@@ -69,7 +69,7 @@ namespace LanreFen.BlueFire.Core.Math.Solver
             // Finalize Solution
             Result = _x;
 
-            return true;
+            return EstimatedError <= _settings.AcceptanceCriteria;
         }
 
         public void Cancel()
