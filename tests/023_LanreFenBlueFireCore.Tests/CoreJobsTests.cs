@@ -228,5 +228,12 @@ namespace LanreFen.BlueFire.Core.Tests
             Assert.False((bool)solver.Solve(new GenericVector(0.0), CancellationToken.None));
             Near(4, solver.Result[0], 1e-6);
         }
+
+        [Fact]
+        public void Transform_GivesBackNegativeModifiedDhAngles()
+        {
+            Assert.True(Transform.CreateFromModifiedDh(-0.5, 10, 20, -0.3).TryGetDhModified(out var a, out var alpha, out var d, out var theta));
+            Near(10, a); Near(-0.5, alpha); Near(20, d); Near(-0.3, theta);
+        }
     }
 }

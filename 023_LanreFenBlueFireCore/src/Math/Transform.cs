@@ -1999,10 +1999,10 @@ namespace LanreFen.BlueFire.Core.Math
 
         public bool TryGetDhModified(out double a, out double alpha, out double d, out double theta)
         {
-            // Acos gives theta and alpha in [0, π]; the Asin branch is used only when the cosine
-            // entry is near zero.
-            theta = BfMath.IsZero(_data[0]) ? BfMath.Asin(-_data[4]) : BfMath.Acos(_data[0]);
-            alpha = BfMath.IsZero(_data[10]) ? BfMath.Asin(-_data[9]) : BfMath.Acos(_data[10]);
+            // Atan2 on the sine and cosine entries gives theta and alpha in (-π, π], keeping
+            // their signs.
+            theta = BfMath.Atan2(-_data[4], _data[0]);
+            alpha = BfMath.Atan2(-_data[9], _data[10]);
             a = _data[12];
             // d comes from entry 13 = -sin(alpha)·d unless that is near zero, and then from entry
             // 14 = cos(alpha)·d.
