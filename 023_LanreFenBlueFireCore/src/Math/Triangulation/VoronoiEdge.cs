@@ -30,7 +30,7 @@ namespace LanreFen.BlueFire.Core.Math.Triangulation {
             int hash = 23;
             unchecked {
                 hash = hash * 31 + Source.GetHashCode();
-                hash = hash * 31 + Target.GetHashCode();
+                hash += Target.GetHashCode();
             }
             return hash;
         }
