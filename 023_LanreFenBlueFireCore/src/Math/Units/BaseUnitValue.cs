@@ -33,7 +33,7 @@ public abstract class BaseUnitValue: IUnitValue
     /// Uses the converted Value, not RawValue, formatted with a '.' decimal separator whatever the
     /// culture.
     /// </summary>
-    public string ToString()
+    public override string ToString()
     {
         return Value.ToString(CultureInfo.InvariantCulture);
     }
