@@ -235,5 +235,17 @@ namespace LanreFen.BlueFire.Core.Tests
             Assert.True(Transform.CreateFromModifiedDh(-0.5, 10, 20, -0.3).TryGetDhModified(out var a, out var alpha, out var d, out var theta));
             Near(10, a); Near(-0.5, alpha); Near(20, d); Near(-0.3, theta);
         }
+
+        [Fact]
+        public void Time_ShowsTheTimeUnit()
+        {
+            var time = new Time(90, new UnitSystem { Mode = UnitMode.Imperial });
+            Near(90, time.Value);
+            Assert.Equal("[s]", time.Unit);
+
+            var units = new UnitSystem { Mode = UnitMode.Custom };
+            units.TimeUnit = TimeUnits.Minute;
+            Near(1.5, new Time(90, units).Value);
+        }
     }
 }

@@ -21,11 +21,11 @@ namespace LanreFen.BlueFire.Core.Math.Units
 
         public override double Value
         {
-            get => TemperatureUnitConverter.Convert(_rawValue, Units.TemperatureUnit);
-            set => _rawValue = TemperatureUnitConverter.ConvertBack(value, Units.TemperatureUnit);
+            get => TimeUnitConverter.Convert(_rawValue, Units.TimeUnit);
+            set => _rawValue = TimeUnitConverter.ConvertBack(value, Units.TimeUnit);
         }
 
-        public override string Unit => TemperatureUnitConverter.GetIdentifier(Units.TemperatureUnit);
+        public override string Unit => TimeUnitConverter.GetIdentifier(Units.TimeUnit);
 
         /// <summary>
         /// The indexer uses the time converter, so this[TimeUnits.Minute] = 2 stores 120.
