@@ -199,12 +199,14 @@ namespace LanreFen.BlueFire.Core.Math
         public bool IsParallelTo(Vector4D b)
         {
             // Sums squared 2x2 terms over the cyclic pairs (y, z), (z, w), (w, x) and (x, y),
-            // using default BfMath tolerance. The pairs (x, z) and (y, w) are not checked.
+            // plus the pairs (x, z) and (y, w), using default BfMath tolerance.
             var x = Y * b.Z - b.Y * Z;
             var y = Z * b.W - b.Z * W;
             var z = W * b.X - b.W * X;
             var w = X * b.Y - b.X * Y;
-            return BfMath.IsZero(x * x + y * y + z * z + w * w);
+            var u = X * b.Z - b.X * Z;
+            var v = Y * b.W - b.Y * W;
+            return BfMath.IsZero(x * x + y * y + z * z + w * w + u * u + v * v);
         }
 
         public bool IsPerpendicularTo(Vector4D b)
