@@ -184,6 +184,8 @@ namespace LanreFen.BlueFire.Core.Services.Serialization.JSon
                                 propertyInfo.PropertyType.IsAssignableFrom(typeof(T2)))
                             {
                                 T2 val = propertyInfo.GetValue(data) as T2;
+                                if (val == null)
+                                    continue;
                                 value = val;
                                 break;
                             }
