@@ -38,8 +38,17 @@ namespace LanreFen.BlueFire.Core.Services.Serialization.Protobuf
 
         public virtual bool TryDeserialize<T>(string message, out T data)
         {
-            var stream = new MemoryStream(Convert.FromBase64String(message)) {Position = 0};
             data = default;
+            MemoryStream stream;
+            try
+            {
+                stream = new MemoryStream(Convert.FromBase64String(message)) {Position = 0};
+            }
+            catch (FormatException e)
+            {
+                _logger.Error($"Failed to decode message for {typeof(T)}, error:{e.Message}");
+                return false;
+            }
             return TryDeserialize(stream, out data);
         }
 
