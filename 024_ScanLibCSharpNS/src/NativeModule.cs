@@ -2879,7 +2879,10 @@ internal partial class NativeModule
 			ftt(self, _New_size);
 			return;
 		}
-		ftw(self, _New_size - size, _Ch);
+		for (ulong i = size; i < _New_size; i++)
+		{
+			evn(self, &_Ch, 1uL);
+		}
 	}
 
 	internal unsafe static void DestroyBadCast(std.bad_cast* self)
