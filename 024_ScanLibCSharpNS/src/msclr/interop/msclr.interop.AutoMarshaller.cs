@@ -50,9 +50,10 @@ namespace msclr.interop
 			// Prevents freeing a null handle when the source string was null.
 			if (this._ip != IntPtr.Zero)
 			{
-				// The handle is not reset afterwards, so a second dispose would free the same
+				// The handle is reset afterwards, so a second dispose does not free the same
 				// block twice.
 				Marshal.FreeHGlobal(this._ip);
+				this._ip = IntPtr.Zero;
 			}
 			GC.KeepAlive(this);
 		}
