@@ -50,9 +50,9 @@ namespace CalFileCreator.Models
                 string currentDir = Directory.GetCurrentDirectory();
                 try
                 {
-                    // The relative suffix is appended straight onto the current directory path
-                    // with no separator added.
-                    Directory.SetCurrentDirectory(currentDir + "..\\..\\..\\");
+                    // The relative suffix is combined with the current directory path
+                    // so a separator is placed between them.
+                    Directory.SetCurrentDirectory(Path.Combine(currentDir, "..\\..\\..\\"));
                     return Marshal.PtrToStringAnsi(GetProductVersion());
                 }
                 catch
