@@ -285,8 +285,8 @@ namespace CalFileCreator.Views.MainView
             return connected;
         }
         /// <summary>
-        /// Also returns true when the connection fails or no server path is set. Only an exception
-        /// while mapping or copying is reported, as one localized message.
+        /// Also returns true when no server path is set. A failed connection or an exception while
+        /// mapping or copying is reported, as one localized message.
         /// </summary>
         private bool copyFileToServer()
         {
@@ -305,6 +305,11 @@ namespace CalFileCreator.Views.MainView
                         File.Copy(calibrationFileCreator.getCalFileFullName(), fullPathOnServer, true);
                         calibrationFileCreator.sendStatusMessage(LanguageManager.Instance["CreationCompleted"] + " " + fullPathOnServer);
                     }
+                }
+                else if (!string.IsNullOrEmpty(AppSettings.TcpIPAddress) &&
+                         !string.IsNullOrEmpty(AppSettings.RenishawEquatorServerPath))
+                {
+                    throw new Exception();
                 }
             }
             catch (Exception exe)
