@@ -92,7 +92,10 @@ namespace ConfigServerInterface
                     // groupName can be null here.
                     string groupName = (string)Microsoft.Win32.Registry.GetValue(keyName, _value, ""
                         );
-                    defaultGroupName = _nameTranslator.GetDisplayString(groupName);
+                    if (groupName != null)
+                    {
+                        defaultGroupName = _nameTranslator.GetDisplayString(groupName);
+                    }
                 }
             }
 
