@@ -86,6 +86,20 @@ namespace ConfigServerInterface.Tests
         }
 
         [Fact]
+        public void AnAlongFeatureEntryAfterTheAvoidanceMoveIsNotAddedTwice()
+        {
+            var strategy = new StrategyData { Parameters = new System.Collections.Generic.List<ParameterData>
+            {
+                new ParameterData(ParameterTypeEnum.AvoidanceType, "BOTH", ParameterDataType.String, false, false),
+                new ParameterData(ParameterTypeEnum.AvoidanceMove, "5", ParameterDataType.Double, true, false),
+                new ParameterData(ParameterTypeEnum.AlongFeature, "ALONG FEATURE VECTOR", ParameterDataType.String, false, false),
+            } };
+
+            strategy.DealWithAvoidanceMoveParameters();
+            Assert.Single(strategy.Parameters, p => p.Type == ParameterTypeEnum.AlongFeature);
+        }
+
+        [Fact]
         public void ToggleOptionsComeInDisplayOrder()
         {
             Assert.Equal(new[] { "Auto", "Global", "Custom" }, ToggleOptionsMap.Get(ParameterTypeEnum.Override));

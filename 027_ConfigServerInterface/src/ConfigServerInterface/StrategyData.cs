@@ -185,13 +185,15 @@ namespace ConfigServerInterface
                     }
 
                     // Removing changes the list being enumerated, so the loop must stop here. This
-                    // means an AVOIDANCE_TYPE or ALONG_FEATURE entry after the move is never seen.
+                    // means an AVOIDANCE_TYPE entry after the move is never seen; an ALONG_FEATURE
+                    // entry is looked for again below.
                     Parameters.Remove(param);
                     break;
                 }
             }
 
-            if (!alongFeature && indexOfPause > -1)
+            if (!alongFeature && indexOfPause > -1 &&
+                !Parameters.Exists(p => p.Type == EnumTypes.ParameterTypeEnum.AlongFeature))
             {
                 // indexOfPause was taken before any remove, so the insert position can be shifted
                 // by one when the move came earlier in the list.
