@@ -350,6 +350,7 @@ namespace ConfigServerInterface
                 else 
                 {
                     isDirectoryExist = false;
+                    _restoredFromDefault = true;
                     // Creates the folder so that the save below can write the regenerated
                     // defaults.
                     Directory.CreateDirectory(_directoryName);
