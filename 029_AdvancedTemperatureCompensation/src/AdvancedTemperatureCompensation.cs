@@ -1,4 +1,5 @@
 using System;
+using System.Globalization;
 using CytaVik.Toolkit;
 using CytaVik.Toolkit.Command;
 using CytaVik.Toolkit.Command.CommandData;
@@ -107,9 +108,9 @@ namespace AdvancedTemperatureCompensation
             // per-degree factor before sending, so the stored 11.3 goes out as 0.0000113.
             double CTE = CTEValue * 0.000001;
 
-            // string.Format uses the current culture, so the decimal separator of CTE and
-            // PartRefTempValue follows the machine's regional settings.
-            ControllerCommand = string.Format("WKPPAR ,{0}, {1}", CTE, PartRefTempValue);
+            // string.Format uses the invariant culture, so the decimal separator of CTE and
+            // PartRefTempValue is always a point, whatever the machine's regional settings.
+            ControllerCommand = string.Format(CultureInfo.InvariantCulture, "WKPPAR ,{0}, {1}", CTE, PartRefTempValue);
             iMgr.ExecutePassthruToController(ControllerCommand,
             ExpectedResponseTerminator,
                 ExpectedResponseCount, true, ControllerResponses);

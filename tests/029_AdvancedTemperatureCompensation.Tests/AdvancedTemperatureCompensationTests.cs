@@ -69,6 +69,30 @@ namespace AdvancedTemperatureCompensation.Tests
         }
 
         [Fact]
+        public void DoExecute_SendsPointDecimalsUnderACommaCulture()
+        {
+            System.Globalization.CultureInfo culture = System.Threading.Thread.CurrentThread.CurrentCulture;
+            System.Threading.Thread.CurrentThread.CurrentCulture = new System.Globalization.CultureInfo("de-DE");
+            AdvancedTemperatureCompensation command;
+            try
+            {
+                using (HostCommandManager manager = NewProgram(out command))
+                {
+                    command.PartRefTempValue = 20.5;
+                    ((IExecute)command).DoExecute(manager.PartProgram.Execution);
+
+                    string wkppar = manager.PartProgram.Execution.Requests.Last().Text;
+                    Assert.Equal(3, wkppar.Split(',').Length);
+                    Assert.EndsWith(" 20.5", wkppar);
+                }
+            }
+            finally
+            {
+                System.Threading.Thread.CurrentThread.CurrentCulture = culture;
+            }
+        }
+
+        [Fact]
         public void DoAfterDeserialization_RepairsCountAndTerminatorAndDropsObsoleteKeys()
         {
             AdvancedTemperatureCompensation command;
