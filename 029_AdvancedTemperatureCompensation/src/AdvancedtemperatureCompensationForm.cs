@@ -78,9 +78,14 @@ namespace AdvancedTemperatureCompensation
             else {
                 selectedSortedMaterialIndex = sortedMaterialList.IndexOf(_advancedTemperatureCompensation.PartMaterial);
             }
-            // Setting SelectedIndex raises SelectedIndexChanged, which overwrites the stored
-            // coefficient shown in txtCTE with the value from the file for that material.
+            // Setting SelectedIndex raises SelectedIndexChanged, which shows the value from the file
+            // for that material in txtCTE, so the coefficient stored with a material is shown again
+            // afterwards.
             cmbPartMaterial.SelectedIndex = selectedSortedMaterialIndex;
+            if (_advancedTemperatureCompensation.PartMaterial != "")
+            {
+                txtCTE.doubleValue = _advancedTemperatureCompensation.CTEValue;
+            }
             lblCTE.Text = "CTE µm·m⁻¹·°C⁻¹";
             lblRefTempUnit.Text =  "°C";
         }

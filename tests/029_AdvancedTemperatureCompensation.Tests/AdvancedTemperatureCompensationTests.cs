@@ -49,6 +49,31 @@ namespace AdvancedTemperatureCompensation.Tests
         }
 
         [Fact]
+        public void Dialog_ReopenedKeepsTheCoefficientTheUserEntered()
+        {
+            string folder = Path.Combine(Path.GetTempPath(), "atc-" + Path.GetRandomFileName());
+            Directory.CreateDirectory(folder);
+            File.WriteAllText(Path.Combine(folder, "MaterialCoefficients.xml"),
+                "<Coefficients><Coefficient Material=\"Steel\" Value=\"11.5\"/></Coefficients>");
+            AdvancedTemperatureCompensation command;
+            using (HostCommandManager manager = NewProgram(out command))
+            {
+                manager.PartProgram.Settings.Set("SystemHiddenDataPath", folder + Path.DirectorySeparatorChar);
+                Form dialog = ((IDialog)command).Dialog;
+                dialog.Show();
+                dialog.Controls.Find("txtCTE", true).Single().Text = "12.5";
+                ((Button)dialog.Controls.Find("bOK", true).Single()).PerformClick();
+
+                dialog.Show();
+                ((Button)dialog.Controls.Find("bOK", true).Single()).PerformClick();
+
+                Assert.Equal("Steel", command.PartMaterial);
+                Assert.Equal(12.5, command.CTEValue);
+                dialog.Dispose();
+            }
+        }
+
+        [Fact]
         public void DoExecute_SendsSCLTMPThenWKPPARWithTheCoefficientAndKeepsTheReplies()
         {
             AdvancedTemperatureCompensation command;
