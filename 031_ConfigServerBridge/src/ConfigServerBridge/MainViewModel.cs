@@ -186,8 +186,8 @@ namespace ConfigServerBridge
                     string path = "DataPath:" + txt.Substring(0, index);
                     ArgumentListInfo.PathXmlData = path;
                     _isImport = true;
-                    int index1 = filename.IndexOf(EXT, StringComparison.Ordinal);
-                    _importFileName = filename.Substring(0, index1);
+                    int index1 = filename.LastIndexOf(EXT, StringComparison.OrdinalIgnoreCase);
+                    _importFileName = index1 >= 0 ? filename.Substring(0, index1) : filename;
                     PCDMIS_XML = new ConfigServerInterface.StrategyRepositoryXml(path);
 
                     GroupNameOptionsHelper.IsXml = true;
@@ -474,7 +474,14 @@ namespace ConfigServerBridge
                     {
                         //We have a previously selected group (valid group) so handle check and save
 
-                        CheckAndSave(groupNameOptions.PreviousSelectedItem.Name, false);
+                        if (!CheckAndSave(groupNameOptions.PreviousSelectedItem.Name, false))
+                        {
+                            // The change message of this reselection comes later, through the
+                            // dispatcher; the flag stays set until that message is skipped below.
+                            _updatingGroupNames = true;
+                            groupNameOptions.SetSelectedOption(groupNameOptions.PreviousSelectedItem.Name);
+                            return;
+                        }
                         GetStrategiesFromServer();
                     }
                     else
@@ -484,6 +491,10 @@ namespace ConfigServerBridge
                         CheckAndSave(true);
                         GetStrategiesFromServer();
                     }
+            }
+            else
+            {
+                _updatingGroupNames = false;
             }
         }
         protected void GetStrategiesFromServer()
@@ -906,6 +917,7 @@ namespace ConfigServerBridge
 
                     UpdateGroupOptionsAfterSave(savedName);
                     SaveStrategiesOfGroup(savedName);
+                    GetStrategiesFromServer();
                
                     return true;
                 }
@@ -1021,6 +1033,7 @@ namespace ConfigServerBridge
 
         private void SetAsDefaultStrategy()
         {
+            if (SelectedStrategy == null) return;
             AvailableStrategies.ForEach(i_Strategy => i_Strategy.IsDefault = (i_Strategy == SelectedStrategy));
             SetAsDefaultStrategy(SelectedStrategy);
             RaisePropertyChanged(() => SelectedStrategy);
@@ -1093,7 +1106,15 @@ namespace ConfigServerBridge
                     case MessageBoxResult.Cancel:
                         return false;
                     case MessageBoxResult.Yes:
-                        OnSave();
+                        if (FactoryDefaultGroupIsSelected() || (DefaultsGroupIsSelected() && !_repo.IsXml()))
+                        {
+                            if (!SaveAs()) return false;
+                            SetAsDefaultGroup();
+                        }
+                        else
+                        {
+                            SaveStrategies(true);
+                        }
                         saved = true;
                         break;
                     case MessageBoxResult.No:
