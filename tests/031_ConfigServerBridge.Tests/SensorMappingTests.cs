@@ -119,5 +119,18 @@ namespace ConfigServerBridge.Tests
             Assert.Equal(new[] { "CIR2", "CIR1", "PLN1" }, vm.Features.Select(f => f.Name));
             vm.CloseWindow();
         }
+
+        [Fact]
+        public void MovingDownWithNoSensorChosenLeavesTheOrder()
+        {
+            var order = new global::StrategyEditorMainView.Views.OrderSensorsWindow.OrderSensorsWindowViewModel();
+            DynamicViewModelBase.Mediator.UnRegisterInstance(order);
+            var first = new ConfigServerBridge.OptimizeSensorWindow.MeasurementSensor("T1A0B0");
+            var second = new ConfigServerBridge.OptimizeSensorWindow.MeasurementSensor("CAM1");
+            order.SetSensors(new System.Collections.ObjectModel.ObservableCollection<ConfigServerBridge.OptimizeSensorWindow.MeasurementSensor> { first, second });
+
+            order.MoveSensorDownCommand.Execute(null);
+            Assert.Equal(new[] { first, second }, order.Sensors);
+        }
     }
 }

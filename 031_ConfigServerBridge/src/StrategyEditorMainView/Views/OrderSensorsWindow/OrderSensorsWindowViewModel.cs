@@ -49,13 +49,13 @@ namespace StrategyEditorMainView.Views.OrderSensorsWindow
         }
 
         /// <summary>
-        /// The last sensor cannot move down. An unknown sensor gives -1, which passes the test and
-        /// moves item 0 down, or throws when the list is empty.
+        /// The last sensor cannot move down. An unknown sensor gives -1, which the index &gt;= 0
+        /// test ignores.
         /// </summary>
         private void OnMoveSensorDownCommand(MeasurementSensor obj)
         {
             var index = Sensors.IndexOf(obj);
-            if (index + 1 < Sensors.Count)
+            if (index >= 0 && index + 1 < Sensors.Count)
             {
                 Sensors.Move(index, index + 1);
             }
