@@ -145,12 +145,12 @@ namespace StrategyEditorMainView.Views.ParameterRuleWindow
         }
 
         /// <summary>
-        /// Adding is still enabled at exactly six records, because the test is &lt;=
+        /// Adding is enabled only below six records, because the test is &lt;
         /// MaxNumOfRecords; removing needs more than one record.
         /// </summary>
         private void EnableAddRemoveButtons()
         {
-            this.EnableAddingRow = ruleData.GetNumberOfRecords() <= MaxNumOfRecords;
+            this.EnableAddingRow = ruleData.GetNumberOfRecords() < MaxNumOfRecords;
             this.EnableRemovingRow = ruleData.GetNumberOfRecords() > MinNumOfRecords;
         }
     }
