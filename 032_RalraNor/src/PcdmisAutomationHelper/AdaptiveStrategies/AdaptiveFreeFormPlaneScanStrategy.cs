@@ -116,10 +116,10 @@ namespace PcdmisAutomationHelper.AdaptiveStrategies
                 cmd.PutToolkitData(jsonPathPoints, "SelectedStrategy.NominalPathJson");
                 cmd.PutToolkitData(NumberOfSegments, "SelectedStrategy.NumberOfSegments");
                 cmd.PutToolkitData(BoundaryOption, "SelectedStrategy.BoundaryOption");
-                cmd.PutToolkitData(PrehitRetract, "PrehitRetract.PrehitRetract");
-                cmd.PutToolkitData(ProbingPeriod, "ProbingPeriod.ProbingPeriod");
-                cmd.PutToolkitData(ReadFileDuringExecute, "ReadFileDuringExecute.ReadFileDuringExecute");
-                cmd.PutToolkitData(ReadFileDuringExecuteFileName, "ReadFileDuringExecuteFileName.ReadFileDuringExecuteFileName");
+                cmd.PutToolkitData(PrehitRetract, "SelectedStrategy.PrehitRetract");
+                cmd.PutToolkitData(ProbingPeriod, "SelectedStrategy.ProbingPeriod");
+                cmd.PutToolkitData(ReadFileDuringExecute, "SelectedStrategy.ReadFileDuringExecute");
+                cmd.PutToolkitData(ReadFileDuringExecuteFileName, "SelectedStrategy.ReadFileDuringExecuteFileName");
 
             }
             catch (Exception)

@@ -1,0 +1,35 @@
+using System.Collections.Generic;
+using Xunit;
+using PCDLRN;
+using WAIToolkit.MathTools;
+using PcdmisAutomationHelper.AdaptiveStrategies;
+using PcdmisAutomationHelper.AutoFeatures.AutoPoints;
+using PcdmisAutomationHelper.GeoTolCommands;
+using RalraNor.PcdmisAutomationHelper.ClassLibrary;
+using Vector = RalraNor.PcdmisAutomationHelper.ClassLibrary.Vector;
+
+namespace RalraNor.Tests
+{
+    /// <summary>Settings written to a command and read back from it.</summary>
+    public class CommandRoundTripTests
+    {
+        static Command NewCommand(OBTYPE type)
+        {
+            return Host.NewProgram("roundtrip.prg").Commands.Add(type, true);
+        }
+
+        [Fact]
+        public void AFreeFormPlaneScanKeepsItsPrehitAndFileSettings()
+        {
+            Command cmd = NewCommand(OBTYPE.CONTACT_PLANE_FEATURE);
+            new AdaptiveFreeFormPlaneScanStrategy { PrehitRetract = 2.5, ProbingPeriod = 0.3, ReadFileDuringExecute = true, ReadFileDuringExecuteFileName = "path.txt" }.toPcdmisCommand(ref cmd);
+
+            var read = new AdaptiveFreeFormPlaneScanStrategy();
+            Assert.True(read.fromPcdmisCommand(cmd));
+            Assert.Equal(2.5, read.PrehitRetract);
+            Assert.Equal(0.3, read.ProbingPeriod);
+            Assert.True(read.ReadFileDuringExecute);
+            Assert.Equal("path.txt", read.ReadFileDuringExecuteFileName);
+        }
+    }
+}
