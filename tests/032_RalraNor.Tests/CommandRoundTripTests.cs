@@ -31,5 +31,17 @@ namespace RalraNor.Tests
             Assert.True(read.ReadFileDuringExecute);
             Assert.Equal("path.txt", read.ReadFileDuringExecuteFileName);
         }
+
+        [Fact]
+        public void APlaneCircleStrategyWithoutAPathReadsItsFilter()
+        {
+            Command cmd = NewCommand(OBTYPE.CONTACT_PLANE_FEATURE);
+            new AdaptivePlaneCircleScanStrategy(false) { FilterType = FilterTypeEnum.LowPass, WaveLength = 0.8 }.toPcdmisCommand(ref cmd);
+
+            var read = new AdaptivePlaneCircleScanStrategy(false);
+            Assert.True(read.fromPcdmisCommand(cmd));
+            Assert.Equal(FilterTypeEnum.LowPass, read.FilterType);
+            Assert.Equal(0.8, read.WaveLength);
+        }
     }
 }

@@ -72,10 +72,10 @@ namespace PcdmisAutomationHelper.AdaptiveStrategies
                 // Path points and their point types are kept as JSON strings, so the two lists are
                 // read as separate keys.
                 string json = (string)cmd.GetToolkitData("SelectedStrategy.NominalPathJson");
-                this.NominalPath = JsonConvert.DeserializeObject<List<Point3Dto>>(json);
+                this.NominalPath = string.IsNullOrEmpty(json) ? null : JsonConvert.DeserializeObject<List<Point3Dto>>(json);
 
                 json = (string)cmd.GetToolkitData("SelectedStrategy.NominalPathPointTypeJson");
-                this.NominalPathPointType = JsonConvert.DeserializeObject<List<int>>(json);
+                this.NominalPathPointType = string.IsNullOrEmpty(json) ? null : JsonConvert.DeserializeObject<List<int>>(json);
 
                 this.StdDevOutlierMultiple = Convert.ToDouble(cmd.GetToolkitData("SelectedStrategy.StdDevOutlierMultiple"));
                 // Same strict unboxing as the surface type; a stored integer of another width
