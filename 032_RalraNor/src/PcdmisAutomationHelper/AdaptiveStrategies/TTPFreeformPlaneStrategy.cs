@@ -30,7 +30,7 @@ namespace PcdmisAutomationHelper.AdaptiveStrategies
         {
             try
             {
-                // The base settings are never read in this method, and it returns true even when a
+                // The base settings are never read in this method, and it returns false when a
                 // read or parse throws, keeping any values already set.
                 PathType = (PathTypeEnum)cmd.GetToolkitData("SelectedStrategy.PathType");
                 var pathJson = (string)cmd.GetToolkitData("SelectedStrategy.NominalPathJson");
@@ -40,7 +40,7 @@ namespace PcdmisAutomationHelper.AdaptiveStrategies
             }
             catch (Exception ex)
             {
-
+                return false;
             }
             return true;
         }
