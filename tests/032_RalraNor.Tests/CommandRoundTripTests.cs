@@ -43,5 +43,20 @@ namespace RalraNor.Tests
             Assert.Equal(FilterTypeEnum.LowPass, read.FilterType);
             Assert.Equal(0.8, read.WaveLength);
         }
+
+        public static IEnumerable<object[]> PatternFeatures()
+        {
+            yield return new object[] { new AutoSurfacePointVision() };
+        }
+
+        [Theory]
+        [MemberData(nameof(PatternFeatures))]
+        public void APatternComparisonLeavesTheFeatureWhereItWas(AutoFeature feature)
+        {
+            object before = feature.Clone();
+            feature.CompareWithPatternTo(null, 1, 2, 3);
+            feature.CompareWithPatternTo(null, 1, 2, 3);
+            Assert.Equal(0, feature.CompareTo(before));
+        }
     }
 }

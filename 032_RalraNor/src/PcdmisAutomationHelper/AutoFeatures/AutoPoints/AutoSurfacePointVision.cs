@@ -372,13 +372,14 @@ namespace PcdmisAutomationHelper.AutoFeatures.AutoPoints
         }
 
         /// <summary>
-        /// This changes this object in place by applying the offset before comparing, and the shift
-        /// stays after the call.
+        /// This applies the offset to a copy of this object before comparing, so this object itself
+        /// is not shifted.
         /// </summary>
         public override int CompareWithPatternTo(object obj, double x, double y, double z)
         {
-            this.updateWithOffset(x, y, z);
-            return CompareTo(obj);
+            AutoSurfacePointVision shifted = new AutoSurfacePointVision(this);
+            shifted.updateWithOffset(x, y, z);
+            return shifted.CompareTo(obj);
         }
 
         public override object Clone()
