@@ -326,7 +326,7 @@ namespace PcdmisAutomationHelper.GeoTolCommands
 
         public static GeoTol PositionSegmentToCommand(this GeoTol geoTol, PositionSegment positionSegment, int segIndex = 1)
         {
-            geoTol.PcdCommand.PutText(positionSegment.ToString(), ENUM_FIELD_TYPES.POSITION_SEGMENT, segIndex);
+            geoTol.PcdCommand.PutText(positionSegment.ToString().Replace(nameof(PositionSegment), "").ToUpperInvariant(), ENUM_FIELD_TYPES.POSITION_SEGMENT, segIndex);
             return geoTol;
         }
 
