@@ -58,5 +58,19 @@ namespace RalraNor.Tests
             feature.CompareWithPatternTo(null, 1, 2, 3);
             Assert.Equal(0, feature.CompareTo(before));
         }
+
+        [Fact]
+        public void APerUnitFlatnessKeepsItsSquareAreaAndAnalysisOptions()
+        {
+            Command cmd = NewCommand(OBTYPE.ISO_TOLERANCE_COMMAND);
+            var flatness = new GeoTolFlatness { StandardType = StandardType.ISO, ID = "FCF1", RefIDs = new List<string> { "PLN1" }, IsPerUnit = true, PerUnitShape = PerUnitShapeEnum.PerUnitShapeSquare };
+            flatness.Segment1AnalysisOption.IsReportGraphic = true;
+            flatness.toPcdmisCommand(ref cmd);
+
+            var read = new GeoTolFlatness();
+            Assert.True(read.fromPcdmisCommand(cmd));
+            Assert.Equal(PerUnitShapeEnum.PerUnitShapeSquare, read.PerUnitShape);
+            Assert.True(read.Segment1AnalysisOption.IsReportGraphic);
+        }
     }
 }

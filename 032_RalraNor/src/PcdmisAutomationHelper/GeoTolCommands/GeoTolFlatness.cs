@@ -110,13 +110,15 @@ namespace PcdmisAutomationHelper.GeoTolCommands
 
             FormTolerance1 = Convert.ToDouble(cmd.GetText(ENUM_FIELD_TYPES.FORM_TOLERANCE, 1));
             Deviation1 = Convert.ToDouble(cmd.GetTextEx(ENUM_FIELD_TYPES.DIM_DEVIATION, 1, "SEG=1"));
+            Segment1AnalysisOption.FromCommand(cmd, 1);
             
             if (IsPerUnit)
             {
                 FormTolerance2 = Convert.ToDouble(cmd.GetText(ENUM_FIELD_TYPES.FORM_TOLERANCE, 2));
-                // The match ignores case and only looks for "UA". Any text without it, such as
-                // "SQUARE AREA", becomes the square shape.
-                PerUnitShape = cmd.GetText(ENUM_FIELD_TYPES.UNIT_AREA_LINE3, 2).ToUpper().Contains("UA")
+                // The match ignores case and looks for "UA" in text that is not "SQUARE". Any other
+                // text, such as "SQUARE AREA", becomes the square shape.
+                var unitArea = cmd.GetText(ENUM_FIELD_TYPES.UNIT_AREA_LINE3, 2).ToUpper();
+                PerUnitShape = unitArea.Contains("UA") && !unitArea.Contains("SQUARE")
                     ? PerUnitShapeEnum.PerUnitShapeCircle : PerUnitShapeEnum.PerUnitShapeSquare;
                 PerUnitLength = Convert.ToDouble(cmd.GetText(ENUM_FIELD_TYPES.PERUNIT_LENGTH, 2));
                 PerUnitWidth = Convert.ToDouble(cmd.GetText(ENUM_FIELD_TYPES.PERUNIT_WIDTH, 2));
