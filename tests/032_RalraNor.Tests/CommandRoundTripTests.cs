@@ -72,5 +72,19 @@ namespace RalraNor.Tests
             Assert.Equal(PerUnitShapeEnum.PerUnitShapeSquare, read.PerUnitShape);
             Assert.True(read.Segment1AnalysisOption.IsReportGraphic);
         }
+
+        [Fact]
+        public void EachPositionSegmentKeepsItsOwnZoneSettings()
+        {
+            Command cmd = NewCommand(OBTYPE.ISO_TOLERANCE_COMMAND);
+            var position = new GeoTolPosition { StandardType = StandardType.ISO, ID = "FCF2", RefIDs = new List<string> { "CIR1" } };
+            position.Segments.Add(new GeoTolPositionSegment { FeatureMathType = FeatureFittingMathType.DEFAULT, OrientationVector = new Vector(1, 0, 0) });
+            position.Segments.Add(new GeoTolPositionSegment { FeatureMathType = FeatureFittingMathType.BEST_FIT, OrientationVector = new Vector(0, 1, 0) });
+            position.toPcdmisCommand(ref cmd);
+
+            Assert.Equal("1", cmd.GetTextEx(ENUM_FIELD_TYPES.ANGVEC_I, 1, "SEG=1"));
+            Assert.Equal("1", cmd.GetTextEx(ENUM_FIELD_TYPES.ANGVEC_J, 2, "SEG=2"));
+            Assert.NotEqual(cmd.GetTextEx(ENUM_FIELD_TYPES.BF_MATH_TYPE, 1, "TOLZONEMATHTYPE"), cmd.GetTextEx(ENUM_FIELD_TYPES.BF_MATH_TYPE, 2, "TOLZONEMATHTYPE"));
+        }
     }
 }

@@ -120,13 +120,12 @@ namespace PcdmisAutomationHelper.GeoTolCommands
 		/// </summary>
 		public virtual void ToCommand(GeoTol geoTol, SegmentType segmentType, int segmentIndex)
         {
-            // Math type, zone type and orientation vector are always written at index 1, not at
-            // segmentIndex.
+            // Math type, zone type and orientation vector are written at segmentIndex.
             geoTol.SegmentTypeToCommand(segmentType, segmentIndex)
 				  .SegmentToleranceToCommand(Tolerance, segmentIndex)
-				  .SegmentToleranceZoneMathTypeToCommand(FeatureMathType, 1)
-				  .ToleranceZoneTypeToCommand(ToleranceZoneType, 1)
-				  .OrientationVectorToCommand(OrientationVector, 1);
+				  .SegmentToleranceZoneMathTypeToCommand(FeatureMathType, segmentIndex)
+				  .ToleranceZoneTypeToCommand(ToleranceZoneType, segmentIndex)
+				  .OrientationVectorToCommand(OrientationVector, segmentIndex);
 			AnalysisOption.ToCommand(geoTol.PcdCommand, segmentIndex);
 			PrimaryDatum?.ToCommand(geoTol, segmentIndex, 1);
 			SecondaryDatum?.ToCommand(geoTol, segmentIndex, 2);
