@@ -86,5 +86,25 @@ namespace RalraNor.Tests
             Assert.Equal("1", cmd.GetTextEx(ENUM_FIELD_TYPES.ANGVEC_J, 2, "SEG=2"));
             Assert.NotEqual(cmd.GetTextEx(ENUM_FIELD_TYPES.BF_MATH_TYPE, 1, "TOLZONEMATHTYPE"), cmd.GetTextEx(ENUM_FIELD_TYPES.BF_MATH_TYPE, 2, "TOLZONEMATHTYPE"));
         }
+
+        static List<BestfitAlignFeature> Features(params string[] ids)
+        {
+            var list = new List<BestfitAlignFeature>();
+            foreach (string id in ids) list.Add(new BestfitAlignFeature { FeatureID = id });
+            return list;
+        }
+
+        [Fact]
+        public void ABestFitAlignmentRewrittenWithFewerFeaturesDropsTheRemovedOnes()
+        {
+            Command cmd = NewCommand(OBTYPE.BF3D_ALIGN);
+            var align = new AlignByBestfit3D { FeatureList = Features("PNT1", "PNT2", "PNT3") };
+            align.toPcdmisCommand(ref cmd);
+            align.FeatureList.RemoveAt(2);
+            align.toPcdmisCommand(ref cmd);
+
+            Assert.Equal("PNT2", cmd.GetText(ENUM_FIELD_TYPES.REF_ID, 2));
+            Assert.Equal("", cmd.GetText(ENUM_FIELD_TYPES.REF_ID, 3));
+        }
     }
 }

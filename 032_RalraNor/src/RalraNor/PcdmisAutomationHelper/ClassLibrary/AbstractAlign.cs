@@ -346,8 +346,8 @@ namespace RalraNor.PcdmisAutomationHelper.ClassLibrary
             return true;
         }
         /// <summary>
-        /// Writes features at indexes 1 to Count and never clears higher indexes, so features
-        /// already on the command beyond Count are left as they are.
+        /// Writes features at indexes 1 to Count and clears the REF_ID of any features already on
+        /// the command beyond Count.
         /// </summary>
         public override bool toPcdmisCommand(ref PCDLRN.Command cmd)
         {
@@ -368,6 +368,16 @@ namespace RalraNor.PcdmisAutomationHelper.ClassLibrary
                 cmd.PutText(this.offset2.ToString(), PCDLRN.ENUM_FIELD_TYPES.F_OFFSET, 2);
                 cmd.PutText(this.offset3.ToString(), PCDLRN.ENUM_FIELD_TYPES.F_OFFSET, 3);
                 cmd.PutText(this.angleOffset.ToString(), PCDLRN.ENUM_FIELD_TYPES.ANGLE_OFFSET, 0);
+
+                int last = FeatureList.Count;
+                while (!string.IsNullOrEmpty(cmd.GetText(PCDLRN.ENUM_FIELD_TYPES.REF_ID, last + 1).Trim()))
+                {
+                    last++;
+                }
+                for (int j = last; j > FeatureList.Count; j--)
+                {
+                    cmd.PutText("", PCDLRN.ENUM_FIELD_TYPES.REF_ID, j);
+                }
 
                 for (int i = 0; i < FeatureList.Count; i++)
                 {
@@ -621,6 +631,16 @@ namespace RalraNor.PcdmisAutomationHelper.ClassLibrary
                 cmd.PutText(this.angleOffset1.ToString(), PCDLRN.ENUM_FIELD_TYPES.ANGLE_OFFSET, 1);
                 cmd.PutText(this.angleOffset2.ToString(), PCDLRN.ENUM_FIELD_TYPES.ANGLE_OFFSET, 2);
                 cmd.PutText(this.angleOffset3.ToString(), PCDLRN.ENUM_FIELD_TYPES.ANGLE_OFFSET, 3);
+
+                int last = FeatureList.Count;
+                while (!string.IsNullOrEmpty(cmd.GetText(PCDLRN.ENUM_FIELD_TYPES.REF_ID, last + 1).Trim()))
+                {
+                    last++;
+                }
+                for (int j = last; j > FeatureList.Count; j--)
+                {
+                    cmd.PutText("", PCDLRN.ENUM_FIELD_TYPES.REF_ID, j);
+                }
 
                 for (int i = 0; i < FeatureList.Count; i++)
                 {
