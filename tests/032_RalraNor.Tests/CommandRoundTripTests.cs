@@ -106,5 +106,19 @@ namespace RalraNor.Tests
             Assert.Equal("PNT2", cmd.GetText(ENUM_FIELD_TYPES.REF_ID, 2));
             Assert.Equal("", cmd.GetText(ENUM_FIELD_TYPES.REF_ID, 3));
         }
+
+        [Fact]
+        public void AUserBestFitAlignmentRewrittenWithFewerFeaturesDropsTheRemovedOnes()
+        {
+            Command cmd = NewCommand(OBTYPE.BFUSER_ALIGN);
+            var align = new AlignByBestfitUser { FeatureList = Features("PNT1", "PNT2", "PNT3") };
+            align.toPcdmisCommand(ref cmd);
+            align.FeatureList.RemoveAt(2);
+            align.toPcdmisCommand(ref cmd);
+
+            var read = new AlignByBestfitUser();
+            read.fromPcdmisCommand(cmd);
+            Assert.Equal(2, read.FeatureList.Count);
+        }
     }
 }

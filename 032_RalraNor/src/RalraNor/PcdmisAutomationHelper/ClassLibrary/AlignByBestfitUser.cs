@@ -273,8 +273,8 @@ namespace   RalraNor.PcdmisAutomationHelper.ClassLibrary
                 cmd.PutText(angleOffset2.ToString(), ENUM_FIELD_TYPES.ANGLE_OFFSET, 2);
                 cmd.PutText(angleOffset3.ToString(), ENUM_FIELD_TYPES.ANGLE_OFFSET, 3);
 
-                // Only the current features are written. Positions past the list's count keep
-                // whatever the command already held.
+                // Only the current features are written. Feature IDs at positions past the list's
+                // count are blanked, so a read stops after the current features.
                 for (int i = 0; i < featureList.Count; i++)
                 {
                     BestfitAlignFeature feature = featureList[i];
@@ -287,6 +287,11 @@ namespace   RalraNor.PcdmisAutomationHelper.ClassLibrary
                     cmd.SetToggleString((feature.UseX == true ? 2 : 1), ENUM_FIELD_TYPES.DEV_X, i + 1);
                     cmd.SetToggleString((feature.UseY == true ? 2 : 1), ENUM_FIELD_TYPES.DEV_Y, i + 1);
                     cmd.SetToggleString((feature.UseZ == true ? 2 : 1), ENUM_FIELD_TYPES.DEV_Z, i + 1);
+                }
+
+                for (int j = featureList.Count + 1; string.IsNullOrEmpty(cmd.GetText(ENUM_FIELD_TYPES.REF_ID, j).Trim()) == false; j++)
+                {
+                    cmd.PutText("", ENUM_FIELD_TYPES.REF_ID, j);
                 }
             }
 
