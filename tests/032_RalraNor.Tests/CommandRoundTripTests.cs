@@ -120,5 +120,21 @@ namespace RalraNor.Tests
             read.fromPcdmisCommand(cmd);
             Assert.Equal(2, read.FeatureList.Count);
         }
+
+        [Fact]
+        public void AnIterativeAlignmentKeepsItsMeasureAllFlagAndDropsRemovedFeatures()
+        {
+            Command cmd = NewCommand(OBTYPE.ITER_ALIGN);
+            var align = new AlignByIterate { MeasureAllFeatures = false };
+            align.LevelFeatures.AddRange(new[] { "PNT1", "PNT2", "PNT3" });
+            align.toPcdmisCommand(ref cmd);
+            align.LevelFeatures.RemoveAt(2);
+            align.toPcdmisCommand(ref cmd);
+
+            var read = new AlignByIterate();
+            read.fromPcdmisCommand(cmd);
+            Assert.False(read.MeasureAllFeatures);
+            Assert.Equal(new[] { "PNT1", "PNT2" }, read.LevelFeatures);
+        }
     }
 }

@@ -244,9 +244,9 @@ namespace   RalraNor.PcdmisAutomationHelper.ClassLibrary
             levelAxis = (IterateAlignAxisTypeEnum)cmd.get_GetToggleValue(ENUM_FIELD_TYPES.AXIS, 1);
             rotateAxis = (IterateAlignAxisTypeEnum)cmd.get_GetToggleValue(ENUM_FIELD_TYPES.AXIS, 2);
             originAxis = (IterateAlignAxisTypeEnum)cmd.get_GetToggleValue(ENUM_FIELD_TYPES.AXIS, 3);
-            // A toggle value of 2 is read as true, but toPcdmisCommand writes 3 for true and 2 for
-            // false, so a value written as false reads back as true.
-            measureAllFeatures = cmd.get_GetToggleValue(ENUM_FIELD_TYPES.MEASURE_ALL_FEATURES, 0) == 2 ? true : false;
+            // A toggle value of 3 is read as true, matching toPcdmisCommand, which writes 3 for true
+            // and 2 for false.
+            measureAllFeatures = cmd.get_GetToggleValue(ENUM_FIELD_TYPES.MEASURE_ALL_FEATURES, 0) == 3 ? true : false;
             
             levelFeatures.Clear();
             // Only positions 1 to 3 are read. Blank IDs are skipped rather than ending the loop,
@@ -315,17 +315,23 @@ namespace   RalraNor.PcdmisAutomationHelper.ClassLibrary
             cmd.SetToggleString((int)originAxis, ENUM_FIELD_TYPES.AXIS, 3);
             cmd.SetToggleString((measureAllFeatures == true) ? 3 : 2, ENUM_FIELD_TYPES.MEASURE_ALL_FEATURES, 0);
             
-            // Entries are written from position 1 in list order. Positions past the count keep
-            // their old text, and a list longer than 3 writes positions that fromPcdmisCommand
+            // Entries are written from position 1 in list order. Positions past the count up to 3
+            // are cleared, and a list longer than 3 writes positions that fromPcdmisCommand
             // never reads.
             for (int i = 0; i < levelFeatures.Count; i++)
                 cmd.PutText(levelFeatures[i], ENUM_FIELD_TYPES.LEVEL_REF_ID, i + 1);
+            for (int i = levelFeatures.Count; i < 3; i++)
+                cmd.PutText(String.Empty, ENUM_FIELD_TYPES.LEVEL_REF_ID, i + 1);
             
             for (int i = 0; i < rotateFeatures.Count; i++)
                 cmd.PutText(rotateFeatures[i], ENUM_FIELD_TYPES.ROTATE_REF_ID, i + 1);
+            for (int i = rotateFeatures.Count; i < 3; i++)
+                cmd.PutText(String.Empty, ENUM_FIELD_TYPES.ROTATE_REF_ID, i + 1);
             
             for (int i = 0; i < originFeatures.Count; i++)
                 cmd.PutText(originFeatures[i], ENUM_FIELD_TYPES.ORIGIN_REF_ID, i + 1);
+            for (int i = originFeatures.Count; i < 3; i++)
+                cmd.PutText(String.Empty, ENUM_FIELD_TYPES.ORIGIN_REF_ID, i + 1);
 
             return true;
         }
