@@ -27,13 +27,13 @@ namespace RalraNor.PcdmisAutomationHelper.ClassLibrary
         }
 
         /// <summary>
-        /// The expression string is not copied, so a clone compares unequal to its source whenever
-        /// the source has an expression.
+        /// The expression string is copied as well, so a clone compares equal to its source.
         /// </summary>
         public AlignByRotateOffset(AlignByRotateOffset rotateOffsetAlign) : base()
         {
             this.axisRotatedAbout = rotateOffsetAlign.AxisRotatedAbout;
             this.offsetAngle = rotateOffsetAlign.OffsetAngle;
+            this.OffsetAngleString = rotateOffsetAlign.OffsetAngleString;
         }
 
         /// <summary>
@@ -761,11 +761,10 @@ namespace RalraNor.PcdmisAutomationHelper.ClassLibrary
             { return false; }
 
             cmd.SetToggleString((int)type, ENUM_FIELD_TYPES.INTERNAL_EXTERNAL, 0);
-            // Only the field that the recall type uses is written: the ID for Internal, the file
-            // name otherwise. The other field stays as it is on the command.
-            if (type == AlignIntExtTypeEnum.Internal)
-            { cmd.PutText(id, ENUM_FIELD_TYPES.REF_ID, 0); }
-            else
+            // The ID is always written; the file name only when the type is not Internal. For
+            // Internal the file name stays as it is on the command.
+            cmd.PutText(id, ENUM_FIELD_TYPES.REF_ID, 0);
+            if (type != AlignIntExtTypeEnum.Internal)
             { cmd.PutText(fileName, ENUM_FIELD_TYPES.FILE_NAME, 0); }
             return true;
         }
