@@ -166,10 +166,11 @@ namespace RalraNor.PcdmisAutomationHelper.ClassLibrary
                 }
 
                 //each command will have two angle vectors
+                angleVectorList.Clear();
                 for (int count = 0; count < 2; count++)
                 {
-                    // Appends without clearing, so reading a second command into the same instance
-                    // leaves four vectors; field index count + 1 is 1-based.
+                    // The list is cleared first, so reading a second command into the same instance
+                    // leaves two vectors; field index count + 1 is 1-based.
                     angleVectorList.Add(new Vector(Convert.ToDouble(cmdPcdmis.GetText(ENUM_FIELD_TYPES.ANGVEC_I, count + 1)),
                                         Convert.ToDouble(cmdPcdmis.GetText(ENUM_FIELD_TYPES.ANGVEC_J, count + 1)),
                                         Convert.ToDouble(cmdPcdmis.GetText(ENUM_FIELD_TYPES.ANGVEC_K, count + 1))));
@@ -186,6 +187,7 @@ namespace RalraNor.PcdmisAutomationHelper.ClassLibrary
                 HitType = (AnglePointHitTypeEnum)cmdPcdmis.get_GetToggleValue(ENUM_FIELD_TYPES.HITINT_TYPE);
 
                 //each command will have two distance indent fields
+                Indents.Clear();
                 for (int count = 0; count < 2; count++)
                 {
                     Indents.Add(Convert.ToDouble(cmdPcdmis.GetText(ENUM_FIELD_TYPES.F_INDENT, count + 1)));
