@@ -73,7 +73,7 @@ namespace RalraNor.PcdmisAutomationHelper.ClassLibrary
         public AutoCalibrateMultipleArm() { }
 
         /// <summary>
-        /// Throws if the source has no TheoIPoint. The default constructor leaves it null.
+        /// Leaves TheoIPoint null if the source has none. The default constructor leaves it null.
         /// </summary>
         public AutoCalibrateMultipleArm(AutoCalibrateMultipleArm input)
         {
@@ -82,7 +82,7 @@ namespace RalraNor.PcdmisAutomationHelper.ClassLibrary
             this.operationType = input.operationType;
             this.QualToolId = input.QualToolId;
             this.SphereCenter = input.SphereCenter;
-            this.TheoIPoint = input.TheoIPoint.Clone() as Point;
+            this.TheoIPoint = input.TheoIPoint == null ? null : input.TheoIPoint.Clone() as Point;
             this.Arm1 = input.Arm1;
             this.Arm2 = input.Arm2;
         }
