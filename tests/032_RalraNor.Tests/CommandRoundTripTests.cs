@@ -47,6 +47,7 @@ namespace RalraNor.Tests
         public static IEnumerable<object[]> PatternFeatures()
         {
             yield return new object[] { new AutoSurfacePointVision() };
+            yield return new object[] { new AutoCircle() };
         }
 
         [Theory]

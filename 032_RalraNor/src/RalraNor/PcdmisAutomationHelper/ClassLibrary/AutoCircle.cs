@@ -197,7 +197,8 @@ namespace RalraNor.PcdmisAutomationHelper.ClassLibrary
             {
                 // Only a contact circle command passes the type check above, so the base import
                 // sees only that type.
-                if (base.fromPcdmisCommand(cmdPcdmis))
+                bool baseRead = base.fromPcdmisCommand(cmdPcdmis);
+                if (baseRead)
                 {
                     ProbeDirection = (ProbeDirectionEnum)cmdPcdmis.get_GetToggleValue(ENUM_FIELD_TYPES.PROBE_DIRECTION, 0);
 
@@ -249,8 +250,10 @@ namespace RalraNor.PcdmisAutomationHelper.ClassLibrary
                     }
                 }
                 // The strategy is read even when the first base import returns false, and that
-                // path still ends by returning true.
+                // path then returns false.
                 SelectedStrategy?.fromPcdmisCommand(cmdPcdmis);
+                if (!baseRead)
+                    return false;
             }
             catch (Exception ex)
             {
@@ -365,13 +368,20 @@ namespace RalraNor.PcdmisAutomationHelper.ClassLibrary
         }
 
         /// <summary>
-        /// This shifts this object in place before comparing, so the offset stays applied after the
-        /// call returns.
+        /// This shifts this object in place before comparing and shifts it back before the call
+        /// returns.
         /// </summary>
         public override int CompareWithPatternTo(object obj, double x, double y, double z)
         {
             updateWithOffset(x, y, z);
-            return this.CompareTo(obj);
+            try
+            {
+                return this.CompareTo(obj);
+            }
+            finally
+            {
+                updateWithOffset(-x, -y, -z);
+            }
         }
 
         public override object Clone()
