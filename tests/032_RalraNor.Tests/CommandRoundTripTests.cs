@@ -48,6 +48,7 @@ namespace RalraNor.Tests
         {
             yield return new object[] { new AutoSurfacePointVision() };
             yield return new object[] { new AutoCircle() };
+            yield return new object[] { new AutoCircleVision() };
         }
 
         [Theory]
@@ -136,6 +137,29 @@ namespace RalraNor.Tests
             read.fromPcdmisCommand(cmd);
             Assert.False(read.MeasureAllFeatures);
             Assert.Equal(new[] { "PNT1", "PNT2" }, read.LevelFeatures);
+        }
+
+        [Fact]
+        public void AClonedVisionCircleWritesEveryTargetAndItsCleanFilterStrength()
+        {
+            var circle = new AutoCircleVision { ID = "CIR2", ActiveTargets = 3 };
+            circle.RemeasFeatID.AddRange(new[] { "", "", "" });
+            for (int t = 0; t < 3; t++)
+            {
+                circle.TargetFocus.Add(true); circle.SurfaceMode.Add(t == 1 ? SurfaceModeEnum.AUTO : SurfaceModeEnum.FULL);
+                circle.SurfaceRange.Add(5); circle.SurfaceDuration.Add(7); circle.FindSurface.Add(false);
+                circle.CleanFilter.Add(true); circle.CleanFilterStrength.Add(10 + t); circle.OutlierFilter.Add(false); circle.DistanceThreshold.Add(false);
+                circle.StdDevThreshold.Add(2); circle.EdgeSelect.Add(0); circle.EdgeStreangth.Add(3); circle.EdgePolarity.Add(0);
+                circle.RGBMixing_R.Add(1); circle.RGBMixing_G.Add(1); circle.RGBMixing_B.Add(1);
+            }
+            Command cmd = NewCommand(OBTYPE.VISION_CIRCLE_FEATURE);
+            Assert.True(((AutoCircleVision)circle.Clone()).toPcdmisCommand(ref cmd));
+
+            var read = new AutoCircleVision();
+            Assert.True(read.fromPcdmisCommand(cmd));
+            Assert.Equal(new[] { 10, 11, 12 }, read.CleanFilterStrength);
+            Assert.Equal(new[] { 5, 0, 5 }, read.SurfaceRange);
+            Assert.True(read.toPcdmisCommand(ref cmd));
         }
     }
 }

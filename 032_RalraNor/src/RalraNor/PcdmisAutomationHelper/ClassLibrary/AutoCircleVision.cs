@@ -313,6 +313,7 @@ namespace RalraNor.PcdmisAutomationHelper.ClassLibrary
             DeepCopyList(inputCircle.edgeStartVal, ref edgeStartVal);
             DeepCopyList(inputCircle.edgeEndVal, ref edgeEndVal);
             DeepCopyList(inputCircle.surfaceMode, ref surfaceMode);
+            DeepCopyList(inputCircle.surfaceRange, ref surfaceRange);
             DeepCopyList(inputCircle.surfaceDuration, ref surfaceDuration);
             DeepCopyList(inputCircle.findSurface, ref findSurface);
             DeepCopyList(inputCircle.rgbMixing_R, ref rgbMixing_R);
@@ -414,9 +415,11 @@ namespace RalraNor.PcdmisAutomationHelper.ClassLibrary
 
             try
             {
-                // If the base class read fails, the method skips every field below and still
-                // returns true.
-                if (base.fromPcdmisCommand(cmdPcdmis))
+                // If the base class read fails, the method skips every field below and returns
+                // false.
+                if (!base.fromPcdmisCommand(cmdPcdmis))
+                    return false;
+                else
                 {
                     // Only the exact text "IN" gives an inside circle. Any other text, including
                     // an empty string, gives an outside circle.
@@ -465,14 +468,20 @@ namespace RalraNor.PcdmisAutomationHelper.ClassLibrary
 
 
                         surfaceMode.Add((SurfaceModeEnum)cmdPcdmis.get_GetToggleValue(ENUM_FIELD_TYPES.TARGET_SURFACE_MODE, field));
-                        // Surface range, duration and find-surface are only added for targets
-                        // whose surface mode is FULL. Those three lists can therefore be shorter
-                        // than targetFocus, and their positions no longer match target numbers.
+                        // Surface range, duration and find-surface are only read for targets
+                        // whose surface mode is FULL. Other targets get placeholder entries, so
+                        // positions in those three lists still match target numbers.
                         if(surfaceMode[count - 1] == SurfaceModeEnum.FULL)
                         {
                             surfaceRange.Add(Convert.ToInt32(cmdPcdmis.GetText(ENUM_FIELD_TYPES.TARGET_SURFACE_RANGE, field)));
                             surfaceDuration.Add(Convert.ToInt32(cmdPcdmis.GetText(ENUM_FIELD_TYPES.TARGET_SURFACE_DURATION, field)));
                             findSurface.Add(cmdPcdmis.get_GetToggleValue(ENUM_FIELD_TYPES.TARGET_SURFACE_FIND_SURFACE, field) == 1 ? false : true);
+                        }
+                        else
+                        {
+                            surfaceRange.Add(0);
+                            surfaceDuration.Add(0);
+                            findSurface.Add(false);
                         }
                         
                         // Clean and outlier filters count as on only when the toggle reads 2. Any
@@ -569,7 +578,6 @@ namespace RalraNor.PcdmisAutomationHelper.ClassLibrary
                     cmdPcdmis.SetToggleString((int)nominalColor, PCDLRN.ENUM_FIELD_TYPES.NOMINAL_COLOR, 0);
 
                     cmdPcdmis.PutText(maginification.ToString(), PCDLRN.ENUM_FIELD_TYPES.MAGNIFICATION, 0);
-                    cmdPcdmis.PutText(cleanFilterStrength.ToString(), PCDLRN.ENUM_FIELD_TYPES.TARGET_FILTER_CLEAN_STRENGTH, 1);
 
                     // Edge density, start and end values share index i, so edgeStartVal and
                     // edgeEndVal need at least as many entries as edgeDenisty.
@@ -604,11 +612,15 @@ namespace RalraNor.PcdmisAutomationHelper.ClassLibrary
                         // reader's mapping.
                         cmdPcdmis.SetToggleString(targetFocus[count] ? 2 : 1, PCDLRN.ENUM_FIELD_TYPES.TARGET_FOCUS, field);
                         cmdPcdmis.SetToggleString((int)surfaceMode[count], PCDLRN.ENUM_FIELD_TYPES.TARGET_SURFACE_MODE, field);
-                        cmdPcdmis.PutText(surfaceRange[count].ToString(), PCDLRN.ENUM_FIELD_TYPES.TARGET_SURFACE_RANGE, field);
-                        cmdPcdmis.PutText(surfaceDuration[count].ToString(), PCDLRN.ENUM_FIELD_TYPES.TARGET_SURFACE_DURATION, field);
-                        cmdPcdmis.SetToggleString(findSurface[count] ? 2 : 1, PCDLRN.ENUM_FIELD_TYPES.TARGET_SURFACE_FIND_SURFACE, field);
+                        if (surfaceMode[count] == SurfaceModeEnum.FULL)
+                        {
+                            cmdPcdmis.PutText(surfaceRange[count].ToString(), PCDLRN.ENUM_FIELD_TYPES.TARGET_SURFACE_RANGE, field);
+                            cmdPcdmis.PutText(surfaceDuration[count].ToString(), PCDLRN.ENUM_FIELD_TYPES.TARGET_SURFACE_DURATION, field);
+                            cmdPcdmis.SetToggleString(findSurface[count] ? 2 : 1, PCDLRN.ENUM_FIELD_TYPES.TARGET_SURFACE_FIND_SURFACE, field);
+                        }
 
                         cmdPcdmis.SetToggleString(cleanFilter[count] ? 2 : 1, PCDLRN.ENUM_FIELD_TYPES.TARGET_FILTER_CLEAN, field);
+                        cmdPcdmis.PutText(cleanFilterStrength[count].ToString(), PCDLRN.ENUM_FIELD_TYPES.TARGET_FILTER_CLEAN_STRENGTH, field);
                         cmdPcdmis.SetToggleString(outlierFilter[count] ? 2 : 1, PCDLRN.ENUM_FIELD_TYPES.TARGET_FILTER_OUTLIER, field);
                         cmdPcdmis.SetToggleString(distanceThreshold[count] ? 2 : 1, PCDLRN.ENUM_FIELD_TYPES.TARGET_FILTER_OUTLIER, field);
                         cmdPcdmis.PutText(stdDevThreshold[count].ToString(), PCDLRN.ENUM_FIELD_TYPES.TARGET_FILTER_OUTLIER_STD_DEV_THRESHOLD, field);
@@ -721,36 +733,41 @@ namespace RalraNor.PcdmisAutomationHelper.ClassLibrary
 
                 // The loop runs over the other circle's target count, so this circle needs at
                 // least that many entries in each list. targetEdgeSize and crosshairCenter have
-                // only two elements, so more than two targets throws. A target is reported as
-                // different only when every listed field differs at once.
+                // only two elements and are compared separately below. A target is reported as
+                // different when any listed field differs.
                 for(int v = 0; v < otherCircle.targetFocus.Count; v++)
                 {
-                    if(this.targetFocus[v] != otherCircle.targetFocus[v] &&
-                       this.targetEdgeSize[v] != otherCircle.targetEdgeSize[v] &&
-                       this.crosshairCenter[v] != otherCircle.crosshairCenter[v] &&
-                       this.surfaceMode[v] != otherCircle.surfaceMode[v] &&
-                       this.surfaceDuration[v] != otherCircle.surfaceDuration[v] &&
-                       this.findSurface[v] != otherCircle.findSurface[v] &&
-                       this.cleanFilter[v] != otherCircle.cleanFilter[v] &&
-                       this.CleanFilterStrength[v] != otherCircle.CleanFilterStrength[v] &&
-                       this.outlierFilter[v] != otherCircle.outlierFilter[v] &&
-                       this.distanceThreshold[v] != otherCircle.distanceThreshold[v] &&
-                       this.stdDevThreshold[v] != otherCircle.stdDevThreshold[v] &&
-                       this.edgeSelect[v] != otherCircle.edgeSelect[v] &&
-                       this.edgeStreangth[v] != otherCircle.edgeStreangth[v] &&
-                       this.edgePolarity[v] != otherCircle.edgePolarity[v] &&
-                       this.rgbMixing_R[v] != otherCircle.rgbMixing_R[v] &&
-                       this.rgbMixing_G[v] != otherCircle.rgbMixing_G[v] &&
+                    if(this.targetFocus[v] != otherCircle.targetFocus[v] ||
+                       this.surfaceMode[v] != otherCircle.surfaceMode[v] ||
+                       this.surfaceDuration[v] != otherCircle.surfaceDuration[v] ||
+                       this.findSurface[v] != otherCircle.findSurface[v] ||
+                       this.cleanFilter[v] != otherCircle.cleanFilter[v] ||
+                       this.CleanFilterStrength[v] != otherCircle.CleanFilterStrength[v] ||
+                       this.outlierFilter[v] != otherCircle.outlierFilter[v] ||
+                       this.distanceThreshold[v] != otherCircle.distanceThreshold[v] ||
+                       this.stdDevThreshold[v] != otherCircle.stdDevThreshold[v] ||
+                       this.edgeSelect[v] != otherCircle.edgeSelect[v] ||
+                       this.edgeStreangth[v] != otherCircle.edgeStreangth[v] ||
+                       this.edgePolarity[v] != otherCircle.edgePolarity[v] ||
+                       this.rgbMixing_R[v] != otherCircle.rgbMixing_R[v] ||
+                       this.rgbMixing_G[v] != otherCircle.rgbMixing_G[v] ||
                        this.rgbMixing_B[v] != otherCircle.rgbMixing_B[v])
                     {return -1;}
                 }
 
-                // Here too -1 comes back only when all three values differ at index v. The loop
+                for(int v = 0; v < 2; v++)
+                {
+                    if(this.targetEdgeSize[v] != otherCircle.targetEdgeSize[v] ||
+                       this.crosshairCenter[v] != otherCircle.crosshairCenter[v])
+                    {return -1;}
+                }
+
+                // Here too -1 comes back when any of the three values differs at index v. The loop
                 // length comes from the other circle.
                 for(int v = 0; v < otherCircle.edgeDenisty.Count; v++)
                 {
-                    if (this.edgeDenisty[v] != otherCircle.edgeDenisty[v] &&
-                        this.edgeStartVal[v] != otherCircle.edgeStartVal[v] &&
+                    if (this.edgeDenisty[v] != otherCircle.edgeDenisty[v] ||
+                        this.edgeStartVal[v] != otherCircle.edgeStartVal[v] ||
                         this.edgeEndVal[v] != otherCircle.edgeEndVal[v])
                     {return -1;}
                 }
@@ -769,13 +786,20 @@ namespace RalraNor.PcdmisAutomationHelper.ClassLibrary
         }
 
         /// <summary>
-        /// This shifts this instance in place by the offset before comparing, so the offset stays
-        /// on it after the call returns.
+        /// This shifts this instance in place by the offset while comparing and shifts it back
+        /// before the call returns.
         /// </summary>
         public override int CompareWithPatternTo(object obj, double x, double y, double z)
         {
             updateWithOffset(x, y, z);
-            return this.CompareTo(obj);
+            try
+            {
+                return this.CompareTo(obj);
+            }
+            finally
+            {
+                updateWithOffset(-x, -y, -z);
+            }
         }
 
         /// <summary>
