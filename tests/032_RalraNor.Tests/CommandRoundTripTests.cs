@@ -49,6 +49,7 @@ namespace RalraNor.Tests
             yield return new object[] { new AutoSurfacePointVision() };
             yield return new object[] { new AutoCircle() };
             yield return new object[] { new AutoCircleVision() };
+            yield return new object[] { new AutoEllipse() };
         }
 
         [Theory]

@@ -340,11 +340,11 @@ namespace RalraNor.PcdmisAutomationHelper.ClassLibrary
 
         public override int CompareWithPatternTo(object obj, double x, double y, double z)
         {
-            // This shifts this object in place before comparing; the offset stays applied after
-            // the call, so calling it twice moves it twice.
-            updateWithOffset(x, y, z);
+            // A copy is shifted and compared, so this object itself keeps its coordinates.
+            AutoEllipse shifted = new AutoEllipse(this);
+            shifted.updateWithOffset(x, y, z);
 
-            return CompareTo(obj);
+            return shifted.CompareTo(obj);
         }
 
         public override object Clone()
