@@ -162,5 +162,24 @@ namespace RalraNor.Tests
             Assert.Equal(new[] { 5, 0, 5 }, read.SurfaceRange);
             Assert.True(read.toPcdmisCommand(ref cmd));
         }
+
+        [Fact]
+        public void AClonedFeatureWritesItsBasicHitsAndAReadCircleComparesEqual()
+        {
+            var line = new AutoLine { ID = "LIN1", BasicHitsNum = 2 };
+            line.RemeasFeatID.AddRange(new[] { "", "", "" });
+            line.BasicHitsType.AddRange(new[] { 0, 0 });
+            line.BasicHits.Add(new BasicHit(1, 2, 3, 0, 0, 1, 1, 2, 3));
+            line.BasicHits.Add(new BasicHit(4, 5, 6, 0, 0, 1, 4, 5, 6));
+            Command cmd = NewCommand(OBTYPE.CONTACT_LINE_FEATURE);
+            ((AutoLine)line.Clone()).toPcdmisCommand(ref cmd);
+            Assert.Equal("4", cmd.GetText(ENUM_FIELD_TYPES.THEO_X, 2));
+
+            var circle = new AutoCircle { ID = "CIR1", TheoDiam = 10 };
+            circle.RemeasFeatID.AddRange(new[] { "", "", "" });
+            var read = new AutoCircle();
+            Assert.True(read.fromPcdmisCommand(circle.CreateCommand(Host.NewProgram("circle.prg"))));
+            Assert.Equal(0, read.CompareTo(circle));
+        }
     }
 }

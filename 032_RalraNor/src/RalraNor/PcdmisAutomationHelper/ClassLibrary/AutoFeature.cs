@@ -48,9 +48,8 @@ namespace RalraNor.PcdmisAutomationHelper.ClassLibrary
         }
         /// <summary>
         /// The remeasure IDs, target point, report vector and hit lists are copied instead of
-        /// shared, so editing the clone does not change the source. BasicRowNum, writeToHitsInBase
-        /// and the theoretical expressions are not copied; BasicRowNum ends up as the property
-        /// default of 0.
+        /// shared, so editing the clone does not change the source. BasicRowNum is copied;
+        /// writeToHitsInBase and the theoretical expressions are not copied.
         /// </summary>
         public AutoFeature(AutoFeature inputFeature) : base(inputFeature)
         {
@@ -81,6 +80,7 @@ namespace RalraNor.PcdmisAutomationHelper.ClassLibrary
                 this.reportVector = (inputFeature.ReportVector as Vector).Clone() as Vector;
 
             this.basicHitsNum = inputFeature.BasicHitsNum;
+            this.BasicRowNum = inputFeature.BasicRowNum;
             this.basicHitsType = inputFeature.BasicHitsType.Clone() as HitsType;
             this.basicHits = inputFeature.BasicHits.Clone() as BasicHits;
             this.spacer = inputFeature.Spacer;
@@ -282,9 +282,9 @@ namespace RalraNor.PcdmisAutomationHelper.ClassLibrary
                         0, 0, 0));
                 }
 
-                // The three remeasure IDs are appended in X, Y, Z order, and toPcdmisCommand reads
-                // them back by index 0, 1 and 2. The list grows on every read and is not cleared
-                // first.
+                // The three remeasure IDs are read in X, Y, Z order, and toPcdmisCommand reads
+                // them back by index 0, 1 and 2. The list is cleared first, so it holds three.
+                RemeasFeatID.Clear();
                 RemeasFeatID.Add(cmdPcdmis.GetText(ENUM_FIELD_TYPES.RMEASFEATIDX,0));
                 RemeasFeatID.Add(cmdPcdmis.GetText(ENUM_FIELD_TYPES.RMEASFEATIDY,0));
                 RemeasFeatID.Add(cmdPcdmis.GetText(ENUM_FIELD_TYPES.RMEASFEATIDZ,0));
@@ -334,7 +334,7 @@ namespace RalraNor.PcdmisAutomationHelper.ClassLibrary
         }
         /// <summary>
         /// Fields are written only when the base write succeeds; if it returns false, this method
-        /// still returns true. Any exception gives false, and fields written before the exception
+        /// returns false. Any exception gives false, and fields written before the exception
         /// stay written to the command.
         /// </summary>
         public override bool toPcdmisCommand(ref Command cmdPcdmis)
@@ -433,6 +433,8 @@ namespace RalraNor.PcdmisAutomationHelper.ClassLibrary
                     if (this.writeToHitsInBase)
                         this.hitsToPcdmis(ref cmdPcdmis);
                 } 
+                else
+                    return false;
             }
             catch (Exception )
             {
@@ -481,12 +483,10 @@ namespace RalraNor.PcdmisAutomationHelper.ClassLibrary
             if (obj is AutoFeature)
             {
                 AutoFeature featureCompare = obj as AutoFeature;
-                // The remeasure-ID test yields -1 when both features share the same list instance,
-                // because List.Equals compares references. Two separate lists never trigger this
-                // test.
+                // The remeasure-ID test yields -1 when the two lists differ in content or order.
                 if (this.CoordinateType != featureCompare.CoordinateType ||
                         (this.TheoPoint != null && (this.TheoPoint as VectorPoint).CompareTo(featureCompare.TheoPoint) != 0) ||
-                        this.remeasFeatID.Equals(featureCompare.remeasFeatID) ||
+                        !this.remeasFeatID.SequenceEqual(featureCompare.remeasFeatID) ||
                         this.findNomsType != featureCompare.FindNomsType ||
                         this.thicknessType != featureCompare.ThicknessType ||
                         Math.Abs(this.thickness - featureCompare.Thickness) > 0.00001 ||
