@@ -50,6 +50,7 @@ namespace RalraNor.Tests
             yield return new object[] { new AutoCircle() };
             yield return new object[] { new AutoCircleVision() };
             yield return new object[] { new AutoEllipse() };
+            yield return new object[] { new AutoLine() };
         }
 
         [Theory]

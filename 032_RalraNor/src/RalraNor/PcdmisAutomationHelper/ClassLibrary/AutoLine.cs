@@ -421,8 +421,9 @@ namespace RalraNor.PcdmisAutomationHelper.ClassLibrary
                 Convert.ToDouble(cmdPcdmis.GetText(PCDLRN.ENUM_FIELD_TYPES.REPORT_SURFVEC_K, 0)));
                 this.Depth = Convert.ToDouble(cmdPcdmis.GetText(PCDLRN.ENUM_FIELD_TYPES.F_DEPTH, 0));
 
-                // Indices 1 and 2 of the indent field hold the two indents. They are appended to
-                // the list, so the list grows on every successful read of a command.
+                // Indices 1 and 2 of the indent field hold the two indents. They go into a new
+                // list, so repeated reads of a command do not grow it.
+                this.Indents = new List<double>();
                 this.Indents.Add(Convert.ToDouble(cmdPcdmis.GetText(PCDLRN.ENUM_FIELD_TYPES.F_INDENT, 1)));
                 this.Indents.Add(Convert.ToDouble(cmdPcdmis.GetText(PCDLRN.ENUM_FIELD_TYPES.F_INDENT, 2)));
 
@@ -448,7 +449,7 @@ namespace RalraNor.PcdmisAutomationHelper.ClassLibrary
                 // written even when the base write later fails.
                 cmdPcdmis.PutText(this.hitsNum.ToString(), PCDLRN.ENUM_FIELD_TYPES.N_HITS, 0);
                 // The line-specific fields are written only if the base write succeeds. When it
-                // fails, the method still reaches the strategy write and returns true.
+                // fails, the method returns false without writing the strategy.
                 if (base.toPcdmisCommand(ref cmdPcdmis))
                 {
                     cmdPcdmis.PutText(this.theoStartPoint.Point.X.ToString(), PCDLRN.ENUM_FIELD_TYPES.THEO_SX, 0);
@@ -511,8 +512,12 @@ namespace RalraNor.PcdmisAutomationHelper.ClassLibrary
                         cmdPcdmis.PutText(this.Indents[1].ToString(), PCDLRN.ENUM_FIELD_TYPES.F_INDENT, 2);
 
 
-                    cmdPcdmis.SetToggleString((int)this.SampleMethod, PCDLRN.ENUM_FIELD_TYPES.SAMPLE_METHOD, 2);
+                    cmdPcdmis.SetToggleString((int)this.SampleMethod, PCDLRN.ENUM_FIELD_TYPES.SAMPLE_METHOD, 0);
                     cmdPcdmis.PutText(this.PermHits.ToString(), ENUM_FIELD_TYPES.PERM_HITS, 0);
+                }
+                else
+                {
+                    return false;
                 }
             }
             catch (Exception)
@@ -602,11 +607,17 @@ namespace RalraNor.PcdmisAutomationHelper.ClassLibrary
 
         public override int CompareWithPatternTo(Object obj, double x, double y, double z)
         {
-            // This shifts this feature in place before comparing, so the offset stays applied
-            // after the call. Calling it twice with the same offset moves the theoretical and
-            // target start points by twice that offset.
+            // This shifts this feature in place before comparing and shifts it back afterwards,
+            // so the offset does not stay applied after the call.
             this.updateWithOffset(x, y, z);
-            return this.CompareTo(obj);
+            try
+            {
+                return this.CompareTo(obj);
+            }
+            finally
+            {
+                this.updateWithOffset(-x, -y, -z);
+            }
         }
         #endregion
         #endregion
