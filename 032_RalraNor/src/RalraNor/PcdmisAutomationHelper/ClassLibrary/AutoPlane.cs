@@ -150,9 +150,11 @@ namespace RalraNor.PcdmisAutomationHelper.ClassLibrary
 
             boundaryOffset = inputPlane.BoundaryOffset;
             useBoundaryOffset = inputPlane.UseBoundaryOffset;
-            // The angle vector reference is shared with the source, not cloned, so editing one
-            // changes the other.
-            AngleVector = inputPlane.AngleVector;
+            // The angle vector is copied by value, so editing one does not change the other.
+            AngleVector = new Vector();
+            AngleVector.I = inputPlane.AngleVector.I;
+            AngleVector.J = inputPlane.AngleVector.J;
+            AngleVector.K = inputPlane.AngleVector.K;
 
         }
               
