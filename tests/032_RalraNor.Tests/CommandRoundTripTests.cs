@@ -182,5 +182,19 @@ namespace RalraNor.Tests
             Assert.True(read.fromPcdmisCommand(circle.CreateCommand(Host.NewProgram("circle.prg"))));
             Assert.Equal(0, read.CompareTo(circle));
         }
+
+        [Fact]
+        public void APolygonKeepsTheMeasuredXOfItsSampleHits()
+        {
+            var polygon = new AutoPolygon { ID = "POLY1", PermHits = 1 };
+            polygon.RemeasFeatID.AddRange(new[] { "", "", "" });
+            polygon.SampleHitsType.Add(0);
+            polygon.SampleHits.Add(new BasicHit(1, 2, 3, 0, 0, 1, 7, 8, 9));
+            Command cmd = polygon.CreateCommand(Host.NewProgram("polygon.prg"));
+
+            var read = new AutoPolygon();
+            Assert.True(read.fromPcdmisCommand(cmd));
+            Assert.Equal(7, read.SampleHits[0].MeasHit.Point.X);
+        }
     }
 }
