@@ -51,6 +51,7 @@ namespace RalraNor.Tests
             yield return new object[] { new AutoCircleVision() };
             yield return new object[] { new AutoEllipse() };
             yield return new object[] { new AutoLine() };
+            yield return new object[] { new AutoRotor() };
         }
 
         [Theory]
@@ -195,6 +196,20 @@ namespace RalraNor.Tests
             var read = new AutoPolygon();
             Assert.True(read.fromPcdmisCommand(cmd));
             Assert.Equal(7, read.SampleHits[0].MeasHit.Point.X);
+        }
+
+        [Fact]
+        public void ARotorKeepsAFractionalPitchAndItsHitCount()
+        {
+            Command cmd = NewCommand(OBTYPE.CONTACT_CIRCLE_FEATURE);
+            var rotor = new AutoRotor { ID = "ROT1", Pitch = 1.5, HitsNum = 6 };
+            rotor.RemeasFeatID.AddRange(new[] { "", "", "" });
+            rotor.toPcdmisCommand(ref cmd);
+
+            var read = new AutoRotor();
+            Assert.True(read.fromPcdmisCommand(cmd));
+            Assert.Equal(1.5, read.Pitch);
+            Assert.Equal(6, read.HitsNum);
         }
     }
 }

@@ -152,9 +152,10 @@ namespace RalraNor.PcdmisAutomationHelper.ClassLibrary
                 EnableReMeasure = cmdPcdmis.get_GetToggleValue(ENUM_FIELD_TYPES.RMEAS_TYPE, 0) == 2;
                 MathType = (MathsTypeEnum)cmdPcdmis.get_GetToggleValue(ENUM_FIELD_TYPES.BF_MATH_TYPE, 0);
                 Depth = Convert.ToDouble(cmdPcdmis.GetText(ENUM_FIELD_TYPES.F_DEPTH, 0));
-                // The pitch text is converted to a 16-bit integer, so a fractional pitch such as
-                // "1.5" throws a FormatException and the whole read returns false.
-                Pitch = Convert.ToInt16(cmdPcdmis.GetText(ENUM_FIELD_TYPES.F_PITCH, 0));
+                // The pitch text is converted to a double, so a fractional pitch such as
+                // "1.5" is read as is.
+                Pitch = Convert.ToDouble(cmdPcdmis.GetText(ENUM_FIELD_TYPES.F_PITCH, 0));
+                HitsNum = Convert.ToInt32(cmdPcdmis.GetText(ENUM_FIELD_TYPES.N_HITS, 0));
                 FindHole = (FindHoleEnum)cmdPcdmis.get_GetToggleValue(ENUM_FIELD_TYPES.FINDHOLE_TYPE, 0);
                 // PermHits is read for every type here, but it is written back only for non-sphere
                 // types.
@@ -193,7 +194,7 @@ namespace RalraNor.PcdmisAutomationHelper.ClassLibrary
                         cmdPcdmis.PutText(TheoDiam.ToString(), ENUM_FIELD_TYPES.THEO_DIAM, 0);
                         cmdPcdmis.PutText(MeasDiam.ToString(), ENUM_FIELD_TYPES.MEAS_DIAM, 0);
                     }
-                    // N_HITS is written for every type, but fromPcdmisCommand never reads it back.
+                    // N_HITS is written for every type, and fromPcdmisCommand reads it back.
                     cmdPcdmis.PutText(HitsNum.ToString(), ENUM_FIELD_TYPES.N_HITS, 0);
                     // update Arc information
                     if (cmdPcdmis.Type != OBTYPE.CONTACT_SLOT_ROUND_FEATURE && cmdPcdmis.Type != OBTYPE.CONTACT_SLOT_SQUARE_FEATURE && cmdPcdmis.Type != OBTYPE.CONTACT_SLOT_NOTCH_FEATURE)
@@ -277,13 +278,14 @@ namespace RalraNor.PcdmisAutomationHelper.ClassLibrary
             base.updateWithOffset(x, y, z);
         }
         /// <summary>
-        /// The offset is applied to this instance before comparing, so this feature stays moved
-        /// after the call.
+        /// The offset is applied to a copy of this instance before comparing, so this feature is
+        /// not moved by the call.
         /// </summary>
         public override int CompareWithPatternTo(object obj, double x, double y, double z)
         {
-            updateWithOffset(x, y, z);
-            return CompareTo(obj);
+            AutoRotor moved = (AutoRotor)Clone();
+            moved.updateWithOffset(x, y, z);
+            return moved.CompareTo(obj);
         }
         public override Object Clone()
         {
