@@ -211,5 +211,19 @@ namespace RalraNor.Tests
             Assert.Equal(1.5, read.Pitch);
             Assert.Equal(6, read.HitsNum);
         }
+
+        [Fact]
+        public void ASphereKeepsFractionalAngles()
+        {
+            var sphere = new AutoSphere { ID = "SPH1", StartAngle1 = 12.5, EndAngle2 = 80.25 };
+            sphere.RemeasFeatID.AddRange(new[] { "", "", "" });
+            for (int h = 0; h < 4; h++) { sphere.SampleHitsType.Add(0); sphere.SampleHits.Add(new BasicHit()); }
+            Command cmd = sphere.CreateCommand(Host.NewProgram("sphere.prg"));
+
+            var read = new AutoSphere();
+            Assert.True(read.fromPcdmisCommand(cmd));
+            Assert.Equal(12.5, read.StartAngle1);
+            Assert.Equal(80.25, read.EndAngle2);
+        }
     }
 }

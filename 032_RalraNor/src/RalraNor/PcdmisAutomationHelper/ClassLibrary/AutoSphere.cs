@@ -114,12 +114,11 @@ namespace RalraNor.PcdmisAutomationHelper.ClassLibrary
                     this.SampleHitsType.Add((f.Equals("Basic Hit")) ? 0 : -1);
                     this.SampleHits.Add(new RalraNor.PcdmisAutomationHelper.ClassLibrary.BasicHit(Convert.ToDouble(cmdPcdmis.GetText(PCDLRN.ENUM_FIELD_TYPES.SAMPLE_HIT_THEO_X, i + 1)), Convert.ToDouble(cmdPcdmis.GetText(PCDLRN.ENUM_FIELD_TYPES.SAMPLE_HIT_THEO_Y, i + 1)), Convert.ToDouble(cmdPcdmis.GetText(PCDLRN.ENUM_FIELD_TYPES.SAMPLE_HIT_THEO_Z, i + 1)), Convert.ToDouble(cmdPcdmis.GetText(PCDLRN.ENUM_FIELD_TYPES.SAMPLE_HIT_THEO_I, i + 1)), Convert.ToDouble(cmdPcdmis.GetText(PCDLRN.ENUM_FIELD_TYPES.SAMPLE_HIT_THEO_J, i + 1)), Convert.ToDouble(cmdPcdmis.GetText(PCDLRN.ENUM_FIELD_TYPES.SAMPLE_HIT_THEO_K, i + 1)), Convert.ToDouble(cmdPcdmis.GetText(PCDLRN.ENUM_FIELD_TYPES.SAMPLE_HIT_MEAS_X, i + 1)), Convert.ToDouble(cmdPcdmis.GetText(PCDLRN.ENUM_FIELD_TYPES.SAMPLE_HIT_MEAS_Y, i + 1)), Convert.ToDouble(cmdPcdmis.GetText(PCDLRN.ENUM_FIELD_TYPES.SAMPLE_HIT_MEAS_Z, i + 1)), 0, 0, 0));
                 }
-                // Angles go through Convert.ToInt16, so a fractional angle text fails the parse
-                // and the method returns false; whole numbers outside the Int16 range fail too.
-                this.StartAngle1 = Convert.ToInt16(cmdPcdmis.GetText(PCDLRN.ENUM_FIELD_TYPES.START_ANG, 1));
-                this.StartAngle2 = Convert.ToInt16(cmdPcdmis.GetText(PCDLRN.ENUM_FIELD_TYPES.START_ANG, 2));
-                this.EndAngle1 = Convert.ToInt16(cmdPcdmis.GetText(PCDLRN.ENUM_FIELD_TYPES.END_ANG, 1));
-                this.EndAngle2 = Convert.ToInt16(cmdPcdmis.GetText(PCDLRN.ENUM_FIELD_TYPES.END_ANG, 2));
+                // Angles go through Convert.ToDouble, matching the double angle properties.
+                this.StartAngle1 = Convert.ToDouble(cmdPcdmis.GetText(PCDLRN.ENUM_FIELD_TYPES.START_ANG, 1));
+                this.StartAngle2 = Convert.ToDouble(cmdPcdmis.GetText(PCDLRN.ENUM_FIELD_TYPES.START_ANG, 2));
+                this.EndAngle1 = Convert.ToDouble(cmdPcdmis.GetText(PCDLRN.ENUM_FIELD_TYPES.END_ANG, 1));
+                this.EndAngle2 = Convert.ToDouble(cmdPcdmis.GetText(PCDLRN.ENUM_FIELD_TYPES.END_ANG, 2));
             }
             catch (Exception)
             {
