@@ -870,17 +870,22 @@ namespace RalraNor.PcdmisAutomationHelper.ClassLibrary
                 }
                 
 
-                // TargetFocus.Count sets how many targets are written. Every other per-target list
-                // is indexed by the same i, so each must hold at least that many entries. Target i
+                // TargetFocus.Count sets how many targets are written. Every other per-target list,
+                // except range, duration and find-surface (indexed by k over FULL targets), is indexed
+                // by the same i, so each must hold at least that many entries. Target i
                 // goes to field index 2i+1.
-                for (int i = 0, j = 1; i < this.targetFocus.Count; i++,j +=2)
+                for (int i = 0, j = 1, k = 0; i < this.targetFocus.Count; i++,j +=2)
                 {
                    
                     cmdPcdmis.SetToggleString(this.targetFocus[i] ? 2 : 1, ENUM_FIELD_TYPES.TARGET_FOCUS , j);
                     cmdPcdmis.SetToggleString((int)surfaceMode[i], ENUM_FIELD_TYPES.TARGET_SURFACE_MODE , j);
-                    cmdPcdmis.PutText(surfaceRange[i].ToString(), ENUM_FIELD_TYPES.TARGET_SURFACE_RANGE , j);
-                    cmdPcdmis.PutText(surfaceDuration[i].ToString(), ENUM_FIELD_TYPES.TARGET_SURFACE_DURATION , j);
-                    cmdPcdmis.SetToggleString(findSurface[i] ? 2 : 1, ENUM_FIELD_TYPES.TARGET_SURFACE_FIND_SURFACE , j);
+                    if (surfaceMode[i] == SurfaceModeEnum.FULL)
+                    {
+                        cmdPcdmis.PutText(surfaceRange[k].ToString(), ENUM_FIELD_TYPES.TARGET_SURFACE_RANGE , j);
+                        cmdPcdmis.PutText(surfaceDuration[k].ToString(), ENUM_FIELD_TYPES.TARGET_SURFACE_DURATION , j);
+                        cmdPcdmis.SetToggleString(findSurface[k] ? 2 : 1, ENUM_FIELD_TYPES.TARGET_SURFACE_FIND_SURFACE , j);
+                        k++;
+                    }
 
                     cmdPcdmis.SetToggleString(this.cleanFilter[i] ? 2 : 1, ENUM_FIELD_TYPES.TARGET_FILTER_CLEAN , j);
                     cmdPcdmis.PutText(this.cleanFilterStrength[i].ToString(), ENUM_FIELD_TYPES.TARGET_FILTER_CLEAN_STRENGTH, j);
@@ -904,7 +909,10 @@ namespace RalraNor.PcdmisAutomationHelper.ClassLibrary
                 {
                     cmdPcdmis.PutText(this.targetEdgeSize[1].ToString(), ENUM_FIELD_TYPES.TARGET_EDGE_SIZE , 2);
                     cmdPcdmis.PutText(this.crosshairCenter[1].ToString(), ENUM_FIELD_TYPES.TARGET_EDGE_CROSSHAIR_CENTER , 2);
-                    cmdPcdmis.SetToggleString(findSurface[1] ? 2 : 1, ENUM_FIELD_TYPES.TARGET_SURFACE_FIND_SURFACE, 2);
+                    if (findSurface.Count > 1)
+                    {
+                        cmdPcdmis.SetToggleString(findSurface[1] ? 2 : 1, ENUM_FIELD_TYPES.TARGET_SURFACE_FIND_SURFACE, 2);
+                    }
 
                 }
                 if (this.GraphAanlysis)
@@ -987,22 +995,22 @@ namespace RalraNor.PcdmisAutomationHelper.ClassLibrary
                 for(int i = 0; i < visionLine.targetFocus.Count; i++)
                 {
                     if (this.targetFocus[i] != visionLine.targetFocus[i]
-                        && this.targetEdgeSize[i] != visionLine.targetEdgeSize[i]
-                        && this.crosshairCenter[i] != visionLine.crosshairCenter[i]
-                        && this.surfaceMode[i] != visionLine.surfaceMode[i]
-                        && this.surfaceDuration[i] != visionLine.surfaceDuration[i]
-                        && this.findSurface[i] != visionLine.findSurface[i]
-                        && this.cleanFilter[i] != visionLine.cleanFilter[i]
-                        && this.CleanFilterStrength[i] != visionLine.CleanFilterStrength[i]
-                        && this.outlierFilter[i] != visionLine.outlierFilter[i]
-                        && this.distanceThreshold[i] != visionLine.distanceThreshold[i]
-                        && this.stdDevThreshold[i] != visionLine.stdDevThreshold[i]
-                        && this.edgeSelect[i] != visionLine.edgeSelect[i]
-                        && this.edgeStreangth[i] != visionLine.edgeStreangth[i]
-                        && this.edgePolarity[i] != visionLine.edgePolarity[i]
-                        && this.rgbMixing_R[i] != visionLine.rgbMixing_R[i]
-                        && this.rgbMixing_G[i] != visionLine.rgbMixing_G[i]
-                        && this.rgbMixing_B[i] != visionLine.rgbMixing_B[i])
+                        || (i < this.targetEdgeSize.Length && i < visionLine.targetEdgeSize.Length && this.targetEdgeSize[i] != visionLine.targetEdgeSize[i])
+                        || (i < this.crosshairCenter.Length && i < visionLine.crosshairCenter.Length && this.crosshairCenter[i] != visionLine.crosshairCenter[i])
+                        || this.surfaceMode[i] != visionLine.surfaceMode[i]
+                        || (i < this.surfaceDuration.Count && i < visionLine.surfaceDuration.Count && this.surfaceDuration[i] != visionLine.surfaceDuration[i])
+                        || (i < this.findSurface.Count && i < visionLine.findSurface.Count && this.findSurface[i] != visionLine.findSurface[i])
+                        || this.cleanFilter[i] != visionLine.cleanFilter[i]
+                        || this.CleanFilterStrength[i] != visionLine.CleanFilterStrength[i]
+                        || this.outlierFilter[i] != visionLine.outlierFilter[i]
+                        || this.distanceThreshold[i] != visionLine.distanceThreshold[i]
+                        || this.stdDevThreshold[i] != visionLine.stdDevThreshold[i]
+                        || this.edgeSelect[i] != visionLine.edgeSelect[i]
+                        || this.edgeStreangth[i] != visionLine.edgeStreangth[i]
+                        || this.edgePolarity[i] != visionLine.edgePolarity[i]
+                        || this.rgbMixing_R[i] != visionLine.rgbMixing_R[i]
+                        || this.rgbMixing_G[i] != visionLine.rgbMixing_G[i]
+                        || this.rgbMixing_B[i] != visionLine.rgbMixing_B[i])
                     {
                         return -1;
                     }
@@ -1010,8 +1018,8 @@ namespace RalraNor.PcdmisAutomationHelper.ClassLibrary
                 for (int i = 0; i < visionLine.edgeDensity.Count; i++)
                 {
                     if (this.edgeDensity[i] != visionLine.edgeDensity[i]
-                        && this.edgeStartVal[i] != visionLine.edgeStartVal[i]
-                        && this.edgeEndVal[i] != visionLine.edgeEndVal[i])
+                        || this.edgeStartVal[i] != visionLine.edgeStartVal[i]
+                        || this.edgeEndVal[i] != visionLine.edgeEndVal[i])
                     {
                         return -1;
                     }
