@@ -111,12 +111,12 @@ namespace RalraNor.PcdmisAutomationHelper.ClassLibrary
         }
 
         /// <summary>
-        /// Only the points are copied. The learn mode and use-theo flag go back to NORMAL and true,
-        /// so a clone whose source had other values compares unequal to it.
+        /// The points, the learn mode and the use-theo flag are all copied,
+        /// so a clone compares equal to its source.
         /// </summary>
         public Object Clone()
         {
-            return new BasicHit((this.theoHit as VectorPoint).Clone() as VectorPoint, (this.measHit as VectorPoint).Clone() as VectorPoint);
+            return new BasicHit((this.theoHit as VectorPoint).Clone() as VectorPoint, (this.measHit as VectorPoint).Clone() as VectorPoint, this.learnMode, this.useTheo);
         }
 
         /// <summary>
