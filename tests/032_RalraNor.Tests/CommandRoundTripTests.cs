@@ -225,5 +225,16 @@ namespace RalraNor.Tests
             Assert.Equal(12.5, read.StartAngle1);
             Assert.Equal(80.25, read.EndAngle2);
         }
+
+        [Fact]
+        public void ABasicScanKeepsItsTheoreticalPoint()
+        {
+            var scan = new BasicScn { Theoretical = new Point(10, 20, 30) };
+            Command cmd = scan.CreateCommand(Host.NewProgram("scan.prg"));
+
+            var read = new BasicScn();
+            read.fromPcdmisCommand(cmd);
+            Assert.Equal(20, read.Theoretical.Y);
+        }
     }
 }

@@ -370,7 +370,7 @@ namespace RalraNor.PcdmisAutomationHelper.ClassLibrary
                     || (Theoretical != null && ((Point)Theoretical).CompareTo(other.Theoretical) != 0)
                     || Math.Abs(other.StartAngle - StartAngle) > 0.00001 || Math.Abs(other.EndAngle - EndAngle) > 0.00001 || other.InOutType != InOutType
                     || Math.Abs(other.TheoreticalDiameter - TheoreticalDiameter) > 0.00001 || other.CCE != CCE || Math.Abs(other.TheoreticalAngle - TheoreticalAngle) > 0.00001
-                    || Math.Abs(other.Pitch - Pitch) > 0.00001)
+                    || Math.Abs(other.Pitch - Pitch) > 0.00001 || other.BasicScnMethodType != BasicScnMethodType)
                 {
                     return -1;
                 }
@@ -518,11 +518,11 @@ namespace RalraNor.PcdmisAutomationHelper.ClassLibrary
                 ScanDirectionVector = new Vector(x, y, z);
             }
 
-            // Theoretical is read from slot 1000001 but toPcdmisCommand writes it to slot 1000004,
-            // so a round trip does not read back the value that was written.
-            if (double.TryParse(cmd.GetText(PCDLRN.ENUM_FIELD_TYPES.THEO_X, 1000001), out x)
-                && double.TryParse(cmd.GetText(PCDLRN.ENUM_FIELD_TYPES.THEO_Y, 1000001), out y)
-                && double.TryParse(cmd.GetText(PCDLRN.ENUM_FIELD_TYPES.THEO_Z, 1000001), out z))
+            // Theoretical is read from slot 1000004, the same slot toPcdmisCommand writes it to,
+            // so a round trip reads back the value that was written.
+            if (double.TryParse(cmd.GetText(PCDLRN.ENUM_FIELD_TYPES.THEO_X, 1000004), out x)
+                && double.TryParse(cmd.GetText(PCDLRN.ENUM_FIELD_TYPES.THEO_Y, 1000004), out y)
+                && double.TryParse(cmd.GetText(PCDLRN.ENUM_FIELD_TYPES.THEO_Z, 1000004), out z))
             {
                 Theoretical = new Point(x, y, z);
             }
