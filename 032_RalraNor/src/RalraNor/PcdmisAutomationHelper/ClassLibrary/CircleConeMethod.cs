@@ -67,8 +67,8 @@ namespace RalraNor.PcdmisAutomationHelper.ClassLibrary
         }
 
         /// <summary>
-        /// Copy constructor used by Clone. It copies only the type, reference enums and trace
-        /// value; RefId and TraceValueExpression stay null in the copy.
+        /// Copy constructor used by Clone. It copies the type, reference enums, trace
+        /// value, RefId and TraceValueExpression.
         /// </summary>
         public CircleConeMethod(CircleConeMethod method)
         {
@@ -76,6 +76,8 @@ namespace RalraNor.PcdmisAutomationHelper.ClassLibrary
             RefPoint = method.RefPoint;
             RefVector = method.RefVector;
             TraceValue = method.TraceValue;
+            RefId = method.RefId;
+            TraceValueExpression = method.TraceValueExpression;
         }
 
         #region BaseMethod override functions

@@ -1,0 +1,22 @@
+using System;
+using Xunit;
+using PCDLRN;
+using RalraNor.PcdmisAutomationHelper.ClassLibrary;
+
+namespace RalraNor.Tests
+{
+    /// <summary>Elements of the object model written to a part program, read back or cloned.</summary>
+    public class ElementReadWriteTests
+    {
+        [Fact]
+        public void AClonedConeCircleKeepsItsIdAndTraceExpression()
+        {
+            var circle = new ConstructedCircle { ID = "CIR3", Type = ConstructedCircleTypeEnum.CONST_CONE_CIRCLE,
+                ConstructedMethod = new CircleConeMethod { RefId = "CIR3", TraceValueExpression = "V1/2" } };
+            Command cmd = ((ConstructedCircle)circle.Clone()).CreateCommand(Host.NewProgram("cone.prg"));
+
+            Assert.Equal("CIR3", cmd.ID);
+            Assert.Equal("V1/2", cmd.GetExpression(ENUM_FIELD_TYPES.TRACE_VALUE, 0));
+        }
+    }
+}
