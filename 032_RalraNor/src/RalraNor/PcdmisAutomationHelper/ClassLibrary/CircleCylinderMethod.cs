@@ -77,11 +77,12 @@ namespace RalraNor.PcdmisAutomationHelper.ClassLibrary
 
         #region BaseMethod override functions
         /// <summary>
-        /// CIRC_TYPE is not read here, so CircularType keeps its default or earlier value even
-        /// though toPcdmisCommand writes it. A height that fails to parse becomes 0.
+        /// CIRC_TYPE is read back into CircularType, matching what toPcdmisCommand writes.
+        /// A height that fails to parse becomes 0.
         /// </summary>
         public override bool fromPcdmisCommand(Command cmd)
         {
+            CircularType = (ConstructedCircleCircularTypeEnum)cmd.get_GetToggleValue(ENUM_FIELD_TYPES.CIRC_TYPE, 0);
             RefPoint = (ConstructedCircleCylinderRefPointTypeEnum)cmd.get_GetToggleValue(ENUM_FIELD_TYPES.F_LOCATION, 0);
             RefVector = (ConstructedCircleCylinderRefVectorTypeEnum)cmd.get_GetToggleValue(ENUM_FIELD_TYPES.AXIS, 0);
             double.TryParse(cmd.GetText(ENUM_FIELD_TYPES.TRACE_VALUE, 0), out theoHeight);
