@@ -99,6 +99,7 @@ namespace RalraNor.PcdmisAutomationHelper.ClassLibrary
             : base(feature)
         {
             UserDefinedTheos = feature.UserDefinedTheos;
+            setMultiInputs = feature.setMultiInputs;
             // Copies the ID strings into a new list so the copy and the source do not share the
             // same List.
             foreach (string id in feature.RefIds)
