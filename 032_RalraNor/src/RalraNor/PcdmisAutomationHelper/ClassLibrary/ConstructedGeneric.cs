@@ -147,15 +147,34 @@ namespace RalraNor.PcdmisAutomationHelper.ClassLibrary
         }
 
         /// <summary>
-        /// Copies only the generic enums and deep-copies the second points. The expression strings,
-        /// diameters, lengths, DisplayDiameter and InOutType are not copied here, so a clone leaves
-        /// them at their defaults unless the base constructor handles them.
+        /// Copies the generic enums, the expression strings, diameters, lengths, DisplayDiameter and
+        /// InOutType, and deep-copies the second points.
         /// </summary>
         public ConstructedGeneric(ConstructedGeneric feature)
             : base(feature)
         {
             GenericAlignmentType = feature.GenericAlignmentType;
             GenericFeatureType = feature.GenericFeatureType;
+            Theo_X_Expr = feature.Theo_X_Expr;
+            Theo_Y_Expr = feature.Theo_Y_Expr;
+            Theo_Z_Expr = feature.Theo_Z_Expr;
+            Meas_X_Expr = feature.Meas_X_Expr;
+            Meas_Y_Expr = feature.Meas_Y_Expr;
+            Meas_Z_Expr = feature.Meas_Z_Expr;
+            Theo_I_Expr = feature.Theo_I_Expr;
+            Theo_J_Expr = feature.Theo_J_Expr;
+            Theo_K_Expr = feature.Theo_K_Expr;
+            Meas_I_Expr = feature.Meas_I_Expr;
+            Meas_J_Expr = feature.Meas_J_Expr;
+            Meas_K_Expr = feature.Meas_K_Expr;
+            TheoDiam = feature.TheoDiam;
+            MeasDiam = feature.MeasDiam;
+            TheoDiamExpr = feature.TheoDiamExpr;
+            MeasDiamExpr = feature.MeasDiamExpr;
+            DisplayDiameter = feature.DisplayDiameter;
+            TheoLength = feature.TheoLength;
+            MeasLength = feature.MeasLength;
+            InOutType = feature.InOutType;
             if (feature.TheoPoint2 != null)
             {
                 // Assumes both second points are the concrete Point type. Any other IPoint
