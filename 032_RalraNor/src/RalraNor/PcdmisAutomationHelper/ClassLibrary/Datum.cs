@@ -83,13 +83,20 @@ namespace RalraNor.PcdmisAutomationHelper.ClassLibrary
         }
 
         /// <summary>
-        /// Any two Datum objects compare equal, whatever their names or reference features.
+        /// Datum objects are ordered by name, then by reference feature.
         /// </summary>
         public override Int32 CompareTo(Object obj)
         {
             if (obj is Datum)
             {
-                return 0;
+                Datum other = (Datum)obj;
+                Int32 result = String.Compare(DatumName, other.DatumName, StringComparison.Ordinal);
+                if (result != 0)
+                {
+                    return result;
+                }
+
+                return String.Compare(ReferenceFeature, other.ReferenceFeature, StringComparison.Ordinal);
             }
 
             return -1;
