@@ -18,5 +18,18 @@ namespace RalraNor.Tests
             Assert.Equal("CIR3", cmd.ID);
             Assert.Equal("V1/2", cmd.GetExpression(ENUM_FIELD_TYPES.TRACE_VALUE, 0));
         }
+
+        [Fact]
+        public void AKeyInDimensionIsReadBackFromItsCommand()
+        {
+            var keyIn = new DimensionalKeyIn { ID = "KEY1", MeasuredValue = 4.98 };
+            keyIn.Tolerances.Nominal = 5;
+            keyIn.Tolerances.Plus = 0.05;
+            var read = new DimensionalKeyIn(keyIn.CreateCommand(Host.NewProgram("keyin.prg")));
+
+            Assert.Equal(5, read.Tolerances.Nominal);
+            Assert.Equal(0.05, read.Tolerances.Plus);
+            Assert.Equal(4.98, read.MeasuredValue);
+        }
     }
 }

@@ -10,8 +10,8 @@ namespace RalraNor.PcdmisAutomationHelper.ClassLibrary
     {
         #region Properties
         /// <summary>
-        /// The default constructor sets OutputType to BOTH. Constructing from a command leaves
-        /// Tolerances null, so fromPcdmisCommand throws on the first tolerance.
+        /// The default constructor sets OutputType to BOTH. Constructing from a command creates
+        /// Tolerances before fromPcdmisCommand reads the command.
         /// </summary>
         public LegacyDimensionOutputTypeEnum OutputType { get; set; }
         public LegacyDimensionTolerances Tolerances { get; set; }
@@ -29,6 +29,7 @@ namespace RalraNor.PcdmisAutomationHelper.ClassLibrary
 
         public DimensionalKeyIn(PCDLRN.Command cmd)
         {
+            Tolerances = new LegacyDimensionTolerances();
             fromPcdmisCommand(cmd);
         }
         #endregion
