@@ -89,8 +89,8 @@ namespace RalraNor.PcdmisAutomationHelper.ClassLibrary
                 this.toOrFrom = (LegacySizeDimensionToOrFromEnum)Convert.ToInt32(toFrom);
 
                 string supplementalAngle = cmd.GetText(PCDLRN.ENUM_FIELD_TYPES.SUPPLEMENTAL_ANGLE);
-                // Only -1 reads as true. Any other number, 1 included, gives false.
-                this.supplementalAngle = (Convert.ToInt32(supplementalAngle) == -1) ? true : false;
+                // Any non-zero number, -1 or 1, reads as true. Zero gives false.
+                this.supplementalAngle = (Convert.ToInt32(supplementalAngle) != 0) ? true : false;
 
                 return true;
             }
@@ -118,8 +118,8 @@ namespace RalraNor.PcdmisAutomationHelper.ClassLibrary
                 PCDLRN.DimensionCmd dimensionCmd = (PCDLRN.DimensionCmd)cmd.DimensionCommand;
                 cmd.SetToggleString((int)dimensionalType, ENUM_FIELD_TYPES.TWO_D_THREE_D_TYPE);
                 cmd.PutText(((int)toOrFrom).ToString(), ENUM_FIELD_TYPES.TOFROM_ANGLE);
-                // The flag is written as 1 or 0, while the reader only treats -1 as true. A
-                // written true therefore reads back as false.
+                // The flag is written as 1 or 0, and the reader treats any non-zero value as
+                // true.
                 cmd.PutText((this.supplementalAngle == true) ? 1.ToString() : 0.ToString(), ENUM_FIELD_TYPES.SUPPLEMENTAL_ANGLE);
                 // The dimension interface is fetched again after the toggles are set. Feat1 and
                 // Feat2 are then assigned through this fresh reference.
