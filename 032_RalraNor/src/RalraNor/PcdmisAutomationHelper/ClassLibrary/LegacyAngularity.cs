@@ -32,11 +32,12 @@ namespace RalraNor.PcdmisAutomationHelper.ClassLibrary
         }
 
         /// <summary>
-        /// RefLength is not copied here, so a clone has a reference length of 0.
+        /// RefLength is copied here, so a clone keeps the reference length.
         /// </summary>
         public LegacyAngularity(LegacyAngularity angularityDim) : base(angularityDim)
         {
             this.nominalAngle = angularityDim.NominalAngle;
+            this.RefLength = angularityDim.RefLength;
         }            
 
         public LegacyAngularity(PCDLRN.Command cmd) : base()
