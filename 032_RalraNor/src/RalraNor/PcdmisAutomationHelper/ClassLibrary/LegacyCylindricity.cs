@@ -37,11 +37,11 @@ namespace RalraNor.PcdmisAutomationHelper.ClassLibrary
                 {
                     this.ID = cmd.GetText(ENUM_FIELD_TYPES.ID);
                     this.Feat1 = cmd.GetText(ENUM_FIELD_TYPES.REF_ID);
-
+                    return true;
                 }
-                // This returns true even when the base read failed. It returns false only on an
+                // This returns false when the base read failed or on an
                 // exception.
-                return true;
+                return false;
             }
             catch (Exception ex)
             {
