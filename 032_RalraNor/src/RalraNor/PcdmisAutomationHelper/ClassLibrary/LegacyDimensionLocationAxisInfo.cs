@@ -144,8 +144,7 @@ namespace RalraNor.PcdmisAutomationHelper.ClassLibrary
         /// <param name="axisInfo">Dimension Location Axis Info.</param>
         public LegacyDimensionLocationAxisInfo(LegacyDimensionLocationAxisInfo axisInfo)
         {
-            // The three expression strings are not copied, so a clone or a collection copy loses
-            // them; CompareTo ignores them too.
+            // CompareTo ignores the three expression strings.
             this.name = axisInfo.Name;
             this.type = axisInfo.Type;
             this.nominal = axisInfo.Nominal;
@@ -155,6 +154,9 @@ namespace RalraNor.PcdmisAutomationHelper.ClassLibrary
             this.deviation = axisInfo.Deviation;
             this.outTol = axisInfo.OutTol;
             this.outputToReport = axisInfo.OutputToReport;
+            this.PlusExpr = axisInfo.PlusExpr;
+            this.MinusExpr = axisInfo.MinusExpr;
+            this.NominalExpr = axisInfo.NominalExpr;
         }
         #region IComparable Interface
 
