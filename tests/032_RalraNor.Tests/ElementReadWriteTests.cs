@@ -31,5 +31,22 @@ namespace RalraNor.Tests
             Assert.Equal(0.05, read.Tolerances.Plus);
             Assert.Equal(4.98, read.MeasuredValue);
         }
+
+        [Fact]
+        public void ALocationReadsBackItsTAxis()
+        {
+            PartProgram program = Host.NewProgram("location.prg");
+            var location = new LegacyLocation { ID = "LOC1", Feat1 = "PNT1" };
+            location.AxesOutput.Add(new LegacyDimensionLocationAxisInfo("T", LegacyDimensionLocationAxisTypeEnum.T) { PlusTol = 0.1, MinusTol = 0.1 });
+            Command start = location.CreateCommand(program);
+            // The results the host fills in when the program runs
+            foreach (ENUM_FIELD_TYPES result in new[] { ENUM_FIELD_TYPES.DIM_MEASURED, ENUM_FIELD_TYPES.DIM_DEVIATION, ENUM_FIELD_TYPES.DIM_OUTTOL })
+                program.Commands.Item(2).PutText("0.02", result, 0);
+
+            var read = new LegacyLocation(start);
+            Assert.Single(read.AxesOutput);
+            Assert.Equal(LegacyDimensionLocationAxisTypeEnum.T, read.AxesOutput[0].Type);
+            Assert.Equal(0.1, read.AxesOutput[0].PlusTol);
+        }
     }
 }

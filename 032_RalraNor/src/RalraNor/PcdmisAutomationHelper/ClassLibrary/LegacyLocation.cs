@@ -253,8 +253,10 @@ namespace RalraNor.PcdmisAutomationHelper.ClassLibrary
                     axisInfo = new LegacyDimensionLocationAxisInfo("RN", LegacyDimensionLocationAxisTypeEnum.ROUNDNESS);
                     getAxisData(axisCommand, ref axisInfo);
                     break;
-                // DIMENSION_T_LOCATION has no case here, so a T axis that CreateCommand can write
-                // is skipped when the command is read back.
+                case OBTYPE.DIMENSION_T_LOCATION:
+                    axisInfo = new LegacyDimensionLocationAxisInfo("T", LegacyDimensionLocationAxisTypeEnum.T);
+                    getAxisData(axisCommand, ref axisInfo);
+                    break;
                 default:
                     break;
 
