@@ -106,6 +106,8 @@ namespace RalraNor.PcdmisAutomationHelper.ClassLibrary
             this.refID1FeatureModifier = parallelismDim.RefID1FeatureModifier;
             this.refID2FeatureModifier = parallelismDim.RefID2FeatureModifier;
             this.extendLength = parallelismDim.ExtendLength;
+            this.DiameterPlusTol = parallelismDim.DiameterPlusTol;
+            this.DiameterMinusTol = parallelismDim.DiameterMinusTol;
         }
         /// <summary>
         /// Constructs Parallelism Dimension from PC-DMIS Command.
@@ -226,8 +228,7 @@ namespace RalraNor.PcdmisAutomationHelper.ClassLibrary
         /// <returns>A new object that is a copy of this instance.</returns>
         public override Object Clone()
         {
-            // The copy constructor does not copy DiameterPlusTol or DiameterMinusTol, so a clone
-            // has them at 0.
+            // The copy constructor also copies DiameterPlusTol and DiameterMinusTol.
             return new LegacyParallelism(this);
         }
         #endregion
