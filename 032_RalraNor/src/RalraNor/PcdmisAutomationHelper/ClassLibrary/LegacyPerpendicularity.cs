@@ -108,6 +108,8 @@ namespace RalraNor.PcdmisAutomationHelper.ClassLibrary
             this.refID1FeatureModifier = perpendicularityDim.RefID1FeatureModifier;
             this.refID2FeatureModifier = perpendicularityDim.RefID2FeatureModifier;
             this.extendLength = perpendicularityDim.ExtendLength;
+            this.DiameterPlusTol = perpendicularityDim.DiameterPlusTol;
+            this.DiameterMinusTol = perpendicularityDim.DiameterMinusTol;
         }
         /// <summary>
         /// Constructs Perpendicularity Dimension from PC-DMIS Command.
@@ -288,8 +290,7 @@ namespace RalraNor.PcdmisAutomationHelper.ClassLibrary
         /// <returns>A new object that is a copy of this instance.</returns>
         public override Object Clone()
         {
-            // The copy constructor does not copy the diameter tolerances, so a clone has them at
-            // 0.
+            // The copy constructor copies the diameter tolerances, so a clone keeps them.
             return new LegacyPerpendicularity(this);
         }
         #endregion
