@@ -769,8 +769,7 @@ namespace RalraNor.PcdmisAutomationHelper.ClassLibrary
         }
 
         /// <summary>
-        /// NominalExpression and FeatureModifier are not copied, so clones get null and the enum
-        /// default for them.
+        /// NominalExpression and FeatureModifier are copied as well.
         /// </summary>
         public LegacyDimensionPositionAxisInfo(LegacyDimensionPositionAxisInfo axisInfo)
         {
@@ -785,6 +784,8 @@ namespace RalraNor.PcdmisAutomationHelper.ClassLibrary
             min = axisInfo.Min;
             outTol = axisInfo.OutTol;
             outputToReport = axisInfo.OutputToReport;
+            NominalExpression = axisInfo.NominalExpression;
+            FeatureModifier = axisInfo.FeatureModifier;
         }
 
         /// <summary>
