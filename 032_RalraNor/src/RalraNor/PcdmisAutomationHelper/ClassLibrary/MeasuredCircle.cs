@@ -124,7 +124,7 @@ namespace RalraNor.PcdmisAutomationHelper.ClassLibrary
                             break;
                     }
 
-                    string strWorkPlane = cmd.GetText(ENUM_FIELD_TYPES.MEASURED_2D3D_TYPE);
+                    string strWorkPlane = cmd.GetText(ENUM_FIELD_TYPES.WORK_PLANE);
                     // ZPLUS is the default; it stays when the work plane text matches none of the
                     // five other names.
                     this.workPlane = WorkPlaneTypeEnum.ZPLUS;
