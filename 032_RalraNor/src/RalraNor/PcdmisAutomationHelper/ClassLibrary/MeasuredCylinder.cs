@@ -109,8 +109,8 @@ namespace RalraNor.PcdmisAutomationHelper.ClassLibrary
             {
                 try
                 {
-                    // If the base read returns false, nothing here is read, yet the method still
-                    // returns true.
+                    // If the base read returns false, nothing here is read and the method
+                    // returns false.
                     if (base.fromPcdmisCommand(cmd) == true)
                     {
                         String str = cmd.GetText(ENUM_FIELD_TYPES.INOUT_TYPE, 0);
@@ -147,6 +147,8 @@ namespace RalraNor.PcdmisAutomationHelper.ClassLibrary
                         measLength = Convert.ToDouble(cmd.GetText(ENUM_FIELD_TYPES.MEAS_LENGTH, 0));
                         this.Hits.fromPcdmisCommand(cmd);
                     }
+                    else
+                        return false;
                 }
                 catch (Exception)
                 {
