@@ -102,10 +102,9 @@ namespace RalraNor.PcdmisAutomationHelper.ClassLibrary
 
         /// <summary>
         /// Hits is created before the read because fromPcdmisCommand fills it in place. The point
-        /// and vector fields stay null if the type check or the base read fails, so later use of
-        /// those fields throws.
+        /// and vector fields keep their default values if the type check or the base read fails.
         /// </summary>
-        public MeasuredLine(Command cmd) : base()
+        public MeasuredLine(Command cmd) : this()
         {
             this.hits = new BasicHits();
             this.fromPcdmisCommand(cmd);
@@ -191,6 +190,8 @@ namespace RalraNor.PcdmisAutomationHelper.ClassLibrary
                         this.Hits.fromPcdmisCommand(cmd);
 
                     }
+                    else
+                        return false;
                 }
                 catch (Exception)
                 {
