@@ -184,7 +184,7 @@ namespace RalraNor.PcdmisAutomationHelper.ClassLibrary
                     // empty or unexpected text becomes that value.
                     int num1 = cmd.GetText(ENUM_FIELD_TYPES.INOUT_TYPE, 0) == "OUT" ? 1 : 2;
                     this.circularFeatureType = (CircularFeatureTypeEnum)num1;
-                    string text = cmd.GetText(ENUM_FIELD_TYPES.MEASURED_2D3D_TYPE, 0);
+                    string text = cmd.GetText(ENUM_FIELD_TYPES.WORK_PLANE, 0);
                     // ZPLUS is the fallback, so an unrecognised or empty plane name leaves the
                     // plane at ZPLUS. The matches below ignore case.
                     this.workPlane = WorkPlaneTypeEnum.ZPLUS;
