@@ -123,6 +123,8 @@ namespace RalraNor.PcdmisAutomationHelper.ClassLibrary
                     this.measDiameter = Convert.ToDouble(cmd.GetText(ENUM_FIELD_TYPES.MEAS_DIAM, 0));
                     this.Hits.fromPcdmisCommand(cmd);
                 }
+                else
+                    return false;
             }
             catch (Exception)
             {
