@@ -48,5 +48,17 @@ namespace RalraNor.Tests
             Assert.Equal(LegacyDimensionLocationAxisTypeEnum.T, read.AxesOutput[0].Type);
             Assert.Equal(0.1, read.AxesOutput[0].PlusTol);
         }
+
+        [Fact]
+        public void AClearPointMoveAndANewMoveAllAreWritten()
+        {
+            PartProgram program = Host.NewProgram("moves.prg");
+            Assert.Equal(OBTYPE.MOVE_ALL, new Move { Type = MoveType.MOVE_ALL }.CreateCommand(program).Type);
+
+            var clearPoint = new Move();
+            Assert.True(clearPoint.fromPcdmisCommand(program.Commands.Add(OBTYPE.MOVE_CLEARPOINT, true)));
+            Assert.Equal(OBTYPE.MOVE_CLEARPOINT, clearPoint.CreateCommand(program).Type);
+            Assert.Equal(MoveType.MOVE_CLEARPOINT, clearPoint.Type);
+        }
     }
 }

@@ -216,8 +216,8 @@ namespace RalraNor.PcdmisAutomationHelper.ClassLibrary
         {
             get
             {
-                // MOVE_CLEARPOINT is registered here, but fromPcdmisCommand has no branch for it.
-                // Such a command is read as MOVE_ALL and the read returns false.
+                // MOVE_CLEARPOINT is registered here and carries no particular data.
+                // It is read and written as MOVE_CLEARPOINT.
                 return new List<OBTYPE>() { OBTYPE.MOVE_ALL, OBTYPE.MOVE_CIRCULAR, OBTYPE.MOVE_CLEARP, OBTYPE.MOVE_EXCLUSIVE, OBTYPE.MOVE_INCREMENT, OBTYPE.MOVE_PH9_OFFSET, OBTYPE.MOVE_POINT, OBTYPE.MOVE_ROTAB, OBTYPE.MOVE_SYNC,OBTYPE.MOVE_CLEARPOINT };
             }
         }
@@ -341,6 +341,12 @@ namespace RalraNor.PcdmisAutomationHelper.ClassLibrary
                 rotateAngle = Convert.ToDouble(cmd.GetText(ENUM_FIELD_TYPES.THEO_ANGLE, 0));
                 return true;
             }
+            if (cmd.Type == OBTYPE.MOVE_CLEARPOINT)
+            {
+                this.type = MoveType.MOVE_CLEARPOINT;
+                //no particular data to fill
+                return true;
+            }
             // not valid command type
             this.type = MoveType.MOVE_ALL;
             return false;
@@ -435,16 +441,28 @@ namespace RalraNor.PcdmisAutomationHelper.ClassLibrary
             if (cmd.Type == OBTYPE.MOVE_ALL)
             {
                 this.type = MoveType.MOVE_ALL;
-                // Throws NullReferenceException if tipValue or the points were never set, for
-                // example on a new Move whose Type was set to MOVE_ALL.
-                cmd.PutText(tipValue.ToString(), ENUM_FIELD_TYPES.REF_ID, 0);
-                cmd.PutText(xYZValue.X.ToString(), ENUM_FIELD_TYPES.THEO_X, 0);
-                cmd.PutText(xYZValue.Y.ToString(), ENUM_FIELD_TYPES.THEO_Y, 0);
-                cmd.PutText(xYZValue.Z.ToString(), ENUM_FIELD_TYPES.THEO_Z, 0);
-                cmd.PutText(iJKValue.X.ToString(), ENUM_FIELD_TYPES.TIP_I, 0);
-                cmd.PutText(iJKValue.Y.ToString(), ENUM_FIELD_TYPES.TIP_J, 0);
-                cmd.PutText(iJKValue.Z.ToString(), ENUM_FIELD_TYPES.TIP_K, 0);
+                // Fields that were never set, for example on a new Move whose Type was set to
+                // MOVE_ALL, are left as they are in the command.
+                if (tipValue != null) cmd.PutText(tipValue.ToString(), ENUM_FIELD_TYPES.REF_ID, 0);
+                if (xYZValue != null)
+                {
+                    cmd.PutText(xYZValue.X.ToString(), ENUM_FIELD_TYPES.THEO_X, 0);
+                    cmd.PutText(xYZValue.Y.ToString(), ENUM_FIELD_TYPES.THEO_Y, 0);
+                    cmd.PutText(xYZValue.Z.ToString(), ENUM_FIELD_TYPES.THEO_Z, 0);
+                }
+                if (iJKValue != null)
+                {
+                    cmd.PutText(iJKValue.X.ToString(), ENUM_FIELD_TYPES.TIP_I, 0);
+                    cmd.PutText(iJKValue.Y.ToString(), ENUM_FIELD_TYPES.TIP_J, 0);
+                    cmd.PutText(iJKValue.Z.ToString(), ENUM_FIELD_TYPES.TIP_K, 0);
+                }
                 cmd.PutText(rotateAngle.ToString(), ENUM_FIELD_TYPES.THEO_ANGLE, 0);
+                return true;
+            }
+            if (cmd.Type == OBTYPE.MOVE_CLEARPOINT)
+            {
+                this.type = MoveType.MOVE_CLEARPOINT;
+                //no particular data to fill
                 return true;
             }
             // not valid command type
