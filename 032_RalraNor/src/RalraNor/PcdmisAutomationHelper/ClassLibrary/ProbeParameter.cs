@@ -254,9 +254,10 @@ namespace RalraNor.PcdmisAutomationHelper.ClassLibrary
 
             var probeOptions = obj as ProbeOptions;
 
-            // PosAccuracy is not part of this comparison, so two options that differ only there
-            // compare equal (0).
+            // PosAccuracy is part of this comparison, so two options that differ only there
+            // compare as different (-1).
             if (Math.Abs(MaxForce - probeOptions.MaxForce) > 0.00001 ||
+                Math.Abs(PosAccuracy - probeOptions.PosAccuracy) > 0.00001 ||
                 Math.Abs(LowForce - probeOptions.LowForce) > 0.00001 ||
                 Math.Abs(UpperForce - probeOptions.UpperForce) > 0.00001 ||
                 Math.Abs(TriggerForce - probeOptions.TriggerForce) > 0.00001 ||
