@@ -190,8 +190,8 @@ namespace RalraNor.PcdmisAutomationHelper.ClassLibrary
         return false;
       cmd.SetToggleString((int) this.statisticsType, ENUM_FIELD_TYPES.STATS_TYPE, 0);
       cmd.SetToggleString((int) this.DatabaseType, ENUM_FIELD_TYPES.STATS_DB_TYPE, 0);
-      // Display trace is written at index 1, but fromPcdmisCommand reads it at index 0.
-      cmd.SetToggleString(this.isDisplayTraceOn ? 2 : 1, ENUM_FIELD_TYPES.DISPLAY_TRACE, 1);
+      // Display trace is written at index 0, matching fromPcdmisCommand.
+      cmd.SetToggleString(this.isDisplayTraceOn ? 2 : 1, ENUM_FIELD_TYPES.DISPLAY_TRACE, 0);
       for (int index = 0; index < this.modeTypes.Count; ++index)
         cmd.SetToggleString((int) this.modeTypes[index], ENUM_FIELD_TYPES.MODE_TYPE, index + 1);
       if (this.DatabaseType == DataBaseOptionEnum.DataPage)
