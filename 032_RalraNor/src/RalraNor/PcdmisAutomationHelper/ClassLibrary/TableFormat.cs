@@ -42,8 +42,8 @@ namespace RalraNor.PcdmisAutomationHelper.ClassLibrary
         /// <summary>
         /// Equality test only: for each pair here, the pair with the same ID in the other list must
         /// have the same flag. IDs present only in the other list are ignored, so a.CompareTo(b)
-        /// can be 0 while b.CompareTo(a) is -1. If an ID here is absent from the other list, Find
-        /// returns null and the flag access throws.
+        /// can be 0 while b.CompareTo(a) is -1. If an ID here is absent from the other list, the
+        /// lists are reported as unequal.
         /// </summary>
         public virtual int CompareTo(object obj)
         {
@@ -54,7 +54,8 @@ namespace RalraNor.PcdmisAutomationHelper.ClassLibrary
             IDCheckPairList input = obj as IDCheckPairList;
             foreach (IDCheckPair pair in this)
             {
-                if (pair.IsChecked != input.Find(item => item.Id == pair.Id).IsChecked)
+                IDCheckPair other = input.Find(item => item.Id == pair.Id);
+                if (other == null || pair.IsChecked != other.IsChecked)
                 {
                     return -1;
                 }
