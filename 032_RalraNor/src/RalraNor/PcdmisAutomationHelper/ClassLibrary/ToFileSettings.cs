@@ -105,9 +105,10 @@ namespace RalraNor.PcdmisAutomationHelper.ClassLibrary
 
             ToFileSettings target = obj as ToFileSettings;
 
-            // FileName and StartIndex are not compared, so settings differing only in those
-            // compare equal.
+            // All settings, including FileName and StartIndex, are compared.
             if (this.isOn == target.IsOn &&
+                String.Equals(this.fileName, target.FileName) &&
+                this.startIndex == target.StartIndex &&
                 this.printMethod == target.PrintMethod &&                
                 this.autoOpenReport == target.AutoOpenReport)               
             {
