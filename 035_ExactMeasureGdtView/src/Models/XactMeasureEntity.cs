@@ -148,16 +148,41 @@ namespace ExactMeasureGdtView.Models
     public XactMeasureEntity()
     {
       _FeatCtrlFrameSegment = new FeatCtrlFrameSegment();
-      // These handlers are attached only to the segment created here; a segment assigned later
-      // through the property is not subscribed.
-      _FeatCtrlFrameSegment.PropertyChanged += FeatCtrlFrameSegmentPropertyChanged;
-      _FeatCtrlFrameSegment.Zone.PropertyChanged += Zone_PropertyChanged;
-      // Each datum slot passes its fixed index, 0, 1 or 2, so the handlers can tell the slots
-      // apart.
-      _FeatCtrlFrameSegment.DatumA.PropertyChanged += ((i_Sender, i_Args) => DatumPropertyChanged(i_Args.PropertyName, FeatCtrlFrameSegment.DatumA, 0));
-      _FeatCtrlFrameSegment.DatumB.PropertyChanged += ((i_Sender, i_Args) => DatumPropertyChanged(i_Args.PropertyName, FeatCtrlFrameSegment.DatumB, 1));
-      _FeatCtrlFrameSegment.DatumC.PropertyChanged += ((i_Sender, i_Args) => DatumPropertyChanged(i_Args.PropertyName, FeatCtrlFrameSegment.DatumC, 2));
+      // These handlers are attached to the segment created here and moved to any segment assigned
+      // later through the property.
+      SubscribeSegment(_FeatCtrlFrameSegment, true);
     }
+
+    private void SubscribeSegment(FeatCtrlFrameSegment i_Segment, bool i_Attach)
+    {
+      if (i_Segment == null)
+      {
+        return;
+      }
+
+      if (i_Attach)
+      {
+        i_Segment.PropertyChanged += FeatCtrlFrameSegmentPropertyChanged;
+        i_Segment.Zone.PropertyChanged += Zone_PropertyChanged;
+        i_Segment.DatumA.PropertyChanged += DatumA_PropertyChanged;
+        i_Segment.DatumB.PropertyChanged += DatumB_PropertyChanged;
+        i_Segment.DatumC.PropertyChanged += DatumC_PropertyChanged;
+      }
+      else
+      {
+        i_Segment.PropertyChanged -= FeatCtrlFrameSegmentPropertyChanged;
+        i_Segment.Zone.PropertyChanged -= Zone_PropertyChanged;
+        i_Segment.DatumA.PropertyChanged -= DatumA_PropertyChanged;
+        i_Segment.DatumB.PropertyChanged -= DatumB_PropertyChanged;
+        i_Segment.DatumC.PropertyChanged -= DatumC_PropertyChanged;
+      }
+    }
+
+    // Each datum slot passes its fixed index, 0, 1 or 2, so the handlers can tell the slots
+    // apart.
+    private void DatumA_PropertyChanged(object i_Sender, PropertyChangedEventArgs i_Args) => DatumPropertyChanged(i_Args.PropertyName, _FeatCtrlFrameSegment.DatumA, 0);
+    private void DatumB_PropertyChanged(object i_Sender, PropertyChangedEventArgs i_Args) => DatumPropertyChanged(i_Args.PropertyName, _FeatCtrlFrameSegment.DatumB, 1);
+    private void DatumC_PropertyChanged(object i_Sender, PropertyChangedEventArgs i_Args) => DatumPropertyChanged(i_Args.PropertyName, _FeatCtrlFrameSegment.DatumC, 2);
 
     private void Zone_PropertyChanged(object sender, System.ComponentModel.PropertyChangedEventArgs e)
     {
@@ -392,7 +417,9 @@ namespace ExactMeasureGdtView.Models
       {
         if (_FeatCtrlFrameSegment != value)
         {
+          SubscribeSegment(_FeatCtrlFrameSegment, false);
           _FeatCtrlFrameSegment = value;
+          SubscribeSegment(_FeatCtrlFrameSegment, true);
 
           RaisePropertyChanged(() => FeatCtrlFrameSegment);
         }
