@@ -59,10 +59,6 @@ namespace Adapter.Service.Favorites.Embedded
             // register message to refresh the checked state
             Mediator.Register( MessageSecurity.None, i_O =>
             {
-                // Cleared for every message first, so a message from any other sender leaves the
-                // tile unchecked.
-                this.IsChecked = false;
-
                 // only react to favorites service messages
                 if ( i_O is ServiceAdapterServiceFavorites )
                 {
