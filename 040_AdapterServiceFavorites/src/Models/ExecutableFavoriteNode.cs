@@ -37,9 +37,8 @@ namespace Adapter.Service.Favorites.Models
 
 			return
 				await
-					Task.FromResult<IList<T>>(
-						innerExecutablePayloads.GetExecutionPayloads<IExecutionPayload>(i_SecurityTokens, i_CancellationToken,
-							i_Progress).Result as IList<T>);
+					innerExecutablePayloads.GetExecutionPayloads<T>(i_SecurityTokens, i_CancellationToken,
+						i_Progress);
 		}
 
 		#region Constructor
