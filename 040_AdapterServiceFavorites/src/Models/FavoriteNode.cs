@@ -120,7 +120,7 @@ namespace Adapter.Service.Favorites.Models
 			// root.
 			if (i_UniqueIdentifier == RealParentService?.Identity)
 			{
-				InnerNode = new RootNode(ParentService);
+				InnerNode = new RootNode(RealParentService);
 			}
 			else
 			{
