@@ -52,6 +52,23 @@ namespace Adapter.Service.Favorites.Tests
         }
 
         [Fact]
+        public async Task Pressing_favourite_twice_on_a_partly_favourite_selection_adds_then_removes_them_all()
+        {
+            var nodes = new[] { "A.prg", "B.prg" }.Select(n => Path.Combine(_folder, n)).ToList();
+            nodes.ForEach(p => File.WriteAllText(p, "routine"));
+            var selection = nodes.Select(p => (Honeycomb.Sdk.v1_0.Adapter.Service.Nodes.INode)new RoutineNode(p, _routines)).ToList();
+            var favorites = NewFavorites();
+            Assert.True(await favorites.ToggleFavorite(selection[0]));
+            var details = new Adapter.Service.Favorites.Views.FavoritesDetailsScopeView.FavoritesDetailsScopeViewModel(_container, favorites, null);
+            details.SetSelectedItems(selection);
+
+            await details.OnFavoriteChangedCommandAsync();
+            Assert.Equal(2, NewFavorites().Load().Count);
+            await details.OnFavoriteChangedCommandAsync();
+            Assert.Empty(NewFavorites().Load());
+        }
+
+        [Fact]
         public async Task A_favourite_whose_file_is_gone_is_left_out_when_loaded()
         {
             var path = Path.Combine(_folder, "Gone.prg");

@@ -233,6 +233,23 @@ namespace Adapter.Service.Favorites.Views.FavoritesDetailsScopeView
                         await TheFavoritesContainer.ToggleFavorite(node, "");
                 }
             }
+
+            RefreshSelectedItemsFavorited();
+        }
+
+        private void RefreshSelectedItemsFavorited()
+        {
+            _selectedItemsFavorited.Clear();
+            foreach (var node in _selectedItems)
+            {
+                var dto = TheFavoritesContainer.FindFavoriteNode(node.UID);
+                if (dto != null)
+                {
+                    _selectedItemsFavorited.Add(dto);
+                }
+            }
+
+            TheFavoritesContainer.IsFavorite = _selectedItems.Count == _selectedItemsFavorited.Count;
         }
 
         [SuppressMessage("Design", "CC0021:Use nameof", Justification = "<Pending>")]
