@@ -99,10 +99,10 @@ public readonly partial struct SdcASMECompositeFeatureControlFrame__Ref : BelleZ
     }
 
     /// <summary>
-    /// Hashes the whole string, so references with equal GUIDs but different prefixes can land in
-    /// different hash buckets.
+    /// Hashes only the text after the last colon, so references with equal GUIDs but different
+    /// prefixes land in the same hash bucket.
     /// </summary>
-    public override int GetHashCode() => AsString.GetHashCode();
+    public override int GetHashCode() => GuidString.GetHashCode();
 
     /// <summary>
     /// Built from Guid.Empty. The field is not readonly.
