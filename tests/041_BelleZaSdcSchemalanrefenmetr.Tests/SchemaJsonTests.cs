@@ -74,6 +74,14 @@ namespace BelleZa.SdcSchema.lanrefen.metr.Tests
             Assert.Equal(machines, machinesRead);
         }
 
+        [Fact]
+        public void ASphereReferenceConvertedFromAFeatureReferenceIsFoundInASet()
+        {
+            var guid = System.Guid.NewGuid();
+            var spheres = new HashSet<metr.feature.v1_0_0.SdcSphere__Ref> { new metr.feature.v1_0_0.SdcSphere__Ref(guid) };
+            Assert.True(spheres.Contains((metr.feature.v1_0_0.SdcSphere__Ref)new metr.feature.v1_0_0.SdcFeature__Ref(guid)));
+        }
+
         [Theory]
         [InlineData("null", typeof(InvalidDataException))]
         [InlineData("{\"name\":\"x\"", typeof(Newtonsoft.Json.JsonReaderException))]

@@ -133,10 +133,10 @@ public readonly partial struct SdcSphere__Ref : BelleZa.SdcSchema.lanrefen.gener
     }
 
     /// <summary>
-    /// The hash covers the full string, prefix included, while Equals ignores the prefix. Two equal
-    /// references with different prefixes can therefore hash differently.
+    /// The hash covers only the text after the last colon, as Equals does, so equal references
+    /// with different prefixes hash alike.
     /// </summary>
-    public override int GetHashCode() => AsString.GetHashCode();
+    public override int GetHashCode() => GuidString.GetHashCode();
 
     /// <summary>
     /// Reference built from Guid.Empty. The field is not readonly, so it can be reassigned.
@@ -210,9 +210,9 @@ public readonly partial struct SdcSurfaceLine__Ref : BelleZa.SdcSchema.lanrefen.
     }
 
     /// <summary>
-    /// Hashes the whole string, prefix included, unlike equality.
+    /// Hashes the text after the last colon only, like equality.
     /// </summary>
-    public override int GetHashCode() => AsString.GetHashCode();
+    public override int GetHashCode() => GuidString.GetHashCode();
 
     public static SdcSurfaceLine__Ref Empty = new SdcSurfaceLine__Ref(Guid.Empty);
 
@@ -283,9 +283,9 @@ public readonly partial struct SdcSurface__Ref : BelleZa.SdcSchema.lanrefen.gene
     }
 
     /// <summary>
-    /// Hashes the whole string, prefix included, unlike equality.
+    /// Hashes the text after the last colon only, like equality.
     /// </summary>
-    public override int GetHashCode() => AsString.GetHashCode();
+    public override int GetHashCode() => GuidString.GetHashCode();
 
     public static SdcSurface__Ref Empty = new SdcSurface__Ref(Guid.Empty);
 
@@ -355,9 +355,9 @@ public readonly partial struct SdcTorus__Ref : BelleZa.SdcSchema.lanrefen.genera
     }
 
     /// <summary>
-    /// Hashes the whole string, prefix included, unlike equality.
+    /// Hashes the text after the last colon only, like equality.
     /// </summary>
-    public override int GetHashCode() => AsString.GetHashCode();
+    public override int GetHashCode() => GuidString.GetHashCode();
 
     public static SdcTorus__Ref Empty = new SdcTorus__Ref(Guid.Empty);
 
@@ -427,9 +427,9 @@ public readonly partial struct SdcWidth__Ref : BelleZa.SdcSchema.lanrefen.genera
     }
 
     /// <summary>
-    /// Hashes the whole string, prefix included, unlike equality.
+    /// Hashes the text after the last colon only, like equality.
     /// </summary>
-    public override int GetHashCode() => AsString.GetHashCode();
+    public override int GetHashCode() => GuidString.GetHashCode();
 
     public static SdcWidth__Ref Empty = new SdcWidth__Ref(Guid.Empty);
 
