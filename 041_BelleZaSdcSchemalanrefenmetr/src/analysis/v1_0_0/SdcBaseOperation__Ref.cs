@@ -78,8 +78,8 @@ namespace BelleZa.SdcSchema.lanrefen.metr.analysis.v1_0_0
 
         public override int GetHashCode()
         {
-            // Uses the whole string, including the prefix, unlike equality.
-            return AsString.GetHashCode();
+            // Uses the GUID part only, like equality.
+            return GuidString.GetHashCode();
         }
 
         public static SdcBaseOperation__Ref Empty = new SdcBaseOperation__Ref(Guid.Empty);
