@@ -146,8 +146,8 @@ namespace BelleZa.SdcSchema.lanrefen.metr.analysis.v1_0_0
 
         public override int GetHashCode()
         {
-            // Hash covers the prefix, so it can differ for references that compare equal.
-            return AsString.GetHashCode();
+            // Hash covers only the GUID part, matching equality.
+            return GuidString.GetHashCode();
         }
 
         public static SdcCalculationOperation__Ref Empty = new SdcCalculationOperation__Ref(Guid.Empty);
