@@ -1339,15 +1339,15 @@ namespace ExcelFormReport.Models
                     switch (dataSet.Orientation)
                     {
                         case SheetOrientationEnum.Columnwise:
-                            // The footer goes one row below the data. For example, StartRow 5 with
-                            // 7 old and 10 new rows gives nowIndex 17 and a footer start of 23.
-                            footerStartRow = Convert.ToInt32(dataSet.StartRow) + nowIndex + 1;
+                            // The footer goes one row below the data, past ignored rows. For example,
+                            // first empty row 12 and 10 new rows give a footer start of 23.
+                            footerStartRow = nextDataIndex(dataSet, nextRows, summaryInfo.CharacteristicCountAll) + 1;
                             footerEndRow = footerStartRow + footerTableRowCount;
                             break;
                         case SheetOrientationEnum.Rowwise:
                             // This is the Rowwise equivalent: the footer starts one column after
                             // the last data column.
-                            footerStartColumn = Convert.ToInt32(dataSet.StartColumn) + nowIndex + 1;
+                            footerStartColumn = nextDataIndex(dataSet, nextColumns, summaryInfo.CharacteristicCountAll) + 1;
                             footerEndColumn =  footerStartColumn + footerTableColumnCount;
                             break;
                         default:
