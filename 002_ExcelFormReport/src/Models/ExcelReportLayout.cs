@@ -413,7 +413,7 @@ namespace ExcelFormReport.Models
             try
             {
                 XmlSerializer x = new XmlSerializer(typeof(ExcelReportLayout));
-                StreamReader sm = new StreamReader(fileName);
+                using StreamReader sm = new StreamReader(fileName);
                 var excelLayout = x.Deserialize(sm);
                 sm.Dispose();
                 sm.Close();
