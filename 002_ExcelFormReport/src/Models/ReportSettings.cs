@@ -88,9 +88,8 @@ namespace ExcelFormReport.Models
             try
             {
                 XmlSerializer deserializer = new XmlSerializer(typeof(ReportSettings));
-                // The reader is closed only on success; when deserializing throws, it is left to
-                // the finalizer.
-                TextReader reader = new StreamReader(fileName);
+                // The reader is disposed when the block ends, also when deserializing throws.
+                using TextReader reader = new StreamReader(fileName);
                 object obj = deserializer.Deserialize(reader);
                 reader.Close();
                 ReportSettings settings = (ReportSettings)obj;
