@@ -126,5 +126,25 @@ namespace MoveSet.Tests
                 Assert.Single(JsonConvert.DeserializeObject<List<Move>>(command.MoveList));
             }
         }
+
+        [Fact]
+        public void AfterReversingWithNoSelection_AReadPositionMoveIsAppendedAndSelected_SoTheNextGoesAfterIt()
+        {
+            using (HostCommandManager manager = new HostCommandManager())
+            {
+                MoveSet.Views.MainView.MainViewModel viewModel = new MoveSet.Views.MainView.MainViewModel(Create(manager));
+                viewModel.Moves.Add(new Move(MoveTypeEnum.Move, 1, 2, 3));
+                viewModel.Moves.Add(new Move(MoveTypeEnum.Move, 4, 5, 6));
+                viewModel.SelectedIndex = -1;
+                manager.PartProgram.Execution.MoveMachine(new Point3(7, 8, 9), 10);
+
+                new MoveSet.Views.MainView.Commands.ReverseMovesCommand { ViewModel = viewModel }.ExecuteCommand(null);
+                new MoveSet.Views.MainView.Commands.AddReadPosMoveCommand { ViewModel = viewModel }.ExecuteCommand(null);
+                new MoveSet.Views.MainView.Commands.AddReadPosMoveCommand { ViewModel = viewModel }.ExecuteCommand(null);
+
+                Assert.Equal(new[] { 4.0, 1, 7, 7 }, viewModel.Moves.Select(m => m.X));
+                Assert.Equal(3, viewModel.SelectedIndex);
+            }
+        }
     }
 }

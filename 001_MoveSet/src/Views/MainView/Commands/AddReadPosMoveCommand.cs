@@ -25,13 +25,11 @@ namespace MoveSet.Views.MainView.Commands
                 DisplayPrecision = ViewModel.DisplayPrecision
             };
 
-            // With no selection or an empty list the move is appended and becomes item 0. The
-            // SelectedIndex of 0 assumes the list held nothing; if a non-empty list had no
-            // selection, index 0 points at the old first item.
+            // With no selection or an empty list the move is appended and becomes the selection.
             if (ViewModel.SelectedIndex == -1 || ViewModel.Moves.Count == 0)
             {
                 ViewModel.Moves.Add(move);
-                ViewModel.SelectedIndex = 0;
+                ViewModel.SelectedIndex = ViewModel.Moves.Count - 1;
             }
             else
             {
