@@ -168,6 +168,11 @@ namespace SizeCommandViewControl.ViewModels
     private string _SearchID = "";
 
     /// <summary>
+    /// The last standard received, or null if none has been received yet
+    /// </summary>
+    private StandardType? _Standard;
+
+    /// <summary>
     /// Property to hold filtered features to display.
     /// </summary>
     public ObservableCollection<FeatureTreeItem> FeatureList { get; set; }
@@ -335,8 +340,10 @@ namespace SizeCommandViewControl.ViewModels
       if (searchID == null)
         return;
       _SearchID = searchID;
-      // Case-insensitive substring match; an empty search string marks every item as a match.
-      UpdateIsMatch(searchID, (i_SearchId, i_Item) => i_Item.FeatureID.ToLower().Contains(i_SearchId.ToLower()));
+      // Case-insensitive substring match; an empty search string marks every item as a match,
+      // except spheres under the PCDMIS standard.
+      UpdateIsMatch(searchID, (i_SearchId, i_Item) => i_Item.FeatureID.ToLower().Contains(i_SearchId.ToLower()) &&
+                                               !(_Standard == StandardType.PCDMIS && i_Item.FeatureType == FeatureType.F_SPHERE));
     }
 
     /// <summary>
@@ -348,6 +355,7 @@ namespace SizeCommandViewControl.ViewModels
       // A direct cast, so the payload must be a StandardType; other standard values leave IsMatch
       // unchanged.
       StandardType selectedStandard = (StandardType)i_O;
+      _Standard = selectedStandard;
       switch (selectedStandard)
       {
         case StandardType.PCDMIS:
