@@ -123,7 +123,7 @@ namespace SizeCommandViewControl.Services
                             // This is the 1-based selection order. IsSelected is set first so the
                             // count includes this item; for example, with two already selected,
                             // this one gets 3.
-                            item.SelectedIndex = _FeatureListViewModel.FeatureList.Count(i_Item => i_Item.IsSelected);
+                            item.SelectedIndex = _FeatureListViewModel.AvailableFeatures.Count(i_Item => i_Item.IsSelected);
                         }
                     }
                 }
