@@ -27,7 +27,7 @@ namespace DimensionSharedViews.Converters
             }
 
             ParameterExpression odepPropInfoExpression = Expression.Parameter(typeof(DimensionSharedViews.Models.UnequalZoneSymbolType), "inSymbolType");
-            PropertyInfo geoProperty = typeof(PcDmisShared.Properties.Resources).GetProperty(PcDmisShared.Properties.Resources.None);
+            PropertyInfo geoProperty = typeof(PcDmisShared.Properties.Resources).GetProperty(nameof(PcDmisShared.Properties.Resources.None));
             // Only UnequalZone and Dynamic replace the initial lookup; every other member keeps
             // it.
             switch (unequalZoneSymbolType)
