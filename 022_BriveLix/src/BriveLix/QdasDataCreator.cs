@@ -3091,6 +3091,11 @@ namespace BriveLix
                         res = 2;
                     }
                     break;
+                case "ROUNDNESS":
+                    {
+                        res = 2;
+                    }
+                    break;
                 case "CYLINDRICITY":
                     {
                         res = 2;
@@ -3861,7 +3866,7 @@ namespace BriveLix
 
                         if (
                             (dimCommand.DimensionType == DimensionTypeEnum.DIMENSION_PROFILE) ||
-                            (dimCommand.DimensionType == DimensionTypeEnum.DIMENSION_PROFILE) ||
+                            isGeotolProfileDimension(dimCommand) ||
                             (dimCommand.DimensionType == DimensionTypeEnum.DIMENSION_PROFILE_LINE)
                            )
                         {
