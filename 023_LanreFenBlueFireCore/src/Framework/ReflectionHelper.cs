@@ -142,7 +142,9 @@ public static class ReflectionHelper
             type = type.BaseType;
             propInfos.AddRange(type
                 .GetProperties(BindingFlags.Instance | BindingFlags.NonPublic)
-                .Where(prop => prop.GetCustomAttribute(typeof(T)) != null));
+                .Where(prop => prop.GetCustomAttribute(typeof(T)) != null)
+                .Where(prop => !propInfos.Any(known => known.Module == prop.Module && known.MetadataToken == prop.MetadataToken))
+                .ToArray());
         }
 
         return propInfos;
