@@ -157,6 +157,7 @@ public class ThreadSafeCheckInCheckOutQueue<T> : IThreadSafeCheckInCheckOutColle
     {
         while (!TryExecuteWhenFull(action))
         {
+            var clearToken = _clearSource.Token;
             if (_isCleared)
             {
                 return false;
@@ -164,7 +165,8 @@ public class ThreadSafeCheckInCheckOutQueue<T> : IThreadSafeCheckInCheckOutColle
 
             try
             {
-                _fullStackAwaiter.Wait(token);
+                using var waitSource = CancellationTokenSource.CreateLinkedTokenSource(token, clearToken);
+                _fullStackAwaiter.Wait(waitSource.Token);
             }
             catch (OperationCanceledException)
             {
