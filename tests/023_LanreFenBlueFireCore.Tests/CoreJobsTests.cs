@@ -247,5 +247,15 @@ namespace LanreFen.BlueFire.Core.Tests
             units.TimeUnit = TimeUnits.Minute;
             Near(1.5, new Time(90, units).Value);
         }
+
+        [Fact]
+        public void PerformanceBenchmark_BuiltEmpty_SumsMetrics()
+        {
+            var benchmark = new PerformanceBenchmark();
+            benchmark.InitializeMetric(BenchmarkMetric.MemoryUsage, "load");
+            benchmark.AddValue("load", 2);
+            benchmark.InitializeTimer("step");
+            Assert.True(benchmark.TryGetTimer("step", out _));
+        }
     }
 }

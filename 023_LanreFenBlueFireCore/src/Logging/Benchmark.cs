@@ -35,6 +35,7 @@ namespace LanreFen.BlueFire.Core.Logging
         /// </summary>
         public Benchmark()
         {
+            _incrementValues = new Dictionary<string, Tuple<BenchmarkMetric, double>>();
         }
 
         /// <summary>
