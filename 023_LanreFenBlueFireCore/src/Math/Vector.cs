@@ -509,10 +509,8 @@ namespace LanreFen.BlueFire.Core.Math
 
 
         /// <summary>String representation of the vector</summary>
-        public new string ToString()
+        public override string ToString()
         {
-            // Declared with new, so it hides object.ToString. Calls made through an object
-            // reference or through string formatting of object do not reach it.
             return $"[{_x}, {_y}, {_z}]";
         }
 
