@@ -145,7 +145,7 @@ namespace LanreFen.BlueFire.Core.Math
 
 
         /// <summary>String representation of the vector</summary>
-        public new string ToString()
+        public override string ToString()
         {
             return $"[{_x}, {_y}]";
         }
