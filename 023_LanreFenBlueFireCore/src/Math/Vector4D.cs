@@ -237,10 +237,8 @@ namespace LanreFen.BlueFire.Core.Math
 
 
         /// <summary>String representation of the vector</summary>
-        public new string ToString()
+        public override string ToString()
         {
-            // Hides object.ToString with new, so calls through an object reference use the default
-            // ToString.
             return $"[{_x}, {_y}, {_z}, {_w}]";
         }
 
