@@ -178,9 +178,8 @@ namespace BelleZa.SdcSchema.lanrefen.metr.analysis.v1_0_0
 
         public override int GetHashCode()
         {
-            // Hashes the full string while equality ignores the prefix, so equal references with
-            // different prefixes can hash differently and misbehave as dictionary keys.
-            return AsString.GetHashCode();
+            // Hashes the text after the last colon only, like equality.
+            return GuidString.GetHashCode();
         }
 
         /// <summary>
