@@ -125,8 +125,8 @@ namespace BelleZa.SdcSchema.lanrefen.metr.analysis.v1_0_0
 
         public override int GetHashCode()
         {
-            // Hash includes the prefix, unlike equality.
-            return AsString.GetHashCode();
+            // Hashes the text after the last colon only, like equality.
+            return GuidString.GetHashCode();
         }
 
         public static SdcPmiFeature__Ref Empty = new SdcPmiFeature__Ref(Guid.Empty);
