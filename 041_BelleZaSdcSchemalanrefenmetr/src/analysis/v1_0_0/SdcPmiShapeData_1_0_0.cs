@@ -112,8 +112,8 @@ namespace BelleZa.SdcSchema.lanrefen.metr.analysis.v1_0_0
 
         public override int GetHashCode()
         {
-            // Hashes the full string, prefix included.
-            return AsString.GetHashCode();
+            // Hashes the text after the last colon only, like equality.
+            return GuidString.GetHashCode();
         }
 
         public static SdcPmiShapeData__Ref Empty = new SdcPmiShapeData__Ref(Guid.Empty);
