@@ -75,10 +75,9 @@ namespace BelleZa.SdcSchema.lanrefen.metr.analysis.v1_0_0
         public override bool Equals(object obj) => (obj is SdcSurfaceSet__Ref as_) ? Equals(as_) : false;
 
         /// <summary>
-        /// Hashes the full string while equality ignores the prefix, so equal values with different
-        /// prefixes can hash differently in sets and dictionaries.
+        /// Hashes the text after the last colon only, like equality.
         /// </summary>
-        public override int GetHashCode() => this.AsString.GetHashCode();
+        public override int GetHashCode() => this.GuidString.GetHashCode();
 
         /// <summary>
         /// Mutable static field; reassigning it changes the shared Empty value for all callers.
