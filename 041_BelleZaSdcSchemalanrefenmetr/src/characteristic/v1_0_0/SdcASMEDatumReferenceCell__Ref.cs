@@ -96,9 +96,8 @@ public readonly struct SdcASMEDatumReferenceCell__Ref : BelleZa.SdcSchema.lanref
 
     public override int GetHashCode()
     {
-        // Hashes the whole string while equality compares only the Guid part, so two equal
-        // references with different prefixes can hash apart in dictionaries.
-        return AsString.GetHashCode();
+        // Hashes the text after the last colon only, like equality.
+        return GuidString.GetHashCode();
     }
 
 }
