@@ -109,8 +109,8 @@ public readonly struct SdcASMEDatum__Ref : BelleZa.SdcSchema.lanrefen.generated.
 
     public override int GetHashCode()
     {
-        // Hash covers the full string, including the prefix, unlike the equality checks.
-        return AsString.GetHashCode();
+        // Hashes the text after the last colon only, like equality.
+        return GuidString.GetHashCode();
     }
 
 }
