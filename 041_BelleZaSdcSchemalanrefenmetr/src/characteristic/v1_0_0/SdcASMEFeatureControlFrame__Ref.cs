@@ -120,9 +120,8 @@ public readonly struct SdcASMEFeatureControlFrame__Ref : BelleZa.SdcSchema.lanre
 
     public override int GetHashCode()
     {
-        // Hash includes the prefix, so equal references with differing prefixes may hash
-        // differently.
-        return AsString.GetHashCode();
+        // Hashes the text after the last colon only, like equality.
+        return GuidString.GetHashCode();
     }
 
 }
