@@ -118,8 +118,8 @@ public readonly struct SdcASMESizeTolerance__Ref : BelleZa.SdcSchema.lanrefen.ge
 
     public override int GetHashCode()
     {
-        // Hash uses the full string, prefix included.
-        return AsString.GetHashCode();
+        // Hashes the text after the last colon only, like equality.
+        return GuidString.GetHashCode();
     }
 
 }
