@@ -95,9 +95,8 @@ public readonly struct SdcASMEToleranceDatumSectionPair__Ref : BelleZa.SdcSchema
 
     public override int GetHashCode()
     {
-        // Hashes the full string including the prefix, so it may differ for references that
-        // compare equal.
-        return AsString.GetHashCode();
+        // Hashes the text after the last colon only, like equality.
+        return GuidString.GetHashCode();
     }
 
 }
