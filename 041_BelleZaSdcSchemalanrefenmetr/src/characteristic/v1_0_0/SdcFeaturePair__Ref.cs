@@ -134,7 +134,7 @@ namespace BelleZa.SdcSchema.lanrefen.metr.characteristic.v1_0_0
 
 
         /// <inheritdoc/>
-        public override int GetHashCode() => AsString.GetHashCode();
+        public override int GetHashCode() => GuidString.GetHashCode();
 
 
         /// <summary>
