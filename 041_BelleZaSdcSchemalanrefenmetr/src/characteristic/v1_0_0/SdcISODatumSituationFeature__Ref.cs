@@ -75,10 +75,9 @@ namespace BelleZa.SdcSchema.lanrefen.metr.characteristic.v1_0_0 {
 		public bool Equals(@SdcISODatumSituationFeature__Ref other) { return GuidString == other.GuidString; }
 		public override bool Equals(object? obj) { return obj is @SdcISODatumSituationFeature__Ref a && Equals(a); }
 		/// <summary>
-		/// The hash uses the whole string while equality ignores the prefix, so equal values with
-		/// different prefixes can hash differently.
+		/// Hashes the text after the last colon only, like equality.
 		/// </summary>
-		public override int GetHashCode() { return AsString.GetHashCode(); }
+		public override int GetHashCode() { return GuidString.GetHashCode(); }
 		/// <summary>
 		/// Empty holds Guid.Empty with the knuckle prefix; the parameterless constructor makes a
 		/// fresh GUID, not Empty.
