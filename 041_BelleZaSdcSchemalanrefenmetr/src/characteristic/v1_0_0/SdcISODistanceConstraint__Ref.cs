@@ -72,9 +72,9 @@ namespace BelleZa.SdcSchema.lanrefen.metr.characteristic.v1_0_0 {
 		public bool Equals(@SdcISODistanceConstraint__Ref other) { return GuidString == other.GuidString; }
 		public override bool Equals(object? obj) { return obj is @SdcISODistanceConstraint__Ref a && Equals(a); }
 		/// <summary>
-		/// The hash uses the full string, so the same GUID under two prefixes can hash differently.
+		/// Hashes the text after the last colon only, like equality.
 		/// </summary>
-		public override int GetHashCode() { return AsString.GetHashCode(); }
+		public override int GetHashCode() { return GuidString.GetHashCode(); }
 		/// <summary>
 		/// Empty is a non-readonly static wrapping Guid.Empty; new() without arguments creates a
 		/// random GUID.
