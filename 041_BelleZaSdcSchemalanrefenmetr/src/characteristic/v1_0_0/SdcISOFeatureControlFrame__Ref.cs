@@ -80,9 +80,9 @@ namespace BelleZa.SdcSchema.lanrefen.metr.characteristic.v1_0_0 {
 		public bool Equals(@SdcISOFeatureControlFrame__Ref other) { return GuidString == other.GuidString; }
 		public override bool Equals(object? obj) { return obj is @SdcISOFeatureControlFrame__Ref a && Equals(a); }
 		/// <summary>
-		/// The hash covers the whole string including the prefix, unlike equality.
+		/// Hashes the text after the last colon only, like equality.
 		/// </summary>
-		public override int GetHashCode() { return AsString.GetHashCode(); }
+		public override int GetHashCode() { return GuidString.GetHashCode(); }
 		/// <summary>
 		/// Empty wraps Guid.Empty and is a mutable static field.
 		/// </summary>
