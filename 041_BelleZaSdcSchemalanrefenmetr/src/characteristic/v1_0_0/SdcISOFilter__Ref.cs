@@ -68,9 +68,9 @@ namespace BelleZa.SdcSchema.lanrefen.metr.characteristic.v1_0_0 {
 		public bool Equals(@SdcISOFilter__Ref other) { return GuidString == other.GuidString; }
 		public override bool Equals(object? obj) { return obj is @SdcISOFilter__Ref a && Equals(a); }
 		/// <summary>
-		/// The hash uses the full string, so it can differ for values that compare equal.
+		/// Hashes the text after the last colon only, like equality.
 		/// </summary>
-		public override int GetHashCode() { return AsString.GetHashCode(); }
+		public override int GetHashCode() { return GuidString.GetHashCode(); }
 		/// <summary>
 		/// Empty wraps Guid.Empty; the parameterless constructor creates a new GUID instead.
 		/// </summary>
