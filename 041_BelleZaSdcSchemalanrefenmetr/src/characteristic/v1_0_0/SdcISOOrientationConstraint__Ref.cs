@@ -75,9 +75,9 @@ namespace BelleZa.SdcSchema.lanrefen.metr.characteristic.v1_0_0 {
 		public bool Equals(@SdcISOOrientationConstraint__Ref other) { return GuidString == other.GuidString; }
 		public override bool Equals(object? obj) { return obj is @SdcISOOrientationConstraint__Ref a && Equals(a); }
 		/// <summary>
-		/// The hash uses the whole string with its prefix, unlike equality.
+		/// Hashes the text after the last colon only, like equality.
 		/// </summary>
-		public override int GetHashCode() { return AsString.GetHashCode(); }
+		public override int GetHashCode() { return GuidString.GetHashCode(); }
 		/// <summary>
 		/// Empty wraps Guid.Empty and is a mutable static field.
 		/// </summary>
