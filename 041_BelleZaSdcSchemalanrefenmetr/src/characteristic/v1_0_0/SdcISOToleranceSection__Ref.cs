@@ -128,7 +128,7 @@ public readonly struct SdcISOToleranceSection__Ref : ISdc__Ref
      /// </summary>
      /// <returns>The hashcode </returns>
      public override int GetHashCode() {
-       return AsString.GetHashCode();
+       return GuidString.GetHashCode();
      }
 
      /// <summary>
