@@ -138,7 +138,7 @@ public readonly struct SdcPlusMinusAngleTolerance__Ref : ISdc__Ref
      /// </summary>
      /// <returns>The hashcode </returns>
      public override int GetHashCode() {
-       return AsString.GetHashCode();
+       return GuidString.GetHashCode();
      }
 
      /// <summary>
