@@ -136,7 +136,7 @@ public readonly struct SdcPlusMinusDistanceTolerance__Ref : ISdc__Ref
      /// </summary>
      /// <returns>The hashcode </returns>
      public override int GetHashCode() {
-       return AsString.GetHashCode();
+       return GuidString.GetHashCode();
      }
 
      /// <summary>
