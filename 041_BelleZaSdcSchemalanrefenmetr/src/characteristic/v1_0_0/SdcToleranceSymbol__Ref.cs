@@ -122,7 +122,7 @@ public readonly struct SdcToleranceSymbol__Ref : ISdc__Ref
      /// </summary>
      /// <returns>The hashcode </returns>
      public override int GetHashCode() {
-       return AsString.GetHashCode();
+       return GuidString.GetHashCode();
      }
 
      /// <summary>
