@@ -263,8 +263,8 @@ return false;
 /// </returns>
 public override int GetHashCode()
 {
-// Hashes the full string including the prefix, while equality looks only at the GUID part.
-return AsString.GetHashCode();
+// Hashes the text after the last colon only, like equality.
+return GuidString.GetHashCode();
 }
 
 /// <summary>
@@ -475,7 +475,7 @@ return false;
 /// </returns>
 public override int GetHashCode()
 {
-return AsString.GetHashCode();
+return GuidString.GetHashCode();
 }
 
 /// <summary>
@@ -709,7 +709,7 @@ return false;
 /// </returns>
 public override int GetHashCode()
 {
-return AsString.GetHashCode();
+return GuidString.GetHashCode();
 }
 
 /// <summary>
@@ -888,7 +888,7 @@ return false;
 /// </returns>
 public override int GetHashCode()
 {
-return AsString.GetHashCode();
+return GuidString.GetHashCode();
 }
 
 /// <summary>
@@ -1176,7 +1176,7 @@ return false;
 /// </returns>
 public override int GetHashCode()
 {
-return AsString.GetHashCode();
+return GuidString.GetHashCode();
 }
 
 /// <summary>
@@ -1520,7 +1520,7 @@ return false;
 /// </returns>
 public override int GetHashCode()
 {
-return AsString.GetHashCode();
+return GuidString.GetHashCode();
 }
 
 /// <summary>
