@@ -70,7 +70,7 @@ namespace BelleZa.SdcSchema.lanrefen.metr.feature.v1_0_0
 
 		public bool Equals(SdcOrientedPoint__Ref other) { return GuidString == other.GuidString; }
 		public override bool Equals(object obj) { if (obj is SdcOrientedPoint__Ref) { return Equals((SdcOrientedPoint__Ref)obj); } else { return false; } }	
-		public override int GetHashCode()  { return AsString.GetHashCode(); }
+		public override int GetHashCode()  { return GuidString.GetHashCode(); }
     }
 
 }
