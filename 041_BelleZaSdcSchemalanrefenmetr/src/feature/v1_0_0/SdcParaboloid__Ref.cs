@@ -67,7 +67,7 @@ namespace BelleZa.SdcSchema.lanrefen.metr.feature.v1_0_0
 
 		public bool Equals(SdcParaboloid__Ref other) { return GuidString == other.GuidString; }
 		public override bool Equals(object obj) { if (obj is SdcParaboloid__Ref) { return Equals((SdcParaboloid__Ref)obj); } else { return false; } }	
-		public override int GetHashCode()  { return AsString.GetHashCode(); }
+		public override int GetHashCode()  { return GuidString.GetHashCode(); }
     }
 
 }
