@@ -66,7 +66,7 @@ namespace BelleZa.SdcSchema.lanrefen.metr.feature.v1_0_0
 
 		public bool Equals(SdcPlane__Ref other) { return GuidString == other.GuidString; }
 		public override bool Equals(object obj) { if (obj is SdcPlane__Ref) { return Equals((SdcPlane__Ref)obj); } else { return false; } }	
-		public override int GetHashCode()  { return AsString.GetHashCode(); }
+		public override int GetHashCode()  { return GuidString.GetHashCode(); }
     }
 
 }
