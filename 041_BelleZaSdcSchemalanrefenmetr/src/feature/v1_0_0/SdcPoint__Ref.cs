@@ -66,7 +66,7 @@ namespace BelleZa.SdcSchema.lanrefen.metr.feature.v1_0_0
 
 		public bool Equals(SdcPoint__Ref other) { return GuidString == other.GuidString; }
 		public override bool Equals(object obj) { if (obj is SdcPoint__Ref) { return Equals((SdcPoint__Ref)obj); } else { return false; } }	
-		public override int GetHashCode()  { return AsString.GetHashCode(); }
+		public override int GetHashCode()  { return GuidString.GetHashCode(); }
     }
 
 }
