@@ -183,6 +183,6 @@ namespace BelleZa.SdcSchema.lanrefen.metr.kinematiclibrary.v1_0_0 {
 			}
 			return false;
 		}
-		public override int GetHashCode() { return AsString .GetHashCode(); }
+		public override int GetHashCode() { return GuidString .GetHashCode(); }
 	}
 }
