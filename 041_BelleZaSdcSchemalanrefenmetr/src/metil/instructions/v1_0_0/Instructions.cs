@@ -212,8 +212,8 @@ namespace BelleZa.SdcSchema.lanrefen.metr.metil.instructions.v1_0_0
 
         public override int GetHashCode()
         {
-            // Hashes the full text, prefix included.
-            return AsString.GetHashCode();
+            // Hashes the text after the last colon only, like equality.
+            return GuidString.GetHashCode();
         }
     }
 
@@ -369,7 +369,7 @@ namespace BelleZa.SdcSchema.lanrefen.metr.metil.instructions.v1_0_0
 
         public override int GetHashCode()
         {
-            return AsString.GetHashCode();
+            return GuidString.GetHashCode();
         }
     }
 
@@ -520,7 +520,7 @@ namespace BelleZa.SdcSchema.lanrefen.metr.metil.instructions.v1_0_0
 
         public override int GetHashCode()
         {
-            return AsString.GetHashCode();
+            return GuidString.GetHashCode();
         }
     }
 
@@ -666,7 +666,7 @@ namespace BelleZa.SdcSchema.lanrefen.metr.metil.instructions.v1_0_0
 
         public override int GetHashCode()
         {
-            return AsString.GetHashCode();
+            return GuidString.GetHashCode();
         }
     }
 
