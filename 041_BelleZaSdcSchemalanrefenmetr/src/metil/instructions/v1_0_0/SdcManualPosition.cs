@@ -213,6 +213,6 @@ namespace BelleZa.SdcSchema.lanrefen.metr.metil.instructions.v1_0_0
 		public static bool operator != (SdcManualPosition__Ref lhs, SdcManualPosition__Ref rhs) { return lhs.GuidString != rhs.GuidString; }
 		public bool Equals(SdcManualPosition__Ref other) { return GuidString == other.GuidString; }
 		public override bool Equals(object? obj) { return (obj is SdcManualPosition__Ref other) && Equals(other); }
-		public override int GetHashCode() { return AsString.GetHashCode(); }
+		public override int GetHashCode() { return GuidString.GetHashCode(); }
 	}
 }
