@@ -84,6 +84,6 @@ namespace BelleZa.SdcSchema.lanrefen.metr.metil.instructions.v1_0_0
 		public static bool operator != (SdcMetILInstruction__Ref lhs, SdcMetILInstruction__Ref rhs) { return lhs.GuidString != rhs.GuidString; }
 		public bool Equals(SdcMetILInstruction__Ref other) { return GuidString == other.GuidString; }
 		public override bool Equals(object? obj) { return (obj is SdcMetILInstruction__Ref other) && Equals(other); }
-		public override int GetHashCode() { return AsString.GetHashCode(); }
+		public override int GetHashCode() { return GuidString.GetHashCode(); }
 	}
 }
