@@ -148,6 +148,6 @@ namespace BelleZa.SdcSchema.lanrefen.metr.metil.instructions.v1_0_0
             return false;
         }
 
-        public override int GetHashCode() => AsString.GetHashCode();
+        public override int GetHashCode() => GuidString.GetHashCode();
     }
 }
