@@ -124,8 +124,8 @@ public readonly struct SdcASMECompositeGeometricToleranceResult__Ref : ISdc__Ref
 	}
 
 	/// <summary>
-	/// Hashes the full string, prefix included, unlike the equality operators.
+	/// Hashes the text after the last colon only, like equality.
 	/// </summary>
-	public override int GetHashCode() => AsString.GetHashCode();
+	public override int GetHashCode() => GuidString.GetHashCode();
 
 }
