@@ -145,8 +145,8 @@ public readonly struct SdcASMEDatumFeatureResult__Ref : ISdc__Ref
 	}
 
 	/// <summary>
-	/// Hashes the prefixed string, so prefix-only differences give different hashes.
+	/// Hashes the text after the last colon only, like equality.
 	/// </summary>
-	public override int GetHashCode() => AsString.GetHashCode();
+	public override int GetHashCode() => GuidString.GetHashCode();
 
 }
