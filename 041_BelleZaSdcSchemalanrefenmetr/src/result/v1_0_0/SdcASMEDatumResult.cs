@@ -123,8 +123,8 @@ public readonly struct SdcASMEDatumResult__Ref : ISdc__Ref
 	}
 
 	/// <summary>
-	/// Uses the whole string, prefix included.
+	/// Hashes the text after the last colon only, like equality.
 	/// </summary>
-	public override int GetHashCode() => AsString.GetHashCode();
+	public override int GetHashCode() => GuidString.GetHashCode();
 
 }
