@@ -84,9 +84,8 @@ public readonly struct SdcASMEFeatureElementResult__Ref : ISdc__Ref
 
     public override int GetHashCode()
     {
-        // Hashing the full string can separate refs that Equals treats as equal when their
-        // prefixes differ.
-        return AsString.GetHashCode();
+        // Hashes the text after the last colon only, like equality.
+        return GuidString.GetHashCode();
     }
 
     public static SdcASMEFeatureElementResult__Ref Empty = new SdcASMEFeatureElementResult__Ref(Guid.Empty);
