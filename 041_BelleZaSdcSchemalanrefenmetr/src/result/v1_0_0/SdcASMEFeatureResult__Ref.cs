@@ -72,7 +72,7 @@ public readonly struct SdcASMEFeatureResult__Ref : ISdc__Ref
 
     public override int GetHashCode()
     {
-        return AsString.GetHashCode();
+        return GuidString.GetHashCode();
     }
 
     public static SdcASMEFeatureResult__Ref Empty = new SdcASMEFeatureResult__Ref(Guid.Empty);
