@@ -88,9 +88,8 @@ public readonly struct SdcASMEGdtErrorCode__Ref : ISdc__Ref
 
     public override int GetHashCode()
     {
-        // The hash covers the whole string while equality ignores the prefix, so equal refs with
-        // different prefixes can hash differently.
-        return AsString.GetHashCode();
+        // Hashes the text after the last colon only, like equality.
+        return GuidString.GetHashCode();
     }
 
     /// <summary>
