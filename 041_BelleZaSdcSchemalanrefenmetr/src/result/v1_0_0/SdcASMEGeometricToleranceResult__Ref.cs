@@ -84,9 +84,8 @@ public readonly struct SdcASMEGeometricToleranceResult__Ref : ISdc__Ref
 
     public override int GetHashCode()
     {
-        // The hash uses the full string, unlike equality, so dictionary lookups can miss refs
-        // whose prefixes differ.
-        return AsString.GetHashCode();
+        // Hashes the text after the last colon only, like equality.
+        return GuidString.GetHashCode();
     }
 
     /// <summary>
