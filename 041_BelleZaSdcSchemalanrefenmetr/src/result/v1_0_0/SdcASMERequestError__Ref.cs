@@ -83,9 +83,8 @@ public readonly struct SdcASMERequestError__Ref : ISdc__Ref
 
     public override int GetHashCode()
     {
-        // The hash includes the prefix while equality does not, so equal refs may hash
-        // differently.
-        return AsString.GetHashCode();
+        // Hashes the text after the last colon only, like equality.
+        return GuidString.GetHashCode();
     }
 
     public static SdcASMERequestError__Ref Empty = new SdcASMERequestError__Ref(Guid.Empty);
