@@ -83,8 +83,8 @@ public readonly struct SdcASMESizeToleranceResult__Ref : ISdc__Ref
 
     public override int GetHashCode()
     {
-        // Hashing the whole string can differ for refs that compare equal by id.
-        return AsString.GetHashCode();
+        // Hashes the text after the last colon only, like equality.
+        return GuidString.GetHashCode();
     }
 
     public static SdcASMESizeToleranceResult__Ref Empty = new SdcASMESizeToleranceResult__Ref(Guid.Empty);
