@@ -51,10 +51,9 @@ namespace BelleZa.SdcSchema.lanrefen.metr.result.v1_0_0
         public bool Equals(SdcASMEToleranceRequestResult__Ref other) { return this.GuidString == other.GuidString; }
         public override bool Equals(object? obj) { if (obj is SdcASMEToleranceRequestResult__Ref) { var r = (SdcASMEToleranceRequestResult__Ref)obj; return this.Equals(r); } return false; }
         /// <summary>
-        /// The hash uses the full string while equality uses only the GUID part, so equal refs with
-        /// different prefixes can hash differently.
+        /// Hashes the text after the last colon only, like equality.
         /// </summary>
-        public override int GetHashCode() { return this.AsString.GetHashCode(); }
+        public override int GetHashCode() { return this.GuidString.GetHashCode(); }
         public static readonly System.Type TypeReferredTo = typeof(SdcASMEToleranceRequestResult);
     }
 }
