@@ -224,8 +224,8 @@ public readonly struct SdcAnalysisResultsDocument__Ref : ISdc__Ref
 	}
 
 	/// <summary>
-	/// Hashes the full string including the prefix, while equality ignores the prefix.
+	/// Hashes the text after the last colon only, like equality.
 	/// </summary>
-	public override int GetHashCode() => AsString.GetHashCode();
+	public override int GetHashCode() => GuidString.GetHashCode();
 
 }
