@@ -42,10 +42,9 @@ namespace BelleZa.SdcSchema.lanrefen.metr.result.v1_0_0
         public bool Equals(SdcISODatumFeatureResult__Ref other) { return this.GuidString == other.GuidString; }
         public override bool Equals(object? obj) { if (obj is SdcISODatumFeatureResult__Ref) { var r = (SdcISODatumFeatureResult__Ref)obj; return this.Equals(r); } return false; }
         /// <summary>
-        /// The hash covers the whole string while equality ignores the prefix, so hash-based
-        /// collections can miss equal refs.
+        /// Hashes the text after the last colon only, like equality.
         /// </summary>
-        public override int GetHashCode() { return this.AsString.GetHashCode(); }
+        public override int GetHashCode() { return this.GuidString.GetHashCode(); }
         public static readonly System.Type TypeReferredTo = typeof(SdcISODatumFeatureResult);
     }
 }
