@@ -40,9 +40,9 @@ namespace BelleZa.SdcSchema.lanrefen.metr.result.v1_0_0
         public bool Equals(SdcISODatumResult__Ref other) { return this.GuidString == other.GuidString; }
         public override bool Equals(object? obj) { if (obj is SdcISODatumResult__Ref) { var r = (SdcISODatumResult__Ref)obj; return this.Equals(r); } return false; }
         /// <summary>
-        /// Hashing the whole string can disagree with the prefix-insensitive equality.
+        /// Hashes the text after the last colon only, like equality.
         /// </summary>
-        public override int GetHashCode() { return this.AsString.GetHashCode(); }
+        public override int GetHashCode() { return this.GuidString.GetHashCode(); }
         public static readonly System.Type TypeReferredTo = typeof(SdcISODatumResult);
     }
 }
