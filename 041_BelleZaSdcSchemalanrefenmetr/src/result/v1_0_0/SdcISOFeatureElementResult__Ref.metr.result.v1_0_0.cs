@@ -41,9 +41,9 @@ namespace BelleZa.SdcSchema.lanrefen.metr.result.v1_0_0
         public bool Equals(SdcISOFeatureElementResult__Ref other) { return this.GuidString == other.GuidString; }
         public override bool Equals(object? obj) { if (obj is SdcISOFeatureElementResult__Ref) { var r = (SdcISOFeatureElementResult__Ref)obj; return this.Equals(r); } return false; }
         /// <summary>
-        /// The hash includes the prefix, which is inconsistent with Equals when prefixes differ.
+        /// Hashes the text after the last colon only, like equality.
         /// </summary>
-        public override int GetHashCode() { return this.AsString.GetHashCode(); }
+        public override int GetHashCode() { return this.GuidString.GetHashCode(); }
         public static readonly System.Type TypeReferredTo = typeof(SdcISOFeatureElementResult);
     }
 }
