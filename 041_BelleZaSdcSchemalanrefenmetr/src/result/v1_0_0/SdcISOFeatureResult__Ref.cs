@@ -75,7 +75,7 @@ namespace BelleZa.SdcSchema.lanrefen.metr.result.v1_0_0
 
             return false;
         }
-        public override int GetHashCode() => this.AsString.GetHashCode();
+        public override int GetHashCode() => this.GuidString.GetHashCode();
 
         /// <summary>
         /// The source string is kept whole when it already has a colon, so the other reference's
