@@ -72,7 +72,7 @@ namespace BelleZa.SdcSchema.lanrefen.metr.result.v1_0_0
 
             return false;
         }
-        public override int GetHashCode() => this.AsString.GetHashCode();
+        public override int GetHashCode() => this.GuidString.GetHashCode();
 
         /// <summary>
         /// A source with a colon keeps its existing prefix.
