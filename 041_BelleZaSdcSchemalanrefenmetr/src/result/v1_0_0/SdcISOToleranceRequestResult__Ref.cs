@@ -63,7 +63,7 @@ namespace BelleZa.SdcSchema.lanrefen.metr.result.v1_0_0
         public static bool operator !=(SdcISOToleranceRequestResult__Ref lhs, SdcISOToleranceRequestResult__Ref rhs) => lhs.GuidString != rhs.GuidString;
         public bool Equals(SdcISOToleranceRequestResult__Ref other) => this.GuidString == other.GuidString;
         public override bool Equals(Object obj) => (obj is SdcISOToleranceRequestResult__Ref other && Equals(other));
-        public override int GetHashCode() => AsString.GetHashCode();
+        public override int GetHashCode() => GuidString.GetHashCode();
 
         public static SdcISOToleranceRequestResult__Ref Empty = new SdcISOToleranceRequestResult__Ref(Guid.Empty);
         public static readonly Type TypeReferredTo = typeof(SdcISOToleranceRequestResult);
