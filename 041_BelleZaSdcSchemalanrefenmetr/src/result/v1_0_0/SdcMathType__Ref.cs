@@ -60,7 +60,7 @@ namespace BelleZa.SdcSchema.lanrefen.metr.result.v1_0_0
         public static bool operator !=(SdcMathType__Ref lhs, SdcMathType__Ref rhs) => lhs.GuidString != rhs.GuidString;
         public bool Equals(SdcMathType__Ref other) => this.GuidString == other.GuidString;
         public override bool Equals(Object obj) => (obj is SdcMathType__Ref other && Equals(other));
-        public override int GetHashCode() => AsString.GetHashCode();
+        public override int GetHashCode() => GuidString.GetHashCode();
 
         public static SdcMathType__Ref Empty = new SdcMathType__Ref(Guid.Empty);
         public static readonly Type TypeReferredTo = typeof(SdcMathType);
