@@ -63,7 +63,7 @@ namespace BelleZa.SdcSchema.lanrefen.metr.result.v1_0_0
         public static bool operator !=(SdcPlusMinusAngleToleranceFeatureResult__Ref lhs, SdcPlusMinusAngleToleranceFeatureResult__Ref rhs) => lhs.GuidString != rhs.GuidString;
         public bool Equals(SdcPlusMinusAngleToleranceFeatureResult__Ref other) => this.GuidString == other.GuidString;
         public override bool Equals(Object obj) => (obj is SdcPlusMinusAngleToleranceFeatureResult__Ref other && Equals(other));
-        public override int GetHashCode() => AsString.GetHashCode();
+        public override int GetHashCode() => GuidString.GetHashCode();
 
         public static SdcPlusMinusAngleToleranceFeatureResult__Ref Empty = new SdcPlusMinusAngleToleranceFeatureResult__Ref(Guid.Empty);
         public static readonly Type TypeReferredTo = typeof(SdcPlusMinusAngleToleranceFeatureResult);
