@@ -61,7 +61,7 @@ namespace BelleZa.SdcSchema.lanrefen.metr.result.v1_0_0
         public static bool operator !=(SdcPlusMinusAngleToleranceResult__Ref lhs, SdcPlusMinusAngleToleranceResult__Ref rhs) => lhs.GuidString != rhs.GuidString;
         public bool Equals(SdcPlusMinusAngleToleranceResult__Ref other) => this.GuidString == other.GuidString;
         public override bool Equals(Object obj) => (obj is SdcPlusMinusAngleToleranceResult__Ref other && Equals(other));
-        public override int GetHashCode() => AsString.GetHashCode();
+        public override int GetHashCode() => GuidString.GetHashCode();
 
         public static SdcPlusMinusAngleToleranceResult__Ref Empty = new SdcPlusMinusAngleToleranceResult__Ref(Guid.Empty);
         public static readonly Type TypeReferredTo = typeof(SdcPlusMinusAngleToleranceResult);
