@@ -61,7 +61,7 @@ namespace BelleZa.SdcSchema.lanrefen.metr.result.v1_0_0
         public static bool operator !=(SdcPlusMinusDistanceToleranceFeatureResult__Ref lhs, SdcPlusMinusDistanceToleranceFeatureResult__Ref rhs) => lhs.GuidString != rhs.GuidString;
         public bool Equals(SdcPlusMinusDistanceToleranceFeatureResult__Ref other) => this.GuidString == other.GuidString;
         public override bool Equals(Object obj) => (obj is SdcPlusMinusDistanceToleranceFeatureResult__Ref other && Equals(other));
-        public override int GetHashCode() => AsString.GetHashCode();
+        public override int GetHashCode() => GuidString.GetHashCode();
 
         public static SdcPlusMinusDistanceToleranceFeatureResult__Ref Empty = new SdcPlusMinusDistanceToleranceFeatureResult__Ref(Guid.Empty);
         public static readonly Type TypeReferredTo = typeof(SdcPlusMinusDistanceToleranceFeatureResult);
