@@ -73,11 +73,10 @@ namespace BelleZa.SdcSchema.lanrefen.metr.result.v1_0_0 {
 		}
 
 		/// <summary>
-		/// The hash uses the full string, while equality ignores the prefix, so equal references
-		/// with different prefixes can hash differently.
+		/// Hashes the text after the last colon only, like equality.
 		/// </summary>
 		public override int GetHashCode()
-			=> AsString.GetHashCode();
+			=> GuidString.GetHashCode();
 
 		public static readonly Type TypeReferredTo = typeof(SdcPlusMinusDistanceToleranceResult);
 
