@@ -117,10 +117,10 @@ namespace BelleZa.SdcSchema.lanrefen.metr.result.v1_0_0 {
 		}
 
 		/// <summary>
-		/// Built from the whole string, unlike equality, which looks only at the trailing id.
+		/// Hashes the text after the last colon only, like equality.
 		/// </summary>
 		public override int GetHashCode()
-			=> AsString.GetHashCode();
+			=> GuidString.GetHashCode();
 
 		public static readonly Type TypeReferredTo = typeof( SdcPlusMinusRequestError );
 
