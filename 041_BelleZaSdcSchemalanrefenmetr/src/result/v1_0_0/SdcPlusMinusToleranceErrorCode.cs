@@ -100,11 +100,10 @@ namespace BelleZa.SdcSchema.lanrefen.metr.result.v1_0_0 {
 		}
 
 		/// <summary>
-		/// The hash covers the prefix too, so a hashed collection can treat references that compare
-		/// equal as different keys.
+		/// Hashes the text after the last colon only, like equality.
 		/// </summary>
 		public override int GetHashCode()
-			=> AsString.GetHashCode();
+			=> GuidString.GetHashCode();
 
 		public static readonly Type TypeReferredTo = typeof( SdcPlusMinusToleranceErrorCode );
 
