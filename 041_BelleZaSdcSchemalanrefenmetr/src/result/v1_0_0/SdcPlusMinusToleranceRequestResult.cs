@@ -131,10 +131,10 @@ namespace BelleZa.SdcSchema.lanrefen.metr.result.v1_0_0 {
 		}
 
 		/// <summary>
-		/// The hash uses the full string, including the prefix, unlike equality.
+		/// Hashes the text after the last colon only, like equality.
 		/// </summary>
 		public override int GetHashCode()
-			=> AsString.GetHashCode();
+			=> GuidString.GetHashCode();
 
 		public static readonly Type TypeReferredTo = typeof( SdcPlusMinusToleranceRequestResult );
 
