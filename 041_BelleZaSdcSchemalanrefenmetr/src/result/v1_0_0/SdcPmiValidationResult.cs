@@ -126,10 +126,10 @@ namespace BelleZa.SdcSchema.lanrefen.metr.result.v1_0_0 {
 		}
 
 		/// <summary>
-		/// The hash includes the prefix, while equality ignores it.
+		/// Hashes the text after the last colon only, like equality.
 		/// </summary>
 		public override int GetHashCode()
-			=> AsString.GetHashCode();
+			=> GuidString.GetHashCode();
 
 		public static readonly Type TypeReferredTo = typeof( SdcPmiValidationResult );
 
