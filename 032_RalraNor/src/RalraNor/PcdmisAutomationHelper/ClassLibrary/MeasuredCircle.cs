@@ -158,10 +158,11 @@ namespace RalraNor.PcdmisAutomationHelper.ClassLibrary
                     // unread.
                     this.Hits.fromPcdmisCommand(cmd);
                 }
+                else
+                    return false;
             }
             catch (Exception) { return false; }
 
-            // True is also returned when the base read failed, as long as nothing threw.
             return true;
         }
 
