@@ -176,8 +176,8 @@ namespace RalraNor.PcdmisAutomationHelper.ClassLibrary
                 return false;
             try
             {
-                // If the base read returns false, no slot fields are touched, yet the method still
-                // returns true.
+                // If the base read returns false, no slot fields are touched and the method
+                // returns false.
                 if (base.fromPcdmisCommand(cmd))
                 {
                     // Any text other than exactly "OUT" is read as the second value (2), so an
@@ -209,6 +209,8 @@ namespace RalraNor.PcdmisAutomationHelper.ClassLibrary
                         this.type = SlotTypeEnum.SQUARE;
                     this.Hits.fromPcdmisCommand(cmd);
                 }
+                else
+                    return false;
             }
             catch (Exception)
             {
