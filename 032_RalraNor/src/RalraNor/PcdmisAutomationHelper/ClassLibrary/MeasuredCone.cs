@@ -151,8 +151,8 @@ namespace RalraNor.PcdmisAutomationHelper.ClassLibrary
                     this.theoDiameter2 = Convert.ToDouble(cmd.GetText(ENUM_FIELD_TYPES.THEO_DIAM, 2));
                     this.measDiameter2 = Convert.ToDouble(cmd.GetText(ENUM_FIELD_TYPES.MEAS_DIAM, 2));
                 }
-                // Hits are read even when the base read failed, and true is still returned if
-                // nothing threw.
+                else
+                    return false;
                 this.hits.fromPcdmisCommand(cmd);
             }
             catch (Exception) { return false; }
