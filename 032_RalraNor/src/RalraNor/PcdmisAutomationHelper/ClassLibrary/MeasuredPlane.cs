@@ -66,6 +66,8 @@ namespace RalraNor.PcdmisAutomationHelper.ClassLibrary
 
                         this.Hits.fromPcdmisCommand(cmd);
                     }
+                    else
+                        return false;
                 }
                 catch (Exception)
                 {
