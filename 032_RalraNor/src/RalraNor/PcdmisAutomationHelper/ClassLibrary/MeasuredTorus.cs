@@ -154,6 +154,8 @@ namespace RalraNor.PcdmisAutomationHelper.ClassLibrary
                     this.measMinorDiameter = Convert.ToDouble(cmd.GetText(ENUM_FIELD_TYPES.MEAS_MINOR_DIAMETER, 0));
                     this.Hits.fromPcdmisCommand(cmd);
                 }
+                else
+                    return false;
             }
             catch (Exception)
             {
