@@ -16,13 +16,15 @@ namespace ConstructedRoughnessScan.Models
     {
         public static Point3 GetClosestAxisVector(this Point3 vector)
         {
-            // The product of pairwise component differences is near zero when any two components
-            // are nearly equal, so no single axis dominates and null is returned.
-            if (Math.Abs(vector.I - vector.J) * Math.Abs(vector.J - vector.K) * Math.Abs(vector.K - vector.I) < RoughnessMath.DoublePrecision)
-                return null;
-
             double biggestComponent = Math.Max(Math.Abs(vector.I), Math.Abs(vector.J));
             biggestComponent = Math.Max(biggestComponent, Math.Abs(vector.K));
+
+            // More than one component at the largest magnitude means no single axis dominates,
+            // e.g. (0.6, -0.6, 0.1), and null is returned.
+            if ((biggestComponent - Math.Abs(vector.I) < RoughnessMath.DoublePrecision ? 1 : 0)
+                + (biggestComponent - Math.Abs(vector.J) < RoughnessMath.DoublePrecision ? 1 : 0)
+                + (biggestComponent - Math.Abs(vector.K) < RoughnessMath.DoublePrecision ? 1 : 0) > 1)
+                return null;
 
             // Truncating each component divided by the largest magnitude keeps only the dominant
             // one as ±1. For example (0.2, -0.9, 0.1) gives (0, -1, 0).
