@@ -122,8 +122,8 @@ namespace ConstructedRoughnessScan.Services
                             {
                                 // Inch rows: Rt/Rz, Ra, RSm, λs and point distance are in µin, λc,
                                 // Ln and Lt in inches. Lt is rounded to about 1.2 × Ln, for
-                                // example 0.16 gives 0.19. The Ra ranges here are not contiguous:
-                                // the second row starts at 0.08, below the first row's 0.8.
+                                // example 0.16 gives 0.19. The Ra ranges adjoin: the second row
+                                // starts at 0.8, the first row's maximum.
                                 MinRtRzInMicro = 1,
                                 MaxRtRzInMicro = 4,
                                 MinRaInMicro = 0.2,
@@ -140,7 +140,7 @@ namespace ConstructedRoughnessScan.Services
                             {
                                 MinRtRzInMicro = 4,
                                 MaxRtRzInMicro = 20,
-                                MinRaInMicro = 0.08,
+                                MinRaInMicro = 0.8,
                                 MaxRaInMicro = 4,
                                 MinRSm = 1600,
                                 MaxRSm = 5000,
