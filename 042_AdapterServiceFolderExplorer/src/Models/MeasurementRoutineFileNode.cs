@@ -40,11 +40,11 @@ namespace Adapter.Service.FolderExplorer.Models
             CancellationToken? i_CancellationToken = null, IProgress<IProgressProvider> i_Progress = null)
             where T : IExecutionPayload
         {
-            // The list is built as IList<IExecutionPayload> and cast through object, so any T
-            // other than IExecutionPayload fails at run time.
-            return Task.FromResult((IList<T>) (object) new List<IExecutionPayload>
+            // The list is built as a list of T, so any T that the payload is (IExecutionPayload,
+            // FolderExplorerExecutionPayload) can be asked for.
+            return Task.FromResult<IList<T>>(new List<T>
             {
-                new FolderExplorerExecutionPayload
+                (T) (IExecutionPayload) new FolderExplorerExecutionPayload
                 {
                     File = this,
                     Service = ParentService
