@@ -102,10 +102,9 @@ namespace BelleZa.SdcSchema.amexecute.runtime.v1_0_0
         public bool Equals(SdcToolComponentEndData__Ref other) => GuidString == other.GuidString;
         public override bool Equals(object obj) => obj is SdcToolComponentEndData__Ref other && Equals(other);
         /// <summary>
-        /// The hash uses the full string while equality uses only the Guid part, so two equal
-        /// references with different prefixes can hash differently.
+        /// Hashes the text after the last colon only, like equality.
         /// </summary>
-        public override int GetHashCode() => AsString.GetHashCode();
+        public override int GetHashCode() => GuidString.GetHashCode();
 
         /// <summary>
         /// A static field that is not readonly, so it can be reassigned; it holds the all-zero Guid
