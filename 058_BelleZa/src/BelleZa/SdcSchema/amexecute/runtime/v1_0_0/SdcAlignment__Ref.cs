@@ -70,10 +70,10 @@ namespace BelleZa.SdcSchema.amexecute.runtime.v1_0_0 {
 		}
 
 		/// <summary>
-		/// The hash covers the prefix as well as the GUID text.
+		/// Hashes the text after the last colon only, like equality.
 		/// </summary>
 		public override int GetHashCode() {
-			return AsString.GetHashCode();
+			return GuidString.GetHashCode();
 		}
 
 		public static SdcAlignment__Ref Empty = new SdcAlignment__Ref(Guid.Empty);
