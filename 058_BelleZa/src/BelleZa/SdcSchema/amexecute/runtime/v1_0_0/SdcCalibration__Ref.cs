@@ -69,10 +69,10 @@ namespace BelleZa.SdcSchema.amexecute.runtime.v1_0_0 {
 		}
 
 		/// <summary>
-		/// The hash includes the prefix that equality leaves out.
+		/// Hashes the text after the last colon only, like equality.
 		/// </summary>
 		public override int GetHashCode() {
-			return AsString.GetHashCode();
+			return GuidString.GetHashCode();
 		}
 
 		public static SdcCalibration__Ref Empty = new SdcCalibration__Ref(Guid.Empty);
