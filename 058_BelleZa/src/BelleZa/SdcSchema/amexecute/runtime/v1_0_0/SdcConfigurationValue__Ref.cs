@@ -71,10 +71,10 @@ namespace BelleZa.SdcSchema.amexecute.runtime.v1_0_0 {
 		}
 
 		/// <summary>
-		/// The hash includes the whole string with its prefix, while equality ignores the prefix.
+		/// Hashes the text after the last colon only, like equality.
 		/// </summary>
 		public override int GetHashCode() {
-			return AsString.GetHashCode();
+			return GuidString.GetHashCode();
 		}
 
 		public static SdcConfigurationValue__Ref Empty = new SdcConfigurationValue__Ref(Guid.Empty);
