@@ -70,11 +70,10 @@ namespace BelleZa.SdcSchema.amexecute.runtime.v1_0_0 {
 		}
 
 		/// <summary>
-		/// The hash covers the full string, prefix included, while equality compares only the GUID
-		/// part.
+		/// Hashes the text after the last colon only, like equality.
 		/// </summary>
 		public override int GetHashCode() {
-			return AsString.GetHashCode();
+			return GuidString.GetHashCode();
 		}
 
 		/// <summary>
