@@ -168,9 +168,9 @@ public readonly struct SdcMachineStatus__Ref : ISdc__Ref
         else { return false; }
     }
     /// <summary>
-    /// The hash covers the full string, prefix included.
+    /// Hashes the text after the last colon only, like equality.
     /// </summary>
-    public override int GetHashCode() { return AsString.GetHashCode(); }
+    public override int GetHashCode() { return GuidString.GetHashCode(); }
     /// <summary>
     /// The all-zero GUID reference; ActiveToolAssembly uses the Empty of its own type to mean that
     /// no tool is mounted.
