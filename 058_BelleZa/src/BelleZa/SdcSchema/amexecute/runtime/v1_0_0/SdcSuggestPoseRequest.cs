@@ -168,9 +168,9 @@ public readonly struct SdcSuggestPoseRequest__Ref : ISdc__Ref
         else { return false; }
     }
     /// <summary>
-    /// Hashes the whole string, prefix included.
+    /// Hashes the text after the last colon only, like equality.
     /// </summary>
-    public override int GetHashCode() { return AsString.GetHashCode(); }
+    public override int GetHashCode() { return GuidString.GetHashCode(); }
     /// <summary>
     /// The all-zero GUID reference.
     /// </summary>
