@@ -161,9 +161,9 @@ public readonly struct SdcSuggestion__Ref : ISdc__Ref
         else { return false; }
     }
     /// <summary>
-    /// Hashes the full AsString, prefix included.
+    /// Hashes the text after the last colon only, like equality.
     /// </summary>
-    public override int GetHashCode() { return AsString.GetHashCode(); }
+    public override int GetHashCode() { return GuidString.GetHashCode(); }
     /// <summary>
     /// The all-zero GUID reference.
     /// </summary>
