@@ -194,8 +194,8 @@ public readonly struct SdcConfiguration__Ref : ISdc__Ref
       return result;
    }
    /// <summary>
-   /// Hashes the whole string, prefix included, while equality does not.
+   /// Hashes the text after the last colon only, like equality.
    /// </summary>
-   public override int GetHashCode() => AsString.GetHashCode();
+   public override int GetHashCode() => GuidString.GetHashCode();
    public static readonly Type TypeReferredTo = typeof(SdcConfiguration);
 }
