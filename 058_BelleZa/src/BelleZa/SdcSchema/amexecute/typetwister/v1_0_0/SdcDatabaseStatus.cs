@@ -152,8 +152,8 @@ public readonly struct SdcDatabaseStatus__Ref : ISdc__Ref
       return result;
    }
    /// <summary>
-   /// The hash includes the prefix while equality does not.
+   /// Hashes the text after the last colon only, like equality.
    /// </summary>
-   public override int GetHashCode() => AsString.GetHashCode();
+   public override int GetHashCode() => GuidString.GetHashCode();
    public static readonly Type TypeReferredTo = typeof(SdcDatabaseStatus);
 }
