@@ -136,8 +136,8 @@ public readonly struct SdcOrganizationRecord__Ref : ISdc__Ref
       return result;
    }
    /// <summary>
-   /// The hash covers the prefix while equality ignores it.
+   /// Hashes the text after the last colon only, like equality.
    /// </summary>
-   public override int GetHashCode() => AsString.GetHashCode();
+   public override int GetHashCode() => GuidString.GetHashCode();
    public static readonly Type TypeReferredTo = typeof(SdcOrganizationRecord);
 }
