@@ -68,10 +68,10 @@ namespace BelleZa.SdcSchema.amexecute.typetwister.v1_0_0 {
 		}
 
 		/// <summary>
-		/// The hash uses the whole string, prefix included, while equality ignores the prefix.
+		/// Hashes the text after the last colon only, like equality.
 		/// </summary>
 		public override int GetHashCode() {
-			return AsString.GetHashCode();
+			return GuidString.GetHashCode();
 		}
 
 		/// <summary>
