@@ -136,9 +136,8 @@ public readonly struct SdcMotionProperties__Ref : ISdc__Ref
       return result;
    }
    /// <summary>
-   /// Hashes the full string while equality ignores the prefix, so equal references with different
-   /// prefixes can hash differently.
+   /// Hashes the text after the last colon only, like equality.
    /// </summary>
-   public override int GetHashCode() => AsString.GetHashCode();
+   public override int GetHashCode() => GuidString.GetHashCode();
    public static readonly Type TypeReferredTo = typeof(SdcMotionProperties);
 }
