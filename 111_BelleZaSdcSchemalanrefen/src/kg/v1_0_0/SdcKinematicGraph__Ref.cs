@@ -96,7 +96,7 @@ namespace BelleZa.SdcSchema.lanrefen.kg.v1_0_0
 
 		public override int GetHashCode()
 		{
-			return this.AsString.GetHashCode();
+			return this.GuidString.GetHashCode();
 		}
 
 		public static SdcKinematicGraph__Ref Empty = new SdcKinematicGraph__Ref(Guid.Empty);
