@@ -120,7 +120,7 @@ namespace BelleZa.SdcSchema.lanrefen.kg.v1_0_0
 
 		public override int GetHashCode()
 		{
-			return this.AsString.GetHashCode();
+			return this.GuidString.GetHashCode();
 		}
 
 		public static SdcLinearJointNode__Ref Empty = new SdcLinearJointNode__Ref(Guid.Empty);
