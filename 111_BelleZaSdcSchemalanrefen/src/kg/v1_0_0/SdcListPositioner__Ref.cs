@@ -104,7 +104,7 @@ namespace BelleZa.SdcSchema.lanrefen.kg.v1_0_0
 
 		public override int GetHashCode()
 		{
-			return this.AsString.GetHashCode();
+			return this.GuidString.GetHashCode();
 		}
 
 		public static SdcListPositioner__Ref Empty = new SdcListPositioner__Ref(Guid.Empty);
