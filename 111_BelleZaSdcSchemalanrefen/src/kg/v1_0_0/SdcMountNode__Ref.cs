@@ -103,7 +103,7 @@ namespace BelleZa.SdcSchema.lanrefen.kg.v1_0_0
 
 		public override int GetHashCode()
 		{
-			return this.AsString.GetHashCode();
+			return this.GuidString.GetHashCode();
 		}
 
 		/// <summary>
