@@ -63,7 +63,7 @@ namespace BelleZa.SdcSchema.lanrefen.mt.v1_0_0 {
 			return false;
 		}
 
-		public override int GetHashCode() => AsString.GetHashCode();
+		public override int GetHashCode() => GuidString.GetHashCode();
 
 		public const string Knuckle = "RANGE1";
 
@@ -165,7 +165,7 @@ namespace BelleZa.SdcSchema.lanrefen.mt.v1_0_0 {
 			return false;
 		}
 
-		public override int GetHashCode() => AsString.GetHashCode();
+		public override int GetHashCode() => GuidString.GetHashCode();
 
 		public const string Knuckle = "RANGE2";
 
@@ -267,7 +267,7 @@ namespace BelleZa.SdcSchema.lanrefen.mt.v1_0_0 {
 			return false;
 		}
 
-		public override int GetHashCode() => AsString.GetHashCode();
+		public override int GetHashCode() => GuidString.GetHashCode();
 
 		public const string Knuckle = "RANGE3";
 
@@ -369,7 +369,7 @@ namespace BelleZa.SdcSchema.lanrefen.mt.v1_0_0 {
 			return false;
 		}
 
-		public override int GetHashCode() => AsString.GetHashCode();
+		public override int GetHashCode() => GuidString.GetHashCode();
 
 		public const string Knuckle = "RANGE4";
 
@@ -469,7 +469,7 @@ namespace BelleZa.SdcSchema.lanrefen.mt.v1_0_0 {
 			return false;
 		}
 
-		public override int GetHashCode() => AsString.GetHashCode();
+		public override int GetHashCode() => GuidString.GetHashCode();
 
 		public const string Knuckle = "SPARSEVECTOR2";
 
@@ -576,7 +576,7 @@ namespace BelleZa.SdcSchema.lanrefen.mt.v1_0_0 {
 			return false;
 		}
 
-		public override int GetHashCode() => AsString.GetHashCode();
+		public override int GetHashCode() => GuidString.GetHashCode();
 
 		public const string Knuckle = "SPARSEVECTOR3";
 
@@ -690,7 +690,7 @@ namespace BelleZa.SdcSchema.lanrefen.mt.v1_0_0 {
 			return false;
 		}
 
-		public override int GetHashCode() => AsString.GetHashCode();
+		public override int GetHashCode() => GuidString.GetHashCode();
 
 		public const string Knuckle = "SPARSEVECTOR4";
 
@@ -788,7 +788,7 @@ namespace BelleZa.SdcSchema.lanrefen.mt.v1_0_0 {
 			return false;
 		}
 
-		public override int GetHashCode() => AsString.GetHashCode();
+		public override int GetHashCode() => GuidString.GetHashCode();
 
 		public const string Knuckle = "VECTOR2";
 
