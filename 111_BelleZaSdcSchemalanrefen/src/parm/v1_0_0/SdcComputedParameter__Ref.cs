@@ -108,9 +108,8 @@ namespace BelleZa.SdcSchema.lanrefen.parm.v1_0_0
 
         public override int GetHashCode()
         {
-            // Hashes the full text, so values equal by id but with different prefixes can hash
-            // differently.
-            return AsString.GetHashCode();
+            // Hashes the text after the last colon only, like equality.
+            return GuidString.GetHashCode();
         }
      
         public static readonly Type TypeReferredTo = typeof(SdcComputedParameter);
