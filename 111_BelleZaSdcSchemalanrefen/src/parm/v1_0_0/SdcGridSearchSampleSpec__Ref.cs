@@ -104,10 +104,9 @@ namespace BelleZa.SdcSchema.lanrefen.parm.v1_0_0
                 ? Equals(t)
                 : false;
         /// <summary>
-        /// Hashes the full string while equality ignores the prefix, so two equal references can
-        /// hash differently once their prefixes differ.
+        /// Hashes the text after the last colon only, like equality.
         /// </summary>
-        public override Int32 GetHashCode() => AsString.GetHashCode();
+        public override Int32 GetHashCode() => GuidString.GetHashCode();
         /// <summary>
         /// Mutable static field holding the all-zero GUID reference.
         /// </summary>
