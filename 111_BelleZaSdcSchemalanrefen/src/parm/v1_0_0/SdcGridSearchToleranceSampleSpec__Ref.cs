@@ -114,10 +114,9 @@ namespace BelleZa.SdcSchema.lanrefen.parm.v1_0_0
                 ? Equals(t)
                 : false;
         /// <summary>
-        /// Hashes the full prefixed string, so equal references with different prefixes can land in
-        /// different hash buckets.
+        /// Hashes the text after the last colon only, like equality.
         /// </summary>
-        public override Int32 GetHashCode() => AsString.GetHashCode();
+        public override Int32 GetHashCode() => GuidString.GetHashCode();
         /// <summary>
         /// Mutable static all-zero reference.
         /// </summary>
