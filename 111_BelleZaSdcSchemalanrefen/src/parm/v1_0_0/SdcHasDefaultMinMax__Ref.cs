@@ -69,9 +69,9 @@ namespace BelleZa.SdcSchema.lanrefen.parm.v1_0_0
                 ? Equals(t)
                 : false;
         /// <summary>
-        /// Hashes the prefix too, unlike equality.
+        /// Hashes the text after the last colon only, like equality.
         /// </summary>
-        public override Int32 GetHashCode() => AsString.GetHashCode();
+        public override Int32 GetHashCode() => GuidString.GetHashCode();
         public static SdcHasDefaultMinMax__Ref Empty = new SdcHasDefaultMinMax__Ref(Guid.Empty);
     }
 }
