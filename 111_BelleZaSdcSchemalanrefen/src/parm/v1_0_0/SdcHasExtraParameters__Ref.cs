@@ -71,9 +71,9 @@ namespace BelleZa.SdcSchema.lanrefen.parm.v1_0_0
                 ? Equals(t)
                 : false;
         /// <summary>
-        /// Hashes the whole string, prefix included, whereas equality does not.
+        /// Hashes the text after the last colon only, like equality.
         /// </summary>
-        public override Int32 GetHashCode() => AsString.GetHashCode();
+        public override Int32 GetHashCode() => GuidString.GetHashCode();
         public static SdcHasExtraParameters__Ref Empty = new SdcHasExtraParameters__Ref(Guid.Empty);
     }
 }
