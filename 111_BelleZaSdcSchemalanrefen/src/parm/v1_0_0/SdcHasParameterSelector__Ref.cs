@@ -70,9 +70,9 @@ namespace BelleZa.SdcSchema.lanrefen.parm.v1_0_0
                 ? Equals(t)
                 : false;
         /// <summary>
-        /// Hashes prefix and id, so equal values need not share a hash.
+        /// Hashes the text after the last colon only, like equality.
         /// </summary>
-        public override Int32 GetHashCode() => AsString.GetHashCode();
+        public override Int32 GetHashCode() => GuidString.GetHashCode();
         public static SdcHasParameterSelector__Ref Empty = new SdcHasParameterSelector__Ref(Guid.Empty);
     }
 }
