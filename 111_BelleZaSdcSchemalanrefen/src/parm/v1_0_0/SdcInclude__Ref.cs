@@ -78,9 +78,9 @@ namespace BelleZa.SdcSchema.lanrefen.parm.v1_0_0
                 ? Equals(t)
                 : false;
         /// <summary>
-        /// Uses the full string, so it can disagree with equality when prefixes differ.
+        /// Hashes the text after the last colon only, like equality.
         /// </summary>
-        public override Int32 GetHashCode() => AsString.GetHashCode();
+        public override Int32 GetHashCode() => GuidString.GetHashCode();
         /// <summary>
         /// Static and not readonly, so it can be reassigned.
         /// </summary>
