@@ -280,9 +280,8 @@ namespace BelleZa.SdcSchema.lanrefen.parm.v1_0_0
     /// </summary>
     public override int GetHashCode()
     {
-      // Hashes the full string while equality compares only the part after the last colon, so two
-      // references equal under == can hash differently when their prefixes differ.
-      return AsString.GetHashCode();
+      // Hashes the text after the last colon only, like equality.
+      return GuidString.GetHashCode();
     }
 
     /// <summary>
