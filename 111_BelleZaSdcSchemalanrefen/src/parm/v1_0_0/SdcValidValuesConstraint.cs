@@ -218,9 +218,8 @@ namespace BelleZa.SdcSchema.lanrefen.parm.v1_0_0
     /// </summary>
     public override int GetHashCode()
     {
-      // Hash covers prefix and Guid while equality compares only the Guid part; differing prefixes
-      // can break hashed lookups.
-      return AsString.GetHashCode();
+      // Hashes the text after the last colon only, like equality.
+      return GuidString.GetHashCode();
     }
 
     /// <summary>
