@@ -253,8 +253,8 @@ namespace BelleZa.SdcSchema.lanrefen.parm.v1_0_0
     /// </summary>
     public override int GetHashCode()
     {
-      // Hash covers the whole string while equality compares only the Guid part.
-      return AsString.GetHashCode();
+      // Hashes the text after the last colon only, like equality.
+      return GuidString.GetHashCode();
     }
 
     /// <summary>
