@@ -95,11 +95,9 @@ namespace BelleZa.SdcSchema.lanrefen.prd.v1_0_0
 		public override bool Equals(object obj) { return (obj is SdcPort__Ref t) && Equals(t); }
 
 		/// <summary>
-		/// The hash is taken from the full string, prefix included, so values that compare equal
-		/// can hash differently when their prefixes differ; keep this in mind before using these
-		/// references as dictionary or set keys.
+		/// Hashes the text after the last colon only, like equality.
 		/// </summary>
-		public override int GetHashCode() => AsString.GetHashCode();
+		public override int GetHashCode() => GuidString.GetHashCode();
 
 		/// <summary>
 		/// Empty is a mutable static field, not readonly, so any code can reassign it for every
@@ -198,7 +196,7 @@ namespace BelleZa.SdcSchema.lanrefen.prd.v1_0_0
 
 		public override bool Equals(object obj) { return (obj is SdcProduces__Ref t) && Equals(t); }
 
-		public override int GetHashCode() => AsString.GetHashCode();
+		public override int GetHashCode() => GuidString.GetHashCode();
 
 		public static SdcProduces__Ref Empty = new SdcProduces__Ref(Guid.Empty);
 		
@@ -351,7 +349,7 @@ namespace BelleZa.SdcSchema.lanrefen.prd.v1_0_0
 
 		public override bool Equals(object obj) { return (obj is SdcProductInformation__Ref t) && Equals(t); }
 
-		public override int GetHashCode() => AsString.GetHashCode();
+		public override int GetHashCode() => GuidString.GetHashCode();
 
 		public static SdcProductInformation__Ref Empty = new SdcProductInformation__Ref(Guid.Empty);
 		
@@ -404,7 +402,7 @@ namespace BelleZa.SdcSchema.lanrefen.prd.v1_0_0
 
 		public override bool Equals(object obj) { return (obj is SdcProduct__Ref t) && Equals(t); }
 
-		public override int GetHashCode() => AsString.GetHashCode();
+		public override int GetHashCode() => GuidString.GetHashCode();
 
 		public static SdcProduct__Ref Empty = new SdcProduct__Ref(Guid.Empty);
 		
@@ -500,7 +498,7 @@ namespace BelleZa.SdcSchema.lanrefen.prd.v1_0_0
 
 		public override bool Equals(object obj) { return (obj is SdcServiceStatusAttribte__Ref t) && Equals(t); }
 
-		public override int GetHashCode() => AsString.GetHashCode();
+		public override int GetHashCode() => GuidString.GetHashCode();
 
 		public static SdcServiceStatusAttribte__Ref Empty = new SdcServiceStatusAttribte__Ref(Guid.Empty);
 		
@@ -590,7 +588,7 @@ namespace BelleZa.SdcSchema.lanrefen.prd.v1_0_0
 
 		public override bool Equals(object obj) { return (obj is SdcUserTimeStamp__Ref t) && Equals(t); }
 
-		public override int GetHashCode() => AsString.GetHashCode();
+		public override int GetHashCode() => GuidString.GetHashCode();
 
 		public static SdcUserTimeStamp__Ref Empty = new SdcUserTimeStamp__Ref(Guid.Empty);
 		
