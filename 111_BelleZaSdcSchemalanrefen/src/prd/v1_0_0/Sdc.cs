@@ -109,10 +109,8 @@ namespace BelleZa.SdcSchema.lanrefen.prd.v1_0_0 {
 		}
 
 		public override int GetHashCode() {
-			// The hash covers the whole AsString, prefix included, while equality ignores the
-			// prefix. Two values that are equal can therefore hash differently, which matters when
-			// mixed-prefix references share a dictionary or set.
-			return AsString.GetHashCode();
+			// Hashes the text after the last colon only, like equality.
+			return GuidString.GetHashCode();
 		}
 
 		/// <summary>
@@ -222,7 +220,7 @@ namespace BelleZa.SdcSchema.lanrefen.prd.v1_0_0 {
 		}
 
 		public override int GetHashCode() {
-			return AsString.GetHashCode();
+			return GuidString.GetHashCode();
 		}
 
 		public static SdcIdentifier__Ref Empty = new SdcIdentifier__Ref(Guid.Empty);
@@ -336,7 +334,7 @@ namespace BelleZa.SdcSchema.lanrefen.prd.v1_0_0 {
 		}
 
 		public override int GetHashCode() {
-			return AsString.GetHashCode();
+			return GuidString.GetHashCode();
 		}
 
 		public static SdcInstanceIdentifier__Ref Empty = new SdcInstanceIdentifier__Ref(Guid.Empty);
@@ -530,7 +528,7 @@ namespace BelleZa.SdcSchema.lanrefen.prd.v1_0_0 {
 		}
 
 		public override int GetHashCode() {
-			return AsString.GetHashCode();
+			return GuidString.GetHashCode();
 		}
 
 		public static SdcLinkedComment__Ref Empty = new SdcLinkedComment__Ref(Guid.Empty);
@@ -686,7 +684,7 @@ namespace BelleZa.SdcSchema.lanrefen.prd.v1_0_0 {
 		}
 
 		public override int GetHashCode() {
-			return AsString.GetHashCode();
+			return GuidString.GetHashCode();
 		}
 
 		public static SdcLinkToExecution__Ref Empty = new SdcLinkToExecution__Ref(Guid.Empty);
@@ -787,7 +785,7 @@ namespace BelleZa.SdcSchema.lanrefen.prd.v1_0_0 {
 		}
 
 		public override int GetHashCode() {
-			return AsString.GetHashCode();
+			return GuidString.GetHashCode();
 		}
 
 		public static SdcLinkTo__Ref Empty = new SdcLinkTo__Ref(Guid.Empty);
