@@ -98,10 +98,10 @@ public readonly struct SdcAuthoringInformation__Ref : ISdc__Ref {
     }
 
     /// <summary>
-    /// Hash covers the whole string, tag included, while equality looks only at the GUID part.
+    /// Hashes the text after the last colon only, like equality.
     /// </summary>
     public override int GetHashCode() {
-        return AsString.GetHashCode();
+        return GuidString.GetHashCode();
     }
 
 }
