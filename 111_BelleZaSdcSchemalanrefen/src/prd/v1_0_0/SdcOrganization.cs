@@ -167,9 +167,8 @@ public Sdc__Ref Ref { get=> this.OrganizationRef; }
             }
             return false;
         }
-        // GetHashCode is overridden as well, but it tracks the AsString value instead
-        // of the components of AsString
-        public override int GetHashCode() => AsString.GetHashCode();
+        // Hashes the text after the last colon only, like equality.
+        public override int GetHashCode() => GuidString.GetHashCode();
 
         // TypeReferredTo is not just conjugate,but more useful as a class type identifier
         public static readonly Type TypeReferredTo = typeof(SdcOrganization);
