@@ -133,9 +133,8 @@ namespace BelleZa.SdcSchema.lanrefen.prd.v1_0_0
             }
             return false;
         }
-        // GetHashCode is overridden as well, but it tracks the AsString value instead
-        // of the components of AsString
-        public override int GetHashCode() => AsString.GetHashCode();
+        // Hashes the text after the last colon only, like equality.
+        public override int GetHashCode() => GuidString.GetHashCode();
 
         // TypeReferredTo is not just conjugate,but more useful as a class type identifier
         public static readonly Type TypeReferredTo = typeof(SdcPerson);
