@@ -112,8 +112,8 @@ using BelleZa.SdcSchema.lanrefen.generated;
         public override bool Equals(object obj) => obj is SdcLayout__Ref o ? this.Equals(o) : false;
         
         /// <summary>
-        /// Hash includes the prefix, unlike equality, so equal refs may hash apart.
+        /// Hashes the text after the last colon only, like equality.
         /// </summary>
-        public override int GetHashCode() => this.AsString.GetHashCode();
+        public override int GetHashCode() => this.GuidString.GetHashCode();
     }
 }
