@@ -96,9 +96,8 @@ namespace BelleZa.SdcSchema.lanrefen.rt.v1_0_0
 
         public override int GetHashCode()
         {
-            // The hash covers the prefix too, so it can differ between refs that == reports as
-            // equal.
-            return AsString.GetHashCode();
+            // Hashes the text after the last colon only, like equality.
+            return GuidString.GetHashCode();
         }
 
         /// <summary>
