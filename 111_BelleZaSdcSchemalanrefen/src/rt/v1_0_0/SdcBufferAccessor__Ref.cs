@@ -85,8 +85,8 @@ namespace BelleZa.SdcSchema.lanrefen.rt.v1_0_0
 
         public override int GetHashCode()
         {
-            // Hashes the whole string, prefix included, unlike ==.
-            return AsString.GetHashCode();
+            // Hashes the text after the last colon only, like equality.
+            return GuidString.GetHashCode();
         }
 
         /// <summary>
