@@ -77,10 +77,9 @@ namespace BelleZa.SdcSchema.lanrefen.rt.v1_0_0
             return false;
         }
         /// <summary>
-        /// The hash covers the prefix while equality ignores it. Two references that are equal but
-        /// carry different prefixes can hash differently and be missed in dictionaries and sets.
+        /// Hashes the text after the last colon only, like equality.
         /// </summary>
-        public override int GetHashCode() { return AsString.GetHashCode(); }
+        public override int GetHashCode() { return GuidString.GetHashCode(); }
         /// <summary>
         /// A mutable static field, so reassigning it changes Empty for every caller. It holds the
         /// all-zero GUID under this kind's prefix.
