@@ -49,10 +49,9 @@ namespace BelleZa.SdcSchema.lanrefen.rt.v1_0_0
             return false;
         }
         /// <summary>
-        /// Hashes the full prefixed string, which is not consistent with the identifier-only
-        /// equality above.
+        /// Hashes the text after the last colon only, like equality.
         /// </summary>
-        public override int GetHashCode() { return AsString.GetHashCode(); }
+        public override int GetHashCode() { return GuidString.GetHashCode(); }
         public static SdcIndexAbstract__Ref Empty = new SdcIndexAbstract__Ref(Guid.Empty);
         /// <summary>
         /// An interface, because this reference can name any concrete index kind.
