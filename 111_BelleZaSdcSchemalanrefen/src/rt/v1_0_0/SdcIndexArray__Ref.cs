@@ -53,9 +53,9 @@ namespace BelleZa.SdcSchema.lanrefen.rt.v1_0_0
             return false;
         }
         /// <summary>
-        /// Hash includes the prefix, which equality ignores.
+        /// Hashes the text after the last colon only, like equality.
         /// </summary>
-        public override int GetHashCode() { return AsString.GetHashCode(); }
+        public override int GetHashCode() { return GuidString.GetHashCode(); }
         /// <summary>
         /// Shared mutable static holding the all-zero GUID under the "INDEXARRAY" prefix.
         /// </summary>
