@@ -45,9 +45,9 @@ namespace BelleZa.SdcSchema.lanrefen.rt.v1_0_0
             return false;
         }
         /// <summary>
-        /// Hashes the full string with its prefix, unlike equality, which ignores the prefix.
+        /// Hashes the text after the last colon only, like equality.
         /// </summary>
-        public override int GetHashCode() { return AsString.GetHashCode(); }
+        public override int GetHashCode() { return GuidString.GetHashCode(); }
         public static SdcLayoutAbstract__Ref Empty = new SdcLayoutAbstract__Ref(Guid.Empty);
         /// <summary>
         /// An interface, because the reference can name any layout implementation.
