@@ -51,9 +51,9 @@ namespace BelleZa.SdcSchema.lanrefen.rt.v1_0_0
             return false;
         }
         /// <summary>
-        /// The hash includes the prefix, so it is not consistent with equality.
+        /// Hashes the text after the last colon only, like equality.
         /// </summary>
-        public override int GetHashCode() { return AsString.GetHashCode(); }
+        public override int GetHashCode() { return GuidString.GetHashCode(); }
         /// <summary>
         /// Mutable static holding the all-zero GUID.
         /// </summary>
