@@ -175,9 +175,8 @@ using BelleZa.SdcSchema.lanrefen.generated;
         public override bool Equals(object obj) => obj is SdcLayoutCompartmented__Ref o ? this.Equals(o) : false;
         
         /// <summary>
-        /// The hash uses the whole string, prefix included, so two equal references with different
-        /// prefixes can hash differently and miss each other in hashed collections.
+        /// Hashes the text after the last colon only, like equality.
         /// </summary>
-        public override int GetHashCode() => this.AsString.GetHashCode();
+        public override int GetHashCode() => this.GuidString.GetHashCode();
     }
 }
