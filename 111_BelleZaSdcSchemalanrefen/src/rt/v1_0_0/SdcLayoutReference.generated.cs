@@ -130,8 +130,8 @@ using BelleZa.SdcSchema.lanrefen.generated;
         public override bool Equals(object obj) => obj is SdcLayoutReference__Ref o ? this.Equals(o) : false;
         
         /// <summary>
-        /// Hash covers the prefix too, so it can differ between refs that compare equal.
+        /// Hashes the text after the last colon only, like equality.
         /// </summary>
-        public override int GetHashCode() => this.AsString.GetHashCode();
+        public override int GetHashCode() => this.GuidString.GetHashCode();
     }
 }
