@@ -131,8 +131,8 @@ using BelleZa.SdcSchema.lanrefen.generated;
         public override bool Equals(object obj) => obj is SdcRichTypesCatalog__Ref o ? this.Equals(o) : false;
         
         /// <summary>
-        /// Hash uses the full string with its prefix, so it can disagree with equality.
+        /// Hashes the text after the last colon only, like equality.
         /// </summary>
-        public override int GetHashCode() => this.AsString.GetHashCode();
+        public override int GetHashCode() => this.GuidString.GetHashCode();
     }
 }
