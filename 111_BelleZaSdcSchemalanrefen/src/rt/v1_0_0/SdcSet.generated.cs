@@ -142,9 +142,9 @@ using BelleZa.SdcSchema.lanrefen.generated;
         public override bool Equals(object obj) => obj is SdcSetAbstract__Ref o ? this.Equals(o) : false;
         
         /// <summary>
-        /// Hash includes the prefix, so equal refs may hash differently.
+        /// Hashes the text after the last colon only, like equality.
         /// </summary>
-        public override int GetHashCode() => this.AsString.GetHashCode();
+        public override int GetHashCode() => this.GuidString.GetHashCode();
     }
     
     [TypeConverter(typeof(SdcReferenceTypeConverter<SdcSetBase__Ref>))]
@@ -216,8 +216,8 @@ using BelleZa.SdcSchema.lanrefen.generated;
         public override bool Equals(object obj) => obj is SdcSetBase__Ref o ? this.Equals(o) : false;
         
         /// <summary>
-        /// Hash covers the prefix as well, unlike equality.
+        /// Hashes the text after the last colon only, like equality.
         /// </summary>
-        public override int GetHashCode() => this.AsString.GetHashCode();
+        public override int GetHashCode() => this.GuidString.GetHashCode();
     }
 }
