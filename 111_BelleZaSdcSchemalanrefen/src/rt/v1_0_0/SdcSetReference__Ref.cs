@@ -85,10 +85,10 @@ public readonly struct SdcSetReference__Ref : ISdc__Ref {
     }
 
     /// <summary>
-    /// Hashes the full string including the tag.
+    /// Hashes the text after the last colon only, like equality.
     /// </summary>
     public override int GetHashCode() {
-        return AsString.GetHashCode();
+        return GuidString.GetHashCode();
     }
 
 }
