@@ -86,10 +86,10 @@ public readonly struct SdcSetSerialized__Ref : ISdc__Ref {
     }
 
     /// <summary>
-    /// Hash covers the tag as well as the GUID.
+    /// Hashes the text after the last colon only, like equality.
     /// </summary>
     public override int GetHashCode() {
-        return AsString.GetHashCode();
+        return GuidString.GetHashCode();
     }
 
 }
