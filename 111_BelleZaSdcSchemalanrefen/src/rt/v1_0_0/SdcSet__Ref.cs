@@ -86,10 +86,10 @@ public readonly struct SdcSet__Ref : ISdc__Ref {
     }
 
     /// <summary>
-    /// Hash is over the whole string, while equality only checks the GUID part.
+    /// Hashes the text after the last colon only, like equality.
     /// </summary>
     public override int GetHashCode() {
-        return AsString.GetHashCode();
+        return GuidString.GetHashCode();
     }
 
 }
