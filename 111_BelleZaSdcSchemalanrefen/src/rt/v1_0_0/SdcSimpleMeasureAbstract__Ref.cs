@@ -79,10 +79,10 @@ public readonly struct SdcSimpleMeasureAbstract__Ref : ISdc__Ref {
     }
 
     /// <summary>
-    /// Hash is over the whole string, tag included.
+    /// Hashes the text after the last colon only, like equality.
     /// </summary>
     public override int GetHashCode() {
-        return AsString.GetHashCode();
+        return GuidString.GetHashCode();
     }
 
 }
