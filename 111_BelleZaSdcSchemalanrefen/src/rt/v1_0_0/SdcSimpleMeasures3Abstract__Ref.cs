@@ -90,10 +90,10 @@ public readonly struct SdcSimpleMeasures3Abstract__Ref : ISdc__Ref {
     }
 
     /// <summary>
-    /// Hash includes the tag, whereas equality only checks the GUID part.
+    /// Hashes the text after the last colon only, like equality.
     /// </summary>
     public override int GetHashCode() {
-        return AsString.GetHashCode();
+        return GuidString.GetHashCode();
     }
 
 }
