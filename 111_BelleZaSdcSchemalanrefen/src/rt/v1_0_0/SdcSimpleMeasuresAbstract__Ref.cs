@@ -78,10 +78,10 @@ public readonly struct SdcSimpleMeasuresAbstract__Ref : ISdc__Ref {
     }
 
     /// <summary>
-    /// Hash covers the full tagged string.
+    /// Hashes the text after the last colon only, like equality.
     /// </summary>
     public override int GetHashCode() {
-        return AsString.GetHashCode();
+        return GuidString.GetHashCode();
     }
 
 }
