@@ -105,9 +105,8 @@ namespace BelleZa.SdcSchema.lanrefen.sg.v1_0_0
         /// <returns>Hash code.</returns>
         public override int GetHashCode()
         {
-            // The hash covers the whole AsString, so two references with the same GUID but
-            // different prefixes hash differently.
-            return this.AsString.GetHashCode();
+            // Hashes the text after the last colon only, like equality.
+            return this.GuidString.GetHashCode();
         }
 
         /// <summary>
