@@ -104,8 +104,8 @@ namespace BelleZa.SdcSchema.lanrefen.sg.v1_0_0
         /// <returns>Hash code.</returns>
         public override int GetHashCode()
         {
-            // The hash covers the whole AsString, prefix included.
-            return this.AsString.GetHashCode();
+            // Hashes the text after the last colon only, like equality.
+            return this.GuidString.GetHashCode();
         }
 
         /// <summary>
