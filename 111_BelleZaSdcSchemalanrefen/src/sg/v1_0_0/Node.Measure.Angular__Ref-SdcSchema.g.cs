@@ -60,7 +60,7 @@ namespace BelleZa.SdcSchema.lanrefen.sg.v1_0_0
 
 		public override int GetHashCode()
 		{
-			return AsString.GetHashCode();
+			return GuidString.GetHashCode();
 		}
 
 		public static readonly Type TypeReferredTo = typeof(SdcAngularMeasureNode);
