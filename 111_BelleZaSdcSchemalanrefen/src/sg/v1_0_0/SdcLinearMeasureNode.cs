@@ -157,10 +157,9 @@ namespace BelleZa.SdcSchema.lanrefen.sg.v1_0_0 {
             }
 
             /// <summary>
-            /// The hash uses the whole text while equality uses only the GUID part, so equal
-            /// references with different prefixes can hash differently.
+            /// Hashes the text after the last colon only, like equality.
             /// </summary>
-            public override int GetHashCode() => AsString.GetHashCode();
+            public override int GetHashCode() => GuidString.GetHashCode();
       }  
 
       
