@@ -111,10 +111,9 @@ namespace BelleZa.SdcSchema.lanrefen.sg.v1_0_0 {
             }
 
             /// <summary>
-            /// Hashes the full text, unlike equality, so hashed lookups can miss references that
-            /// compare equal.
+            /// Hashes the text after the last colon only, like equality.
             /// </summary>
-            public override int GetHashCode() => AsString.GetHashCode();
+            public override int GetHashCode() => GuidString.GetHashCode();
       }  
 
       
