@@ -102,8 +102,7 @@ namespace BelleZa.SdcSchema.lanrefen.sg.v1_0_0 {
 
 
             /// <summary>
-            /// Equality is by GUID part only; GetHashCode uses the whole text and can disagree with
-            /// it.
+            /// Equality and GetHashCode are by GUID part only.
             /// </summary>
             public static bool operator ==(SdcLocationProperty__Ref lhs, SdcLocationProperty__Ref rhs) => lhs.GuidString == rhs.GuidString;
             public static bool operator !=(SdcLocationProperty__Ref lhs, SdcLocationProperty__Ref rhs) => lhs.GuidString != rhs.GuidString;
@@ -115,7 +114,7 @@ namespace BelleZa.SdcSchema.lanrefen.sg.v1_0_0 {
                   return false;
             }
 
-            public override int GetHashCode() => AsString.GetHashCode();
+            public override int GetHashCode() => GuidString.GetHashCode();
       }  
 
       
