@@ -102,8 +102,7 @@ namespace BelleZa.SdcSchema.lanrefen.sg.v1_0_0 {
 
 
             /// <summary>
-            /// Compared by GUID part only; the hash covers the whole text, so equal values may hash
-            /// differently.
+            /// Compared and hashed by GUID part only.
             /// </summary>
             public static bool operator ==(SdcMatrixTransformProperty__Ref lhs, SdcMatrixTransformProperty__Ref rhs) => lhs.GuidString == rhs.GuidString;
             public static bool operator !=(SdcMatrixTransformProperty__Ref lhs, SdcMatrixTransformProperty__Ref rhs) => lhs.GuidString != rhs.GuidString;
@@ -115,7 +114,7 @@ namespace BelleZa.SdcSchema.lanrefen.sg.v1_0_0 {
                   return false;
             }
 
-            public override int GetHashCode() => AsString.GetHashCode();
+            public override int GetHashCode() => GuidString.GetHashCode();
       }  
 
       
