@@ -65,7 +65,7 @@ namespace BelleZa.SdcSchema.lanrefen.sg.v1_0_0 {
 
 
             /// <summary>
-            /// The GUID part alone decides equality; GetHashCode hashes the whole text instead.
+            /// The GUID part alone decides equality; GetHashCode hashes that part only too.
             /// </summary>
             public static bool operator ==(SdcMeasureNode__Ref lhs, SdcMeasureNode__Ref rhs) => lhs.GuidString == rhs.GuidString;
             public static bool operator !=(SdcMeasureNode__Ref lhs, SdcMeasureNode__Ref rhs) => lhs.GuidString != rhs.GuidString;
@@ -77,7 +77,7 @@ namespace BelleZa.SdcSchema.lanrefen.sg.v1_0_0 {
                   return false;
             }
 
-            public override int GetHashCode() => AsString.GetHashCode();
+            public override int GetHashCode() => GuidString.GetHashCode();
       }  
 
       
