@@ -62,8 +62,7 @@ namespace BelleZa.SdcSchema.lanrefen.sg.v1_0_0 {
 
 
             /// <summary>
-            /// Equality ignores the prefix; the hash does not, so hashed lookups can miss equal
-            /// values.
+            /// Equality ignores the prefix, and so does the hash.
             /// </summary>
             public static bool operator ==(SdcModelNode__Ref lhs, SdcModelNode__Ref rhs) => lhs.GuidString == rhs.GuidString;
             public static bool operator !=(SdcModelNode__Ref lhs, SdcModelNode__Ref rhs) => lhs.GuidString != rhs.GuidString;
@@ -75,7 +74,7 @@ namespace BelleZa.SdcSchema.lanrefen.sg.v1_0_0 {
                   return false;
             }
 
-            public override int GetHashCode() => AsString.GetHashCode();
+            public override int GetHashCode() => GuidString.GetHashCode();
       }  
 
       
