@@ -68,7 +68,7 @@ namespace BelleZa.SdcSchema.lanrefen.sg.v1_0_0 {
                   return false;
             }
 
-            public override int GetHashCode() => AsString.GetHashCode();
+            public override int GetHashCode() => GuidString.GetHashCode();
       }  
 
       
