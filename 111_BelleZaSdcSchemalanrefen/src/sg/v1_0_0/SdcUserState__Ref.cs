@@ -89,9 +89,8 @@ namespace BelleZa.SdcSchema.lanrefen.sg.v1_0_0
 
         public override int GetHashCode()
         {
-            // Hashes the whole string, prefix included, so two refs equal by GUID but with
-            // different prefixes can get different hashes.
-            return AsString.GetHashCode();
+            // Hashes the text after the last colon only, like equality.
+            return GuidString.GetHashCode();
         }
 
         /// <summary>
