@@ -92,8 +92,8 @@ namespace BelleZa.SdcSchema.lanrefen.sg.v1_0_0
 
         public override int GetHashCode()
         {
-            // The hash covers the full string, so it can differ for refs that == reports as equal.
-            return AsString.GetHashCode();
+            // Hashes the text after the last colon only, like equality.
+            return GuidString.GetHashCode();
         }
 
         /// <summary>
