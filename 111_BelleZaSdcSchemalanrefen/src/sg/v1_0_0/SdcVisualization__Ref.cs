@@ -101,8 +101,8 @@ namespace BelleZa.SdcSchema.lanrefen.sg.v1_0_0
 
         public override int GetHashCode()
         {
-            // The hash uses the full string, so it can disagree with == when the prefixes differ.
-            return AsString.GetHashCode();
+            // Hashes the text after the last colon only, like equality.
+            return GuidString.GetHashCode();
         }
 
         /// <summary>
