@@ -56,7 +56,7 @@ namespace BelleZa.SdcSchema.lanrefen.st.v1_0_0
 
 		public override int GetHashCode()
 		{
-			return AsString.GetHashCode();
+			return GuidString.GetHashCode();
 		}
 
 		public static readonly Type TypeReferredTo = typeof(SdcVolume);
