@@ -166,7 +166,7 @@ namespace BelleZa.SdcSchema.lanrefen.tst.v1_0_0
 
         public override int GetHashCode()
         {
-            return AsString.GetHashCode();
+            return GuidString.GetHashCode();
         }
         /// <summary>
         /// Empty is the default for reference-typed properties such as SdcMeasure.KpiRef, built
@@ -309,7 +309,7 @@ namespace BelleZa.SdcSchema.lanrefen.tst.v1_0_0
 
         public override int GetHashCode()
         {
-            return AsString.GetHashCode();
+            return GuidString.GetHashCode();
         }
         public static SdcMeasure__Ref Empty = new SdcMeasure__Ref(Guid.Empty);
         public static readonly Type TypeReferredTo = typeof(SdcMeasure);
@@ -436,7 +436,7 @@ namespace BelleZa.SdcSchema.lanrefen.tst.v1_0_0
 
         public override int GetHashCode()
         {
-            return AsString.GetHashCode();
+            return GuidString.GetHashCode();
         }
         public static SdcRequirements__Ref Empty = new SdcRequirements__Ref(Guid.Empty);
         public static readonly Type TypeReferredTo = typeof(SdcRequirements);
@@ -576,7 +576,7 @@ namespace BelleZa.SdcSchema.lanrefen.tst.v1_0_0
 
         public override int GetHashCode()
         {
-            return AsString.GetHashCode();
+            return GuidString.GetHashCode();
         }
         public static SdcSystemInstance__Ref Empty = new SdcSystemInstance__Ref(Guid.Empty);
         public static readonly Type TypeReferredTo = typeof(SdcSystemInstance);
