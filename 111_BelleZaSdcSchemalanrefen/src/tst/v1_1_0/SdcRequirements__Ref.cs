@@ -116,7 +116,7 @@ namespace BelleZa.SdcSchema.lanrefen.tst.v1_1_0
 
         public override int GetHashCode()
         {
-            return AsString.GetHashCode();
+            return GuidString.GetHashCode();
         }
         public static SdcRequirements__Ref Empty = new SdcRequirements__Ref(Guid.Empty);
         public static readonly Type TypeReferredTo = typeof(SdcRequirements);
