@@ -94,12 +94,11 @@ public readonly struct SdcFunctionNaturalLog__Ref : BelleZa.SdcSchema.lanrefen.g
     }
 
     /// <summary>
-    /// Hashes the whole string while equality uses only the GUID part, so two equal values with
-    /// different tags can hash differently.
+    /// Hashes the text after the last colon only, like equality.
     /// </summary>
     public override int GetHashCode()
     {
-        return this.AsString.GetHashCode();
+        return this.GuidString.GetHashCode();
     }
     /// <summary>
     /// A reference whose GUID part is all zeros.
