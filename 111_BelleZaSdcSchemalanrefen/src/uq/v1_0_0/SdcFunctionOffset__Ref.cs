@@ -93,12 +93,11 @@ public readonly struct SdcFunctionOffset__Ref : BelleZa.SdcSchema.lanrefen.gener
     }
 
     /// <summary>
-    /// Hashes the full text although equality compares only the GUID part, so equal values with
-    /// different tags may hash apart.
+    /// Hashes the text after the last colon only, like equality.
     /// </summary>
     public override int GetHashCode()
     {
-        return this.AsString.GetHashCode();
+        return this.GuidString.GetHashCode();
     }
     public static SdcFunctionOffset__Ref Empty = new SdcFunctionOffset__Ref(Guid.Empty);
 }
