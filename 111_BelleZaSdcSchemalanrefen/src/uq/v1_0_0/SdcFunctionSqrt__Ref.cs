@@ -93,12 +93,11 @@ public readonly struct SdcFunctionSqrt__Ref : BelleZa.SdcSchema.lanrefen.generat
     }
 
     /// <summary>
-    /// Uses the full string, while equality uses only the GUID, so hash and equality can disagree
-    /// across tags.
+    /// Hashes the text after the last colon only, like equality.
     /// </summary>
     public override int GetHashCode()
     {
-        return this.AsString.GetHashCode();
+        return this.GuidString.GetHashCode();
     }
     public static SdcFunctionSqrt__Ref Empty = new SdcFunctionSqrt__Ref(Guid.Empty);
 }
