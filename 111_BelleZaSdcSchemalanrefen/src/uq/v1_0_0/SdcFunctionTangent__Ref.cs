@@ -94,12 +94,11 @@ public readonly struct SdcFunctionTangent__Ref : BelleZa.SdcSchema.lanrefen.gene
     }
 
     /// <summary>
-    /// Hashes the whole string, but equality uses the GUID alone, so equal values with different
-    /// tags may hash differently.
+    /// Hashes the text after the last colon only, like equality.
     /// </summary>
     public override int GetHashCode()
     {
-        return this.AsString.GetHashCode();
+        return this.GuidString.GetHashCode();
     }
     public static SdcFunctionTangent__Ref Empty = new SdcFunctionTangent__Ref(Guid.Empty);
 }
