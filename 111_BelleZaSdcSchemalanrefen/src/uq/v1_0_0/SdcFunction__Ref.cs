@@ -84,12 +84,11 @@ public readonly struct SdcFunction__Ref : BelleZa.SdcSchema.lanrefen.generated.I
     }
 
     /// <summary>
-    /// Full-string hash against GUID-only equality: a general and a specific tag for one GUID
-    /// compare equal but may hash apart.
+    /// Hashes the text after the last colon only, like equality.
     /// </summary>
     public override int GetHashCode()
     {
-        return this.AsString.GetHashCode();
+        return this.GuidString.GetHashCode();
     }
     public static SdcFunction__Ref Empty = new SdcFunction__Ref(Guid.Empty);
 }
