@@ -92,12 +92,11 @@ public readonly struct SdcPrefix__Ref : BelleZa.SdcSchema.lanrefen.generated.ISd
     }
 
     /// <summary>
-    /// Hashes the full text though equality reads only the GUID, so tags can make equal values hash
-    /// differently.
+    /// Hashes the text after the last colon only, like equality.
     /// </summary>
     public override int GetHashCode()
     {
-        return this.AsString.GetHashCode();
+        return this.GuidString.GetHashCode();
     }
     public static SdcPrefix__Ref Empty = new SdcPrefix__Ref(Guid.Empty);
 }
