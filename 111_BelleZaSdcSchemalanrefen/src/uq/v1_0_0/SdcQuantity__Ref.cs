@@ -93,12 +93,11 @@ public readonly struct SdcQuantity__Ref : BelleZa.SdcSchema.lanrefen.generated.I
     }
 
     /// <summary>
-    /// The whole string is hashed while equality uses the GUID part, so equal values with different
-    /// tags may hash apart.
+    /// Hashes the text after the last colon only, like equality.
     /// </summary>
     public override int GetHashCode()
     {
-        return this.AsString.GetHashCode();
+        return this.GuidString.GetHashCode();
     }
     public static SdcQuantity__Ref Empty = new SdcQuantity__Ref(Guid.Empty);
 }
