@@ -85,7 +85,7 @@ namespace BelleZa.SdcSchema.lanrefen.uq.v1_0_0
         }
         public override int GetHashCode()
         {
-            return AsString.GetHashCode();
+            return GuidString.GetHashCode();
         }
 
         public static readonly System.Type TypeReferredTo = typeof(SdcUnitsAndQuantities);
