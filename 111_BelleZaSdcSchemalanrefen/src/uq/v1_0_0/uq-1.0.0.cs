@@ -116,7 +116,7 @@ public	readonly	struct	SdcCoherentUnitSystem__Ref : ISdc__Ref {
 	}
 
 	public override int GetHashCode() {
-		return AsString.GetHashCode();
+		return GuidString.GetHashCode();
 	}
 
 	/// <summary>
@@ -225,7 +225,7 @@ public	readonly	struct	SdcEntityDerived__Ref : ISdc__Ref {
 	}
 
 	public override int GetHashCode() {
-		return AsString.GetHashCode();
+		return GuidString.GetHashCode();
 	}
 
 	public static SdcEntityDerived__Ref Empty =
@@ -298,7 +298,7 @@ public	readonly	struct	SdcEntity__Ref : ISdc__Ref {
 	}
 
 	public override int GetHashCode() {
-		return AsString.GetHashCode();
+		return GuidString.GetHashCode();
 	}
 
 	public static SdcEntity__Ref Empty =
@@ -402,7 +402,7 @@ public	readonly	struct	SdcExpression__Ref : ISdc__Ref {
 	}
 
 	public override int GetHashCode() {
-		return AsString.GetHashCode();
+		return GuidString.GetHashCode();
 	}
 
 	public static SdcExpression__Ref Empty =
@@ -502,7 +502,7 @@ public	readonly	struct	SdcFunctionBinaryLog__Ref : ISdc__Ref {
 	}
 
 	public override int GetHashCode() {
-		return AsString.GetHashCode();
+		return GuidString.GetHashCode();
 	}
 
 	public static SdcFunctionBinaryLog__Ref Empty =
@@ -602,7 +602,7 @@ public	readonly	struct	SdcFunctionCommonLog__Ref : ISdc__Ref {
 	}
 
 	public override int GetHashCode() {
-		return AsString.GetHashCode();
+		return GuidString.GetHashCode();
 	}
 
 	public static SdcFunctionCommonLog__Ref Empty =
