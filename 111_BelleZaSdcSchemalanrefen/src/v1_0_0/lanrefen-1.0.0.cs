@@ -103,7 +103,7 @@ public	readonly	struct	SdcTimeSpan__Ref : ISdc__Ref {
 	}
 
 	public override int GetHashCode() {
-		return AsString.GetHashCode();
+		return GuidString.GetHashCode();
 	}
 
 	public static SdcTimeSpan__Ref Empty =
