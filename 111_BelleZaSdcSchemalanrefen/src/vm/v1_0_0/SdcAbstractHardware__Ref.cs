@@ -101,12 +101,11 @@ namespace BelleZa.SdcSchema.lanrefen.vm.v1_0_0
 		} // bool Equals()
 
 		/// <summary>
-		/// Hashes the full string, prefix included, so equal references from different kinds may
-		/// fall in different hash buckets.
+		/// Hashes the text after the last colon only, like equality.
 		/// </summary>
 		public override int GetHashCode()
 		{
-			return AsString.GetHashCode();
+			return GuidString.GetHashCode();
 		} // int GetHashCode()
 
 	} // SdcAbstractHardware__Ref
