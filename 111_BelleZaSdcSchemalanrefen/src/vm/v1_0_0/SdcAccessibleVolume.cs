@@ -137,12 +137,11 @@ namespace BelleZa.SdcSchema.lanrefen.vm.v1_0_0
 			} // bool Equals()
 
 			/// <summary>
-			/// The hash includes the prefix while == ignores it, so prefixed and cast references
-			/// that are equal may hash apart.
+			/// Hashes the text after the last colon only, like equality.
 			/// </summary>
 			public override int GetHashCode()
 			{
-				return AsString.GetHashCode();
+				return GuidString.GetHashCode();
 			} // int GetHashCode()
 
         } // SdcAccessibleVolume__Ref
