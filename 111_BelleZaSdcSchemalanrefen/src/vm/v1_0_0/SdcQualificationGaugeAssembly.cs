@@ -316,9 +316,9 @@ namespace BelleZa.SdcSchema.lanrefen.vm.v1_0_0
             ?   Equals(t)
             :   false;
         /// <summary>
-        /// Hashes the whole string, prefix included.
+        /// Hashes the text after the last colon only, like equality.
         /// </summary>
-        public override int GetHashCode() => AsString.GetHashCode();
+        public override int GetHashCode() => GuidString.GetHashCode();
 
         /// <summary>
         /// Shared starting value for new references. Its identifier part is Guid.Empty.
@@ -457,7 +457,7 @@ namespace BelleZa.SdcSchema.lanrefen.vm.v1_0_0
             (obj is SdcQualificationGauge__Ref t)
             ?   Equals(t)
             :   false;
-        public override int GetHashCode() => AsString.GetHashCode();
+        public override int GetHashCode() => GuidString.GetHashCode();
 
         public static SdcQualificationGauge__Ref Empty = new SdcQualificationGauge__Ref( Guid.Empty );
         public static readonly Type TypeReferredTo = typeof( SdcQualificationGauge );
@@ -599,7 +599,7 @@ namespace BelleZa.SdcSchema.lanrefen.vm.v1_0_0
             (obj is SdcReferenceConfiguration__Ref t)
             ?   Equals(t)
             :   false;
-        public override int GetHashCode() => AsString.GetHashCode();
+        public override int GetHashCode() => GuidString.GetHashCode();
 
         public static SdcReferenceConfiguration__Ref Empty = new SdcReferenceConfiguration__Ref( Guid.Empty );
         public static readonly Type TypeReferredTo = typeof( SdcReferenceConfiguration );
