@@ -98,9 +98,8 @@ namespace BelleZa.SdcSchema.lanrefen.vm.v1_0_0
     }
 
     /// <summary>
-    /// The hash covers the full string with its prefix, but equality compares only the guid part.
-    /// Two equal refs with different prefixes can therefore hash differently.
+    /// Hashes the text after the last colon only, like equality.
     /// </summary>
-    public override int GetHashCode() { return (this.AsString.GetHashCode()); }
+    public override int GetHashCode() { return (this.GuidString.GetHashCode()); }
   }
 } // End of namespace
