@@ -92,9 +92,8 @@ namespace BelleZa.SdcSchema.lanrefen.vm.v1_0_0
     }
 
     /// <summary>
-    /// This hash includes the prefix, while Equals ignores it. Keep the two consistent before using
-    /// refs from mixed sources as dictionary keys.
+    /// Hashes the text after the last colon only, like equality.
     /// </summary>
-    public override int GetHashCode() { return (this.AsString.GetHashCode()); }
+    public override int GetHashCode() { return (this.GuidString.GetHashCode()); }
   }
 } // End of namespace
