@@ -82,6 +82,6 @@ namespace BelleZa.SdcSchema.lanrefen.vm.v1_0_0
       }
     }
 
-    public override int GetHashCode() { return (this.AsString.GetHashCode()); }
+    public override int GetHashCode() { return (this.GuidString.GetHashCode()); }
   }
 } // End of namespace
