@@ -84,8 +84,7 @@ public readonly struct SdcLaserStripeEnd__Ref : ISdc__Ref
 
     /// <summary>
     /// Equality compares only the part after the last ':', so refs with different prefixes but the
-    /// same GUID text are equal. GetHashCode hashes the whole AsString, so two such equal refs can
-    /// hash differently in a dictionary or set.
+    /// same GUID text are equal. GetHashCode hashes only that part too.
     /// </summary>
     public static bool operator ==(SdcLaserStripeEnd__Ref lhs, SdcLaserStripeEnd__Ref rhs) { return lhs.GuidString == rhs.GuidString; }
     public static bool operator !=(SdcLaserStripeEnd__Ref lhs, SdcLaserStripeEnd__Ref rhs) { return lhs.GuidString != rhs.GuidString; }
@@ -103,7 +102,7 @@ public readonly struct SdcLaserStripeEnd__Ref : ISdc__Ref
     }
     public override int GetHashCode()
     {
-        return this.AsString.GetHashCode();
+        return this.GuidString.GetHashCode();
     }
     }
 
