@@ -96,7 +96,7 @@ namespace BelleZa.SdcSchema.lanrefen.wf.v1_0_0
                 return false;
             }
         }
-        public override int GetHashCode() => AsString.GetHashCode();
+        public override int GetHashCode() => GuidString.GetHashCode();
 
         /// <summary>
         /// Empty wraps Guid.Empty with this type's prefix. It serves as the placeholder default for
@@ -205,7 +205,7 @@ namespace BelleZa.SdcSchema.lanrefen.wf.v1_0_0
                 return false;
             }
         }
-        public override int GetHashCode() => AsString.GetHashCode();
+        public override int GetHashCode() => GuidString.GetHashCode();
 
         public static SdcExecutionLog__Ref Empty = new SdcExecutionLog__Ref(System.Guid.Empty);
     }
@@ -269,7 +269,7 @@ namespace BelleZa.SdcSchema.lanrefen.wf.v1_0_0
                 return false;
             }
         }
-        public override int GetHashCode() => AsString.GetHashCode();
+        public override int GetHashCode() => GuidString.GetHashCode();
 
         public static SdcExecution__Ref Empty = new SdcExecution__Ref(System.Guid.Empty);
     }
@@ -352,7 +352,7 @@ namespace BelleZa.SdcSchema.lanrefen.wf.v1_0_0
                 return false;
             }
         }
-        public override int GetHashCode() => AsString.GetHashCode();
+        public override int GetHashCode() => GuidString.GetHashCode();
 
         public static SdcMutex__Ref Empty = new SdcMutex__Ref(System.Guid.Empty);
     }
@@ -500,7 +500,7 @@ namespace BelleZa.SdcSchema.lanrefen.wf.v1_0_0
                 return false;
             }
         }
-        public override int GetHashCode() => AsString.GetHashCode();
+        public override int GetHashCode() => GuidString.GetHashCode();
 
         public static SdcProcessInstanceGeneric__Ref Empty = new SdcProcessInstanceGeneric__Ref(System.Guid.Empty);
     }
@@ -564,7 +564,7 @@ namespace BelleZa.SdcSchema.lanrefen.wf.v1_0_0
                 return false;
             }
         }
-        public override int GetHashCode() => AsString.GetHashCode();
+        public override int GetHashCode() => GuidString.GetHashCode();
 
         public static SdcProcessInstance__Ref Empty = new SdcProcessInstance__Ref(System.Guid.Empty);
     }
