@@ -131,12 +131,11 @@ namespace BelleZa.SdcSchema.lanrefen.wf.v1_0_0
 			} // bool Equals()
 
 			/// <summary>
-			/// The hash covers the whole string, prefix included, while equality compares only the
-			/// id part, so two equal references with different prefixes can hash differently.
+			/// Hashes the text after the last colon only, like equality.
 			/// </summary>
 			public override int GetHashCode()
 			{
-				return AsString.GetHashCode();
+				return GuidString.GetHashCode();
 			} // int GetHashCode()
 
         } // SdcWorkflow__Ref
