@@ -157,9 +157,8 @@ namespace BelleZa.SdcSchema.lanrefen.ws.am.v1_0_0
 
         public override int GetHashCode()
         {
-            // The hash covers the prefix as well, so equal references with different prefixes may
-            // fall into different hash buckets.
-            return this.AsString.GetHashCode();
+            // Hashes the text after the last colon only, like equality.
+            return this.GuidString.GetHashCode();
         }
 
         /// <summary>
