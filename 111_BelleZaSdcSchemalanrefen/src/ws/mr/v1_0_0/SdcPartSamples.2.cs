@@ -102,12 +102,11 @@ namespace BelleZa.SdcSchema.lanrefen.ws.mr.v1_0_0
         }
 
         /// <summary>
-        /// The hash uses the whole prefixed string while equality ignores the prefix, so two equal
-        /// references with different prefixes can hash differently in a dictionary or set.
+        /// Hashes the text after the last colon only, like equality.
         /// </summary>
         public override int GetHashCode()
         {
-            return this.AsString.GetHashCode();
+            return this.GuidString.GetHashCode();
         }
 
         /// <summary>
@@ -260,9 +259,8 @@ namespace BelleZa.SdcSchema.lanrefen.ws.mr.v1_0_0
 
         public override int GetHashCode()
         {
-            // Hashes the full string while equality ignores the prefix, so equal values can hash
-            // differently.
-            return this.AsString.GetHashCode();
+            // Hashes the text after the last colon only, like equality.
+            return this.GuidString.GetHashCode();
         }
 
         public static SdcSample__Ref Empty = new SdcSample__Ref(Guid.Empty);
