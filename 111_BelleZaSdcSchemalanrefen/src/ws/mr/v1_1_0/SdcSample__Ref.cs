@@ -143,7 +143,7 @@ namespace BelleZa.SdcSchema.lanrefen.ws.mr.v1_1_0
 		/// Return hash for this type reference.
 		/// </summary>
 		/// <returns>Hash code for this type reference.</returns>
-		public override int GetHashCode() => AsString.GetHashCode();
+		public override int GetHashCode() => GuidString.GetHashCode();
 
 		/// <summary>
 		/// Typed reference with empty Guid value (<c>SAMPLE:00000000-0000-0000-0000-000000000000</c>)
