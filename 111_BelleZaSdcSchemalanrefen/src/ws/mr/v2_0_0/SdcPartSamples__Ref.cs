@@ -191,7 +191,7 @@ namespace BelleZa.SdcSchema.lanrefen.ws.mr.v2_0_0
 		/// Return hash for this type reference.
 		/// </summary>
 		/// <returns>Hash code for this type reference.</returns>
-		public override int GetHashCode() => AsString.GetHashCode();
+		public override int GetHashCode() => GuidString.GetHashCode();
 
 		/// <summary>
 		/// Typed reference with empty Guid value (<c>PARTSAMPLES:00000000-0000-0000-0000-000000000000</c>)
