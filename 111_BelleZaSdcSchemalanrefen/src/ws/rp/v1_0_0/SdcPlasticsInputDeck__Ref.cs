@@ -73,7 +73,7 @@ namespace BelleZa.SdcSchema.lanrefen.ws.rp.v1_0_0
 			return false;
 		}
 
-		public override int GetHashCode() => AsString.GetHashCode();
+		public override int GetHashCode() => GuidString.GetHashCode();
         public static SdcPlasticsInputDeck__Ref Empty = new(Guid.Empty);
     	public static readonly Type TypeReferredTo = typeof(BelleZa.SdcSchema.lanrefen.ws.rp.v1_0_0.SdcPlasticsInputDeck);
     }
