@@ -92,8 +92,8 @@ public readonly struct SdcReinforcedPlasticsWorkspace__Ref : ISdc__Ref
         && Equals(other);
 
     /// <summary>
-    /// The hash includes the prefix, unlike equality.
+    /// Hashes the text after the last colon only, like equality.
     /// </summary>
     public override int GetHashCode()
-        => AsString.GetHashCode();
+        => GuidString.GetHashCode();
 }
