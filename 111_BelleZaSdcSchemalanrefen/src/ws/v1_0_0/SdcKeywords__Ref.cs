@@ -90,8 +90,8 @@ public readonly struct SdcKeywords__Ref : ISdc__Ref
         && Equals(other);
 
     /// <summary>
-    /// The hash uses the whole string, prefix included, which is more than equality compares.
+    /// Hashes the text after the last colon only, like equality.
     /// </summary>
     public override int GetHashCode()
-        => AsString.GetHashCode();
+        => GuidString.GetHashCode();
 }
