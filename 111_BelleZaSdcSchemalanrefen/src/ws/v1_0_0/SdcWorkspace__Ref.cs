@@ -88,9 +88,8 @@ public readonly struct SdcWorkspace__Ref : ISdc__Ref
         && Equals(other);
 
     /// <summary>
-    /// The hash covers the prefix as well, so two equal refs with different prefixes can hash apart
-    /// in dictionaries.
+    /// Hashes the text after the last colon only, like equality.
     /// </summary>
     public override int GetHashCode()
-        => AsString.GetHashCode();
+        => GuidString.GetHashCode();
 }
