@@ -52,6 +52,7 @@ namespace RalraNor.Tests
             yield return new object[] { new AutoEllipse() };
             yield return new object[] { new AutoLine() };
             yield return new object[] { new AutoRotor() };
+            yield return new object[] { new AutoAnglePoint() };
         }
 
         [Theory]

@@ -309,7 +309,9 @@ namespace RalraNor.PcdmisAutomationHelper.ClassLibrary
         public override int CompareWithPatternTo(Object obj, Double x, Double y, Double z)
         {
             updateWithOffset(x, y, z);
-            return CompareTo(obj);
+            int result = CompareTo(obj);
+            updateWithOffset(-x, -y, -z);
+            return result;
         }
 
         public override object Clone()
