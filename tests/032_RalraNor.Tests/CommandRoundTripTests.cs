@@ -53,6 +53,7 @@ namespace RalraNor.Tests
             yield return new object[] { new AutoLine() };
             yield return new object[] { new AutoRotor() };
             yield return new object[] { new AutoAnglePoint() };
+            yield return new object[] { new AutoBasicSlot() };
         }
 
         [Theory]

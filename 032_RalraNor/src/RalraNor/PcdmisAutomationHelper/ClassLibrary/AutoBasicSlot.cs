@@ -123,9 +123,11 @@ namespace RalraNor.PcdmisAutomationHelper.ClassLibrary
                 this.measWidth = Convert.ToDouble(cmdPcdmis.GetText(PCDLRN.ENUM_FIELD_TYPES.MEAS_WIDTH, 0));
                 this.measLength = Convert.ToDouble(cmdPcdmis.GetText(PCDLRN.ENUM_FIELD_TYPES.MEAS_LENGTH, 0));
                 this.targetAngleSlotVector = new Vector(Convert.ToDouble(cmdPcdmis.GetText(ENUM_FIELD_TYPES.TARGSLOT_I, 0)), Convert.ToDouble(cmdPcdmis.GetText(ENUM_FIELD_TYPES.TARGSLOT_J, 0)), Convert.ToDouble(cmdPcdmis.GetText(ENUM_FIELD_TYPES.TARGSLOT_K, 0)));
-                // The loop runs PermHits times and appends to SampleHitsType and SampleHits
-                // without clearing them, so calling this twice on the same object doubles the
+                // The loop runs PermHits times and fills SampleHitsType and SampleHits after
+                // clearing them, so calling this twice on the same object does not double the
                 // lists.
+                SampleHitsType.Clear();
+                SampleHits.Clear();
                 for (int i = 0; i < PermHits; i++)
                 {
                     string f = cmdPcdmis.GetText(ENUM_FIELD_TYPES.SAMPLE_HIT_TYPE, i + 1);
@@ -253,13 +255,15 @@ namespace RalraNor.PcdmisAutomationHelper.ClassLibrary
         }
 
         /// <summary>
-        /// This shifts this object in place before comparing, so the offset stays applied
-        /// afterwards; compare a clone to keep the original.
+        /// This shifts this object in place before comparing and shifts it back afterwards, so
+        /// the offset does not stay applied.
         /// </summary>
         public override int CompareWithPatternTo(object obj, double x, double y, double z)
         {
             this.updateWithOffset(x, y, z);
-            return this.CompareTo(obj);
+            int result = this.CompareTo(obj);
+            this.updateWithOffset(-x, -y, -z);
+            return result;
         }
 
         public override object Clone()
