@@ -54,6 +54,7 @@ namespace RalraNor.Tests
             yield return new object[] { new AutoRotor() };
             yield return new object[] { new AutoAnglePoint() };
             yield return new object[] { new AutoBasicSlot() };
+            yield return new object[] { new AutoCone() };
         }
 
         [Theory]

@@ -295,12 +295,14 @@ namespace RalraNor.PcdmisAutomationHelper
             }
 
             /// <summary>
-            /// This shifts this object itself before comparing, and the shift stays after the call.
+            /// This shifts this object itself before comparing, and shifts it back after the call.
             /// </summary>
             public override int CompareWithPatternTo(object obj, double x, double y, double z)
             {
                 this.updateWithOffset(x, y, z);
-                return this.CompareTo(obj);
+                int result = this.CompareTo(obj);
+                this.updateWithOffset(-x, -y, -z);
+                return result;
             }
             #endregion
 
