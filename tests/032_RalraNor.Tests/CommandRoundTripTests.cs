@@ -55,6 +55,7 @@ namespace RalraNor.Tests
             yield return new object[] { new AutoAnglePoint() };
             yield return new object[] { new AutoBasicSlot() };
             yield return new object[] { new AutoCone() };
+            yield return new object[] { new AutoCornerPoint() };
         }
 
         [Theory]

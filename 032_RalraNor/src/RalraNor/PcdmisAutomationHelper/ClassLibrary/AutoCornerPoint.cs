@@ -123,16 +123,18 @@ namespace RalraNor.PcdmisAutomationHelper.ClassLibrary
                 }
 
                 //each command will have two angle vectors
+                angleVectorList.Clear();
                 for (int count = 0; count < 2; count++)
                 {
-                    // Appends without clearing, so reading repeatedly grows the list and later
-                    // compares fail on count. Field indexes are 1-based.
+                    // The list is cleared first, so reading repeatedly does not grow it. Field
+                    // indexes are 1-based.
                     angleVectorList.Add(new Vector(Convert.ToDouble(cmdPcdmis.GetText(ENUM_FIELD_TYPES.ANGVEC_I, count + 1)),
                                         Convert.ToDouble(cmdPcdmis.GetText(ENUM_FIELD_TYPES.ANGVEC_J, count + 1)),
                                         Convert.ToDouble(cmdPcdmis.GetText(ENUM_FIELD_TYPES.ANGVEC_K, count + 1))));
                 }
 
                 //each command will have three indent fields
+                Indents.Clear();
                 for (int count = 0; count < 3; count++)
                 {
                     // Reads three indents, where the angle point reads two; e.g. indent slots 1 to
@@ -244,10 +246,12 @@ namespace RalraNor.PcdmisAutomationHelper.ClassLibrary
 
         public override int CompareWithPatternTo(Object obj, Double x, Double y, Double z)
         {
-            // This feature is shifted in place by the offset before comparing; callers needing the
-            // original should clone first.
+            // This feature is shifted in place by the offset before comparing and shifted back
+            // afterwards.
             updateWithOffset(x, y, z);
-            return CompareTo(obj);
+            int result = CompareTo(obj);
+            updateWithOffset(-x, -y, -z);
+            return result;
         }
 
         public override object Clone()
