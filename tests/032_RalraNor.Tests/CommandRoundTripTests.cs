@@ -56,6 +56,7 @@ namespace RalraNor.Tests
             yield return new object[] { new AutoBasicSlot() };
             yield return new object[] { new AutoCone() };
             yield return new object[] { new AutoCornerPoint() };
+            yield return new object[] { new AutoCylinder() };
         }
 
         [Theory]

@@ -216,13 +216,15 @@ namespace RalraNor.PcdmisAutomationHelper
             }
 
             /// <summary>
-            /// This shifts this object itself by the offset before comparing, so the change stays
+            /// This shifts this object itself by the offset before comparing and shifts it back
             /// after the call.
             /// </summary>
             public override int CompareWithPatternTo(object obj, double x, double y, double z)
             {
                 this.updateWithOffset(x, y, z);
-                return this.CompareTo(obj);
+                int result = this.CompareTo(obj);
+                this.updateWithOffset(-x, -y, -z);
+                return result;
             }
 
             public override object Clone(){
