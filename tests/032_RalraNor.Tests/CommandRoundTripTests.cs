@@ -57,6 +57,7 @@ namespace RalraNor.Tests
             yield return new object[] { new AutoCone() };
             yield return new object[] { new AutoCornerPoint() };
             yield return new object[] { new AutoCylinder() };
+            yield return new object[] { new AutoEdgePoint() };
         }
 
         [Theory]

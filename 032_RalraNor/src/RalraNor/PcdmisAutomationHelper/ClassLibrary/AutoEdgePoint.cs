@@ -421,13 +421,15 @@ namespace RalraNor.PcdmisAutomationHelper.ClassLibrary
 
         }
         /// <summary>
-        /// This object is shifted in place and stays shifted after the call. Repeating the call
-        /// adds the offset again, so pass a clone when the original must stay put.
+        /// This object is shifted in place and shifted back after the call, so repeating the call
+        /// does not add the offset again.
         /// </summary>
         public override int CompareWithPatternTo(object obj, double x, double y, double z)
         {
             updateWithOffset(x, y, z);
-            return CompareTo(obj);
+            int result = CompareTo(obj);
+            updateWithOffset(-x, -y, -z);
+            return result;
         }
 
         public override object Clone()
