@@ -263,8 +263,10 @@ namespace RalraNor.PcdmisAutomationHelper.ClassLibrary
 
                 // BasicHitsNum is never read from the command in this method, so this loop runs
                 // only as often as the value already held. It is zero for a fresh object unless
-                // the base read sets it. Hits are appended to the lists, so reading twice into the
-                // same object doubles them.
+                // the base read sets it. The lists are cleared first, so reading twice into the
+                // same object does not double them.
+                this.BasicHitsType.Clear();
+                this.BasicHits.Clear();
                 for (int i = 0; i < this.BasicHitsNum; i++)
                 {
                     // Hit fields on the command are 1-based, so hit i is read at index i + 1.
