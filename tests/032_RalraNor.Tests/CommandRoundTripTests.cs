@@ -58,6 +58,7 @@ namespace RalraNor.Tests
             yield return new object[] { new AutoCornerPoint() };
             yield return new object[] { new AutoCylinder() };
             yield return new object[] { new AutoEdgePoint() };
+            yield return new object[] { new AutoHighPoint() };
         }
 
         [Theory]

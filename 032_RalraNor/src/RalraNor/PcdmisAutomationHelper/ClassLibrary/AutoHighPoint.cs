@@ -228,12 +228,14 @@ namespace RalraNor.PcdmisAutomationHelper.ClassLibrary
             this.MidPoint.Z += z;
         }
         /// <summary>
-        /// This object is shifted in place before the comparison and is not restored afterwards.
+        /// This object is shifted in place before the comparison and is restored afterwards.
         /// </summary>
         public override int CompareWithPatternTo(object obj, double x, double y, double z)
         {
             updateWithOffset(x, y, z);
-            return CompareTo(obj);
+            int result = CompareTo(obj);
+            updateWithOffset(-x, -y, -z);
+            return result;
         }
         public override object Clone()
         {
