@@ -59,6 +59,7 @@ namespace RalraNor.Tests
             yield return new object[] { new AutoCylinder() };
             yield return new object[] { new AutoEdgePoint() };
             yield return new object[] { new AutoHighPoint() };
+            yield return new object[] { new AutoNotchSlot() };
         }
 
         [Theory]

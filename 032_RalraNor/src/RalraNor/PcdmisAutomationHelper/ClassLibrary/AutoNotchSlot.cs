@@ -197,10 +197,12 @@ namespace RalraNor.PcdmisAutomationHelper.ClassLibrary
 
         public override Int32 CompareWithPatternTo(Object obj, Double x, Double y, Double z)
         {
-            // The offset is applied to this instance itself before comparing, so the call changes
-            // this feature's state.
+            // The offset is applied to this instance itself before comparing and removed
+            // afterwards, so the call leaves this feature's state as it was.
             updateWithOffset(x, y, z);
-            return CompareTo(obj);
+            int result = CompareTo(obj);
+            updateWithOffset(-x, -y, -z);
+            return result;
         }
 
         public override object Clone()
