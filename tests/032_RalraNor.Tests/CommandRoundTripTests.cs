@@ -60,6 +60,7 @@ namespace RalraNor.Tests
             yield return new object[] { new AutoEdgePoint() };
             yield return new object[] { new AutoHighPoint() };
             yield return new object[] { new AutoNotchSlot() };
+            yield return new object[] { new AutoPlane() };
         }
 
         [Theory]

@@ -291,7 +291,9 @@ namespace RalraNor.PcdmisAutomationHelper.ClassLibrary
         public override Int32 CompareWithPatternTo(Object obj, Double x, Double y, Double z)
         {
             updateWithOffset(x, y, z);
-            return CompareTo(obj);
+            int result = CompareTo(obj);
+            updateWithOffset(-x, -y, -z);
+            return result;
         }
 
         public override object Clone()
