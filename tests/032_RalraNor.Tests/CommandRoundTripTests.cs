@@ -61,6 +61,7 @@ namespace RalraNor.Tests
             yield return new object[] { new AutoHighPoint() };
             yield return new object[] { new AutoNotchSlot() };
             yield return new object[] { new AutoPlane() };
+            yield return new object[] { new AutoPolygon() };
         }
 
         [Theory]

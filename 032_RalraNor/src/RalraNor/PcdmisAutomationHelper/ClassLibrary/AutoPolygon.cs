@@ -174,9 +174,11 @@ namespace RalraNor.PcdmisAutomationHelper.ClassLibrary
                         AutoOnErrorType = (cmdPcdmis.get_GetToggleValue(PCDLRN.ENUM_FIELD_TYPES.AUTO_ONERROR_TYPE, 0) == 1) ? false : true;
                         ReadPosition = (cmdPcdmis.get_GetToggleValue(PCDLRN.ENUM_FIELD_TYPES.READPOS_TYPE, 0) == 1) ? false : true;
 
-                        // PermHits sets how many per-hit types and hits are read; neither list is
-                        // cleared first, so repeated reads append.
+                        // PermHits sets how many per-hit types and hits are read; both lists are
+                        // cleared first, so repeated reads do not append.
                         PermHits = Convert.ToInt16(cmdPcdmis.GetText(PCDLRN.ENUM_FIELD_TYPES.PERM_HITS, 0));
+                        SampleHitsType.Clear();
+                        sampleHits.Clear();
                         for (int counter = 0; counter < PermHits; counter++)
                         {
                             // Unlike the surface point, each hit here has its own type, read at
@@ -340,7 +342,9 @@ namespace RalraNor.PcdmisAutomationHelper.ClassLibrary
         {
             // update this object with the pattern offset only, do not update the pattern
             updateWithOffset(x, y, z);
-            return this.CompareTo(obj);
+            int result = this.CompareTo(obj);
+            updateWithOffset(-x, -y, -z);
+            return result;
         }
 
         /// <summary>
