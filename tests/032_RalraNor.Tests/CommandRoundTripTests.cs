@@ -62,6 +62,7 @@ namespace RalraNor.Tests
             yield return new object[] { new AutoNotchSlot() };
             yield return new object[] { new AutoPlane() };
             yield return new object[] { new AutoPolygon() };
+            yield return new object[] { new AutoRoundSlot() };
         }
 
         [Theory]

@@ -176,10 +176,12 @@ namespace RalraNor.PcdmisAutomationHelper.ClassLibrary
         }
         public override int CompareWithPatternTo(object obj, double x, double y, double z)
         {
-            // Applies the offset to this feature itself before comparing, so this feature stays
-            // moved afterward.
+            // Applies the offset to this feature itself before comparing and removes it afterward,
+            // so this feature does not stay moved.
             updateWithOffset(x, y, z);
-            return CompareTo(obj);
+            int result = CompareTo(obj);
+            updateWithOffset(-x, -y, -z);
+            return result;
         }
         public override Object Clone()
         {
