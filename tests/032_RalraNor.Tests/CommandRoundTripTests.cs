@@ -63,6 +63,7 @@ namespace RalraNor.Tests
             yield return new object[] { new AutoPlane() };
             yield return new object[] { new AutoPolygon() };
             yield return new object[] { new AutoRoundSlot() };
+            yield return new object[] { new AutoSphere() };
         }
 
         [Theory]

@@ -227,12 +227,14 @@ namespace RalraNor.PcdmisAutomationHelper.ClassLibrary
         }
 
         /// <summary>
-        /// This applies the offset to this object permanently before comparing.
+        /// This applies the offset to this object before comparing and removes it afterwards.
         /// </summary>
         public override int CompareWithPatternTo(object obj, double x, double y, double z)
         {
             this.updateWithOffset(x, y, z);
-            return this.CompareTo(obj);
+            int result = this.CompareTo(obj);
+            this.updateWithOffset(-x, -y, -z);
+            return result;
         }
 
         public override object Clone()
