@@ -64,6 +64,7 @@ namespace RalraNor.Tests
             yield return new object[] { new AutoPolygon() };
             yield return new object[] { new AutoRoundSlot() };
             yield return new object[] { new AutoSphere() };
+            yield return new object[] { new AutoSquareSlot() };
         }
 
         [Theory]

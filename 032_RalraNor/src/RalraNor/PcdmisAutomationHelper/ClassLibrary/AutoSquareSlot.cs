@@ -225,13 +225,15 @@ namespace RalraNor.PcdmisAutomationHelper.ClassLibrary
         }
 
         /// <summary>
-        /// Shifts this object in place by the offset before comparing, so it stays moved after the
-        /// call.
+        /// Shifts this object in place by the offset while comparing and shifts it back before the
+        /// call returns.
         /// </summary>
         public override int CompareWithPatternTo(object obj, double x, double y, double z)
         {
             updateWithOffset(x, y, z);
-            return CompareTo(obj);
+            int result = CompareTo(obj);
+            updateWithOffset(-x, -y, -z);
+            return result;
         }
 
         public override Object Clone()
