@@ -65,6 +65,7 @@ namespace RalraNor.Tests
             yield return new object[] { new AutoRoundSlot() };
             yield return new object[] { new AutoSphere() };
             yield return new object[] { new AutoSquareSlot() };
+            yield return new object[] { new AutoSurfacePoint() };
         }
 
         [Theory]

@@ -219,7 +219,9 @@ namespace RalraNor.PcdmisAutomationHelper.ClassLibrary
         {
             // update this object with the pattern offset only, do not update the pattern
             updateWithOffset(x, y, z);
-            return this.CompareTo(obj);
+            int result = this.CompareTo(obj);
+            updateWithOffset(-x, -y, -z);
+            return result;
         }
 
         /// <summary>
