@@ -66,6 +66,7 @@ namespace RalraNor.Tests
             yield return new object[] { new AutoSphere() };
             yield return new object[] { new AutoSquareSlot() };
             yield return new object[] { new AutoSurfacePoint() };
+            yield return new object[] { new AutoVectorPoint() };
         }
 
         [Theory]

@@ -145,9 +145,11 @@ namespace RalraNor.PcdmisAutomationHelper.ClassLibrary
 
         public override Int32 CompareWithPatternTo(Object obj, Double x, Double y, Double z)
         {
-            // The offset changes this feature before comparing, and it is not undone afterwards.
+            // The offset changes this feature before comparing, and it is undone afterwards.
             updateWithOffset(x, y, z);
-            return CompareTo(obj);
+            int result = CompareTo(obj);
+            updateWithOffset(-x, -y, -z);
+            return result;
         }
 
         public override Command CreateCommand(PartProgram partProgram)
