@@ -101,6 +101,25 @@ public class QdasExportTests : IClassFixture<QdasFolder>
     }
 
     [Fact]
+    public void CounterGivesEachRunOfANumberedFileItsOwnFile()
+    {
+        string dataFile = q.Out("counter.QdasData.xml");
+        Directory.CreateDirectory(Path.GetDirectoryName(dataFile));
+        QdasExportService.CreateQdasDataFile(q.Cfg, q.Catalog, q.Settings, q.Predefined, "en-US", q.Stat, dataFile);
+        var data = classQdasData.XmlDeserializeQdasData(dataFile);
+        data.InterfaceSettings.DefaultFolder = q.Out("counter");
+        data.InterfaceSettings.FileNameSegment2 = data.InterfaceSettings.FileNameSegment3 = classQdasInterfaceSettings.EnumFileName.Empty;
+        data.InterfaceSettings.Use4DigitsCounter = true;
+        foreach (var c in data.CharacteristicsData.Cast<classCharacteristicData>().Skip(1)) c.FileNumber = "1";
+        data.XMLSerializeQdasData(dataFile);
+
+        QdasExportService.CreateQdasAsciiFile(dataFile, q.Stat, "", "", "", classQdasInterfaceSettings.EnumQdasFileType.DFQ);
+        QdasExportService.CreateQdasAsciiFile(dataFile, q.Stat, "", "", "", classQdasInterfaceSettings.EnumQdasFileType.DFQ);
+
+        Assert.Equal(2, Directory.GetFiles(q.Out("counter"), "*.dfq").Length);
+    }
+
+    [Fact]
     public void ReadsKeySettingsCatalogItemsAndStatisticsInfo()
     {
         var predefinedK2 = QdasExportService.QueryKeySettingsFromQdasCfgFile(q.Cfg, StatusFilterEnum.All, WhereFromFilterEnum.All,
@@ -128,6 +147,26 @@ public class QdasExportTests : IClassFixture<QdasFolder>
 
         var machines = classQdasMainCatalog.XmlDeserializeclassQdasMainCatalog(Path.Combine(folder, "Mine", "K4060.QdasCatalog.xml"));
         Assert.NotEmpty(machines.CatalogValues);
+    }
+
+    [Fact]
+    public void CatalogFileEndingInASingleByteAccentedLetterIsParsed()
+    {
+        string folder = Path.Combine(q.Root, "latin1");
+        Directory.CreateDirectory(folder);
+        File.WriteAllBytes(Path.Combine(folder, "Mine.dfd"), File.ReadAllBytes(q.Catalog).Concat(new byte[] { 0x0D, 0x0A, (byte)'K', (byte)'4', (byte)'0', (byte)'6', (byte)'2', (byte)'/', (byte)'9', (byte)' ', 0xE9 }).ToArray());
+        QdasExportService.ParseCatalogFile("Mine.dfd", folder);
+
+        Assert.True(File.Exists(Path.Combine(folder, "Mine", "K4060.QdasCatalog.xml")));
+    }
+
+    [Fact]
+    public void InsertedCharacteristicWhosePredecessorIsGoneIsAppended()
+    {
+        var list = new CollectionCharacteristicsData { new classCharacteristicData { UID = "a", FileNumber = "1" } };
+        list.Insert(new classCharacteristicData { UID = "b", LastUID = "removed", FileNumber = "1" });
+
+        Assert.Equal(new[] { "a", "b" }, list.Select(c => c.UID));
     }
 
     [Fact]

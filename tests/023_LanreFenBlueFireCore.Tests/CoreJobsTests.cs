@@ -182,5 +182,80 @@ namespace LanreFen.BlueFire.Core.Tests
                 File.Delete(file);
             }
         }
+
+        [Fact]
+        public void MovingWindowFilter_MirrorsBothEndsAlike()
+        {
+            // Unit weights over 1 + 1 + 1 samples: the padded signal is 1, 1, 2, 3, 4, 4.
+            Assert.Equal(new List<double> { 4, 6, 9, 11 }, new Math.Filtering.MovingWindowFilter(2).Process(new List<double> { 1, 2, 3, 4 }, Math.Filtering.BoundaryOption.Mirror));
+            // A signal of exactly nR samples: 2, 1, 1, 2, 2, 1.
+            Assert.Equal(new List<double> { 8, 7 }, new Math.Filtering.MovingWindowFilter(4).Process(new List<double> { 1, 2 }, Math.Filtering.BoundaryOption.Mirror));
+        }
+
+        [Fact]
+        public void JointSet_FormatsWithUnitsAndCopiesTheLastValues()
+        {
+            Assert.StartsWith("[1, 2]", new JointSet(1.0, 2.0).ToString(new JointTypeSet(Data.Machines.JointType.Linear, Data.Machines.JointType.Linear)));
+            Assert.Equal(new[] { 1.0, 5, 6 }, new JointSet(1.0, 2, 3).SetLast(2, new JointSet(4.0, 5, 6)).ToArray());
+        }
+
+        [Fact]
+        public void Segment_ClosestPointStaysOnTheSegment()
+        {
+            var segment = new Segment(new Point(0, 0, 0), new Point(1, 0, 0));
+            // The lines meet closest beyond End; the other segment's Start is then the nearest point.
+            Near(0, segment.ComputeClosestPoint(new Segment(new Point(3, -1, 1), new Point(5, 1, 1)), out var distance).DistanceToPoint(new Point(1, 0, 0)));
+            Near(System.Math.Sqrt(6), distance);
+
+            // A collinear segment before Start.
+            Near(0, segment.ComputeClosestPoint(new Segment(new Point(-3, 0, 0), new Point(-2, 0, 0)), out distance).DistanceToPoint(new Point(0, 0, 0)));
+            Near(2, distance);
+        }
+
+        private class Unreachable : ISolvable
+        {
+            // Residuals x0 - 3 and x0 - 5 cannot both be zero.
+            public void GetSystemSize(out int nEq, out int nVar) { nEq = 2; nVar = 1; }
+            public void SetPerturbation(GenericVector dx) { dx[0] = 1e-7; }
+            public void Evaluate(GenericVector rhs, GenericVector x) { rhs[0] = x[0] - 3; rhs[1] = x[0] - 5; }
+            public void Evaluate(GenericVector rhs, GenericVector nullSpaceOptimization, GenericVector x) => Evaluate(rhs, x);
+        }
+
+        [Fact]
+        public void GaussNewtonSolver_ReportsAnUnreachedAcceptance()
+        {
+            var solver = MathFactory.GetQuasiGausNewtonSolver(new Unreachable(), new SolverSettings(), null);
+            Assert.False((bool)solver.Solve(new GenericVector(0.0), CancellationToken.None));
+            Near(4, solver.Result[0], 1e-6);
+        }
+
+        [Fact]
+        public void Transform_GivesBackNegativeModifiedDhAngles()
+        {
+            Assert.True(Transform.CreateFromModifiedDh(-0.5, 10, 20, -0.3).TryGetDhModified(out var a, out var alpha, out var d, out var theta));
+            Near(10, a); Near(-0.5, alpha); Near(20, d); Near(-0.3, theta);
+        }
+
+        [Fact]
+        public void Time_ShowsTheTimeUnit()
+        {
+            var time = new Time(90, new UnitSystem { Mode = UnitMode.Imperial });
+            Near(90, time.Value);
+            Assert.Equal("[s]", time.Unit);
+
+            var units = new UnitSystem { Mode = UnitMode.Custom };
+            units.TimeUnit = TimeUnits.Minute;
+            Near(1.5, new Time(90, units).Value);
+        }
+
+        [Fact]
+        public void PerformanceBenchmark_BuiltEmpty_SumsMetrics()
+        {
+            var benchmark = new PerformanceBenchmark();
+            benchmark.InitializeMetric(BenchmarkMetric.MemoryUsage, "load");
+            benchmark.AddValue("load", 2);
+            benchmark.InitializeTimer("step");
+            Assert.True(benchmark.TryGetTimer("step", out _));
+        }
     }
 }

@@ -49,6 +49,31 @@ namespace AdvancedTemperatureCompensation.Tests
         }
 
         [Fact]
+        public void Dialog_ReopenedKeepsTheCoefficientTheUserEntered()
+        {
+            string folder = Path.Combine(Path.GetTempPath(), "atc-" + Path.GetRandomFileName());
+            Directory.CreateDirectory(folder);
+            File.WriteAllText(Path.Combine(folder, "MaterialCoefficients.xml"),
+                "<Coefficients><Coefficient Material=\"Steel\" Value=\"11.5\"/></Coefficients>");
+            AdvancedTemperatureCompensation command;
+            using (HostCommandManager manager = NewProgram(out command))
+            {
+                manager.PartProgram.Settings.Set("SystemHiddenDataPath", folder + Path.DirectorySeparatorChar);
+                Form dialog = ((IDialog)command).Dialog;
+                dialog.Show();
+                dialog.Controls.Find("txtCTE", true).Single().Text = "12.5";
+                ((Button)dialog.Controls.Find("bOK", true).Single()).PerformClick();
+
+                dialog.Show();
+                ((Button)dialog.Controls.Find("bOK", true).Single()).PerformClick();
+
+                Assert.Equal("Steel", command.PartMaterial);
+                Assert.Equal(12.5, command.CTEValue);
+                dialog.Dispose();
+            }
+        }
+
+        [Fact]
         public void DoExecute_SendsSCLTMPThenWKPPARWithTheCoefficientAndKeepsTheReplies()
         {
             AdvancedTemperatureCompensation command;
@@ -65,6 +90,30 @@ namespace AdvancedTemperatureCompensation.Tests
                 Assert.Equal(new[] { "SCLTMP", string.Format("WKPPAR ,{0}, {1}", 23.0 * 0.000001, 20.5) },
                     machine.Requests.Select(r => r.Text));
                 Assert.Equal(new[] { "1.0%", "OK%" }, command.ControllerResponses);
+            }
+        }
+
+        [Fact]
+        public void DoExecute_SendsPointDecimalsUnderACommaCulture()
+        {
+            System.Globalization.CultureInfo culture = System.Threading.Thread.CurrentThread.CurrentCulture;
+            System.Threading.Thread.CurrentThread.CurrentCulture = new System.Globalization.CultureInfo("de-DE");
+            AdvancedTemperatureCompensation command;
+            try
+            {
+                using (HostCommandManager manager = NewProgram(out command))
+                {
+                    command.PartRefTempValue = 20.5;
+                    ((IExecute)command).DoExecute(manager.PartProgram.Execution);
+
+                    string wkppar = manager.PartProgram.Execution.Requests.Last().Text;
+                    Assert.Equal(3, wkppar.Split(',').Length);
+                    Assert.EndsWith(" 20.5", wkppar);
+                }
+            }
+            finally
+            {
+                System.Threading.Thread.CurrentThread.CurrentCulture = culture;
             }
         }
 

@@ -88,12 +88,18 @@ namespace ExcelFormReport.Models
             try
             {
                 XmlSerializer deserializer = new XmlSerializer(typeof(ReportSettings));
-                // The reader is closed only on success; when deserializing throws, it is left to
-                // the finalizer.
-                TextReader reader = new StreamReader(fileName);
+                // The reader is disposed when the block ends, also when deserializing throws.
+                using TextReader reader = new StreamReader(fileName);
                 object obj = deserializer.Deserialize(reader);
                 reader.Close();
-                return (ReportSettings)obj;
+                ReportSettings settings = (ReportSettings)obj;
+                // The serializer appends the saved options after the constructor defaults; drop those defaults.
+                int defaultCount = new ReportSettings().FileNameOptions.Count;
+                if (settings.FileNameOptions.Count > defaultCount)
+                {
+                    settings.FileNameOptions.RemoveRange(0, defaultCount);
+                }
+                return settings;
             }
             catch (Exception) 
             {

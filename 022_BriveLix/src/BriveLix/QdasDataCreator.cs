@@ -2714,6 +2714,12 @@ namespace BriveLix
                     }
                     break;
 
+                case "ROUNDNESS":
+                    {
+                        res = 102;
+                    }
+                    break;
+
                 case "CYLINDRICITY":
                     {
                         res = 103;
@@ -3081,6 +3087,11 @@ namespace BriveLix
                     }
                     break;
                 case "CIRCULARITY":
+                    {
+                        res = 2;
+                    }
+                    break;
+                case "ROUNDNESS":
                     {
                         res = 2;
                     }
@@ -3855,7 +3866,7 @@ namespace BriveLix
 
                         if (
                             (dimCommand.DimensionType == DimensionTypeEnum.DIMENSION_PROFILE) ||
-                            (dimCommand.DimensionType == DimensionTypeEnum.DIMENSION_PROFILE) ||
+                            isGeotolProfileDimension(dimCommand) ||
                             (dimCommand.DimensionType == DimensionTypeEnum.DIMENSION_PROFILE_LINE)
                            )
                         {

@@ -174,9 +174,11 @@ namespace RalraNor.PcdmisAutomationHelper.ClassLibrary
                         AutoOnErrorType = (cmdPcdmis.get_GetToggleValue(PCDLRN.ENUM_FIELD_TYPES.AUTO_ONERROR_TYPE, 0) == 1) ? false : true;
                         ReadPosition = (cmdPcdmis.get_GetToggleValue(PCDLRN.ENUM_FIELD_TYPES.READPOS_TYPE, 0) == 1) ? false : true;
 
-                        // PermHits sets how many per-hit types and hits are read; neither list is
-                        // cleared first, so repeated reads append.
+                        // PermHits sets how many per-hit types and hits are read; both lists are
+                        // cleared first, so repeated reads do not append.
                         PermHits = Convert.ToInt16(cmdPcdmis.GetText(PCDLRN.ENUM_FIELD_TYPES.PERM_HITS, 0));
+                        SampleHitsType.Clear();
+                        sampleHits.Clear();
                         for (int counter = 0; counter < PermHits; counter++)
                         {
                             // Unlike the surface point, each hit here has its own type, read at
@@ -191,8 +193,8 @@ namespace RalraNor.PcdmisAutomationHelper.ClassLibrary
                                 Convert.ToDouble(cmdPcdmis.GetText(PCDLRN.ENUM_FIELD_TYPES.SAMPLE_HIT_THEO_I, counter + 1)),
                                 Convert.ToDouble(cmdPcdmis.GetText(PCDLRN.ENUM_FIELD_TYPES.SAMPLE_HIT_THEO_J, counter + 1)),
                                 Convert.ToDouble(cmdPcdmis.GetText(PCDLRN.ENUM_FIELD_TYPES.SAMPLE_HIT_THEO_K, counter + 1)),
-                                Convert.ToDouble(cmdPcdmis.GetText(PCDLRN.ENUM_FIELD_TYPES.SAMPLE_HIT_MEAS_Z, counter + 1)), // because mixed-up in PCDLRN
-                                Convert.ToDouble(cmdPcdmis.GetText(PCDLRN.ENUM_FIELD_TYPES.SAMPLE_HIT_MEAS_Y, counter + 1)), // because mixed-up in PCDLRN
+                                Convert.ToDouble(cmdPcdmis.GetText(PCDLRN.ENUM_FIELD_TYPES.SAMPLE_HIT_MEAS_X, counter + 1)),
+                                Convert.ToDouble(cmdPcdmis.GetText(PCDLRN.ENUM_FIELD_TYPES.SAMPLE_HIT_MEAS_Y, counter + 1)),
                                 Convert.ToDouble(cmdPcdmis.GetText(PCDLRN.ENUM_FIELD_TYPES.SAMPLE_HIT_MEAS_Z, counter + 1)),
                                 0.0, 0.0, 0.0));
                         }
@@ -340,7 +342,9 @@ namespace RalraNor.PcdmisAutomationHelper.ClassLibrary
         {
             // update this object with the pattern offset only, do not update the pattern
             updateWithOffset(x, y, z);
-            return this.CompareTo(obj);
+            int result = this.CompareTo(obj);
+            updateWithOffset(-x, -y, -z);
+            return result;
         }
 
         /// <summary>

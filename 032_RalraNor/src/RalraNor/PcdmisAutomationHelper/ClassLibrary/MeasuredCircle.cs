@@ -124,7 +124,7 @@ namespace RalraNor.PcdmisAutomationHelper.ClassLibrary
                             break;
                     }
 
-                    string strWorkPlane = cmd.GetText(ENUM_FIELD_TYPES.MEASURED_2D3D_TYPE);
+                    string strWorkPlane = cmd.GetText(ENUM_FIELD_TYPES.WORK_PLANE);
                     // ZPLUS is the default; it stays when the work plane text matches none of the
                     // five other names.
                     this.workPlane = WorkPlaneTypeEnum.ZPLUS;
@@ -158,10 +158,11 @@ namespace RalraNor.PcdmisAutomationHelper.ClassLibrary
                     // unread.
                     this.Hits.fromPcdmisCommand(cmd);
                 }
+                else
+                    return false;
             }
             catch (Exception) { return false; }
 
-            // True is also returned when the base read failed, as long as nothing threw.
             return true;
         }
 

@@ -176,15 +176,15 @@ namespace RalraNor.PcdmisAutomationHelper.ClassLibrary
                 return false;
             try
             {
-                // If the base read returns false, no slot fields are touched, yet the method still
-                // returns true.
+                // If the base read returns false, no slot fields are touched and the method
+                // returns false.
                 if (base.fromPcdmisCommand(cmd))
                 {
                     // Any text other than exactly "OUT" is read as the second value (2), so an
                     // empty or unexpected text becomes that value.
                     int num1 = cmd.GetText(ENUM_FIELD_TYPES.INOUT_TYPE, 0) == "OUT" ? 1 : 2;
                     this.circularFeatureType = (CircularFeatureTypeEnum)num1;
-                    string text = cmd.GetText(ENUM_FIELD_TYPES.MEASURED_2D3D_TYPE, 0);
+                    string text = cmd.GetText(ENUM_FIELD_TYPES.WORK_PLANE, 0);
                     // ZPLUS is the fallback, so an unrecognised or empty plane name leaves the
                     // plane at ZPLUS. The matches below ignore case.
                     this.workPlane = WorkPlaneTypeEnum.ZPLUS;
@@ -209,6 +209,8 @@ namespace RalraNor.PcdmisAutomationHelper.ClassLibrary
                         this.type = SlotTypeEnum.SQUARE;
                     this.Hits.fromPcdmisCommand(cmd);
                 }
+                else
+                    return false;
             }
             catch (Exception)
             {
