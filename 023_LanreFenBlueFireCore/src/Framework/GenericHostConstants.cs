@@ -93,11 +93,7 @@ public static class GenericHostConstants
         }
 
         var sourcePath = Path.Combine(AppContext.BaseDirectory, fileName);
-        var destinationDirectory = Path.GetDirectoryName(destinationPath);
-        if (!string.IsNullOrEmpty(destinationDirectory))
-        {
-            PathExtensions.CreateDirectory(destinationDirectory);
-        }
+        PathExtensions.CreateDirectory(Path.GetDirectoryName(destinationPath));
 
         CopyFile(sourcePath, destinationPath);
 

@@ -111,11 +111,7 @@ namespace LanreFen.BlueFire.Core.Math
             {
                 // vp is the length of the vector part, sin(angle/2) for a unit quaternion.
                 var vp = BfMath.Sqrt(X * X + Y * Y + Z * Z);
-                // Below this threshold vp is close to zero; Atan2 still gives the angle.
-                if (vp <= 1e-06)
-                    return (2.0 * BfMath.Atan2(vp, W));
-                // Beyond the threshold the same formula applies, so both branches measure the
-                // rotation angle.
+                // Atan2 gives the rotation angle whatever the size of vp, also close to zero.
                 return (2.0 * BfMath.Atan2(vp, W));
             }
         }

@@ -135,13 +135,12 @@ namespace LanreFen.BlueFire.Core.Math
             // The denominator |u|^2 |v|^2 - (u.v)^2 equals |u x v|^2 and is nonzero here, because
             // the parallel cases have already returned.
             var constant = (Start - segment.Start) / (LengthSquare * segment.LengthSquare - product * product);
-            // The Vector-by-Vector product is a dot product, so each ratio is a scalar parameter
-            // along its own segment.
+            // The Vector-by-Vector product is a dot product, so the ratio is a scalar parameter
+            // along this segment.
             var firstRatio = -(segment.LengthSquare * Vector - product * segment.Vector) * constant;
             // GetPointByRatio clamps the ratio to the endpoints, so the pair is then refined by
             // projecting onto the other segment and back.
             var p = GetPointByRatio(firstRatio);
-            var secondRatio = (LengthSquare * segment.Vector - product * Vector) * constant;
             var q = segment.ProjectOnSegment(p);
             p = ProjectOnSegment(q);
             distance = (p - q).Length;
