@@ -155,6 +155,23 @@ namespace RalraNor.PcdmisAutomationHelper.ClassLibrary
         }
 
         /// <summary>
+        /// Blanks the feature IDs that the command holds past the first count, last first, so a
+        /// read stops after the current features.
+        /// </summary>
+        protected static void clearRefIdsAfter(Command cmd, int count)
+        {
+            int last = count;
+            while (!string.IsNullOrEmpty(cmd.GetText(PCDLRN.ENUM_FIELD_TYPES.REF_ID, last + 1).Trim()))
+            {
+                last++;
+            }
+            for (int j = last; j > count; j--)
+            {
+                cmd.PutText("", PCDLRN.ENUM_FIELD_TYPES.REF_ID, j);
+            }
+        }
+
+        /// <summary>
         /// The base class cannot pick a command type, so only the 2D and 3D subclasses create
         /// commands.
         /// </summary>
@@ -369,15 +386,7 @@ namespace RalraNor.PcdmisAutomationHelper.ClassLibrary
                 cmd.PutText(this.offset3.ToString(), PCDLRN.ENUM_FIELD_TYPES.F_OFFSET, 3);
                 cmd.PutText(this.angleOffset.ToString(), PCDLRN.ENUM_FIELD_TYPES.ANGLE_OFFSET, 0);
 
-                int last = FeatureList.Count;
-                while (!string.IsNullOrEmpty(cmd.GetText(PCDLRN.ENUM_FIELD_TYPES.REF_ID, last + 1).Trim()))
-                {
-                    last++;
-                }
-                for (int j = last; j > FeatureList.Count; j--)
-                {
-                    cmd.PutText("", PCDLRN.ENUM_FIELD_TYPES.REF_ID, j);
-                }
+                clearRefIdsAfter(cmd, FeatureList.Count);
 
                 for (int i = 0; i < FeatureList.Count; i++)
                 {
@@ -632,15 +641,7 @@ namespace RalraNor.PcdmisAutomationHelper.ClassLibrary
                 cmd.PutText(this.angleOffset2.ToString(), PCDLRN.ENUM_FIELD_TYPES.ANGLE_OFFSET, 2);
                 cmd.PutText(this.angleOffset3.ToString(), PCDLRN.ENUM_FIELD_TYPES.ANGLE_OFFSET, 3);
 
-                int last = FeatureList.Count;
-                while (!string.IsNullOrEmpty(cmd.GetText(PCDLRN.ENUM_FIELD_TYPES.REF_ID, last + 1).Trim()))
-                {
-                    last++;
-                }
-                for (int j = last; j > FeatureList.Count; j--)
-                {
-                    cmd.PutText("", PCDLRN.ENUM_FIELD_TYPES.REF_ID, j);
-                }
+                clearRefIdsAfter(cmd, FeatureList.Count);
 
                 for (int i = 0; i < FeatureList.Count; i++)
                 {

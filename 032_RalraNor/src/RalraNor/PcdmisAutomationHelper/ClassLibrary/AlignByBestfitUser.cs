@@ -289,10 +289,7 @@ namespace   RalraNor.PcdmisAutomationHelper.ClassLibrary
                     cmd.SetToggleString((feature.UseZ == true ? 2 : 1), ENUM_FIELD_TYPES.DEV_Z, i + 1);
                 }
 
-                for (int j = featureList.Count + 1; string.IsNullOrEmpty(cmd.GetText(ENUM_FIELD_TYPES.REF_ID, j).Trim()) == false; j++)
-                {
-                    cmd.PutText("", ENUM_FIELD_TYPES.REF_ID, j);
-                }
+                clearRefIdsAfter(cmd, featureList.Count);
             }
 
             return true;
