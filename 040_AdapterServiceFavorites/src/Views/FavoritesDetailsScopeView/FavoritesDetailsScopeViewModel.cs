@@ -131,17 +131,7 @@ namespace Adapter.Service.Favorites.Views.FavoritesDetailsScopeView
                 _selectedItems.Add(node);
             }
 
-            // Holds the container's favorite entries matched by UID, not the selected nodes, so
-            // only the counts are compared later.
-            _selectedItemsFavorited.Clear();
-            foreach (var node in _selectedItems)
-            {
-                var dto = TheFavoritesContainer.FindFavoriteNode(node.UID);
-                if (dto != null)
-                {
-                    _selectedItemsFavorited.Add(dto);
-                }
-            }
+            RefreshSelectedItemsFavorited();
 
             IsSingleSelection = _selectedItems.Count == 1;
             if (IsSingleSelection)
@@ -235,8 +225,13 @@ namespace Adapter.Service.Favorites.Views.FavoritesDetailsScopeView
             }
 
             RefreshSelectedItemsFavorited();
+            TheFavoritesContainer.IsFavorite = _selectedItems.Count == _selectedItemsFavorited.Count;
         }
 
+        /// <summary>
+        /// Holds the container's favorite entries matched by UID, not the selected nodes, so only
+        /// the counts are compared later.
+        /// </summary>
         private void RefreshSelectedItemsFavorited()
         {
             _selectedItemsFavorited.Clear();
@@ -248,8 +243,6 @@ namespace Adapter.Service.Favorites.Views.FavoritesDetailsScopeView
                     _selectedItemsFavorited.Add(dto);
                 }
             }
-
-            TheFavoritesContainer.IsFavorite = _selectedItems.Count == _selectedItemsFavorited.Count;
         }
 
         [SuppressMessage("Design", "CC0021:Use nameof", Justification = "<Pending>")]
