@@ -59,7 +59,7 @@ namespace BelleZa.SdcSchema.lanrefen.metr.meas.v1_0_0
                 Point = (ISdcVector3)Point.Clone(),
                 Deflection = Deflection is not null ? (ISdcVector3)Deflection.Clone() : null,
                 Normal = Normal is not null ? (ISdcVector3)Normal.Clone() : null,
-                JointPositions = JointPositions.ToDictionary(entry => entry.Key, entry => entry.Value),
+                JointPositions = JointPositions?.ToDictionary(entry => entry.Key, entry => entry.Value)!,
                 Tag = Tag,
                 Quality = Quality
             };
