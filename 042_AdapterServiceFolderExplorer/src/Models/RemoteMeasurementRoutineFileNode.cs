@@ -100,6 +100,7 @@ namespace Adapter.Service.FolderExplorer.Models
           document.FilePath = location;
         }
 
+        File.Copy(FileInfo.FullName, Path.Combine(location, Name), true);
         FileItems.Add(new FileMeasurementRoutine(Path.Combine(location, Name)));
       }
       catch (Exception E)
