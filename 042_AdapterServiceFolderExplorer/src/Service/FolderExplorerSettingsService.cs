@@ -90,9 +90,9 @@ namespace Adapter.Service.FolderExplorer.Service
                 {
                     i_App.SupportedFileTypes.ForEach(i_Type =>
                     {
-                        // The check is a substring test on the joined string, so a type already
-                        // contained inside a longer pattern is skipped as if it were a duplicate.
-                        if (!retTypes.Contains(i_Type))
+                        // The check compares whole patterns in the joined string, so only an exact
+                        // duplicate is skipped.
+                        if (!retTypes.Split(FileSeparator.ToCharArray()).Contains("*" + i_Type))
                         {
                             if (!string.IsNullOrEmpty(retTypes))
                             {
