@@ -490,12 +490,22 @@ namespace Adapter.Service.FolderExplorer
         {
             var tcs = new TaskCompletionSource<List<INode>>();
             // Shell32 COM objects are created on a dedicated STA thread. The thread is never
-            // joined; the task completes when the loop finishes. An exception from EnumerateFiles
-            // outside the per-file try would leave the task never completing.
+            // joined; the task completes when the loop finishes. If EnumerateFiles fails, the
+            // task completes with an empty list.
             var thread = new Thread(() =>
             {
                 var tempItemsInParentDirectory = new List<INode>();
-                var tempShortcutFileList = Directory.EnumerateFiles(i_ParentDirectory.DirectoryInfo.FullName, "*.lnk", SearchOption.TopDirectoryOnly);
+                List<string> tempShortcutFileList;
+                try
+                {
+                    tempShortcutFileList = Directory.EnumerateFiles(i_ParentDirectory.DirectoryInfo.FullName, "*.lnk", SearchOption.TopDirectoryOnly).ToList();
+                }
+                catch (Exception e)
+                {
+                    Console.WriteLine(e);
+                    tcs.TrySetResult(tempItemsInParentDirectory);
+                    return;
+                }
                 foreach (var f in tempShortcutFileList)
                 {
                     try
@@ -732,7 +742,17 @@ namespace Adapter.Service.FolderExplorer
             var thread = new Thread(() =>
             {
                 var tempFiles = new List<INode>();
-                var tempShortcutFileList = Directory.EnumerateFiles(i_ParentDirectory.DirectoryInfo.FullName, "*.lnk", SearchOption.TopDirectoryOnly);
+                List<string> tempShortcutFileList;
+                try
+                {
+                    tempShortcutFileList = Directory.EnumerateFiles(i_ParentDirectory.DirectoryInfo.FullName, "*.lnk", SearchOption.TopDirectoryOnly).ToList();
+                }
+                catch (Exception e)
+                {
+                    Console.WriteLine(e);
+                    tcs.TrySetResult(tempFiles);
+                    return;
+                }
 
                 foreach (var f in tempShortcutFileList)
                 {
