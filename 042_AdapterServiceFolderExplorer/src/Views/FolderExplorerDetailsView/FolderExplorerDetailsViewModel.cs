@@ -121,7 +121,7 @@ namespace Adapter.Service.FolderExplorer.Views.FolderExplorerDetailsView
     private async void OnSetThumbnailCommand()
     {
       var thumbnailService = MeasurementRoutine?.ParentService as IServiceThumbnailUpdate;
-      if (thumbnailService == null) { return; }
+      if (thumbnailService == null || _previewHostObj == null) { return; }
 
       var windowRect = new Rect();
       GetWindowRect(_previewHostObj.Handle, ref windowRect);
