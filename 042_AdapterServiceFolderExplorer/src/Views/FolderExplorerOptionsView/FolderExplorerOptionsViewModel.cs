@@ -405,8 +405,8 @@ namespace Adapter.Service.FolderExplorer.Views.FolderExplorerOptionsView
 					}
 			}
 
-			RaisePropertyChanged(nameof(CanAddNewFolder));
 			PropErrors[i_PropName] = validationResults;
+			RaisePropertyChanged(nameof(CanAddNewFolder));
 
 			ErrorsChanged?.Invoke(this, new DataErrorsChangedEventArgs(i_PropName));
 		}
@@ -445,8 +445,17 @@ namespace Adapter.Service.FolderExplorer.Views.FolderExplorerOptionsView
 					propError.Value.Add(this.ValidateFileExtensions(ExtensionList));
 				}
 
+				// Checked once, as the check may ask to create a missing folder.
+				var cacheLocationError = string.Equals(propError.Key, nameof(CacheLocation)) ? this.ValidateFolderPath(CacheLocation) : string.Empty;
+				if (cacheLocationError != string.Empty)
+				{
+					propError.Value.Add(cacheLocationError);
+				}
+
 				ErrorsChanged?.Invoke(this, new DataErrorsChangedEventArgs(propError.Key));
 			}
+
+			RaisePropertyChanged(nameof(CanAddNewFolder));
 		}
 
 		/// <summary>

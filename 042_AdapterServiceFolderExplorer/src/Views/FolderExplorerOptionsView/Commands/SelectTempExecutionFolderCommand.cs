@@ -35,7 +35,8 @@ namespace Adapter.Service.FolderExplorer.Views.FolderExplorerOptionsView.Command
 			}
 
 			// Runs after the try block, so the current location is stored even when the dialog is
-			// cancelled or fails.
+			// cancelled or fails, unless it failed validation.
+			if (ViewModel.PropErrors.TryGetValue(nameof(ViewModel.CacheLocation), out var errors) && errors.Count > 0) { return; }
 			ViewModel.SaveExecutionLocation();
 		}
 
