@@ -39,7 +39,7 @@ namespace Internal.Schema.V1009
                 // throws when added.
                 foreach (var x in contained)
                 {
-                    json.Add(x);
+                    json.Add(x.Key, x.Value);
                 }
             }
             json.WriteTo(writer);
@@ -73,9 +73,9 @@ namespace Internal.Schema.V1009
             {
                 var propertyName = (string)reader.Value!;
                 reader.Read();
-                // Values are read untyped, so SetValue gets JToken or primitive values and throws
-                // when their type does not match the property.
-                var value = serializer.Deserialize(reader);
+                // Values are read as tokens and converted to the matched property's type before
+                // SetValue.
+                var value = JToken.ReadFrom(reader);
                 reader.Read();
                 // Names are compared by exact case, so a camel-cased JSON name does not match a
                 // Pascal-cased property.
@@ -91,12 +91,12 @@ namespace Internal.Schema.V1009
                      }
                      else
                      {
-                         property2.SetValue( container, value);
+                         property2.SetValue( container, value.ToObject(property2.PropertyType, serializer));
                      }
                 }
                 else
                 {
-                    property.SetValue(contained, value);
+                    property.SetValue(contained, value.ToObject(property.PropertyType, serializer));
                 }
             }
 
@@ -106,7 +106,7 @@ namespace Internal.Schema.V1009
 
         public override bool CanConvert(Type objectType)
         {
-            return objectType == typeof(TContained);
+            return objectType == typeof(TContainer);
         }
         
     }
