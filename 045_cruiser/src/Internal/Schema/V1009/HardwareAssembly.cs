@@ -17,6 +17,7 @@ namespace Internal.Schema.V1009
     {
         private SdcKinematicGraph? _sdcKinematicGraph;
         private SdcCollisionGraph? _sdcCollisionGraph;
+        private Task? _graphsTask;
 
         public HardwareAssembly()
         {
@@ -85,7 +86,7 @@ namespace Internal.Schema.V1009
             if (Instances.Count == 0)
             {
                 // Both graphs are set to empty objects before any early return, so the lazy
-                // getters see non-null fields and do not rebuild on each call.
+                // getters return non-null fields.
                 return;
             }
 
@@ -199,7 +200,12 @@ namespace Internal.Schema.V1009
                 // Find the node where it exists in the conjoined graph
                 foreach (var componentInstance in Instances)
                 {
-                    var originalComponentRefMap = clonedCollisionGraphs[componentInstance.Value.SdcComponentInstanceRef].MapOriginalRefsToCloneRefs;
+                    if (!clonedCollisionGraphs.TryGetValue(componentInstance.Value.SdcComponentInstanceRef, out var clonedCollision))
+                    {
+                        continue;
+                    }
+
+                    var originalComponentRefMap = clonedCollision.MapOriginalRefsToCloneRefs;
                     var potentialKey = new cruiser.lanrefen.cg.v1_0_0.SdcNodeRef(mountParent.AsString);
                     if (originalComponentRefMap.ContainsKey(potentialKey))
                     {
@@ -222,7 +228,12 @@ namespace Internal.Schema.V1009
                 // Find the node where it exists in the conjoined graph
                 foreach (var componentInstance in Instances)
                 {
-                    var originalComponentRefMap = clonedKinematicGraphs[componentInstance.Value.SdcComponentInstanceRef].MapOriginalRefsToCloneRefs;
+                    if (!clonedKinematicGraphs.TryGetValue(componentInstance.Value.SdcComponentInstanceRef, out var clonedKinematic))
+                    {
+                        continue;
+                    }
+
+                    var originalComponentRefMap = clonedKinematic.MapOriginalRefsToCloneRefs;
                     if (originalComponentRefMap.ContainsKey(mountParent))
                     {
                         // After this loop mountParent holds the cloned ref; if no instance map
@@ -310,14 +321,30 @@ namespace Internal.Schema.V1009
         /// <returns>SdcCollisionGraph object</returns>
         public async Task<SdcCollisionGraph> GetCollisionGraphAsync()
         {
-            // The first call builds both graphs together; concurrent first calls are not guarded
-            // and may each rebuild the graphs.
-            if (_sdcCollisionGraph == null)
-            {
-                await GenerateGraphsAsync();
-            }
+            // The first call builds both graphs together; concurrent first calls share one build.
+            await EnsureGraphsAsync();
 
             return _sdcCollisionGraph ?? throw new InvalidOperationException();
+        }
+
+        private async Task EnsureGraphsAsync()
+        {
+            var task = _graphsTask ??= GenerateGraphsAsync();
+            try
+            {
+                await task;
+            }
+            catch
+            {
+                if (_graphsTask == task)
+                {
+                    _graphsTask = null;
+                    _sdcCollisionGraph = null;
+                    _sdcKinematicGraph = null;
+                }
+
+                throw;
+            }
         }
 
         /// <summary>
@@ -328,10 +355,7 @@ namespace Internal.Schema.V1009
         {
             // Shares GenerateGraphsAsync with the collision getter, so calling either one fills
             // both fields.
-            if (_sdcKinematicGraph == null)
-            {
-                await GenerateGraphsAsync();
-            }
+            await EnsureGraphsAsync();
 
             return _sdcKinematicGraph ?? throw new InvalidOperationException();
         }
@@ -392,8 +416,8 @@ namespace Internal.Schema.V1009
 
             foreach (var partInstance in Instances)
             {
-                // Non-hardware instances get no clone, so lookups by their instance ref elsewhere
-                // in graph generation throw KeyNotFoundException.
+                // Non-hardware instances get no clone, so graph generation skips them when
+                // searching for parent connectors.
                 if (components.ContainsKey(partInstance.Value.Component))
                 {
                     var component = components[partInstance.Value.Component];
