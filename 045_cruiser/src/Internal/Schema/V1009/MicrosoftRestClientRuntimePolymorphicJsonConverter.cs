@@ -108,6 +108,17 @@ namespace Internal.Schema.V1009 {
 					// Each dotted property name is looked up as a nested path, so nested JSON is
 					// flattened back onto the target.
 					var value = SelectTokenCaseInsensitive(jObject, jsonProperty.PropertyName);
+					// A "properties." name written flat at the top level is read back from there.
+					if (value == null && jsonProperty.PropertyName.StartsWith("properties.", StringComparison.OrdinalIgnoreCase))
+					{
+						var flatName = jsonProperty.PropertyName.Substring("properties.".Length);
+						var flatProperty = jObject.Properties().FirstOrDefault(p => string.Equals(p.Name, flatName, StringComparison.OrdinalIgnoreCase));
+						if (flatProperty != null)
+						{
+							processedProperties.Add(flatProperty.Name);
+							value = flatProperty.Value;
+						}
+					}
 					if (value != null)
 					{
 						var propVal = value.ToObject(jsonProperty.PropertyType, serializer);
