@@ -81,6 +81,10 @@ namespace Internal.Schema.V1009
                 // Moves onto EndObject, which is where the caller expects a converter to leave the
                 // reader; any further properties fail here.
                 reader.Read();
+                if (reader.TokenType != JsonToken.EndObject)
+                {
+                    throw new InvalidDataException("Refs can only have an AsString property");
+                }
             }
             else if (reader.TokenType == JsonToken.String)
             {
