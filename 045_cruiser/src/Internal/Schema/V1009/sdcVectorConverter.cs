@@ -145,8 +145,8 @@ namespace Internal.Schema.V1009
                     }
                     break;
                 case JTokenType.Null:
-                    // Null always yields an SdcVector3, whatever type was requested.
-                    return new SdcVector3();
+                    // Null yields a default instance of the requested type.
+                    return Activator.CreateInstance(objectType)!;
             }
             throw new InvalidDataException("SdcVector3 must be represented as an array of 3 doubles or an object");
         }
