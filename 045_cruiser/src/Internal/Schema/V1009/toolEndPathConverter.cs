@@ -30,7 +30,12 @@ namespace Internal.Schema.V1009
 
         public override object? ReadJson(JsonReader reader, Type objectType, object? existingValue, JsonSerializer serializer)
         {
-            // Null tokens are rejected too, though WriteJson writes null for a null value.
+            // Null tokens read back as null, matching what WriteJson writes for a null value.
+            if (reader.TokenType == JsonToken.Null)
+            {
+                return null;
+            }
+
             if (reader.TokenType != JsonToken.String)
             {
                 throw new InvalidDataException("ToolEndPath must be represented as a string");
