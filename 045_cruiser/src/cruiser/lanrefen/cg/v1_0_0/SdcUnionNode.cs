@@ -33,6 +33,7 @@ namespace cruiser.lanrefen.cg.v1_0_0
 		{
 			// A new list with the same ref objects; the clone keeps the same members.
 			Volumes = source.Volumes.ToList();
+			SdcUnionNodeRef = new SdcUnionNodeRef(source.SdcUnionNodeRef);
 		}
 		
 		/// <summary>
