@@ -244,10 +244,9 @@ namespace cruiser.lanrefen.prd.v1_0_0
                 case "MAGAZINEASSEMBLY": return await new Internal.Schema.V1009.MagazineAssemblyRef((SdcRef)this).DerefAsync();
                 case "QUALIFICATIONGAUGEASSEMBLY": return await new Internal.Schema.V1009.QualificationGaugeAssemblyRef(this).DerefAsync();
                 case "TOOLASSEMBLY": return await new Internal.Schema.V1009.ToolAssemblyRef(this).DerefAsync();
-                // ASSEMBLY falls through to default and throws here, even for an SdcAssemblyRef.
-                // SdcAssemblyRef is not in the type switch above, so its own DerefAsync is used
-                // only when it is called through an SdcAssemblyRef-typed variable.
-                case "ASSEMBLY":
+                // ASSEMBLY is resolved through the SdcAssemblyRef dereferencer. SdcAssemblyRef is
+                // not in the type switch above, so it reaches this prefix case.
+                case "ASSEMBLY": return await new SdcAssemblyRef(this).DerefAsync();
                 // Any prefix not listed above, including an empty string, ends here with
                 // NotSupportedException rather than a null result.
                 default: throw new NotSupportedException("Support for dereferencing this kind of ref (" + this.AsString + ") is not supported");
