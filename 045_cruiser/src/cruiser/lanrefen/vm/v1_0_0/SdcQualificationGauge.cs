@@ -25,10 +25,15 @@ namespace cruiser.lanrefen.vm.v1_0_0
         public SdcQualificationGauge() : base() { }
 
         /// <summary>
-        /// The dimensions are not copied, so a copy or Clone has all of them at zero.
+        /// The dimensions are copied, so a copy or Clone has the same values as the source.
         /// </summary>
         public SdcQualificationGauge(SdcQualificationGauge source)
         : base(source) {
+            ConeHeight = source.ConeHeight;
+            ConeMajorDiameter = source.ConeMajorDiameter;
+            ConeMinorDiameter = source.ConeMinorDiameter;
+            Diameter = source.Diameter;
+            StemLength = source.StemLength;
         }
 
         public override object Clone() { return new SdcQualificationGauge(this); }
