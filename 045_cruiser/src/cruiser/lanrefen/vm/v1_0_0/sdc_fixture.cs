@@ -101,7 +101,7 @@ namespace cruiser.lanrefen.vm.v1_0_0
 
         /// <summary>
         /// Serialized as "_id". The initializer gives every new fixture a fresh random Guid, and
-        /// this includes fixtures built by the copy constructor.
+        /// the copy constructor replaces it with the source id.
         /// </summary>
         [JsonProperty("_id")]
         public SdcFixtureRef SdcFixtureRef { get; set; } = new SdcFixtureRef();
@@ -119,7 +119,7 @@ namespace cruiser.lanrefen.vm.v1_0_0
         public SdcFixture(){}
         /// <summary>
         /// Copies the four fixture fields. The enums, the double and the bool are value types, so
-        /// the copy shares no state with the source. SdcFixtureRef is not assigned here.
+        /// the copy shares no state with the source. SdcFixtureRef is taken from the source.
         /// </summary>
         public SdcFixture(SdcFixture source)
             : base(source)
@@ -128,6 +128,7 @@ namespace cruiser.lanrefen.vm.v1_0_0
             FixtureCheckType = source.FixtureCheckType;
             ClampDistance = source.ClampDistance;
             AutomaticMode = source.AutomaticMode;
+            SdcFixtureRef = source.SdcFixtureRef;
         }
 
         public override object Clone()
