@@ -222,7 +222,7 @@ internal class LegacyCone : LegacyFeature, ICone
 			double num = 0.0;
 			double num2 = this.MeasDiameter * 0.5;
 			num = num2 / Math.Tan(this.MeasAngle * 3.141592653589793 / 360.0);
-			point -= this.TheoAxisVector * num;
+			point -= this.MeasAxisVector * num;
 			GC.KeepAlive(this);
 			return point;
 		}
@@ -233,7 +233,7 @@ internal class LegacyCone : LegacyFeature, ICone
 			double num = 0.0;
 			double num2 = this.MeasDiameter * 0.5;
 			num = num2 / Math.Tan(this.MeasAngle * 3.141592653589793 / 360.0);
-			value += this.TheoAxisVector * num;
+			value += this.MeasAxisVector * num;
 			base.Set("MeasCenter", value);
 		}
 	}
