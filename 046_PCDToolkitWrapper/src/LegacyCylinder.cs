@@ -59,7 +59,7 @@ internal class LegacyCylinder : LegacyFeature, ICylinder
 
 	/// <summary>
 	/// This reads through this.Get, so the override maps the read to "TheoVector". The setter
-	/// writes the "TheoAxisVector" key directly through base.Set.
+	/// writes the same "TheoVector" key directly through base.Set.
 	/// </summary>
 	public virtual Point3 TheoAxisVector
 	{
@@ -69,7 +69,7 @@ internal class LegacyCylinder : LegacyFeature, ICylinder
 		}
 		set
 		{
-			base.Set("TheoAxisVector", value);
+			base.Set("TheoVector", value);
 		}
 	}
 
