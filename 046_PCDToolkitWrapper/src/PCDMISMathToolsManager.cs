@@ -22,7 +22,7 @@ internal partial class PCDMISMathToolsManager : IPCDMISMathToolsManager, IReshap
 
 	private IPartProgramManager m_pPartProgramMgr;
 	/// <summary>
-	/// Never set to true in this class, so Initialized reports false even after Initialize has run.
+	/// Set to true by Initialize and reported through Initialized.
 	/// </summary>
 	private bool m_bIsInitialized = false;
 	private string m_sPath;
@@ -91,11 +91,12 @@ internal partial class PCDMISMathToolsManager : IPCDMISMathToolsManager, IReshap
 
 	public void Initialize(string i_sPath, string i_LanguageCulture, IPartProgramManager i_PartProgramMgr)
 	{
-		// Initialize only stores its arguments; no check is made that the path exists or that the
+		// Initialize only stores its arguments and marks the object initialized; no check is made that the path exists or that the
 		// culture string is valid, and calling it again simply overwrites the earlier values.
 		m_sPath = i_sPath;
 		m_sLanguageCulture = i_LanguageCulture;
 		m_pPartProgramMgr = i_PartProgramMgr;
+		m_bIsInitialized = true;
 	}
 
 	//////////////////////////////////////////////////////////////////////////////////////////////////////////
