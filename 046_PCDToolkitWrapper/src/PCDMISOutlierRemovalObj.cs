@@ -298,6 +298,7 @@ internal class PCDMISOutlierRemovalObj : IOutlierRemoval
 	public virtual unsafe int RemoveOutliers(IFilter i_Filter, IMathToolsManager i_MathToolsManager)
 	{
 		int result = 0;
+		Point3 initialCenter = this.InitialCenter;
 		OutlierData outlierData = this.PrepareOutlierData(i_Filter);
 		if (this.IsPolarGaussFilter(i_Filter))
 		{
@@ -314,7 +315,12 @@ internal class PCDMISOutlierRemovalObj : IOutlierRemoval
 			outlierData.compRefVector = null;
 			result = this.ApplyLinearRemoval(outlierData);
 		}
+		this.m_nNumberOutliersRemoved = i_Filter.InputPoints.Count - outlierData.numValidInputs;
 		this.FinalizeOutlierData(outlierData);
+		if (!this.IsTransformableFilter(i_Filter))
+		{
+			this.InitialCenter = initialCenter;
+		}
 		return result;
 	}
 
