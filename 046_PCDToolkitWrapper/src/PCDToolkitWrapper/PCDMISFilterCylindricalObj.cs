@@ -242,6 +242,7 @@ namespace PCDToolkitWrapper
                     else
                     {
                         // With no input points the getter returns null, not an empty list.
+                        m_FilterPoints.Clear() ;
                         return null;
                     }
                 }
