@@ -280,6 +280,7 @@ namespace PCDToolkitWrapper
                     else
                     {
                         // With no input points the getter returns null.
+                        m_FilterPoints.Clear() ;
                         return null ;
                     }
                 }
