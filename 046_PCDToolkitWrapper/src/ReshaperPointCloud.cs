@@ -16,7 +16,7 @@ internal partial class ReshaperPointCloud : IPointCloud, IDisposable
 
 	private void DestroyManaged()
 	{
-		((IDisposable)this).Dispose();
+		this.FinalizeNative();
 	}
 
 	public unsafe Pointcloud3DRSDK* getCloud()
