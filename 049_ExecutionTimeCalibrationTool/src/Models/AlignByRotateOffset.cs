@@ -37,6 +37,7 @@ namespace ExecutionTimeCalibrationTool.Models
         {
             this.axisRotatedAbout = rotateOffsetAlign.AxisRotatedAbout;
             this.offsetAngle = rotateOffsetAlign.OffsetAngle;
+            this.OffsetAngleString = rotateOffsetAlign.OffsetAngleString;
         }
         /// <summary>
         /// Returns false and leaves this object unchanged when the command is not a rotate-offset
