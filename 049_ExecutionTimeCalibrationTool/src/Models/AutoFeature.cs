@@ -3,6 +3,7 @@ using ExecutionTimeCalibrationTool.Models.Strategies;
 using PCDLRN;
 using System;
 using System.Collections.Generic;
+using System.Linq;
 
 
 namespace ExecutionTimeCalibrationTool.Models
@@ -254,6 +255,7 @@ namespace ExecutionTimeCalibrationTool.Models
                 this.reportVector = (inputFeature.ReportVector as Vector).Clone() as Vector;
             }
             this.basicHitsNum = inputFeature.BasicHitsNum;
+            this.BasicRowNum = inputFeature.BasicRowNum;
             this.basicHitsType = inputFeature.BasicHitsType.Clone() as HitsType;
             this.basicHits = inputFeature.BasicHits.Clone() as BasicHits;
             this.spacer = inputFeature.Spacer;
@@ -335,7 +337,7 @@ namespace ExecutionTimeCalibrationTool.Models
                 {
                     moveType = MoveTypeEnum.NO;
                 }
-                double.TryParse(cmdPcdmis.GetText(ENUM_FIELD_TYPES.F_AUTOMOVE), out avoidanceMoveDistance);
+                double.TryParse(cmdPcdmis.GetText(this.MoveType == MoveTypeEnum.AFTER ? ENUM_FIELD_TYPES.F_AUTOMOVE2 : ENUM_FIELD_TYPES.F_AUTOMOVE), out avoidanceMoveDistance);
 
                 int ii = 0;
                 // An unparsable direction text leaves ii at 0, which is then cast to the direction
@@ -540,7 +542,7 @@ namespace ExecutionTimeCalibrationTool.Models
                         return -1;
                     }
                 }
-                if (remeasFeatID.Equals(inputFeature.remeasFeatID)) return -1;
+                if (!remeasFeatID.SequenceEqual(inputFeature.remeasFeatID)) return -1;
                 if (findNomsType != inputFeature.FindNomsType) return -1;
                 if (thicknessType != inputFeature.ThicknessType) return -1;
                 // Distances and thickness match within an absolute 1e-05, so for example 2.000004
