@@ -121,6 +121,7 @@ namespace ExecutionTimeCalibrationTool.Models
                 this.MathType = (MathsTypeEnum)cmdPcdmis[ENUM_FIELD_TYPES.BF_MATH_TYPE, 0];
                 this.Depth = System.Convert.ToDouble(cmdPcdmis.GetText(ENUM_FIELD_TYPES.F_DEPTH, 0));
                 this.Pitch = System.Convert.ToDouble(cmdPcdmis.GetText(ENUM_FIELD_TYPES.F_PITCH, 0));
+                this.HitsNum = System.Convert.ToInt32(cmdPcdmis.GetText(ENUM_FIELD_TYPES.N_HITS, 0));
                 this.FindHole = (FindHoleEnum)cmdPcdmis[ENUM_FIELD_TYPES.FINDHOLE_TYPE, 0];
                 // Convert.ToInt16 throws for values above 32767; that exception is caught and
                 // turned into false.
@@ -160,7 +161,7 @@ namespace ExecutionTimeCalibrationTool.Models
                             cmdPcdmis.PutText(TheoDiam.ToString(), ENUM_FIELD_TYPES.THEO_DIAM, 0);
                         cmdPcdmis.PutText(MeasDiam.ToString(), ENUM_FIELD_TYPES.MEAS_DIAM, 0);
                     }
-                    // HitsNum is written but never read in fromPcdmisCommand.
+                    // HitsNum is written for every feature type, as it is read in fromPcdmisCommand.
                     cmdPcdmis.PutText(this.HitsNum.ToString(), ENUM_FIELD_TYPES.N_HITS, 0);
                     // Unlike reading, spheres get start and end angles written here.
                     if (cmdPcdmis.Type != OBTYPE.CONTACT_SLOT_ROUND_FEATURE && cmdPcdmis.Type != OBTYPE.CONTACT_SLOT_SQUARE_FEATURE && cmdPcdmis.Type != OBTYPE.CONTACT_SLOT_NOTCH_FEATURE)
