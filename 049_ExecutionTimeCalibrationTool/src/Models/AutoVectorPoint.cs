@@ -122,11 +122,16 @@ namespace ExecutionTimeCalibrationTool.Models
 
         public override int CompareWithPatternTo(object obj, double x, double y, double z)
         {
-            // This shifts this object by the offset before comparing, so the offset stays applied
-            // after the call.
+            // This shifts this object by the offset before comparing and shifts it back afterwards.
             updateWithOffset(x, y, z);
-
-            return CompareTo(obj);
+            try
+            {
+                return CompareTo(obj);
+            }
+            finally
+            {
+                updateWithOffset(-x, -y, -z);
+            }
         }
 
         public override Command CreateCommand(PartProgram partProgram)
