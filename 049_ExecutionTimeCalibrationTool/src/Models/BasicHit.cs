@@ -91,9 +91,9 @@ namespace ExecutionTimeCalibrationTool.Models
 
         public Object Clone()
         {
-            // The clone keeps only the two points; learn mode and use-theo fall back to NORMAL and
-            // true, so a clone may not compare equal to its source.
-            return new BasicHit((VectorPoint) (theoHit as VectorPoint).Clone(), (VectorPoint) (measHit as VectorPoint).Clone());
+            // The clone keeps the two points, learn mode and use-theo, so it compares equal to its
+            // source.
+            return new BasicHit((VectorPoint) (theoHit as VectorPoint).Clone(), (VectorPoint) (measHit as VectorPoint).Clone(), learnMode, useTheo);
         }
 
         #endregion
