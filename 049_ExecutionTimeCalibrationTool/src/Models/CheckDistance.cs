@@ -102,10 +102,13 @@ namespace ExecutionTimeCalibrationTool.Models
 
         public override int CompareTo(object obj)
         {
-            // Any two CheckDistance objects count as equal; distance and percent are not compared.
+            // Distance is compared first, then the find-hole percent.
             if (!(obj is CheckDistance)) return -1;
 
-            return 0;
+            var other = (CheckDistance) obj;
+            var result = Distance.CompareTo(other.Distance);
+            if (result != 0) return result;
+            return FindHolePrecent.CompareTo(other.FindHolePrecent);
         }
 
         #endregion
