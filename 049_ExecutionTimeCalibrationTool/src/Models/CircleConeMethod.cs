@@ -47,8 +47,8 @@ namespace ExecutionTimeCalibrationTool.Models
         }
 
         /// <summary>
-        /// The copy leaves RefId and TraceValueExpression null, so a clone written back with
-        /// toPcdmisCommand puts a null ID and skips the expression.
+        /// The copy carries RefId and TraceValueExpression, so a clone written back with
+        /// toPcdmisCommand keeps the ID and the expression.
         /// </summary>
         public CircleConeMethod(CircleConeMethod method)
         {
@@ -56,6 +56,8 @@ namespace ExecutionTimeCalibrationTool.Models
             RefPoint = method.RefPoint;
             RefVector = method.RefVector;
             TraceValue = method.TraceValue;
+            RefId = method.RefId;
+            TraceValueExpression = method.TraceValueExpression;
         }
 
         public override bool fromPcdmisCommand(Command cmd)
