@@ -82,6 +82,7 @@ namespace ExecutionTimeCalibrationTool.Models
         public ConstructedFeature(ConstructedFeature feature) : base(feature)
         {
             this.UserDefinedTheos = feature.UserDefinedTheos;
+            this.setMultiInputs = feature.setMultiInputs;
             this.RefIdsExpression = new List<string>();
             foreach (var refid in feature.RefIds)
             {
