@@ -580,7 +580,7 @@ namespace ExecutionTimeCalibrationTool.Models
         }
 
         /// <summary>
-        /// The three expression strings are not copied, and CompareTo ignores them as well.
+        /// The three expression strings are copied, but CompareTo ignores them.
         /// </summary>
         public LegacyDimensionLocationAxisInfo(LegacyDimensionLocationAxisInfo axisInfo)
         {
@@ -593,6 +593,9 @@ namespace ExecutionTimeCalibrationTool.Models
             deviation = axisInfo.Deviation;
             outTol = axisInfo.OutTol;
             outputToReport = axisInfo.OutputToReport;
+            PlusExpr = axisInfo.PlusExpr;
+            MinusExpr = axisInfo.MinusExpr;
+            NominalExpr = axisInfo.NominalExpr;
         }
 
         /// <summary>
