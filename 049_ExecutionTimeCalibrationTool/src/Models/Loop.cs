@@ -89,7 +89,7 @@ namespace ExecutionTimeCalibrationTool.Models
             this.ShowIds = cmd.GetText(PCDLRN.ENUM_FIELD_TYPES.SHOW_IDS, 0)== "YES";
             this.StartNumber = Convert.ToInt32(cmd.GetText(PCDLRN.ENUM_FIELD_TYPES.START_NUM, 0));
             this.EndNumber = Convert.ToInt32(cmd.GetText(PCDLRN.ENUM_FIELD_TYPES.END_NUM, 0));
-            // SkipNumber is read here but never written back in toPcdmisCommand.
+            // SkipNumber is read here and written back in toPcdmisCommand.
             this.SkipNumber = Convert.ToInt32(cmd.GetText(PCDLRN.ENUM_FIELD_TYPES.SKIP_NUM, 0));
             this.XOffset = Convert.ToDouble(cmd.GetText(PCDLRN.ENUM_FIELD_TYPES.X_OFFSET, 0));
             this.YOffset = Convert.ToDouble(cmd.GetText(PCDLRN.ENUM_FIELD_TYPES.Y_OFFSET, 0));
@@ -124,6 +124,7 @@ namespace ExecutionTimeCalibrationTool.Models
             {
                 cmd.PutText(this.EndNumber.ToString(), PCDLRN.ENUM_FIELD_TYPES.END_NUM, 0);
             }
+            cmd.PutText(this.SkipNumber.ToString(), PCDLRN.ENUM_FIELD_TYPES.SKIP_NUM, 0);
             cmd.PutText(this.XOffset.ToString(), PCDLRN.ENUM_FIELD_TYPES.X_OFFSET, 0);
             cmd.PutText(this.YOffset.ToString(), PCDLRN.ENUM_FIELD_TYPES.Y_OFFSET, 0);
             cmd.PutText(this.ZOffset.ToString(), PCDLRN.ENUM_FIELD_TYPES.Z_OFFSET, 0);
