@@ -132,7 +132,7 @@ namespace ExecutionTimeCalibrationTool.Models
             get
             {
                 // MOVE_PH9_OFFSET is listed here, but fromPcdmisCommand and CreateCommand have no
-                // branch for it. MOVE_CLEARPOINT is likewise not read by fromPcdmisCommand.
+                // branch for it. MOVE_CLEARPOINT is read and written with no value fields.
                 return new List<OBTYPE>() {
                     OBTYPE.MOVE_ALL,
                     OBTYPE.MOVE_CIRCULAR,
@@ -240,6 +240,11 @@ namespace ExecutionTimeCalibrationTool.Models
                 iJKValue.Y = Convert.ToDouble(cmd.GetText(PCDLRN.ENUM_FIELD_TYPES.TIP_J, 0));
                 iJKValue.Z = Convert.ToDouble(cmd.GetText(PCDLRN.ENUM_FIELD_TYPES.TIP_K, 0));
                 this.rotateAngle = Convert.ToDouble(cmd.GetText(PCDLRN.ENUM_FIELD_TYPES.THEO_ANGLE, 0));
+                return true;
+            }
+            else if (cmd.Type == PCDLRN.OBTYPE.MOVE_CLEARPOINT)
+            {
+                type = MoveType.MOVE_CLEARPOINT;
                 return true;
             }
             else
@@ -373,16 +378,27 @@ namespace ExecutionTimeCalibrationTool.Models
             else if (cmd.Type == PCDLRN.OBTYPE.MOVE_ALL)
             {
                 type = MoveType.MOVE_ALL;
-                // Requires tipValue, xYZValue and iJKValue to be set. They are set only by reading
-                // a MOVE_ALL command or by assigning the properties.
-                cmd.PutText(this.tipValue.ToString(), PCDLRN.ENUM_FIELD_TYPES.REF_ID, 0);
-                cmd.PutText(this.xYZValue.X.ToString(), PCDLRN.ENUM_FIELD_TYPES.THEO_X, 0);
-                cmd.PutText(this.xYZValue.Y.ToString(), PCDLRN.ENUM_FIELD_TYPES.THEO_Y, 0);
-                cmd.PutText(this.xYZValue.Z.ToString(), PCDLRN.ENUM_FIELD_TYPES.THEO_Z, 0);
-                cmd.PutText(this.iJKValue.X.ToString(), PCDLRN.ENUM_FIELD_TYPES.TIP_I, 0);
-                cmd.PutText(this.iJKValue.Y.ToString(), PCDLRN.ENUM_FIELD_TYPES.TIP_J, 0);
-                cmd.PutText(this.iJKValue.Z.ToString(), PCDLRN.ENUM_FIELD_TYPES.TIP_K, 0);
+                // tipValue, xYZValue and iJKValue are set only by reading a MOVE_ALL command or by
+                // assigning the properties; those never set are left as they are in the command.
+                if (this.tipValue != null) cmd.PutText(this.tipValue.ToString(), PCDLRN.ENUM_FIELD_TYPES.REF_ID, 0);
+                if (this.xYZValue != null)
+                {
+                    cmd.PutText(this.xYZValue.X.ToString(), PCDLRN.ENUM_FIELD_TYPES.THEO_X, 0);
+                    cmd.PutText(this.xYZValue.Y.ToString(), PCDLRN.ENUM_FIELD_TYPES.THEO_Y, 0);
+                    cmd.PutText(this.xYZValue.Z.ToString(), PCDLRN.ENUM_FIELD_TYPES.THEO_Z, 0);
+                }
+                if (this.iJKValue != null)
+                {
+                    cmd.PutText(this.iJKValue.X.ToString(), PCDLRN.ENUM_FIELD_TYPES.TIP_I, 0);
+                    cmd.PutText(this.iJKValue.Y.ToString(), PCDLRN.ENUM_FIELD_TYPES.TIP_J, 0);
+                    cmd.PutText(this.iJKValue.Z.ToString(), PCDLRN.ENUM_FIELD_TYPES.TIP_K, 0);
+                }
                 cmd.PutText(this.rotateAngle.ToString(), PCDLRN.ENUM_FIELD_TYPES.THEO_ANGLE, 0);
+                return true;
+            }
+            else if (cmd.Type == PCDLRN.OBTYPE.MOVE_CLEARPOINT)
+            {
+                type = MoveType.MOVE_CLEARPOINT;
                 return true;
             }
             else
