@@ -34,7 +34,8 @@ namespace ExecutionTimeCalibrationTool.Models
 
             // Only the numeric text is read back; DistanceExpression and UseExpression keep
             // whatever values they had.
-            Distance = Convert.ToDouble(cmd.GetText(ENUM_FIELD_TYPES.DISTANCE, 0));
+            double distance;
+            if(double.TryParse(cmd.GetText(ENUM_FIELD_TYPES.DISTANCE, 0), out distance)) Distance = distance;
 
             return true;
         }
