@@ -186,10 +186,14 @@ namespace ExecutionTimeCalibrationTool.Models
                 return -1;
             }
 
-            // Options count only for operator selection; the loop indexes the other list by this
-            // count, so a shorter other list throws.
+            // Options count only for operator selection; option lists of different lengths
+            // compare as different.
             if (CurrentDataSource == TraceDataSourceEnum.OPERATOR_SELECTION)
             {
+                if (ValueOptions.Count != trace.ValueOptions.Count)
+                {
+                    return -1;
+                }
                 for (var i = 0; i < ValueOptions.Count; ++i)
                 {
                     if (ValueOptions[i] != trace.ValueOptions[i])
