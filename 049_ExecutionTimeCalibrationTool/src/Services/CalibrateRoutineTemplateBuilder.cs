@@ -664,15 +664,15 @@ namespace ExecutionTimeCalibrationTool.Services
                        Expression = $"FORMAT(ELAPSEDEXECUTIONTIME(),\"ss\")",
                    });
 
-                    // Elapsed seconds between V1 and V2 are divided by 20 to give seconds per tip
-                    // change. Example: V1 = 10 and V2 = 70 give 60 / 20 = 3 s. The divisor is a
+                    // Elapsed seconds between V1 and V2 are divided by 15 to give seconds per tip
+                    // change. Example: V1 = 10 and V2 = 55 give 45 / 15 = 3 s. The divisor is a
                     // fixed literal, so it does not follow the number of TipData nodes added
                     // above.
                     ppTemplate.PartProgramElements.Add(
                         new Assign()
                         {
                             DestVar = "TIME_PER_TIP",
-                            Expression = "(V2 - V1) / 20",
+                            Expression = "(V2 - V1) / 15",
                         });
 
                     ppTemplate.PartProgramElements.Add(
@@ -1079,7 +1079,7 @@ namespace ExecutionTimeCalibrationTool.Services
                 {
                     ID = Keywords.HitPointMinSY,
                     TheoXExpr = "0",
-                    TheoYExpr = $"{Keywords.SphereDiameter}/2",
+                    TheoYExpr = $"-{Keywords.SphereDiameter}/2",
                     TheoZExpr = "0",
                     TheoIExpr = "0",
                     TheoJExpr = "-1",
@@ -1289,13 +1289,6 @@ namespace ExecutionTimeCalibrationTool.Services
                           ShowDetails = true
                       });
 
-                    // Fast-probe mode is switched on before the loop and off after the last hit
-                    // but before V14 is read, so the final timing includes the mode switch back.
-                    ppTemplate.PartProgramElements.Add(new FastProbeMode()
-                    {
-                        Mode = FastProbeModeEnum.ON,
-                    });
-
                     ppTemplate.PartProgramElements.Add(
                     new Loop()
                     {
@@ -1304,6 +1297,14 @@ namespace ExecutionTimeCalibrationTool.Services
                         StartNumber = 1,
                         EndNumber = 4,
                         ShowIds = false,
+                    });
+
+                    // Fast-probe mode is switched on at the start of each pass and off after its
+                    // last hit but before V14 is read, so the final timing includes the mode
+                    // switch back.
+                    ppTemplate.PartProgramElements.Add(new FastProbeMode()
+                    {
+                        Mode = FastProbeModeEnum.ON,
                     });
 
                     ppTemplate.PartProgramElements.Add(
@@ -1647,7 +1648,7 @@ namespace ExecutionTimeCalibrationTool.Services
                     {
                         ID = Keywords.FHitPointMinSY,
                         TheoXExpr = "0",
-                        TheoYExpr = $"{Keywords.SphereDiameter}/2",
+                        TheoYExpr = $"-{Keywords.SphereDiameter}/2",
                         TheoZExpr = "0",
                         TheoIExpr = "0",
                         TheoJExpr = "-1",
@@ -1946,22 +1947,22 @@ namespace ExecutionTimeCalibrationTool.Services
                     }
 
                     ppTemplate.PartProgramElements.Add(
+                         new ExecutionAwait());
+                    ppTemplate.PartProgramElements.Add(
                         new Assign()
                         {
                             DestVar = "V10",
                             Expression = $"FORMAT(ELAPSEDEXECUTIONTIME(),\"ss\")",
                         });
 
-                    ppTemplate.PartProgramElements.Add(
-                         new ExecutionAwait());
-                    // Seconds per tool change is elapsed time divided by a fixed 5. Example: V9 =
-                    // 0 and V10 = 50 give 10 s. The ExecutionAwait sits after V10 here, unlike in
-                    // the other sections, so V10 is assigned before queued motion is awaited.
+                    // Seconds per tool change is elapsed time divided by a fixed 4. Example: V9 =
+                    // 0 and V10 = 40 give 10 s. As in the other sections, V10 is assigned after
+                    // queued motion is awaited.
                     ppTemplate.PartProgramElements.Add(
                      new Assign()
                      {
                          DestVar = "TIME_PER_TOOLCHANGE",
-                         Expression = "(V10-V9)/5",
+                         Expression = "(V10-V9)/4",
                      });
 
 
