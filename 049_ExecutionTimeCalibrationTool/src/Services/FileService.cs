@@ -44,7 +44,7 @@ namespace ExecutionTimeCalibrationTool.Services
                     String fileName = fileInfo.Name;
                     //remove extension name while true
                     if (removeExtName)
-                        fileName = fileName.Substring(0, fileName.Length - 4);
+                        fileName = Path.GetFileNameWithoutExtension(fileName);
                     fileNames.Add(fileName);
                 }
             }
