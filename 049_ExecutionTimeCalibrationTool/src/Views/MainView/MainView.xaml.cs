@@ -60,6 +60,8 @@ namespace ExecutionTimeCalibrationTool.Views.MainView
 
             // first try to catch PC-DMIS application as it is required to read some setups. we also need to ensure we can work with PC-DMIS
             pcdApp = PcdmisAutomationService.ConnectToPcdmis();
+            if (pcdApp == null)
+                return;
             viewModel.DefaultMeasurementRoutineFolder = PcdmisAutomationService.GetDefaultMeasurementRoutineFolder(pcdApp);
             viewModel.FoundProbeList = PcdmisAutomationService.GetProbeNames(pcdApp);
             // The tool changer defaults to the second probe when one exists, so that it differs
@@ -95,6 +97,11 @@ namespace ExecutionTimeCalibrationTool.Views.MainView
 
             updateStatusMessage(LanguageManager.Instance["ConnectPcdmis"]);
             pcdApp = PcdmisAutomationService.ConnectToPcdmis();
+            if (pcdApp == null)
+            {
+                viewModel.WorkingInProgress = false;
+                return;
+            }
 
             updateStatusMessage(LanguageManager.Instance["ClosePartPrograms"]);
             // All open part programs are closed first, so that prg is the only routine open during
