@@ -178,8 +178,8 @@ namespace ExecutionTimeCalibrationTool.Views.MainView
             if (File.Exists(settingsXmlFileTotalPath))
             {
                 Settings = ExecutionTimeSettings.Deserialize(settingsXmlFileTotalPath);
-                // Without a CalibrationWindowSettings section only the default file name is set;
-                // saveSettings then writes through that null section.
+                // Without a CalibrationWindowSettings section a new one is made and only the
+                // default file name is set.
                 if (Settings.CalibrationWindowSettings != null)
                 {
                     ResultFileName = Settings.CalibrationWindowSettings.ResultFileName;
@@ -191,7 +191,10 @@ namespace ExecutionTimeCalibrationTool.Views.MainView
                     FastProbeOn = Settings.CalibrationWindowSettings.FastProbeOn;
                 }
                 else
+                {
+                    Settings.CalibrationWindowSettings = new CalibrationWindowSettings();
                     ResultFileName = "My Machine Time Calibration";
+                }
             }
             else
             {
