@@ -253,8 +253,8 @@ namespace BlueFire.Core.Data
     public override Item Clone()
     {
       var visualItem = (VisualItem)base.Clone();
-      // Throws NullReferenceException when Transform is null, because it has no initializer.
-      visualItem.Transform = Transform.Clone();
+      // Transform has no initializer, so a null transform is left null in the clone.
+      visualItem.Transform = Transform?.Clone();
       visualItem.Primitives = new List<Primitives.Primitive>();
       visualItem.SnappingPrimitives = new List<Primitives.Primitive>();
       foreach (var primitive in Primitives)
