@@ -4,7 +4,7 @@ using LanreFen.BlueFire.Core.Math;
 namespace BlueFire.Core.Data.Modelling.Framework
 {
     /// <summary>
-    /// The constructor's joint set goes into a field that nothing reads; Values is set on its own.
+    /// The constructor's joint set is kept in a field and also becomes the initial Values.
     /// </summary>
     [Serializable]
     public class InitialCondition
@@ -14,6 +14,7 @@ namespace BlueFire.Core.Data.Modelling.Framework
         public InitialCondition(JointSet jointSet)
         {
             _jointSet = jointSet;
+            Values = jointSet;
         }
 
         public JointSet Values { get; internal set; }
