@@ -64,6 +64,8 @@ namespace BlueFire.Core.Data.Tools.Tracker.Alrinor
         /// <inheritdoc />
         public AlrinorTScanSettings(AlrinorTScanSettings settings)
         {
+            Standoff = settings.Standoff;
+            LineWidth = settings.LineWidth;
             PointToPoint = settings.PointToPoint;
             MinStepScanToScan = settings.MinStepScanToScan;
             MaxAngleOfIncidence = settings.MaxAngleOfIncidence;
