@@ -73,9 +73,9 @@ namespace BlueFire.Core.Data.Tools.Tracker
         case ReflectorType.HalfInch:
           diameter = 12.7;
           break;
-        // TwoInch uses the same 12.7 value as HalfInch.
+        // TwoInch uses a 50.8 diameter.
         case ReflectorType.TwoInch:
-          diameter = 12.7;
+          diameter = 50.8;
           break;
         case ReflectorType.Probe:
           diameter = 12.7;
