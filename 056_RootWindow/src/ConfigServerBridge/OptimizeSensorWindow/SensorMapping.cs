@@ -173,6 +173,7 @@ namespace ConfigServerBridge.OptimizeSensorWindow
             if (orderedSensorslist != null)
             {
                 // Ajust my sensor order
+                int targetIndex = 0;
                 for (int index = 0; index < orderedSensorslist.Count; index++)
                 {
                     var searchedName = orderedSensorslist[index].Name;
@@ -181,10 +182,11 @@ namespace ConfigServerBridge.OptimizeSensorWindow
                         var sensorName = this.Sensors[index2].Name;
                         if (searchedName == sensorName)
                         {
-                            if (index != index2)
+                            if (targetIndex != index2)
                             {
-                                this.Sensors.Move(index2, index);
+                                this.Sensors.Move(index2, targetIndex);
                             }
+                            targetIndex++;
                             break;
                         }
                     }
