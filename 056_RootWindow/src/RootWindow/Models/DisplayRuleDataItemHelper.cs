@@ -117,7 +117,7 @@ namespace RootWindow.Models
         }
 
         /// <summary>
-        /// Changes the display record in place, so a record saved this way now holds millimetres.
+        /// Changes the display record in place; CreateDataRecord puts the shown values back.
         /// </summary>
         private static void ConvertBack(DisplayRuleDataRecord record)
         {
@@ -162,9 +162,14 @@ namespace RootWindow.Models
         public static RuleDataRecord CreateDataRecord(RuleDataRecord recordTemplate, DisplayRuleDataRecord _displaydata)
         {
             var dataRecord = new RuleDataRecord();
-            // This call changes _displaydata itself. If the same records are saved twice in inch
-            // mode, they are converted twice.
+            // ConvertBack changes _displaydata itself, so the shown values are put back afterwards.
+            string displayReference = _displaydata.ReferenceParameter;
+            string displayTarget = _displaydata.TargetParameter;
             ConvertBack(_displaydata);
+            string storedReference = _displaydata.ReferenceParameter;
+            string storedTarget = _displaydata.TargetParameter;
+            _displaydata.ReferenceParameter = displayReference;
+            _displaydata.TargetParameter = displayTarget;
 
             if (recordTemplate.At(0) != null)
             {
@@ -172,7 +177,7 @@ namespace RootWindow.Models
                                    recordTemplate.At(0).DataType,
                                    recordTemplate.At(0).ParameterType,
                                    recordTemplate.At(0).ConversionType,
-                                   _displaydata.ReferenceParameter));
+                                   storedReference));
             }
 
             if (recordTemplate.At(1) != null)
@@ -181,7 +186,7 @@ namespace RootWindow.Models
                                    recordTemplate.At(1).DataType,
                                    recordTemplate.At(1).ParameterType,
                                    recordTemplate.At(1).ConversionType,
-                                   _displaydata.TargetParameter));
+                                   storedTarget));
             }
 
             return dataRecord;
