@@ -84,6 +84,7 @@ namespace RalvoLio.Models
                 if (!p.Ignored)
                 {
                     knownProperties.Add(p.PropertyName);
+                    knownProperties.Add(p.PropertyName.Split('.')[0]);
 
                     // Values are set through each property's value provider, so dotted names are
                     // read from nested objects.
