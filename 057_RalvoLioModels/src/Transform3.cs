@@ -225,6 +225,7 @@ namespace RalvoLio.Models
             }
             xAxis.Normalize();
             yAxis.Normalize();
+            zAxis.Normalize();
             _rotationMatrix.SetColumn(0, xAxis._data);
             _rotationMatrix.SetColumn(1, yAxis._data);
             _rotationMatrix.SetColumn(2, zAxis._data);
@@ -258,7 +259,7 @@ namespace RalvoLio.Models
                 zAxis = xAxis.CrossProduct(yAxis);
             }
             xAxis.Normalize();
-            yAxis.Normalize();
+            zAxis.Normalize();
             _rotationMatrix.SetColumn(0, xAxis._data);
             _rotationMatrix.SetColumn(1, yAxis._data);
             _rotationMatrix.SetColumn(2, zAxis._data);
