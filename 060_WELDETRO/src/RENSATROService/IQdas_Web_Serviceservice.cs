@@ -331,6 +331,9 @@ namespace WELDETRO.RENSATROService {
         public IQdas_Web_Serviceservice(System.ServiceModel.Channels.Binding binding, System.ServiceModel.EndpointAddress remoteAddress) {
             this.binding = binding;
             this.remoteAddress = remoteAddress;
+            if ((remoteAddress != null)) {
+                this.Url = remoteAddress.Uri.AbsoluteUri;
+            }
         }
 
         /// <remarks/>
