@@ -466,11 +466,11 @@ namespace WELDETRO
 				string value = productXDoc.Descendants("Field").First().Attribute("value").Value;
 
 				QDASProduct prod = new QDASProduct { name = value, id = Convert.ToInt32(key) };
-				// A match returns at once, before WebDisconnect, so a found id leaves the session
-				// open.
+				// A match disconnects the session and returns at once.
 				if (prod.name == productName)
 				{
 					t2 = DateTime.Now;
+					qdas.WebDisconnect(sessID);
 					return prod.id;
 				}
 
@@ -485,6 +485,7 @@ namespace WELDETRO
 					if (prod.name == productName)
 					{
 						t2 = DateTime.Now;
+						qdas.WebDisconnect(sessID);
 						return prod.id;
 					}
 				}
@@ -553,10 +554,11 @@ namespace WELDETRO
 					string value = charXDoc.Descendants("Field").First().Attribute("value").Value;
 
 					QDASCharacteristic prod = new QDASCharacteristic { name = value, id = Convert.ToInt32(key) };
-					// As in getProductID, returning on a match skips WebDisconnect.
+					// As in getProductID, a match disconnects the session before returning.
 					if (prod.name == dimensionName)
 					{
 						t2 = DateTime.Now;
+						qdas.WebDisconnect(sessID);
 						return prod.id;
 					}
 
@@ -570,6 +572,7 @@ namespace WELDETRO
 						if (prod.name == dimensionName)
 						{
 							t2 = DateTime.Now;
+							qdas.WebDisconnect(sessID);
 							return prod.id;
 						}
 					}
