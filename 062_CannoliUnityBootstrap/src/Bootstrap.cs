@@ -214,7 +214,7 @@ namespace Cannoli.UnityBootstrap
                                     // implementation in another file or the entry program is never
                                     // matched to an interface marked here; the interface itself is
                                     // excluded so it is not mapped to itself.
-                                    IEnumerable<TypeContainer> mapTypes = i_Types.Where(i_Type => (type.IsAssignableFrom(i_Type.Type) || IsAssignableToGenericType(i_Type.Type, type)) && i_Type.Type != type);
+                                    IEnumerable<TypeContainer> mapTypes = i_Types.Where(i_Type => (type.IsAssignableFrom(i_Type.Type) || IsAssignableToGenericType(i_Type.Type, type)) && i_Type.Type != type && !i_Type.Type.IsInterface && !i_Type.Type.IsAbstract);
 
                                     foreach (TypeContainer mapType in mapTypes)
                                     {
@@ -299,7 +299,7 @@ namespace Cannoli.UnityBootstrap
                                 // The filter is lazy and runs over the whole batch once per marked
                                 // interface, so cost grows with marked interfaces times scanned
                                 // types.
-                                IEnumerable<TypeContainer> mapTypes = i_Types.Where(i_Type => (type.IsAssignableFrom(i_Type.Type) || IsAssignableToGenericType(i_Type.Type, type)) && i_Type.Type != type);
+                                IEnumerable<TypeContainer> mapTypes = i_Types.Where(i_Type => (type.IsAssignableFrom(i_Type.Type) || IsAssignableToGenericType(i_Type.Type, type)) && i_Type.Type != type && !i_Type.Type.IsInterface && !i_Type.Type.IsAbstract);
 
                                 foreach (TypeContainer mapType in mapTypes)
                                 {
