@@ -518,11 +518,11 @@ namespace GeometricToleranceView
             var datum = GetDatum(inDatumIndex, segment);
             if (datum == null)
                 return;
-            // Every DOF is marked as matched. A DOF is checked when its name appears as a
-            // substring of the DRF string.
+            // A DOF is matched when its name appears in the candidate string. A DOF is checked
+            // when its name appears as a substring of the DRF string.
             foreach (var dof in datum.CustomizedDofs)
             {
-                dof.IsMatched = true;
+                dof.IsMatched = inDrfCandidates.Contains(dof.Name);
                 dof.IsChecked = dof.IsMatched && inDrfs.Contains(dof.Name);
             }
         });
@@ -864,7 +864,7 @@ namespace GeometricToleranceView
             // overlap, nothing changes.
             if (inIsCadSelection)
             {
-                var items = MainWindowModel.DatumDefinitionViewModel.ListItems.Where(item => item.Visibility == System.Windows.Visibility.Visible).OfType<FeatureViewItem>().ToList();
+                var items = MainWindowModel.DatumDefinitionViewModel.ListItems.OfType<FeatureViewItem>().Where(item => item.Visibility == System.Windows.Visibility.Visible).ToList();
                 List<ulong> commonPtrs = items.Select(item => item.UniqueID).Intersect(inFeaturePtrs).ToList();
                 if (!commonPtrs.Any())
                     return;
