@@ -300,9 +300,9 @@ namespace GeometricToleranceView.Services {
                 // when we updated the type using the drop down menu, we don't know the direction of the change, the user may have selected the upper or lower frame
                 // move segments from the lower frame into the prior frame
                 var aSegments = aTol.Segments;
-                // Reporting entries are kept here (false), because the segments move to the frame
-                // above rather than being deleted.
-                RemoveTolerance( aTolIndex, false );
+                // Reporting entries are removed here, because each moved segment gets a new
+                // reporting entry in the frame above.
+                RemoveTolerance( aTolIndex );
 
                 // For the first frame (index 0) there is no frame above, so its segments leave the
                 // view.
@@ -317,7 +317,7 @@ namespace GeometricToleranceView.Services {
                 // The indices are taken after the move, so they reflect the segments' new
                 // positions.
                 var allSegments = AllFeatCtrlFrameSegments.ToList();
-                _GeometricToleranceViewService.OnIsLowerSegmentChanged( true, aSegments.Select( segment => allSegments.IndexOf( segment ) ).ToList() );
+                _GeometricToleranceViewService.OnIsLowerSegmentChanged( true, aSegments.Select( segment => allSegments.FindIndex( s => s.FeatCtrlFrameSegment == segment.FeatCtrlFrameSegment ) ).ToList() );
             } // composite frame - bridged
             else if( aTol.ToleranceSymbol.ToleranceSymbolType == ToleranceSymbolType.CompositeToleranceBridged ) {
 
@@ -332,7 +332,7 @@ namespace GeometricToleranceView.Services {
                     RemoveSegment( inSender, lastSegment );
 
                     // delete ToleranceViewModel itself
-                    RemoveTolerance( aTolIndex, false );
+                    RemoveTolerance( aTolIndex );
 
                     // recreate the composite segments, either CompositeToleranceStart or CompositeToleranceNext
                     AddTolerancedSegments( inOldValue, inSender.Segments.Select( s => s.FeatCtrlFrameSegment ).Where( s => s != null ), aTolIndex );
@@ -341,7 +341,7 @@ namespace GeometricToleranceView.Services {
                     AddTolerancedSegments( inOldValue, lastSegment.FeatCtrlFrameSegment, aTolIndex + 1 );
 
                     // perform the same tasks as a delete if user changed from composite to single or additional segment
-                    _GeometricToleranceViewService.OnIsLowerSegmentChanged( false, new List<int> { GetSegmentIndex( lastSegment ) } );
+                    _GeometricToleranceViewService.OnIsLowerSegmentChanged( false, new List<int> { AllFeatCtrlFrameSegments.ToList().FindIndex( s => s.FeatCtrlFrameSegment == lastSegment.FeatCtrlFrameSegment ) } );
                 }
             }
             else {
