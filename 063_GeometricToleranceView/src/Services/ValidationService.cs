@@ -79,8 +79,9 @@ namespace GeometricToleranceView.Services
             //Only 1 segment exist
             if (features.Count <= 1)
             {
-                // Text that does not parse leaves 0, which passes the check below.
-                double.TryParse(tol, out double singleSegTol);
+                // Text that does not parse is rejected.
+                if (!double.TryParse(tol, out double singleSegTol))
+                    return false;
 
                 //if the segment is the only one, we will only check if it is more than zero.
                 return singleSegTol >= 0;
