@@ -1035,8 +1035,11 @@ namespace BladeScanRT.Controls.BladeNominalsSectionViewCtrl
 								// Every point is first reset to its normal look. Nose and tail
 								// marks are then reapplied, so a hover from the previous move does
 								// not stay.
-								this.ActivePoint = null;
-								this.ActivePointIndex = 0;
+								if (i == 0)
+								{
+									this.ActivePoint = null;
+									this.ActivePointIndex = 0;
+								}
 								c.Points[j].DrawRadius = this.PointRadius * this.DisplayFactor;
 								c.Points[j].Color = ColorInactiveCurve;
 								c.Points[j].HoveringOn = false;
@@ -1135,8 +1138,11 @@ namespace BladeScanRT.Controls.BladeNominalsSectionViewCtrl
 						Curve2D c = m_CurvesList[i];
 						for (int j = 0; j < c.Points.Count; ++j)
 						{
-							this.ActivePoint = null;
-							this.ActivePointIndex = 0;
+							if (i == 0)
+							{
+								this.ActivePoint = null;
+								this.ActivePointIndex = 0;
+							}
 							c.Points[j].DrawRadius = this.PointRadius * this.DisplayFactor;
 							c.Points[j].Color = ColorInactiveCurve;
 							if (NoseEndType == 0)
@@ -2536,6 +2542,9 @@ namespace BladeScanRT.Controls.BladeNominalsSectionViewCtrl
 		public void automatedZoomWindow()
 		{
 			// Each call creates a fresh timer with 100 ms ticks. Ten steps take about one second.
+			this.m_AutoZoomStartScale = this.MyScalePercentage;
+			this.m_AutoZoomStartOffsetX = this.MyOffsetX;
+			this.m_AutoZoomStartOffsetY = this.MyOffsetY;
 			this.m_AutomatedZoomTimer = new System.Windows.Forms.Timer();
 			this.m_AutomatedZoomTimer.Interval = 100;
 			this.m_AutomatedZoomTimer.Enabled = true;
@@ -2548,6 +2557,9 @@ namespace BladeScanRT.Controls.BladeNominalsSectionViewCtrl
 		/// </summary>
 		private double TotalSteps = 10;
 		private double CurrentStep;
+		private double m_AutoZoomStartScale;
+		private double m_AutoZoomStartOffsetX;
+		private double m_AutoZoomStartOffsetY;
 
 		private void m_AutomatedZoomTimer_Tick(object sender, EventArgs e)
 		{
@@ -2570,7 +2582,12 @@ namespace BladeScanRT.Controls.BladeNominalsSectionViewCtrl
 			// 100-pixel window, step 1 gives 400 - 300/10 = 370.
 			double w = this.Width - this.CurrentStep * (this.Width - zoomWidth) / this.TotalSteps;
 			double h = this.Height - this.CurrentStep * (this.Height - zoomHeight) / TotalSteps;
-			this.zoomWindow(0, 0, w, h);
+			double x = this.CurrentStep * zoomX / this.TotalSteps;
+			double y = this.CurrentStep * zoomY / this.TotalSteps;
+			this.MyScalePercentage = this.m_AutoZoomStartScale;
+			this.MyOffsetX = this.m_AutoZoomStartOffsetX;
+			this.MyOffsetY = this.m_AutoZoomStartOffsetY;
+			this.zoomWindow(x, y, w, h);
 			this.Invalidate();
 		}
 
@@ -2668,12 +2685,12 @@ namespace BladeScanRT.Controls.BladeNominalsSectionViewCtrl
 		/// </summary>
 		public void UnLock()
 		{
-			// Releases the confinement by clipping to the primary screen's bounds.
+			// Releases the confinement by clipping to the bounds of the whole virtual screen.
 			RECT r = new RECT();
-			r.top = 0;
-			r.left = 0;
-			r.bottom = System.Windows.Forms.Screen.PrimaryScreen.Bounds.Bottom;
-			r.right = System.Windows.Forms.Screen.PrimaryScreen.Bounds.Right;
+			r.top = System.Windows.Forms.SystemInformation.VirtualScreen.Top;
+			r.left = System.Windows.Forms.SystemInformation.VirtualScreen.Left;
+			r.bottom = System.Windows.Forms.SystemInformation.VirtualScreen.Bottom;
+			r.right = System.Windows.Forms.SystemInformation.VirtualScreen.Right;
 			NativeMethods.ClipCursor(ref r);
 		}
 
