@@ -294,7 +294,7 @@ namespace BladeScanRT.Controls.BladeNominalsSectionViewCtrl
         {
             // Reversal is skipped entirely while window selection is disabled. In that case the
             // context menu item does nothing.
-            if (!MySectionViewBox.EnabledSelectPointsByWindow) return;
+            if (section == null || !MySectionViewBox.EnabledSelectPointsByWindow) return;
 
             // Reversing the list moves every position, so the nose and tail points are cloned
             // first and found again afterwards. Point 2 of an end is captured and restored only
