@@ -98,8 +98,8 @@ namespace BladeScanRT.Controls.BladeSectionViewCtrl {
 
         /// <summary>
         /// Setting this property in code also forwards the value to the embedded display. A binding
-        /// or style writes through SetValue and skips this setter, and OnPropertyChanged does not
-        /// forward this property, so only direct assignment reaches the display.
+        /// or style writes through SetValue and skips this setter; OnPropertyChanged then forwards
+        /// the value to the display.
         /// </summary>
         public bool ShowSpeedZonePercentage {
             get { return (bool)GetValue( ShowSpeedZonePercentageProperty ); }
@@ -243,6 +243,8 @@ namespace BladeScanRT.Controls.BladeSectionViewCtrl {
                 MySectionViewCtrl.SlowZoneRadius = HighDensityZoneRadius * decelerateFactor;
             } else if (e.Property == MaxCPCircleRadiusProperty) {
                 MySectionViewCtrl.MaxCPCircleRadius = MaxCPCircleRadius;
+            } else if (e.Property == ShowSpeedZonePercentageProperty) {
+                MySectionViewCtrl.ShowSpeedZonePercentage = ShowSpeedZonePercentage;
             }
         }
         #endregion Methods
