@@ -1894,22 +1894,21 @@ namespace BladeScanRT.Controls.BladeSectionViewCtrl
         }
 
         /// <summary>
-        /// Releases the clip by setting it to the primary screen bounds. The clip is also cleared
+        /// Releases the clip by setting it to the virtual screen bounds. The clip is also cleared
         /// on every mouse-up through the finally block.
         /// </summary>
         public void UnLock()
         {
             var rectangle = new Rect();
 
-            rectangle.Top = 0;
+            rectangle.Top = SystemInformation.VirtualScreen.Top;
 
-            rectangle.Left = 0;
+            rectangle.Left = SystemInformation.VirtualScreen.Left;
 
-            // Only the primary screen bounds are used, so with more than one monitor the cursor
-            // stays on the primary screen.
-            rectangle.Bottom = Screen.PrimaryScreen.Bounds.Bottom;
+            // The virtual screen bounds cover every monitor, so the cursor can reach all of them.
+            rectangle.Bottom = SystemInformation.VirtualScreen.Bottom;
 
-            rectangle.Right = Screen.PrimaryScreen.Bounds.Right;
+            rectangle.Right = SystemInformation.VirtualScreen.Right;
 
             NativeMethods.ClipCursor(ref rectangle);
         }
