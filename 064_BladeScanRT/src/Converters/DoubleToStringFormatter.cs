@@ -45,9 +45,11 @@ namespace BladeScanRT.Converters {
             else {
                 object[] retVal = new object[2];
                 double val;
-                // On a parse failure both slots stay null; the negation applied in Convert is not
+                // On a parse failure both slots stay null; the negation applied in Convert is
                 // undone here.
                 if (double.TryParse(value.ToString(), out val)) {
+                    if (!this.minusTolShowNegative)
+                        val = val * -1;
                     retVal[0] = val;
                     retVal[1] = this.displayPrecision;
                 }
