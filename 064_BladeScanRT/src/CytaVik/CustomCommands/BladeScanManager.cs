@@ -841,7 +841,7 @@ namespace CytaVik.CustomCommands
                 // may be null if control points weren't supported.
                 if (SendDebugMessage)
                 {
-                    List<ControlPoint> ctList = definedScan.ControlPoints;
+                    List<ControlPoint> ctList = definedScan.ControlPoints ?? new List<ControlPoint>();
                     inMgr.PartProgramManager.CurrentSettings.DebugMessage =
                         string.Format("BladeScanRT - Create Control Points With Tag, Control Point Count = {0}", ctList.Count);
                     foreach (ControlPoint ct in ctList)
