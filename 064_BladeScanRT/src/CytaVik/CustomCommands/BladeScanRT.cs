@@ -877,11 +877,12 @@ namespace CytaVik.CustomCommands
         private static void splitBothData(IToolkitCommand line, ref IToolkitCommand lineCv,
             ref IToolkitCommand lineCc)
         {
-            // Needs at least two data points. The caller only calls this when the count is greater
-            // than zero, so a single-point line would throw on the index.
+            // The caller only calls this when the count is greater than zero. A single-point line
+            // skips the direction check below.
             IPoint firstPoint = ((IMeasuredLine)line).DataPoints[0];
-            IPoint secondPoint =
-                ((IMeasuredLine)line).DataPoints[1];
+            IPoint secondPoint = ((IMeasuredLine)line).DataPoints.Count > 1
+                ? ((IMeasuredLine)line).DataPoints[1]
+                : null;
             int count = ((IMeasuredLine)line).DataPoints.Count;
             if (firstPoint is IContactPoint && secondPoint is IContactPoint)
             {
