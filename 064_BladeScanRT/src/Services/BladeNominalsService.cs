@@ -278,10 +278,10 @@ namespace BladeScanRT.Services
                                         // tokens (position only).
                                         if (sectionDataTokens.Length == 8)
                                         {
-                                            var pos = new Point3(Convert.ToDouble(sectionDataTokens[0]), Convert.ToDouble(sectionDataTokens[1]), Convert.ToDouble(sectionDataTokens[2]));
-                                            var ijk = new Point3(Convert.ToDouble(sectionDataTokens[3]), Convert.ToDouble(sectionDataTokens[4]), Convert.ToDouble(sectionDataTokens[5]));
-                                            var twoDDeviationToleranceValue = Convert.ToDouble(sectionDataTokens[6]);
-                                            var threeDDeviationToleranceValue = Convert.ToDouble(sectionDataTokens[7]);
+                                            var pos = new Point3(Convert.ToDouble(sectionDataTokens[0], CultureInfo.InvariantCulture), Convert.ToDouble(sectionDataTokens[1], CultureInfo.InvariantCulture), Convert.ToDouble(sectionDataTokens[2], CultureInfo.InvariantCulture));
+                                            var ijk = new Point3(Convert.ToDouble(sectionDataTokens[3], CultureInfo.InvariantCulture), Convert.ToDouble(sectionDataTokens[4], CultureInfo.InvariantCulture), Convert.ToDouble(sectionDataTokens[5], CultureInfo.InvariantCulture));
+                                            var twoDDeviationToleranceValue = Convert.ToDouble(sectionDataTokens[6], CultureInfo.InvariantCulture);
+                                            var threeDDeviationToleranceValue = Convert.ToDouble(sectionDataTokens[7], CultureInfo.InvariantCulture);
                                             // Convert CAD space into the PP space
                                             trans.TransformPointBack(Transform.TransformOptions.TransformationOptionTranslationAndRotation, pos, ref pos);
                                             trans.TransformPointBack(Transform.TransformOptions.TransformationOptionRotationOnly, ijk, ref ijk);
@@ -290,8 +290,8 @@ namespace BladeScanRT.Services
                                         }
                                         else if (sectionDataTokens.Length == 6)
                                         {
-                                            var pos = new Point3(Convert.ToDouble(sectionDataTokens[0]), Convert.ToDouble(sectionDataTokens[1]), Convert.ToDouble(sectionDataTokens[2]));
-                                            var ijk = new Point3(Convert.ToDouble(sectionDataTokens[3]), Convert.ToDouble(sectionDataTokens[4]), Convert.ToDouble(sectionDataTokens[5]));
+                                            var pos = new Point3(Convert.ToDouble(sectionDataTokens[0], CultureInfo.InvariantCulture), Convert.ToDouble(sectionDataTokens[1], CultureInfo.InvariantCulture), Convert.ToDouble(sectionDataTokens[2], CultureInfo.InvariantCulture));
+                                            var ijk = new Point3(Convert.ToDouble(sectionDataTokens[3], CultureInfo.InvariantCulture), Convert.ToDouble(sectionDataTokens[4], CultureInfo.InvariantCulture), Convert.ToDouble(sectionDataTokens[5], CultureInfo.InvariantCulture));
                                             // Transformation to PartProgram
                                             trans.TransformPointBack(Transform.TransformOptions.TransformationOptionTranslationAndRotation, pos, ref pos);
                                             trans.TransformPointBack(Transform.TransformOptions.TransformationOptionRotationOnly, ijk, ref ijk);
@@ -299,7 +299,7 @@ namespace BladeScanRT.Services
                                         }
                                         else if (sectionDataTokens.Length == 3)
                                         {
-                                            var pos = new Point3(Convert.ToDouble(sectionDataTokens[0]), Convert.ToDouble(sectionDataTokens[1]), Convert.ToDouble(sectionDataTokens[2]));
+                                            var pos = new Point3(Convert.ToDouble(sectionDataTokens[0], CultureInfo.InvariantCulture), Convert.ToDouble(sectionDataTokens[1], CultureInfo.InvariantCulture), Convert.ToDouble(sectionDataTokens[2], CultureInfo.InvariantCulture));
                                             // A 3-token point gets a zero vector, which
                                             // findZeroVector reports later.
                                             var ijk = new Point3(0.0, 0.0, 0.0);
