@@ -32,8 +32,8 @@ namespace BladeScanRT.Views.EditNominalsView.Commands
 
         public bool CanExecuteCommand(object param)
         {
-            // Throws if Sections is null, for example before any import.
-            return ViewModel.Sections.Count > 0;
+            // Sections is null before any import, so nothing can be exported yet.
+            return ViewModel.Sections != null && ViewModel.Sections.Count > 0;
         }
 
         public IRelayCommand<object> Wire(IViewModel viewModel)
