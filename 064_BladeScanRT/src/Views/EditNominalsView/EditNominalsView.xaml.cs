@@ -320,11 +320,17 @@ namespace BladeScanRT.Views.EditNominalsView
             if (isSkewAngleChanged)
             {
                 // When the skew changes, no initial nose or tail point goes to the cutter, so the
-                // generator finds its own; the old first picks are kept only to locate the nearest
+                // generator finds its own; the old picks are kept only to locate the nearest
                 // new indices afterwards. The stored indices are 1-based, so each one is reduced
                 // by one before indexing Points.
                 nosePoint1 = (BladeSectionPoint) tempSection.Points[tempSection.NosePointIndex1 - 1].Clone();
                 tailPoint1 = (BladeSectionPoint) tempSection.Points[tempSection.TailPointIndex1 - 1].Clone();
+                if (viewModel.SelectedSection.NoseEndType != SectionTypeEnum.Spline)
+                    initNosePointInMachineSpace2 =
+                        (BladeSectionPoint) tempSection.Points[tempSection.NosePointIndex2 - 1].Clone();
+                if (viewModel.SelectedSection.TailEndType != SectionTypeEnum.Spline)
+                    initTailPointInMachineSpace2 =
+                        (BladeSectionPoint) tempSection.Points[tempSection.TailPointIndex2 - 1].Clone();
             }
             else
             {
@@ -403,6 +409,12 @@ namespace BladeScanRT.Views.EditNominalsView
             // The cut is made in the alignment frame and is brought back to the machine frame
             // here, before its points replace those of the copy.
             var transform = new BladeTransform(viewModel.OwnerCommand.CurrentAlignment);
+            if (initNosePointInMachineSpace != null)
+                initNosePointInMachineSpace = transform.DoTransform(TransformDirectionEnum.ToMachineFrame,
+                    initNosePointInMachineSpace);
+            if (initTailPointInMachineSpace != null)
+                initTailPointInMachineSpace = transform.DoTransform(TransformDirectionEnum.ToMachineFrame,
+                    initTailPointInMachineSpace);
             sectionInMachineSpace = transform.DoTransform(TransformDirectionEnum.ToMachineFrame,
                 sectionInMachineSpace);
             tempSection.Points = sectionInMachineSpace.Points;
