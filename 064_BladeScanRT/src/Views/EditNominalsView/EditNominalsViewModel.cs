@@ -299,8 +299,8 @@ namespace BladeScanRT.Views.EditNominalsView
 
         #region Constructers
         /// <summary>
-        /// Used for design time. OwnerCommand stays null here, so readGlobalSettings throws unless
-        /// the base types guard against it.
+        /// Used for design time. OwnerCommand stays null here, so readGlobalSettings is skipped
+        /// and the display flags keep their defaults.
         /// </summary>
         public EditNominalsViewModel()
         {
@@ -326,7 +326,7 @@ namespace BladeScanRT.Views.EditNominalsView
 
             // Must run after the display flags exist, because it overwrites them with the stored
             // values.
-            readGlobalSettings();
+            if (OwnerCommand != null) { readGlobalSettings(); }
         }
 
         /// <summary>
