@@ -152,9 +152,8 @@ namespace BladeScanRT.Views.MainView
                     // redraws and refreshes commands.
                     if (value != null && value.Count >= 1)
                     {
-                        // MainWindow must be assigned before the selection changes, or this call
-                        // throws.
-                        MainWindow.updateTextBoxesDataContext(value.Count > 1);
+                        // While MainWindow is not yet assigned, the text box update is skipped.
+                        MainWindow?.updateTextBoxesDataContext(value.Count > 1);
                         if (value.Count > 1)
                         {
                             // With several rows selected no single section's data can be edited,
@@ -682,7 +681,7 @@ namespace BladeScanRT.Views.MainView
             else
             {
                 // SelectedIndex may be -1 here, which would make the indexer throw.
-                if (Sections != null && Sections.Count > 0 && SelectedIndex < Sections.Count)
+                if (Sections != null && Sections.Count > 0 && SelectedIndex >= 0 && SelectedIndex < Sections.Count)
                 {
                     drawSectionOnCad(Sections[SelectedIndex]);
                 }
