@@ -1,6 +1,7 @@
 // Stand-in for Telerik Document Processing's format providers: Xlsx and Xlsm through ClosedXML (an .xlsm keeps its
-// macros); CSV and tab-separated TXT are read and written here, one sheet (the active one) per file; PDF export is
-// not carried (its only caller, the report's PDF export, is never called).
+// macros); Xls import only, its cell values read through ExcelDataReader; CSV and tab-separated TXT are read and
+// written here, one sheet (the active one) per file; PDF export is not carried (its only caller, the report's PDF
+// export, is never called).
 using System;
 using System.Collections.Generic;
 using System.Globalization;
@@ -8,6 +9,7 @@ using System.IO;
 using System.Linq;
 using System.Text;
 using ClosedXML.Excel;
+using ExcelDataReader;
 using Telerik.Windows.Documents.Spreadsheet.Model;
 
 namespace Telerik.Windows.Documents.Spreadsheet.FormatProviders
@@ -168,6 +170,34 @@ namespace Telerik.Windows.Documents.Spreadsheet.FormatProviders.OpenXml.Xlsm
 {
     public class XlsmFormatProvider : Xlsx.XlsxFormatProvider
     {
+    }
+}
+
+namespace Telerik.Windows.Documents.Spreadsheet.FormatProviders.Xls
+{
+    public class XlsFormatProvider
+    {
+        /// <summary>Each sheet of the binary workbook, under its name, with its cell values (no formatting).</summary>
+        public Workbook Import(Stream input)
+        {
+            var workbook = new XLWorkbook();
+            using (IExcelDataReader reader = ExcelReaderFactory.CreateBinaryReader(input))
+            {
+                do
+                {
+                    IXLWorksheet sheet = workbook.Worksheets.Add(reader.Name);
+                    for (int row = 1; reader.Read(); row++)
+                    {
+                        for (int column = 0; column < reader.FieldCount; column++)
+                        {
+                            sheet.Cell(row, column + 1).Value = XLCellValue.FromObject(reader.GetValue(column));
+                        }
+                    }
+                }
+                while (reader.NextResult());
+            }
+            return new Workbook(workbook);
+        }
     }
 }
 

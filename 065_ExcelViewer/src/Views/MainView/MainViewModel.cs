@@ -179,6 +179,13 @@ namespace ExcelViewer.Views.MainView
 			{
 				case ".xls":
 				case ".xlt":
+					using (Stream input = new FileStream(@excelFile, FileMode.Open, FileAccess.Read, FileShare.ReadWrite))
+					{
+						this.Workbook = new Telerik.Windows.Documents.Spreadsheet.FormatProviders.Xls.XlsFormatProvider().Import(input);
+						protectWorkbook(this.Workbook);
+					}
+					break;
+
 				case ".xlsx":
 				case ".xlsm":
 				case ".xltm":
