@@ -175,14 +175,19 @@ namespace Garrolor.Help.View.Views.HelpView
     private static Dictionary<string, IHelpProviderInfo> HelpProviders = new();
     public event HelpErrorHandler OnHelpError;
     public event OnModalHelpClosed OnModalHelpClosed;
+    private static bool _HelpCommandRegistered;
     /// <summary>
-    /// The Help command binding is registered for every FrameworkElement class-wide, and each
-    /// constructed HelpView registers again.
+    /// The Help command binding is registered for every FrameworkElement class-wide, once, by the
+    /// first constructed HelpView.
     /// </summary>
     public HelpView() : base()
     {
       // help command
-      CommandManager.RegisterClassCommandBinding(typeof(FrameworkElement), new CommandBinding(ApplicationCommands.Help, HelpCommandExecuted, HelpCommandCanExecute));
+      if (!_HelpCommandRegistered)
+      {
+        _HelpCommandRegistered = true;
+        CommandManager.RegisterClassCommandBinding(typeof(FrameworkElement), new CommandBinding(ApplicationCommands.Help, HelpCommandExecuted, HelpCommandCanExecute));
+      }
       InitializeComponent();
 
       Loaded += HelpView_Loaded;
