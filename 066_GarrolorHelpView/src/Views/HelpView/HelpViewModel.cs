@@ -467,9 +467,9 @@ namespace Garrolor.Help.View.Views.HelpView {
 
 							String root = directoryInfo.ToString();
 							if (useContextHelp) {
-								// For secure web help the fallback root is the location string
-								// itself, not its parent folder.
-								var contextDir = new DirectoryInfo(HelpContextLocation);
+								// For secure web help the fallback root is the folder that
+								// holds the module location.
+								var contextDir = new FileInfo(HelpContextLocation).Directory;
 								if (contextDir != null) {
 									root = contextDir.ToString();
 								}
@@ -577,7 +577,7 @@ namespace Garrolor.Help.View.Views.HelpView {
 				String key2 = useContextHelp ? HelpContext : "Default";
 				// Without a matching context the "Default" topic table is used, so it must exist
 				// when a topic is given.
-				Int32 id2 = ContextDirTopics[key2];
+				Int32 id2 = String.IsNullOrEmpty(topic) ? -1 : ContextDirTopics[key2];
 
 				if (!String.IsNullOrEmpty(topic)) {
 					if (TableContentOfTopics[id2].ContainsKey(topic)) {
