@@ -112,7 +112,7 @@ namespace Adapter.Service.Recent.Embedded {
 			// list leaves nothing selected. Other IList types are checked but keep the previous
 			// selection.
 			if (i_Nodes is List<INode> tempList) {
-				SelectedPlaylistItems.Clear();
+				SelectedPlaylistItems = new List<INode>();
 				// A single null node rejects the whole selection.
 				if (tempList.TrueForAll(i_X => i_X != null) == false) {
 					return false;
