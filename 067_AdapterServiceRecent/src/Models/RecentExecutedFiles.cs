@@ -118,9 +118,9 @@ namespace Adapter.Service.Recent.Models
                 return false;
             }
 
-            // Throws if any stored item has a null UID, which includes items added with the
-            // default i_RoutineId.
-            var existingItem = RecentExecutedItems.FirstOrDefault(i_Item => i_Item.UID.Equals(i_RecentExecutedItemExecutedItem.UID));
+            // Stored items with a null UID, which includes items added with the default
+            // i_RoutineId, are compared by value as well.
+            var existingItem = RecentExecutedItems.FirstOrDefault(i_Item => object.Equals(i_Item.UID, i_RecentExecutedItemExecutedItem.UID));
             if (existingItem == null)
             {
                 if (i_RecentExecutedItemExecutedItem.Init(_container))
@@ -283,7 +283,14 @@ namespace Adapter.Service.Recent.Models
                 // finished.
                 Parallel.ForEach(RecentExecutedItems.ToList(), async i_Item =>
                 {
-                    await i_Item.UpdateInfoFromService(false);
+                    try
+                    {
+                        await i_Item.UpdateInfoFromService(false);
+                    }
+                    catch (System.Exception err)
+                    {
+                        _logger?.Error($"{this}>>> {err.Message}:{err.InnerException?.Message} {err.Source}");
+                    }
                 });
             });
         }
