@@ -100,24 +100,24 @@ namespace Adapter.Service.Recent
             return Task.FromResult(new Tuple<bool, string>(false, "Not Implemented"));
         }
 
-        public Task<Tuple<IList<INode>, string>> Read<T>(IList<ISecurityToken> i_SecurityTokens,
+        public async Task<Tuple<IList<INode>, string>> Read<T>(IList<ISecurityToken> i_SecurityTokens,
             INode i_Parent = null, CancellationToken? i_CancellationToken = null,
             IProgress<IProgressProvider> i_Progress = null) where T : INode
         {
             var listNodes = new List<INode>();
             if (_recentItems.RecentExecutedItems.Any())
             {
-                // ForEach does not await the async lambda, so the returned list may still be empty
-                // or partly filled when the task completes, and entries are added in completion
-                // order.
-                _recentItems.RecentExecutedItems.ForEach(async (i_Node) =>
+                // Each entry is loaded in turn, so the returned list is complete when the task
+                // completes and keeps the order of the recent entries; a copy is walked, as the
+                // entries may change while a load is awaited.
+                foreach (var i_Node in _recentItems.RecentExecutedItems.ToList())
                 {
                     await i_Node.LoadRealNode(i_SecurityTokens, i_Node.UID, i_CancellationToken, i_Progress);
                     listNodes.Add(i_Node.InnerNode);
-                });
+                }
             }
 
-            return Task.FromResult(new Tuple<IList<INode>, string>(listNodes, string.Empty));
+            return new Tuple<IList<INode>, string>(listNodes, string.Empty);
         }
 
         public Task<Tuple<bool, string>> Delete(IList<ISecurityToken> i_SecurityTokens, INode i_Node,
