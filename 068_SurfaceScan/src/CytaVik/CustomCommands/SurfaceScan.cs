@@ -397,9 +397,12 @@ namespace CytaVik.CustomCommands
                 return;
             }
 
-            if (isCommunicationWithControllorLost() && executionManager is IExecuteDialog executeDialog2)
+            if (isCommunicationWithControllorLost())
             {
-                executeDialog2.ShowError(global::SurfaceScan.Properties.Resources.NoCommunicationWithController);
+                if (executionManager is IExecuteDialog executeDialog2)
+                {
+                    executeDialog2.ShowError(global::SurfaceScan.Properties.Resources.NoCommunicationWithController);
+                }
                 return;
             }
 
@@ -1016,7 +1019,7 @@ namespace CytaVik.CustomCommands
 
         public bool doesCopExistDownwards(string copID)
         {
-            return findCOPIDList(false).IndexOf(copID) != -1;
+            return findCOPIDList(false).Exists(s => s.Equals(copID, StringComparison.OrdinalIgnoreCase));
         }
 
         public bool isAnySensorParameterChanged()
@@ -1193,7 +1196,7 @@ namespace CytaVik.CustomCommands
 
             if (iCmd is IPointCloud)
             {
-                searchResultantCopNameList.Add(iCmd.ID.ToUpper());
+                searchResultantCopNameList.Add(iCmd.ID);
             }
             return true;
         }
@@ -1245,8 +1248,8 @@ namespace CytaVik.CustomCommands
                 id = id.Substring(0, index);
             }
 
-            // The comparison is case-sensitive. findCOPIDList returns upper-cased IDs, so a lookup
-            // with one of those names matches only IDs that are already upper case.
+            // The comparison is case-sensitive. findCOPIDList returns IDs with their original case,
+            // so a lookup with one of those names matches the command it came from.
             if (id == pointCloudSearchingName)
             {
                 if (command is IPointCloud point_Cloud)

@@ -264,7 +264,7 @@ namespace SurfaceScan.Views.MainView
         {
             // An ID already in the list passes at once. Otherwise an ID that exists further down
             // is refused, and a new one is inserted above only if the user says Yes.
-            if (AvailableReferencedCOPIDs.FirstOrDefault(s => s.Equals(DisplayCOPID)) == null)
+            if (AvailableReferencedCOPIDs.FirstOrDefault(s => s.Equals(DisplayCOPID, StringComparison.OrdinalIgnoreCase)) == null)
             {
                 if(OwnerCommand.doesCopExistDownwards(DisplayCOPID)) 
                 { 
