@@ -170,7 +170,7 @@ namespace SurfaceScan.Views.MainView
             HelpTopic = new HelpTopicClass
             {
                 Topic = (uint)91039,
-                HelpManager = OwnerCommand.CommandManager.PartProgramManager.HelpManager
+                HelpManager = OwnerCommand?.CommandManager.PartProgramManager.HelpManager
             };
             AvailableReferencedCOPIDs = new ObservableCollection<string>();
 
@@ -240,8 +240,8 @@ namespace SurfaceScan.Views.MainView
             // SaveToCommand.
             CenterOfROI = new ROIPoint3(OwnerCommand.CenterOfROI);
 
-            // The handler is attached to each new copy; the copy made by readMachinePosition has
-            // none, so later edits to it do not redraw.
+            // The handler is attached to each new copy, including the one made by
+            // readMachinePosition.
             CenterOfROI.PropertyChanged += CenterOfROI_PropertyChanged;
 
             ROIWidthInRoutineUnit = OwnerCommand.ROIWidthInRoutineUnit;
@@ -352,6 +352,7 @@ namespace SurfaceScan.Views.MainView
                 (mgr as IReadMachinePosition).ReadMachinePosition(ref tempResult, ref unused1, ref unused2, ref unused3);
 
                 CenterOfROI = new ROIPoint3(tempResult);
+                CenterOfROI.PropertyChanged += CenterOfROI_PropertyChanged;
 
                 DrawService.Redraw(OwnerCommand, CenterOfROI.toPoint3(), ROIWidthInRoutineUnit, ROIHeightInRoutineUnit);
             }
