@@ -78,9 +78,7 @@ namespace Honeycomb.Sdk.v1_0.Adapter.Events
                             {
                                 // Only a snapshot of the subscriber keys is used, so subscribers
                                 // added during the call are not invoked.
-                                _factory
-                                    .ContinueWhenAll
-                                        (new ConcurrentBag<Task>(
+                                var r_Tasks = new ConcurrentBag<Task>(
                                             new ConcurrentBag<object>(r_Subscribers.Keys)
                                                 .Where(i_P => i_P != i_Sender
                                                     && r_Subscribers.ContainsKey(i_P))
@@ -140,9 +138,17 @@ namespace Honeycomb.Sdk.v1_0.Adapter.Events
                                                             })
                                                         );
                                                 }))
-                                                .ToArray()
-                                        ,
-                                        r_TaskCompletionSource.SetResult);
+                                                .ToArray();
+
+                                if (r_Tasks.Length == 0)
+                                {
+                                    Log(i_Sender, "No known subscribers", r_EventType);
+                                    r_TaskCompletionSource.SetResult(null);
+                                }
+                                else
+                                {
+                                    _factory.ContinueWhenAll(r_Tasks, r_TaskCompletionSource.SetResult);
+                                }
                             }
                             else
                             {
@@ -178,9 +184,14 @@ namespace Honeycomb.Sdk.v1_0.Adapter.Events
                 Task<TEvent> i_EventDataTask
             )
         {
-            // The List is not synchronized, so concurrent Publish calls race on this Add.
-            _backgroundTasks
-                .Add(Task.Run(() => ProcessSynchronous(i_Sender, i_EventDataTask)));
+            // The List is not synchronized by itself, so every access takes its lock; completed
+            // tasks are dropped so the list does not keep growing.
+            lock (_backgroundTasks)
+            {
+                _backgroundTasks.RemoveAll(i_X => i_X.IsCompleted);
+                _backgroundTasks
+                    .Add(Task.Run(() => ProcessSynchronous(i_Sender, i_EventDataTask)));
+            }
         }
 
         private void ProcessSynchronous<TEvent>
@@ -439,14 +450,25 @@ namespace Honeycomb.Sdk.v1_0.Adapter.Events
         {
             Log(_adapter, "Disposing", GetChannelType());
 
-            var r_BackgroundTasks = _backgroundTasks
+            Task[] r_PendingTasks;
+            lock (_backgroundTasks)
+            {
+                r_PendingTasks = _backgroundTasks.ToArray();
+            }
+            var r_BackgroundTasks = r_PendingTasks
                 .Count(i_X => !i_X.IsCompleted);
             if (r_BackgroundTasks > 0)
             {
                 Log(_adapter, $"Waiting for {r_BackgroundTasks} episodes to complete", GetChannelType());
-                // A faulted background task makes WaitAll throw, and then the broadcast is never
-                // stopped and the hub is not cleared.
-                Task.WaitAll(_backgroundTasks.ToArray());
+                // A faulted background task makes WaitAll throw; that is caught so the broadcast
+                // is still stopped and the hub is cleared.
+                try
+                {
+                    Task.WaitAll(r_PendingTasks);
+                }
+                catch (AggregateException)
+                {
+                }
                 Log(_adapter, "Episodes are complete", GetChannelType());
             }
 
