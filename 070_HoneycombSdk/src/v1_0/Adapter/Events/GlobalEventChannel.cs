@@ -58,9 +58,12 @@ namespace Honeycomb.Sdk.v1_0.Adapter.Events
                 .RemoveAll(i_X => i_X.Key == typeof(T1));
             GlobalEndSubscribersWaitingForPublishers
                 .RemoveAll(i_X => i_X.Key == typeof(T1));
-            // Disposes the channel provider of every global publisher, not only those of kind T1,
-            // while only T1 instances are removed.
-            GlobalPublishers.ForEach(i_X => i_X.ChannelProvider.Dispose());
+            // Disposes the channel providers of the T1 publishers that are removed below.
+            GlobalPublishers.ForEach(i_X =>
+            {
+                if (i_X.GetType() == typeof(T1))
+                    i_X.ChannelProvider.Dispose();
+            });
             // Matches the exact runtime type, so subclasses of T1 stay in the list.
             GlobalPublishers.RemoveAll(i_X => i_X.GetType() == typeof(T1));
         }
