@@ -76,8 +76,7 @@ namespace Honeycomb.Sdk.v1_0
       if (typeof(IView).IsAssignableFrom(typeof(T)))
       {
         var list = i_Container.Views.SelectMany(i_AdapterView => i_AdapterView.Views).OfType<T>();
-        foreach (var item in list)
-          i_Action(item);
+        return list.ForEachAsync(i_Action);
       }
       if (typeof(IAdapterService).IsAssignableFrom(typeof(T)))
       {
