@@ -26,9 +26,9 @@ namespace CommonResources
 
         public static string GetUserVisibleDataPath()
         {
-            // 256 characters is enough for MAX_PATH (260 with terminator only just), which
+            // 260 characters is MAX_PATH (including the terminator), which
             // SHGetFolderPath expects the buffer to hold.
-            StringBuilder szPath = new StringBuilder(256);
+            StringBuilder szPath = new StringBuilder(260);
             // The return code is not checked; on failure the buffer may stay empty and an empty
             // string is returned.
             int result = SHGetFolderPath(0, CSIDL_PERSONAL + CSIDL_FLAG_CREATE, 0, 0, szPath);
@@ -37,21 +37,21 @@ namespace CommonResources
 
         public static string GetUserHiddenDataPath()
         {
-            StringBuilder szPath = new StringBuilder(256);
+            StringBuilder szPath = new StringBuilder(260);
             int result = SHGetFolderPath(0, CSIDL_LOCAL_APPDATA + CSIDL_FLAG_CREATE, 0, 0, szPath);
             return szPath.ToString();
         }
 
         public static string GetSystemVisibleDataPath()
         {
-            StringBuilder szPath = new StringBuilder(256);
+            StringBuilder szPath = new StringBuilder(260);
             int result = SHGetFolderPath(0, CSIDL_COMMON_DOCUMENTS + CSIDL_FLAG_CREATE, 0, 0, szPath);
             return szPath.ToString();
         }
 
         public static string GetSystemHiddenDataPath()
         {
-            StringBuilder szPath = new StringBuilder(256);
+            StringBuilder szPath = new StringBuilder(260);
             int result = SHGetFolderPath(0, CSIDL_COMMON_APPDATA + CSIDL_FLAG_CREATE, 0, 0, szPath);
             return szPath.ToString();
         }
