@@ -11,7 +11,7 @@ namespace BlueFire.Communication.Messaging.Services.Business
     public class RequestActivateCalibration : BusinessEvent
     {
         [JsonConstructor]
-        public RequestActivateCalibration(BfKey itemId, CalibrationAction action)
+        public RequestActivateCalibration([JsonProperty("ActOnItemId")] BfKey itemId, CalibrationAction action)
             : base(itemId, Guid.NewGuid())
         {
             this.Action = action;
