@@ -16,7 +16,7 @@ namespace BlueFire.Communication.Messaging.Services.Connection
         /// Both properties are get-only and are restored through this constructor.
         /// </summary>
         [JsonConstructor]
-        public ConnectionStatusEvent(BfKey id, ConnectionState connectionState)
+        public ConnectionStatusEvent(BfKey id, [JsonProperty("State")] ConnectionState connectionState)
         {
             Id = id;
             State = connectionState;
