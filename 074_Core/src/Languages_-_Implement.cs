@@ -43,9 +43,8 @@ namespace Core
 		{
 			unchecked
 			{
-				// The hash mixes ID and FullName while Equals compares ID only, so equal entries
-				// can hash differently.
-				return ((ID != null ? ID.GetHashCode() : 0) * 397) ^ (FullName != null ? FullName.GetHashCode() : 0);
+				// The hash uses ID only, matching Equals.
+				return ID != null ? ID.GetHashCode() : 0;
 			}
 		}
 
