@@ -58,6 +58,9 @@ namespace Garrolor.Metrology.Controls.Behaviors
             if (AspectRatioHeight == 0 || AspectRatioWidth == 0)
                 return;
 
+            if (AssociatedObject == null)
+                return;
+
 
             // For example, 16 by 9 gives a ratio of about 1.778, and 3 by 4 gives 0.75.
             var xRatio = (double)AspectRatioWidth / (double)AspectRatioHeight;
@@ -105,6 +108,8 @@ namespace Garrolor.Metrology.Controls.Behaviors
         protected override void OnAttached()
         {
             base.OnAttached();
+            if (!DesignerProperties.GetIsInDesignMode(this))
+                UpdateSize();
 
         }
 
