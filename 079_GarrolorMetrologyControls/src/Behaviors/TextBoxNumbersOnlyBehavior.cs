@@ -176,16 +176,16 @@ namespace Garrolor.Metrology.Controls.Behaviors
 
             // Text that cannot be parsed leaves the value at 0, which is then clamped and
             // formatted like any other value.
-            double.TryParse(xCleanedField, NumberStyles.Any, CultureInfo.CurrentCulture, out xTempVal);
+            double.TryParse(xCleanedField, NumberStyles.Any, CultureInfo.InvariantCulture, out xTempVal);
             
             if(xTempVal < MinValue)
             {
-                xCleanedField = MinValue.ToString(CultureInfo.CurrentCulture);
+                xCleanedField = MinValue.ToString(CultureInfo.InvariantCulture);
             }
 
             if (xTempVal > MaxValue)
             {
-                xCleanedField = MaxValue.ToString(CultureInfo.CurrentCulture);
+                xCleanedField = MaxValue.ToString(CultureInfo.InvariantCulture);
             }
 
             // The sign is removed before trimming so that TrimStart can reach the leading zeros.
@@ -294,9 +294,15 @@ namespace Garrolor.Metrology.Controls.Behaviors
             {
                 string xPastedText = Convert.ToString(e.DataObject.GetData(DataFormats.Text));
 
-                // Only the pasted fragment is checked, not the text it would produce once combined
-                // with the existing content.
-                if (!ValidateText(xPastedText))
+                // The check runs on the text the paste would produce once combined with the
+                // existing content.
+                string xText;
+                if (TreatSelectedText(out xText))
+                    xText = (xText ?? AssociatedObject.Text).Insert(AssociatedObject.SelectionStart, xPastedText);
+                else
+                    xText = AssociatedObject.Text.Insert(AssociatedObject.CaretIndex, xPastedText);
+
+                if (!ValidateText(xText))
                     e.CancelCommand();
             }
             else
