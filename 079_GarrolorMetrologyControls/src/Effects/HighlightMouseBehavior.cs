@@ -88,6 +88,7 @@ namespace Garrolor.Metrology.Controls.Effects
 
     private void AssociatedObject_MouseEnter(object sender, MouseEventArgs e)
     {
+      AssociatedObject.MouseMove -= AssociatedObject_MouseMove;
       AssociatedObject.MouseMove += AssociatedObject_MouseMove;
       // Brightness is restored from this behavior's value when the pointer enters.
       _effect.Brightness = Brightness;
