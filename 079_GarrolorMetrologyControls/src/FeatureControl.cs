@@ -232,7 +232,7 @@ namespace Garrolor.Metrology.Controls
                                   new UIPropertyMetadata(null));
       SelectedItemsProperty = DependencyProperty.Register(
                                   "SelectedItems", typeof(SortableListItemCollection<ListItem>), typeof(FeatureControl),
-                                  new UIPropertyMetadata(new SortableListItemCollection<ListItem>()));
+                                  new UIPropertyMetadata(null));
       FiltersProperty = DependencyProperty.Register(
                                   "Filters", typeof(ObservableCollection<FilterGroup>), typeof(FeatureControl),
                                   new UIPropertyMetadata(null));
@@ -276,6 +276,11 @@ namespace Garrolor.Metrology.Controls
                                    "SelectionChanged", typeof(Action), typeof(FeatureControl),
                                    new PropertyMetadata(null));
       DefaultStyleKeyProperty.OverrideMetadata(typeof(FeatureControl), new FrameworkPropertyMetadata(typeof(FeatureControl)));
+    }
+
+    public FeatureControl()
+    {
+      SetCurrentValue(SelectedItemsProperty, new SortableListItemCollection<ListItem>());
     }
 
     public override void OnApplyTemplate()
