@@ -52,7 +52,7 @@ namespace Garrolor.Metrology.Controls
         /// <summary>
         /// Dependency for the selected geometric shape
         /// </summary>
-        public static readonly DependencyProperty SelectedShapeProperty = DependencyProperty.Register("SelectedShape", typeof(GeometricIcons), typeof(FeatureControlFrame), new UIPropertyMetadata(null));
+        public static readonly DependencyProperty SelectedShapeProperty = DependencyProperty.Register("SelectedShape", typeof(GeometricIcons), typeof(FeatureControlFrame), new UIPropertyMetadata(GeometricIcons.Blank));
         
         /// <summary>
         /// Value of the geometry.
