@@ -45,6 +45,7 @@ namespace SmartRemoteProxy
             StatusDataInterface.Instance.InterfaceCalibrationStepRequestedCB = pCalibrationCallbackFunction_p;
             m_CalibrationConfigRequest.Getorset = CalibrationConfigRequest.Types.GetOrSet.Set;
             m_CalibrationConfigRequest.TypeOfValue = CalibrationConfigRequest.Types.ValueType.InitLateralResCalib;
+            m_CalibrationConfigRequest.FileNames.Clear();
             m_CalibrationConfigRequest.FileNames.Add(pCalibrationProcedureInfoFilesRootPath_p);
 
             m_CalibrationConfigRequest.FileNames.Add(pCalibrationProcedureStepsInstructionsFileName_p);
@@ -99,6 +100,7 @@ namespace SmartRemoteProxy
             m_CalibrationConfigRequest.Getorset = CalibrationConfigRequest.Types.GetOrSet.Set;
             m_CalibrationConfigRequest.TypeOfValue = CalibrationConfigRequest.Types.ValueType.InitFlatnessCalib;
             m_CalibrationConfigRequest.BValue = CheckLateralResolutionCalibratedStatus_p;
+            m_CalibrationConfigRequest.FileNames.Clear();
             m_CalibrationConfigRequest.FileNames.Add(pCalibrationProcedureInfoFilesRootPath_p);
             m_CalibrationConfigRequest.FileNames.Add(pCalibrationProcedureStepsInstructionsFileName_p);
             m_CalibrationConfigRequest.FileNames.Add(pCalibrationProcedureStepsPositioningInfosFileName_p);
