@@ -335,9 +335,8 @@ namespace SmartRemoteProxy
                 pHeightDataOffset_p = 0;
 
                 var datarequest = new DataRequest();
-                // This sends the same request type as the single-layer extended call,
-                // GetExtendedMeasurementResultData, not a multi-layer type.
-                datarequest.TypeOfValue = DataRequest.Types.ValueType.GetExtendedMeasurementResultData;
+                // This sends the multi-layer extended request type.
+                datarequest.TypeOfValue = DataRequest.Types.ValueType.GetMultiLayerExtendedMeasurementResultData;
                 datarequest.DataFieldsWidth = pDataFieldsWidth_p;
                 datarequest.DataFieldsHeight = pDataFieldsHeight_p;
                 m_WLIRequest.DataReq = datarequest;
