@@ -170,7 +170,16 @@ namespace SmartRemoteProxy
                     // determine the incoming message size
                     int sizePacket = 4;
                     byte[] data = new byte[sizePacket];
-                    m_ControlSocket.Receive(data, 0, sizePacket, SocketFlags.None);
+                    int headerRead = 0;
+                    while (headerRead < sizePacket)
+                    {
+                        int headerFragment = m_ControlSocket.Receive(data, headerRead, sizePacket - headerRead, SocketFlags.None);
+                        if (headerFragment == 0)
+                        {
+                            throw new ProxyDataTransferException("Connection closed before message size was complete.");
+                        }
+                        headerRead += headerFragment;
+                    }
                     // convert the little endian byte array to int size
                     bool platformIsLittleEndian = BitConverter.IsLittleEndian;
                     // BitConverter reads in host byte order. On a little-endian host, bytes A0 86
