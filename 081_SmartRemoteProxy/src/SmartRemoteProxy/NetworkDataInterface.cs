@@ -101,6 +101,7 @@ namespace SmartRemoteProxy
         private const int s_SocketTimeout = 3000;
         private Thread m_ReceiveDataThread;
         private Socket m_DataSocket;
+        private TcpListener m_Listener;
 
 
         /// <summary>
@@ -148,9 +149,14 @@ namespace SmartRemoteProxy
         public void CloseDataThread()
         {
             m_dataThreadAbort = true;
+            if (m_Listener != null)
+            {
+                // Aborts a pending accept
+                m_Listener.Stop();
+            }
             if (m_DataSocket != null)
             {
-                // Aborts accept and receive
+                // Aborts receive
                 m_DataSocket.Disconnect(false);
             }
 
@@ -176,6 +182,7 @@ namespace SmartRemoteProxy
             try
             {
                 TcpListener listener = new TcpListener(IPAddress.Any, m_DataPort);
+                m_Listener = listener;
                 listener.Start(1);  // Listen with a backlog of one.
                 m_dataThreadReady = true;
                 // AcceptSocket blocks the thread until a client connects, which is the desired behavior.
@@ -186,6 +193,10 @@ namespace SmartRemoteProxy
             }
             catch (Exception exc)
             {
+                if (m_dataThreadAbort)
+                {
+                    return;
+                }
                 throw new Exception("DataThread : failed to listen on socket" + exc.ToString());
             }
 
@@ -201,7 +212,10 @@ namespace SmartRemoteProxy
 
                 try
                 {
-                    m_DataSocket.Receive(m_ReceivedData, 0, 1, SocketFlags.None);
+                    if (m_DataSocket.Receive(m_ReceivedData, 0, 1, SocketFlags.None) == 0)
+                    {
+                        break;
+                    }
                     // A handler must be attached before the first signal. With none attached, this
                     // call throws, and the generic catch ends the thread.
                     OnMeasDataReceived(this);
