@@ -91,11 +91,9 @@ namespace SmartRemoteProxy
 
                 m_WLIRequest.PosStageConfReq = m_PositioningStageConfigRequest;
                 SendRequestAndGetResponse();
+                // This read happens inside the lock, as in the Y and Z variants.
+                pIsSoftwareControllable_p = m_WLIResponse.PosStageConfResp.BValue;
             }
-            // This read happens after the lock is released, so another thread's request could
-            // already have replaced the shared response; the Y and Z variants read inside the
-            // lock.
-            pIsSoftwareControllable_p = m_WLIResponse.PosStageConfResp.BValue;
         }
 
         /// <summary>
@@ -390,10 +388,16 @@ namespace SmartRemoteProxy
                 m_PositioningStageConfigRequest.RepeatedDoubleValue.Add(TargetYPosition_p);
 
                 m_WLIRequest.PosStageConfReq = m_PositioningStageConfigRequest;
-                SendRequestAndGetResponse();
-                // Runs only if the request succeeds; on an exception the two targets stay in the
-                // list and the next two-axis move sends four values.
-                m_PositioningStageConfigRequest.RepeatedDoubleValue.Clear();
+                try
+                {
+                    SendRequestAndGetResponse();
+                }
+                finally
+                {
+                    // Runs whether or not the request succeeds, so the two targets never stay in
+                    // the list for the next two-axis move.
+                    m_PositioningStageConfigRequest.RepeatedDoubleValue.Clear();
+                }
             }
         }
 
