@@ -171,30 +171,28 @@ namespace SmartRemoteProxy
             {
                 try
                 {
+                    dataReq = null;
                     // Block thread till data is received
                     int lastReceivedSize = m_DataSocket.Receive(m_ReceivedData, 0, (int)s_MaxDataSize, SocketFlags.None);
                     if (lastReceivedSize != 0)
                     {
                         dataReq = WLIState.WLIStateRequest.Parser.ParseFrom(m_ReceivedData, 0, lastReceivedSize);
                     }
+                    else
+                    {
+                        m_dataThreadAbort = true;
+                    }
                 }
                 catch (SocketException exp)
                 {
                     if (exp.ErrorCode != (int)SocketError.TimedOut)
                     {
-                        if (exp.ErrorCode == (int)SocketError.ConnectionAborted || m_dataThreadAbort)
-                        {
-                            m_dataThreadAbort = true;
-                        }
-                        else
-                        {
-                            throw new Exception("Error while receiving Data : " + exp.Message);
-                        }
+                        m_dataThreadAbort = true;
                     }
                 }
-                catch (Exception exp)
+                catch (Exception)
                 {
-                    throw new Exception("Error while receiving Data : " + exp.Message);
+                    m_dataThreadAbort = true;
                 }
 
                 if (dataReq != null)
