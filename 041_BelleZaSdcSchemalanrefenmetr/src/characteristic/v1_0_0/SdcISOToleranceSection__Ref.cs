@@ -123,7 +123,7 @@ public readonly struct SdcISOToleranceSection__Ref : ISdc__Ref
      }
 
      /// <summary>
-     /// Takes the hash code of the underlying <see cref="Sdc__Ref"/>
+     /// Takes the hash code of the GUID part, the same text that Equals compares
      /// Allows this type to be used as a key in a <see cref="Dictionary"/> or <see cref="HashSet"/>
      /// </summary>
      /// <returns>The hashcode </returns>
