@@ -117,7 +117,7 @@ public readonly struct SdcPolarToleranceZone__Ref : ISdc__Ref
      }
 
      /// <summary>
-     /// Takes the hash code of the underlying <see cref="Sdc__Ref"/>
+     /// Takes the hash code of the GUID segment, matching the equality members
      /// Allows this type to be used as a key in a <see cref="Dictionary"/> or <see cref="HashSet"/>
      /// </summary>
      /// <returns>The hashcode </returns>
