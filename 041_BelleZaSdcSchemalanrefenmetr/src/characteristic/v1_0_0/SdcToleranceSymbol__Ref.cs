@@ -117,7 +117,7 @@ public readonly struct SdcToleranceSymbol__Ref : ISdc__Ref
      }
 
      /// <summary>
-     /// Takes the hash code of the underlying <see cref="Sdc__Ref"/>
+     /// Takes the hash code of the GuidString, matching the equality rules
      /// Allows this type to be used as a key in a <see cref="Dictionary"/> or <see cref="HashSet"/>
      /// </summary>
      /// <returns>The hashcode </returns>
