@@ -67,6 +67,7 @@ namespace BelleZa.SdcSchema.lanrefen.metr.metil.instructions.v1_0_0
 			// out is reset to its default in the copy.
 			return new SdcManualPosition()
 			{
+				MetILInstructionRef = this.MetILInstructionRef,
 				Arm = this.Arm,
 				ToolEndIndex = this.ToolEndIndex,
 				Prompt = (ISdcPrompt)((ICloneable)this.Prompt).Clone(),
