@@ -43,7 +43,7 @@ namespace BriveLix.Services
         {
             // The buffer must be allocated before the call, because the native function writes the
             // path into it.
-            StringBuilder szPath = new StringBuilder(256);
+            StringBuilder szPath = new StringBuilder(260);
             // The HRESULT return value is not read. If the call fails, the caller receives
             // whatever the buffer holds, possibly an empty string.
             SHGetFolderPath(0, (CSIDL_PERSONAL + CSIDL_FLAG_CREATE), 0, (short)ShGetFlags.CurrentFolders, szPath);
@@ -55,7 +55,7 @@ namespace BriveLix.Services
         /// </summary>
         public static string GetUserHiddenDataPath()
         {
-            StringBuilder szPath = new StringBuilder(256);
+            StringBuilder szPath = new StringBuilder(260);
             SHGetFolderPath(0, CSIDL_LOCAL_APPDATA + CSIDL_FLAG_CREATE, 0, (short)ShGetFlags.CurrentFolders, szPath);
 
             return szPath.ToString();
@@ -66,7 +66,7 @@ namespace BriveLix.Services
         /// </summary>
         public static string GetSystemVisibleDataPath()
         {
-            StringBuilder szPath = new StringBuilder(256);
+            StringBuilder szPath = new StringBuilder(260);
             SHGetFolderPath(0, CSIDL_COMMON_DOCUMENTS + CSIDL_FLAG_CREATE, 0, (short)ShGetFlags.CurrentFolders, szPath);
             return szPath.ToString();
         }
@@ -76,7 +76,7 @@ namespace BriveLix.Services
         /// </summary>
         public static string GetSystemHiddenDataPath()
         {
-            StringBuilder szPath = new StringBuilder(256);
+            StringBuilder szPath = new StringBuilder(260);
             SHGetFolderPath(0, CSIDL_COMMON_APPDATA + CSIDL_FLAG_CREATE, 0, (short)ShGetFlags.CurrentFolders, szPath);
 
             return szPath.ToString();
