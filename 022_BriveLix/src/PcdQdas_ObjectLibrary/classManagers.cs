@@ -14,7 +14,7 @@ namespace PcdQdas_ObjectLibrary
         const int CSIDL_COMMON_APPDATA = 0x23;
         const int CSIDL_FLAG_CREATE = 0x8000;
         /// <summary>
-        /// SHGetFolderPath is called with a 256-character buffer, and its result code is ignored.
+        /// SHGetFolderPath is called with a MAX_PATH (260-character) buffer, and its result code is ignored.
         /// If the call fails, the buffer stays empty and the returned path is relative.
         /// </summary>
         [DllImport("shell32.dll")]
@@ -70,7 +70,7 @@ namespace PcdQdas_ObjectLibrary
         /// <param name="hasProductVersion">Is there Verson name in the res=ult path</param>
         public static string GetSystemVisibleDataPath(bool hasProductVersion = true)
         {
-            System.Text.StringBuilder path = new System.Text.StringBuilder(256);
+            System.Text.StringBuilder path = new System.Text.StringBuilder(260);
             SHGetFolderPath(0, CSIDL_COMMON_DOCUMENTS | CSIDL_FLAG_CREATE, 0, 0, path);
             // When hasProductVersion is false, the version segment is an empty string, which
             // Path.Combine collapses. For example, this gives ...\Garrolor\PC-DMIS\Q-DAS.
@@ -81,7 +81,7 @@ namespace PcdQdas_ObjectLibrary
         /// </summary>
         public static string GetSystemDefaultResultPath()
         {
-            System.Text.StringBuilder path = new System.Text.StringBuilder(256);
+            System.Text.StringBuilder path = new System.Text.StringBuilder(260);
             SHGetFolderPath(0, CSIDL_COMMON_DOCUMENTS | CSIDL_FLAG_CREATE, 0, 0, path);
             return Path.Combine(path.ToString(), CompanyName, ProductName);
         }
@@ -90,7 +90,7 @@ namespace PcdQdas_ObjectLibrary
         /// </summary>
         public static string GetSystemHiddenDataPath()
         {
-            System.Text.StringBuilder path = new System.Text.StringBuilder(256);
+            System.Text.StringBuilder path = new System.Text.StringBuilder(260);
             SHGetFolderPath(0, CSIDL_COMMON_APPDATA | CSIDL_FLAG_CREATE, 0, 0, path);
             // The hidden path is always per version, whereas GetSystemHiddenPcdmisDataPath below
             // leaves the version out.
@@ -98,7 +98,7 @@ namespace PcdQdas_ObjectLibrary
         }
         public static string GetSystemHiddenPcdmisDataPath()
         {
-            System.Text.StringBuilder path = new System.Text.StringBuilder(256);
+            System.Text.StringBuilder path = new System.Text.StringBuilder(260);
             SHGetFolderPath(0, CSIDL_COMMON_APPDATA | CSIDL_FLAG_CREATE, 0, 0, path);
             return Path.Combine(path.ToString(), CompanyName, ProductName, ModuleName);
         }
