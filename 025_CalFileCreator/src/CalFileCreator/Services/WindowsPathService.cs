@@ -4,8 +4,8 @@ using System.Text;
 namespace CalFileCreator.Services
 {
     /// <summary>
-    /// Wraps SHGetFolderPath for the standard folders; each result is capped by the 256-character
-    /// buffer.
+    /// Wraps SHGetFolderPath for the standard folders; each result is capped by the MAX_PATH
+    /// (260-character) buffer.
     /// </summary>
     public static class WindowsPathService
     {
@@ -25,7 +25,7 @@ namespace CalFileCreator.Services
 
         public static string GetUserVisibleDataPath()
         {
-            System.Text.StringBuilder szpath = new System.Text.StringBuilder(256);
+            System.Text.StringBuilder szpath = new System.Text.StringBuilder(260);
             int ret;
 
             // The return code is not checked, so a failed call yields an empty string.
@@ -35,7 +35,7 @@ namespace CalFileCreator.Services
 
         public static string GetUserHiddenDataPath()
         {
-            System.Text.StringBuilder szpath = new System.Text.StringBuilder(256);
+            System.Text.StringBuilder szpath = new System.Text.StringBuilder(260);
             int ret;
 
             ret = SHGetFolderPath(0, CSIDL_LOCAL_APPDATA + CSIDL_FLAG_CREATE, 0, 0, szpath);
@@ -44,7 +44,7 @@ namespace CalFileCreator.Services
 
         public static string GetSystemVisibleDataPath()
         {
-            System.Text.StringBuilder szpath = new System.Text.StringBuilder(256);
+            System.Text.StringBuilder szpath = new System.Text.StringBuilder(260);
             int ret;
 
             ret = SHGetFolderPath(0, CSIDL_COMMON_DOCUMENTS + CSIDL_FLAG_CREATE, 0, 0, szpath);
@@ -56,7 +56,7 @@ namespace CalFileCreator.Services
         /// </summary>
         public static string GetSystemHiddenDataPath()
         {
-            System.Text.StringBuilder szpath = new System.Text.StringBuilder(256);
+            System.Text.StringBuilder szpath = new System.Text.StringBuilder(260);
             int ret;
 
             ret = SHGetFolderPath(0, CSIDL_COMMON_APPDATA + CSIDL_FLAG_CREATE, 0, 0, szpath);
