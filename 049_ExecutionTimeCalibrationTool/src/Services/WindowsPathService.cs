@@ -25,30 +25,29 @@ namespace ExecutionTimeCalibrationTool.Services
         public static string GetUserVisibleDataPath()
         {
             // The return code is ignored; if the call fails, the empty builder gives an empty
-            // string. 256 covers MAX_PATH, 260, only because the builder grows to its capacity
-            // when marshalled.
-            StringBuilder path = new StringBuilder(256);
+            // string. The buffer holds MAX_PATH, 260, as the call expects.
+            StringBuilder path = new StringBuilder(260);
             SHGetFolderPath(0, CSIDL_PERSONAL | CSIDL_FLAG_CREATE, 0, 0, path);
             return path.ToString();
         }
 
         public static string GetUserHiddenDataPath()
         {
-            StringBuilder path = new StringBuilder(256);
+            StringBuilder path = new StringBuilder(260);
             SHGetFolderPath(0, CSIDL_LOCAL_APPDATA | CSIDL_FLAG_CREATE, 0, 0, path);
             return path.ToString();
         }
 
         public static string GetSystemVisibleDataPath()
         {
-            StringBuilder path = new StringBuilder(256);
+            StringBuilder path = new StringBuilder(260);
             SHGetFolderPath(0, CSIDL_COMMON_DOCUMENTS | CSIDL_FLAG_CREATE, 0, 0, path);
             return path.ToString();
         }
 
         public static string GetSystemHiddenDataPath()
         {
-            StringBuilder path = new StringBuilder(256);
+            StringBuilder path = new StringBuilder(260);
             // The all-users application data folder; the language file path is built on it.
             SHGetFolderPath(0, CSIDL_COMMON_APPDATA | CSIDL_FLAG_CREATE, 0, 0, path);
             return path.ToString();
