@@ -17,7 +17,7 @@ namespace PcDmisViews.Services
 
         public static string GetUserVisibleDataPath()
         {
-            StringBuilder path = new StringBuilder(256);
+            StringBuilder path = new StringBuilder(260);
             SHGetFolderPath(
                      0,
                     CSIDL_PERSONAL | CSIDL_FLAG_CREATE,
@@ -29,7 +29,7 @@ namespace PcDmisViews.Services
 
         public static string GetUserHiddenDataPath()
         {
-            StringBuilder path = new StringBuilder(256);
+            StringBuilder path = new StringBuilder(260);
             SHGetFolderPath(
                      0,
                     CSIDL_FLAG_CREATE | CSIDL_LOCAL_APPDATA,
@@ -41,7 +41,7 @@ namespace PcDmisViews.Services
 
         public static string GetSystemVisibleDataPath()
         {
-            StringBuilder path = new StringBuilder(256);
+            StringBuilder path = new StringBuilder(260);
             SHGetFolderPath(
                      0,
                     CSIDL_COMMON_DOCUMENTS | CSIDL_FLAG_CREATE,
@@ -53,7 +53,7 @@ namespace PcDmisViews.Services
 
         public static string GetSystemHiddenDataPath()
         {
-            StringBuilder path = new StringBuilder(256);
+            StringBuilder path = new StringBuilder(260);
             SHGetFolderPath(
                      0,
                     CSIDL_COMMON_APPDATA | CSIDL_FLAG_CREATE,
