@@ -20,28 +20,28 @@ public static class WindowsPathService
     /// </summary>
     public static string GetUserVisibleDataPath()
     {
-        StringBuilder szPath = new StringBuilder(256);
+        StringBuilder szPath = new StringBuilder(260);
         SHGetFolderPath(0, CSIDL_PERSONAL | CSIDL_FLAG_CREATE, 0, 0, szPath);
         return szPath.ToString();
     }
 
     public static string GetUserHiddenDataPath()
     {
-        StringBuilder szPath = new StringBuilder(256);
+        StringBuilder szPath = new StringBuilder(260);
         SHGetFolderPath(0, CSIDL_LOCAL_APPDATA | CSIDL_FLAG_CREATE, 0, 0, szPath);
         return szPath.ToString();
     }
 
     public static string GetSystemVisibleDataPath()
     {
-        StringBuilder szPath = new StringBuilder(256);
+        StringBuilder szPath = new StringBuilder(260);
         SHGetFolderPath(0, CSIDL_COMMON_DOCUMENTS | CSIDL_FLAG_CREATE, 0, 0, szPath);
         return szPath.ToString();
     }
 
     public static string GetSystemHiddenDataPath()
     {
-        StringBuilder szPath = new StringBuilder(256);
+        StringBuilder szPath = new StringBuilder(260);
         SHGetFolderPath(0, CSIDL_COMMON_APPDATA | CSIDL_FLAG_CREATE, 0, 0, szPath);
         return szPath.ToString();
     }
