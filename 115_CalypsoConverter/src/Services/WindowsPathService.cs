@@ -25,27 +25,27 @@ namespace CalypsoConverter.Services
         public static string GetUserVisibleDataPath()
         {
             // The buffer must hold at least MAX_PATH (260) characters for SHGetFolderPath.
-            StringBuilder path = new StringBuilder(256);
+            StringBuilder path = new StringBuilder(260);
             SHGetFolderPath(0, CSIDL_PERSONAL | CSIDL_FLAG_CREATE, 0, 0, path);
             return path.ToString();
         }
 
         public static string GetUserHiddenDataPath()
         {
-            StringBuilder path = new StringBuilder(256);
+            StringBuilder path = new StringBuilder(260);
             SHGetFolderPath(0, CSIDL_LOCAL_APPDATA | CSIDL_FLAG_CREATE, 0, 0, path);
             return path.ToString();
         }
         public static string GetSystemVisibleDataPath()
         {
-            StringBuilder path = new StringBuilder(256);
+            StringBuilder path = new StringBuilder(260);
             SHGetFolderPath(0, CSIDL_COMMON_DOCUMENTS | CSIDL_FLAG_CREATE, 0, 0, path);
             return path.ToString();
         }
 
         public static string GetSystemHiddenDataPath()
         {
-            StringBuilder path = new StringBuilder(256);
+            StringBuilder path = new StringBuilder(260);
             SHGetFolderPath(0, CSIDL_COMMON_APPDATA | CSIDL_FLAG_CREATE, 0, 0, path);
             return path.ToString();
         }
