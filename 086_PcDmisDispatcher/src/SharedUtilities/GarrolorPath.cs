@@ -24,9 +24,9 @@ namespace PcDmisDispatcher.SharedUtilities
 
         public static string GetSystemVisibleDataPath()
         {
-            // 256 chars covers MAX_PATH (260 is the shell's stated minimum); the return code is
+            // 260 chars is MAX_PATH, the shell's stated minimum; the return code is
             // ignored, so a failure yields an empty string.
-            StringBuilder Path = new StringBuilder(256);
+            StringBuilder Path = new StringBuilder(260);
             SHGetFolderPath(0, CSIDL_COMMON_DOCUMENTS | CSIDL_FLAG_CREATE, 0, 0, Path);
             return Path.ToString();
         }
@@ -36,7 +36,7 @@ namespace PcDmisDispatcher.SharedUtilities
         }
         public static string GetSystemHiddenDataPath()
         {
-            StringBuilder Path = new StringBuilder(256);
+            StringBuilder Path = new StringBuilder(260);
             SHGetFolderPath(0, CSIDL_COMMON_APPDATA | CSIDL_FLAG_CREATE, 0, 0, Path);
             return Path.ToString();
         }
