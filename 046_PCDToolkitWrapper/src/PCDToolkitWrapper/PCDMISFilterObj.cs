@@ -100,8 +100,9 @@ namespace PCDToolkitWrapper
                     }
                     else
                     {
-                        // With no input points the getter returns null and leaves the previous
-                        // list untouched.
+                        // With no input points the getter returns null and empties the previous
+                        // list.
+                        m_FilterPoints.Clear();
                         return null;
                     }
                 }
