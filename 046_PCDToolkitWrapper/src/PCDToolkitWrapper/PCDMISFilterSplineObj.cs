@@ -54,7 +54,7 @@ namespace PCDToolkitWrapper
                     m_bIsDirty = false;
 
                     // With no input points the getter returns null rather than an empty list, and
-                    // the previous buffer contents are left in place.
+                    // the previous buffer contents are cleared.
                     if (numInput > 0)
                     {
                         m_FilterPoints.Clear();
@@ -115,6 +115,7 @@ namespace PCDToolkitWrapper
                     }
                     else
                     {
+                        m_FilterPoints.Clear();
                         return null;
                     }
                 }
