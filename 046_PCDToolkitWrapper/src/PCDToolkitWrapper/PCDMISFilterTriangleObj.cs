@@ -171,6 +171,7 @@ namespace PCDToolkitWrapper
                     }
                     else
                     {
+                        m_FilterPoints.Clear();
                         return null;
                     }
                 }
