@@ -148,6 +148,7 @@ namespace PCDToolkitWrapper
                     }
                     else
                     {
+                        m_FilterPoints.Clear();
                         return null;
                     }
                 }
