@@ -45,6 +45,28 @@ namespace ExcelViewer.Tests
         }
 
         [Fact]
+        public void ALegacyBinaryFileOpensProtected()
+        {
+            // An Excel 2.x worksheet, the smallest .xls: BOF, LABEL "LOC1" in A1, NUMBER 25 in B1, EOF.
+            string file = Path.Combine(folder, "run.xls");
+            using (var writer = new BinaryWriter(File.Create(file)))
+            {
+                writer.Write(new byte[] { 9, 0, 4, 0, 2, 0, 0x10, 0 });
+                writer.Write(new byte[] { 4, 0, 12, 0, 0, 0, 0, 0, 0, 0, 0, 4, (byte)'L', (byte)'O', (byte)'C', (byte)'1' });
+                writer.Write(new byte[] { 3, 0, 15, 0, 0, 0, 1, 0, 0, 0, 0 });
+                writer.Write(25.0);
+                writer.Write(new byte[] { 10, 0, 0, 0 });
+            }
+
+            viewModel.openFile(file);
+
+            Worksheet sheet = viewModel.Workbook.Worksheets.Single();
+            Assert.True(sheet.IsProtected);
+            Assert.Equal("LOC1", sheet.Cells[0, 0].GetValue().Value.GetValueAsString(CellValueFormat.GeneralFormat));
+            Assert.Equal("25", sheet.Cells[0, 1].GetValue().Value.GetValueAsString(CellValueFormat.GeneralFormat));
+        }
+
+        [Fact]
         public void ACsvFileOpensAsOneProtectedSheetAndOtherFilesChangeNothing()
         {
             string csv = Path.Combine(folder, "run.csv");
