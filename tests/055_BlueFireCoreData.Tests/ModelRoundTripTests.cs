@@ -8,6 +8,7 @@ using BlueFire.Core.Data.Machines.DhTables;
 using BlueFire.Core.Data.Parts;
 using BlueFire.Core.Data.Primitives;
 using BlueFire.Core.Data.Sensors.Tracker.Alrinor;
+using BlueFire.Core.Data.Tools.Tracker.Alrinor;
 using LanreFen.BlueFire.Core.Logging;
 using LanreFen.BlueFire.Core.Math;
 using LanreFen.BlueFire.Core.Services.Serialization.JSon;
@@ -60,6 +61,27 @@ namespace BlueFire.Core.Data.Tests
             {
                 File.Delete(file);
             }
+        }
+
+        [Fact]
+        public void AnItemWithoutTransform_Clones()
+        {
+            var part = new Part { Name = "Bracket" };
+            part.Primitives.Add(new Circle { Name = "Bore", Radius = 4.5 });
+
+            var copy = (Part)part.Clone();
+
+            Assert.Null(copy.Transform);
+            Assert.Equal("Bore", copy.Primitives.Single().Name);
+        }
+
+        [Fact]
+        public void ScanSettingsCopy_KeepsStandoffAndLineWidth()
+        {
+            var copy = new AlrinorTScanSettings(new AlrinorTScanSettings { Standoff = 160, LineWidth = 80 });
+
+            Assert.Equal(160, copy.Standoff);
+            Assert.Equal(80, copy.LineWidth);
         }
     }
 }
