@@ -142,6 +142,28 @@ namespace Garrolor.Help.View.Tests
       Assert.Equal(HelpViewModel.ViewHelpModes.ViewHelpContent, m_ViewModel.HelpMode);
     }
 
+    [Fact]
+    public void UnreachableSecureContextHelpShowsTheLocalPageBesideTheModule()
+    {
+      // A module's page on an https address that does not answer; its local alternative lies beside the module.
+      string l_Module = Path.Combine(Path.GetTempPath(), "help-module-" + Guid.NewGuid().ToString("N"));
+      Directory.CreateDirectory(Path.Combine(l_Module, "en"));
+      string l_Local = Path.Combine(l_Module, "en", "local-help.htm");
+      File.WriteAllText(l_Local, "");
+      m_Files.Add(l_Local);
+      m_ViewModel.HostType = HtmlHostType.HtmlWebSecure;
+      m_ViewModel.DefaultHelpFileName = "main-help.htm";
+      m_ViewModel.HtmlLocalFileAlternative = "local-help.htm";
+      m_ViewModel.ContextDirTopics.Add("Module", 1);
+      m_ViewModel.ContextHelpFileNames.Add("127.0.0.1:1/module-help.htm");
+      m_ViewModel.TableContentOfTopics.Add(new Dictionary<string, object> { { "Probe", "#probe" } });
+
+      m_ViewModel.ShowHelp(new HelpMessage { Title = "Help", Topic = "Probe", HelpAssemblyName = "Module", HelpAssemblyLocation = Path.Combine(l_Module, "Module.dll") });
+
+      Assert.Empty(m_Errors);
+      Assert.Equal(l_Local + "#probe", m_ViewModel.HelpHtmlUrl);
+    }
+
     /// <summary>
     /// Without the embedded browser an HTML page goes to the shell, a compiled help file to Help.ShowHelp (whose
     /// keyword call reaches the help viewer), any other file to the shell.
