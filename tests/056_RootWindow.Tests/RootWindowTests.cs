@@ -1,4 +1,5 @@
 using System;
+using System.Collections.ObjectModel;
 using System.Globalization;
 using System.IO;
 using System.Linq;
@@ -102,6 +103,42 @@ namespace RootWindow.Tests
             Assert.Equal("25.4", parameter.RuleDataSet.DataRecords[1].At(0).ParameterValue);
             Assert.Equal("12", parameter.RuleDataSet.DataRecords[1].At(1).ParameterValue);
             Assert.Equal(ParameterRuleConversionType.MMtoInches, parameter.RuleDataSet.DataRecords[1].At(0).ConversionType);
+        }
+
+        [Fact]
+        public void RuleDataSavedTwiceInInchesKeepsItsValues()
+        {
+            Thread.CurrentThread.CurrentCulture = CultureInfo.InvariantCulture;
+            var record = new RuleDataRecord();
+            record.Add(new RuleDataItem(ParameterDataType.Double, ParameterRuleTypeEnum.MaxDiameterValue, ParameterRuleConversionType.MMtoInches, "50.8"));
+            record.Add(new RuleDataItem(ParameterDataType.Int, ParameterRuleTypeEnum.NumberOfHits, ParameterRuleConversionType.None, "8"));
+            var set = new ReferenceComparisonRuleDataSet();
+            set.Add(record);
+            var parameter = new ParameterData(ParameterTypeEnum.Hits, "8", ParameterDataType.Int, false, true, true, true, set);
+
+            var display = new DisplayRuleData { Units = EnumStrings.UnitsType.INCH };
+            display.LoadData(set);
+            display.SaveData(parameter);
+            display.SaveData(parameter);
+
+            Assert.Equal("2", display.RuleItems.Single().ReferenceParameter);
+            Assert.Equal("50.8", parameter.RuleDataSet.DataRecords.Single().At(0).ParameterValue);
+        }
+
+        [Fact]
+        public void SensorsAreOrderedWhenAnOrderedSensorHasNoFeatures()
+        {
+            var mapping = new SensorMapping { Sensors = new ObservableCollection<MeasurementSensor>(), FeatureMapping = new ObservableCollection<MeasurementSensorInfo>() };
+            var features = new ObservableCollection<Feature>
+            {
+                new Feature { Name = "CIR1", Sensor = new MeasurementSensorInfo("T1A0B0") },
+                new Feature { Name = "CIR2", Sensor = new MeasurementSensorInfo("T2A0B0") },
+            };
+            var ordered = new ObservableCollection<MeasurementSensor> { new MeasurementSensor("T0A0B0"), new MeasurementSensor("T2A0B0"), new MeasurementSensor("T1A0B0") };
+
+            mapping.MapSensorsToFeatures(features, ordered);
+
+            Assert.Equal(new[] { "T2A0B0", "T1A0B0" }, mapping.Sensors.Select(s => s.Name));
         }
 
         [Fact]
