@@ -421,10 +421,14 @@ namespace SmartRemoteProxy
                 m_PositioningStageConfigRequest.RepeatedDoubleValue.Add(TargetYPosition_p);
 
                 m_WLIRequest.PosStageConfReq = m_PositioningStageConfigRequest;
-                SendRequestAndGetResponse();
-                // Skipped when SendRequestAndGetResponse throws, leaving stale targets in the
-                // reused list.
-                m_PositioningStageConfigRequest.RepeatedDoubleValue.Clear();
+                try
+                {
+                    SendRequestAndGetResponse();
+                }
+                finally
+                {
+                    m_PositioningStageConfigRequest.RepeatedDoubleValue.Clear();
+                }
             }
         }
 
@@ -446,8 +450,14 @@ namespace SmartRemoteProxy
                 m_PositioningStageConfigRequest.RepeatedDoubleValue.Add(TargetZPosition_p);
 
                 m_WLIRequest.PosStageConfReq = m_PositioningStageConfigRequest;
-                SendRequestAndGetResponse();
-                m_PositioningStageConfigRequest.RepeatedDoubleValue.Clear();
+                try
+                {
+                    SendRequestAndGetResponse();
+                }
+                finally
+                {
+                    m_PositioningStageConfigRequest.RepeatedDoubleValue.Clear();
+                }
             }
         }
 
@@ -469,8 +479,14 @@ namespace SmartRemoteProxy
                 m_PositioningStageConfigRequest.RepeatedDoubleValue.Add(TargetZPosition_p);
 
                 m_WLIRequest.PosStageConfReq = m_PositioningStageConfigRequest;
-                SendRequestAndGetResponse();
-                m_PositioningStageConfigRequest.RepeatedDoubleValue.Clear();
+                try
+                {
+                    SendRequestAndGetResponse();
+                }
+                finally
+                {
+                    m_PositioningStageConfigRequest.RepeatedDoubleValue.Clear();
+                }
             }
         }
 
@@ -492,8 +508,14 @@ namespace SmartRemoteProxy
                 m_PositioningStageConfigRequest.RepeatedDoubleValue.Add(TargetZPosition_p);
 
                 m_WLIRequest.PosStageConfReq = m_PositioningStageConfigRequest;
-                SendRequestAndGetResponse();
-                m_PositioningStageConfigRequest.RepeatedDoubleValue.Clear();
+                try
+                {
+                    SendRequestAndGetResponse();
+                }
+                finally
+                {
+                    m_PositioningStageConfigRequest.RepeatedDoubleValue.Clear();
+                }
             }
         }
 
@@ -515,8 +537,14 @@ namespace SmartRemoteProxy
                 m_PositioningStageConfigRequest.RepeatedDoubleValue.Add(TargetZPosition_p);
 
                 m_WLIRequest.PosStageConfReq = m_PositioningStageConfigRequest;
-                SendRequestAndGetResponse();
-                m_PositioningStageConfigRequest.RepeatedDoubleValue.Clear();
+                try
+                {
+                    SendRequestAndGetResponse();
+                }
+                finally
+                {
+                    m_PositioningStageConfigRequest.RepeatedDoubleValue.Clear();
+                }
             }
         }
 
