@@ -229,12 +229,12 @@ namespace SmartRemoteProxy
                 catch (SocketException sockExc)
                 {
                     // A receive timeout is a valid situation, and so is the error of a receive that
-                    // CloseDataThread ends; throw other exceptions.
+                    // CloseDataThread ends; other errors end the thread.
                     if (sockExc.ErrorCode != (int) System.Net.Sockets.SocketError.TimedOut && !m_dataThreadAbort)
                     {
                         // Timeouts keep the loop running. Any other socket error ends the data
                         // thread.
-                        throw new Exception("Error while receiving Data : " + sockExc.Message);
+                        break;
                     }
                 }
                 catch (Exception exc)
