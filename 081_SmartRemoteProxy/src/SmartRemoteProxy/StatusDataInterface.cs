@@ -85,6 +85,7 @@ namespace SmartRemoteProxy
         private Boolean m_dataThreadReady = false;
         private Thread m_ReceiveDataThread = null;
         private Socket m_DataSocket = null;
+        private TcpListener m_Listener = null;
         const uint s_MaxDataSize = 1024;    // maximun data Size, If you request large amount of data,Increase s_MaxDataSize
         const int s_SocketTimeout = 2000;   // in Millisecond
         #endregion
@@ -129,6 +130,10 @@ namespace SmartRemoteProxy
         public void CloseDataThread()
         {
             m_dataThreadAbort = true;
+            if (m_Listener != null)
+            {
+                m_Listener.Stop();
+            }
             if (m_DataSocket != null)
             {
                 m_DataSocket.Disconnect(false);
@@ -148,6 +153,7 @@ namespace SmartRemoteProxy
             try
             {
                 TcpListener listener = new TcpListener(IPAddress.Any, m_DataPort);
+                m_Listener = listener;
                 listener.Start(1);
                 // Signal that data thread has started
                 m_dataThreadReady = true;
@@ -160,6 +166,10 @@ namespace SmartRemoteProxy
             }
             catch (Exception exp)
             {
+                if (m_dataThreadAbort)
+                {
+                    return;
+                }
                 throw new Exception("DataThread : failed to listen on socket" + exp.ToString());
             }
 
