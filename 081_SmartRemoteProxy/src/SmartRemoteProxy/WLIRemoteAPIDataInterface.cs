@@ -30,6 +30,7 @@ namespace SmartRemoteProxy
         private Boolean m_dataThreadReady = false;
         private Thread m_ReceiveDataThread = null;
         private Socket m_DataSocket = null;
+        private TcpListener m_Listener = null;
         const uint s_MaxDataSize = 8 * 1024 * 1024;    // maximun data Size, If you request large amount of data,Increase s_MaxDataSize
         const int s_SocketTimeout = 1000;   // in Millisecond
         public const byte s_DataHeaderSizeInByte = 16;
@@ -93,6 +94,10 @@ namespace SmartRemoteProxy
         {
             m_requestedData = null;
             m_dataThreadAbort = true;
+            if (m_Listener != null)
+            {
+                m_Listener.Stop();
+            }
             if (m_DataSocket != null)
             {
                 m_DataSocket.Disconnect(false);
@@ -112,6 +117,7 @@ namespace SmartRemoteProxy
             try
             {
                 TcpListener listener = new TcpListener(IPAddress.Any, m_DataPort);
+                m_Listener = listener;
                 listener.Start(1);
                 // Signal that data thread has started
                 m_dataThreadReady = true;
@@ -124,6 +130,10 @@ namespace SmartRemoteProxy
             }
             catch (Exception exp)
             {
+                if (m_dataThreadAbort)
+                {
+                    return;
+                }
                 throw new Exception("DataThread : failed to listen on socket" + exp.ToString());
             }
 
