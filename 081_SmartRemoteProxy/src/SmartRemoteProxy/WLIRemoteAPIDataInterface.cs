@@ -227,7 +227,7 @@ namespace SmartRemoteProxy
                         }
                         else
                         {
-                            throw new Exception("Error while receiving Data : " + exp.Message);
+                            m_dataThreadAbort = true;
                         }
                     }
                     catch (Exception exp)
