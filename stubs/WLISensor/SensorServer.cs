@@ -8,6 +8,8 @@
 // that no one set, and a data request with no result, answer ErrResp with NotSetError; GET_ERROR answers ErrResp
 // with the code and its text. Results of a measurement (DataResponse) are given by the caller (SetResult); a started
 // measurement ends with the result-ready signal, one byte on the measurement data link (DataPort + 1).
+// A request can be made to fail once (FailNext): it answers ErrResp with the code given, and a failed INIT connects no
+// data link. What a set request sent can be read back whole (Stored).
 // The camera's area of interest is a parameter like the others, the whole image on a fresh sensor; the image size the
 // camera gives is that of its area of interest.
 using System;
@@ -38,6 +40,7 @@ namespace WLISensor
 
         private readonly TcpListener _listener;
         private readonly Dictionary<string, IMessage> _store = new Dictionary<string, IMessage>();
+        private readonly Dictionary<string, uint> _failures = new Dictionary<string, uint>();
         private readonly List<Socket> _dataSockets = new List<Socket>();
         private readonly Thread _thread;
         private volatile bool _stopped;
@@ -70,6 +73,18 @@ namespace WLISensor
         public void SetResult(DataRequest.Types.ValueType type, DataResponse result)
         {
             lock (_store) _store[Key(WLIRequest.RequestOneofCase.DataReq, type)] = result;
+        }
+
+        /// <summary>The next request of this kind and value type answers ErrResp with this code.</summary>
+        public void FailNext(WLIRequest.RequestOneofCase kind, object type, uint code)
+        {
+            lock (_failures) _failures[Key(kind, type)] = code;
+        }
+
+        /// <summary>The last set request of this kind and value type, as it was sent (null if none).</summary>
+        public IMessage Stored(WLIRequest.RequestOneofCase kind, object type)
+        {
+            lock (_store) return _store.TryGetValue(Key(kind, type), out var stored) ? stored : null;
         }
 
         private static string Key(WLIRequest.RequestOneofCase kind, object type) => kind + "/" + type;
@@ -114,6 +129,18 @@ namespace WLISensor
 
         private WLIResponse Answer(WLIRequest request, IPAddress clientAddress)
         {
+            var kindMsg = (IMessage)WLIRequest.Descriptor.FindFieldByNumber((int)request.RequestCase).Accessor.GetValue(request);
+            var kindType = Field(kindMsg.Descriptor, "TypeOfValue") ?? Field(kindMsg.Descriptor, "RequestedParameter") ?? Field(kindMsg.Descriptor, "TypeOfReq");
+            var failKey = Key(request.RequestCase, kindType?.Accessor.GetValue(kindMsg));
+            lock (_failures)
+            {
+                if (_failures.TryGetValue(failKey, out var code) && _failures.Remove(failKey))
+                {
+                    lock (Log) Log.Add("failed " + failKey);
+                    return new WLIResponse { ErrResp = new ErrorResponse { ErrorCode = code, ErrorMessage = ErrorTexts[code] } };
+                }
+            }
+
             if (request.RequestCase == WLIRequest.RequestOneofCase.ServerConfReq)
                 return AnswerServerConfig(request.ServerConfReq, clientAddress);
 

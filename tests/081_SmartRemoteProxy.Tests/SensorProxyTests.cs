@@ -6,7 +6,7 @@ using Xunit;
 
 namespace SmartRemoteProxy.Tests
 {
-    // The sensor's ports are fixed: one test drives the whole session against the loopback sensor stand-in.
+    // The sensor's ports are fixed: the tests of this class run one after another, each against its own loopback sensor stand-in.
     public class SensorProxyTests
     {
         [Fact]
@@ -78,6 +78,55 @@ namespace SmartRemoteProxy.Tests
                 server.DeInit();
                 Assert.False(server.IsInit());
                 Assert.Equal("server Close", sensor.Log.Last());
+            }
+        }
+
+        [Fact]
+        public void ReusedRequests_SendOnlyTheValuesOfTheirCall()
+        {
+            using (var sensor = new SensorServer())
+            {
+                var server = new ServerConfigProxy();
+                Assert.True(server.InitializeSmartRemoteProxy("127.0.0.1", "cell.cfg", null, null));
+
+                // A second calibration start sends its own four file names, not those of the first as well.
+                var calibration = new CalibrationConfigProxy();
+                calibration.InitializeLateralResolutionCalibration(null, null, "lateral", "steps", "positions", "distances");
+                calibration.InitializeFlatnessCalibration(null, "flatness", "fsteps", "fpositions", "fdistances", true);
+                var flatness = (CalibrationConfigRequest)sensor.Stored(WLIRequest.RequestOneofCase.CalibConfReq, CalibrationConfigRequest.Types.ValueType.InitFlatnessCalib);
+                Assert.Equal(new[] { "flatness", "fsteps", "fpositions", "fdistances" }, flatness.FileNames);
+
+                // A two-axis move the sensor refuses leaves no target behind for the next one.
+                var stage = new PositioningStageConfigProxy();
+                sensor.FailNext(WLIRequest.RequestOneofCase.PosStageConfReq, PositioningStageConfigRequest.Types.ValueType.MoveXYAxis, SensorServer.NotSetError);
+                Assert.Throws<ServerResponseErrorException>(() => stage.MoveSoftwareControllableXYAxisToPosition(1, 2));
+                stage.MoveSoftwareControllableXYAxisToPosition(3, 4);
+                var move = (PositioningStageConfigRequest)sensor.Stored(WLIRequest.RequestOneofCase.PosStageConfReq, PositioningStageConfigRequest.Types.ValueType.MoveXYAxis);
+                Assert.Equal(new[] { 3.0, 4.0 }, move.RepeatedDoubleValue);
+
+                server.DeInit();
+            }
+        }
+
+        [Fact]
+        public void DeInit_EndsTheDataThreadsBeforeAndAfterTheSensorConnects()
+        {
+            using (var sensor = new SensorServer())
+            {
+                var server = new ServerConfigProxy();
+                var data = new DataProxy();
+                int resultsReady = 0;
+                data.OnMeasDataReady += sender => resultsReady++;
+
+                // A refused INIT connects no data link: DeInit still ends the threads that wait for one.
+                sensor.FailNext(WLIRequest.RequestOneofCase.ServerConfReq, ServerConfigRequest.Types.ValueType.Init, SensorServer.NotSetError);
+                Assert.Throws<ServerResponseErrorException>(() => server.InitializeSmartRemoteProxy("127.0.0.1", "cell.cfg", null, null));
+                server.DeInit();
+
+                // Init again: the sensor closing the data links at DeInit is no result-ready signal.
+                Assert.True(server.InitializeSmartRemoteProxy("127.0.0.1", "cell.cfg", null, null));
+                server.DeInit();
+                Assert.Equal(0, resultsReady);
             }
         }
     }
