@@ -103,7 +103,7 @@ namespace BladeScanRT.Services
 
                                     if (sectionTokens.Length > 3)
                                     {
-                                        skewedAngle = Convert.ToDouble(sectionTokens[3]);
+                                        skewedAngle = Convert.ToDouble(sectionTokens[3], CultureInfo.InvariantCulture);
                                     }
 
                                     var bladeType = 0;
