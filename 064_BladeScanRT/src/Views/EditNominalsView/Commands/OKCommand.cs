@@ -48,7 +48,7 @@ namespace BladeScanRT.Views.EditNominalsView.Commands
         public bool CanExecuteCommand(object i_obj)
         {
             // Confirmation needs at least one section.
-            return ViewModel.Sections.Count > 0;
+            return ViewModel.Sections != null && ViewModel.Sections.Count > 0;
         }
 
         public IRelayCommand<object> Wire(Cannoli.Interfaces.ViewModels.IViewModel i_Vm)
