@@ -33,7 +33,7 @@ namespace BladeScanRT.Views.MainView
             HelpTopic = new HelpTopicClass
             {
                 Topic = 91050,
-                HelpManager = OwnerCommand.CommandManager.PartProgramManager.HelpManager
+                HelpManager = OwnerCommand?.CommandManager.PartProgramManager.HelpManager
             };
             CreateOrEditNominalsCommand = new CreateOrEditNominalsCommand().Wire(this);
             ToggleSelectAllSectionsCommand = new ToggleSelectAllSectionsCommand().Wire(this);
