@@ -118,6 +118,32 @@ namespace BladeScanRT.Tests
         }
 
         [Fact]
+        public void ImportNominalFile_ReadsTheDotDecimalsAlsoWhereTheCommaIsTheDecimalSeparator()
+        {
+            CultureInfo culture = CultureInfo.CurrentCulture;
+            CultureInfo.CurrentCulture = new CultureInfo("de-DE");
+            try
+            {
+                using (var manager = new HostCommandManager())
+                {
+                    var command = Create(manager);
+                    command.ImportNominalFile(NomFile("MM", Section("S1", 10).Replace("SECTION S1 8 0", "SECTION S1 8 12.5")));
+
+                    BladeSectionData s1 = command.SectionData[0];
+                    Assert.Equal(12.5, s1.SkewedAngle);
+                    Assert.Equal(20 * Math.Cos(Math.PI / 4), s1.TargetPoints[1].Point.X, 9);
+                    Assert.Equal(10.0, s1.TargetPoints[1].Point.Z, 9);
+                    Assert.Equal(-0.1, s1.MinusTolerances[1]);
+                    Assert.Equal(0.2, s1.PlusTolerances[1]);
+                }
+            }
+            finally
+            {
+                CultureInfo.CurrentCulture = culture;
+            }
+        }
+
+        [Fact]
         public void NominalEditorFile_WrittenBySectionsComesBackThroughTheImport()
         {
             using (var manager = new HostCommandManager())
@@ -224,6 +250,25 @@ namespace BladeScanRT.Tests
                 Assert.Equal(70, line.DataPoints.Count);
                 Assert.DoesNotContain(line.DataPoints, p => p.Quality == 9);
                 Assert.Equal(new[] { 35, 35 }, command.GetInternalCommands().Skip(2).Select(l => ((IMeasuredLine)l).DataPoints.Count));
+            }
+        }
+
+        [Fact]
+        public void AfterExecute_SplitsASectionScanWithOneDataPoint()
+        {
+            using (var manager = new HostCommandManager())
+            {
+                var command = Scan(manager);
+                command.SectionData[1].Selected = false;
+                Execute(manager, command);
+                var line = (IMeasuredLine)command.Get("S1");
+                line.DataPoints.RemoveRange(1, line.DataPoints.Count - 1);
+
+                command.DoAfterExecute();
+
+                List<IToolkitCommand> lines = command.GetInternalCommands();
+                Assert.Same(line.DataPoints[0], ((IMeasuredLine)lines[0]).DataPoints.Single());
+                Assert.Empty(((IMeasuredLine)lines[1]).DataPoints);
             }
         }
 
