@@ -16,11 +16,11 @@ namespace SurfaceScan.Tests
             public readonly HostPointCloud Cloud;
             public readonly CytaVik.CustomCommands.SurfaceScan Command;
 
-            public Program(Transform i_MachineToPart = null)
+            public Program(Transform i_MachineToPart = null, string i_CloudID = "COP1")
             {
                 Manager.PartProgram.Sensor = Sensor;
                 Manager.Add(new HostAlignment(Manager, "A1", null, i_MachineToPart));
-                Cloud = new HostPointCloud(Manager, "COP1");
+                Cloud = new HostPointCloud(Manager, i_CloudID);
                 Manager.Add(Cloud);
                 Command = CommandWithoutDialog.Create<CytaVik.CustomCommands.SurfaceScan>(Manager, CytaVik.CustomCommands.SurfaceScan.StaticCreationGUID, "SURFSCAN_1");
                 Command.CenterOfROI = new Point3(10, 20, 30);
@@ -50,6 +50,23 @@ namespace SurfaceScan.Tests
                 // The sensor stood below the lower bound: the scan range was set first.
                 Assert.Equal(20.0, program.Sensor.position);
                 Assert.Empty(program.Machine.Errors);
+            }
+        }
+
+        [Fact]
+        public void DoExecute_ScansIntoThePointCloudPickedFromTheList_WhoseIDHasLowerCaseLetters()
+        {
+            using (Program program = new Program(i_CloudID: "Cop1"))
+            {
+                // The list's field initializer (skipped with the command's constructor).
+                typeof(CytaVik.CustomCommands.SurfaceScan).GetField("searchResultantCopNameList", System.Reflection.BindingFlags.Instance | System.Reflection.BindingFlags.NonPublic)
+                    .SetValue(program.Command, new System.Collections.Generic.List<string>());
+                program.Command.ReferenceCOPID = program.Command.findCOPIDList(true).Single();
+
+                program.Command.DoExecute(program.Machine);
+
+                Assert.Empty(program.Machine.Errors);
+                Assert.NotEmpty(program.Cloud.Points);
             }
         }
 
