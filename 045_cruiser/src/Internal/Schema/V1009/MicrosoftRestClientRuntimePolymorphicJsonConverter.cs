@@ -105,6 +105,7 @@ namespace Internal.Schema.V1009 {
 				if (!jsonProperty.Ignored)
 				{
 					processedProperties.Add(jsonProperty.PropertyName);
+					processedProperties.Add(jsonProperty.PropertyName.Split('.')[0]);
 					// Each dotted property name is looked up as a nested path, so nested JSON is
 					// flattened back onto the target.
 					var value = SelectTokenCaseInsensitive(jObject, jsonProperty.PropertyName);
@@ -131,8 +132,8 @@ namespace Internal.Schema.V1009 {
 				}
 			}
 			var extensionData = new System.Collections.Generic.Dictionary<string, object>();
-			// Only top-level names are compared here, so the top-level object holding nested
-			// "properties." values also lands in extension data.
+			// Only top-level names are compared here; the top-level object holding nested
+			// "properties." values is marked processed above, so it stays out of extension data.
 			foreach (var prop in jObject.Properties())
 			{
 				if (!processedProperties.Contains(prop.Name))
