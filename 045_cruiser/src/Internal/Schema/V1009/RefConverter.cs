@@ -44,6 +44,11 @@ namespace Internal.Schema.V1009
                 return unknown.ToObject(objectType);
             }
 
+            if (reader.TokenType == JsonToken.Null)
+            {
+                return null;
+            }
+
             var ctor = objectType.GetConstructor(new[] { typeof(string) });
             if (ctor == null)
             {
