@@ -36,6 +36,7 @@ namespace cruiser.lanrefen.cg.v1_0_0
 		{
 			Radius = source.Radius;
 			DistanceBetweenCenters = source.DistanceBetweenCenters;
+			SdcCapsuleNodeRef = source.SdcCapsuleNodeRef;
 		}
 		
 		/// <summary>
