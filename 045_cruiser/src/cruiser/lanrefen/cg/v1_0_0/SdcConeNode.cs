@@ -38,6 +38,7 @@ namespace cruiser.lanrefen.cg.v1_0_0
 			TopRadius = source.TopRadius;
 			BottomRadius = source.BottomRadius;
 			Height = source.Height;
+			SdcConeNodeRef = source.SdcConeNodeRef;
 		}
 		
 		/// <summary>
