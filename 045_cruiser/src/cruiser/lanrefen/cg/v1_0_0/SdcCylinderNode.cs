@@ -34,6 +34,7 @@ namespace cruiser.lanrefen.cg.v1_0_0
 		{
 			Radius = source.Radius;
 			Height = source.Height;
+			SdcCylinderNodeRef = source.SdcCylinderNodeRef;
 		}
 		
 		/// <summary>
