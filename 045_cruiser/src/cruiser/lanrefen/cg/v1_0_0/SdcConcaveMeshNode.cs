@@ -22,10 +22,11 @@ namespace cruiser.lanrefen.cg.v1_0_0
 		{
 		}
 		/// <summary>
-		/// Only the mesh base state is copied; this type adds no fields of its own.
+		/// The mesh base state and the id object are copied; this type adds no other fields.
 		/// </summary>
 		public SdcConcaveMeshNode(SdcConcaveMeshNode source) : base(source)
 		{
+			SdcConcaveMeshNodeRef = source.SdcConcaveMeshNodeRef;
 		}
 		
 		/// <summary>
