@@ -22,10 +22,11 @@ namespace cruiser.lanrefen.cg.v1_0_0
 		{
 		}
 		/// <summary>
-		/// Only the mesh base state is copied; no own fields.
+		/// The mesh base state and the id object are copied; no other own fields.
 		/// </summary>
 		public SdcConvexMeshNode(SdcConvexMeshNode source) : base(source)
 		{
+			SdcConvexMeshNodeRef = source.SdcConvexMeshNodeRef;
 		}
 		
 		/// <summary>
