@@ -34,6 +34,7 @@ namespace cruiser.lanrefen.cg.v1_0_0
 			// A new list with the same ref objects, so adding or removing children on the copy
 			// leaves the source list intact.
 			Children = source.Children.ToList();
+			SdcConnectorNodeRef = source.SdcConnectorNodeRef;
 		}
 		
 		/// <summary>
