@@ -30,6 +30,7 @@ namespace cruiser.lanrefen.cg.v1_0_0
 		public SdcSphereNode(SdcSphereNode source) : base(source)
 		{
 			Radius = source.Radius;
+			SdcSphereNodeRef = source.SdcSphereNodeRef;
 		}
 		
 		/// <summary>
