@@ -58,6 +58,7 @@ namespace Internal.Schema.V1009
 			// protected as its source in memory.
 			ReadOnly = toolAssembly.ReadOnly;
 			MachineAssemblyRef = toolAssembly.MachineAssemblyRef;
+			ToolAssemblyRef = toolAssembly.ToolAssemblyRef;
 		}
 		
 		/// <summary>
