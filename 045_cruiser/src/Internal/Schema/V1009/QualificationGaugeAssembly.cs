@@ -76,6 +76,11 @@ namespace Internal.Schema.V1009
 		{
 			QualificationGaugeAssemblyRef = other.QualificationGaugeAssemblyRef;
 			MachineAssemblyRef = other.MachineAssemblyRef;
+			ConeHeight = other.ConeHeight;
+			ConeMajorDiameter = other.ConeMajorDiameter;
+			ConeMinorDiameter = other.ConeMinorDiameter;
+			Diameter = other.Diameter;
+			StemLength = other.StemLength;
 		}
 
 		public override object Clone()
