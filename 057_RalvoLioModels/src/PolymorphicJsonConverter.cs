@@ -89,6 +89,17 @@ namespace RalvoLio.Models
                     // Values are set through each property's value provider, so dotted names are
                     // read from nested objects.
                     var value = SelectTokenCaseInsensitive(jsonObject, p.PropertyName);
+                    // A "properties." name written flat at the top level is read back from there.
+                    if (value == null && p.PropertyName.StartsWith("properties.", StringComparison.OrdinalIgnoreCase))
+                    {
+                        var flatName = p.PropertyName.Substring("properties.".Length);
+                        var flatProperty = jsonObject.Properties().FirstOrDefault(d => string.Equals(d.Name, flatName, StringComparison.OrdinalIgnoreCase));
+                        if (flatProperty != null)
+                        {
+                            knownProperties.Add(flatProperty.Name);
+                            value = flatProperty.Value;
+                        }
+                    }
                     if (value != null)
                     {
                         var pValue = value.ToObject(p.PropertyType, serializer);
