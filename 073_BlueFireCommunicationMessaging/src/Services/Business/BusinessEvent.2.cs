@@ -282,7 +282,7 @@ namespace BlueFire.Communication.Messaging.Services.Business
         /// item still carry different values.
         /// </summary>
         [JsonConstructor]
-        public RequestDeleteEvent(BfKey itemId) : base(itemId, Guid.NewGuid())
+        public RequestDeleteEvent([JsonProperty("ActOnItemId")] BfKey itemId) : base(itemId, Guid.NewGuid())
         {
         }
     }
@@ -383,7 +383,7 @@ namespace BlueFire.Communication.Messaging.Services.Business
     public class RequestLoadEvent : BusinessEvent
     {
         [JsonConstructor]
-        public RequestLoadEvent(BfKey actoOnItem, IEnumerable<Item> itemsToLoad)
+        public RequestLoadEvent([JsonProperty("ActOnItemId")] BfKey actoOnItem, IEnumerable<Item> itemsToLoad)
             : base(actoOnItem)
         {
             this.ItemsToLoad = itemsToLoad;
