@@ -12,7 +12,7 @@ namespace BlueFire.Communication.Messaging.Services.Business
    public class RequestAddFeaturesCreateGroupEvent : RequestLoadEvent
    {
        [JsonConstructor]
-       public RequestAddFeaturesCreateGroupEvent(BfKey actoOnItem, IEnumerable<Item> itemsToLoad,
+       public RequestAddFeaturesCreateGroupEvent([JsonProperty("ActOnItemId")] BfKey actoOnItem, IEnumerable<Item> itemsToLoad,
                                                  string groupName) 
                     : base(actoOnItem, itemsToLoad)
       {
