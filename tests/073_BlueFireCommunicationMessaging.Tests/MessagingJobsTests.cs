@@ -8,9 +8,12 @@ using BlueFire.Communication.Interfaces;
 using BlueFire.Communication.Logging;
 using BlueFire.Communication.Messaging;
 using BlueFire.Communication.Messaging.Data;
+using BlueFire.Communication.Messaging.Services.Business;
+using BlueFire.Communication.Messaging.Services.Connection;
 using BlueFire.Communication.Messaging.Services.RequestResponse;
 using BlueFire.Communication.Messaging.Services.UI;
 using LanreFen.BlueFire.Core.Data;
+using LanreFen.BlueFire.Core.Data.Machines;
 using LanreFen.BlueFire.Core.Logging;
 using LanreFen.BlueFire.Core.Services.Serialization.JSon;
 using BlueFire.Communication.Processing;
@@ -119,6 +122,24 @@ namespace BlueFire.Communication.Tests
 
             processor.Verify(p => p.ProcessItemCreated(created), Times.Once);
             processor.Verify(p => p.OnBatchProcessingFinished(It.IsAny<bool>()), Times.Once);
+        }
+
+        [Fact]
+        public void Requests_AndConnectionStatus_KeepTargetAndStateThroughJson()
+        {
+            var serializer = new JsonSerializationService(new ILogTestDouble());
+            var key = new BfKey(Guid.NewGuid());
+
+            Assert.True(serializer.TrySerialize(new RequestActivateCalibration(key, default(CalibrationAction)), out var activate));
+            Assert.True(serializer.TrySerialize(new RequestDeleteEvent(key), out var delete));
+            Assert.True(serializer.TrySerialize(new ConnectionStatusEvent(key, ConnectionState.ConnectedToReal), out var status));
+
+            Assert.True(serializer.TryDeserialize(activate, out RequestActivateCalibration activateBack));
+            Assert.True(serializer.TryDeserialize(delete, out RequestDeleteEvent deleteBack));
+            Assert.True(serializer.TryDeserialize(status, out ConnectionStatusEvent statusBack));
+            Assert.Equal(key, activateBack.ActOnItemId);
+            Assert.Equal(key, deleteBack.ActOnItemId);
+            Assert.Equal(ConnectionState.ConnectedToReal, statusBack.State);
         }
     }
 }
