@@ -25,6 +25,20 @@ public class RalvoLioModelsTests
     }
 
     [Fact]
+    public void AxesSetOffSquareStayUnitAndAnglesIgnoreLength()
+    {
+        Assert.Equal(0, Vector3.AngleBetween(new Vector3(1, 0, 0), new Vector3(3, 0, 0)), 9);
+
+        var byX = new Transform3();
+        byX.SetXAxis(new Vector3(1, 1, 0));
+        var byY = new Transform3();
+        byY.SetYAxis(new Vector3(1, 1, 0));
+
+        Assert.Equal(1, byX.GetZAxis().Magnitude(), 9);
+        Assert.Equal(1, byY.GetZAxis().Magnitude(), 9);
+    }
+
+    [Fact]
     public void IntervalsContainIntersectAndRefuseADisjointUnion()
     {
         var closed = new Interval<double>(new IntervalValue<double>(1, IntervalValueType.Inclusive), new IntervalValue<double>(5, IntervalValueType.Inclusive));
