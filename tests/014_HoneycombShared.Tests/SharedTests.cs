@@ -142,5 +142,20 @@ namespace Honeycomb.Shared.Tests
                 Assert.Same(payload, Assert.Single(ended));
             }
         }
+
+        [Fact]
+        public async Task A_publish_whose_only_subscriber_is_the_publisher_completes()
+        {
+            var publisher = new Publisher();
+
+            using (var channel = new EventChannel<IApplicationStatePublisher>(publisher))
+            {
+                channel.Subscribe<string>(publisher, i_Task => Task.CompletedTask);
+                var publish = channel.PublishAsync(publisher, "Part.prg".AsTask());
+
+                Assert.Same(publish, await Task.WhenAny(publish, Task.Delay(5000)));
+                Assert.Null(await publish);
+            }
+        }
     }
 }
