@@ -44,6 +44,11 @@ public class SdcReferenceJsonConverter : JsonConverter
             return jobject.ToObject(objectType);
         }
 
+        if (reader.TokenType == JsonToken.Null)
+        {
+            return null;
+        }
+
         if (reader.TokenType != JsonToken.String)
         {
             throw new InvalidDataException("Refs must be represented as a string");
