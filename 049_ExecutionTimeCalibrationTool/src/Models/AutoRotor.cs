@@ -68,8 +68,7 @@ namespace ExecutionTimeCalibrationTool.Models
             this.angleVector = (inputRotator.AngleVector as Vector).Clone() as Vector;
             this.theoDiam = inputRotator.TheoDiam;
             this.measDiam = inputRotator.MeasDiam;
-            // TheoDiamExpr is not copied, so a clone writes the numeric diameter instead of the
-            // expression.
+            this.theoDiamExpr = inputRotator.TheoDiamExpr;
             this.circleType = inputRotator.circleType;
             this.startAngle = inputRotator.StartAngle;
             this.endAngle = inputRotator.EndAngle;
@@ -236,13 +235,19 @@ namespace ExecutionTimeCalibrationTool.Models
             base.updateWithOffset(x, y, z);
         }
         /// <summary>
-        /// Shifts this object by the offset before comparing, so the object itself is changed by
-        /// the call.
+        /// Shifts this object by the offset before comparing and shifts it back afterwards.
         /// </summary>
         public override int CompareWithPatternTo(object obj, double x, double y, double z)
         {
             this.updateWithOffset(x, y, z);
-            return this.CompareTo(obj);
+            try
+            {
+                return this.CompareTo(obj);
+            }
+            finally
+            {
+                this.updateWithOffset(-x, -y, -z);
+            }
         }
         public override object Clone()
         {
