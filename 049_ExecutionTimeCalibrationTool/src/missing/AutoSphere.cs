@@ -230,12 +230,19 @@ namespace ExecutionTimeCalibrationTool.Models
         }
 
         /// <summary>
-        /// This applies the offset to this object permanently before comparing.
+        /// This applies the offset to this object before comparing and removes it afterwards.
         /// </summary>
         public override int CompareWithPatternTo(object obj, double x, double y, double z)
         {
             this.updateWithOffset(x, y, z);
-            return this.CompareTo(obj);
+            try
+            {
+                return this.CompareTo(obj);
+            }
+            finally
+            {
+                this.updateWithOffset(-x, -y, -z);
+            }
         }
 
         public override object Clone()
