@@ -55,7 +55,8 @@ namespace ExecutionTimeCalibrationTool.Models
             // Reading never sets the expression or UseExpression, so those keep their previous
             // values.
             if (cmd.Type != OBTYPE.CHECK_DISTANCE) return false;
-            Distance = Convert.ToDouble(cmd.GetText(ENUM_FIELD_TYPES.DISTANCE));
+            double distance;
+            if (double.TryParse(cmd.GetText(ENUM_FIELD_TYPES.DISTANCE), out distance)) Distance = distance;
             FindHolePrecent = Convert.ToDouble(cmd.GetText(ENUM_FIELD_TYPES.FIND_HOLE_PERCENT));
             return true;
         }
