@@ -67,14 +67,14 @@ namespace ExecutionTimeCalibrationTool.Models
         }
 
         /// <summary>
-        /// Any two retract elements compare equal, whatever their distances.
+        /// Equality only: 0 when the distances differ by less than 1e-5, otherwise -1.
         /// </summary>
         public override int CompareTo(object obj) {
             if(!(obj is RetractDistance)) {
                 return -1;
             }
 
-            return 0;
+            return Math.Abs(Distance - ((RetractDistance)obj).Distance) < 1e-5 ? 0 : -1;
         }
     }
 }
