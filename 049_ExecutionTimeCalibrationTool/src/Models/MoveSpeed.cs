@@ -69,14 +69,14 @@ namespace ExecutionTimeCalibrationTool.Models
         }
 
         /// <summary>
-        /// Any two MoveSpeed objects compare equal; Speed is not compared.
+        /// Equality only: 0 when the speeds differ by less than 1e-5, otherwise -1.
         /// </summary>
         public override int CompareTo(object obj)
         {
             if (!(obj is MoveSpeed))
                 return -1;
 
-            return 0;
+            return Math.Abs(Speed - ((MoveSpeed)obj).Speed) < 1e-5 ? 0 : -1;
         }
     }
 }
