@@ -28,12 +28,10 @@ namespace ExecutionTimeCalibrationTool.Models
             fromPcdmisCommand(cmd);
         }
 
-        /// <summary>
-        /// SpeedExpr is not copied, so a clone writes the plain Speed value.
-        /// </summary>
         public TouchSpeed(TouchSpeed touchSpeed)
         {
             Speed = touchSpeed.Speed;
+            SpeedExpr = touchSpeed.SpeedExpr;
         }
 
         public override bool fromPcdmisCommand(Command cmd)
@@ -43,7 +41,8 @@ namespace ExecutionTimeCalibrationTool.Models
                 return false;
             }
 
-            Speed = Convert.ToDouble(cmd.GetText(ENUM_FIELD_TYPES.F_TOUCHSPEED, 0));
+            double speed;
+            if (double.TryParse(cmd.GetText(ENUM_FIELD_TYPES.F_TOUCHSPEED, 0), out speed)) Speed = speed;
             return true;
         }
 
@@ -78,7 +77,7 @@ namespace ExecutionTimeCalibrationTool.Models
         }
 
         /// <summary>
-        /// Any two touch speeds compare equal; Speed is not compared.
+        /// Equality only: 0 when the speeds differ by less than 1e-5, otherwise -1.
         /// </summary>
         public override int CompareTo(object obj)
         {
@@ -86,7 +85,7 @@ namespace ExecutionTimeCalibrationTool.Models
             {
                 return -1;
             }
-            return 0;
+            return Math.Abs(Speed - ((TouchSpeed)obj).Speed) < 1e-5 ? 0 : -1;
         }
     }
 }
