@@ -69,11 +69,10 @@ namespace ExecutionTimeCalibrationTool.Models
 
         public override int CompareTo(object obj)
         {
-            // Any two FastProbeMode instances compare equal whatever their Mode; other types give
-            // -1.
+            // Two FastProbeMode instances compare equal when their Mode matches; otherwise -1.
             if (!(obj is FastProbeMode))
                 return -1;
-            return 0;
+            return Mode == ((FastProbeMode)obj).Mode ? 0 : -1;
         }
     }
 }
