@@ -69,14 +69,14 @@ namespace ExecutionTimeCalibrationTool.Models
         }
 
         /// <summary>
-        /// Any two ManDccMode objects compare equal; Mode is not compared.
+        /// Two ManDccMode objects compare equal when their Mode matches; otherwise -1.
         /// </summary>
         public override int CompareTo(object obj)
         {
             if (!(obj is ManDccMode))
                 return -1;
 
-            return 0;
+            return Mode == ((ManDccMode)obj).Mode ? 0 : -1;
         }
     }
 }
