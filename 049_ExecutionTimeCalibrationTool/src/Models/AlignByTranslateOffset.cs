@@ -22,8 +22,7 @@ namespace ExecutionTimeCalibrationTool.Models
             set {offsetDistance = value;}
         }
         /// <summary>
-        /// Only written to the command when UseExpression is true; it is neither read back nor
-        /// copied by the copy constructor.
+        /// Only written to the command when UseExpression is true; it is not read back.
         /// </summary>
         public string OffsetDistanceExpression { get; set; }
         public Boolean UseExpression { get; set; }
@@ -41,6 +40,8 @@ namespace ExecutionTimeCalibrationTool.Models
         {
             this.axisTranslatedAlong = translateOffsetAlign.AxisTranslatedAlong;
             this.offsetDistance = translateOffsetAlign.OffsetDistance;
+            this.OffsetDistanceExpression = translateOffsetAlign.OffsetDistanceExpression;
+            this.UseExpression = translateOffsetAlign.UseExpression;
         }
         public override bool fromPcdmisCommand(PCDLRN.Command cmd)
         {
