@@ -76,14 +76,13 @@ namespace ExecutionTimeCalibrationTool.Models
         }
 
         /// <summary>
-        /// The copy gets its own RefIds list and a cloned method. RefIdsExpression starts empty and
-        /// is not copied from the source.
+        /// The copy gets its own RefIds and RefIdsExpression lists and a cloned method.
         /// </summary>
         public ConstructedFeature(ConstructedFeature feature) : base(feature)
         {
             this.UserDefinedTheos = feature.UserDefinedTheos;
             this.setMultiInputs = feature.setMultiInputs;
-            this.RefIdsExpression = new List<string>();
+            this.RefIdsExpression = new List<string>(feature.RefIdsExpression);
             foreach (var refid in feature.RefIds)
             {
                 this.RefIds.Add(refid);
