@@ -466,8 +466,7 @@ namespace ExecutionTimeCalibrationTool.Models
         }
 
         /// <summary>
-        /// Deep-copies the points. The Move*Expr strings are not copied, so a clone writes plain
-        /// coordinates instead of expressions.
+        /// Deep-copies the points and copies the Move*Expr strings.
         /// </summary>
         public override object Clone()
         {
@@ -483,6 +482,9 @@ namespace ExecutionTimeCalibrationTool.Models
                 TipValue = tipValue,
                 XYZValue = xYZValue?.Clone() as Point,
                 IJKValue = iJKValue?.Clone() as Point,
+                MoveXExpr = MoveXExpr,
+                MoveYExpr = MoveYExpr,
+                MoveZExpr = MoveZExpr,
             };
         }
 
