@@ -54,12 +54,13 @@ namespace ExecutionTimeCalibrationTool.Models
             this.DisplayDuringExecution = inputCmd.DisplayDuringExecution;
             this.TraceName = inputCmd.TraceName;
             this.TraceValue = inputCmd.TraceValue;
+            this.TraceValueExpr = inputCmd.TraceValueExpr;
             this.DisplayMessage = inputCmd.DisplayMessage;
             this.Report = inputCmd.Report;
             this.Mandatory = inputCmd.Mandatory;
             this.CurrentDataSource = inputCmd.CurrentDataSource;
             // ValueOptions starts as an empty list from the field initializer, so Clear only
-            // guards the order of copy. TraceValueExpr is not copied.
+            // guards the order of copy.
             this.ValueOptions.Clear();
             for (var i = 0; i < inputCmd.ValueOptions.Count(); ++i)
             {
