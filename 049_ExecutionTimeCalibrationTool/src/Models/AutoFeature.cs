@@ -295,8 +295,10 @@ namespace ExecutionTimeCalibrationTool.Models
                     ReportVector = new Vector(Convert.ToDouble(cmdPcdmis.GetText(ENUM_FIELD_TYPES.REPORTVEC_I)), Convert.ToDouble(cmdPcdmis.GetText(ENUM_FIELD_TYPES.REPORTVEC_J)), Convert.ToDouble(cmdPcdmis.GetText(ENUM_FIELD_TYPES.REPORTVEC_K)));
                 }
                 // Reads as many hits as BasicHitsNum holds at this point. A freshly constructed
-                // object has 0, so no hits are read unless the count was set earlier. Hits are
-                // appended to the existing lists, so reading the same object twice doubles them.
+                // object has 0, so no hits are read unless the count was set earlier. The lists
+                // are cleared first, so reading the same object twice does not double them.
+                this.BasicHitsType.Clear();
+                this.BasicHits.Clear();
                 for (int i = 0; i < BasicHitsNum; i++)
                 {
                     string hitType = cmdPcdmis.GetText(ENUM_FIELD_TYPES.HIT_TYPE, i + 1);
@@ -307,8 +309,8 @@ namespace ExecutionTimeCalibrationTool.Models
                     // are always stored as 0.0.
                     BasicHits.Add(new BasicHit(Convert.ToDouble(cmdPcdmis.GetText(ENUM_FIELD_TYPES.THEO_X, i + 1)), Convert.ToDouble(cmdPcdmis.GetText(ENUM_FIELD_TYPES.THEO_Y, i + 1)), Convert.ToDouble(cmdPcdmis.GetText(ENUM_FIELD_TYPES.THEO_Z, i + 1)), Convert.ToDouble(cmdPcdmis.GetText(ENUM_FIELD_TYPES.THEO_I, i + 1)), Convert.ToDouble(cmdPcdmis.GetText(ENUM_FIELD_TYPES.THEO_J, i + 1)), Convert.ToDouble(cmdPcdmis.GetText(ENUM_FIELD_TYPES.THEO_K, i + 1)), Convert.ToDouble(cmdPcdmis.GetText(ENUM_FIELD_TYPES.MEAS_X, i + 1)), Convert.ToDouble(cmdPcdmis.GetText(ENUM_FIELD_TYPES.MEAS_Y, i + 1)), Convert.ToDouble(cmdPcdmis.GetText(ENUM_FIELD_TYPES.MEAS_Z, i + 1)), 0.0, 0.0, 0.0));
                 }
-                // These IDs are appended, not replaced. A second read leaves six entries, with the
-                // older three first.
+                // These IDs replace the earlier ones, so a second read leaves three entries.
+                RemeasFeatID.Clear();
                 RemeasFeatID.Add(cmdPcdmis.GetText(ENUM_FIELD_TYPES.RMEASFEATIDX));
                 RemeasFeatID.Add(cmdPcdmis.GetText(ENUM_FIELD_TYPES.RMEASFEATIDY));
                 RemeasFeatID.Add(cmdPcdmis.GetText(ENUM_FIELD_TYPES.RMEASFEATIDZ));
