@@ -188,8 +188,7 @@ namespace ExecutionTimeCalibrationTool.Models
         }
 
         /// <summary>
-        /// Returns null for command types with no case below, including the T location type, which
-        /// convertToPCDObjectType can still write.
+        /// Returns null for command types with no case below.
         /// </summary>
         private LegacyDimensionLocationAxisInfo getAxisInfo(PCDLRN.Command axisCommand)
         {
@@ -259,6 +258,12 @@ namespace ExecutionTimeCalibrationTool.Models
                 case PCDLRN.OBTYPE.DIMENSION_PA_LOCATION:
                     {
                         axisInfo = new LegacyDimensionLocationAxisInfo("PA", LegacyDimensionLocationAxisTypeEnum.PANG);
+                        getAxisData(axisCommand, ref axisInfo);
+                        break;
+                    }
+                case PCDLRN.OBTYPE.DIMENSION_T_LOCATION:
+                    {
+                        axisInfo = new LegacyDimensionLocationAxisInfo("T", LegacyDimensionLocationAxisTypeEnum.T);
                         getAxisData(axisCommand, ref axisInfo);
                         break;
                     }
