@@ -37,6 +37,34 @@ namespace ExecutionTimeCalibrationTool.Tests
         }
 
         [Fact]
+        public void TheTemplateTimesWhatItCountsAfterQueuedMotionAndProbesTheMinusYSideInEveryFastProbePass()
+        {
+            var elements = CalibrateRoutineTemplateBuilder.BuildAsync(true, "MAIN", true, "CHANGER", false, true,
+                50, 1, 2, 3, 4, new Vector { I = 0, J = 0, K = 1 }, Path.GetTempPath(), CancellationToken.None).Result.PartProgramElements;
+            int At(string variable) => elements.FindLastIndex(e => e is Assign a && a.DestVar == variable);
+            int Divisor(string variable) { string x = elements.OfType<Assign>().Last(a => a.DestVar == variable).Expression; return int.Parse(x.Substring(x.LastIndexOf('/') + 1)); }
+
+            Assert.Equal(elements.Skip(At("V1")).Take(At("V2") - At("V1")).Count(e => e is TipData), Divisor("TIME_PER_TIP"));
+            Assert.Equal(elements.Skip(At("V9")).Take(At("V10") - At("V9")).Count(e => e is LoadProbe), Divisor("TIME_PER_TOOLCHANGE"));
+            Assert.All(elements.OfType<Assign>().Where(a => a.Expression.StartsWith("FORMAT(ELAPSEDEXECUTIONTIME()")),
+                a => Assert.IsType<ExecutionAwait>(elements[elements.IndexOf(a) - 1]));
+            Assert.All(elements.OfType<AutoVectorPoint>(), p => Assert.Equal(p.TargetYExpr, p.TheoYExpr));
+            Assert.Equal(FastProbeModeEnum.ON, elements.Skip(elements.FindIndex(e => e is Loop l && l.ID == "F1")).OfType<FastProbeMode>().First().Mode);
+        }
+
+        [Fact]
+        public void DistancesWrittenAsExpressionsAndAClearPointMoveAreReadBackAndWrittenAgain()
+        {
+            var app = new PCDLRN.Application();
+            PCDLRN.PartProgram prg = app.PartPrograms.CreateRoutine(Path.Combine(Path.GetTempPath(), "049_Tests", Guid.NewGuid().ToString("N") + ".prg"), string.Empty, "CMM1", "MAIN");
+
+            Assert.True(new PrehitDistance().fromPcdmisCommand(new PrehitDistance { UseExpression = true, DistanceExpression = Keywords.PrehitD }.CreateCommand(prg)));
+            Assert.True(new RetractDistance().fromPcdmisCommand(new RetractDistance { UseExpression = true, DistanceExpression = Keywords.RetractD }.CreateCommand(prg)));
+            var clearPoint = new Move(prg.Commands.Add(PCDLRN.OBTYPE.MOVE_CLEARPOINT, true));
+            Assert.Equal(PCDLRN.OBTYPE.MOVE_CLEARPOINT, clearPoint.CreateCommand(prg).Type);
+        }
+
+        [Fact]
         public void ACancelledBuildGivesNoTemplate()
         {
             Assert.Null(CalibrateRoutineTemplateBuilder.BuildAsync(false, "MAIN", false, "", false, false,
