@@ -135,13 +135,19 @@ namespace PcDmisDispatcher.Features
         }
 
         /// <summary>
-        /// Applies the x, y, z offset to this object itself before comparing, so the offset stays
-        /// on it after the call.
+        /// Shifts this object by the x, y, z offset before comparing and shifts it back afterwards.
         /// </summary>
         public override int CompareWithPatternTo(object obj,double x, double y, double z)
         {
             updateWithOffset(x, y, z);
-            return this.CompareTo(obj);
+            try
+            {
+                return this.CompareTo(obj);
+            }
+            finally
+            {
+                updateWithOffset(-x, -y, -z);
+            }
 
         }
 
