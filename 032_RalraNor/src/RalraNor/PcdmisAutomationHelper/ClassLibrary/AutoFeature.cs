@@ -314,7 +314,7 @@ namespace RalraNor.PcdmisAutomationHelper.ClassLibrary
                 this.MoveType = (MoveTypeEnum)cmdPcdmis.GetToggleValue(ENUM_FIELD_TYPES.MOVE_TYPE, 0);
                 if (MoveType == MoveTypeEnum.NO)
                     moveType = MoveTypeEnum.NO; //just incase its null?
-                double.TryParse(cmdPcdmis.GetText(ENUM_FIELD_TYPES.F_AUTOMOVE, 0), out avoidanceMoveDistance);
+                double.TryParse(cmdPcdmis.GetText(this.MoveType == MoveTypeEnum.AFTER ? ENUM_FIELD_TYPES.F_AUTOMOVE2 : ENUM_FIELD_TYPES.F_AUTOMOVE, 0), out avoidanceMoveDistance);
                 int avoidIntTmp = 0;
                 // If DIRECTION_TYPE does not parse, avoidIntTmp stays 0 and the direction becomes
                 // the enum member for 0.
