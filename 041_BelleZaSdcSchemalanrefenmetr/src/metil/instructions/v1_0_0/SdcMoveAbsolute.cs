@@ -58,6 +58,7 @@ namespace BelleZa.SdcSchema.lanrefen.metr.metil.instructions.v1_0_0
 		{
 			return new SdcMoveAbsolute()
 			{
+				MetILInstructionRef = this.MetILInstructionRef,
 				Arm = this.Arm,
 				ToolEndIndex = this.ToolEndIndex,
 				SpecifiedJointPositions = this.SpecifiedJointPositions.ToDictionary(entry => entry.Key, entry => entry.Value),
