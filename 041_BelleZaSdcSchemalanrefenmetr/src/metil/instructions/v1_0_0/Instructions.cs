@@ -62,6 +62,7 @@ namespace BelleZa.SdcSchema.lanrefen.metr.metil.instructions.v1_0_0
         {
             return new SdcChangeFixture()
             {
+                MetILInstructionRef = MetILInstructionRef,
                 Arm = Arm,
                 FixtureAssembly = FixtureAssembly,
                 OutputMetILTransform = OutputMetILTransform,
@@ -253,6 +254,7 @@ namespace BelleZa.SdcSchema.lanrefen.metr.metil.instructions.v1_0_0
         {
             return new SdcChangeTool()
             {
+                MetILInstructionRef = MetILInstructionRef,
                 Arm = Arm,
                 ToolAssembly = ToolAssembly,
                 DisplayName = DisplayName,
@@ -409,6 +411,7 @@ namespace BelleZa.SdcSchema.lanrefen.metr.metil.instructions.v1_0_0
         {
             return new SdcGenericCommand()
             {
+                MetILInstructionRef = MetILInstructionRef,
                 FirILName = FirILName,
                 DisplayName = DisplayName,
                 AdditionalParameters = AdditionalParameters.ToDictionary(entry => entry.Key, entry => (string)entry.Value),
@@ -549,13 +552,14 @@ namespace BelleZa.SdcSchema.lanrefen.metr.metil.instructions.v1_0_0
         public SdcHome() { }
 
         /// <summary>
-        /// Only the display name, estimated time and a new copy of the parameter dictionary are set
-        /// on the clone.
+        /// Only the id, display name, estimated time and a new copy of the parameter dictionary are
+        /// set on the clone.
         /// </summary>
         public virtual object Clone()
         {
             return new SdcHome()
             {
+                MetILInstructionRef = MetILInstructionRef,
                 DisplayName = DisplayName,
                 AdditionalParameters = AdditionalParameters.ToDictionary(entry => entry.Key, entry => (string)entry.Value),
                 EstimatedExecutionTimeMilliseconds = EstimatedExecutionTimeMilliseconds,
@@ -720,6 +724,7 @@ namespace BelleZa.SdcSchema.lanrefen.metr.metil.instructions.v1_0_0
         {
             return new SdcManualMeasurePoint()
             {
+                MetILInstructionRef = MetILInstructionRef,
                 Arm = Arm,
                 ToolEndIndex = ToolEndIndex,
                 Prompt = (ISdcPrompt)((ICloneable)Prompt).Clone(),
