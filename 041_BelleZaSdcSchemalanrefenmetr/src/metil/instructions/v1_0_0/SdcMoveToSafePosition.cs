@@ -68,6 +68,7 @@ namespace BelleZa.SdcSchema.lanrefen.metr.metil.instructions.v1_0_0
             // time estimate are values or immutable strings, so plain assignment is enough.
             return new SdcMoveToSafePosition
             {
+                MetILInstructionRef = MetILInstructionRef,
                 Arm = Arm,
                 DisplayName = DisplayName,
                 AdditionalParameters = AdditionalParameters.ToDictionary(entry => entry.Key, entry => entry.Value),
