@@ -73,6 +73,7 @@ namespace BelleZa.SdcSchema.lanrefen.metr.metil.instructions.v1_0_0
             // implement ICloneable or the cast throws.
             return new SdcPrompt
             {
+                MetILInstructionRef = MetILInstructionRef,
                 Message = Message,
                 Media = Media != null ? (BelleZa.SdcSchema.lanrefen.art.v1_0_0.ISdcMediaObject)((ICloneable)Media).Clone() : null,
                 DisplayName = DisplayName,
