@@ -62,6 +62,7 @@ namespace BelleZa.SdcSchema.lanrefen.metr.metil.instructions.v1_0_0
 			// added here, or the copy resets it to its default.
 			return new SdcMeasurePoint()
 			{
+				MetILInstructionRef = this.MetILInstructionRef,
 				Arm = this.Arm,
 				ToolEndIndex = this.ToolEndIndex,
 				Bucket = this.Bucket,
