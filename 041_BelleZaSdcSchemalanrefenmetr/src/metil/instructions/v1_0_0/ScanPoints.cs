@@ -83,11 +83,12 @@ namespace BelleZa.SdcSchema.lanrefen.metr.metil.instructions.v1_0_0
             // NominalSurfacePoints and InputMetILTransforms are copied with ToList, so the clone
             // gets its own list but shares the same point elements; the two dictionaries are
             // rebuilt entry by entry, and since their values are strings and doubles the clone
-            // shares nothing with the source through them. MetILInstructionRef is not set here, so
-            // the clone always carries the Empty reference rather than the source's identifier.
+            // shares nothing with the source through them. MetILInstructionRef is copied, so the
+            // clone keeps the source's identifier.
             return new SdcScanPoints
             {
 
+                MetILInstructionRef = MetILInstructionRef,
                 Arm = Arm,
                 ToolEndIndex = ToolEndIndex,
                 Bucket = Bucket,
