@@ -105,6 +105,7 @@ namespace BelleZa.SdcSchema.lanrefen.metr.metil.instructions.v1_0_0
             // new instances, so editing the copy leaves this one untouched.
             return new SdcMoveCircular
             {
+                MetILInstructionRef = MetILInstructionRef,
                 Arm = Arm,
                 ToolEndIndex = ToolEndIndex,
                 Destination = (BelleZa.SdcSchema.lanrefen.mt.v1_0_0.ISdcSparseVector3)((ICloneable)Destination).Clone(),
