@@ -62,6 +62,7 @@ namespace BelleZa.SdcSchema.lanrefen.metr.metil.instructions.v1_0_0
             // value types.
             return new SdcReset
             {
+                MetILInstructionRef = MetILInstructionRef,
                 DisplayName = DisplayName,
                 AdditionalParameters = AdditionalParameters.ToDictionary(entry => entry.Key, entry => entry.Value),
                 EstimatedExecutionTimeMilliseconds = EstimatedExecutionTimeMilliseconds
