@@ -96,12 +96,13 @@ namespace BelleZa.SdcSchema.lanrefen.metr.metil.instructions.v1_0_0
 		/// <summary>
 		/// Lists and the dictionary are copied shallowly, so entries are shared but adding or
 		/// removing does not touch the source. The matrix is cloned only when present. The _id
-		/// reference is not copied, so the clone gets the empty reference.
+		/// reference is copied, so the clone keeps the source's identity.
 		/// </summary>
 		public virtual object Clone()
 		{
 			return new SdcCalculate
 			{
+				MetILInstructionRef = MetILInstructionRef,
 				BucketIds = BucketIds.ToList(),
 				Features = Features.ToList(),
 				InputMetILTransforms = InputMetILTransforms.ToList(),
