@@ -82,6 +82,25 @@ namespace BelleZa.SdcSchema.lanrefen.metr.Tests
             Assert.True(spheres.Contains((metr.feature.v1_0_0.SdcSphere__Ref)new metr.feature.v1_0_0.SdcFeature__Ref(guid)));
         }
 
+        [Fact]
+        public void ASamplePointWithNullJointPositionsIsCloned()
+        {
+            var point = Newtonsoft.Json.JsonConvert.DeserializeObject<metr.meas.v1_0_0.SdcSamplePoint>("{\"point\":{\"data\":[1,2,3]},\"jointPositions\":null}");
+            var copy = (metr.meas.v1_0_0.SdcSamplePoint)point.Clone();
+            Assert.Null(copy.JointPositions);
+            Assert.Equal(3, copy.Point.Data[2]);
+        }
+
+        [Fact]
+        public void ClonedInstructionsKeepTheirIds()
+        {
+            var id = new SdcMetILInstruction__Ref("MANUALPOSITION:33333333-3333-3333-3333-333333333333");
+            var clones = new[] {
+                new SdcManualPosition { MetILInstructionRef = id }.Clone(), new SdcMoveAbsolute { MetILInstructionRef = id }.Clone(),
+                new SdcMeasurePoint { MetILInstructionRef = id }.Clone(), new SdcHome { MetILInstructionRef = id }.Clone() };
+            Assert.All(clones, c => Assert.Equal(id.AsString, ((ISdcMetILInstruction)c).MetILInstructionRef.AsString));
+        }
+
         [Theory]
         [InlineData("null", typeof(InvalidDataException))]
         [InlineData("{\"name\":\"x\"", typeof(Newtonsoft.Json.JsonReaderException))]
