@@ -51,5 +51,25 @@ namespace Adapter.Service.FolderExplorer.Tests
             Settings.Set("FolderExplorer.CalibrateAccess", CalibrateAccess.User);
             Assert.True(service.IsAllowableActivity(tokens, PermissionFactory<ICanCalibrate>.Get()));
         }
+
+        [Fact]
+        public async Task A_remote_routine_is_copied_on_download()
+        {
+            var folder = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N"));
+            Directory.CreateDirectory(folder);
+            File.WriteAllText(Path.Combine(folder, "Block.prg"), "PART");
+            Settings.Set("FolderExplorer.TempExecutionLocation", Path.Combine(folder, "cache"));
+
+            Assert.True(await new RemoteMeasurementRoutineFileNode(new FileInfo(Path.Combine(folder, "Block.prg")), null).Download());
+            Assert.Equal("PART", File.ReadAllText(Path.Combine(folder, "cache", "Block.prg", "Block.prg")));
+        }
+
+        [Fact]
+        public async Task Shortcuts_of_a_vanished_folder_read_as_none()
+        {
+            var resolve = typeof(ServiceFolderExplorer).GetMethod("ResolveFolderShortcuts", BindingFlags.NonPublic | BindingFlags.Static);
+            var vanished = new DirectoryNode(new DirectoryInfo(Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N"))), null, new List<string> { "*.prg" });
+            Assert.Empty(await (Task<List<INode>>)resolve.Invoke(null, new object[] { null, vanished }));
+        }
     }
 }
