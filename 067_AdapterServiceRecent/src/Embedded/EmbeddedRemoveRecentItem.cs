@@ -164,8 +164,7 @@ namespace Adapter.Service.Recent.Embedded {
 			}
 
 			// A valid mouse-over replaces any multi-selection with just this node.
-			SelectedPlaylistItems.Clear();
-			SelectedPlaylistItems.Add(i_Node);
+			SelectedPlaylistItems = new List<INode> { i_Node };
 
 			return true;
 		}
