@@ -119,7 +119,7 @@ namespace Adapter.Service.Recent.Embedded {
 				}
 
 				if (tempList.TrueForAll(i_Node =>
-					_recentItems.RecentExecutedItems.FirstOrDefault(i_X => i_X.UID.Equals(i_Node.UID)) != null)) {
+					_recentItems.RecentExecutedItems.FirstOrDefault(i_X => object.Equals(i_X.UID, i_Node.UID)) != null)) {
 					// The caller's list instance is kept, not copied, so later changes to it
 					// change what gets deleted.
 					SelectedPlaylistItems = tempList;
@@ -129,7 +129,7 @@ namespace Adapter.Service.Recent.Embedded {
 			// Every node must match a recent item by UID; one unknown node rejects the whole
 			// selection.
 			foreach (INode node in i_Nodes) {
-				if (_recentItems.RecentExecutedItems.FirstOrDefault(i_X => i_X.UID.Equals(node.UID)) == null) {
+				if (_recentItems.RecentExecutedItems.FirstOrDefault(i_X => object.Equals(i_X.UID, node.UID)) == null) {
 					return false;
 				}
 			}
@@ -159,7 +159,7 @@ namespace Adapter.Service.Recent.Embedded {
 				return false;
 			}
 
-			if (_recentItems.RecentExecutedItems.FirstOrDefault(i_X => i_X.UID.Equals(i_Node.UID)) == null) {
+			if (_recentItems.RecentExecutedItems.FirstOrDefault(i_X => object.Equals(i_X.UID, i_Node.UID)) == null) {
 				return false;
 			}
 
