@@ -126,7 +126,7 @@ namespace Adapter.Service.Recent
         {
             // Reloads the entries first so the lookup runs against the current list.
             _recentItems.LoadAllWhenReady();
-            var itemTobeRemoved = _recentItems.RecentExecutedItems.FirstOrDefault(i_Item => i_Item.UID.Equals(i_Node.UID));
+            var itemTobeRemoved = _recentItems.RecentExecutedItems.FirstOrDefault(i_Item => object.Equals(i_Item.UID, i_Node.UID));
             if (itemTobeRemoved == null)
             {
                 // An unknown UID reports failure and sends no change notification.
