@@ -58,5 +58,18 @@ namespace Adapter.Service.Recent.Tests
             for (var i = 0; i < 50 && reloaded.RecentExecutedItems.Count == 0; i++) Thread.Sleep(20);
             Assert.Equal(new[] { bracket }, reloaded.RecentExecutedItems.Select(i_I => i_I.UID));
         }
+
+        [Fact]
+        public async Task A_recent_entry_without_a_routine_id_does_not_block_later_entries()
+        {
+            var block = Routine("Block.prg");
+            var recent = NewRecent();
+
+            await recent.AddRecentItem(_routines, RecentExecutedItem.RecentType.Default, "Playlist");
+            Thread.Sleep(20);
+            await recent.AddRecentItem(_routines, RecentExecutedItem.RecentType.Default, "Block", block);
+
+            Assert.Equal(new[] { block, null }, recent.RecentExecutedItems.Select(i_I => i_I.UID));
+        }
     }
 }
