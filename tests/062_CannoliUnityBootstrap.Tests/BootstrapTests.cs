@@ -81,5 +81,16 @@ public class BootstrapTests
         Assert.Single(container.Registrations, i_R => i_R.RegisteredType == typeof(IClock));
     }
 
+    [Fact]
+    public void AnInterfaceOrAbstractClassMetBeforeTheImplementationIsNotMapped()
+    {
+        var container = new UnityContainer();
+        Bootstrap.RegisterUnityTypes(container, new[] { typeof(IClock), typeof(ISteppedClock), typeof(ClockBase), typeof(Clock) }.Select(i_T => new TypeContainer(i_T, "test")), false);
+
+        Assert.IsType<Clock>(container.Resolve<IClock>());
+    }
+
     public class OtherClock : IClock { }
+    public interface ISteppedClock : IClock { }
+    public abstract class ClockBase : IClock { }
 }
