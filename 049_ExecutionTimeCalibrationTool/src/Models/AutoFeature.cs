@@ -3,6 +3,7 @@ using ExecutionTimeCalibrationTool.Models.Strategies;
 using PCDLRN;
 using System;
 using System.Collections.Generic;
+using System.Linq;
 
 
 namespace ExecutionTimeCalibrationTool.Models
@@ -254,6 +255,7 @@ namespace ExecutionTimeCalibrationTool.Models
                 this.reportVector = (inputFeature.ReportVector as Vector).Clone() as Vector;
             }
             this.basicHitsNum = inputFeature.BasicHitsNum;
+            this.BasicRowNum = inputFeature.BasicRowNum;
             this.basicHitsType = inputFeature.BasicHitsType.Clone() as HitsType;
             this.basicHits = inputFeature.BasicHits.Clone() as BasicHits;
             this.spacer = inputFeature.Spacer;
@@ -293,8 +295,10 @@ namespace ExecutionTimeCalibrationTool.Models
                     ReportVector = new Vector(Convert.ToDouble(cmdPcdmis.GetText(ENUM_FIELD_TYPES.REPORTVEC_I)), Convert.ToDouble(cmdPcdmis.GetText(ENUM_FIELD_TYPES.REPORTVEC_J)), Convert.ToDouble(cmdPcdmis.GetText(ENUM_FIELD_TYPES.REPORTVEC_K)));
                 }
                 // Reads as many hits as BasicHitsNum holds at this point. A freshly constructed
-                // object has 0, so no hits are read unless the count was set earlier. Hits are
-                // appended to the existing lists, so reading the same object twice doubles them.
+                // object has 0, so no hits are read unless the count was set earlier. The lists
+                // are cleared first, so reading the same object twice does not double them.
+                this.BasicHitsType.Clear();
+                this.BasicHits.Clear();
                 for (int i = 0; i < BasicHitsNum; i++)
                 {
                     string hitType = cmdPcdmis.GetText(ENUM_FIELD_TYPES.HIT_TYPE, i + 1);
@@ -305,8 +309,8 @@ namespace ExecutionTimeCalibrationTool.Models
                     // are always stored as 0.0.
                     BasicHits.Add(new BasicHit(Convert.ToDouble(cmdPcdmis.GetText(ENUM_FIELD_TYPES.THEO_X, i + 1)), Convert.ToDouble(cmdPcdmis.GetText(ENUM_FIELD_TYPES.THEO_Y, i + 1)), Convert.ToDouble(cmdPcdmis.GetText(ENUM_FIELD_TYPES.THEO_Z, i + 1)), Convert.ToDouble(cmdPcdmis.GetText(ENUM_FIELD_TYPES.THEO_I, i + 1)), Convert.ToDouble(cmdPcdmis.GetText(ENUM_FIELD_TYPES.THEO_J, i + 1)), Convert.ToDouble(cmdPcdmis.GetText(ENUM_FIELD_TYPES.THEO_K, i + 1)), Convert.ToDouble(cmdPcdmis.GetText(ENUM_FIELD_TYPES.MEAS_X, i + 1)), Convert.ToDouble(cmdPcdmis.GetText(ENUM_FIELD_TYPES.MEAS_Y, i + 1)), Convert.ToDouble(cmdPcdmis.GetText(ENUM_FIELD_TYPES.MEAS_Z, i + 1)), 0.0, 0.0, 0.0));
                 }
-                // These IDs are appended, not replaced. A second read leaves six entries, with the
-                // older three first.
+                // These IDs replace the earlier ones, so a second read leaves three entries.
+                RemeasFeatID.Clear();
                 RemeasFeatID.Add(cmdPcdmis.GetText(ENUM_FIELD_TYPES.RMEASFEATIDX));
                 RemeasFeatID.Add(cmdPcdmis.GetText(ENUM_FIELD_TYPES.RMEASFEATIDY));
                 RemeasFeatID.Add(cmdPcdmis.GetText(ENUM_FIELD_TYPES.RMEASFEATIDZ));
@@ -335,7 +339,7 @@ namespace ExecutionTimeCalibrationTool.Models
                 {
                     moveType = MoveTypeEnum.NO;
                 }
-                double.TryParse(cmdPcdmis.GetText(ENUM_FIELD_TYPES.F_AUTOMOVE), out avoidanceMoveDistance);
+                double.TryParse(cmdPcdmis.GetText(this.MoveType == MoveTypeEnum.AFTER ? ENUM_FIELD_TYPES.F_AUTOMOVE2 : ENUM_FIELD_TYPES.F_AUTOMOVE), out avoidanceMoveDistance);
 
                 int ii = 0;
                 // An unparsable direction text leaves ii at 0, which is then cast to the direction
@@ -540,7 +544,7 @@ namespace ExecutionTimeCalibrationTool.Models
                         return -1;
                     }
                 }
-                if (remeasFeatID.Equals(inputFeature.remeasFeatID)) return -1;
+                if (!remeasFeatID.SequenceEqual(inputFeature.remeasFeatID)) return -1;
                 if (findNomsType != inputFeature.FindNomsType) return -1;
                 if (thicknessType != inputFeature.ThicknessType) return -1;
                 // Distances and thickness match within an absolute 1e-05, so for example 2.000004

@@ -68,8 +68,7 @@ namespace ExecutionTimeCalibrationTool.Models
             this.angleVector = (inputRotator.AngleVector as Vector).Clone() as Vector;
             this.theoDiam = inputRotator.TheoDiam;
             this.measDiam = inputRotator.MeasDiam;
-            // TheoDiamExpr is not copied, so a clone writes the numeric diameter instead of the
-            // expression.
+            this.theoDiamExpr = inputRotator.TheoDiamExpr;
             this.circleType = inputRotator.circleType;
             this.startAngle = inputRotator.StartAngle;
             this.endAngle = inputRotator.EndAngle;
@@ -121,6 +120,7 @@ namespace ExecutionTimeCalibrationTool.Models
                 this.MathType = (MathsTypeEnum)cmdPcdmis[ENUM_FIELD_TYPES.BF_MATH_TYPE, 0];
                 this.Depth = System.Convert.ToDouble(cmdPcdmis.GetText(ENUM_FIELD_TYPES.F_DEPTH, 0));
                 this.Pitch = System.Convert.ToDouble(cmdPcdmis.GetText(ENUM_FIELD_TYPES.F_PITCH, 0));
+                this.HitsNum = System.Convert.ToInt32(cmdPcdmis.GetText(ENUM_FIELD_TYPES.N_HITS, 0));
                 this.FindHole = (FindHoleEnum)cmdPcdmis[ENUM_FIELD_TYPES.FINDHOLE_TYPE, 0];
                 // Convert.ToInt16 throws for values above 32767; that exception is caught and
                 // turned into false.
@@ -160,7 +160,7 @@ namespace ExecutionTimeCalibrationTool.Models
                             cmdPcdmis.PutText(TheoDiam.ToString(), ENUM_FIELD_TYPES.THEO_DIAM, 0);
                         cmdPcdmis.PutText(MeasDiam.ToString(), ENUM_FIELD_TYPES.MEAS_DIAM, 0);
                     }
-                    // HitsNum is written but never read in fromPcdmisCommand.
+                    // HitsNum is written for every feature type, as it is read in fromPcdmisCommand.
                     cmdPcdmis.PutText(this.HitsNum.ToString(), ENUM_FIELD_TYPES.N_HITS, 0);
                     // Unlike reading, spheres get start and end angles written here.
                     if (cmdPcdmis.Type != OBTYPE.CONTACT_SLOT_ROUND_FEATURE && cmdPcdmis.Type != OBTYPE.CONTACT_SLOT_SQUARE_FEATURE && cmdPcdmis.Type != OBTYPE.CONTACT_SLOT_NOTCH_FEATURE)
@@ -235,13 +235,19 @@ namespace ExecutionTimeCalibrationTool.Models
             base.updateWithOffset(x, y, z);
         }
         /// <summary>
-        /// Shifts this object by the offset before comparing, so the object itself is changed by
-        /// the call.
+        /// Shifts this object by the offset before comparing and shifts it back afterwards.
         /// </summary>
         public override int CompareWithPatternTo(object obj, double x, double y, double z)
         {
             this.updateWithOffset(x, y, z);
-            return this.CompareTo(obj);
+            try
+            {
+                return this.CompareTo(obj);
+            }
+            finally
+            {
+                this.updateWithOffset(-x, -y, -z);
+            }
         }
         public override object Clone()
         {

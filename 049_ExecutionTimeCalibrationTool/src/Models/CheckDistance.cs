@@ -55,7 +55,8 @@ namespace ExecutionTimeCalibrationTool.Models
             // Reading never sets the expression or UseExpression, so those keep their previous
             // values.
             if (cmd.Type != OBTYPE.CHECK_DISTANCE) return false;
-            Distance = Convert.ToDouble(cmd.GetText(ENUM_FIELD_TYPES.DISTANCE));
+            double distance;
+            if (double.TryParse(cmd.GetText(ENUM_FIELD_TYPES.DISTANCE), out distance)) Distance = distance;
             FindHolePrecent = Convert.ToDouble(cmd.GetText(ENUM_FIELD_TYPES.FIND_HOLE_PERCENT));
             return true;
         }
@@ -102,10 +103,13 @@ namespace ExecutionTimeCalibrationTool.Models
 
         public override int CompareTo(object obj)
         {
-            // Any two CheckDistance objects count as equal; distance and percent are not compared.
+            // Distance is compared first, then the find-hole percent.
             if (!(obj is CheckDistance)) return -1;
 
-            return 0;
+            var other = (CheckDistance) obj;
+            var result = Distance.CompareTo(other.Distance);
+            if (result != 0) return result;
+            return FindHolePrecent.CompareTo(other.FindHolePrecent);
         }
 
         #endregion

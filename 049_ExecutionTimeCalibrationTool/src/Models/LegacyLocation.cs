@@ -188,8 +188,7 @@ namespace ExecutionTimeCalibrationTool.Models
         }
 
         /// <summary>
-        /// Returns null for command types with no case below, including the T location type, which
-        /// convertToPCDObjectType can still write.
+        /// Returns null for command types with no case below.
         /// </summary>
         private LegacyDimensionLocationAxisInfo getAxisInfo(PCDLRN.Command axisCommand)
         {
@@ -259,6 +258,12 @@ namespace ExecutionTimeCalibrationTool.Models
                 case PCDLRN.OBTYPE.DIMENSION_PA_LOCATION:
                     {
                         axisInfo = new LegacyDimensionLocationAxisInfo("PA", LegacyDimensionLocationAxisTypeEnum.PANG);
+                        getAxisData(axisCommand, ref axisInfo);
+                        break;
+                    }
+                case PCDLRN.OBTYPE.DIMENSION_T_LOCATION:
+                    {
+                        axisInfo = new LegacyDimensionLocationAxisInfo("T", LegacyDimensionLocationAxisTypeEnum.T);
                         getAxisData(axisCommand, ref axisInfo);
                         break;
                     }
@@ -580,7 +585,7 @@ namespace ExecutionTimeCalibrationTool.Models
         }
 
         /// <summary>
-        /// The three expression strings are not copied, and CompareTo ignores them as well.
+        /// The three expression strings are copied, but CompareTo ignores them.
         /// </summary>
         public LegacyDimensionLocationAxisInfo(LegacyDimensionLocationAxisInfo axisInfo)
         {
@@ -593,6 +598,9 @@ namespace ExecutionTimeCalibrationTool.Models
             deviation = axisInfo.Deviation;
             outTol = axisInfo.OutTol;
             outputToReport = axisInfo.OutputToReport;
+            PlusExpr = axisInfo.PlusExpr;
+            MinusExpr = axisInfo.MinusExpr;
+            NominalExpr = axisInfo.NominalExpr;
         }
 
         /// <summary>

@@ -34,7 +34,8 @@ namespace ExecutionTimeCalibrationTool.Models
 
             // Only the numeric text is read back; DistanceExpression and UseExpression keep
             // whatever values they had.
-            Distance = Convert.ToDouble(cmd.GetText(ENUM_FIELD_TYPES.DISTANCE, 0));
+            double distance;
+            if(double.TryParse(cmd.GetText(ENUM_FIELD_TYPES.DISTANCE, 0), out distance)) Distance = distance;
 
             return true;
         }
@@ -66,14 +67,14 @@ namespace ExecutionTimeCalibrationTool.Models
         }
 
         /// <summary>
-        /// Any two prehit elements compare equal, whatever their distances.
+        /// Equality only: 0 when the distances differ by less than 1e-5, otherwise -1.
         /// </summary>
         public override int CompareTo(object obj) {
             if(!(obj is PrehitDistance)){
                 return -1;
             }
 
-            return 0;
+            return Math.Abs(Distance - ((PrehitDistance)obj).Distance) < 1e-5 ? 0 : -1;
         }
     }
 }

@@ -105,9 +105,21 @@ namespace Internal.Schema.V1009 {
 				if (!jsonProperty.Ignored)
 				{
 					processedProperties.Add(jsonProperty.PropertyName);
+					processedProperties.Add(jsonProperty.PropertyName.Split('.')[0]);
 					// Each dotted property name is looked up as a nested path, so nested JSON is
 					// flattened back onto the target.
 					var value = SelectTokenCaseInsensitive(jObject, jsonProperty.PropertyName);
+					// A "properties." name written flat at the top level is read back from there.
+					if (value == null && jsonProperty.PropertyName.StartsWith("properties.", StringComparison.OrdinalIgnoreCase))
+					{
+						var flatName = jsonProperty.PropertyName.Substring("properties.".Length);
+						var flatProperty = jObject.Properties().FirstOrDefault(p => string.Equals(p.Name, flatName, StringComparison.OrdinalIgnoreCase));
+						if (flatProperty != null)
+						{
+							processedProperties.Add(flatProperty.Name);
+							value = flatProperty.Value;
+						}
+					}
 					if (value != null)
 					{
 						var propVal = value.ToObject(jsonProperty.PropertyType, serializer);
@@ -120,8 +132,8 @@ namespace Internal.Schema.V1009 {
 				}
 			}
 			var extensionData = new System.Collections.Generic.Dictionary<string, object>();
-			// Only top-level names are compared here, so the top-level object holding nested
-			// "properties." values also lands in extension data.
+			// Only top-level names are compared here; the top-level object holding nested
+			// "properties." values is marked processed above, so it stays out of extension data.
 			foreach (var prop in jObject.Properties())
 			{
 				if (!processedProperties.Contains(prop.Name))

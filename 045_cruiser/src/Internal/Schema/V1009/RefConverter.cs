@@ -44,6 +44,11 @@ namespace Internal.Schema.V1009
                 return unknown.ToObject(objectType);
             }
 
+            if (reader.TokenType == JsonToken.Null)
+            {
+                return null;
+            }
+
             var ctor = objectType.GetConstructor(new[] { typeof(string) });
             if (ctor == null)
             {
@@ -81,6 +86,10 @@ namespace Internal.Schema.V1009
                 // Moves onto EndObject, which is where the caller expects a converter to leave the
                 // reader; any further properties fail here.
                 reader.Read();
+                if (reader.TokenType != JsonToken.EndObject)
+                {
+                    throw new InvalidDataException("Refs can only have an AsString property");
+                }
             }
             else if (reader.TokenType == JsonToken.String)
             {
