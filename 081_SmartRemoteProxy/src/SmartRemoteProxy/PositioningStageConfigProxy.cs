@@ -22,6 +22,22 @@ namespace SmartRemoteProxy
         }
 
         /// <summary>
+        /// Sends a two-axis move and clears its targets whether or not the request succeeds, so
+        /// they never stay in the list for the next two-axis move.
+        /// </summary>
+        private void SendTargetsAndClearThem()
+        {
+            try
+            {
+                SendRequestAndGetResponse();
+            }
+            finally
+            {
+                m_PositioningStageConfigRequest.RepeatedDoubleValue.Clear();
+            }
+        }
+
+        /// <summary>
         /// Moves the software controllable X-Axis to the specified target position.
         /// </summary>
         /// <param name="TargetXPosition_p">The new target position for the X-axis, in physical units [mm].</param>
@@ -388,16 +404,7 @@ namespace SmartRemoteProxy
                 m_PositioningStageConfigRequest.RepeatedDoubleValue.Add(TargetYPosition_p);
 
                 m_WLIRequest.PosStageConfReq = m_PositioningStageConfigRequest;
-                try
-                {
-                    SendRequestAndGetResponse();
-                }
-                finally
-                {
-                    // Runs whether or not the request succeeds, so the two targets never stay in
-                    // the list for the next two-axis move.
-                    m_PositioningStageConfigRequest.RepeatedDoubleValue.Clear();
-                }
+                SendTargetsAndClearThem();
             }
         }
 
@@ -421,14 +428,7 @@ namespace SmartRemoteProxy
                 m_PositioningStageConfigRequest.RepeatedDoubleValue.Add(TargetYPosition_p);
 
                 m_WLIRequest.PosStageConfReq = m_PositioningStageConfigRequest;
-                try
-                {
-                    SendRequestAndGetResponse();
-                }
-                finally
-                {
-                    m_PositioningStageConfigRequest.RepeatedDoubleValue.Clear();
-                }
+                SendTargetsAndClearThem();
             }
         }
 
@@ -450,14 +450,7 @@ namespace SmartRemoteProxy
                 m_PositioningStageConfigRequest.RepeatedDoubleValue.Add(TargetZPosition_p);
 
                 m_WLIRequest.PosStageConfReq = m_PositioningStageConfigRequest;
-                try
-                {
-                    SendRequestAndGetResponse();
-                }
-                finally
-                {
-                    m_PositioningStageConfigRequest.RepeatedDoubleValue.Clear();
-                }
+                SendTargetsAndClearThem();
             }
         }
 
@@ -479,14 +472,7 @@ namespace SmartRemoteProxy
                 m_PositioningStageConfigRequest.RepeatedDoubleValue.Add(TargetZPosition_p);
 
                 m_WLIRequest.PosStageConfReq = m_PositioningStageConfigRequest;
-                try
-                {
-                    SendRequestAndGetResponse();
-                }
-                finally
-                {
-                    m_PositioningStageConfigRequest.RepeatedDoubleValue.Clear();
-                }
+                SendTargetsAndClearThem();
             }
         }
 
@@ -508,14 +494,7 @@ namespace SmartRemoteProxy
                 m_PositioningStageConfigRequest.RepeatedDoubleValue.Add(TargetZPosition_p);
 
                 m_WLIRequest.PosStageConfReq = m_PositioningStageConfigRequest;
-                try
-                {
-                    SendRequestAndGetResponse();
-                }
-                finally
-                {
-                    m_PositioningStageConfigRequest.RepeatedDoubleValue.Clear();
-                }
+                SendTargetsAndClearThem();
             }
         }
 
@@ -537,14 +516,7 @@ namespace SmartRemoteProxy
                 m_PositioningStageConfigRequest.RepeatedDoubleValue.Add(TargetZPosition_p);
 
                 m_WLIRequest.PosStageConfReq = m_PositioningStageConfigRequest;
-                try
-                {
-                    SendRequestAndGetResponse();
-                }
-                finally
-                {
-                    m_PositioningStageConfigRequest.RepeatedDoubleValue.Clear();
-                }
+                SendTargetsAndClearThem();
             }
         }
 
