@@ -481,6 +481,22 @@ namespace Adapter.Service.FolderExplorer
         }
 
         /// <summary>
+        /// The shortcut files directly inside the directory, or null when they can't be listed.
+        /// </summary>
+        private static List<string> ListShortcutFiles(DirectoryNode i_ParentDirectory)
+        {
+            try
+            {
+                return Directory.EnumerateFiles(i_ParentDirectory.DirectoryInfo.FullName, "*.lnk", SearchOption.TopDirectoryOnly).ToList();
+            }
+            catch (Exception e)
+            {
+                Console.WriteLine(e);
+                return null;
+            }
+        }
+
+        /// <summary>
         /// Resolve all of the shortcuts that are folders inside of the parent dir
         /// </summary>
         /// <param name="i_ParentService"></param>
@@ -495,14 +511,9 @@ namespace Adapter.Service.FolderExplorer
             var thread = new Thread(() =>
             {
                 var tempItemsInParentDirectory = new List<INode>();
-                List<string> tempShortcutFileList;
-                try
+                List<string> tempShortcutFileList = ListShortcutFiles(i_ParentDirectory);
+                if (tempShortcutFileList == null)
                 {
-                    tempShortcutFileList = Directory.EnumerateFiles(i_ParentDirectory.DirectoryInfo.FullName, "*.lnk", SearchOption.TopDirectoryOnly).ToList();
-                }
-                catch (Exception e)
-                {
-                    Console.WriteLine(e);
                     tcs.TrySetResult(tempItemsInParentDirectory);
                     return;
                 }
@@ -742,14 +753,9 @@ namespace Adapter.Service.FolderExplorer
             var thread = new Thread(() =>
             {
                 var tempFiles = new List<INode>();
-                List<string> tempShortcutFileList;
-                try
+                List<string> tempShortcutFileList = ListShortcutFiles(i_ParentDirectory);
+                if (tempShortcutFileList == null)
                 {
-                    tempShortcutFileList = Directory.EnumerateFiles(i_ParentDirectory.DirectoryInfo.FullName, "*.lnk", SearchOption.TopDirectoryOnly).ToList();
-                }
-                catch (Exception e)
-                {
-                    Console.WriteLine(e);
                     tcs.TrySetResult(tempFiles);
                     return;
                 }
