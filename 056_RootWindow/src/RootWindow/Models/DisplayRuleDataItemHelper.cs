@@ -117,7 +117,7 @@ namespace RootWindow.Models
         }
 
         /// <summary>
-        /// Changes the display record in place; CreateDataRecord puts the shown values back.
+        /// Changes the record in place; CreateDataRecord hands it a copy, so the shown values stay.
         /// </summary>
         private static void ConvertBack(DisplayRuleDataRecord record)
         {
@@ -162,14 +162,10 @@ namespace RootWindow.Models
         public static RuleDataRecord CreateDataRecord(RuleDataRecord recordTemplate, DisplayRuleDataRecord _displaydata)
         {
             var dataRecord = new RuleDataRecord();
-            // ConvertBack changes _displaydata itself, so the shown values are put back afterwards.
-            string displayReference = _displaydata.ReferenceParameter;
-            string displayTarget = _displaydata.TargetParameter;
-            ConvertBack(_displaydata);
-            string storedReference = _displaydata.ReferenceParameter;
-            string storedTarget = _displaydata.TargetParameter;
-            _displaydata.ReferenceParameter = displayReference;
-            _displaydata.TargetParameter = displayTarget;
+            // ConvertBack changes the record it is given, so it converts a copy and _displaydata
+            // keeps the shown values.
+            var storedData = new DisplayRuleDataRecord(_displaydata);
+            ConvertBack(storedData);
 
             if (recordTemplate.At(0) != null)
             {
@@ -177,7 +173,7 @@ namespace RootWindow.Models
                                    recordTemplate.At(0).DataType,
                                    recordTemplate.At(0).ParameterType,
                                    recordTemplate.At(0).ConversionType,
-                                   storedReference));
+                                   storedData.ReferenceParameter));
             }
 
             if (recordTemplate.At(1) != null)
@@ -186,7 +182,7 @@ namespace RootWindow.Models
                                    recordTemplate.At(1).DataType,
                                    recordTemplate.At(1).ParameterType,
                                    recordTemplate.At(1).ConversionType,
-                                   storedTarget));
+                                   storedData.TargetParameter));
             }
 
             return dataRecord;
