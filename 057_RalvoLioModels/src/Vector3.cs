@@ -155,8 +155,10 @@ namespace RalvoLio.Models
         /// </summary>
         public static double AngleBetween(Vector3 left, Vector3 right)
         {
-            double sum = (left._data.Normalize(2) + right._data.Normalize(2)).Norm(2);
-            double difference = (left._data.Normalize(2) - right._data.Normalize(2)).Norm(2);
+            var leftUnit = left._data.Normalize(2);
+            var rightUnit = right._data.Normalize(2);
+            double sum = (leftUnit + rightUnit).Norm(2);
+            double difference = (leftUnit - rightUnit).Norm(2);
             return 2.0 * Math.Atan2(difference, sum);
         }
 
