@@ -1,3 +1,4 @@
+using System.Linq;
 using System.Windows;
 using System.Windows.Controls;
 using System.Windows.Input;
@@ -58,9 +59,16 @@ namespace ConstructedRoughnessScan.Controls
             if (!isDataValid(content))
             {
                 e.Handled = true;
-                // If the text does not parse, the last character is dropped. This assumes the
-                // invalid character was appended at the end.
-                box.Text = content.Remove(content.Length - 1);
+                // If the text does not parse, the characters added by this change are dropped
+                // wherever they were inserted.
+                int caret = content.Length;
+                foreach (TextChange change in e.Changes.OrderByDescending(c => c.Offset))
+                {
+                    content = content.Remove(change.Offset, change.AddedLength);
+                    caret = change.Offset;
+                }
+                box.Text = content;
+                box.CaretIndex = caret;
             }
         }
 
