@@ -211,8 +211,8 @@ namespace CytaVik.CustomCommands {
         }
 
         /// <summary>
-        /// Errors while loading the points are only sent as a debug message, so DoAfterExecute then
-        /// works with whatever scanPoints and inputFileType were left from before.
+        /// Errors while loading the points are only sent as a debug message, and scanPoints is
+        /// emptied so DoAfterExecute does not reuse the points of a previous run.
         /// </summary>
         public void DoExecute(IExecutionManager executionManager) {
             try {
@@ -223,6 +223,7 @@ namespace CytaVik.CustomCommands {
 
                 updatePcdmisStatusBarHitsMessage(0);
             } catch (Exception ex) {
+                scanPoints = new List<VectorPoint>();
                 sendDebugMessage("ConstructedRoughnessScan: ERROR - " + ex.Message);
             }
         }
