@@ -8,6 +8,7 @@ using CytaVik.Toolkit.Command;
 using RoughnessClassLibrary;
 using RoughnessClassLibrary.Models;
 using System.IO;
+using System.Globalization;
 
 namespace ConstructedRoughnessScan.Models
 {
@@ -196,7 +197,7 @@ namespace ConstructedRoughnessScan.Models
             double convertedDouble;
             for (int i = 0; i < values.Length; i++)
             {
-                if (double.TryParse(values[i].Trim(), out convertedDouble))
+                if (double.TryParse(values[i].Trim(), NumberStyles.Float, CultureInfo.InvariantCulture, out convertedDouble))
                 {
                     vecPoint[i] = convertedDouble;
                 }
