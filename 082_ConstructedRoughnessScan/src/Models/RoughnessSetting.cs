@@ -244,6 +244,8 @@ namespace ConstructedRoughnessScan.Models
             NumberOfSections = 5;
             PreTravel = 1;
             SyncPreAndPostTravel = true;
+            // Sync stays off until the stored flag is read, so both travels load as saved.
+            SyncPreAndPostTravel = false;
             PointDistance = 0.5;
         }
 
@@ -370,9 +372,10 @@ namespace ConstructedRoughnessScan.Models
 
         public int pointCount()
         {
-            // Lt is in mm or inch while PointDistance is in µm or µinch, so the factor 1000 aligns
-            // the units. For example 4.8 mm at 0.5 µm gives 9600 points.
-            return (int)(Lt * 1000 / PointDistance);
+            // Lt is in mm or inch while PointDistance is in µm or µinch, so the factor 1000 or
+            // 1000000 aligns the units. For example 4.8 mm at 0.5 µm gives 9600 points.
+            double factor = RoughnessSystem == RoughnessParameterSystemEnum.English ? 1000000 : 1000;
+            return (int)(Lt * factor / PointDistance);
         }
     }
 }
