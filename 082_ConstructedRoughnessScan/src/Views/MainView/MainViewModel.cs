@@ -349,9 +349,9 @@ namespace ConstructedRoughnessScan.Views.MainView
                 ScanNames.Add(name); 
             }
 
-            if (!OwnerCommand.isInEditMode())
+            if (!OwnerCommand.isInEditMode() && ScanNames.Count > 0)
             {
-                // This throws if the manager returns no scan names. In edit mode the stored
+                // The first scan is selected when scan names exist. In edit mode the stored
                 // reference name is kept instead of the first scan.
                 ReferenceName = ScanNames[0];
             }
@@ -434,7 +434,7 @@ namespace ConstructedRoughnessScan.Views.MainView
             {
                 // PointDistance is shown in micrometres for metric, so dividing by 1000 gives mm,
                 // e.g. 1.5 becomes 0.0015.
-                List<double> magnitudes = scanPathManager.calculateMeasuredValues(scanPoints, SelectedRoughnessSetting.Lt, SelectedRoughnessSetting.PointDistance / 1000.0);
+                List<double> magnitudes = scanPathManager.calculateMeasuredValues(scanPoints, SelectedRoughnessSetting.Lt, IsInUnitInch ? (SelectedRoughnessSetting.PointDistance / 1e6) : (SelectedRoughnessSetting.PointDistance / 1000.0));
                 OwnerCommand.updateMeasuredValuesFromDeviations(magnitudes);
             }
         }
