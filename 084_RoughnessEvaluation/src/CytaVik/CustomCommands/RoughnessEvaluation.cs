@@ -116,8 +116,8 @@ namespace CytaVik.CustomCommands
       public RoughnessEvaluation(Guid instanceGuid, ICommandManager manager, string id)
          : base(m_StaticCreationGUID, instanceGuid, manager, id)
       {
-         // The data paths stay null when there are no current settings. Path.Combine on a null
-         // ProductVisibleDataPath below then throws.
+         // The data paths stay null when there are no current settings, and the export folder
+         // default is then left empty.
          if (((IToolkitManager)manager).PartProgramManager.CurrentSettings != null)
          {
             ProductVisibleDataPath = Path.Combine(
@@ -130,7 +130,10 @@ namespace CytaVik.CustomCommands
          }
          // Uses the ExportFolder indexer, so the default is stored in command data. InitializeData
          // runs in the base constructor first and registers the key with an empty value.
-         ExportFolder = Path.Combine(ProductVisibleDataPath, "Exported Files");
+         if (ProductVisibleDataPath != null)
+         {
+            ExportFolder = Path.Combine(ProductVisibleDataPath, "Exported Files");
+         }
          viewModel = new MainViewModel(this);
          viewModel.MainWindow = new MainView(viewModel);
          m_Dialog = viewModel.MainWindow;
