@@ -52,9 +52,8 @@ namespace RoughnessEvaluation.Behaviors
             };
             window.InputBindings.Add(binding);
 
-            // Subscribed to Closing, so the owner handling runs as soon as closing starts, even if
-            // the close is later cancelled.
-            window.Closing += this.Window_Closed;
+            // Subscribed to Closed, so the owner handling runs only once the close has completed.
+            window.Closed += this.Window_Closed;
             window.Loaded += this.Window_Loaded;
             // The message hook needs the window handle, which exists only from SourceInitialized
             // onward.
@@ -70,7 +69,7 @@ namespace RoughnessEvaluation.Behaviors
         protected override void OnDetaching()
         {
             // Handlers are removed before the base detach, while AssociatedObject is still set.
-            this.AssociatedObject.Closing -= this.Window_Closed;
+            this.AssociatedObject.Closed -= this.Window_Closed;
             this.AssociatedObject.Loaded -= this.Window_Loaded;
             this.AssociatedObject.SourceInitialized -= Window_SourceInitialized;
             base.OnDetaching();
