@@ -149,7 +149,7 @@ namespace RoughnessEvaluation.Views.Validation
                     // revalidates pre-travel.
                     parameters.Ln = parameters.LambdaC * num_sections;
 
-                    validateTextBox(mainViewModel.MainWindow, "TextBoxLn", false);
+                    validateTextBox(mainViewModel.MainWindow, "TextBoxLn", true);
                 }
             }
             #endregion validate NumberOfSections
