@@ -45,7 +45,9 @@ namespace RougnnessEvaluation.Models
         {
             foreach(var item in CategoryNodes)
             {
+                var categoryName = item.Name;
                 item.clear();
+                item.Name = categoryName;
             }
         }
     }
