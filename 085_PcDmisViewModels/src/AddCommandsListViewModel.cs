@@ -62,8 +62,8 @@ namespace PcDmisViewModels
             // itself yields no matches.
             if (String.Empty == searchValue && this.CommandsToAdd.Count == 0)
             {
-                this.CommandsToAdd = allCommandsToAdd;
-                this.SelectedItem = allCommandsToAdd[0];
+                this.CommandsToAdd = new ObservableCollection<string>(allCommandsToAdd);
+                this.SelectedItem = allCommandsToAdd.FirstOrDefault();
             }
             else if(this.CommandsToAdd.Count > 0)
                 this.SelectedItem = this.CommandsToAdd[0];
