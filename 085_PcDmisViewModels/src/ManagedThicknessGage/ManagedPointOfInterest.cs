@@ -133,9 +133,9 @@ namespace PcDmisViewModels.ManagedThicknessGage
 					b = 1;
 				}
 				byte b2 = b;
-				// IsDirty is overwritten rather than OR-ed, so setting the same value again clears
+				// IsDirty is OR-ed rather than overwritten, so setting the same value again keeps
 				// a dirty flag left by an earlier change.
-				this.IsDirty = (b2 != 0);
+				this.IsDirty = this.IsDirty || (b2 != 0);
 				this.reportThickness = value;
 				this.ThicknessToolTip = this.getToolTip(value, this.thicknessAvailable);
 				// Raised unconditionally, even when the value did not change.
@@ -172,7 +172,7 @@ namespace PcDmisViewModels.ManagedThicknessGage
 					b = 1;
 				}
 				byte b2 = b;
-				this.IsDirty = (b2 != 0);
+				this.IsDirty = this.IsDirty || (b2 != 0);
 				this.reportPrimaryDropPoint = value;
 				this.PrimaryDropPointToolTip = this.getToolTip(value, this.primaryDropPointAvailable);
 				this.RaisePropertyChanged("ReportPrimaryDropPoint");
@@ -208,7 +208,7 @@ namespace PcDmisViewModels.ManagedThicknessGage
 					b = 1;
 				}
 				byte b2 = b;
-				this.IsDirty = (b2 != 0);
+				this.IsDirty = this.IsDirty || (b2 != 0);
 				this.reportSecondaryDropPoint = value;
 				this.SecondaryDropPointToolTip = this.getToolTip(value, this.secondaryDropPointAvailable);
 				this.RaisePropertyChanged("ReportSecondaryDropPoint");
