@@ -203,12 +203,18 @@ internal class Module1
                 }
                 return System.Text.RegularExpressions.Regex.IsMatch(commandName, textBoxString);
             }
+            string pattern = System.Text.RegularExpressions.Regex.Escape(textBoxString);
+            if (isMatchWordChecked)
+            {
+                pattern = "(?<!\\w)" + pattern + "(?!\\w)";
+            }
+            return System.Text.RegularExpressions.Regex.IsMatch(commandName, pattern, isMatchCaseChecked ? System.Text.RegularExpressions.RegexOptions.None : System.Text.RegularExpressions.RegexOptions.IgnoreCase);
         }
         catch (System.Exception)
         {
             return false;
         }
-        // Without the regex option nothing matches, and the match-word flag is never read.
+        // Every path above returns, so this is not normally reached.
         return false;
     }
 }
