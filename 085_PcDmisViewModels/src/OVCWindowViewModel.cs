@@ -151,10 +151,10 @@ namespace PcDmisViewModels
         public void setAcquisitionParams(bool laserState, int laserGuide, double rotationAngle,
             bool wdiVisibility, bool angleVisibility, bool tipVisibility)
         {
-            // Writes the field and not the property, so none of the toggle logic runs here. WDI
-            // and dynamic guide state are not saved or restored, GuideDynamicEnable is unchanged,
-            // no laser start or stop handler runs, and no change is raised.
-            isLaserToggleButtonChecked = laserState;
+            // Goes through the property, so a changed state runs the same toggle logic as the
+            // laser button: WDI and dynamic guide state are saved or restored, GuideDynamicEnable
+            // follows, the laser start or stop handler runs, and the change is raised.
+            IsLaserToggleButtonChecked = laserState;
             // Goes through the property, so a value beyond plus or minus halfAngle is ignored, and
             // an accepted value is rounded to 0.1 and also moves the slider.
             CurrentRotatedAngle = rotationAngle;
