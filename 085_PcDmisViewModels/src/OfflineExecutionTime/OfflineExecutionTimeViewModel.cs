@@ -13,8 +13,8 @@ namespace PcDmisViewModels.OfflineExecutionTime;
 public partial class OfflineExecutionTimeViewModel : ViewModelBase, IPcDmisViewModelWithHook, IPcDmisModalViewModel, IDisposable
 {
 	/// <summary>
-	/// One selectable row in the parameter-file list. The setters raise no change notification, so
-	/// the list is refreshed as a whole after bulk changes.
+	/// One selectable row in the parameter-file list. The selection setter raises a change
+	/// notification; the file-name setter does not.
 	/// </summary>
 	public class ParameterFile : ViewModelBase
 	{
@@ -45,6 +45,7 @@ public partial class OfflineExecutionTimeViewModel : ViewModelBase, IPcDmisViewM
 			set
 			{
 				isSelected = value;
+				RaisePropertyChanged("IsSelected");
 			}
 		}
 	}
@@ -145,8 +146,8 @@ public partial class OfflineExecutionTimeViewModel : ViewModelBase, IPcDmisViewM
 	}
 
 	/// <summary>
-	/// Rows raise no notification of their own, so the whole collection property is raised
-	/// afterwards for the view to re-read the selection. An empty list just raises the
+	/// Each row notifies its own selection change; the whole collection property is also raised
+	/// afterwards. An empty list just raises the
 	/// notification.
 	/// </summary>
 	private void onSelectAllParameterFiles()
