@@ -138,7 +138,7 @@ public partial class OfflineExecutionTimeResultViewModel : ViewModelBase, IPcDmi
 
 	/// <summary>
 	/// Write-only and ignores the value; the displayed time is read from DisplayExecutioTime, which
-	/// is raised through this name when the format changes.
+	/// is raised under its own name when the format changes.
 	/// </summary>
 	public string ExecutionTime
 	{
@@ -168,9 +168,9 @@ public partial class OfflineExecutionTimeResultViewModel : ViewModelBase, IPcDmi
 		set
 		{
 			selectedTimeFormatIndex = value;
-			// The displayed time depends on the chosen format, so the binding on ExecutionTime is
+			// The displayed time depends on the chosen format, so the binding on DisplayExecutioTime is
 			// told to refresh.
-			RaisePropertyChanged("ExecutionTime");
+			RaisePropertyChanged("DisplayExecutioTime");
 		}
 	}
 
