@@ -420,9 +420,9 @@ namespace PcDmisViewModels.ShoppingCart
             ObservableCollection<ManagedCartItem> collectionOfValidatedCartItems = new ObservableCollection<ManagedCartItem>();
             foreach (ManagedCartItem anItem in this.CartItems)
             {
-                // The flag is true only when the item is not from similar components and the
-                // requester's country is in the supported list.
-                anItem.NotSoldOnLine = !anItem.FromSimilarCompoments && isSellableInRequestersCountry;
+                // The flag is true when the item is from similar components or the requester's
+                // country is not in the supported list.
+                anItem.NotSoldOnLine = anItem.FromSimilarCompoments || !isSellableInRequestersCountry;
                 collectionOfValidatedCartItems.Add(anItem);
             }
 
