@@ -2951,6 +2951,10 @@ namespace PcDmisViewModels
 								// loaded state removes it by handle.
 								summaryTreeViewItem2.hParent = item.hParent;
 								deleteTreeViewItem(summaryTreeViewItem2.hItem);
+								if (!item.ChildElements.Contains(summaryTreeViewItem2))
+								{
+									num3--;
+								}
 								if (getItem(item.hParent) == null)
 								{
 									summaryElements.Insert(num2, summaryTreeViewItem2);
