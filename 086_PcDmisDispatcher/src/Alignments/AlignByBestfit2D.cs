@@ -205,7 +205,7 @@ namespace PcDmisDispatcher.Alignments
         {
             if (cmd.Type != PCDLRN.OBTYPE.ALIGNMENT_BESTFIT_2D) return false;
             if (!base.ToPcdmisCommand(ref cmd))
-                return true;
+                return false;
             cmd.SetToggleString((int)bestFitMathType, ENUM_FIELD_TYPES.BESTFIT_ALIGN_OPTIMAZATION, 0);
             cmd.SetToggleString((int)axis, ENUM_FIELD_TYPES.AXIS_LEVEL_ZX_2D, 0);
             // Written back as 2 or 1, the same encoding FromPcdmisCommand reads.
