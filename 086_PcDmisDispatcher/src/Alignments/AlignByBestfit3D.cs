@@ -210,7 +210,7 @@ namespace PcDmisDispatcher.Alignments
         {
             if (cmd.Type != PCDLRN.OBTYPE.ALIGNMENT_BESTFIT_3D) return false;
             if (!base.ToPcdmisCommand(ref cmd))
-                return true;
+                return false;
 
 
             cmd.SetToggleString((int)(bestFitMathType), ENUM_FIELD_TYPES.BESTFIT_ALIGN_OPTIMAZATION, 0);
