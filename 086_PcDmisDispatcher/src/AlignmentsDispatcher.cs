@@ -96,7 +96,7 @@ namespace PcDmisDispatcher
         {
             Element element = null;
             // An offset and matrix equal to the identity give no alignment, and null is returned.
-            if (getInstructionProperties(instruction)) element = CreateRecallAlignment("aln" + counter.ToString());
+            if (getInstructionProperties(instruction)) element = CreateRecallAlignment("aln" + (counter++).ToString());
             return element;
 
         }
@@ -105,7 +105,9 @@ namespace PcDmisDispatcher
             // The offset must deserialize to a Point3 and the matrix must yield at least nine
             // numbers. Otherwise indexing below throws.
             Point3 translation = JsonConvert.DeserializeObject<Point3> (instruction.AdditionalParameters.GetValueFromKey("Offset"));
-            List<double> matrix = GetMatrixFromObject(instruction.AdditionalParameters.GetValueFromKey("RowMajorValues"));
+            List<double> matrix = GetMatrixFromObject(JsonConvert.DeserializeObject<List<string>>(instruction.AdditionalParameters.GetValueFromKey("RowMajorValues")));
+            trans = new List<double> { translation[0], translation[1], translation[2] };
+            rot = matrix;
             // The twelve values are laid out one axis at a time: the offset component, then three
             // matrix entries.
             return !IsEqualToIdentity(new double[] { translation[0], matrix[0], matrix[3], matrix[6], translation[1], matrix[1], matrix[4], matrix[7], translation[2], matrix[3], matrix[5], matrix[8] });
