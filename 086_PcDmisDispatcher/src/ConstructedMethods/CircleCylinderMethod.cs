@@ -58,8 +58,7 @@ public class CircleCylinderMethod : BaseMethod
     #endregion
     public override bool FromPcdmisCommand(Command cmd)
     {
-        // CircularType is not read here, so it keeps its current value (HEIGHT by default)
-        // although ToPcdmisCommand writes it.
+        CircularType = (ConstructedCircleCircularTypeEnum)cmd.get_GetToggleValue(ENUM_FIELD_TYPES.ENUM_CIRCULAR_TYPE, 0);
         RefPoint = (ConstructedCircleCylinderRefPointTypeEnum)cmd.get_GetToggleValue(ENUM_FIELD_TYPES.ENUM_CIRCLE_CONE_REF_POINT, 0);
         RefVector = (ConstructedCircleCylinderRefVectorTypeEnum)cmd.get_GetToggleValue(ENUM_FIELD_TYPES.ENUM_ALIGNMENT_AXIS_TYPE, 0);
         // The theoretical height uses the circle trace value field; if parsing fails it becomes 0.
