@@ -6,6 +6,7 @@ using PcDmisDispatcher.Features.Strategies;
 using PcDmisDispatcher.Interfaces;
 using PcDmisDispatcher.Logics;
 using System.Globalization;
+using System.Linq;
 
 namespace PcDmisDispatcher.Features
 {
@@ -211,6 +212,7 @@ namespace PcDmisDispatcher.Features
                 reportVector = (inputFeature.ReportVector as Vector).Clone() as Vector;                                           // 報告點
             }
             basicHitsNum = inputFeature.BasicHitsNum;                                               // Basic Hits個數(計算hit資料庫的筆數)
+            BasicRowNum = inputFeature.BasicRowNum;                                                 // Basic Hits的每個Row的資料筆數
             basicHitsType = inputFeature.BasicHitsType.Clone() as HitsType;                                            // HITS 的種類
             basicHits = inputFeature.BasicHits.Clone() as BasicHits;                                            // 基本點資料 with Normal
             spacer = inputFeature.Spacer;                                                  // 板厚         
@@ -507,7 +509,7 @@ namespace PcDmisDispatcher.Features
                 AutoFeature feature = obj as AutoFeature;
                 if (CoordinateType == feature.CoordinateType &&
                     ((TheoPoint == null) || (((TheoPoint as VectorPoint).CompareTo(feature.TheoPoint) == 0))) &&
-                    !remeasFeatID.Equals(feature.remeasFeatID) &&
+                    (remeasFeatID == feature.remeasFeatID || (remeasFeatID != null && feature.remeasFeatID != null && remeasFeatID.SequenceEqual(feature.remeasFeatID))) &&
                    (findNomsType == feature.FindNomsType) &&
                    (thicknessType == feature.ThicknessType) &&
                    !(Math.Abs(thickness - feature.Thickness) > 0.00001) &&
