@@ -140,6 +140,11 @@ namespace PcDmisDispatcher.Features
             for (int i = 1; i <= measuredFeature.Parent.Parent.Commands.Count; i++)
             {
                 PCDLRN.Command c = measuredFeature.Parent.Parent.Commands.Item(i) as PCDLRN.Command;
+                if (!startAdd && c == measuredFeature)
+                {
+                    startAdd = true;
+                    continue;
+                }
                 // Collection stops at the first OB_END_MEASURE once adding has begun.
                 if (startAdd && c.Type == PCDLRN.OBTYPE.OB_END_MEASURE)
                 {
