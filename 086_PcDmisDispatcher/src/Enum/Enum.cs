@@ -657,8 +657,8 @@ namespace PcDmisDispatcher.Enum
     }
 
     /// <summary>
-    /// Feature.ToPcdmisCommand writes these integers as text to POLAR_CMD_TYPE, so changing a value
-    /// changes what is written.
+    /// Feature.ToPcdmisCommand writes these names as text to POLAR_CMD_TYPE, the text that
+    /// FromPcdmisCommand reads.
     /// </summary>
     public enum CoordinateTypeEnum
     {

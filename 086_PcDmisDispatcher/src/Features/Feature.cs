@@ -243,9 +243,9 @@ namespace PcDmisDispatcher.Features
                     ID = cmd.ID;
 
                 cmd.PutText("NO", ENUM_FIELD_TYPES.FEAT_NOHIT_ALLOWED, 1);//1 indicate the text params
-                // The enum's integer value is written as text, so CARTESIAN is "1" and POLAR is
-                // "2".
-                cmd.PutText(((int)CoordinateType).ToString(CultureInfo.InvariantCulture), ENUM_FIELD_TYPES.POLAR_CMD_TYPE, 0);
+                // The coordinate type is written as the text "POLAR" or "CARTESIAN", the same text
+                // FromPcdmisCommand reads.
+                cmd.PutText(CoordinateType == CoordinateTypeEnum.POLAR ? "POLAR" : "CARTESIAN", ENUM_FIELD_TYPES.POLAR_CMD_TYPE, 0);
 
 
                 // A null TheoPoint still counts as success, with only ID, FEAT_NOHIT_ALLOWED and
