@@ -242,9 +242,9 @@ namespace PcDmisDispatcher.GDT
                 {
                     cmd.PutTextEx(refDatumsIds[i], ENUM_FIELD_TYPES.PCDLRN_FT_REFLET, i + 1, content);
 
-                    // Every entry of refDatumsMaterialCondition is written to the current datum's
-                    // field in turn, so the last entry is the value that remains.
-                    for (int j = 0; j < refDatumsMaterialCondition.Count; j++)
+                    // Only the entry of refDatumsMaterialCondition at the current datum's own
+                    // index is written to that datum's field.
+                    for (int j = i; j < refDatumsMaterialCondition.Count && j == i; j++)
                     {
                         if (0 == i)
                         {
