@@ -92,7 +92,11 @@ namespace PcDmisDispatcher.GDT
 
             if (cmd != null)
             {
-                this.ToPcdmisCommand(ref cmd);
+                if (!this.ToPcdmisCommand(ref cmd))
+                {
+                    cmd.Remove();
+                    return null;
+                }
             }
 
             return cmd;
