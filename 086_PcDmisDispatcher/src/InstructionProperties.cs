@@ -38,6 +38,7 @@ public static class InstructionProperties
             // millimetres. With the invariant culture, "2,5" does not parse as 2.5.
             if (double.TryParse(
                     metilInstruction.AdditionalParameters.GetValueFromKey(CheckDistanceKey).ToString(),
+                    NumberStyles.Float,
                     CultureInfo.InvariantCulture,
                     out var valueArgument))
             {
@@ -75,6 +76,7 @@ public static class InstructionProperties
         {
             if (double.TryParse(
                     metilInstruction.AdditionalParameters.GetValueFromKey(CheckDistanceKey).ToString(), 
+                    NumberStyles.Float,
                     CultureInfo.InvariantCulture,
                     out double valueArgument))
             {
