@@ -148,7 +148,9 @@ public class MainDispatcher : IMainDispatcher, IDisposable
             var elem = StandByElements.ElementAt(index);
             if (CanAddElement(elem))
             {
-                AddToTheEndOfMeasurementRoutine(elem);
+                var cmd = AddToTheEndOfMeasurementRoutine(elem);
+                if (cmd != null && !string.IsNullOrEmpty(elem.CruiserId))
+                    pcDmisToCruiserIdsMap[elem.CruiserId] = cmd;
                 StandByElements.Remove(elem);
             }
         }
@@ -282,6 +284,7 @@ public class MainDispatcher : IMainDispatcher, IDisposable
                 }
             }
         }
+        CheckStandByList();
         utilities.PcDmisPrg.RefreshPart();
     }
 
@@ -418,30 +421,36 @@ public class MainDispatcher : IMainDispatcher, IDisposable
 
         DispatchingInProgress = true;
         CreateTrace(fileName, false);
-        // A failed deserialization returns before the trace is disposed and before
-        // DispatchingInProgress is cleared.
+        // A failed deserialization disposes the trace and clears DispatchingInProgress before
+        // returning.
         var errorMsg = DeserializeFiles(fileName, metilStream, analysisStream);
         if (!string.IsNullOrEmpty(errorMsg))
         {
             MessageBox.Show(errorMsg, LanguageManager.Instance["MetILConverter"]);
+            DisposeTrace();
+            DispatchingInProgress = false;
             return false;
         }
         var deploymentName = Path.GetFileNameWithoutExtension(fileName);
 
         if (!InitializePcDmisActivePartProgram(deploymentName, true))
+        {
+            DisposeTrace();
+            DispatchingInProgress = false;
             return false;
+        }
 
         bool result = ImportMetilAndAnalysisFromFile(fileName, analysisStream);
-        // With auto close on, the program is saved and closed, and its trace disposed, before the
+        // With auto close on, the program is saved and closed, and its trace disposed, after the
         // CAD import is attempted.
         if (result == true)
         {
+            ImportCadFileIfPossible(fileName);
+
             if (ApplicationSettings.ClientAutoClose)
             {
                 SaveAndQuitPartProgram();
             }
-
-            ImportCadFileIfPossible(fileName);
         }
         DisposeTrace();
         DispatchingInProgress = false;
@@ -489,7 +498,7 @@ public class MainDispatcher : IMainDispatcher, IDisposable
 
                 try
                 {
-                    utilities.GetPCDApp().ApplicationSettings.GetWarningReturnVal(16, 9999);
+                    originalCadSetting = (uint)utilities.GetPCDApp().ApplicationSettings.GetWarningReturnVal(16, 9999);
                 }
                 catch (Exception)
                 {
