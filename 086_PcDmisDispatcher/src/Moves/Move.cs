@@ -60,7 +60,7 @@ namespace PcDmisDispatcher.Moves
         {
             if (cmd.Type == OBTYPE.COMMAND_TYPE_MOVE_POINT)
             {
-                base.ToPcdmisCommand(ref cmd);
+                Disabled = !cmd.Marked;
                 type = MoveType.MOVE_POINT;
 
                 // The DIG_BIT4 toggle picks the move mode. Coordinates are read only in NORMAL
@@ -77,7 +77,7 @@ namespace PcDmisDispatcher.Moves
             }
             else if (cmd.Type == OBTYPE.COMMAND_TYPE_MOVE_INCREMENT)
             {
-                base.ToPcdmisCommand(ref cmd);
+                Disabled = !cmd.Marked;
                 type = MoveType.MOVE_INCREMENT;
 
                 // Each read builds a new point, so a Move produced by an earlier read never shares
@@ -90,14 +90,14 @@ namespace PcDmisDispatcher.Moves
             }
             else if (cmd.Type == OBTYPE.COMMAND_TYPE_MOVE_CIRCULAR)
             {
-                base.ToPcdmisCommand(ref cmd);
+                Disabled = !cmd.Marked;
                 type = MoveType.MOVE_CIRCULAR;
 
                 return true;
             }
             else if (cmd.Type == OBTYPE.COMMAND_TYPE_MOVE_ROTAB)
             {
-                base.ToPcdmisCommand(ref cmd);
+                Disabled = !cmd.Marked;
                 type = MoveType.MOVE_ROTAB;
                 // The angle comes from the DEC_CHAR field and the direction from the PLUS_MINUS
                 // toggle. The toggle index is cast straight to RotationTypeEnum, so the enum
@@ -108,21 +108,21 @@ namespace PcDmisDispatcher.Moves
             }
             else if (cmd.Type == OBTYPE.COMMAND_TYPE_MOVE_SYNC)
             {
-                base.ToPcdmisCommand(ref cmd);
+                Disabled = !cmd.Marked;
                 type = MoveType.MOVE_SYNC;
 
                 return true;
             }
             else if (cmd.Type == OBTYPE.COMMAND_TYPE_MOVE_CLEARPLANE)
             {
-                base.ToPcdmisCommand(ref cmd);
+                Disabled = !cmd.Marked;
                 type = MoveType.MOVE_CLEARPLANE;
 
                 return true;
             }
             else if (cmd.Type == OBTYPE.COMMAND_TYPE_MOVE_EXCLUSIVE)
             {
-                base.ToPcdmisCommand(ref cmd);
+                Disabled = !cmd.Marked;
                 type = MoveType.MOVE_EXCLUSIVE;
                 // The zone counts as enabled only when the field text is exactly "ON". Any other
                 // text leaves the corners unread and keeps their earlier values.
@@ -147,7 +147,7 @@ namespace PcDmisDispatcher.Moves
             }
             else if (cmd.Type == OBTYPE.COMMAND_TYPE_MOVE_ALL)
             {
-                base.ToPcdmisCommand(ref cmd);
+                Disabled = !cmd.Marked;
                 type = MoveType.MOVE_ALL;
                 xYZValue = new Features.Point();
                 iJKValue = new Features.Point();
@@ -279,6 +279,11 @@ namespace PcDmisDispatcher.Moves
                 cmd.PutText(rotateAngle.ToString(CultureInfo.InvariantCulture), ENUM_FIELD_TYPES.COMMAND_FIELD_APPROACH_DIST);
                 return true;
             }
+            else if (cmd.Type == OBTYPE.COMMAND_TYPE_MOVE_CLEARPOINT)
+            {
+                type = MoveType.MOVE_CLEARPOINT;
+                return true;
+            }
             // For an unknown type, Type falls back to MOVE_POINT, unlike the read path, and
             // nothing is written.
             type = MoveType.MOVE_POINT;
@@ -344,7 +349,7 @@ namespace PcDmisDispatcher.Moves
             }
             if (cmd != null)
             {
-                // MOVE_CLEARPOINT has no branch in ToPcdmisCommand. Its command is added but its
+                // MOVE_CLEARPOINT writes no fields in ToPcdmisCommand. Its command is added but its
                 // fields are left at the software's defaults.
                 ToPcdmisCommand(ref cmd);
             }
@@ -370,6 +375,10 @@ namespace PcDmisDispatcher.Moves
             {
                 Type = type,
                 Point = (Features.Point)point?.Clone(),
+                UseExpression = UseExpression,
+                ExpressionX = ExpressionX,
+                ExpressionY = ExpressionY,
+                ExpressionZ = ExpressionZ,
                 Norm_Relearn_mode = norm_Relearn_mode,
                 RotateType = rotateType,
                 RotateAngle = rotateAngle,
