@@ -866,8 +866,8 @@ namespace PcDmisDispatcher.Processors
                     foreach (var size in analysis.Tolerances.OfType<SdcASMESizeTolerance>().Where(t => t.TolerancedFeatureIds.Contains(featId)))
                     {
                         geoTolElement.NominalSize = size.NominalSize;
-                        geoTolElement.LowerTolerance = size.UpperLimit - size.NominalSize;
-                        geoTolElement.UpperTolerance = size.NominalSize - size.LowerLimit;
+                        geoTolElement.LowerTolerance = size.NominalSize - size.LowerLimit;
+                        geoTolElement.UpperTolerance = size.UpperLimit - size.NominalSize;
                     }
                 }
             }
@@ -898,8 +898,8 @@ namespace PcDmisDispatcher.Processors
                                         foreach (var size in analysis.Tolerances.OfType<SdcASMESizeTolerance>().Where(t => t.TolerancedFeatureIds.Contains(featId)))
                                         {
                                             geoTolElement.NominalSize = size.NominalSize;
-                                            geoTolElement.LowerTolerance = size.UpperLimit - size.NominalSize;
-                                            geoTolElement.UpperTolerance = size.NominalSize - size.LowerLimit;
+                                            geoTolElement.LowerTolerance = size.NominalSize - size.LowerLimit;
+                                            geoTolElement.UpperTolerance = size.UpperLimit - size.NominalSize;
                                         }
                                     }
                                 }
