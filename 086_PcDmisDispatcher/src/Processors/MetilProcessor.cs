@@ -101,6 +101,7 @@ namespace PcDmisDispatcher.Processors
             }
 
             this.elementsToAdd.Clear();
+            this.alignmentRefsTuples.Clear();
 
             // Keep track of changes tools change and add the relevant mode
             // Manuals mode is activated as soon as one manual element is encountered until a dcc element shows up
@@ -154,11 +155,10 @@ namespace PcDmisDispatcher.Processors
                     if (instruction is ISdcCalculate)
                     {
                         var SubElements = this.DoAlignment(instruction);
-                        if (SubElements != null)
+                        if (SubElements != null && SubElements.Item1 != null)
                         {
-                            // Item1 is used without a null check. When CreateAlignment returns
-                            // nothing, the tuple still comes back with a null Item1, and the catch
-                            // below ends the loop early.
+                            // When CreateAlignment returns nothing, the tuple still comes back
+                            // with a null Item1, and it is skipped.
                             SubElements.Item1.CruiserId = ((ISdcCalculate)instruction).MetILInstructionRef.AsString;
                             this.elementsToAdd.Add(SubElements.Item1);
                             // Recorded so that adjustElementOrders can later move the alignment
@@ -331,10 +331,10 @@ namespace PcDmisDispatcher.Processors
 
                 foreach (var refID in alignmentAndRefsTuple.Item2)
                 {
-                    // FindIndex returns -1 when no element carries the referenced id, so unmatched
+                    // FindLastIndex returns -1 when no element carries the referenced id, so unmatched
                     // references never raise the maximum; if none match, the alignment stays where
                     // it was added.
-                    var targetPosition = this.elementsToAdd.FindIndex(element => element.CruiserId == refID);
+                    var targetPosition = this.elementsToAdd.FindLastIndex(element => element.CruiserId == refID);
 
                     if (targetPosition > currentMaxPosition)
                     {
@@ -345,8 +345,9 @@ namespace PcDmisDispatcher.Processors
                 // Adjust Alignment position in list
                 if (currentMaxPosition > 0)
                 {
+                    int alignmentPosition = this.elementsToAdd.IndexOf(currentAlignment);
                     this.elementsToAdd.Remove(currentAlignment);
-                    this.elementsToAdd.Insert(currentMaxPosition, currentAlignment);
+                    this.elementsToAdd.Insert(alignmentPosition >= 0 && alignmentPosition < currentMaxPosition ? currentMaxPosition : currentMaxPosition + 1, currentAlignment);
                 }
             }
         }
