@@ -134,6 +134,7 @@ namespace PcDmisDispatcher.Scans
             TheoreticalDiameter = scan.TheoreticalDiameter;
             TheoreticalAngle = scan.TheoreticalAngle;
             Pitch = scan.Pitch;
+            IsInsideDccScan = scan.IsInsideDccScan;
         }
 
         /// <summary>
@@ -257,6 +258,7 @@ namespace PcDmisDispatcher.Scans
                     scan.UseStartEndDelay != UseStartEndDelay ||
                     scan.BasicScnHitType != BasicScnHitType ||
                     scan.BoundaryType != BoundaryType ||
+                    scan.BasicScnMethodType != BasicScnMethodType ||
                     (BoundaryPlaneVector != null && ((PcDmisDispatcher.Features.Vector)BoundaryPlaneVector).CompareTo(scan.BoundaryPlaneVector) != 0) ||
                     (BoundaryEndVector != null && ((PcDmisDispatcher.Features.Vector)BoundaryEndVector).CompareTo(scan.BoundaryEndVector) != 0) ||
                     (Theoretical != null && ((PcDmisDispatcher.Features.Point)Theoretical).CompareTo(scan.Theoretical) != 0) ||
@@ -548,9 +550,9 @@ namespace PcDmisDispatcher.Scans
             cmd.SetToggleString((int)BoundaryType, PCDLRN.ENUM_FIELD_TYPES.ENUM_BOUNDARY_TYPE, 1000004);
             if (Theoretical != null)
             {
-                cmd.PutText(Theoretical.X.ToString(CultureInfo.InvariantCulture), PCDLRN.ENUM_FIELD_TYPES.ENUM_NORM_X, 1000004);
-                cmd.PutText(Theoretical.Y.ToString(CultureInfo.InvariantCulture), PCDLRN.ENUM_FIELD_TYPES.ENUM_NORM_Y, 1000004);
-                cmd.PutText(Theoretical.Z.ToString(CultureInfo.InvariantCulture), PCDLRN.ENUM_FIELD_TYPES.ENUM_NORM_Z, 1000004);
+                cmd.PutText(Theoretical.X.ToString(CultureInfo.InvariantCulture), PCDLRN.ENUM_FIELD_TYPES.ENUM_NORM_X, 1000001);
+                cmd.PutText(Theoretical.Y.ToString(CultureInfo.InvariantCulture), PCDLRN.ENUM_FIELD_TYPES.ENUM_NORM_Y, 1000001);
+                cmd.PutText(Theoretical.Z.ToString(CultureInfo.InvariantCulture), PCDLRN.ENUM_FIELD_TYPES.ENUM_NORM_Z, 1000001);
             }
             if (BoundaryPlaneVector != null)
             {
