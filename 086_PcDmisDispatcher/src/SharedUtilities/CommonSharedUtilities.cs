@@ -535,6 +535,10 @@ namespace PcDmisDispatcher.SharedUtilities
         public void CloseActivePartProgram()
         {
             pcDmisApp = this.GetPCDApp();
+            if (pcDmisApp is null)
+            {
+                return;
+            }
             pcDmisPrg = pcDmisApp.ActivePartProgram;
             if (!(pcDmisPrg is null))
             {
