@@ -46,7 +46,7 @@ namespace PcDmisDispatcher.SharedUtilities
         public void restore()
         {
             // Both restore methods replay the same Items list in insertion order.
-            Items.ForEach(r => RegistryInfo.write(r.Key, r.Value));
+            Items.ForEach(r => { if (r.Value != null) RegistryInfo.write(r.Key, r.Value); });
         }
 
         public void CurrentUserset(string key, object newValue)
@@ -55,7 +55,7 @@ namespace PcDmisDispatcher.SharedUtilities
         }
         public void CurrentUserrestore()
         {
-            Items.ForEach(r => CurrentRegistryInfo.CurrentUserwrite(r.Key, r.Value));
+            Items.ForEach(r => { if (r.Value != null) CurrentRegistryInfo.CurrentUserwrite(r.Key, r.Value); });
         }
     }
 }
