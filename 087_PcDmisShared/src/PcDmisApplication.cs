@@ -28,7 +28,8 @@ namespace PcDmisShared
 
         public static void Initialize()
         {
-            _instance = new PcDmisApplication();
+            if (_instance == null)
+                _instance = new PcDmisApplication();
 
             // Installing a dispatcher context here lets async continuations started on this thread
             // resume on the WPF dispatcher.
@@ -36,7 +37,7 @@ namespace PcDmisShared
 
             DispatcherHelper.Initialize();
 
-            // The container is started only once per process; later calls just replace the
+            // The container is started only once per process; later calls just reuse the
             // application instance.
             if (IoC.Current == null)
             {
