@@ -18,7 +18,7 @@ namespace RoughnessClassLibrary.Evaluation
 
             // The step is pointDistance; for example, 4 points at 0.5 give x = 0, 0.5, 1.0, 1.5.
             // An empty profile gives an end value below the start.
-            var x_range = MathNet.Numerics.Generate.LinearRange(0, pointDistance, pointDistance * (rawProfileSize - 1));
+            var x_range = MathNet.Numerics.Generate.LinearSpaced(rawProfileSize, 0, pointDistance * (rawProfileSize - 1));
 
             // QR avoids forming the normal equations, which lose precision at higher degrees; the
             // degree has to be less than the point count.
