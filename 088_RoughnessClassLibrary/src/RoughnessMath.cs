@@ -351,7 +351,7 @@ namespace RoughnessClassLibrary
             var initialDistance = inch ? interval * 25.4 : interval;
 
             // y-direction will be re-generated base on X-distance
-            int ret = pcdmisMathTool.GenerateBSplineAsPoints(BSPLINE_CURVETYPE.BSPLINE_CLOSED, BSPLINE_CALCTYPE.BSPLINE_FUNCT_OF_X, BSPLINE_USEWEIGHTS.BSPLINE_DONT_USE_WEIGHTS, BSPLINE_SPACETYPE.BSPLINE_SPACE_2D, initialDistance, inPoints, inVectors, ref outSplinedPoints, ref outSplinedVectors);
+            int ret = pcdmisMathTool.GenerateBSplineAsPoints(BSPLINE_CURVETYPE.BSPLINE_OPEN, BSPLINE_CALCTYPE.BSPLINE_FUNCT_OF_X, BSPLINE_USEWEIGHTS.BSPLINE_DONT_USE_WEIGHTS, BSPLINE_SPACETYPE.BSPLINE_SPACE_2D, initialDistance, inPoints, inVectors, ref outSplinedPoints, ref outSplinedVectors);
             // Only a return code of 0 counts as success, and the outputs are left untouched
             // otherwise.
             if (ret == 0)
