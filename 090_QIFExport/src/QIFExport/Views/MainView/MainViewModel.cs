@@ -222,7 +222,7 @@ namespace QIFExport.Views.MainView
             HelpTopic = new HelpTopicClass
                         {
                             Topic = 91054,
-                            HelpManager = ((IToolkitManager)OwnerCommand.CommandManager).PartProgramManager.HelpManager
+                            HelpManager = ((IToolkitManager)OwnerCommand?.CommandManager)?.PartProgramManager.HelpManager
                         };
 
             // Defaults, overwritten by readFromCommand when a command is present.
