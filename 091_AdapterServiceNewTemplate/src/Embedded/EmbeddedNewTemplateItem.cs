@@ -113,8 +113,13 @@ namespace Adapter.Service.NewTemplate.Embedded
                 return false;
             }
 
-            // Hovering replaces the node from selection; the command uses whichever was validated
-            // last.
+            // Hovering over a qualifying node replaces the node from selection; the command uses
+            // whichever was accepted last.
+            if (!(i_Node is IFileMeasurementRoutine))
+            {
+                return false;
+            }
+
             SelectedNode = i_Node;
 
             if (SelectedNode == null)
