@@ -765,6 +765,7 @@ namespace Adapter.Service.NewTemplate.Models
                 // LoadThumbnail.
                 l_filesToBeDeleted.AddRange(l_fileInfo.Directory?.GetFiles(Path.GetFileNameWithoutExtension(l_fileInfo.Name) + ".png").ToList() ?? new List<FileInfo>());
                 l_filesToBeDeleted.AddRange(l_fileInfo.Directory?.GetFiles(Path.GetFileNameWithoutExtension(l_fileInfo.Name) + ".jpg").ToList() ?? new List<FileInfo>());
+                l_filesToBeDeleted.AddRange(l_fileInfo.Directory?.GetFiles(Path.GetFileNameWithoutExtension(l_fileInfo.Name) + ".jpeg").ToList() ?? new List<FileInfo>());
                 l_filesToBeDeleted.AddRange(l_fileInfo.Directory?.GetFiles(Path.GetFileNameWithoutExtension(l_fileInfo.Name) + ".bmp").ToList() ?? new List<FileInfo>());
 
                 foreach (var l_fileToBeDeleted in l_filesToBeDeleted)
