@@ -470,14 +470,14 @@ namespace Adapter.Service.NewTemplate.Models
                 }
 
                 //Load xml
-                var templateDir = Directory.GetDirectories(selectedNode.TemplateDir).First(i_X => new DirectoryInfo(i_X).Name.Equals(i_SelectedNode.Name));
+                var templateDir = Path.GetDirectoryName(selectedNode.FilePath);
 
                 if (string.IsNullOrEmpty(templateDir))
                 {
                     return;
                 }
 
-                var path = Path.Combine(templateDir, selectedNode.Name + ".xml");
+                var path = Path.Combine(templateDir, new DirectoryInfo(templateDir).Name + ".xml");
 
                 if (!File.Exists(path))
                 {
