@@ -57,8 +57,9 @@ namespace Adapter.Service.NewTemplate.Views.EmbeddedTemplateDetailsView.Commands
         {
             // If the view model is not an EmbeddedTemplateDetailsViewModel, ViewModel becomes null
             // and ExecuteCommand fails inside its try block.
-            this.ViewModel = i_Vm as EmbeddedTemplateDetailsViewModel;
-            return new RelayCommand<object>(ExecuteCommand, CanExecuteCommand);
+            var vm = i_Vm as EmbeddedTemplateDetailsViewModel;
+            this.ViewModel = vm;
+            return new RelayCommand<object>(o => { this.ViewModel = vm; ExecuteCommand(o); }, CanExecuteCommand);
         }
     }
 }
