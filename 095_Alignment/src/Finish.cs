@@ -467,6 +467,16 @@ namespace Alignment
 				MyProject.Forms.Step42DLinePoint.Show();
 				MyProject.Forms.Step42DLinePoint.Step42DLinePoint_Activated(RuntimeHelpers.GetObjectValue(eventSender), eventArgs);
 			}
+			else if (MyProject.Forms.Step1.StandardOpt.Checked)
+			{
+				MyProject.Forms.Step4.Show();
+				MyProject.Forms.Step4.Step4_Activated(RuntimeHelpers.GetObjectValue(eventSender), eventArgs);
+			}
+			else if (MyProject.Forms.Step1.OtherOption.Checked)
+			{
+				MyProject.Forms.Step3b.Show();
+				MyProject.Forms.Step3b.Step3b_Activated(RuntimeHelpers.GetObjectValue(eventSender), eventArgs);
+			}
 			else
 			{
 				MyProject.Forms.Step3c.Show();
