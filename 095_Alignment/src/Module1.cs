@@ -23,6 +23,15 @@ namespace Alignment
 		public static void ActivatePrevInstance()
 		{
 			string sTitle = My.MyProject.Application.Info.Title;
+			System.Diagnostics.Process current = System.Diagnostics.Process.GetCurrentProcess();
+			foreach (System.Diagnostics.Process p in System.Diagnostics.Process.GetProcessesByName(current.ProcessName))
+			{
+				if (p.Id == current.Id || p.MainWindowHandle == System.IntPtr.Zero) continue;
+				int hMain = p.MainWindowHandle.ToInt32();
+				OpenIcon(hMain);
+				SetForegroundWindow(hMain);
+				ProjectData.EndApp();
+			}
 			string sClass = "ThunderRTMain";
 			// Class names are tried in order until one returns a nonzero handle, all matched
 			// against the same application title.
