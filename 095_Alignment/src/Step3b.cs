@@ -579,6 +579,7 @@ namespace Alignment
 				}
 			}
 			StrTmp = My.MyProject.Forms.Step2.AxisCB.Text;
+			AxisCB.Items.Clear();
 			// The axis pair already chosen in Step2 is left out, and the first pair added becomes
 			// the default. For example, XPLUS in Step2 gives ZPLUS, ZMINUS, YPLUS and YMINUS, with
 			// ZPLUS shown.
