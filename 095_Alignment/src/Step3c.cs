@@ -36,10 +36,12 @@ partial class Step3c
         // The second axis may not lie on the same line as the level axis, so both signs of the
         // chosen axis are left out. For example, choosing ZPLUS leaves XPLUS, XMINUS, YPLUS and
         // YMINUS, with XPLUS as the default.
+        m_AxisCB.Items.Clear();
+        m_AxisCB.Text = string.Empty;
         if (strAX != "XPLUS" && strAX != "XMINUS") //Update the list with all axes except the one that has been selected and the opposite, which wouldn't make any sense
         {
-            // Items are added without clearing first, so changing the first axis again adds
-            // entries next to the ones already in the list.
+            // Items are cleared first, so changing the first axis again replaces the
+            // entries already in the list.
             m_AxisCB.Items.Add("XPLUS");
             m_AxisCB.Items.Add("XMINUS");
             m_AxisCB.Text = "XPLUS";
