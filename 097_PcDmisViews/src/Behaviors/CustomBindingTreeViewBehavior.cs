@@ -222,9 +222,11 @@ namespace PcDmisViews.Behaviors
             ItemsControl itemContainerGenerator;
             if (item is TreeViewItem)
             {
-                // For a TreeViewItem, the search for a panel begins at its logical parent
-                // ItemsControl.
-                itemContainerGenerator = (item as TreeViewItem).Parent as ItemsControl;
+                // For a TreeViewItem, the search for a panel begins at the item itself, so its
+                // own children's panel is scrolled. Layout is updated so a just-expanded item has
+                // its panel.
+                itemContainerGenerator = item as TreeViewItem;
+                itemContainerGenerator.UpdateLayout();
             }
             else
             {
