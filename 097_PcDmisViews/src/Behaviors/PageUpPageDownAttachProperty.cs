@@ -33,8 +33,8 @@ namespace PcDmisViews.Behaviors {
         }
 
         /// <summary>
-        /// Static and shared by every element using these properties; it is filled on first
-        /// successful lookup and never replaced afterwards.
+        /// Static and shared by every element using these properties; it is looked up again for
+        /// the requesting element on each request and cleared after paging.
         /// </summary>
         private static ScrollViewer _scrollViewer = null;
         /// <summary>
@@ -66,9 +66,7 @@ namespace PcDmisViews.Behaviors {
             }
 
             if ((bool)e.NewValue == true) {
-                if (_scrollViewer == null) {
-                    _scrollViewer = GetVisualChild<ScrollViewer>(d as TreeView);
-                }
+                _scrollViewer = GetVisualChild<ScrollViewer>(d as TreeView);
 
                 // Before the template creates a ScrollViewer nothing pages, and the flag is left
                 // true.
@@ -77,6 +75,7 @@ namespace PcDmisViews.Behaviors {
                 }
 
                 _scrollViewer.PageDown();
+                _scrollViewer = null;
                 // Resetting to false lets the next true raise a change again; the change to false
                 // is ignored by the check above.
                 SetPageDownBool(d, false);
@@ -90,9 +89,7 @@ namespace PcDmisViews.Behaviors {
                 return;
             }
             if ((bool)e.NewValue == true) {
-                if (_scrollViewer == null) {
-                    _scrollViewer = GetVisualChild<ScrollViewer>(d as TreeView);
-                }
+                _scrollViewer = GetVisualChild<ScrollViewer>(d as TreeView);
 
                 if (_scrollViewer == null) {
                     return;
@@ -100,6 +97,7 @@ namespace PcDmisViews.Behaviors {
 
                 // Same reset as for page down, so repeated requests each scroll one page.
                 _scrollViewer.PageUp();
+                _scrollViewer = null;
                 SetPageUpBool(d, false);
             }
         }
