@@ -60,8 +60,10 @@ namespace GridBorderSample
             {
                 // Borders are added on Loaded rather than here so that children declared in XAML
                 // are already in the collection.
-                grid.Loaded += (s, arg) =>
+                RoutedEventHandler handler = null;
+                handler = (s, arg) =>
                  {
+                     grid.Loaded -= handler;
                      UIElementCollection children = grid.Children;
 
                      // The count is taken before the loop so the borders added inside it are not
@@ -97,6 +99,7 @@ namespace GridBorderSample
                          grid.Children.Add(border);
                      }
                  };
+                grid.Loaded += handler;
             }
         }
     }
