@@ -68,6 +68,7 @@ namespace ImageFunctions
                             0, 0, opacityBitmap.Width,
                             opacityBitmap.Height, GraphicsUnit.Pixel, imageAttributes);
 
+                opacityBitmap.Dispose();
                 opacityBitmap = (Bitmap)bitmap.Clone();
 
                 // The faded image is stamped with its top-left at the given position, stretched to
