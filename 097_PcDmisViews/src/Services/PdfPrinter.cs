@@ -151,6 +151,12 @@ namespace PcDmisViews.Services
             if (view == null)
                 return;
 
+            if (!view.CheckAccess())
+            {
+                view.Dispatcher.Invoke(new Action(Print));
+                return;
+            }
+
             // 尝试为控件完成测量过程（在STA线程中完成pdf打印）
             SafeForceUpdateLayout(view, viewSize, startPoint);
 
