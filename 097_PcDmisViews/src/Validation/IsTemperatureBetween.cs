@@ -60,9 +60,9 @@ namespace PcDmisViews.Validation
                 {
                     try
                     {
-                        // AllowDecimalPoint rejects a sign, so a negative entry raises
-                        // FormatException and returns the incorrect-value result.
-                        testedValue = double.Parse(stringValue, NumberStyles.AllowDecimalPoint);
+                        // A leading sign is accepted; other malformed entries raise
+                        // FormatException and return the incorrect-value result.
+                        testedValue = double.Parse(stringValue, NumberStyles.AllowDecimalPoint | NumberStyles.AllowLeadingSign);
                     }
                     catch (FormatException)
                     {
@@ -71,9 +71,13 @@ namespace PcDmisViews.Validation
                 }
                 else
                 {
-                    // Whitespace-only input is reported as out of range.
+                    // A numeric value that is not a string is reported as out of range.
                     return inRangeResult;
                 }
+            }
+            else
+            {
+                return incorrectResult;
             }
 
             // Check if between range
