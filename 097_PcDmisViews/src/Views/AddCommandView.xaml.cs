@@ -39,9 +39,9 @@ namespace PcDmisViews.Views
         /// <param name="e">What why this method was called</param>
         private void AddCommand_Loaded(object sender, RoutedEventArgs e)
         {
-            // Keyboard focus goes to the window at Input priority, after loading finishes, while
-            // the search box gets logical focus right away.
-            Dispatcher.BeginInvoke(DispatcherPriority.Input, new Action(() => Keyboard.Focus(this)));
+            // Keyboard focus goes to the search box at Input priority, after loading finishes, and
+            // the search box also gets logical focus right away.
+            Dispatcher.BeginInvoke(DispatcherPriority.Input, new Action(() => Keyboard.Focus(SearchText)));
             SearchText.Focus();
         }
     }
