@@ -322,7 +322,7 @@ namespace PcDmisViews.Views
                 {
                     // The whole-routine keyword matches no mini routine ID, so the tree is then
                     // left empty.
-                    var miniRoutine = this.miniRoutineData.MiniRoutineList.FirstOrDefault(item => { return item.ID == this.MiniRoutinesComboBox.SelectedItem.ToString(); });
+                    var miniRoutine = this.miniRoutineData?.MiniRoutineList.FirstOrDefault(item => { return item.ID == this.MiniRoutinesComboBox.SelectedItem?.ToString(); });
                     this.updateTreeViewModel(miniRoutine);
                     // Panel 1 is shown when a mission mode also exists; otherwise panel 2 is
                     // shown.
