@@ -53,6 +53,10 @@ namespace PcDmisViews.Views
             closingCalls++;
             if (closingCalls == 1)
             {
+                if (e.Error != null)
+                {
+                    MessageBox.Show(this, e.Error.Message, Title, MessageBoxButton.OK, MessageBoxImage.Error);
+                }
                 Close();
             }
         }
