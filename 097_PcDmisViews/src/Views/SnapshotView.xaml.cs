@@ -26,8 +26,8 @@ namespace PcDmisViews.Views
         private void SnapshotView_Loaded(object sender, RoutedEventArgs e)
         {
             // Keyboard focus is queued at Input priority so that it runs after layout. The text
-            // box focus call that follows gives the entry field focus for typing.
-            this.Dispatcher.BeginInvoke(DispatcherPriority.Input, new System.Action(() => { Keyboard.Focus(this); }));
+            // box is then focused again inside the queued call so that the entry field keeps focus for typing.
+            this.Dispatcher.BeginInvoke(DispatcherPriority.Input, new System.Action(() => { Keyboard.Focus(this); this.SnapShotTextBox.Focus(); }));
             this.SnapShotTextBox.Focus();
         }
         #endregion
