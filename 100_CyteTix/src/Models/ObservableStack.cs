@@ -46,9 +46,8 @@ namespace CyteTix.Models
         public new virtual T Pop()
         {
             var item = base.Pop();
-            // Count after removal equals the index the item held, counting from the bottom of the
-            // stack.
-            OnCollectionChanged(new NotifyCollectionChangedEventArgs(NotifyCollectionChangedAction.Remove, item, Count));
+            // Enumeration starts at the top of the stack, so the popped item held index 0.
+            OnCollectionChanged(new NotifyCollectionChangedEventArgs(NotifyCollectionChangedAction.Remove, item, 0));
             return item;
         }
 
