@@ -130,9 +130,9 @@ namespace CyteTix.Models
         // If we changed the true / false state of IsBusy, then raise the event
         if (change)
         {
-          // When CheckAccess is true the call is already on the dispatcher thread and Invoke runs
-          // the raise synchronously; from any other thread the event is raised directly.
-          if (Dispatcher.CheckAccess())
+          // When CheckAccess is false the call is off the dispatcher thread and Invoke marshals
+          // the raise to it; on the dispatcher thread the event is raised directly.
+          if (!Dispatcher.CheckAccess())
             Dispatcher.Invoke(() => RaisePropertyChanged("IsBusy"));
           else
             RaisePropertyChanged("IsBusy");
