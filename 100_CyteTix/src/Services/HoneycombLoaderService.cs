@@ -164,6 +164,7 @@ namespace CyteTix.Services
                             if (x >= 20)
                             {
                                 System.Windows.MessageBox.Show("The_system_could_not_properly_update_adapters");
+                                break;
                             }
                         }
                     }
@@ -174,14 +175,14 @@ namespace CyteTix.Services
                         {
                             System.Windows.MessageBox.Show(
                                 "Initialize_The_system_could_not_properly_backup_previous_adapters");
+                            break;
                         }
                     }
                     x++;
                     // Each pass waits 100 ms, so x counts attempts: after 20 failed moves of the
-                    // pending folder (about 2 seconds) every further failure shows a message box,
-                    // and backup failures start showing one after 50 attempts. The loop only exits
-                    // once the pending folder has been moved, so a lasting failure keeps it
-                    // retrying.
+                    // pending folder (about 2 seconds) a message box is shown and the loop stops,
+                    // and backup failures do the same after 50 attempts. Otherwise the loop exits
+                    // once the pending folder has been moved.
                     Thread.Sleep(100);
                 }
             }
