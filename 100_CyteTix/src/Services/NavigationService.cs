@@ -216,8 +216,9 @@ namespace CyteTix.Services
                 }
                 else
                 {
-                    // IsMultiSelection is never reset here: going from several items back to one
-                    // leaves it true, and UpdateDetails keeps showing the multi-selection text.
+                    // With one item or none the multi-selection flag is cleared, so UpdateDetails
+                    // shows the single item again.
+                    IsMultiSelection = false;
                     if (SelectedItems.Any())
                     {
                         SelectedItem = SelectedItems.LastOrDefault();
@@ -607,7 +608,7 @@ namespace CyteTix.Services
                                 i_X.IsBusy = true;
                                 if (parentService is IServiceThumbnailLoad serviceThumbnail)
                                 {
-                                    await StartStaTask(async () => await serviceThumbnail.ThumbnailLoad(_container.SecurityTokens, i_X.Current as IHasThumbnail));
+                                    await StartStaTask(() => serviceThumbnail.ThumbnailLoad(_container.SecurityTokens, i_X.Current as IHasThumbnail).GetAwaiter().GetResult());
                                     i_X.Refresh();
                                 }
                             }
