@@ -43,7 +43,35 @@ namespace CyteTix.Services.WebServices
 
             // The credentials are sent with the first request rather than after a 401 challenge.
             request.PreAuthenticate = true;
+
+            var proxy = CreateConfiguredProxy();
+            if (proxy != null)
+                request.Proxy = proxy;
             return request;
+        }
+
+        private WebProxy CreateConfiguredProxy()
+        {
+            if (string.IsNullOrEmpty(_webConfiguration.ProxyServer))
+                return null;
+
+            var proxyBuilder = new UriBuilder(_webConfiguration.ProxyServer);
+            proxyBuilder.Port = _webConfiguration.ProxyPort;
+            var proxy = new WebProxy
+            {
+                Address = proxyBuilder.Uri,
+                BypassProxyOnLocal = _webConfiguration.BypassProxyOnLocal,
+                UseDefaultCredentials = true
+            };
+            if (_webConfiguration.ProxyCredentials != null)
+            {
+                proxy.Credentials = new NetworkCredential(_webConfiguration.ProxyCredentials.Username,
+                    _webConfiguration.ProxyCredentials.Password);
+                // Explicit proxy credentials take precedence over the Windows default
+                // credentials.
+                proxy.UseDefaultCredentials = false;
+            }
+            return proxy;
         }
 
         public Task<object> DownloadFileAsync(IRemoteFile i_RemoteFile, object i_UserData,
@@ -78,26 +106,9 @@ namespace CyteTix.Services.WebServices
 
             var destinationUri = new Uri(i_Server.Server + "/" + i_RemoteFullFilename);
 
-            if (!string.IsNullOrEmpty(_webConfiguration.ProxyServer))
+            var proxy = CreateConfiguredProxy();
+            if (proxy != null)
             {
-                var proxyBuilder = new UriBuilder(_webConfiguration.ProxyServer);
-                proxyBuilder.Port = _webConfiguration.ProxyPort;
-                var proxy = new WebProxy
-                {
-                    Address = proxyBuilder.Uri,
-                    BypassProxyOnLocal = _webConfiguration.BypassProxyOnLocal,
-                    UseDefaultCredentials = true
-                };
-                if (_webConfiguration.ProxyCredentials != null)
-                {
-                    proxy.Credentials = new NetworkCredential(_webConfiguration.ProxyCredentials.Username,
-                        _webConfiguration.ProxyCredentials.Password);
-                    // Explicit proxy credentials take precedence over the Windows default
-                    // credentials.
-                    proxy.UseDefaultCredentials = false;
-                }
-
-                
                 Logger.Trace($"   Using configured proxy ({proxy.Address} - {_webConfiguration.ProxyCredentials?.Username})");
                 web.Proxy = proxy;
             }
