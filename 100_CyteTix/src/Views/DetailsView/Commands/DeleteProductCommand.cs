@@ -110,11 +110,11 @@ namespace CyteTix.Views.DetailsView.Commands
         public bool CanExecuteCommand()
         {
             // With a selection but no security parent the command stays enabled; with a security
-            // parent the Create permission on measurement routines decides.
+            // parent the Delete permission on measurement routines decides.
             var perm = _navigationService?.SelectedItem != null;
             if (_navigationService?.SelectedItem?.GetParentService() is IServiceSecurity parent)
             {
-                perm = parent.IsAllowableActivity(_container.SecurityTokens, PermissionFactory<Create, IFileMeasurementRoutine>.Get());
+                perm = parent.IsAllowableActivity(_container.SecurityTokens, PermissionFactory<Delete, IFileMeasurementRoutine>.Get());
             }
             return perm;
         }
