@@ -57,7 +57,7 @@ namespace CyteTix.Views.DetailsView.Commands
                 // Names match case-insensitively, but the exclusion of the item's own name is
                 // case-sensitive, so changing only the case of a name that another product holds
                 // is still rejected.
-                if (files.Item1.Any(i_Product => (i_Product.Name.Equals(i_NewName, StringComparison.InvariantCultureIgnoreCase)) && (!i_NewName.Equals(originalName))))
+                if (files.Item1.Any(i_Product => (!i_Product.Name.Equals(originalName)) && (i_Product.Name.Equals(i_NewName, StringComparison.InvariantCultureIgnoreCase)) && (!i_NewName.Equals(originalName))))
                 {
                     _messageBoxService.ShowWarning(string.Format(Resources.DetailsView_EditProductNameExists, i_NewName));
                     return;
