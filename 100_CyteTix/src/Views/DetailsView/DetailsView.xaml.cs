@@ -229,12 +229,13 @@ namespace CyteTix.Views.DetailsView
 
             NavigationServices.Add(i_NavigationService);
             // SelectNavigationService already subscribes the handler when the service is present
-            // in the list, so the subscription below attaches a second handler for the same event.
+            // in the list, so the handler is detached first and the subscription below stays single.
             SelectNavigationService(i_NavigationService);
 
             if (NavigationService == null)
                 return;
 
+            NavigationService.SelectedDetailsChanged -= NavigationService_SelectedDetailsChanged;
             NavigationService.SelectedDetailsChanged += NavigationService_SelectedDetailsChanged;
         }
 
@@ -312,9 +313,20 @@ namespace CyteTix.Views.DetailsView
                 }
             });
 
-            // With zero or one panel there is nothing to order, but this also skips the root-node
-            // and permission updates further down, so CanModify, CanDelete and
-            // IsSelectedItemRootNode keep their previous values.
+            IsSelectedItemRootNode = NavigationService?.SelectedItem?.Current is RootNode;
+            // Both flags default to true and are narrowed only when the parent service implements
+            // IServiceSecurity and the selection is not the root node.
+            CanModify = true;
+            CanDelete = true;
+
+            IServiceCRUDable parentService = NavigationService?.SelectedItem?.GetParentService();
+            if (parentService is IServiceSecurity security && !(NavigationService.SelectedItem.Current is RootNode))
+            {
+                CanDelete = security.IsAllowableActivity(_container.SecurityTokens, PermissionFactory<Delete, IProduct>.Get());
+                CanModify = security.IsAllowableActivity(_container.SecurityTokens, PermissionFactory<Update, IProduct>.Get());
+            }
+
+            // With zero or one panel there is nothing to order.
             if (DetailsViews.Count <= 1)
                 return;
 
@@ -352,19 +364,6 @@ namespace CyteTix.Views.DetailsView
             // because OrderBy is stable.
             viewItems.ForEach(i_X => DetailsViews.Remove(i_X.Item1));
             DetailsViews.AddRange(viewItems.OrderBy(i_X => i_X.Item2).Select(i_Y => i_Y.Item1));
-
-            IsSelectedItemRootNode = NavigationService?.SelectedItem?.Current is RootNode;
-            // Both flags default to true and are narrowed only when the parent service implements
-            // IServiceSecurity and the selection is not the root node.
-            CanModify = true;
-            CanDelete = true;
-
-            IServiceCRUDable parentService = NavigationService?.SelectedItem?.GetParentService();
-            if (parentService is IServiceSecurity security && !(NavigationService.SelectedItem.Current is RootNode))
-            {
-                CanDelete = security.IsAllowableActivity(_container.SecurityTokens, PermissionFactory<Delete, IProduct>.Get());
-                CanModify = security.IsAllowableActivity(_container.SecurityTokens, PermissionFactory<Update, IProduct>.Get());
-            }
         }
 
         private async void OnRevertThumbnail(TreeNode i_Obj)
@@ -495,8 +494,8 @@ namespace CyteTix.Views.DetailsView
 
                 if (!string.IsNullOrEmpty(xml))
                 {
-                    // An empty file leaves EmbeddedViewItems null, and so does a parse failure
-                    // that is caught below.
+                    // An empty file or a parse failure caught below leaves EmbeddedViewItems null
+                    // until it is replaced by an empty set after the catch.
                     EmbeddedViewItems = xml.XmlToObject<EmbeddedViewItems>();
                 }
             }
@@ -504,6 +503,8 @@ namespace CyteTix.Views.DetailsView
             {
                 _logger.Error(e, "DetailsViewEmbeddedViewItems.xml appears to be corrupt. Reinitializing Customization.");
             }
+
+            EmbeddedViewItems = EmbeddedViewItems ?? new EmbeddedViewItems();
         }
 
         /// <inheritdoc />
