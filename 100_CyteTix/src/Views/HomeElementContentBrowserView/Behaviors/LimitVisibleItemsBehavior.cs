@@ -18,7 +18,7 @@ namespace CyteTix.Views.HomeElementContentBrowserView.Behaviors
             "NavigationService", typeof(NavigationService), typeof(LimitVisibleItemsBehavior), new UIPropertyMetadata(null));
 
         public static readonly DependencyProperty ItemWidthProperty = DependencyProperty.Register(
-            "ItemWidth", typeof(double), typeof(LimitVisibleItemsBehavior), new UIPropertyMetadata(null));
+            "ItemWidth", typeof(double), typeof(LimitVisibleItemsBehavior), new UIPropertyMetadata(0.0));
 
         public static readonly DependencyProperty LimitingEnabledProperty = DependencyProperty.Register(
             "LimitingEnabled", typeof(bool), typeof(LimitVisibleItemsBehavior), new UIPropertyMetadata(
@@ -52,7 +52,7 @@ namespace CyteTix.Views.HomeElementContentBrowserView.Behaviors
         /// </summary>
         private static void LimitingEnabledChanged(DependencyObject i_D, DependencyPropertyChangedEventArgs i_E)
         {
-            if (i_D is LimitVisibleItemsBehavior that)
+            if (i_D is LimitVisibleItemsBehavior that && that.AssociatedObject != null)
             {
                 that.UpdateCount(null, null);
             }
