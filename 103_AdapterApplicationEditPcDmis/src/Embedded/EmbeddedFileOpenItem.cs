@@ -63,12 +63,12 @@ namespace Adapter.Application.Edit.PcDmis.Embedded
 		}
 
 		/// <summary>
-		/// CurrentDispatcher belongs to whichever thread raises the event. If the host raises it
-		/// off the UI thread, the re-query runs on that thread's dispatcher.
+		/// The re-query is marshalled to the application's UI dispatcher, whichever thread the host
+		/// raises the event on.
 		/// </summary>
 		private void OnBusyStateEvent(IHostApplication i_Sender, bool i_IsBusy)
 		{
-			System.Windows.Threading.Dispatcher.CurrentDispatcher.Invoke(() => (Command as RelayCommand)?.RaiseCanExecuteChanged());
+			(System.Windows.Application.Current?.Dispatcher ?? System.Windows.Threading.Dispatcher.CurrentDispatcher).Invoke(() => (Command as RelayCommand)?.RaiseCanExecuteChanged());
 		}
 
 		private void OnOpenFile()
