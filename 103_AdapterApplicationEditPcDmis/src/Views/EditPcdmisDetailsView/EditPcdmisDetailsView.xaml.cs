@@ -29,7 +29,7 @@ namespace Adapter.Application.Edit.PcDmis.Views.EditPcdmisDetailsView
             {
                 // OverrideCursor applies application-wide, so leaving must reset it or the hand
                 // cursor would persist.
-                Mouse.OverrideCursor = Cursors.Arrow;
+                Mouse.OverrideCursor = null;
             }
         }
 
