@@ -78,9 +78,17 @@ namespace ExecutionAwait.Controls
             if (!isDataValid(data))
             {
                 e.Handled = true;
-                // Only the last character is dropped, assuming the invalid text came from one new
-                // keystroke; "1-" becomes "1".
-                element.Text = data.Remove(data.Length - 1);
+                // The characters just added are dropped where they were inserted; "1-2" becomes "12".
+                TextChange added = e.Changes.FirstOrDefault(c => c.AddedLength > 0);
+                if (added != null)
+                {
+                    element.Text = data.Remove(added.Offset, added.AddedLength);
+                    element.CaretIndex = added.Offset;
+                }
+                else
+                {
+                    element.Text = data.Remove(data.Length - 1);
+                }
             }
         }
 
