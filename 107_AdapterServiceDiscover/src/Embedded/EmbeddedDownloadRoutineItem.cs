@@ -191,12 +191,17 @@ namespace Adapter.Service.Discover.Embedded
 
         public bool CanExecute(INode i_Node, CancellationToken? i_CancellationToken = null, IProgress<IProgressProvider> i_Progress = null)
         {
-            // When the file is downloaded this returns true without refreshing SelectedNode.
-            return IsDownloaded || ValidateMouseOver(i_Node, i_CancellationToken, i_Progress);
+            // SelectedNode is refreshed from the given node before the downloaded state is checked.
+            return ValidateMouseOver(i_Node, i_CancellationToken, i_Progress) || IsDownloaded;
         }
 
         public void Execute(INode i_Node, CancellationToken? i_CancellationToken = null, IProgress<IProgressProvider> i_Progress = null)
         {
+            if (i_Node is DiscoveryRoutineNode)
+            {
+                ValidateMouseOver(i_Node, i_CancellationToken, i_Progress);
+            }
+
             if (IsDownloaded)
             {
                 OnOpen();
@@ -215,7 +220,7 @@ namespace Adapter.Service.Discover.Embedded
         {
             get
             {
-                if (SelectedNode == null)
+                if (SelectedNode == null || string.IsNullOrEmpty(SelectedNode.FileName))
                 {
                     return false;
                 }
