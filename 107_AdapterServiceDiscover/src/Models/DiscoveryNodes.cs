@@ -59,6 +59,11 @@ namespace Adapter.Service.Discover.Models
                 await _articles;
             }
 
+            if (!_routines.IsCompleted)
+            {
+                await _routines;
+            }
+
             // Both lists are replaced instead of cleared, so a caller holding an older list never
             // sees it change during the rebuild.
             Dispatcher.CurrentDispatcher.Invoke(() =>
@@ -94,8 +99,8 @@ namespace Adapter.Service.Discover.Models
                     localPath = System.IO.Path.Combine(appData, "Contoso", hostInfo.Name ?? "", "Examples");
                 }
 
-                // Only _articles is awaited above, so this blocks until the routines task
-                // completes.
+                // Both tasks are awaited above, so the routines task has already
+                // completed here.
                 foreach (Routine item in _routines.Result)
                 {
                     AllDiscoveryRoutinesNodes.Add(
@@ -127,8 +132,13 @@ namespace Adapter.Service.Discover.Models
 
             // The routines configuration is loaded only after the feed configuration, so a routine
             // load cannot begin before the articles task exists.
-            await contentService.LoadRoutinesConfiguration(new Services.WebServices.HttpService());
-            _routines = contentService.GetRoutines();
+            _routines = LoadRoutines(contentService);
+        }
+
+        private async System.Threading.Tasks.Task<List<Routine>> LoadRoutines(WebContentService i_ContentService)
+        {
+            await i_ContentService.LoadRoutinesConfiguration(new Services.WebServices.HttpService());
+            return await i_ContentService.GetRoutines();
         }
     }
 }
