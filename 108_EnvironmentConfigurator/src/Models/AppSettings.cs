@@ -45,9 +45,9 @@ namespace EnvironmentConfigurator.Models
                 string oldCurrentDirectory = Directory.GetCurrentDirectory();
                 try
                 {
-                    // The relative part is appended without a separator, so the result depends on
-                    // the form of the current directory.
-                    Directory.SetCurrentDirectory(oldCurrentDirectory + @"..\..\..\");
+                    // The relative part is joined with a separator, whatever the form of the
+                    // current directory.
+                    Directory.SetCurrentDirectory(Path.Combine(oldCurrentDirectory, @"..\..\..\"));
                     return Marshal.PtrToStringAnsi(GetProductVersion()); ;
                 }
                 catch
