@@ -48,9 +48,9 @@ namespace EnvironmentConfigurator.Models
                 return -1;
             }
 
-            // This is reference equality on the parts, so two separate deep copies never compare
-            // equal here.
-            if (HardwareSettings == other.HardwareSettings && PCDMISSettings == other.PCDMISSettings)
+            // Each part is compared with its own CompareTo; two null parts count as equal.
+            if ((HardwareSettings == other.HardwareSettings || (HardwareSettings != null && HardwareSettings.CompareTo(other.HardwareSettings) == 0))
+                && (PCDMISSettings == other.PCDMISSettings || (PCDMISSettings != null && PCDMISSettings.CompareTo(other.PCDMISSettings) == 0)))
             {
                 return 0;
             }
@@ -97,8 +97,9 @@ namespace EnvironmentConfigurator.Models
                 return -1;
             }
 
-            // Again reference equality, not the CompareTo of each part.
-            if (Sensor == other.Sensor && Controller == other.Controller)
+            // Again the CompareTo of each part; two null parts count as equal.
+            if ((Sensor == other.Sensor || (Sensor != null && Sensor.CompareTo(other.Sensor) == 0))
+                && (Controller == other.Controller || (Controller != null && Controller.CompareTo(other.Controller) == 0)))
             {
                 return 0;
             }
@@ -265,6 +266,8 @@ namespace EnvironmentConfigurator.Models
             // The backing fields are set directly, so the copy raises no change events.
             displayMachineType = inInterface.DisplayMachineType;
             displayController = inInterface.DisplayController;
+            MSIInterface = inInterface.MSIInterface;
+            Items = inInterface.Items != null ? inInterface.Items.Select(i => new ControllerItem() { Type = i.Type, ControllerName = i.ControllerName }).ToList() : null;
             // The field is set before the loop below adds through the property.
             controllerNames = new ObservableCollection<string>();
             foreach (string machineType in inInterface.MachineTypes)
