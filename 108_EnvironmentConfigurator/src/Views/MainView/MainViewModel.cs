@@ -336,6 +336,7 @@ namespace EnvironmentConfigurator.Views.MainView
                     PropagationFlags.None,
                     AccessControlType.Allow));
                 Directory.SetAccessControl(AppSettings.EnvironmentDirectory, info);
+                this.FileList = new ObservableCollection<string>();
                 return;
             }
 
@@ -525,7 +526,7 @@ namespace EnvironmentConfigurator.Views.MainView
             {
                 var controllerNames = this.EnvJsonDatabases.queryControllerNamesOfMachineTypeFromSensorName(this.InterfaceInfo.DisplayMachineType, tmpSensor.Name, this.ShowGarrolorIntefaceOnly);
 
-                if (workingControllerNames.Count == 0)
+                if (ReferenceEquals(tmpSensor, selectedSensors[0]))
                 {
                     workingControllerNames.AddRange(controllerNames);
                 }
