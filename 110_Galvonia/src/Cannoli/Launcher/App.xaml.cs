@@ -227,9 +227,13 @@ RunTime Commands:
                     }
                 }
             }
-            else
+            else if (_mainWindow != null)
             {
                 _mainWindow.Close();
+            }
+            else
+            {
+                Shutdown();
             }
         }
 
@@ -359,10 +363,28 @@ RunTime Commands:
 
                 // Replaces _mainWindow with a fresh WhatsNewWindow and hands it the same
                 // configuration.
+                Window previousWindow = _mainWindow;
                 _mainWindow = new WhatsNewWindow();
-                (_mainWindow.DataContext as IConfigurationViewModel)?.SetConfiguration(ConfigurationModel);
+                wndContext = _mainWindow.DataContext as IConfigurationViewModel;
+                wndContext?.SetConfiguration(ConfigurationModel);
                 _mainWindow.Visibility = Visibility.Visible;
                 _mainWindow.Topmost = true;
+                MainWindow = _mainWindow;
+                // A previous WhatsNewWindow ends the application when it closes, so it is only
+                // hidden; a previous main window closes without its closing animation.
+                if (previousWindow is WhatsNewWindow)
+                {
+                    previousWindow.Hide();
+                }
+                else
+                {
+                    if (previousWindow is Views.MainWindow.MainWindow previousMainWindow)
+                    {
+                        previousMainWindow.IsClosing = true;
+                    }
+
+                    previousWindow.Close();
+                }
                 ConfigurationModel.CurrentMode = wndContext.CurrentMode = ConfigurationModel.Mode.WhatsNew;
             }
             else
@@ -595,6 +617,7 @@ RunTime Commands:
                 return;
             }
 
+            bool timerStopped = false;
             try
             {
                 // Disabled while running so ticks don't overlap while IsPcdmisRunning blocks.
@@ -603,14 +626,18 @@ RunTime Commands:
                 if (!ConfigurationModel.IsExeProcessRunning())
                 {
                     LaunchAppTimer.Stop();
+                    timerStopped = true;
                     ConfigurationModel.SetTimer();
                     IsPcdmisRunning();
                 }
             }
             finally
             {
-                // Re-enabling here restarts the timer even after the Stop above.
-                LaunchAppTimer.Enabled = true;
+                // Re-enabled here unless the Stop above was reached.
+                if (!timerStopped)
+                {
+                    LaunchAppTimer.Enabled = true;
+                }
             }
 
             _timerElapsedTime += TimerIntervall;
