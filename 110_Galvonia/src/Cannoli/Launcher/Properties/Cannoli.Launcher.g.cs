@@ -661,7 +661,7 @@ namespace Galvonia.Launcher.Utilities {
             }
 
             // If we went to add something to a previous update, we will reuse that element
-            var localElement = FindElement(i_Document.Root, i_Section, i_Name);
+            var localElement = string.IsNullOrEmpty(i_Section) ? null : FindElement(i_Document.Root, i_Section, null);
 
             // If we didn't need to update, we need to create the element
             if (localElement == null)
@@ -675,7 +675,7 @@ namespace Galvonia.Launcher.Utilities {
                 if (i_Document.Root != null)
                 {
                     i_Document.Root.Add(newElement);
-                    return newElement;
+                    return string.IsNullOrEmpty(i_Section) ? newElement : newElement.Elements().Last();
                 }
                 else
                 {
