@@ -75,7 +75,7 @@ namespace Galvonia.Launcher.Services
             InitializeMissingConfig( config );
             // Called even when args is null; ParseCommandLineConfig expects a sequence to loop
             // over.
-            ParseCommandLineConfig( args, config );
+            ParseCommandLineConfig( args ?? Enumerable.Empty<string>(), config );
 
             return config;
         }
