@@ -57,8 +57,9 @@ namespace Galvonia.Launcher.Services
         {
             var p = GetProcess(i_ProcessRunning);
 
-            // GetProcess can return null, and this line reads its MainWindowHandle without a
-            // check.
+            // GetProcess can return null, in which case there is no window to switch to.
+            if (p == null)
+                return;
             Utilities.SwitchToThisWindow(p.MainWindowHandle, true);
         }
 
