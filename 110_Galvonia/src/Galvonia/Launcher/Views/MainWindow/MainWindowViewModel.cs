@@ -50,7 +50,17 @@ namespace Galvonia.Launcher.Views.MainWindow
 
         private ConfigurationModel _configuration;
 
-        public string Copyright { get; set; }
+        public string Copyright
+        {
+            get { return _copyright; }
+            set
+            {
+                _copyright = value;
+                RaisePropertyChanged( () => Copyright );
+            }
+        }
+
+        private string _copyright;
 
         public ConfigurationModel.BusyBackgroundMode BusyBackgroundMode
         {
