@@ -32,6 +32,9 @@ public class SdcTypeConverter : JsonConverter {
     public static void DeRegisterType<TDest>(String discriminator) {
         DiscriminatorTypeMap.Remove(discriminator);
         TypeTypeMap.Remove(typeof(TDest));
+        foreach (var key in TypeTypeMap.Where(pair => pair.Value == typeof(TDest)).Select(pair => pair.Key).ToList()) {
+            TypeTypeMap.Remove(key);
+        }
         Factories.Remove(typeof(TDest));
     }
     
