@@ -189,8 +189,8 @@ namespace BelleZa.SdcSchema.lanrefen {
                     break;
                 }
                 case JTokenType.Null: {
-                    // A JSON null gives an empty SdcVector3 whatever type was asked for.
-                    return new SdcVector3();
+                    // A JSON null gives an empty SdcVector3 for a three-component vector, and null otherwise.
+                    return objectType == typeof(SdcVector3) ? new SdcVector3() : null;
                 }
             }
 
