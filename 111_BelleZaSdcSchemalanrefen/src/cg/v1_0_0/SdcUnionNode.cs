@@ -8,8 +8,8 @@ using System.Linq;
 namespace BelleZa.SdcSchema.lanrefen.cg.v1_0_0;
 
 /// <summary>
-/// Union node record. The Clone copies every member except NodeRef, so a clone keeps the default
-/// empty node reference.
+/// Union node record. The Clone copies every member, including NodeRef, so a clone keeps the
+/// source node reference.
 /// </summary>
 [JsonObject]
 public class SdcUnionNode : ISdcUnionNode {
@@ -58,6 +58,7 @@ public class SdcUnionNode : ISdcUnionNode {
     // The list and dictionary are new containers, but Properties values are the same instances as
     // in the source; Rotation and Translation go through their own Clone.
     var sdcClone = new SdcUnionNode() {
+      NodeRef = this.NodeRef, 
       Volumes = this.Volumes.ToList(), 
       Rotation = (ISdcQuaternion) this.Rotation.Clone(), 
       Translation = (ISdcVector3) this.Translation.Clone(), 
