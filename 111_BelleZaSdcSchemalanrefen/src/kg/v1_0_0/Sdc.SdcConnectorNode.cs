@@ -54,6 +54,7 @@ namespace BelleZa.SdcSchema.lanrefen.kg.v1_0_0
         {
             return new SdcConnectorNode
             {
+                NodeRef = NodeRef,
                 DhParameters = (BelleZa.SdcSchema.lanrefen.mt.v1_0_0.ISdcDHParameters) DhParameters.Clone(), 
                 ConnectorType = ConnectorType, 
                 Gender = Gender, 
