@@ -83,12 +83,13 @@ namespace BelleZa.SdcSchema.lanrefen.kg.v1_0_0 // imports: [lanrefen.gdt:v1.0.0,
 
 		public virtual object Clone()
 		{
-			// NodeRef is not copied, so the clone carries SdcNode__Ref.Empty as its "_id" and not
-			// the source's. DhParameters is cloned through its own Clone. Children and Properties
+			// NodeRef is copied, so the clone carries the source's "_id" and node references still
+			// resolve to it. DhParameters is cloned through its own Clone. Children and Properties
 			// get new containers, but the entity values in Properties are the same objects as in
 			// the source.
 			return new SdcEndNode
 			{
+				NodeRef = this.NodeRef,
 				DhParameters = (BelleZa.SdcSchema.lanrefen.mt.v1_0_0.ISdcDHParameters)this.DhParameters.Clone(),
 				Name = this.Name,
 				Children = this.Children.ToList(),
@@ -975,7 +976,7 @@ namespace BelleZa.SdcSchema.lanrefen.kg.v1_0_0 // imports: [lanrefen.gdt:v1.0.0,
 
 		public virtual object Clone()
 		{
-			// Unlike SdcEndNode.Clone, this keeps the same identifier, so the clone compares equal
+			// Like SdcEndNode.Clone, this keeps the same identifier, so the clone compares equal
 			// to the source by reference. Nodes gets a new dictionary holding the same node
 			// objects, so editing a node through the clone also changes the source graph.
 			return new SdcKinematicGraph
