@@ -4,7 +4,7 @@ using BelleZa.SdcSchema.lanrefen.generated;
 
 namespace BelleZa.SdcSchema.lanrefen.rt.v1_0_0
 {
-    public interface ISdcDataObjectAbstract : BelleZa.SdcSchema.lanrefen.prd.v1_0_0.ISdcBusinessEntityAbstract { }
+    public interface ISdcDataObjectAbstract : BelleZa.SdcSchema.lanrefen.prd.v1_0_0.ISdcBusinessEntityAbstract, System.ICloneable { }
     public interface ISdcDataObject : ISdcDataObjectAbstract { }
     public interface ISdcDetailsAbstract : ISdcSerializable, System.ICloneable { }
     public interface ISdcIndexAbstract : ISdcSerializable, System.ICloneable { }
