@@ -83,8 +83,8 @@ namespace BelleZa.SdcSchema.lanrefen.parm.v1_0_0
     ///<inheritdoc />
     public virtual object Clone()
     {
-      // Tags and Properties are read without a null check, so Clone throws if either was set or
-      // read in as null. Alternative parameter values are shared with the copy; only the
+      // Tags is read without a null check, so Clone throws if it was set or read in as null;
+      // a null Properties stays null. Alternative parameter values are shared with the copy; only the
       // dictionary is new.
       return new SdcVirtualParameter {
         Alternatives = Alternatives.ToDictionary(entry => entry.Key, entry => entry.Value),
@@ -95,7 +95,7 @@ namespace BelleZa.SdcSchema.lanrefen.parm.v1_0_0
         Tags = Tags.ToList(),
         Description = Description,
         Label = Label,
-        Properties = Properties.ToDictionary(entry => entry.Key, entry => entry.Value)
+        Properties = Properties?.ToDictionary(entry => entry.Key, entry => entry.Value)
       };
     }
 
