@@ -1,3 +1,4 @@
+using System.Linq;
 using System.Text.RegularExpressions;
 using System.Windows;
 using System.Windows.Controls;
@@ -69,9 +70,17 @@ namespace RoughnessScan.Controls
 			if (!isDataValid(text))
 			{
 				e.Handled = true;
-				// Drops only the last character, on the assumption that the newest keystroke made
-				// the text invalid.
-				textBox.Text = text.Remove(text.Length - 1);
+				// The characters just added are dropped where they were inserted; "1-2" becomes "12".
+				TextChange added = e.Changes.FirstOrDefault(c => c.AddedLength > 0);
+				if (added != null)
+				{
+					textBox.Text = text.Remove(added.Offset, added.AddedLength);
+					textBox.CaretIndex = added.Offset;
+				}
+				else
+				{
+					textBox.Text = text.Remove(text.Length - 1);
+				}
 			}
 		}
 
