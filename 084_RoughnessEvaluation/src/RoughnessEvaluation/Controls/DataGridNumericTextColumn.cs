@@ -1,4 +1,5 @@
 using System;
+using System.Linq;
 using System.Text.RegularExpressions;
 using System.Windows;
 using System.Windows.Controls;
@@ -74,9 +75,15 @@ namespace RoughnessEvaluation.Controls
 
       if (!isDataValid(newText))
       {
-        // Only the last character is removed, on the assumption that the edit appended one
-        // unparseable character; a middle insertion still loses the final character.
-        textBox.Text = newText.Remove(newText.Length - 1);
+        // The characters added by this change are removed wherever they were inserted.
+        int caret = newText.Length;
+        foreach (TextChange change in e.Changes.OrderByDescending(c => c.Offset))
+        {
+          newText = newText.Remove(change.Offset, change.AddedLength);
+          caret = change.Offset;
+        }
+        textBox.Text = newText;
+        textBox.CaretIndex = caret;
         e.Handled = true;
       }
     }
