@@ -145,6 +145,17 @@ namespace RoughnessClassLibrary.Tests
         }
 
         [Fact]
+        public void FormRemovalKeepsEveryPointOfTheProfile()
+        {
+            // 2002 points at 1 um: 0.001 * 2001 / 0.001 falls just below 2001.
+            var raw = Profile(x => 3 + 2 * x + Math.Sin(2 * Math.PI * x / 0.1), 2002);
+            var rest = EvaluationUtilities.removePolynomialFormFromEquispacedData(raw, Dx, 1);
+
+            Assert.Equal(raw.Count, rest.Count);
+            Assert.Equal(Math.Sin(2 * Math.PI * 2001 * Dx / 0.1), rest[2001], 0.05);
+        }
+
+        [Fact]
         public void SettingsAreRegisteredOnceAndRead()
         {
             var folder = Path.Combine(Path.GetTempPath(), "roughness-settings-" + Guid.NewGuid());
