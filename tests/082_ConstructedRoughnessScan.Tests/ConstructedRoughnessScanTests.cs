@@ -69,5 +69,71 @@ namespace ConstructedRoughnessScan.Tests
                 Assert.Equal(-0.001, command.MeasuredValues.Min(), 4);
             }
         }
+
+        [Fact]
+        public void ScanThatIsGoneGivesNoHeightsOfTheRunBefore()
+        {
+            using (var manager = new HostCommandManager())
+            {
+                var scan = new HostScan(manager, "SCN1");
+                for (int i = 0; i <= 19600; i++)
+                {
+                    double x = i * 0.00025;
+                    scan.DataPoints.Add(new HostPoint(new Point3(x, 0, 0), new Point3(x, 0, 0)));
+                }
+                manager.Add(scan);
+                var command = Create(manager);
+                command.DataSource = Properties.Resources.DataSourceScan.ToUpper();
+                command.DataSourceInfo = "scn1";
+                Run(command);
+                Assert.Equal(9600, command.MeasuredValues.Count);
+
+                // The next run names a scan the program no longer has: loading fails.
+                command.DataSourceInfo = "scn2";
+                Run(command);
+
+                Assert.Empty(command.MeasuredValues);
+            }
+        }
+
+        [Fact]
+        public void SettingKeepsDifferingTravelsAsTheyAreRead()
+        {
+            // As the dialog reads a command's custom travels: before and after differ.
+            var setting = new RoughnessSetting();
+            setting.PreTravel = 2;
+            setting.PostTravel = 0;
+
+            Assert.Equal(2, setting.PreTravel);
+            Assert.Equal(0, setting.PostTravel);
+        }
+
+        [Fact]
+        public void InchSettingCountsItsPointsInMicroinches()
+        {
+            // Lt 0.19 inch at 20 microinches.
+            Assert.Equal(9500, new RoughnessSetting(RoughnessParameterSystemEnum.English).pointCount());
+            Assert.Equal(9600, new RoughnessSetting(RoughnessParameterSystemEnum.Metric).pointCount());
+        }
+
+        [Fact]
+        public void PointFileReadsDecimalPointsInACommaLocale()
+        {
+            var culture = System.Threading.Thread.CurrentThread.CurrentCulture;
+            try
+            {
+                System.Threading.Thread.CurrentThread.CurrentCulture = new System.Globalization.CultureInfo("de-DE");
+                var split = typeof(RoughnessScanPathManager).GetMethod("splitForVectorPointInput", BindingFlags.Instance | BindingFlags.NonPublic);
+                var point = (VectorPoint)split.Invoke(new RoughnessScanPathManager(null), new object[] { "1.5, 2.25, -0.5, 0, 0, 1".Split(',') });
+
+                Assert.Equal(1.5, point[0]);
+                Assert.Equal(2.25, point[1]);
+                Assert.Equal(-0.5, point[2]);
+            }
+            finally
+            {
+                System.Threading.Thread.CurrentThread.CurrentCulture = culture;
+            }
+        }
     }
 }
