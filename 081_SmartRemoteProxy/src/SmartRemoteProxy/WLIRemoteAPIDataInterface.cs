@@ -158,8 +158,12 @@ namespace SmartRemoteProxy
                         m_ReceivedData = new byte[blockRequestLength];
                         while (blockRequestLength > noOfBytesReceived)
                         {
-                            int lastReceivedSize = m_DataSocket.Receive(m_ReceivedData, noOfBytesReceived, blockRequestLength - noOfBytesReceived, SocketFlags.None);
+                            int lastReceivedSize = ReceiveFrameBytes(m_ReceivedData, noOfBytesReceived, blockRequestLength - noOfBytesReceived, noOfBytesReceived > 0);
                             noOfBytesReceived += lastReceivedSize;
+                            if (lastReceivedSize == 0)
+                            {
+                                return;
+                            }
                             if (m_DataSocket.Connected == false)
                             {
                                 connexionIsClosed = true;
@@ -174,8 +178,12 @@ namespace SmartRemoteProxy
                             //Receive number of line
                             while (blockRequestLength > noOfBytesReceived)
                             {
-                                int lastReceivedSize = m_DataSocket.Receive(m_ReceivedData, noOfBytesReceived, blockRequestLength - noOfBytesReceived, SocketFlags.None);
+                                int lastReceivedSize = ReceiveFrameBytes(m_ReceivedData, noOfBytesReceived, blockRequestLength - noOfBytesReceived, true);
                                 noOfBytesReceived += lastReceivedSize;
+                                if (lastReceivedSize == 0)
+                                {
+                                    return;
+                                }
                                 if (m_DataSocket.Connected == false)
                                 {
                                     connexionIsClosed = true;
@@ -197,8 +205,12 @@ namespace SmartRemoteProxy
                                 m_ReceivedData = new byte[blockRequestLength];
                                 while (noOfBytesReceived != blockRequestLength)
                                 {
-                                    int lastReceivedSize = m_DataSocket.Receive(m_ReceivedData, noOfBytesReceived, blockRequestLength - noOfBytesReceived, SocketFlags.None);
+                                    int lastReceivedSize = ReceiveFrameBytes(m_ReceivedData, noOfBytesReceived, blockRequestLength - noOfBytesReceived, true);
                                     noOfBytesReceived += lastReceivedSize;
+                                    if (lastReceivedSize == 0)
+                                    {
+                                        return;
+                                    }
                                     if (m_DataSocket.Connected == false)
                                     {
                                         connexionIsClosed = true;
@@ -238,5 +250,24 @@ namespace SmartRemoteProxy
             }
         }
         #endregion
+
+        // Keeps waiting on timeout once a frame has started, unless the thread is closing.
+        private int ReceiveFrameBytes(byte[] buffer, int offset, int size, bool midFrame)
+        {
+            while (true)
+            {
+                try
+                {
+                    return m_DataSocket.Receive(buffer, offset, size, SocketFlags.None);
+                }
+                catch (SocketException exp)
+                {
+                    if (!midFrame || m_dataThreadAbort || exp.ErrorCode != (int)SocketError.TimedOut)
+                    {
+                        throw;
+                    }
+                }
+            }
+        }
     }
 }
