@@ -78,7 +78,16 @@ namespace PcDmisViewModels.Tests
             Assert.False(Module1("MatchesSearchText", "^cir", "CIR1", true, true, false));
             Assert.True(Module1("MatchesSearchText", "^cir", "CIR1", true, false, false));
             Assert.False(Module1("MatchesSearchText", "(", "CIR1", true, false, false));
-            Assert.False(Module1("MatchesSearchText", "CIR", "CIR1", false, false, false));
+            Assert.True(Module1("MatchesSearchText", "CIR", "CIR1", false, false, false));
+        }
+
+        [Fact]
+        public void PlainSearchTextMatchesAsTextWithTheCaseAndWordOptions()
+        {
+            Assert.True(Module1("MatchesSearchText", "cir", "CIR1", false, false, false));
+            Assert.False(Module1("MatchesSearchText", "cir", "CIR1", false, true, false));
+            Assert.False(Module1("MatchesSearchText", "CIR", "CIR1", false, false, true));
+            Assert.True(Module1("MatchesSearchText", "CIR1", "DIST CIR1", false, false, true));
         }
     }
 }
