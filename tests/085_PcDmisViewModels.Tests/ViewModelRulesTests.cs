@@ -89,5 +89,17 @@ namespace PcDmisViewModels.Tests
             Assert.False(Module1("MatchesSearchText", "CIR", "CIR1", false, false, true));
             Assert.True(Module1("MatchesSearchText", "CIR1", "DIST CIR1", false, false, true));
         }
+
+        [Fact]
+        public void PointStaysDirtyWhenAReportSwitchIsSetAgainUnchanged()
+        {
+            var point = new ManagedPointOfInterest(new ThicknessGageViewModel());
+            point.ReportThickness = true;
+            Assert.True(point.IsDirty);
+
+            point.ReportPrimaryDropPoint = false;
+            point.ReportThickness = true;
+            Assert.True(point.IsDirty);
+        }
     }
 }
