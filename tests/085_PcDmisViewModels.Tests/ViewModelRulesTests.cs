@@ -1,14 +1,18 @@
 using System;
+using System.Collections.ObjectModel;
+using System.Linq;
 using System.Reflection;
 using PcDmisViewModels.ManagedThicknessGage;
+using PcDmisViewModels.ShoppingCart;
 using Xunit;
 
 namespace PcDmisViewModels.Tests
 {
     /// <summary>
     /// The rules of 085 that hold no WPF types: the thickness gage's create/add state and the summary
-    /// tree's command and search rules (Module1). The values the host's native layer fills (the chosen
-    /// features, a point's gage distance) are set on their fields, as the native side does.
+    /// tree's command and search rules (Module1), the shopping cart's not-sold-online flag. The values the host's
+    /// native layer fills (the chosen features, a point's gage distance, the requester, the supported countries) are set on
+    /// their fields, as the native side does.
     /// </summary>
     public class ViewModelRulesTests
     {
@@ -100,6 +104,22 @@ namespace PcDmisViewModels.Tests
             point.ReportPrimaryDropPoint = false;
             point.ReportThickness = true;
             Assert.True(point.IsDirty);
+        }
+
+        [Fact]
+        public void CartItemIsNotSoldOnlineOnlyWhenFromSimilarComponentsOrTheCountryIsNotSupported()
+        {
+            var cart = new ShoppingCartViewModel();
+            var germany = new CountryOption("DE", "Germany", "emea", "de_DE", "EUR");
+            SetField(cart, "requesterInfomation", new ManagedRequesterInfo { Country = germany });
+            SetField(cart, "supportedCountries", new ObservableCollection<CountryOption> { germany });
+            cart.CartItems = new ObservableCollection<ManagedCartItem> { new ManagedCartItem(), new ManagedCartItem { FromSimilarCompoments = true } };
+            cart.updateCartItems();
+            Assert.Equal(new[] { false, true }, cart.CartItems.Select(item => item.NotSoldOnLine));
+
+            SetField(cart, "supportedCountries", new ObservableCollection<CountryOption>());
+            cart.updateCartItems();
+            Assert.Equal(new[] { true, true }, cart.CartItems.Select(item => item.NotSoldOnLine));
         }
     }
 }
