@@ -46,8 +46,8 @@ namespace PcDmisViews.Views
         private void FileHeader_Loaded(object sender, RoutedEventArgs e)
         {
             // Keyboard focus is queued at Input priority, so it runs after the direct Focus call
-            // below.
-            this.Dispatcher.BeginInvoke(DispatcherPriority.Input, new Action(() => Keyboard.Focus(this)));
+            // below; it goes to the part name box, so typing reaches that box.
+            this.Dispatcher.BeginInvoke(DispatcherPriority.Input, new Action(() => Keyboard.Focus(this.PartNameTextBox)));
             this.PartNameTextBox.Focus();
             
         }
