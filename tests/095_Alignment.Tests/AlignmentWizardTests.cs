@@ -38,14 +38,23 @@ public class AlignmentWizardTests
             lines.Where(l => l.StartsWith("COMMAND ")).Select(l => l.Substring(8)).Take(6).ToArray());
     }
 
-    static string[] RunWizard(string mode, out string output)
+    // Previous on Finish in the plane - line - point mode goes back to Step4, the step before Finish in that mode.
+    [Fact]
+    public void PreviousOnFinishReturnsToStep4()
+    {
+        RunWizard("back", out string output, "COMMAND MEASURED_POINT\nID 0 PNT2\nEND\n");
+        Assert.Contains("Back to Step4: True, Step3c: False", output);
+        Assert.Contains("Points CIR1 PNT1 PNT2", output);
+    }
+
+    static string[] RunWizard(string mode, out string output, string extra = "")
     {
         string dir = Path.Combine(Path.GetTempPath(), "alignment-" + Guid.NewGuid().ToString("N"));
         Directory.CreateDirectory(dir);
         string prg = Path.Combine(dir, "block.prg");
         File.WriteAllText(prg, "PCDLRN STAND-IN PART PROGRAM\nNAME BLOCK\n" +
             "COMMAND MEASURED_PLANE\nID 0 PLN1\nEND\nCOMMAND MEASURED_CIRCLE\nID 0 CIR1\nEND\n" +
-            "COMMAND MEASURED_LINE\nID 0 LIN1\nEND\nCOMMAND MEASURED_POINT\nID 0 PNT1\nEND\n");
+            "COMMAND MEASURED_LINE\nID 0 LIN1\nEND\nCOMMAND MEASURED_POINT\nID 0 PNT1\nEND\n" + extra);
 
         var psi = new ProcessStartInfo("mono", "\"" + Assembly.GetExecutingAssembly().Location + "\" " + mode)
         {
@@ -101,6 +110,13 @@ public class AlignmentWizardTests
         click(form("Step3a"), "NextButn_Click");
         pickFirst(form("Step4"), "lstPoints");
         click(form("Step4"), "btnNext_Click");
+        if (args[0] == "back")
+        {
+            click(form("Finish"), "m_PrevBtn_Click");
+            Console.WriteLine("Back to Step4: " + form("Step4").Visible + ", Step3c: " + form("Step3c").Visible);
+            Console.WriteLine("Points " + string.Join(" ", ((ListBox)form("Step4").GetType().GetProperty("lstPoints").GetValue(form("Step4"))).Items.Cast<object>()));
+            return 0;
+        }
         click(form("Finish"), "m_FinishBtn_Click");
         return 2; // Finish ends the process itself
     }
