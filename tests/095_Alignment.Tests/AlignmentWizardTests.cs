@@ -47,6 +47,14 @@ public class AlignmentWizardTests
         Assert.Contains("Points CIR1 PNT1 PNT2", output);
     }
 
+    // Step3b, shown again after going back to Step2, lists each axis once, the level axis (ZPLUS) left out.
+    [Fact]
+    public void Step3bShownAgainListsEachAxisOnce()
+    {
+        RunWizard("circles", out string output, "COMMAND MEASURED_CIRCLE\nID 0 CIR2\nEND\n");
+        Assert.Contains("Axes XPLUS XMINUS YPLUS YMINUS (XPLUS)", output);
+    }
+
     static string[] RunWizard(string mode, out string output, string extra = "")
     {
         string dir = Path.Combine(Path.GetTempPath(), "alignment-" + Guid.NewGuid().ToString("N"));
@@ -91,7 +99,23 @@ public class AlignmentWizardTests
             f.GetType().GetMethod(handler, BindingFlags.NonPublic | BindingFlags.Instance).Invoke(f, new object[] { null, EventArgs.Empty });
         Action<Form, string> pickFirst = (f, list) => ((ListBox)f.GetType().GetProperty(list).GetValue(f)).SelectedIndex = 0;
 
+        Func<Form, string, ComboBox> combo = (f, name) => (ComboBox)f.GetType().GetProperty(name).GetValue(f);
+        Func<ComboBox, string> axes = cb => "Axes " + string.Join(" ", cb.Items.Cast<object>()) + " (" + cb.Text + ")";
+
         form("Step1").Show();
+        if (args[0] == "circles")
+        {
+            // Step1 (circles) -> Step2 -> Step3b, back to Step2 and on to Step3b again.
+            ((RadioButton)form("Step1").GetType().GetProperty("OtherOption").GetValue(form("Step1"))).Checked = true;
+            click(form("Step1"), "NextButn_Click");
+            pickFirst(form("Step2"), "lstPlanes");
+            click(form("Step2"), "NextButn_Click");
+            click(form("Step3b"), "PrevButn_Click");
+            pickFirst(form("Step2"), "lstPlanes");
+            click(form("Step2"), "NextButn_Click");
+            Console.WriteLine(axes(combo(form("Step3b"), "AxisCB")));
+            return 0;
+        }
         click(form("Step1"), "NextButn_Click");
         if (args[0] == "measure")
         {
