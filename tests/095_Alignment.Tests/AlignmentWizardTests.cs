@@ -55,6 +55,14 @@ public class AlignmentWizardTests
         Assert.Contains("Axes XPLUS XMINUS YPLUS YMINUS (XPLUS)", output);
     }
 
+    // Changing the first axis in Step3c (2D) lists the other axes once, and the default is not the new first axis.
+    [Fact]
+    public void Step3cFirstAxisChangedListsTheOtherAxesOnce()
+    {
+        RunWizard("points2d", out string output, "COMMAND MEASURED_POINT\nID 0 PNT2\nEND\n");
+        Assert.Contains("Axes ZPLUS ZMINUS YPLUS YMINUS (ZPLUS)", output);
+    }
+
     static string[] RunWizard(string mode, out string output, string extra = "")
     {
         string dir = Path.Combine(Path.GetTempPath(), "alignment-" + Guid.NewGuid().ToString("N"));
@@ -114,6 +122,15 @@ public class AlignmentWizardTests
             pickFirst(form("Step2"), "lstPlanes");
             click(form("Step2"), "NextButn_Click");
             Console.WriteLine(axes(combo(form("Step3b"), "AxisCB")));
+            return 0;
+        }
+        if (args[0] == "points2d")
+        {
+            // Step1 (2D points) -> Step3c, whose first axis starts at ZPLUS; the user picks XPLUS.
+            ((RadioButton)form("Step1").GetType().GetProperty("Option2D2").GetValue(form("Step1"))).Checked = true;
+            click(form("Step1"), "NextButn_Click");
+            combo(form("Step3c"), "cmb1stAxis").SelectedIndex = 0;
+            Console.WriteLine(axes(combo(form("Step3c"), "m_AxisCB")));
             return 0;
         }
         click(form("Step1"), "NextButn_Click");
