@@ -117,10 +117,9 @@ namespace CyteTix.Services
                     _isBusyStack.Pop();
                 }
 
-                // Raises IsBusy through Dispatcher.Invoke when CheckAccess is true and raises it
-                // directly otherwise, so a change made off the UI thread notifies on the calling
-                // thread.
-                if (Dispatcher.CheckAccess())
+                // Raises IsBusy through Dispatcher.Invoke when CheckAccess is false, so a change
+                // made off the UI thread notifies on the UI thread; on it the event is raised directly.
+                if (!Dispatcher.CheckAccess())
                 {
                     Dispatcher.Invoke(() => this.RaisePropertyChanged(nameof(IsBusy)));
                 }
