@@ -59,6 +59,21 @@ namespace CyteTix.Tests
         }
 
         [Fact]
+        public void Popping_a_crumb_reports_the_place_it_held_in_the_listing()
+        {
+            var crumbs = new CyteTix.Models.ObservableStack<string>();
+            crumbs.Push("Home");
+            crumbs.Push("Folder");
+            crumbs.Push("Routine");
+            var shown = crumbs.ToList();
+            crumbs.CollectionChanged += (i_Sender, i_E) => shown.RemoveAt(i_E.OldStartingIndex);
+
+            crumbs.Pop();
+
+            Assert.Equal(new[] { "Folder", "Home" }, shown);
+        }
+
+        [Fact]
         public async System.Threading.Tasks.Task Articles_are_read_from_the_news_page_that_the_feed_catalog_names()
         {
             using (var server = new LocalWebServer())
