@@ -1,10 +1,13 @@
 using System;
+using System.Collections.Generic;
 using System.IO;
 using System.Threading.Tasks;
+using Adapter.Service.Discover.Embedded;
 using Adapter.Service.Discover.Models;
 using Adapter.Service.Discover.Services;
 using Adapter.Service.Discover.Services.WebServices;
 using Cannoli.UniversalSettings;
+using Honeycomb.Sdk.v1_0.Adapter.Service.Nodes;
 using Honeycomb.Sdk.v1_2.HostApplication;
 using Honeycomb.Tests;
 using Xunit;
@@ -74,6 +77,32 @@ namespace Adapter.Service.Discover.Tests
 
             Assert.False(await missing.Download());
             Assert.False(File.Exists(Path.Combine(_folder, "Gone.prg")));
+        }
+
+        [Fact]
+        public void The_download_tile_acts_on_the_routine_it_is_given_after_a_downloaded_one()
+        {
+            Directory.CreateDirectory(_folder);
+            File.WriteAllText(Path.Combine(_folder, "Bracket.prg"), "PART/BRACKET");
+            var downloaded = new DiscoveryRoutineNode { Name = "Bracket", FileName = _server.Url + "/files/Bracket.prg", LocalPath = _folder };
+            var other = new DiscoveryRoutineNode { Name = "Housing", FileName = _server.Url + "/files/Housing.prg", LocalPath = _folder };
+            var tile = new EmbeddedDownloadRoutineItem(null, null, null, null);
+
+            Assert.True(tile.ValidateSelected(new List<INode> { downloaded }));
+            Assert.True(tile.IsDownloaded);
+            Assert.True(tile.CanExecute(other));
+            Assert.Same(other, tile.SelectedNode);
+            Assert.False(tile.IsDownloaded);
+        }
+
+        [Fact]
+        public void The_download_tile_accepts_a_routine_without_a_file_name()
+        {
+            var tile = new EmbeddedDownloadRoutineItem(null, null, null, null);
+            var routine = new DiscoveryRoutineNode { Name = "Bracket", LocalPath = _folder };
+
+            Assert.True(tile.ValidateMouseOver(routine));
+            Assert.False(tile.IsDownloaded);
         }
 
         [Fact]
