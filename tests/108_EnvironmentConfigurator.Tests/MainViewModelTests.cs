@@ -83,4 +83,31 @@ public class EnvironmentFileTests : IDisposable
         Assert.NotEqual(0, opened.PCDMISSettings.CompareTo(original.PCDMISSettings));
         Assert.Null(ConfigurationParser.getPcdmisConfiguration(Path.Combine(_root, "missing.json")));
     }
+
+    [Fact]
+    public void UnchangedCopyOfAConfigurationComparesEqual()
+    {
+        var config = new PcdmisConfiguration();
+        config.HardwareSettings.Controller = new Controller { DisplayController = "Offline", DisplayMachineType = "Tactile" };
+        config.HardwareSettings.Sensor.Items.Add(new SensorItem { Name = _sensors[0] });
+
+        var copy = new PcdmisConfiguration(config);
+
+        Assert.Equal(0, copy.CompareTo(config));
+        Assert.Equal(0, copy.HardwareSettings.CompareTo(config.HardwareSettings));
+    }
+
+    [Fact]
+    public void CopiedControllerKeepsItsInterfaceAndItems()
+    {
+        var controller = new Controller { DisplayController = "Offline", DisplayMachineType = "Tactile", MSIInterface = "HexMSI" };
+        controller.Items = new System.Collections.Generic.List<ControllerItem> { new ControllerItem { Type = "Vision", ControllerName = "Cam" } };
+
+        var copy = new Controller(controller);
+
+        Assert.Equal("HexMSI", copy.MSIInterface);
+        var item = Assert.Single(copy.Items);
+        Assert.Equal("Vision", item.Type);
+        Assert.Equal("Cam", item.ControllerName);
+    }
 }
