@@ -50,4 +50,18 @@ public class LauncherConfigTests
         Assert.Null(config.GetElementValue<string>("a"));
         Assert.False(ConfigService.ParseCommandLineConfig(new[] { "{close}" }, config));
     }
+
+    [Fact]
+    public void ValueSetForANewElementInASectionIsReadBack()
+    {
+        var config = new XmlConfigFile();
+        config.LoadXmlFromString("<Config><Title>Host</Title></Config>");
+
+        config.SetElementValue("Window", "Width", 640);
+        config.SetElementValue("Window", "Height", 480);
+
+        Assert.Equal(640, config.GetElementValue("Window", "Width", 0));
+        Assert.Equal(480, config.GetElementValue("Window", "Height", 0));
+        Assert.Single(config.XDocument.Root.Elements("Window"));
+    }
 }
