@@ -35,6 +35,7 @@ namespace BelleZa.SdcSchema.lanrefen.cg.v1_0_0
     {
       return new SdcBoxNode()
         {
+          NodeRef = NodeRef, 
           Dimensions = (ISdcVector3)Dimensions.Clone(), 
           Rotation = (ISdcQuaternion)Rotation.Clone(), 
           Translation = (ISdcVector3)Translation.Clone(), 
