@@ -34,6 +34,7 @@ namespace BelleZa.SdcSchema.lanrefen.cg.v1_0_0
     {
       return new SdcCapsuleNode()
         {
+          NodeRef = NodeRef, 
           Radius = Radius, 
           DistanceBetweenCenters = DistanceBetweenCenters, 
           Rotation = (ISdcQuaternion)Rotation.Clone(), 
