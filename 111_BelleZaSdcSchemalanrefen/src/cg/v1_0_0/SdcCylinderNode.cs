@@ -67,12 +67,13 @@ namespace BelleZa.SdcSchema.lanrefen.cg.v1_0_0 {
 		}
 
 		/// <summary>
-		/// The copy keeps NodeRef at Empty rather than the source id. Rotation and Translation are
+		/// The copy keeps the source's NodeRef. Rotation and Translation are
 		/// cloned, while the dictionary is new but its entry values are the same objects as the
 		/// source's.
 		/// </summary>
 		public virtual object Clone() {
 			return new SdcCylinderNode {
+				NodeRef = NodeRef,
 				Radius = Radius,
 				Height = Height,
 				Rotation = (mt.v1_0_0.ISdcQuaternion)Rotation.Clone(),
