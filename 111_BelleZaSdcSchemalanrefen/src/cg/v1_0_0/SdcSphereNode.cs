@@ -67,11 +67,12 @@ namespace BelleZa.SdcSchema.lanrefen.cg.v1_0_0 {
 		}
 
 		/// <summary>
-		/// NodeRef is not copied, so the clone has the Empty id. Rotation and Translation are
+		/// NodeRef is copied, so the clone keeps the source's id. Rotation and Translation are
 		/// cloned, while dictionary values are the source's own objects.
 		/// </summary>
 		public virtual object Clone() {
 			return new SdcSphereNode {
+				NodeRef = NodeRef,
 				Radius = Radius,
 				Rotation = (mt.v1_0_0.ISdcQuaternion)Rotation.Clone(),
 				Translation = (mt.v1_0_0.ISdcVector3)Translation.Clone(),
