@@ -208,13 +208,14 @@ namespace BelleZa.SdcSchema.lanrefen.kg.v1_0_0
 
 		/// <summary>
 		/// DhParameters, LockTime and UnlockTime are cloned. Positioners, Children and Properties
-		/// get new containers that hold the same elements. NodeRef is not assigned, so the copy
-		/// keeps SdcNode__Ref.Empty.
+		/// get new containers that hold the same elements. NodeRef is copied, so the copy keeps
+		/// the source's id.
 		/// </summary>
 		public virtual object Clone()
 		{
 			return new SdcLinearJointNode()
 			{
+				NodeRef = this.NodeRef,
 				DesignValue = this.DesignValue,
 				Value = this.Value,
 				ParkValue = this.ParkValue,
