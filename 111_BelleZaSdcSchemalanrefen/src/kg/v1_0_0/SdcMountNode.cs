@@ -107,12 +107,13 @@ namespace BelleZa.SdcSchema.lanrefen.kg.v1_0_0
 
 		/// <summary>
 		/// DhParameters is cloned. Children and Properties are new containers holding the same
-		/// elements. NodeRef is not assigned, so the copy keeps SdcNode__Ref.Empty.
+		/// elements. NodeRef is copied, so the copy keeps the source's id.
 		/// </summary>
 		public virtual object Clone()
 		{
 			return new SdcMountNode()
 			{
+				NodeRef = this.NodeRef,
 				DhParameters = (BelleZa.SdcSchema.lanrefen.mt.v1_0_0.ISdcDHParameters)this.DhParameters.Clone(),
 				ConnectorType = this.ConnectorType,
 				Gender = this.Gender,
