@@ -147,11 +147,11 @@ namespace BelleZa.SdcSchema.lanrefen.kg.v1_0_0
         {
         }
         /// <summary>
-        /// NodeRef is not copied, so the clone starts with SdcNode__Ref.Empty and needs its own
-        /// identity assigned before use.
+        /// NodeRef is copied, so the clone keeps the source's identity.
         /// </summary>
         public virtual object Clone() { return new SdcRotationalJointNode()
         {
+            NodeRef = NodeRef,
             DesignValue = DesignValue,
             Value = Value,
             ParkValue = ParkValue,
