@@ -44,6 +44,7 @@ namespace BelleZa.SdcSchema.lanrefen.kg.v1_0_0
         {
             return new SdcContainerNode
             {
+                NodeRef = NodeRef,
                 DhParameters = (BelleZa.SdcSchema.lanrefen.mt.v1_0_0.ISdcDHParameters) DhParameters.Clone(), 
                 Name = Name,
                 Children = Children.ToList(), 
