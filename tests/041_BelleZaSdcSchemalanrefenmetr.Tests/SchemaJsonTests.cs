@@ -101,6 +101,23 @@ namespace BelleZa.SdcSchema.lanrefen.metr.Tests
             Assert.All(clones, c => Assert.Equal(id.AsString, ((ISdcMetILInstruction)c).MetILInstructionRef.AsString));
         }
 
+        [Fact]
+        public void ClonedNodesKeepTheirIds()
+        {
+            var cgId = new cg.v1_0_0.SdcNode__Ref(System.Guid.NewGuid());
+            var kgId = new kg.v1_0_0.SdcNode__Ref(System.Guid.NewGuid());
+            var clones = new[] {
+                new cg.v1_0_0.SdcUnionNode { NodeRef = cgId }.Clone(), new cg.v1_0_0.SdcBoxNode { NodeRef = cgId }.Clone(),
+                new cg.v1_0_0.SdcCapsuleNode { NodeRef = cgId }.Clone(), new cg.v1_0_0.SdcCylinderNode { NodeRef = cgId }.Clone(),
+                new cg.v1_0_0.SdcSphereNode { NodeRef = cgId }.Clone() };
+            Assert.All(clones, c => Assert.Equal(cgId, c.GetType().GetProperty("NodeRef").GetValue(c)));
+            var kgClones = new[] {
+                new kg.v1_0_0.SdcEndNode { NodeRef = kgId }.Clone(), new kg.v1_0_0.SdcConnectorNode { NodeRef = kgId }.Clone(),
+                new kg.v1_0_0.SdcContainerNode { NodeRef = kgId }.Clone(), new kg.v1_0_0.SdcMountNode { NodeRef = kgId }.Clone(),
+                new kg.v1_0_0.SdcLinearJointNode { NodeRef = kgId }.Clone(), new kg.v1_0_0.SdcRotationalJointNode { NodeRef = kgId }.Clone() };
+            Assert.All(kgClones, c => Assert.Equal(kgId, c.GetType().GetProperty("NodeRef").GetValue(c)));
+        }
+
         [Theory]
         [InlineData("null", typeof(InvalidDataException))]
         [InlineData("{\"name\":\"x\"", typeof(Newtonsoft.Json.JsonReaderException))]
