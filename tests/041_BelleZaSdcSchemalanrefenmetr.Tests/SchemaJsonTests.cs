@@ -118,6 +118,24 @@ namespace BelleZa.SdcSchema.lanrefen.metr.Tests
             Assert.All(kgClones, c => Assert.Equal(kgId, c.GetType().GetProperty("NodeRef").GetValue(c)));
         }
 
+        [Fact]
+        public void ClonesDoNotShareTheirPointsOrDataSets()
+        {
+            var polygon = new mg.v1_0_0.SdcPolygon3 { Points = { new SdcVector3(1, 2, 3) } };
+            ((SdcVector3)((mg.v1_0_0.SdcPolygon3)polygon.Clone()).Points[0]).Data[0] = 9;
+            var verts = new cg.v1_0_0.SdcPolygon { Verts = { new SdcVector3(1, 2, 3) } };
+            ((SdcVector3)((cg.v1_0_0.SdcPolygon)verts.Clone()).Verts[0]).Data[0] = 9;
+            var compartmented = new ds.v1_0_0.SdcCompartmented { DataSets = { ["a"] = new ds.v1_0_0.SdcFloat64 { Value = 1 } } };
+            ((ds.v1_0_0.SdcFloat64)((ds.v1_0_0.SdcCompartmented)compartmented.Clone()).DataSets["a"]).Value = 9;
+            var group = new rt.v1_0_0.SdcDataObjectGroup { Group = { ["a"] = new rt.v1_0_0.SdcDataObjectGroup { Name = "inner" } } };
+            ((rt.v1_0_0.SdcDataObjectGroup)((rt.v1_0_0.SdcDataObjectGroup)group.Clone()).Group["a"]).Name = "changed";
+
+            Assert.Equal(1, polygon.Points[0].Data[0]);
+            Assert.Equal(1, verts.Verts[0].Data[0]);
+            Assert.Equal(1, ((ds.v1_0_0.SdcFloat64)compartmented.DataSets["a"]).Value);
+            Assert.Equal("inner", ((rt.v1_0_0.SdcDataObjectGroup)group.Group["a"]).Name);
+        }
+
         [Theory]
         [InlineData("null", typeof(InvalidDataException))]
         [InlineData("{\"name\":\"x\"", typeof(Newtonsoft.Json.JsonReaderException))]
