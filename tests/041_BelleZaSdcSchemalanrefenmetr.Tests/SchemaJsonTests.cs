@@ -136,6 +136,18 @@ namespace BelleZa.SdcSchema.lanrefen.metr.Tests
             Assert.Equal("inner", ((rt.v1_0_0.SdcDataObjectGroup)group.Group["a"]).Name);
         }
 
+        [Fact]
+        public void AVirtualParameterReadWithNullPropertiesIsCloned()
+        {
+            var settings = new Newtonsoft.Json.JsonSerializerSettings(JsonConvert.JsonSerializerSettings) { NullValueHandling = Newtonsoft.Json.NullValueHandling.Include };
+            var json = Newtonsoft.Json.Linq.JObject.Parse(JsonConvert.SerializeObject(new parm.v1_0_0.SdcVirtualParameter { Name = "p" }));
+            json["properties"] = Newtonsoft.Json.Linq.JValue.CreateNull();
+            var parameter = Newtonsoft.Json.JsonConvert.DeserializeObject<parm.v1_0_0.SdcVirtualParameter>(json.ToString(), settings);
+            var copy = (parm.v1_0_0.SdcVirtualParameter)parameter.Clone();
+            Assert.Null(copy.Properties);
+            Assert.Equal("p", copy.Name);
+        }
+
         [Theory]
         [InlineData("null", typeof(InvalidDataException))]
         [InlineData("{\"name\":\"x\"", typeof(Newtonsoft.Json.JsonReaderException))]
