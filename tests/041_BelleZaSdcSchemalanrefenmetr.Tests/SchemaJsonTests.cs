@@ -148,6 +148,14 @@ namespace BelleZa.SdcSchema.lanrefen.metr.Tests
             Assert.Equal("p", copy.Name);
         }
 
+        [Fact]
+        public void NullVectorsOfOtherSizesAreReadAsNull()
+        {
+            var settings = JsonConvert.JsonSerializerSettings;
+            Assert.Equal(new ISdcQuaternion[] { null }, Newtonsoft.Json.JsonConvert.DeserializeObject<List<ISdcQuaternion>>("[null]", settings));
+            Assert.Equal(new ISdcVector2[] { null }, Newtonsoft.Json.JsonConvert.DeserializeObject<List<ISdcVector2>>("[null]", settings));
+        }
+
         [Theory]
         [InlineData("null", typeof(InvalidDataException))]
         [InlineData("{\"name\":\"x\"", typeof(Newtonsoft.Json.JsonReaderException))]
