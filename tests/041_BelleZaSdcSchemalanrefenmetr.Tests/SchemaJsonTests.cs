@@ -156,6 +156,15 @@ namespace BelleZa.SdcSchema.lanrefen.metr.Tests
             Assert.Equal(new ISdcVector2[] { null }, Newtonsoft.Json.JsonConvert.DeserializeObject<List<ISdcVector2>>("[null]", settings));
         }
 
+        [Fact]
+        public void ADeregisteredTypeIsNoLongerReadInPlaceOfItsSourceType()
+        {
+            SdcTypeConverter.RegisterType<cg.v1_0_0.SdcSphereNode, cg.v1_0_0.SdcBoxNode>("test:SphereForBox");
+            SdcTypeConverter.DeRegisterType<cg.v1_0_0.SdcSphereNode>("test:SphereForBox");
+            var json = JsonConvert.SerializeObject(new cg.v1_0_0.SdcBoxNode { Name = "box" });
+            Assert.Equal("box", JsonConvert.DeserializeObject<cg.v1_0_0.SdcBoxNode>(json).Name);
+        }
+
         [Theory]
         [InlineData("null", typeof(InvalidDataException))]
         [InlineData("{\"name\":\"x\"", typeof(Newtonsoft.Json.JsonReaderException))]
