@@ -46,7 +46,41 @@ namespace Adapter.Service.Discover.Services.WebServices
 			httpWebRequest.UserAgent = "Content Update";
 			httpWebRequest.Credentials = new NetworkCredential(i_Server.Username, i_Server.Password);
 			httpWebRequest.PreAuthenticate = true;
+			WebProxy proxy = CreateConfiguredProxy();
+			if (proxy != null)
+			{
+				httpWebRequest.Proxy = proxy;
+			}
 			return httpWebRequest;
+		}
+
+		private WebProxy CreateConfiguredProxy()
+		{
+			if (string.IsNullOrEmpty(_webConfiguration.ProxyServer))
+			{
+				return null;
+			}
+
+			// configure proxy with server and port
+			var builder = new UriBuilder(_webConfiguration.ProxyServer)
+			{
+				// drop any existing port (because we override it in the next line)
+				Port = _webConfiguration.ProxyPort
+			};
+			WebProxy proxy = new WebProxy()
+			{
+				Address = builder.Uri,
+				BypassProxyOnLocal = _webConfiguration.BypassProxyOnLocal,
+				UseDefaultCredentials = true
+			};
+
+			if(_webConfiguration.ProxyCredentials != null)
+			{
+				// use explicit credentials
+				proxy.Credentials = new NetworkCredential(_webConfiguration.ProxyCredentials.Username, _webConfiguration.ProxyCredentials.Password);
+				proxy.UseDefaultCredentials = false;
+			}
+			return proxy;
 		}
 
 		public Task<object> DownloadFileAsync(IRemoteFile i_RemoteFile, object i_UserData,
@@ -73,28 +107,9 @@ namespace Adapter.Service.Discover.Services.WebServices
 
 			var web = new WebClient {Credentials = new NetworkCredential(i_Server.Username, i_Server.Password)};
 
-			if (!string.IsNullOrEmpty(_webConfiguration.ProxyServer))
+			WebProxy proxy = CreateConfiguredProxy();
+			if (proxy != null)
 			{
-				// configure proxy with server and port
-				var builder = new UriBuilder(_webConfiguration.ProxyServer)
-				{
-					// drop any existing port (because we override it in the next line)
-					Port = _webConfiguration.ProxyPort
-				};
-				WebProxy proxy = new WebProxy()
-				{
-					Address = builder.Uri,
-					BypassProxyOnLocal = _webConfiguration.BypassProxyOnLocal,
-					UseDefaultCredentials = true
-				};
-
-				if(_webConfiguration.ProxyCredentials != null)
-				{
-					// use explicit credentials
-					proxy.Credentials = new NetworkCredential(_webConfiguration.ProxyCredentials.Username, _webConfiguration.ProxyCredentials.Password);
-					proxy.UseDefaultCredentials = false;
-				}
-
 				Logger.Trace($"   Using configured proxy ({proxy.Address} - {_webConfiguration.ProxyCredentials?.Username})");
 				web.Proxy = proxy;
 			}
