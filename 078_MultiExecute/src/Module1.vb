@@ -16,8 +16,9 @@ Module Module1
     (ByVal hwnd As Integer) As Integer
 
     ''' <summary>
-    ''' Returns only when no window has this title and one of the three class names; otherwise End
-    ''' stops this process at once, without form closing events.
+    ''' Returns only when no other copy of this program has a window and no window has this title and
+    ''' one of the three class names; otherwise End stops this process at once, without form
+    ''' closing events.
     ''' </summary>
     Sub ActivatePrevInstance()
         Dim OldTitle As String
@@ -26,6 +27,17 @@ Module Module1
 
         ' Save this app's title in OldTitle variable.
         OldTitle = My.Application.Info.Title
+
+        ' A copy of this program has no Visual Basic 5 or 6 window class, so it is found by its
+        ' process name first.
+        Dim current As System.Diagnostics.Process = System.Diagnostics.Process.GetCurrentProcess()
+        For Each p As System.Diagnostics.Process In System.Diagnostics.Process.GetProcessesByName(current.ProcessName)
+            If p.Id <> current.Id AndAlso p.MainWindowHandle <> IntPtr.Zero Then
+                result = OpenIcon(p.MainWindowHandle.ToInt32())
+                result = SetForegroundWindow(p.MainWindowHandle.ToInt32())
+                End
+            End If
+        Next
 
         ' Look for an instance of the earlier version of this 
         ' app using the general Visual Basic 5 and 6 window 
