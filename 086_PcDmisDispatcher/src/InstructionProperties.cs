@@ -51,6 +51,7 @@ public static class InstructionProperties
         {
             if (double.TryParse(
                     metilInstruction.AdditionalParameters.GetValueFromKey(PrehitDistanceKey).ToString(),
+                    NumberStyles.Float,
                     CultureInfo.InvariantCulture,
                     out var valueArgument))
             {
@@ -101,6 +102,7 @@ public static class InstructionProperties
         {
             if (double.TryParse(
                     metilInstruction.AdditionalParameters.GetValueFromKey(PrehitDistanceKey).ToString(), 
+                    NumberStyles.Float,
                     CultureInfo.InvariantCulture,
                     out double valueArgument))
             {
@@ -120,6 +122,7 @@ public static class InstructionProperties
         {
             if (double.TryParse(
                     metilInstruction.AdditionalParameters.GetValueFromKey(TouchSpeedKey).ToString(), 
+                    NumberStyles.Float,
                     CultureInfo.InvariantCulture,
                     out double valueArgument))
             {
@@ -139,6 +142,7 @@ public static class InstructionProperties
         {
             if (double.TryParse(
                     metilInstruction.AdditionalParameters.GetValueFromKey(MoveSpeed3DKey).ToString(), 
+                    NumberStyles.Float,
                     CultureInfo.InvariantCulture,
                     out double valueArgument))
             {
@@ -160,6 +164,7 @@ public static class InstructionProperties
         {
             if (double.TryParse(
                     metilInstruction.AdditionalParameters.GetValueFromKey(DensityKey).ToString(), 
+                    NumberStyles.Float,
                     CultureInfo.InvariantCulture,
                     out double valueArgument))
             {
