@@ -243,8 +243,9 @@ namespace PcDmisDispatcher.Alignments
                     cmd.SetToggleString(feature.UseZ ? 2 : 1, ENUM_FIELD_TYPES.kToggleUseZDirection, i + 1);
 
                 }
+                return true;
             }
-            return true;
+            return false;
         }
 
         /// <summary>
