@@ -102,6 +102,34 @@ namespace PcDmisDispatcher.Tests
         }
 
         [Fact]
+        public void BestFitAlignmentIsAddedAfterThePointItFits()
+        {
+            string dir = TempDir();
+            var app = new Application();
+            PartProgram part = app.PartPrograms.Add(Path.Combine(dir, "Bracket.prg"), UNITTYPE.MM, "", "");
+            ApplicationSettings.ActivePathFolder = dir;
+            ApplicationSettings.ClientAsSoonAsPossible = false;
+            ApplicationSettings.ClientAutoClose = false;
+            Process host = StartHostProcess(dir);
+            try
+            {
+                var dispatcher = new MainDispatcher(new DirectoryInfo(dir));
+                Assert.True(dispatcher.ImportFromFile("Bracket.json", Data("Bracket.aligned.metil.json"), Data("Bracket.analysis.json")));
+
+                // The routine's best fit of bucket 7 follows its point, as in the routine.
+                var vectorPoint = (OBTYPE)(-(int)OBTYPE.OB_NORMAL_VECTOR);
+                var types = part.Commands.Cast<Command>().Select(c => c.Type).ToList();
+                Assert.Equal(string.Join(",", OBTYPE.SET_COMMENT, OBTYPE.COMMAND_TYPE_MOVE_POINT, vectorPoint, OBTYPE.START_ALIGN,
+                    OBTYPE.ALIGNMENT_BESTFIT_3D, OBTYPE.END_ALIGN, OBTYPE.SET_COMMENT, OBTYPE.DATDEF_COMMAND, OBTYPE.SET_COMMENT), string.Join(",", types));
+            }
+            finally
+            {
+                host.Kill();
+                host.WaitForExit();
+            }
+        }
+
+        [Fact]
         public void HostStartedByTheDispatcherGetsItsStartOptionsBackOnDispose()
         {
             // No host process runs (another test's may still be ending): the dispatcher starts the host itself and
