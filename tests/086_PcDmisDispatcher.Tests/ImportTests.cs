@@ -130,6 +130,34 @@ namespace PcDmisDispatcher.Tests
         }
 
         [Fact]
+        public void CadModelBesideThePlanIsImportedBeforeAutoCloseClosesTheProgram()
+        {
+            string dir = TempDir();
+            string cad = Path.Combine(dir, "Bracket.stp");
+            File.WriteAllText(cad, "ISO-10303-21;");
+            var app = new Application();
+            PartProgram part = app.PartPrograms.Add(Path.Combine(dir, "Bracket.prg"), UNITTYPE.MM, "", "");
+            ApplicationSettings.ActivePathFolder = dir;
+            ApplicationSettings.ClientAsSoonAsPossible = false;
+            ApplicationSettings.ClientAutoClose = true;
+            Process host = StartHostProcess(dir);
+            try
+            {
+                var dispatcher = new MainDispatcher(new DirectoryInfo(dir));
+                Assert.True(dispatcher.ImportFromFile("Bracket.json", Data("Bracket.metil.json"), Data("Bracket.analysis.json")));
+
+                Assert.Equal(new[] { cad }, part.ImportedFiles);
+                Assert.DoesNotContain(part, app.PartPrograms.Cast<PartProgram>());
+            }
+            finally
+            {
+                ApplicationSettings.ClientAutoClose = false;
+                host.Kill();
+                host.WaitForExit();
+            }
+        }
+
+        [Fact]
         public void HostStartedByTheDispatcherGetsItsStartOptionsBackOnDispose()
         {
             // No host process runs (another test's may still be ending): the dispatcher starts the host itself and
