@@ -55,6 +55,7 @@ namespace LanreFen.A2M.API.Tests
                 WaitFor(() => component.Projects.Count() == 1);
                 var project = component.Projects.Single();
                 Assert.Equal("Bracket", project.Name);
+                WaitFor(() => project.Features.Count() == 1);
                 Assert.Equal("Circle 1", project.Features.Single().Name);
                 automation.Publish(new PropertyChangedEvent(part.Id, "Name", "Bracket B"));
                 WaitFor(() => project.Name == "Bracket B");
