@@ -38,6 +38,7 @@ public static class InstructionProperties
             // millimetres. With the invariant culture, "2,5" does not parse as 2.5.
             if (double.TryParse(
                     metilInstruction.AdditionalParameters.GetValueFromKey(CheckDistanceKey).ToString(),
+                    NumberStyles.Float,
                     CultureInfo.InvariantCulture,
                     out var valueArgument))
             {
@@ -50,6 +51,7 @@ public static class InstructionProperties
         {
             if (double.TryParse(
                     metilInstruction.AdditionalParameters.GetValueFromKey(PrehitDistanceKey).ToString(),
+                    NumberStyles.Float,
                     CultureInfo.InvariantCulture,
                     out var valueArgument))
             {
@@ -75,6 +77,7 @@ public static class InstructionProperties
         {
             if (double.TryParse(
                     metilInstruction.AdditionalParameters.GetValueFromKey(CheckDistanceKey).ToString(), 
+                    NumberStyles.Float,
                     CultureInfo.InvariantCulture,
                     out double valueArgument))
             {
@@ -99,6 +102,7 @@ public static class InstructionProperties
         {
             if (double.TryParse(
                     metilInstruction.AdditionalParameters.GetValueFromKey(PrehitDistanceKey).ToString(), 
+                    NumberStyles.Float,
                     CultureInfo.InvariantCulture,
                     out double valueArgument))
             {
@@ -118,6 +122,7 @@ public static class InstructionProperties
         {
             if (double.TryParse(
                     metilInstruction.AdditionalParameters.GetValueFromKey(TouchSpeedKey).ToString(), 
+                    NumberStyles.Float,
                     CultureInfo.InvariantCulture,
                     out double valueArgument))
             {
@@ -137,6 +142,7 @@ public static class InstructionProperties
         {
             if (double.TryParse(
                     metilInstruction.AdditionalParameters.GetValueFromKey(MoveSpeed3DKey).ToString(), 
+                    NumberStyles.Float,
                     CultureInfo.InvariantCulture,
                     out double valueArgument))
             {
@@ -158,6 +164,7 @@ public static class InstructionProperties
         {
             if (double.TryParse(
                     metilInstruction.AdditionalParameters.GetValueFromKey(DensityKey).ToString(), 
+                    NumberStyles.Float,
                     CultureInfo.InvariantCulture,
                     out double valueArgument))
             {

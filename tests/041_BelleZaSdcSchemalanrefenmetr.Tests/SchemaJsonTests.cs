@@ -101,6 +101,70 @@ namespace BelleZa.SdcSchema.lanrefen.metr.Tests
             Assert.All(clones, c => Assert.Equal(id.AsString, ((ISdcMetILInstruction)c).MetILInstructionRef.AsString));
         }
 
+        [Fact]
+        public void ClonedNodesKeepTheirIds()
+        {
+            var cgId = new cg.v1_0_0.SdcNode__Ref(System.Guid.NewGuid());
+            var kgId = new kg.v1_0_0.SdcNode__Ref(System.Guid.NewGuid());
+            var clones = new[] {
+                new cg.v1_0_0.SdcUnionNode { NodeRef = cgId }.Clone(), new cg.v1_0_0.SdcBoxNode { NodeRef = cgId }.Clone(),
+                new cg.v1_0_0.SdcCapsuleNode { NodeRef = cgId }.Clone(), new cg.v1_0_0.SdcCylinderNode { NodeRef = cgId }.Clone(),
+                new cg.v1_0_0.SdcSphereNode { NodeRef = cgId }.Clone() };
+            Assert.All(clones, c => Assert.Equal(cgId, c.GetType().GetProperty("NodeRef").GetValue(c)));
+            var kgClones = new[] {
+                new kg.v1_0_0.SdcEndNode { NodeRef = kgId }.Clone(), new kg.v1_0_0.SdcConnectorNode { NodeRef = kgId }.Clone(),
+                new kg.v1_0_0.SdcContainerNode { NodeRef = kgId }.Clone(), new kg.v1_0_0.SdcMountNode { NodeRef = kgId }.Clone(),
+                new kg.v1_0_0.SdcLinearJointNode { NodeRef = kgId }.Clone(), new kg.v1_0_0.SdcRotationalJointNode { NodeRef = kgId }.Clone() };
+            Assert.All(kgClones, c => Assert.Equal(kgId, c.GetType().GetProperty("NodeRef").GetValue(c)));
+        }
+
+        [Fact]
+        public void ClonesDoNotShareTheirPointsOrDataSets()
+        {
+            var polygon = new mg.v1_0_0.SdcPolygon3 { Points = { new SdcVector3(1, 2, 3) } };
+            ((SdcVector3)((mg.v1_0_0.SdcPolygon3)polygon.Clone()).Points[0]).Data[0] = 9;
+            var verts = new cg.v1_0_0.SdcPolygon { Verts = { new SdcVector3(1, 2, 3) } };
+            ((SdcVector3)((cg.v1_0_0.SdcPolygon)verts.Clone()).Verts[0]).Data[0] = 9;
+            var compartmented = new ds.v1_0_0.SdcCompartmented { DataSets = { ["a"] = new ds.v1_0_0.SdcFloat64 { Value = 1 } } };
+            ((ds.v1_0_0.SdcFloat64)((ds.v1_0_0.SdcCompartmented)compartmented.Clone()).DataSets["a"]).Value = 9;
+            var group = new rt.v1_0_0.SdcDataObjectGroup { Group = { ["a"] = new rt.v1_0_0.SdcDataObjectGroup { Name = "inner" } } };
+            ((rt.v1_0_0.SdcDataObjectGroup)((rt.v1_0_0.SdcDataObjectGroup)group.Clone()).Group["a"]).Name = "changed";
+
+            Assert.Equal(1, polygon.Points[0].Data[0]);
+            Assert.Equal(1, verts.Verts[0].Data[0]);
+            Assert.Equal(1, ((ds.v1_0_0.SdcFloat64)compartmented.DataSets["a"]).Value);
+            Assert.Equal("inner", ((rt.v1_0_0.SdcDataObjectGroup)group.Group["a"]).Name);
+        }
+
+        [Fact]
+        public void AVirtualParameterReadWithNullPropertiesIsCloned()
+        {
+            var settings = new Newtonsoft.Json.JsonSerializerSettings(JsonConvert.JsonSerializerSettings) { NullValueHandling = Newtonsoft.Json.NullValueHandling.Include };
+            var json = Newtonsoft.Json.Linq.JObject.Parse(JsonConvert.SerializeObject(new parm.v1_0_0.SdcVirtualParameter { Name = "p" }));
+            json["properties"] = Newtonsoft.Json.Linq.JValue.CreateNull();
+            var parameter = Newtonsoft.Json.JsonConvert.DeserializeObject<parm.v1_0_0.SdcVirtualParameter>(json.ToString(), settings);
+            var copy = (parm.v1_0_0.SdcVirtualParameter)parameter.Clone();
+            Assert.Null(copy.Properties);
+            Assert.Equal("p", copy.Name);
+        }
+
+        [Fact]
+        public void NullVectorsOfOtherSizesAreReadAsNull()
+        {
+            var settings = JsonConvert.JsonSerializerSettings;
+            Assert.Equal(new ISdcQuaternion[] { null }, Newtonsoft.Json.JsonConvert.DeserializeObject<List<ISdcQuaternion>>("[null]", settings));
+            Assert.Equal(new ISdcVector2[] { null }, Newtonsoft.Json.JsonConvert.DeserializeObject<List<ISdcVector2>>("[null]", settings));
+        }
+
+        [Fact]
+        public void ADeregisteredTypeIsNoLongerReadInPlaceOfItsSourceType()
+        {
+            SdcTypeConverter.RegisterType<cg.v1_0_0.SdcSphereNode, cg.v1_0_0.SdcBoxNode>("test:SphereForBox");
+            SdcTypeConverter.DeRegisterType<cg.v1_0_0.SdcSphereNode>("test:SphereForBox");
+            var json = JsonConvert.SerializeObject(new cg.v1_0_0.SdcBoxNode { Name = "box" });
+            Assert.Equal("box", JsonConvert.DeserializeObject<cg.v1_0_0.SdcBoxNode>(json).Name);
+        }
+
         [Theory]
         [InlineData("null", typeof(InvalidDataException))]
         [InlineData("{\"name\":\"x\"", typeof(Newtonsoft.Json.JsonReaderException))]

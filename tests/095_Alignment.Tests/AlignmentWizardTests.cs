@@ -38,14 +38,39 @@ public class AlignmentWizardTests
             lines.Where(l => l.StartsWith("COMMAND ")).Select(l => l.Substring(8)).Take(6).ToArray());
     }
 
-    static string[] RunWizard(string mode, out string output)
+    // Previous on Finish in the plane - line - point mode goes back to Step4, the step before Finish in that mode.
+    [Fact]
+    public void PreviousOnFinishReturnsToStep4()
+    {
+        RunWizard("back", out string output, "COMMAND MEASURED_POINT\nID 0 PNT2\nEND\n");
+        Assert.Contains("Back to Step4: True, Step3c: False", output);
+        Assert.Contains("Points CIR1 PNT1 PNT2", output);
+    }
+
+    // Step3b, shown again after going back to Step2, lists each axis once, the level axis (ZPLUS) left out.
+    [Fact]
+    public void Step3bShownAgainListsEachAxisOnce()
+    {
+        RunWizard("circles", out string output, "COMMAND MEASURED_CIRCLE\nID 0 CIR2\nEND\n");
+        Assert.Contains("Axes XPLUS XMINUS YPLUS YMINUS (XPLUS)", output);
+    }
+
+    // Changing the first axis in Step3c (2D) lists the other axes once, and the default is not the new first axis.
+    [Fact]
+    public void Step3cFirstAxisChangedListsTheOtherAxesOnce()
+    {
+        RunWizard("points2d", out string output, "COMMAND MEASURED_POINT\nID 0 PNT2\nEND\n");
+        Assert.Contains("Axes ZPLUS ZMINUS YPLUS YMINUS (ZPLUS)", output);
+    }
+
+    static string[] RunWizard(string mode, out string output, string extra = "")
     {
         string dir = Path.Combine(Path.GetTempPath(), "alignment-" + Guid.NewGuid().ToString("N"));
         Directory.CreateDirectory(dir);
         string prg = Path.Combine(dir, "block.prg");
         File.WriteAllText(prg, "PCDLRN STAND-IN PART PROGRAM\nNAME BLOCK\n" +
             "COMMAND MEASURED_PLANE\nID 0 PLN1\nEND\nCOMMAND MEASURED_CIRCLE\nID 0 CIR1\nEND\n" +
-            "COMMAND MEASURED_LINE\nID 0 LIN1\nEND\nCOMMAND MEASURED_POINT\nID 0 PNT1\nEND\n");
+            "COMMAND MEASURED_LINE\nID 0 LIN1\nEND\nCOMMAND MEASURED_POINT\nID 0 PNT1\nEND\n" + extra);
 
         var psi = new ProcessStartInfo("mono", "\"" + Assembly.GetExecutingAssembly().Location + "\" " + mode)
         {
@@ -82,7 +107,32 @@ public class AlignmentWizardTests
             f.GetType().GetMethod(handler, BindingFlags.NonPublic | BindingFlags.Instance).Invoke(f, new object[] { null, EventArgs.Empty });
         Action<Form, string> pickFirst = (f, list) => ((ListBox)f.GetType().GetProperty(list).GetValue(f)).SelectedIndex = 0;
 
+        Func<Form, string, ComboBox> combo = (f, name) => (ComboBox)f.GetType().GetProperty(name).GetValue(f);
+        Func<ComboBox, string> axes = cb => "Axes " + string.Join(" ", cb.Items.Cast<object>()) + " (" + cb.Text + ")";
+
         form("Step1").Show();
+        if (args[0] == "circles")
+        {
+            // Step1 (circles) -> Step2 -> Step3b, back to Step2 and on to Step3b again.
+            ((RadioButton)form("Step1").GetType().GetProperty("OtherOption").GetValue(form("Step1"))).Checked = true;
+            click(form("Step1"), "NextButn_Click");
+            pickFirst(form("Step2"), "lstPlanes");
+            click(form("Step2"), "NextButn_Click");
+            click(form("Step3b"), "PrevButn_Click");
+            pickFirst(form("Step2"), "lstPlanes");
+            click(form("Step2"), "NextButn_Click");
+            Console.WriteLine(axes(combo(form("Step3b"), "AxisCB")));
+            return 0;
+        }
+        if (args[0] == "points2d")
+        {
+            // Step1 (2D points) -> Step3c, whose first axis starts at ZPLUS; the user picks XPLUS.
+            ((RadioButton)form("Step1").GetType().GetProperty("Option2D2").GetValue(form("Step1"))).Checked = true;
+            click(form("Step1"), "NextButn_Click");
+            combo(form("Step3c"), "cmb1stAxis").SelectedIndex = 0;
+            Console.WriteLine(axes(combo(form("Step3c"), "m_AxisCB")));
+            return 0;
+        }
         click(form("Step1"), "NextButn_Click");
         if (args[0] == "measure")
         {
@@ -101,6 +151,13 @@ public class AlignmentWizardTests
         click(form("Step3a"), "NextButn_Click");
         pickFirst(form("Step4"), "lstPoints");
         click(form("Step4"), "btnNext_Click");
+        if (args[0] == "back")
+        {
+            click(form("Finish"), "m_PrevBtn_Click");
+            Console.WriteLine("Back to Step4: " + form("Step4").Visible + ", Step3c: " + form("Step3c").Visible);
+            Console.WriteLine("Points " + string.Join(" ", ((ListBox)form("Step4").GetType().GetProperty("lstPoints").GetValue(form("Step4"))).Items.Cast<object>()));
+            return 0;
+        }
         click(form("Finish"), "m_FinishBtn_Click");
         return 2; // Finish ends the process itself
     }
