@@ -38,13 +38,13 @@ namespace BelleZa.SdcSchema.lanrefen.cg.v1_0_0 {
 		}
 
 		/// <summary>
-		/// Each cloneable vertex is cloned too, so the clone does not share those vertex objects with
-		/// the source. A null Verts, e.g. after assignment, throws here.
+		/// Each vertex is cloned too, so the clone does not share vertex objects with the
+		/// source. A null Verts, e.g. after assignment, throws here.
 		/// </summary>
 		public virtual object Clone() {
 			return new SdcPolygon {
 				Verts = 
-					Verts.Select(v => v is ICloneable c ? (mt.v1_0_0.ISdcVector3)c.Clone() : v).ToList()
+					Verts.Select(v => (mt.v1_0_0.ISdcVector3)v?.Clone()).ToList()
 			};
 		}
 		#endregion	// Initialization

@@ -32,7 +32,7 @@ namespace BelleZa.SdcSchema.lanrefen.ds.v1_0_0
         {
             return new SdcCompartmented
             {
-                DataSets = this.DataSets.ToDictionary(entry => entry.Key, entry => entry.Value is not null ? (global::BelleZa.SdcSchema.lanrefen.ds.v1_0_0.ISdcAbstract)entry.Value.Clone() : entry.Value),
+                DataSets = this.DataSets.ToDictionary(entry => entry.Key, entry => (global::BelleZa.SdcSchema.lanrefen.ds.v1_0_0.ISdcAbstract)entry.Value?.Clone()),
             };
         }
         /// <summary>

@@ -30,14 +30,14 @@ namespace BelleZa.SdcSchema.lanrefen.mg.v1_0_0
         public List<BelleZa.SdcSchema.lanrefen.mt.v1_0_0.ISdcVector3> Points { get; set; } = new List<BelleZa.SdcSchema.lanrefen.mt.v1_0_0.ISdcVector3>();
     	
     	/// <summary>
-    	/// Each cloneable point is cloned too, so the clone does not share those point instances with
-    	/// the original. A null Points throws.
+    	/// Each point is cloned too, so the clone does not share point instances with the
+    	/// original. A null Points throws.
     	/// </summary>
     	public virtual object Clone() 
         {
             return new SdcPolygon3 
 			{
-				Points = this.Points.Select(p => p is System.ICloneable c ? (BelleZa.SdcSchema.lanrefen.mt.v1_0_0.ISdcVector3)c.Clone() : p).ToList(),
+				Points = this.Points.Select(p => (BelleZa.SdcSchema.lanrefen.mt.v1_0_0.ISdcVector3)p?.Clone()).ToList(),
 			};
         } 
     	

@@ -156,12 +156,12 @@ namespace BelleZa.SdcSchema.lanrefen.rt.v1_0_0
 		public SdcDataObjectGroup() {}
 		
 		/// <summary>
-		/// Group gets a new dictionary with the same keys; entries that support cloning are cloned,
-		/// so changes to them in one copy do not show in the other.
+		/// Group gets a new dictionary with the same keys and cloned entries, so changes to them in
+		/// one copy do not show in the other.
 		/// </summary>
 		public virtual object Clone() {
 			return new SdcDataObjectGroup {
-				Group = Group.ToDictionary(entry => entry.Key, entry => entry.Value is ICloneable cloneable ? (ISdcDataObjectAbstract)cloneable.Clone() : entry.Value),
+				Group = Group.ToDictionary(entry => entry.Key, entry => (ISdcDataObjectAbstract)entry.Value?.Clone()),
 				Name = Name
 			};
 		}
