@@ -244,19 +244,19 @@ namespace PcDmisDispatcher.GDT
 
                     // Only the entry of refDatumsMaterialCondition at the current datum's own
                     // index is written to that datum's field.
-                    for (int j = i; j < refDatumsMaterialCondition.Count && j == i; j++)
+                    if (i < refDatumsMaterialCondition.Count)
                     {
                         if (0 == i)
                         {
-                            cmd.PutTextEx(refDatumsMaterialCondition[j], ENUM_FIELD_TYPES.PCDLRN_FT_TOLABM_A, 0, content);
+                            cmd.PutTextEx(refDatumsMaterialCondition[i], ENUM_FIELD_TYPES.PCDLRN_FT_TOLABM_A, 0, content);
                         }
                         else if (1 == i)
                         {
-                            cmd.PutTextEx(refDatumsMaterialCondition[j], ENUM_FIELD_TYPES.PCDLRN_FT_TOLABM_B, 0, content);
+                            cmd.PutTextEx(refDatumsMaterialCondition[i], ENUM_FIELD_TYPES.PCDLRN_FT_TOLABM_B, 0, content);
                         }
                         else if (2 == i)
                         {
-                            cmd.PutTextEx(refDatumsMaterialCondition[j], ENUM_FIELD_TYPES.PCDLRN_FT_TOLABM_C, 0, content);
+                            cmd.PutTextEx(refDatumsMaterialCondition[i], ENUM_FIELD_TYPES.PCDLRN_FT_TOLABM_C, 0, content);
                         }
                     }
                 }
