@@ -33,11 +33,6 @@ namespace PcDmisViews.Behaviors {
         }
 
         /// <summary>
-        /// Static and shared by every element using these properties; it is looked up again for
-        /// the requesting element on each request and cleared after paging.
-        /// </summary>
-        private static ScrollViewer _scrollViewer = null;
-        /// <summary>
         /// Depth-first search of the visual tree; returns the first T found, or null when there is
         /// none.
         /// </summary>
@@ -66,16 +61,15 @@ namespace PcDmisViews.Behaviors {
             }
 
             if ((bool)e.NewValue == true) {
-                _scrollViewer = GetVisualChild<ScrollViewer>(d as TreeView);
+                ScrollViewer scrollViewer = GetVisualChild<ScrollViewer>(d as TreeView);
 
                 // Before the template creates a ScrollViewer nothing pages, and the flag is left
                 // true.
-                if (_scrollViewer == null) {
+                if (scrollViewer == null) {
                     return;
                 }
 
-                _scrollViewer.PageDown();
-                _scrollViewer = null;
+                scrollViewer.PageDown();
                 // Resetting to false lets the next true raise a change again; the change to false
                 // is ignored by the check above.
                 SetPageDownBool(d, false);
@@ -89,15 +83,14 @@ namespace PcDmisViews.Behaviors {
                 return;
             }
             if ((bool)e.NewValue == true) {
-                _scrollViewer = GetVisualChild<ScrollViewer>(d as TreeView);
+                ScrollViewer scrollViewer = GetVisualChild<ScrollViewer>(d as TreeView);
 
-                if (_scrollViewer == null) {
+                if (scrollViewer == null) {
                     return;
                 }
 
                 // Same reset as for page down, so repeated requests each scroll one page.
-                _scrollViewer.PageUp();
-                _scrollViewer = null;
+                scrollViewer.PageUp();
                 SetPageUpBool(d, false);
             }
         }
