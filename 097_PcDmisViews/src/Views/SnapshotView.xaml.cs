@@ -25,9 +25,9 @@ namespace PcDmisViews.Views
 
         private void SnapshotView_Loaded(object sender, RoutedEventArgs e)
         {
-            // Keyboard focus is queued at Input priority so that it runs after layout. The text
-            // box is then focused again inside the queued call so that the entry field keeps focus for typing.
-            this.Dispatcher.BeginInvoke(DispatcherPriority.Input, new System.Action(() => { Keyboard.Focus(this); this.SnapShotTextBox.Focus(); }));
+            // Keyboard focus is queued at Input priority so that it runs after layout; it goes to
+            // the text box, so the entry field keeps focus for typing.
+            this.Dispatcher.BeginInvoke(DispatcherPriority.Input, new System.Action(() => { Keyboard.Focus(this.SnapShotTextBox); }));
             this.SnapShotTextBox.Focus();
         }
         #endregion
