@@ -56,6 +56,6 @@ namespace BelleZa.SdcSchema.lanrefen.v1_0_0
         }
 
         [Newtonsoft.Json.JsonIgnoreAttribute]
-        public DateTime AsDateTime => DateTimeOffset.FromUnixTimeMilliseconds((long)this.TimestampMs).DateTime;
+        public DateTime AsDateTime => DateTimeOffset.FromUnixTimeMilliseconds((long)this.TimestampMs).UtcDateTime;
     }
 }
