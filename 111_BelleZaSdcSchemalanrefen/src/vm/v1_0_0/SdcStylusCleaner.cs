@@ -37,7 +37,7 @@ namespace BelleZa.SdcSchema.lanrefen.vm.v1_0_0
 
         /// <summary>
         /// A null list is written as an explicit null, and a null read from JSON replaces the empty
-        /// default, so Clone would then throw.
+        /// default, so Clone then copies the null.
         /// </summary>
         [JsonProperty("compatibleControllerTypes", NullValueHandling = NullValueHandling.Include)]
         public List<SdcController__Ref> CompatibleControllerTypes { get; set; } =
@@ -81,7 +81,7 @@ namespace BelleZa.SdcSchema.lanrefen.vm.v1_0_0
                 CollisionGraph = this.CollisionGraph,
                 KinematicGraph = this.KinematicGraph,
                 SceneGraph = this.SceneGraph,
-                CompatibleControllerTypes = this.CompatibleControllerTypes.ToList(),
+                CompatibleControllerTypes = this.CompatibleControllerTypes?.ToList(),
                 Name = this.Name,
                 Attributes = this.Attributes.ToDictionary(entry => entry.Key, entry => entry.Value),
                 DerivedFrom = (BelleZa.SdcSchema.lanrefen.prd.v1_0_0.ISdcDerivedFromAbstract)(this.DerivedFrom?.Clone() ?? null),
