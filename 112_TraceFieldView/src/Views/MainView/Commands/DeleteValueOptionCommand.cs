@@ -29,9 +29,9 @@ namespace TraceFieldView.Views.MainView.Commands
       trace.ValueSettings.ValueType = tempType;
 
       trace.ValueOptions.Remove(tvo);
-      if(tvo.IsDefault)
+      if(tvo.IsDefault && trace.ValueOptions.Count > 0)
       {
-        // Throws if the deleted option was the last one.
+        // Only applies when at least one option remains.
         var newDefault = trace.ValueOptions[0];
         trace.DefaultOption = newDefault;
         newDefault.IsDefault = true;
