@@ -36,6 +36,7 @@ namespace Cannoli.v5_0.Base.Utilities
         private static readonly ConcurrentDictionary<Type, IDictionary<string, List<string>>>       _methodMap       = new ConcurrentDictionary<Type, IDictionary<string, List<string>>>();
         private static readonly ConcurrentDictionary<Type, IDictionary<string, List<string>>>       _commandMap      = new ConcurrentDictionary<Type, IDictionary<string, List<string>>>();
         private static readonly object                                                              _mapLocker       = new object();
+        private static readonly ConcurrentDictionary<Tuple<Type, string, bool>, DependencyProperty> _notifyProps     = new ConcurrentDictionary<Tuple<Type, string, bool>, DependencyProperty>();
 	    /// <summary>
 	    /// Counter that makes each registered dependency property name unique. WPF throws if the
 	    /// same name is registered twice on one owner type.
@@ -91,8 +92,9 @@ namespace Cannoli.v5_0.Base.Utilities
         {
             var type = i_Instance.GetType();
 
-            // The whole step runs under one lock, so the map build and the dependency property
-            // registrations never run concurrently.
+            // The map build runs under one lock, released before the dispatcher call so that no
+            // thread holds it while waiting on the UI thread; each dependency property
+            // registration takes it on its own.
             lock( _mapLocker )
             {
                 // The three maps are filled together, so checking the property map alone decides
@@ -105,6 +107,9 @@ namespace Cannoli.v5_0.Base.Utilities
                     _methodMap.TryAdd( type, MapDependencies( () => type.GetMethods( BindingFlags.Instance | BindingFlags.Public | BindingFlags.FlattenHierarchy ).Where( i_Method => !i_Method.Name.StartsWith( CanExecutePrefix ) ) ) );
                     _commandMap.TryAdd( type, MapDependencies( () => type.GetMethods( BindingFlags.Instance | BindingFlags.Public | BindingFlags.FlattenHierarchy ).Where( i_Method => i_Method.Name.StartsWith( CanExecutePrefix ) ) ) );
                 }
+            }
+
+            {
 
                 // Complex paths are remapped on every call, since bindings are per instance while
                 // the maps are per type.
@@ -118,14 +123,11 @@ namespace Cannoli.v5_0.Base.Utilities
 		            {
 			            var propPath = new PropertyPath( pair.Key );
 
-			            // Each binding needs a new dependency property, because the callback
-			            // captures this instance and this dependent list. Nested type names have
+			            // Each path gets one dependency property per type, whose callback finds
+			            // the instance through the binding source. Nested type names have
 			            // '+' replaced with '.', so the result is a name like
 			            // "Ns.Outer.Inner.3_OnDependsUponNotify".
-			            var depProp = DependencyProperty.Register(i_Instance.GetType().ToString().Replace("+", ".") + "." + _depPropMoniker++ + "_OnDependsUponNotify", typeof(object), dependencyObject.GetType(), new PropertyMetadata( ( i_D, i_E ) =>
-			            {
-				            RaiseDependencyProperties( i_Instance, pair.Value );
-			            } ) );
+			            var depProp = GetNotifyProperty<T>( type, pair.Key, false, pair.Value, dependencyObject.GetType() );
 
 			            // A one-way binding to the path makes WPF listen for changes on every
 			            // object along it.
@@ -143,10 +145,7 @@ namespace Cannoli.v5_0.Base.Utilities
 		            {
 			            var propPath = new PropertyPath( pair.Key );
 
-			            var depProp = DependencyProperty.Register(i_Instance.GetType().ToString().Replace("+", ".") + "." + _depPropMoniker++ + "_OnDependsUponNotify", typeof(object), dependencyObject.GetType(), new PropertyMetadata( ( i_D, i_E ) =>
-			            {
-				            RaiseDependencyProperties( i_Instance, pair.Value );
-			            } ) );
+			            var depProp = GetNotifyProperty<T>( type, pair.Key, true, pair.Value, dependencyObject.GetType() );
 
 			            var binding = new Binding
 			            {
@@ -266,6 +265,20 @@ namespace Cannoli.v5_0.Base.Utilities
                 // mapped.
                 throw new ArgumentException( "DependsUpon Property Does Not Exist: " + i_PropertyName );
             }
+        }
+
+        private static DependencyProperty GetNotifyProperty<T>( Type i_Type, string i_Path, bool i_Methods, List<string> i_DepProps, Type i_OwnerType ) where T : class, ISupportDependsUpon
+        {
+            lock( _mapLocker )
+            return _notifyProps.GetOrAdd( Tuple.Create( i_Type, i_Path, i_Methods ), i_Key => DependencyProperty.Register( i_Type.ToString().Replace( "+", "." ) + "." + _depPropMoniker++ + "_OnDependsUponNotify", typeof( object ), i_OwnerType, new PropertyMetadata( ( i_D, i_E ) =>
+            {
+                var binding = BindingOperations.GetBinding( i_D, i_E.Property );
+                var instance = binding != null ? binding.Source as T : null;
+                if( instance != null )
+                {
+                    RaiseDependencyProperties( instance, i_DepProps );
+                }
+            } ) ) );
         }
 
         private static void ExecuteDependentMethods<T>( T i_Instance, string i_Name )
