@@ -284,12 +284,13 @@ namespace Cannoli.v5_0.Base.ViewModels.Simple
                 {
                 try
                     {
-                    if (this.PropertyChanged != null)
+                    System.ComponentModel.PropertyChangedEventHandler handler = this.PropertyChanged;
+                    if (handler != null)
                         {
                         // Queued rather than invoked so that all instances' notices run in order
                         // on the processor thread. Set wakes that thread.
-                        _queue.Enqueue(() => PropertyChanged(this,
-                                                             new System.ComponentModel.PropertyChangedEventArgs(i_PropertyName)));
+                        _queue.Enqueue(() => handler(this,
+                                                     new System.ComponentModel.PropertyChangedEventArgs(i_PropertyName)));
                         _processorBlocker.Set();
                         }
 
@@ -323,9 +324,10 @@ namespace Cannoli.v5_0.Base.ViewModels.Simple
                 {
                 try
                     {
-                    if (this.PropertyChanged != null)
+                    System.ComponentModel.PropertyChangedEventHandler handler = this.PropertyChanged;
+                    if (handler != null)
                         {
-                        _queue.Enqueue(() => PropertyChanged(this,
+                        _queue.Enqueue(() => handler(this,
                                                              new PropertyChangedEventArgs<T>(i_PropertyName,
                                                                                              i_PreviousValue,
                                                                                              i_NewValue)));
@@ -355,7 +357,8 @@ namespace Cannoli.v5_0.Base.ViewModels.Simple
 
 
         /// <summary>
-        /// The thread is a foreground thread, so the Exit hook is what stops it. An Application is
+        /// The thread is a background thread, so it does not keep the process alive; the Exit hook
+        /// also stops it. An Application is
         /// created when none exists so that Exit can be hooked.
         /// </summary>
         private static void CreateEventProcessor()
@@ -367,6 +370,7 @@ namespace Cannoli.v5_0.Base.ViewModels.Simple
 
             // thread for processing the property changed events.
             _eventProcessor = new Thread(ProcessQueue);
+            _eventProcessor.IsBackground = true;
             _eventProcessor.Start();
 
             if (Application.Current == null)
@@ -405,7 +409,15 @@ namespace Cannoli.v5_0.Base.ViewModels.Simple
                 if ((_queue.TryDequeue(out action)) &&
                     (action != null))
                     {
-                    action();
+                    try
+                        {
+                        action();
+                        }
+                    catch (Exception ex)
+                        {
+                        Logger.Error("Error in PropertyChanged handler",
+                                     ex);
+                        }
                     }
                 }
            }
