@@ -324,10 +324,11 @@ namespace Cannoli.v5_0.Base.ViewModels.Simple
                 {
                 try
                     {
-                    if (this.PropertyChanged != null)
+                    PropertyChangedEventHandler handler = this.PropertyChanged;
+                    if (handler != null)
                         {
-                        _queue.Enqueue(() => PropertyChanged(this,
-                                                             new PropertyChangedEventArgs(i_PropertyName)));
+                        _queue.Enqueue(() => handler(this,
+                                                     new PropertyChangedEventArgs(i_PropertyName)));
                         _processorBlocker.Set();
                         }
 
@@ -357,9 +358,10 @@ namespace Cannoli.v5_0.Base.ViewModels.Simple
                 {
                 try
                     {
-                    if (this.PropertyChanged != null)
+                    PropertyChangedEventHandler handler = this.PropertyChanged;
+                    if (handler != null)
                         {
-                        _queue.Enqueue(() => PropertyChanged(this,
+                        _queue.Enqueue(() => handler(this,
                                                              new PropertyChangedEventArgs<T>(i_PropertyName,
                                                                                              i_PreviousValue,
                                                                                              i_NewValue)));
@@ -387,8 +389,8 @@ namespace Cannoli.v5_0.Base.ViewModels.Simple
 
 
         /// <summary>
-        /// Creates the thread once. It is a foreground thread, so the Exit hook, which aborts it,
-        /// is what stops it.
+        /// Creates the thread once. It is a background thread, so it does not keep the process
+        /// alive; the Exit hook also aborts it.
         /// </summary>
         private static void CreateEventProcessor()
            {
@@ -396,6 +398,7 @@ namespace Cannoli.v5_0.Base.ViewModels.Simple
                 {
                 // thread for processing the property changed events.
                 _eventProcessor = new Thread(ProcessQueue);
+                _eventProcessor.IsBackground = true;
                 _eventProcessor.Start();
 
                 if (Application.Current == null)
@@ -434,7 +437,15 @@ namespace Cannoli.v5_0.Base.ViewModels.Simple
                 if ((_queue.TryDequeue(out action)) &&
                     (action != null))
                     {
-                    action();
+                    try
+                        {
+                        action();
+                        }
+                    catch (Exception ex)
+                        {
+                        Logger.Error("Error in NotifyPropertyChanged",
+                                     ex);
+                        }
                     }
                 }
            }
