@@ -37,7 +37,7 @@ namespace Cannoli.v5_0.Base
             {
                 // The exception is not rethrown; any service resolved after the failing one stays
                 // null.
-                _logger.Error(exception.Message, exception);
+                _logger?.Error(exception.Message, exception);
             }
         }
 
