@@ -218,17 +218,9 @@ namespace Cannoli.v5_0.Helpers
                 i_Action.Invoke();
                 return;
             }
-            // Only the cross-thread path catches exceptions, so a failure there returns to the
-            // caller with no sign of it.
-            try
-            {
-                // DataBind priority puts this ahead of rendering and lower-priority work.
-                UiDispatcher.Invoke(i_Action, DispatcherPriority.DataBind);
-            }
-            catch
-            {
-                //do nothing
-            }
+            // Exceptions on the cross-thread path are passed on to the caller as well.
+            // DataBind priority puts this ahead of rendering and lower-priority work.
+            UiDispatcher.Invoke(i_Action, DispatcherPriority.DataBind);
         }
 
         /// <summary>
