@@ -34,6 +34,14 @@ namespace Cannoli.v5_0.Helpers
             /// The parent.
             /// </value>
             public Window Parent { get; set; }
+            /// <summary>
+            /// Gets or sets whether the parent was disabled when the popup was shown.
+            /// </summary>
+            public bool DisabledOwner { get; set; }
+            /// <summary>
+            /// Gets or sets whether the popup has already closed.
+            /// </summary>
+            public bool IsClosed { get; set; }
         }
         #endregion
 
@@ -71,6 +79,7 @@ namespace Cannoli.v5_0.Helpers
             // Dictionary.Add throws if this key is already registered. It also throws when both
             // the view model and the window's DataContext are null.
             AddToWindowManager(i_Window, i_ParentWindow, i_ViewModel);
+            i_Window.Closed += PopupWindowClosed;
 
             if (i_ParentWindow != null)
             {
@@ -110,11 +119,15 @@ namespace Cannoli.v5_0.Helpers
             {
                 // Closing comes first. Then the owner is re-enabled and focused, so it takes input
                 // again.
-                windowItem.Popup.Close();
+                windowItem.Popup.Closed -= PopupWindowClosed;
+                if (!windowItem.IsClosed)
+                {
+                    windowItem.Popup.Close();
+                }
                 if (windowItem.Popup.Owner != null)
                 {
-                    // DoModal is read now, at close time, not at the time the popup was shown.
-                    if (DoModal)
+                    // The owner is only re-enabled if DoModal was set when the popup was shown.
+                    if (windowItem.DisabledOwner)
                     {
                         windowItem.Popup.Owner.IsEnabled = true;
                     }
@@ -151,7 +164,8 @@ namespace Cannoli.v5_0.Helpers
             _windowManager.Add(i_ViewModel ?? i_Window.DataContext, new PopupWindowItem
             {
                 Popup = i_Window,
-                Parent = i_ParentWindow
+                Parent = i_ParentWindow,
+                DisabledOwner = DoModal && i_ParentWindow != null
             });
         }
         #endregion
@@ -164,6 +178,16 @@ namespace Cannoli.v5_0.Helpers
         private void RootWindowSizeChanged(object i_Sender, EventArgs i_EventArgs)
         {
             RootWindowSizeOrPositionChanged();
+        }
+
+        private void PopupWindowClosed(object i_Sender, EventArgs i_EventArgs)
+        {
+            var entry = _windowManager.FirstOrDefault(i_Entry => i_Entry.Value != null && ReferenceEquals(i_Entry.Value.Popup, i_Sender));
+            if (entry.Value != null)
+            {
+                entry.Value.IsClosed = true;
+                CloseWindow(entry.Key);
+            }
         }
 
         /// <summary>
