@@ -71,8 +71,8 @@ namespace Cannoli.v5_0.Helpers
             i_Action.Invoke();
             if (EnableLogging)
             {
-                // Milliseconds is the 0-999 component of the span, not the total, so an action
-                // taking 1,250 ms is written as 250.
+                // The whole total of milliseconds in the span is written, so an action taking
+                // 1,250 ms is written as 1250.
                 TimeSpan timeSpan = DateTime.Now - dateTime;
                 // Only the file name is kept, without its directory; a null or blank path becomes
                 // an empty string.
@@ -87,24 +87,24 @@ namespace Cannoli.v5_0.Helpers
                     {
                         // Tab-separated columns (start ticks, key, "took", elapsed ms) let the
                         // output be loaded as a begin/end table.
-                        Logger.Debug($"          {i_Caller} => ({i_CallBack.Target})\t{dateTime.Ticks}\t{i_CallBack.Key}\ttook\t{timeSpan.Milliseconds}\tms ", i_FilePath,
+                        Logger.Debug($"          {i_Caller} => ({i_CallBack.Target})\t{dateTime.Ticks}\t{i_CallBack.Key}\ttook\t{(long)timeSpan.TotalMilliseconds}\tms ", i_FilePath,
                             i_Line);
                     }
                     else
                     {
                         Logger.Debug(
-                            $"          {i_Caller} => ({i_CallBack.Target})\t{dateTime.Ticks}\t{i_CallBack.Key}\ttook\t{timeSpan.Milliseconds}\tms", i_FilePath, i_Line);
+                            $"          {i_Caller} => ({i_CallBack.Target})\t{dateTime.Ticks}\t{i_CallBack.Key}\ttook\t{(long)timeSpan.TotalMilliseconds}\tms", i_FilePath, i_Line);
                     }
                 }
                 else
                 {
                     if (!string.IsNullOrWhiteSpace(i_FilePath))
                     {
-                        Logger.Debug($"{i_Caller} => ({i_CallBack.Target})\t{dateTime.Ticks}\t{i_CallBack.Key}\ttook\t{timeSpan.Milliseconds}\tms ", i_FilePath, i_Line);
+                        Logger.Debug($"{i_Caller} => ({i_CallBack.Target})\t{dateTime.Ticks}\t{i_CallBack.Key}\ttook\t{(long)timeSpan.TotalMilliseconds}\tms ", i_FilePath, i_Line);
                     }
                     else
                     {
-                        Logger.Debug($"{i_Caller} => ({i_CallBack.Target})\t{dateTime.Ticks}\t{i_CallBack.Key}\ttook\t{timeSpan.Milliseconds}\tms", i_FilePath, i_Line);
+                        Logger.Debug($"{i_Caller} => ({i_CallBack.Target})\t{dateTime.Ticks}\t{i_CallBack.Key}\ttook\t{(long)timeSpan.TotalMilliseconds}\tms", i_FilePath, i_Line);
                     }
                 }
             }
