@@ -81,12 +81,10 @@ namespace Cannoli.v5_0.Logging
 
         private void SetLogger(string i_LoggerName, Type i_CallingType)
         {
-            // With a calling type, NLog's type-taking GetLogger overload is used. Without one,
-            // only the name is used. In both cases a null name becomes "Generic". Both calls
-            // return the logger registered under that name.
-            _currentLogger = i_CallingType != null
-                ? LogManager.GetLogger(i_LoggerName ?? "Generic", i_CallingType)
-                : LogManager.GetLogger(i_LoggerName ?? "Generic");
+            // The calling type is not handed to NLog, which would read it as a Logger subclass.
+            // Only the name is used; a null name becomes "Generic". The call returns the logger
+            // registered under that name.
+            _currentLogger = LogManager.GetLogger(i_LoggerName ?? "Generic");
         }
 
         /// <summary>
