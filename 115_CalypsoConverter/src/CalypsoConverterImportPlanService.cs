@@ -95,6 +95,10 @@ namespace CalypsoConverter
                     converterSettings.XmlFile = inFile;
                     endConversion(ConvertXmlFileToPartProgram() ? 1 : 0);
                 }
+                else
+                {
+                    endConversion(0);
+                }
             }
             catch (Exception outException)
             {
@@ -171,6 +175,7 @@ namespace CalypsoConverter
                 if (!CommandsCreator.createPartprogram(measureRoutine, converterSettings.ManualAlnOnly))
                 {
                     StatusMessageHelper.WaitForCancellingThread();
+                    return false;
                 }
 
                 Logger.WriteLog($"Finish to convert xml file to PC-DMIS part program - {converterSettings.XmlFile}", LogType.Info);
@@ -285,6 +290,7 @@ namespace CalypsoConverter
                 return;
             }
 
+            bool ended = false;
             try
             {
                 //If cancelled by user, return 0
@@ -292,6 +298,7 @@ namespace CalypsoConverter
                 {
                     timer.Enabled = false;
                     StatusMessageHelper.SetSingleStepProcessMsg(LanguageManager.Instance["ReadingInspectionFileCancelled"]);
+                    ended = true;
                     endConversion(0);
                     return;
                 }
@@ -378,14 +385,19 @@ namespace CalypsoConverter
 
                 if (status.Task > 1 && status.Task <= 5)
                 {
+                    ended = true;
                     endConversion(ret);
                 }
             }
             catch (Exception exception)
             {
-                // Exceptions are only logged and the timer keeps running, so a later tick can
-                // still finish or cancel.
+                // Exceptions are logged; while the timer is still running a later tick can
+                // still finish or cancel, otherwise the conversion ends here if it has not already.
                 Logger.WriteLog(LanguageManager.Instance["ReadingInspectionFileDone"] + exception.Message, LogType.Error);
+                if (!timer.Enabled && !ended)
+                {
+                    endConversion(0);
+                }
             }
         }
     }
