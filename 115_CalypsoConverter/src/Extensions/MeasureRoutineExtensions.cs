@@ -51,7 +51,7 @@ namespace CalypsoConverter.Extensions
             }
 
             // 3. Basisaln
-            var basisSys = measureRoutine.CoordinateSystems.LastOrDefault(f => f.CsysType.Contains("Basissystem"));
+            var basisSys = measureRoutine.CoordinateSystems.LastOrDefault(f => f.CsysType.ToUpper().Contains("Basissystem".ToUpper()));
             // An import cannot proceed without a base system, so its absence aborts the whole
             // conversion.
             if (basisSys == null)
