@@ -372,9 +372,13 @@ namespace CalypsoConverter.Extensions
             // carry this value or the conversion throws.
             string strBreakCondition = xmlBestFilt.LoopBreakCondition;
 
-            // Only the text after the first '.' is parsed, so a leading label such as "x.0.02" is
-            // dropped; with no '.' IndexOf gives -1 and the whole string is used.
+            // When the text before the first '.' holds a letter it is a label and is dropped, so
+            // "x.0.02" gives 0.02; otherwise, or with no '.', the whole string is used.
             int dotPostion = strBreakCondition.IndexOf('.');
+            if (dotPostion >= 0 && !strBreakCondition.Substring(0, dotPostion).Any(char.IsLetter))
+            {
+                dotPostion = -1;
+            }
             double breakConditonValue;
 
             string numberPart = strBreakCondition.Substring(dotPostion + 1);
