@@ -603,7 +603,7 @@ namespace CalypsoConverter.Extensions
 
         static Dictionary<string, FeatureType> featureTypeMap = new Dictionary<string, FeatureType>() {
             {"Plane".ToUpper(),FeatureType.Plane},
-            {"Raum-Punkt",FeatureType.Point},
+            {"Raum-Punkt".ToUpper(),FeatureType.Point},
             {"Line".ToUpper(),FeatureType.Line},
             {"Line3d".ToUpper(),FeatureType.Line3d},
             {"Cylinder".ToUpper(),FeatureType.Cylinder},
