@@ -1,5 +1,6 @@
 using System;
 using System.Collections.Generic;
+using System.Globalization;
 using PCDLRN;
 using RalraNor.PcdmisAutomationHelper.ClassLibrary;
 using CalypsoConverter.Models.Features;
@@ -179,8 +180,9 @@ namespace CalypsoConverter.Models
         }
 
         /// <summary>
-        /// Converts length fields in place, so calling it twice divides twice. The rotation fields
-        /// of each transformation are passed through the same conversion as the offsets.
+        /// Converts length fields in place, so calling it twice divides twice. The rotation coordinates
+        /// and distance of each transformation are passed through the same conversion as the offsets;
+        /// the rotation angle stays in degrees.
         /// </summary>
         public void toUnitInch()
         {
@@ -191,13 +193,13 @@ namespace CalypsoConverter.Models
             {
                 foreach (var trans in Transformations)
                 {
-                    trans.RotationAngle = trans.RotationAngle.MMToInch();
                     trans.RotationX = trans.RotationX.MMToInch();
                     trans.RotationY = trans.RotationY.MMToInch();
                     trans.RotationZ = trans.RotationZ.MMToInch();
                     trans.XOffset = trans.XOffset.MMToInch();
                     trans.YOffset = trans.YOffset.MMToInch();
                     trans.ZOffset = trans.ZOffset.MMToInch();
+                    trans.Distance = trans.Distance.MMToInch();
                 }
             }
         }
@@ -221,7 +223,7 @@ namespace CalypsoConverter.Models
 
     /// <summary>
     /// Builds target expression strings for rotations that are given as geometry rather than as a
-    /// fixed angle. The strings are concatenated, so they use the current culture's number format.
+    /// fixed angle. Numbers in the strings are written with the invariant culture's number format.
     /// </summary>
     public class Transformation
     {
@@ -290,7 +292,7 @@ namespace CalypsoConverter.Models
             // NoSet.
             var rotAxis = this.RotateAboutAxis == CalypsoAxisType.None ? CalypsoAxisType.PlusZ : RotateAboutAxis;
             dist = rotAxisIsPositive(rotAxis) ? Distance : (-1 * Distance);
-            return asin + leftBracket + dist + "/" + refFeatId+".PR" + rightBracket +arcToDegree;
+            return asin + leftBracket + dist?.ToString(CultureInfo.InvariantCulture) + "/" + refFeatId+".PR" + rightBracket +arcToDegree;
         }
 
         /// <summary>
@@ -304,7 +306,7 @@ namespace CalypsoConverter.Models
             {
                 if (RotationX != null && RotationZ != null)
                 {
-                    return atan + leftBracket + (double)RotationX + "/" + (double)RotationZ + rightBracket + arcToDegree;
+                    return atan + leftBracket + ((double)RotationX).ToString(CultureInfo.InvariantCulture) + "/" + ((double)RotationZ).ToString(CultureInfo.InvariantCulture) + rightBracket + arcToDegree;
                 }
                 else
                     return "";
@@ -313,7 +315,7 @@ namespace CalypsoConverter.Models
             {
                 if (RotationY != null && RotationZ != null)
                 {
-                    return atan + leftBracket + (double)RotationY + "/" + (double)RotationZ + rightBracket + arcToDegree;
+                    return atan + leftBracket + ((double)RotationY).ToString(CultureInfo.InvariantCulture) + "/" + ((double)RotationZ).ToString(CultureInfo.InvariantCulture) + rightBracket + arcToDegree;
                 }
                 else
                     return "";
@@ -322,7 +324,7 @@ namespace CalypsoConverter.Models
             {
                 if (RotationY != null && RotationX != null)
                 {
-                    return atan + leftBracket + (double)RotationX + "/" + (double)RotationY + rightBracket + arcToDegree;
+                    return atan + leftBracket + ((double)RotationX).ToString(CultureInfo.InvariantCulture) + "/" + ((double)RotationY).ToString(CultureInfo.InvariantCulture) + rightBracket + arcToDegree;
                 }
                 else
                     return "";
