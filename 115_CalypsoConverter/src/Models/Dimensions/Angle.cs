@@ -445,6 +445,7 @@ namespace CalypsoConverter.Models.Dimensions
         private bool refsAreCircles()
         {
             return RefFeature1.FeatureType == FeatureType.Circle &&
+                   RefFeature2 != null &&
                    RefFeature2.FeatureType == FeatureType.Circle;
         }
 
