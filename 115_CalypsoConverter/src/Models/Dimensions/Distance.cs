@@ -112,11 +112,11 @@ namespace CalypsoConverter.Models.Dimensions
                     break;
             }
 
-            if (RefFeature1.hasRadius() && refVec.dot(RefFeature1.Geo.vz) > Services.Util.TwoDegreeCosin)
+            if (RefFeature1.hasRadius() && Math.Abs(refVec.dot(RefFeature1.Geo.vz)) > Services.Util.TwoDegreeCosin)
             {
                 return true;
             }
-            else if (RefFeature2.hasRadius() && refVec.dot(RefFeature2.Geo.vz) > Services.Util.TwoDegreeCosin)
+            else if (RefFeature2.hasRadius() && Math.Abs(refVec.dot(RefFeature2.Geo.vz)) > Services.Util.TwoDegreeCosin)
             {
                 return true;
             }
