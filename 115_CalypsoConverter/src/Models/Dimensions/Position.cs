@@ -52,12 +52,13 @@ namespace CalypsoConverter.Models.Dimensions
             AxesOutput.AddRange(pos.AxesOutput);
         }
         /// <summary>
-        /// The constructor has already added the source's axis entries; this adds independent
-        /// copies after them, so the copy holds every axis twice.
+        /// The constructor has already added the source's axis entries; this replaces them with
+        /// independent copies, so the copy holds every axis once.
         /// </summary>
         public override Dimension Copy()
         {
             Position ret = new Position(this);
+            ret.AxesOutput.Clear();
             foreach (LegacyDimensionPositionAxisInfo info in AxesOutput)
                 ret.AxesOutput.Add(new LegacyDimensionPositionAxisInfo(info));
 
@@ -92,13 +93,16 @@ namespace CalypsoConverter.Models.Dimensions
         /// </summary>
         private void manageAxesOutput()
         {
-            // A spherical zone adds X, Y and Z to the zone plane list on every call, so repeated
-            // calls keep appending duplicates.
+            // A spherical zone adds whichever of X, Y and Z is missing from the zone plane list,
+            // so repeated calls add no duplicates.
             if (ToleranceZoneShape == ToleranceZoneShape.Spherical)
             {
-                ToleranceZonePlane.Add(AxisType.X);
-                ToleranceZonePlane.Add(AxisType.Y);
-                ToleranceZonePlane.Add(AxisType.Z);
+                if (!ToleranceZonePlane.Contains(AxisType.X))
+                    ToleranceZonePlane.Add(AxisType.X);
+                if (!ToleranceZonePlane.Contains(AxisType.Y))
+                    ToleranceZonePlane.Add(AxisType.Y);
+                if (!ToleranceZonePlane.Contains(AxisType.Z))
+                    ToleranceZonePlane.Add(AxisType.Z);
             }
 
             AxesOutput.Clear();
