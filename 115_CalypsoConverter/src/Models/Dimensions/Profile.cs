@@ -30,6 +30,8 @@ namespace CalypsoConverter.Models.Dimensions
                 lowertol = this.lowertol,
                 value = this.value,
                 Tolerance = this.Tolerance,
+                ToleranceZone = this.ToleranceZone,
+                UnequalValue = this.UnequalValue,
                 PrimaryDatum = this.PrimaryDatum,
                 SecondaryDatum = this.SecondaryDatum,
                 TertiaryDatum = this.TertiaryDatum
