@@ -124,6 +124,7 @@ namespace CalypsoConverter.Models.Features
             NomXFormula = geo.NomXFormula;
             NomYFormula = geo.NomYFormula;
             NomZFormula = geo.NomZFormula;
+            NomDFormula = geo.NomDFormula;
         }
 
         /// <summary>
