@@ -102,6 +102,7 @@ namespace CalypsoConverter.Models.Features
             Pitch = Pitch.MMToInch();
             CornerOffset = CornerOffset.MMToInch();
             StartLevel = StartLevel.MMToInch();
+            if (levelHeight != null) { for (int i = 0; i < levelHeight.Count; i++) { levelHeight[i] = levelHeight[i].MMToInch(); } }
             
             // Hits, Paths and ScanPaths may be null after other setup, so each is checked.
             if (Hits != null)
