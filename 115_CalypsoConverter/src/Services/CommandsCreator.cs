@@ -115,10 +115,11 @@ namespace CalypsoConverter.Services
         /// are built, probes and tips are resolved before features (createProbeAndTipIfRequired
         /// reads ProbeInfo.ProbesDic), and the active alignment and work plane are read from the
         /// program before generators compare against them. Returns false for missing connection, no
-        /// active program, or cancellation. Any other exception is logged and still returns true.
+        /// active program, or cancellation. Any other exception is logged and also returns false.
         /// </summary>
         public static bool createPartprogram(MeasureRoutine commandContainer, bool manAlnOnly)
         {
+            bool editWinSaved = false;
             try
             {
                 // Pumps the message loop so the status UI repaints before the blocking COM work
@@ -143,6 +144,7 @@ namespace CalypsoConverter.Services
                 // Hides the edit window during insertion; RestoreEditWin must run on success and
                 // on cancellation to put it back.
                 saveEditWin();
+                editWinSaved = true;
                 
                 StatusMessageHelper.SetSingleStepProcessMsg(Resources.CreateTips);
                 StatusMessageHelper.SetProgressValue(ProgressBarValue.creatingTipsStart, 0);
@@ -208,7 +210,11 @@ namespace CalypsoConverter.Services
             catch (Exception exception)
             {
                 CalypsoConverterImportPlanService.Logger.WriteLog("[createPartprogram] " + exception.Message, LogType.Error);
-                return true;
+                if (editWinSaved)
+                {
+                    RestoreEditWin();
+                }
+                return false;
             }
         }
 
@@ -687,6 +693,8 @@ namespace CalypsoConverter.Services
             loadProbeElement?.CreateCommand(pcdPrg);
             int index = 0;
 
+            try
+            {
             foreach (var pair in ProbeTipDic)
             {
                 Application.DoEvents();
@@ -820,9 +828,13 @@ namespace CalypsoConverter.Services
                 pcdProbes.SaveChangesAndCloseDialog();
             }
 
-            // Remove unnecessary Tip and Load Probe commands
-            pcdPrg.Commands.LastCommand.Remove();
-            pcdPrg.Commands.LastCommand.Remove();
+            }
+            finally
+            {
+                // Remove unnecessary Tip and Load Probe commands
+                pcdPrg.Commands.LastCommand.Remove();
+                pcdPrg.Commands.LastCommand.Remove();
+            }
             return tipDic;
 
         }
@@ -994,29 +1006,29 @@ namespace CalypsoConverter.Services
         {
             if (baseCoSys.BestFits == null)
             {
-                // With no best fit, these names are dereferenced directly, so all five must be
-                // non-null here or ToUpper throws.
-                if (baseCoSys.planar_rotation_feature.ToUpper() == featId.ToUpper())
+                // With no best fit, each of the five names is compared directly; a missing name
+                // simply does not match.
+                if (string.Compare(baseCoSys.planar_rotation_feature, featId, true) == 0)
                 {
                     baseCoSys.planar_rotation_feature += "_MAN";
                 }
 
-                if (baseCoSys.spatial_rotation_feature.ToUpper() == featId.ToUpper())
+                if (string.Compare(baseCoSys.spatial_rotation_feature, featId, true) == 0)
                 {
                     baseCoSys.spatial_rotation_feature += "_MAN";
                 }
 
-                if (baseCoSys.x_origin_feature.ToUpper() == featId.ToUpper())
+                if (string.Compare(baseCoSys.x_origin_feature, featId, true) == 0)
                 {
                     baseCoSys.x_origin_feature += "_MAN";
                 }
 
-                if (baseCoSys.y_origin_feature.ToUpper() == featId.ToUpper())
+                if (string.Compare(baseCoSys.y_origin_feature, featId, true) == 0)
                 {
                     baseCoSys.y_origin_feature += "_MAN";
                 }
 
-                if (baseCoSys.z_origin_feature.ToUpper() == featId.ToUpper())
+                if (string.Compare(baseCoSys.z_origin_feature, featId, true) == 0)
                 {
                     baseCoSys.z_origin_feature += "_MAN";
                 }
@@ -1324,12 +1336,11 @@ namespace CalypsoConverter.Services
                     recallAlnId = measureRoutine.BaseCoordinateSystem.ID;
                 }
 
-                // The comparison uses the mapped ID, but baseCoSys.refsys is passed below. For a
-                // "Basissystem" reference, the created or recalled alignment has the literal name,
-                // not the mapped ID.
+                // The mapped ID is used both for the comparison and for the alignment created or
+                // recalled below.
                 if (recallAlnId != activeAln) // Don't need recall if baseCoSys.refsys is same as the active alignment
                 {
-                    commandList.AddRange(createAlignment(baseCoSys.refsys, ref measureRoutine, ignoreAlnCheck));
+                    commandList.AddRange(createAlignment(recallAlnId, ref measureRoutine, ignoreAlnCheck));
                 }
             }
 
@@ -1373,7 +1384,7 @@ namespace CalypsoConverter.Services
         /// renamed "_Step1", the work plane for the rotation axis, optionally a projection
         /// alignment, the projected point, optionally a final alignment, an assign for the rotation
         /// angle, and finally a rotation under the original ID. Each step references the previous
-        /// one through activeAln. Note that sys itself is renamed, not copied. Returns nothing if
+        /// one through activeAln. Note that a renamed copy of sys is emitted. Returns nothing if
         /// the target feature is not found.
         /// </summary>
         private static List<IPcdCommandGenerator> createCommandsForRotateToDistanceCSys(CoordinateSystem sys, Transformation rotToDistTrans, MeasureRoutine measureRoutine)
@@ -1395,9 +1406,10 @@ namespace CalypsoConverter.Services
 
             sys.handlePlanarRotationFeatureForRotateToDistanceCSys(origFeatIdInSpatialAxis, measureRoutine);
 
-            sys.ID += "_Step1";
-            commandList.Add(sys);
-            activeAln = sys.ID;
+            var step1Sys = new CoordinateSystem(sys);
+            step1Sys.ID += "_Step1";
+            commandList.Add(step1Sys);
+            activeAln = step1Sys.ID;
 
             // An unset axis is treated as +Z.
             CalypsoAxisType rotateAxis = rotToDistTrans.RotateAboutAxis == CalypsoAxisType.None ? CalypsoAxisType.PlusZ : rotToDistTrans.RotateAboutAxis;
