@@ -173,9 +173,8 @@ namespace CalypsoConverter.Services
             // Two hits per row is the fallback when the strategy leaves hitsperlevel unset.
             autoPlane.HitsNum = modelsFeature.strategy.hitsperlevel ?? 2;
             // Without an explicit level count, the rows fall back to half the hit count using
-            // integer division, so 7 hits give 3 rows. This line throws if both levels and Hits
-            // are null.
-            autoPlane.RowsNum = modelsFeature.strategy.levels ?? modelsFeature.strategy.Hits.Count / 2;
+            // integer division, so 7 hits give 3 rows. A null Hits list counts as zero hits.
+            autoPlane.RowsNum = modelsFeature.strategy.levels ?? (modelsFeature.strategy.Hits?.Count ?? 0) / 2;
             autoPlane.BoundaryOffset = 0;
             autoPlane.UseBoundaryOffset = false;
 
