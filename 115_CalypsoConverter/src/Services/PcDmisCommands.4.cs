@@ -62,7 +62,7 @@ namespace CalypsoConverter.Services
             // value above 1 is NaN. A min above the radius or a max below -radius is not clamped
             // and still gives NaN. A null or zero diameter makes the radius 0, so the division
             // yields NaN or an infinity rather than throwing.
-            endAngle2 = max - ratio >= 0.000001 ? 90 : Math.Asin(max / ratio) * 180 / PI;
+            endAngle2 = max - ratio >= -0.000001 ? 90 : Math.Asin(max / ratio) * 180 / PI;
 
             pcDmisFeature.StartAngle2 = startAngle2;
             pcDmisFeature.EndAngle2 = endAngle2;
