@@ -256,8 +256,11 @@ namespace CalypsoConverter.Services
                 // default is mm...  can only have one deviation value.
                 action.DeviationThreshold = prg.Units == UNITTYPE.MM ? 0.01 : 0.00039370078740157485;
             }
-            // When is3D is false, action stays null and a null entry is added to AlignActions.
-            aln.AlignActions.Add(action);
+            // When is3D is false, action stays null and nothing is added to AlignActions.
+            if (action != null)
+            {
+                aln.AlignActions.Add(action);
+            }
             return aln;
         }
 
