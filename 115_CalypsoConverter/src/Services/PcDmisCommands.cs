@@ -211,7 +211,7 @@ namespace CalypsoConverter.Services
             // A helix ends whole turns after its start, so the angle range is ignored there. With
             // a start of 30 and 3 rotations the end angle is 30 + 1080 = 1110. Other strategies
             // end at start + range, for example 0 + 360 = 360 when neither value is given.
-            double endAngle = strategy.type == StrategyType.Helix ? (double)(startAngle + 360 * strategy.NumberOfRotations) : startAngle + angleRange;
+            double endAngle = strategy.type == StrategyType.Helix ? (double)(startAngle + 360 * (strategy.NumberOfRotations ?? 0)) : startAngle + angleRange;
             double depth = strategy.depth ?? 0;
             // A depth of zero, or no depth at all, skips the sign handling and is passed through
             // as 0.
