@@ -109,7 +109,7 @@ namespace CalypsoConverter.Services
                 }
                 else
                 {
-                    angleB = (tipVector.I > 0 ? -90 : 90);
+                    angleB = ((tipVector.I > 0) == (angleA >= 0) ? -90 : 90);
                 }
             }
 
