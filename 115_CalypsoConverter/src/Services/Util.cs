@@ -537,10 +537,10 @@ namespace CalypsoConverter.Services
                     PopulateFeatureTypeAndIsConstructed(feature, measureRoutine.Features);
                     feature.handleConstructedIntersections();
                     changeStylusnameIfCAA(feature, measureRoutine);
-                    // When more than one derived feature has been inserted in front of this one,
+                    // When any derived feature has been inserted in front of this one,
                     // the list has shifted. The same index is processed again, so the newly
                     // inserted features get handled first.
-                    if (convertToConstructedFeature(feature, measureRoutine) > 1)
+                    if (convertToConstructedFeature(feature, measureRoutine) > 0)
                     {
                         --i;
                         continue;
@@ -588,7 +588,7 @@ namespace CalypsoConverter.Services
         /// Convert the feature to a constructed feature.
         /// </summary>
         /// <param name="feature"></param>
-        /// <returns>0 if no convert happens, 1 if conferted to constructed, > 1 constructed and more features generated</returns>
+        /// <returns>the number of features inserted in front of the feature, 0 if none</returns>
         private static int convertToConstructedFeature(Feature feature, MeasureRoutine measureRoutine)
         {
             if (feature.strategy.ScanPaths != null && feature.strategy.ScanPaths.numberOfPaths >= 1)
