@@ -161,6 +161,7 @@ namespace UserControls.ArchiveView
                 }
                 else
                 {
+                    CurrentInfo = null;
                     OnTextEditorContentChanged?.Invoke(this, string.Empty);
                 }
             }
@@ -245,6 +246,7 @@ namespace UserControls.ArchiveView
                         }
                         else
                         {
+                            CurrentInfo = null;
                             OnTextEditorContentChanged?.Invoke(this, string.Empty);
                         }
                     }));
@@ -253,6 +255,7 @@ namespace UserControls.ArchiveView
                 {
                     ArchiveViewModel.SelectedInfo = null;
                     SelectedInfo();
+                    CurrentInfo = null;
                     OnTextEditorContentChanged?.Invoke(this, string.Empty);
                 }
             }
