@@ -4,6 +4,7 @@ using System.Windows;
 using System.Windows.Data;
 using System.Windows.Interop;
 using System.Windows.Media.Imaging;
+using System.Runtime.InteropServices;
 
 using Cannoli.Icon;
 
@@ -11,6 +12,9 @@ namespace UserControls.BaseView
 {
     internal class ImageConverter : IValueConverter
     {
+        [DllImport("gdi32.dll")]
+        [return: MarshalAs(UnmanagedType.Bool)]
+        private static extern bool DeleteObject(IntPtr hObject);
         /// <summary>
         /// Any input that is not a Bitmap, including null, gives null.
         /// </summary>
@@ -18,13 +22,21 @@ namespace UserControls.BaseView
         {
             if (i_Value is Bitmap bitmap)
             {
-                // GetHbitmap creates a GDI bitmap handle that this call never releases. Passing
+                // GetHbitmap creates a GDI bitmap handle that is deleted after the copy. Passing
                 // Int32Rect.Empty converts the whole bitmap.
-                return System.Windows.Interop.Imaging.CreateBitmapSourceFromHBitmap(
-                    bitmap.GetHbitmap(),
-                    IntPtr.Zero,
-                    Int32Rect.Empty,
-                    BitmapSizeOptions.FromEmptyOptions());
+                IntPtr hBitmap = bitmap.GetHbitmap();
+                try
+                {
+                    return System.Windows.Interop.Imaging.CreateBitmapSourceFromHBitmap(
+                        hBitmap,
+                        IntPtr.Zero,
+                        Int32Rect.Empty,
+                        BitmapSizeOptions.FromEmptyOptions());
+                }
+                finally
+                {
+                    DeleteObject(hBitmap);
+                }
             }
             else
             {
