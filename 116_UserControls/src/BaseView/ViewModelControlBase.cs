@@ -17,10 +17,11 @@ namespace UserControls.BaseView
     {
         #region Fields
         /// <summary>
-        /// One generator is shared by every instance, so each object gets a distinct numeric id
+        /// One counter is shared by every instance, so each object gets a distinct numeric id
         /// that is combined with ViewModelMediatorId when it registers its own mediator.
         /// </summary>
-        private static readonly ObjectIDGenerator IDGenerator_ = new ObjectIDGenerator();
+        private static long IDGenerator_ = 0;
+        private long Id_ = 0;
         private IViewModelBase ViewModel_;
 
         /// <summary>
@@ -272,10 +273,10 @@ namespace UserControls.BaseView
                 // message channels.
                 if (!string.IsNullOrEmpty(ViewModelMediatorId))
                 {
-                    bool firstTime = false;
                     // The id is stable for this object's lifetime, e.g. id 3 with "Foo" gives
-                    // mediator id "3Foo". firstTime is not used.
-                    long id = IDGenerator_.GetId(this, out firstTime);
+                    // mediator id "3Foo".
+                    if (Id_ == 0) Id_ = System.Threading.Interlocked.Increment(ref IDGenerator_);
+                    long id = Id_;
                     RegisterViewModelMediator(id.ToString() + ViewModelMediatorId);
                 }
 
