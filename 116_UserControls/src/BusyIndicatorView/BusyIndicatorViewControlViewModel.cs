@@ -92,7 +92,6 @@ namespace UserControls.BusyIndicatorView
                 // bound properties.
                 await Task.Run(() => background.Wait(millisToWait)).ConfigureAwait(true);
             }
-            catch { }
             finally
             {
                 // Runs on success, on timeout and on failure. If the wait times out, the action
