@@ -46,9 +46,9 @@ namespace UserControls.FileView
             TextBox.Select(pos, length);
 
             int currentLineIndex = TextBox.GetLineIndexFromCharacterIndex(pos);
-            // Scrolls one line past the hit unless it is already the last visible line, so it is
-            // not left at the bottom edge.
-            TextBox.ScrollToLine(currentLineIndex + ((TextBox.GetLastVisibleLineIndex() == currentLineIndex)?0:1));
+            // Scrolls one line past the hit unless it is already the last visible line or the final
+            // line, so it is not left at the bottom edge.
+            TextBox.ScrollToLine(currentLineIndex + ((TextBox.GetLastVisibleLineIndex() == currentLineIndex || currentLineIndex >= TextBox.LineCount - 1)?0:1));
 
             // Focus was only taken to make the selection visible; it returns to the search box so
             // typing can continue.
