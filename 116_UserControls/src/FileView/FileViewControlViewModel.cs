@@ -312,8 +312,8 @@ namespace UserControls.FileView
                 {
                     if (FileViewModel.Ascending)
                     {
-                        // Ids are assigned before Skip, so the kept lines keep their original
-                        // numbers (e.g. 2500 lines give Ids 500 to 2499).
+                        // Ids are assigned before Skip; they are renumbered below once the header
+                        // lines are in.
                         FileLines = Lines.Select((string s, int idx) => new FileLine() { Id = idx, Text = s})
                                          .Skip(Lines.Length - maxLines)
                                          .ToArray();
@@ -328,12 +328,17 @@ namespace UserControls.FileView
                                          .ToArray();
                     }
 
-                    // The two header lines get Ids maxLines and maxLines + 1 and are prepended, so
-                    // the notice appears first and a blank line follows it.
+                    // The two header lines are prepended, so the notice appears first and a blank
+                    // line follows it.
                     FileLines = FileLines.Prepend(new FileLine() { Id = maxLines, Text = "" })
                                          .ToArray();
 
                     FileLines = FileLines.Prepend(new FileLine() { Id = maxLines+1 , Text = $"Only the last {maxLines} lines loaded, all over lines: {Lines.Length}"})
+                                         .ToArray();
+
+                    // Every line is renumbered to its shown position, so Ids follow the display
+                    // order with the header lines first, as the search expects.
+                    FileLines = FileLines.Select((FileLine l, int idx) => new FileLine() { Id = idx, Text = l.Text })
                                          .ToArray();
 
                     FileViewModel.LinesTruncated = true;
