@@ -175,7 +175,7 @@ namespace UserControls.ItemView
         {
             //Ensure the view-model is only updated when there is a change in the combobox as the lost focus command is
             // re-called whenever focus is returned to the combobox after the dropdown list is closed.
-            if (ComboBoxInitialSelection != e.AddedItems[0].ToString())
+            if (e.AddedItems.Count > 0 && ComboBoxInitialSelection != e.AddedItems[0].ToString())
             {
                 (this.DataContext as ItemViewControlViewModel).RelayCommand_KeyUp.Execute(null);
                 // Updated only after reporting, so selecting the same value again produces no
