@@ -124,9 +124,9 @@ namespace UserControls.ListView
 			ListViewControlViewModel listViewControlViewModel = this.DataContext as ListViewControlViewModel;
 			if (listViewControlViewModel != null)
 			{
-				// Once generation is done the flag stays false, so a later regeneration does not
-				// call the begin step again.
-				BeginAutoGeneratingColumns = false;
+				// Once generation is done the flag is reset to true, so a later regeneration
+				// calls the begin step again.
+				BeginAutoGeneratingColumns = true;
 			}
 		}
 
