@@ -232,10 +232,8 @@ namespace UserControls.ListView
             OnExecuteDeleteAll?.Invoke(DataList);
             // The list is cleared and then reloaded from the host, so what remains shows the
             // host's state after deletion, not a local removal.
-            ListViewModel.DataList.Clear();
-            OnExecuteRefresh?.Invoke(this.ListViewModel.DataList);
             // The selection is reset to the first reloaded entry, or null when nothing came back.
-            Selected = ListViewModel.DataList.Count > 0 ? ListViewModel.DataList[0] : null;
+            Refresh(null);
         }
 
         public IDataModel Selected
@@ -290,9 +288,7 @@ namespace UserControls.ListView
 
             // As in DeleteAll, the list is rebuilt from the host rather than removing the single
             // entry locally.
-            ListViewModel.DataList.Clear();
-            OnExecuteRefresh?.Invoke(this.ListViewModel.DataList);
-            Selected = ListViewModel.DataList.Count > 0 ? ListViewModel.DataList[0] : null;
+            Refresh(null);
         }
 
         private void Get(object obj)
