@@ -41,14 +41,21 @@ namespace UserControls.PluginView
 			RelayCommand_Init = new ViewModelRelayCommand(o => Init(o), null);
 		}
 		/// <summary>
-		/// Runs on the finalizer thread; it assumes Init has set the tab view model.
+		/// Runs on the finalizer thread; it does nothing unless Init has set the tab view model,
+		/// and hands the mediator cleanup to the UI thread.
 		/// </summary>
 		~PluginViewControlViewModel()
 		{
-			PluginViewModel.ViewModelTabViewControl.ViewModelMediator.UnRegister();
-			PluginViewModel.ViewModelTabViewControl.ViewModelMediator.Content.RemoveChannel(TabViewControlViewModel.VMMChannel.OUT_CurrentTabItemClicked.ToString());
-			PluginViewModel.ViewModelTabViewControl.ViewModelMediator.Content.RemoveChannel(TabViewControlViewModel.VMMChannel.OUT_CurrentTabItemChangedLeave.ToString());
-			PluginViewModel.ViewModelTabViewControl.ViewModelMediator.Content.RemoveChannel(TabViewControlViewModel.VMMChannel.OUT_CurrentTabItemChangedEnter.ToString());
+			var tabViewModel = PluginViewModel?.ViewModelTabViewControl;
+			if (tabViewModel == null)
+				return;
+			System.Windows.Application.Current?.Dispatcher.BeginInvoke(new Action(() =>
+			{
+				tabViewModel.ViewModelMediator.UnRegister();
+				tabViewModel.ViewModelMediator.Content.RemoveChannel(TabViewControlViewModel.VMMChannel.OUT_CurrentTabItemClicked.ToString());
+				tabViewModel.ViewModelMediator.Content.RemoveChannel(TabViewControlViewModel.VMMChannel.OUT_CurrentTabItemChangedLeave.ToString());
+				tabViewModel.ViewModelMediator.Content.RemoveChannel(TabViewControlViewModel.VMMChannel.OUT_CurrentTabItemChangedEnter.ToString());
+			}));
 		}
 
 		protected override void Loaded()
