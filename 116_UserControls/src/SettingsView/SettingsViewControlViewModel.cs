@@ -57,14 +57,21 @@ namespace UserControls.SettingsView
 			SettingViewModel_.ViewModelTabViewControl.ViewModelMediator.Register();
 		}
 		/// <summary>
-		/// Runs on the finalizer thread; the tab view model must still be set or this throws.
+		/// Runs on the finalizer thread; it does nothing unless Init has set the tab view model,
+		/// and hands the mediator cleanup to the UI thread.
 		/// </summary>
 		~SettingsViewControlViewModel()
 		{
-			SettingViewModel_.ViewModelTabViewControl.ViewModelMediator.UnRegister();
-			SettingViewModel_.ViewModelTabViewControl.ViewModelMediator.Content.RemoveChannel(TabViewControlViewModel.VMMChannel.OUT_CurrentTabItemClicked.ToString());
-			SettingViewModel_.ViewModelTabViewControl.ViewModelMediator.Content.RemoveChannel(TabViewControlViewModel.VMMChannel.OUT_CurrentTabItemChangedLeave.ToString());
-			SettingViewModel_.ViewModelTabViewControl.ViewModelMediator.Content.RemoveChannel(TabViewControlViewModel.VMMChannel.OUT_CurrentTabItemChangedEnter.ToString());
+			var tabViewModel = SettingViewModel_?.ViewModelTabViewControl;
+			if (tabViewModel == null)
+				return;
+			System.Windows.Application.Current?.Dispatcher.BeginInvoke(new Action(() =>
+			{
+				tabViewModel.ViewModelMediator.UnRegister();
+				tabViewModel.ViewModelMediator.Content.RemoveChannel(TabViewControlViewModel.VMMChannel.OUT_CurrentTabItemClicked.ToString());
+				tabViewModel.ViewModelMediator.Content.RemoveChannel(TabViewControlViewModel.VMMChannel.OUT_CurrentTabItemChangedLeave.ToString());
+				tabViewModel.ViewModelMediator.Content.RemoveChannel(TabViewControlViewModel.VMMChannel.OUT_CurrentTabItemChangedEnter.ToString());
+			}));
 		}
 
 		protected override void Loaded()
