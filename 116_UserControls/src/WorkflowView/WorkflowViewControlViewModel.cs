@@ -128,15 +128,21 @@ namespace UserControls.WorkflowView
         }
 
         /// <summary>
-        /// The finalizer runs on the finalizer thread at an unpredictable time, and it assumes Init
-        /// ran; otherwise ViewModelPluginViewControl may be null.
+        /// The finalizer runs on the finalizer thread at an unpredictable time; it does nothing
+        /// unless Init ran, and hands the mediator cleanup to the UI thread.
         /// </summary>
         ~WorkflowViewControlViewModel() 
         {
-            WorkflowViewModel.ViewModelPluginViewControl.ViewModelMediator.UnRegister();
-            WorkflowViewModel.ViewModelPluginViewControl.ViewModelMediator.Content.RemoveChannel(PluginViewControlViewModel.VMMChannel.OUT_CurrentPluginItemClicked.ToString());
-            WorkflowViewModel.ViewModelPluginViewControl.ViewModelMediator.Content.RemoveChannel(PluginViewControlViewModel.VMMChannel.OUT_CurrentPluginItemChangedLeave.ToString());
-            WorkflowViewModel.ViewModelPluginViewControl.ViewModelMediator.Content.RemoveChannel(PluginViewControlViewModel.VMMChannel.OUT_CurrentPluginItemChangedEnter.ToString());
+            var pluginViewControl = WorkflowViewModel?.ViewModelPluginViewControl;
+            if (pluginViewControl == null)
+                return;
+            System.Windows.Application.Current?.Dispatcher.BeginInvoke(new Action(() =>
+            {
+                pluginViewControl.ViewModelMediator.UnRegister();
+                pluginViewControl.ViewModelMediator.Content.RemoveChannel(PluginViewControlViewModel.VMMChannel.OUT_CurrentPluginItemClicked.ToString());
+                pluginViewControl.ViewModelMediator.Content.RemoveChannel(PluginViewControlViewModel.VMMChannel.OUT_CurrentPluginItemChangedLeave.ToString());
+                pluginViewControl.ViewModelMediator.Content.RemoveChannel(PluginViewControlViewModel.VMMChannel.OUT_CurrentPluginItemChangedEnter.ToString());
+            }));
         }
 
         protected override void Loaded()
