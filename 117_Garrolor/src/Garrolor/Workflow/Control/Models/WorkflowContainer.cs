@@ -80,6 +80,7 @@ namespace Garrolor.Workflow.Control.Models
 
       // Reset to the first step; with no steps the lines below throw on the index.
       StepIndex = 0;
+      ViewModel.IsLastStep = StepIndex == Steps.Count - 1;
       RiseCanExecuteChanged();
       CurrentActiveStep.Position = Enums.StepViewPosition.Center;
       CurrentActiveStep.IsActive = true;
@@ -217,7 +218,7 @@ namespace Garrolor.Workflow.Control.Models
 
       // Going forward marks the old step done, where going back only leaves it.
       PreviousViewModel.StepDone();
-      CurrentStepViewModel.StepInit();
+      CurrentStepViewModel?.StepInit();
 
       return true;
     }
