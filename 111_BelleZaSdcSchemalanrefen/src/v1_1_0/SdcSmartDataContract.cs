@@ -75,7 +75,7 @@ namespace BelleZa.SdcSchema.lanrefen.v1_1_0
                 Materials = (BelleZa.SdcSchema.lanrefen.mat.v1_0_0.ISdcMaterials)this.Materials.Clone(),
                 Test = (BelleZa.SdcSchema.lanrefen.tst.v1_0_0.ISdcTestPlan)this.Test.Clone(),
                 Workspaces = this.Workspaces.ToDictionary(entry => entry.Key,
-                                               entry => entry.Value),
+                                               entry => (BelleZa.SdcSchema.lanrefen.ws.v1_0_0.ISdcWorkspace)entry.Value?.Clone()),
             };
         }
 
