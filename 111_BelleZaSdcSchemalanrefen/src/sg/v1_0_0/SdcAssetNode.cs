@@ -424,13 +424,13 @@ public class SdcAssetNode : ISdcAssetNode
     /// <summary>
     /// Asset and Name are strings and are shared. The Children and Properties lists are copied into
     /// new lists, so editing one node's list does not affect the other's. A null list from JSON
-    /// makes ToList throw.
+    /// stays null.
     /// </summary>
     public virtual object Clone() => new SdcAssetNode() {
         Asset = this.Asset,
         Name = this.Name,
-        Children = this.Children.ToList(),
-        Properties = this.Properties.ToList()
+        Children = this.Children?.ToList(),
+        Properties = this.Properties?.ToList()
     };
 
     /// <summary>
@@ -463,7 +463,7 @@ public class SdcAssetNode : ISdcAssetNode
 
     /// <summary>
     /// With NullValueHandling.Include, a JSON null overwrites the default empty list with null, and
-    /// Clone then throws on it.
+    /// Clone then copies the null.
     /// </summary>
     [Newtonsoft.Json.JsonProperty(PropertyName = "children", NullValueHandling=Newtonsoft.Json.NullValueHandling.Include)]
     public List<SdcNode__Ref> Children { get; set; } = new List<SdcNode__Ref>();
@@ -529,8 +529,8 @@ public class SdcCameraNode : ISdcCameraNode
     public virtual object Clone() => new SdcCameraNode() {
         Camera = (ISdcCamera)this.Camera.Clone(),
         Name = this.Name,
-        Children = this.Children.ToList(),
-        Properties = this.Properties.ToList()
+        Children = this.Children?.ToList(),
+        Properties = this.Properties?.ToList()
     };
 
     /// <summary>
@@ -650,8 +650,8 @@ public class SdcGeometryNode : ISdcGeometryNode
     public virtual object Clone() => new SdcGeometryNode() {
         Geometry = this.Geometry.ToDictionary(entry => entry.Key, entry => entry.Value),
         Name = this.Name,
-        Children = this.Children.ToList(),
-        Properties = this.Properties.ToList()
+        Children = this.Children?.ToList(),
+        Properties = this.Properties?.ToList()
     };
 
     /// <summary>
