@@ -133,7 +133,7 @@ public class SdcCrossProductSampleSpec : ISdcCrossProductSampleSpec {
     /// </summary>
     public virtual object Clone() {
         return new SdcCrossProductSampleSpec() {
-            SampleSpecs = this.SampleSpecs.ToList(),
+            SampleSpecs = this.SampleSpecs?.ToList(),
             Name = this.Name,
         };
     }
@@ -267,7 +267,7 @@ public class SdcDesignSpace : ISdcDesignSpace {
             Parameters = this.Parameters.ToDictionary(entry => entry.Key, entry => entry.Value),
             Constraints = this.Constraints.ToDictionary(entry => entry.Key, entry => entry.Value),
             Applicators = this.Applicators.ToDictionary(entry => entry.Key, entry => entry.Value),
-            Includes = this.Includes.ToList(),
+            Includes = this.Includes?.ToList(),
             Samples = this.Samples.ToDictionary(entry => entry.Key, entry => entry.Value),
             Name = this.Name,
         };
@@ -340,10 +340,10 @@ public class SdcGridSearchSampleSpec : ISdcGridSearchSampleSpec {
             ContinuousCountDefault = this.ContinuousCountDefault,
             ContinuousCountByParameterId = this.ContinuousCountByParameterId.ToDictionary(entry => entry.Key, entry => entry.Value),
             Name = this.Name,
-            ActivateIds = this.ActivateIds.ToList(),
-            DeactivateIds = this.DeactivateIds.ToList(),
-            ActivateTags = this.ActivateTags.ToList(),
-            DeactivateTags = this.DeactivateTags.ToList(),
+            ActivateIds = this.ActivateIds?.ToList(),
+            DeactivateIds = this.DeactivateIds?.ToList(),
+            ActivateTags = this.ActivateTags?.ToList(),
+            DeactivateTags = this.DeactivateTags?.ToList(),
             ExtraParameters = (BelleZa.SdcSchema.lanrefen.rt.v1_0_0.ISdcDataFrame)this.ExtraParameters.Clone(),
         };
     }
