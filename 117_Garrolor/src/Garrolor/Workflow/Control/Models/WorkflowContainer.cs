@@ -156,7 +156,7 @@ namespace Garrolor.Workflow.Control.Models
 
       // Leave runs on the old step before Init runs on the new one.
       PreviousViewModel.StepLeave();
-      CurrentStepViewModel.StepInit();
+      CurrentStepViewModel?.StepInit();
 
       return true;
     }
