@@ -149,6 +149,29 @@ namespace BelleZa.SdcSchema.lanrefen.metr.Tests
         }
 
         [Fact]
+        public void ObjectsReadWithNullListsAreCloned()
+        {
+            var cleanerJson = Newtonsoft.Json.Linq.JObject.Parse(JsonConvert.SerializeObject(new SdcStylusCleaner { Name = "c" }));
+            cleanerJson["compatibleControllerTypes"] = Newtonsoft.Json.Linq.JValue.CreateNull();
+            var cleaner = (SdcStylusCleaner)JsonConvert.DeserializeObject<SdcStylusCleaner>(cleanerJson.ToString()).Clone();
+            var nodeJson = Newtonsoft.Json.Linq.JObject.Parse(JsonConvert.SerializeObject(new sg.v1_0_0.SdcAssetNode { Name = "n" }));
+            nodeJson["children"] = Newtonsoft.Json.Linq.JValue.CreateNull();
+            var node = (sg.v1_0_0.SdcAssetNode)JsonConvert.DeserializeObject<sg.v1_0_0.SdcAssetNode>(nodeJson.ToString()).Clone();
+            Assert.Null(cleaner.CompatibleControllerTypes);
+            Assert.Equal("c", cleaner.Name);
+            Assert.Null(node.Children);
+            Assert.Equal("n", node.Name);
+        }
+
+        [Fact]
+        public void ADateTimeGivenBackAsADateTimeKeepsItsInstant()
+        {
+            var time = new SdcDateTime { TimestampMs = 1700000000000 };
+            Assert.Equal(System.DateTimeKind.Utc, time.AsDateTime.Kind);
+            Assert.Equal(1700000000000d, new SdcDateTime(time.AsDateTime).TimestampMs);
+        }
+
+        [Fact]
         public void NullVectorsOfOtherSizesAreReadAsNull()
         {
             var settings = JsonConvert.JsonSerializerSettings;

@@ -59,6 +59,19 @@ namespace TraceFieldView.Tests
         }
 
         [Fact]
+        public void DeletingTheOnlyOption_WhichIsTheDefault_LeavesNoOptions()
+        {
+            var service = TraceFieldViewService.Instance;
+            var model = EditorModel();
+            service.SetCurrentTraceDefaultValueOption("SHIFT A");
+            Assert.Equal(1, service.GetCurrentTraceValueOptionsCount());
+
+            model.DeleteValueOptionCommand.Execute(model.CurrentTrace.ValueOptions[0]);
+            Assert.Equal(0, service.GetCurrentTraceValueOptionsCount());
+            Assert.Equal("", service.GetCurrentTraceDefaultValue());
+        }
+
+        [Fact]
         public void QdasTraces_TakeOnlyListedDefaults()
         {
             var service = TraceFieldViewService.Instance;
