@@ -1,4 +1,7 @@
 using System;
+using System.Text.RegularExpressions;
+using System.Threading;
+using Cannoli.v5_0.Helpers;
 using Cannoli.v5_0.Logging;
 using NLog;
 using NLog.Config;
@@ -22,5 +25,49 @@ public class LoggingTests
 
         Assert.Matches(@"^Info\|Cannoli\.Tests\|probe calibrated, LoggingTests\.cs:\d+\|$", memory.Logs[0]);
         Assert.Matches(@"^Error\|Cannoli\.Tests\|probe lost, LoggingTests\.cs:\d+\|no contact$", memory.Logs[1]);
+    }
+
+    [Fact]
+    public void NLoggerAdapterWithACallingTypeLogsUnderItsNameWhenNLogThrowsExceptions()
+    {
+        var memory = new MemoryTarget { Layout = "${level}|${logger}|${message}" };
+        var config = new LoggingConfiguration();
+        config.AddRuleForAllLevels(memory);
+        LogManager.Configuration = config;
+
+        LogManager.ThrowExceptions = true;
+        try
+        {
+            NLoggerAdapter.GetLogger("Cannoli.Tests.Typed", typeof(LoggingTests)).Info("probe homed");
+        }
+        finally
+        {
+            LogManager.ThrowExceptions = false;
+        }
+
+        Assert.Matches(@"^Info\|Cannoli\.Tests\.Typed\|probe homed", memory.Logs[0]);
+    }
+
+    [Fact]
+    public void TimeAuditLogsTheWholeDurationOfAnActionLongerThanOneSecond()
+    {
+        var memory = new MemoryTarget { Layout = "${message}" };
+        var config = new LoggingConfiguration();
+        config.AddRuleForAllLevels(memory);
+        LogManager.Configuration = config;
+
+        TimeAudit.Logger = NLoggerAdapter.GetLogger("Cannoli.Tests.TimeAudit");
+        TimeAudit.EnableLogging = true;
+        try
+        {
+            TimeAudit.Time(() => Thread.Sleep(1200), "scan");
+        }
+        finally
+        {
+            TimeAudit.EnableLogging = false;
+        }
+
+        var took = long.Parse(Regex.Match(memory.Logs[0], @"took\t(\d+)\tms").Groups[1].Value);
+        Assert.InRange(took, 1200, 60000);
     }
 }
