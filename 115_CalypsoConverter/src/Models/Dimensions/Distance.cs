@@ -574,7 +574,7 @@ namespace CalypsoConverter.Models.Dimensions
             double cosin = Math.Cos(2 * Math.PI / 180);
             // The cylinder axis already lines up with a coordinate axis, so no levelling alignment
             // is needed.
-            if (axesVec.dot(this.RefFeature1.Geo.vz) > cosin)
+            if (Math.Abs(axesVec.dot(this.RefFeature1.Geo.vz)) > cosin)
             {
                 return null;
             }
