@@ -55,9 +55,9 @@ namespace CalypsoConverter.Services
             var ratio = 0.5 * (modelsFeature.Geo.diameter ?? 0.0);
             // Half the diameter is the sphere radius, so min/ratio is the sine of the latitude
             // angle in degrees. Example: diameter 20, depth -5, endingOffset 5 gives radius 10,
-            // start asin(-0.5) = -30 and end asin(0.5) = 30. When min lies more than 0.000001
-            // below -radius the start clamps to -90, since asin would return NaN below -1.
-            startAngle2 = min + ratio < -0.000001 ? -90 : Math.Asin(min / ratio) * 180 / PI;
+            // start asin(-0.5) = -30 and end asin(0.5) = 30. When min reaches -radius within
+            // 0.000001 the start clamps to -90, since asin would return NaN below -1.
+            startAngle2 = min + ratio <= 0.000001 ? -90 : Math.Asin(min / ratio) * 180 / PI;
             // When max reaches the radius within 0.000001 the end clamps to 90, since asin of a
             // value above 1 is NaN. A min above the radius or a max below -radius is not clamped
             // and still gives NaN. A null or zero diameter makes the radius 0, so the division
