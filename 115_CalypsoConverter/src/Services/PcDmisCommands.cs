@@ -296,8 +296,8 @@ namespace CalypsoConverter.Services
             }
 
             circle.Depth = depth;
-            // Pitch is read only for a helix; every other strategy writes 0.
-            circle.Pitch = strategy.type == StrategyType.Helix ? (double)strategy.Pitch : 0;
+            // Pitch is read only for a helix (0 when it has none); every other strategy writes 0.
+            circle.Pitch = strategy.type == StrategyType.Helix ? (strategy.Pitch ?? 0) : 0;
 
             // Without a clearance distance the moves are reordered individually. With one, each
             // hit lifts by that distance along the tool vector. The same rule is used for points,
