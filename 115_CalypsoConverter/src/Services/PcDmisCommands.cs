@@ -211,7 +211,7 @@ namespace CalypsoConverter.Services
             // A helix ends whole turns after its start, so the angle range is ignored there. With
             // a start of 30 and 3 rotations the end angle is 30 + 1080 = 1110. Other strategies
             // end at start + range, for example 0 + 360 = 360 when neither value is given.
-            double endAngle = strategy.type == StrategyType.Helix ? (double)(startAngle + 360 * strategy.NumberOfRotations) : startAngle + angleRange;
+            double endAngle = strategy.type == StrategyType.Helix ? (double)(startAngle + 360 * (strategy.NumberOfRotations ?? 0)) : startAngle + angleRange;
             double depth = strategy.depth ?? 0;
             // A depth of zero, or no depth at all, skips the sign handling and is passed through
             // as 0.
@@ -296,8 +296,8 @@ namespace CalypsoConverter.Services
             }
 
             circle.Depth = depth;
-            // Pitch is read only for a helix; every other strategy writes 0.
-            circle.Pitch = strategy.type == StrategyType.Helix ? (double)strategy.Pitch : 0;
+            // Pitch is read only for a helix (0 when it has none); every other strategy writes 0.
+            circle.Pitch = strategy.type == StrategyType.Helix ? (strategy.Pitch ?? 0) : 0;
 
             // Without a clearance distance the moves are reordered individually. With one, each
             // hit lifts by that distance along the tool vector. The same rule is used for points,

@@ -112,11 +112,11 @@ namespace CalypsoConverter.Models.Dimensions
                     break;
             }
 
-            if (RefFeature1.hasRadius() && refVec.dot(RefFeature1.Geo.vz) > Services.Util.TwoDegreeCosin)
+            if (RefFeature1.hasRadius() && Math.Abs(refVec.dot(RefFeature1.Geo.vz)) > Services.Util.TwoDegreeCosin)
             {
                 return true;
             }
-            else if (RefFeature2.hasRadius() && refVec.dot(RefFeature2.Geo.vz) > Services.Util.TwoDegreeCosin)
+            else if (RefFeature2.hasRadius() && Math.Abs(refVec.dot(RefFeature2.Geo.vz)) > Services.Util.TwoDegreeCosin)
             {
                 return true;
             }
@@ -574,7 +574,7 @@ namespace CalypsoConverter.Models.Dimensions
             double cosin = Math.Cos(2 * Math.PI / 180);
             // The cylinder axis already lines up with a coordinate axis, so no levelling alignment
             // is needed.
-            if (axesVec.dot(this.RefFeature1.Geo.vz) > cosin)
+            if (Math.Abs(axesVec.dot(this.RefFeature1.Geo.vz)) > cosin)
             {
                 return null;
             }
