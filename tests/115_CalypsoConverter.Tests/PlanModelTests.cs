@@ -14,7 +14,7 @@ using Feature = CalypsoConverter.Models.Features.Feature;
 namespace CalypsoConverter.Tests
 {
     /// <summary>Plan values and dimension models as the conversion reads and rewrites them.</summary>
-    public class ModelsMendTests
+    public class PlanModelTests
     {
         private static Feature Cylinder(double k)
         {

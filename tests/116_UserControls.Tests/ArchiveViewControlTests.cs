@@ -6,7 +6,7 @@ using UserControls.ArchiveView;
 using UserControls.DataIf;
 using Xunit;
 
-public class MendTestsArchiveBaseBusyFile
+public class ArchiveViewControlTests
 {
     const BindingFlags Any = BindingFlags.Instance | BindingFlags.NonPublic | BindingFlags.Public;
 

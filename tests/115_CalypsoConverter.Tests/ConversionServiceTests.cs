@@ -20,15 +20,15 @@ using Vector = CalypsoConverter.Models.Vector;
 namespace CalypsoConverter.Tests
 {
     /// <summary>Imports share the converter's static state with ImportPlanTests, so they do not run beside them.</summary>
-    [CollectionDefinition("ServicesMend", DisableParallelization = true)]
-    public class ServicesMendCollection { }
+    [CollectionDefinition("ConversionService", DisableParallelization = true)]
+    public class ConversionServiceCollection { }
 
     /// <summary>
-    /// The converter's services (issue 45): plan imports through the host's hook into the PCDLRN stand-in, and the
+    /// The converter's services: plan imports through the host's hook into the PCDLRN stand-in, and the
     /// feature builders and tip angle conversion on plain model input.
     /// </summary>
-    [Collection("ServicesMend")]
-    public class ServicesMendTests : IDisposable
+    [Collection("ConversionService")]
+    public class ConversionServiceTests : IDisposable
     {
         private readonly string root = Path.Combine(Path.GetTempPath(), "CalypsoConverterTests", Guid.NewGuid().ToString("N"));
 
@@ -42,7 +42,7 @@ namespace CalypsoConverter.Tests
         {
             string dir = Path.Combine(root, name);
             Directory.CreateDirectory(dir);
-            string here = Path.GetDirectoryName(typeof(ServicesMendTests).Assembly.Location);
+            string here = Path.GetDirectoryName(typeof(ConversionServiceTests).Assembly.Location);
             string text = File.ReadAllText(Path.Combine(here, "Plans", "Block.xml"));
             for (int i = 0; i < replacements.Length; i += 2)
             {
