@@ -1,6 +1,5 @@
 using System;
 using System.Runtime.CompilerServices;
-using System.Runtime.Serialization;
 using UserControls.BaseIf;
 using UserControls.Services;
 using Cannoli.v5_0.Base.ViewModels.Dynamic;
