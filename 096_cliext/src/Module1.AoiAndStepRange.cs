@@ -1,5 +1,5 @@
 // What Module1 calls and the decompiled file lacks: kernel32's SetEvent, and the bodies behind GetAoi*,
-// GetProcessingStepRange (ann/ano/anp), written like the other wrappers: one proxy call, its outcome as 0,
+// GetProcessingStepRange (the Query* functions), written like the other wrappers: one proxy call, its outcome as 0,
 // -16777216 (no link), the server's code (recorded in the error map) or -1.
 using System;
 using System.Runtime.CompilerServices;
@@ -41,7 +41,7 @@ internal partial class Module1
 		return 0;
 	}
 
-	internal unsafe static int ann(uint* pAOIXOffsetIncrement_p, uint* pAOIYOffsetIncrement_p, uint* pAOIWidthIncrement_p, uint* pAOIHeightIncrement_p, uint* pAOIWidthMinimum_p, uint* pAOIWidthMaximum_p, uint* pAOIHeightMinimum_p, uint* pAOIHeightMaximum_p)
+	internal unsafe static int QueryAoiIncrementsAndLimits(uint* pAOIXOffsetIncrement_p, uint* pAOIYOffsetIncrement_p, uint* pAOIWidthIncrement_p, uint* pAOIHeightIncrement_p, uint* pAOIWidthMinimum_p, uint* pAOIWidthMaximum_p, uint* pAOIHeightMinimum_p, uint* pAOIHeightMaximum_p)
 	{
 		uint xInc = 0, yInc = 0, wInc = 0, hInc = 0, wMin = 0, wMax = 0, hMin = 0, hMax = 0;
 		int result = Outcome(() => ProxyRef.CameraCfgProxy.GetCameraAOISettingLimits(out xInc, out yInc, out wInc, out hInc, out wMin, out wMax, out hMin, out hMax));
@@ -53,7 +53,7 @@ internal partial class Module1
 		return result;
 	}
 
-	internal unsafe static int ano(uint* pAOIXOffset_p, uint* pAOIYOffset_p, uint* pAOIWidth_p, uint* pAOIHeight_p)
+	internal unsafe static int QueryAoi(uint* pAOIXOffset_p, uint* pAOIYOffset_p, uint* pAOIWidth_p, uint* pAOIHeight_p)
 	{
 		uint x = 0, y = 0, w = 0, h = 0;
 		int result = Outcome(() => ProxyRef.CameraCfgProxy.GetCameraAOI(out x, out y, out w, out h));
@@ -64,7 +64,7 @@ internal partial class Module1
 		return result;
 	}
 
-	internal unsafe static int anp(int* pProcessingStepMinimum_p, int* pProcessingStepMaximum_p)
+	internal unsafe static int QueryProcessingStepRange(int* pProcessingStepMinimum_p, int* pProcessingStepMaximum_p)
 	{
 		int min = 0, max = 0;
 		int result = Outcome(() => ProxyRef.MeasurementCfgProxy.GetHighPrecisionModeProcessingStepsRange(out min, out max));

@@ -929,17 +929,17 @@ internal partial class Module1
 		{
 			return 805335050;
 		}
-		return ann(pAOIXOffsetIncrement_p, pAOIYOffsetIncrement_p, pAOIWidthIncrement_p, pAOIHeightIncrement_p, pAOIWidthMinimum_p, pAOIWidthMaximum_p, pAOIHeightMinimum_p, pAOIHeightMaximum_p);
+		return QueryAoiIncrementsAndLimits(pAOIXOffsetIncrement_p, pAOIYOffsetIncrement_p, pAOIWidthIncrement_p, pAOIHeightIncrement_p, pAOIWidthMinimum_p, pAOIWidthMaximum_p, pAOIHeightMinimum_p, pAOIHeightMaximum_p);
 	}
 
 	internal unsafe static int GetAoi(uint* pAOIXOffset_p, uint* pAOIYOffset_p, uint* pAOIWidth_p, uint* pAOIHeight_p)
 	{
-		// Null output pointers return 805335050 before ano is called, so nothing is written.
+		// Null output pointers return 805335050 before QueryAoi is called, so nothing is written.
 		if (pAOIXOffset_p == null || pAOIYOffset_p == null || pAOIWidth_p == null || pAOIHeight_p == null)
 		{
 			return 805335050;
 		}
-		return ano(pAOIXOffset_p, pAOIYOffset_p, pAOIWidth_p, pAOIHeight_p);
+		return QueryAoi(pAOIXOffset_p, pAOIYOffset_p, pAOIWidth_p, pAOIHeight_p);
 	}
 
 	/// <summary>
@@ -1264,12 +1264,12 @@ internal partial class Module1
 
 	internal unsafe static int GetProcessingStepRange(int* pProcessingStepMinimum_p, int* pProcessingStepMaximum_p)
 	{
-		// Both pointers must be non-null. Otherwise 805335050 is returned and anp is not called.
+		// Both pointers must be non-null. Otherwise 805335050 is returned and QueryProcessingStepRange is not called.
 		if (pProcessingStepMinimum_p == null || pProcessingStepMaximum_p == null)
 		{
 			return 805335050;
 		}
-		return anp(pProcessingStepMinimum_p, pProcessingStepMaximum_p);
+		return QueryProcessingStepRange(pProcessingStepMinimum_p, pProcessingStepMaximum_p);
 	}
 
 	/// <summary>
