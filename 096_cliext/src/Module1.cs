@@ -889,8 +889,8 @@ internal partial class Module1
 			else
 			{
 				_ = ProxyRef.Instance;
-				DatProxy datProxy2 = ProxyRef.DatProxy;
-				datProxy2.DisableLiveImgStream();
+				DatProxy datProxy = ProxyRef.DatProxy;
+				datProxy.DisableLiveImgStream();
 			}
 		}
 		catch (ProxyDataTransferException)

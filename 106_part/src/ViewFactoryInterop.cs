@@ -14,8 +14,8 @@ internal static partial class ViewFactoryInterop
 	/// </summary>
 	internal unsafe static PcDmisViewModels.OVCWindowViewModel getOvcWindowViewModel(long ptr)
 	{
-		IntPtr ptr2 = new IntPtr(ptr);
-		GCHandle gCHandle = (GCHandle)ptr2;
+		IntPtr handleAddress = new IntPtr(ptr);
+		GCHandle gCHandle = (GCHandle)handleAddress;
 		return (PcDmisViewModels.OVCWindowViewModel)gCHandle.Target;
 	}
 
@@ -388,8 +388,8 @@ internal static partial class ViewFactoryInterop
 
 	internal static PcDmisViewModels.SummaryTreeViewModel getSummaryTreeViewModel(long ptr)
 	{
-		IntPtr ptr2 = new IntPtr(ptr);
-		GCHandle gCHandle = GCHandle.FromIntPtr(ptr2);
+		IntPtr handleAddress = new IntPtr(ptr);
+		GCHandle gCHandle = GCHandle.FromIntPtr(handleAddress);
 		return (PcDmisViewModels.SummaryTreeViewModel)gCHandle.Target;
 	}
 
@@ -401,8 +401,8 @@ internal static partial class ViewFactoryInterop
 		// The target is read before the handle is freed, because a freed GCHandle can no longer
 		// hand out its Target.
 		PcDmisViewModels.SummaryTreeViewModel summaryTreeViewModel = getSummaryTreeViewModel(ptr);
-		IntPtr ptr2 = new IntPtr(ptr);
-		GCHandle gCHandle = GCHandle.FromIntPtr(ptr2);
+		IntPtr handleAddress = new IntPtr(ptr);
+		GCHandle gCHandle = GCHandle.FromIntPtr(handleAddress);
 		gCHandle.Free();
 		// Dispose runs only when the handle still pointed at a model. The handle itself is freed
 		// in either case.
