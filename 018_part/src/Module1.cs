@@ -550,13 +550,13 @@ internal unsafe partial class Module1
     {
         // Returns false without locking when no lock object exists. Only a true result must be
         // paired with an exit.
-        bool flag = false;
+        bool entered = false;
         if (IsLockCreated())
         {
             EnterLock();
-            flag = true;
+            entered = true;
         }
-        return flag;
+        return entered;
     }
 
     [global::System.Diagnostics.DebuggerStepThrough]
@@ -564,13 +564,13 @@ internal unsafe partial class Module1
     [return: global::System.Runtime.InteropServices.MarshalAs(global::System.Runtime.InteropServices.UnmanagedType.U1)]
     internal static bool TryExitLock()
     {
-        bool flag = false;
+        bool exited = false;
         if (IsLockCreated())
         {
             ExitLock();
-            flag = true;
+            exited = true;
         }
-        return flag;
+        return exited;
     }
 
     [global::System.Diagnostics.DebuggerStepThrough]
@@ -775,7 +775,7 @@ internal unsafe partial class Module1
     [global::System.Security.SecurityCritical]
     [global::System.Runtime.ConstrainedExecution.PrePrepareMethod]
     [global::System.Runtime.ConstrainedExecution.ReliabilityContract(global::System.Runtime.ConstrainedExecution.Consistency.WillNotCorruptState, global::System.Runtime.ConstrainedExecution.Cer.Success)]
-    internal static void OnDomainUnload(object A_0, global::System.EventArgs A_1)
+    internal static void OnDomainUnload(object sender, global::System.EventArgs e)
     {
         // Unload handling runs at most once. The exchange lets only the first caller that sees 0
         // proceed, and nothing happens unless the module finished initializing.
@@ -784,9 +784,9 @@ internal unsafe partial class Module1
             // The decrement result is captured before the exit callback runs. The decision to call
             // up() then rests on this caller's own decrement, not on a later read that another
             // thread could change.
-            bool flag = global::System.Threading.Interlocked.Decrement(ref ls) == 0;
+            bool lastReference = global::System.Threading.Interlocked.Decrement(ref ls) == 0;
             RunAppExitCallback();
-            if (flag)
+            if (lastReference)
             {
                 up();
             }
@@ -803,9 +803,9 @@ internal unsafe partial class Module1
             // The counter and the exit callback run here as in OnDomainUnload, so a failed load
             // leaves the same state as an unload. Only the caller that brings the count to zero
             // calls up().
-            bool flag = global::System.Threading.Interlocked.Decrement(ref ls) == 0;
+            bool lastReference = global::System.Threading.Interlocked.Decrement(ref ls) == 0;
             RunAppExitCallback();
-            if (flag)
+            if (lastReference)
             {
                 up();
             }
@@ -840,7 +840,7 @@ internal unsafe partial class Module1
     [global::System.Security.SecurityCritical]
     internal unsafe static void InitializeLanguageSupport(b.LanguageSupport* t)
     {
-        bool flag = false;
+        bool countRaised = false;
         global::System.Runtime.CompilerServices.RuntimeHelpers.PrepareConstrainedRegions();
         try
         {
@@ -854,10 +854,10 @@ internal unsafe partial class Module1
             finally
             {
                 // The increment sits in the finally block of an empty constrained try. That way a
-                // thread abort cannot land between the increment and setting the flag, and the
-                // flag always tells whether the count was raised.
+                // thread abort cannot land between the increment and setting countRaised, and
+                // countRaised always tells whether the count was raised.
                 global::System.Threading.Interlocked.Increment(ref ls);
-                flag = true;
+                countRaised = true;
             }
             // If um() throws, the catch blocks run Cleanup only when the count was raised. Then
             // re-throw with whatever message the handle holds at that moment. Each init stage
@@ -866,7 +866,7 @@ internal unsafe partial class Module1
         }
         catch (global::System.Exception ex)
         {
-            if (flag)
+            if (countRaised)
             {
                 Cleanup(t, ex);
             }
@@ -876,7 +876,7 @@ internal unsafe partial class Module1
         }
         catch
         {
-            if (flag)
+            if (countRaised)
             {
                 Cleanup(t, null);
             }

@@ -991,7 +991,7 @@ internal partial class Module1
     [ReliabilityContract(Consistency.WillNotCorruptState, Cer.Success)]
     [SecurityCritical]
     [PrePrepareMethod]
-    internal static void onDomainUnload(object A_0, EventArgs A_1)
+    internal static void onDomainUnload(object sender, EventArgs e)
     {
         // The Interlocked.Exchange lets only the first unload notification do the cleanup, and
         // only once the module was initialized.
@@ -999,9 +999,9 @@ internal partial class Module1
         {
             // The count fz is decremented before the exit callbacks run, but nl() runs only for
             // the last user and only after them.
-            bool flag = Interlocked.Decrement(ref fz) == 0;
+            bool lastReference = Interlocked.Decrement(ref fz) == 0;
             runAppExitCallbacks();
-            if (flag)
+            if (lastReference)
             {
                 nl();
             }
@@ -1017,9 +1017,9 @@ internal partial class Module1
         {
             // This cleanup mirrors onDomainUnload, undoing the increment done in
             // initializeLanguageSupport.
-            bool flag = Interlocked.Decrement(ref fz) == 0;
+            bool lastReference = Interlocked.Decrement(ref fz) == 0;
             runAppExitCallbacks();
-            if (flag)
+            if (lastReference)
             {
                 nl();
             }
@@ -1054,21 +1054,21 @@ internal partial class Module1
     [ReliabilityContract(Consistency.WillNotCorruptState, Cer.Success)]
     internal static unsafe void initializeLanguageSupport(LanguageSupport* languageSupport)
     {
-        bool flag = false;
+        bool countRaised = false;
         RuntimeHelpers.PrepareConstrainedRegions();
         try
         {
             setHandleMessage((bf*)languageSupport, "The C++ module failed to load.\n");
             RuntimeHelpers.PrepareConstrainedRegions();
             // The increment sits in a finally of a constrained region so that it cannot be
-            // interrupted partway. flag then records exactly whether it happened.
+            // interrupted partway. countRaised then records exactly whether it happened.
             try
             {
             }
             finally
             {
                 Interlocked.Increment(ref fz);
-                flag = true;
+                countRaised = true;
             }
             ni(languageSupport);
         }
@@ -1076,7 +1076,7 @@ internal partial class Module1
         {
             // Cleanup runs only if fz was incremented; otherwise the count would be decremented
             // without a matching increment.
-            if (flag)
+            if (countRaised)
             {
                 cleanupAfterFailedLoad(languageSupport, innerException);
             }
@@ -1086,7 +1086,7 @@ internal partial class Module1
         }
         catch
         {
-            if (flag)
+            if (countRaised)
             {
                 cleanupAfterFailedLoad(languageSupport, null);
             }
