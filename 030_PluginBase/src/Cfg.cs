@@ -959,7 +959,7 @@ namespace PluginBase
         /// </summary>
         public class PluginDefTuple : System.Tuple<PluginEnum, ControllerEnum, PluginEnum, int, AccessGroupEnum>
         {
-            public PluginDefTuple(PluginEnum i1, ControllerEnum i2, PluginEnum i3, int i4, AccessGroupEnum i5) : base(i1, i2, i3, i4, i5)
+            public PluginDefTuple(PluginEnum parent, ControllerEnum controller, PluginEnum plugin, int position, AccessGroupEnum accessGroup) : base(parent, controller, plugin, position, accessGroup)
             {
 
             }
