@@ -1,5 +1,5 @@
 // Stand-in for the toolkit SDK's geometry: CytaVik.Toolkit.MathTools (Point3, ITransform),
-// (Transform and its TransformOptions: Added_Shared.cs), CytaVik.Toolkit.Command.Alignments
+// (Transform and its TransformOptions: Transform.cs), CytaVik.Toolkit.Command.Alignments
 // (IAlignment), CytaVik.Toolkit.Features (IFeature, IPoint), CytaVik.Toolkit.Command.Dimensions
 // (IDimension), CytaVik.Toolkit.Sensors (tips and probes). Only the members the parts call.
 using System.Collections.Generic;
