@@ -475,7 +475,7 @@ namespace WAIToolkit.StandIn
     }
 }
 
-// ---- 003: the roughness sensor, its tips and holds, rotary table, clearance planes, scan lines, and their host side.
+// ---- RoughnessScan: the roughness sensor, its tips and holds, rotary table, clearance planes, scan lines, and their host side.
 
 namespace CytaVik.Toolkit.MathTools
 {

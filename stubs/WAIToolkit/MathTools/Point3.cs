@@ -1,4 +1,4 @@
-// Stand-in for the toolkit SDK members 032_RalraNor uses (added for 032): the scan filter, point and
+// Stand-in for the toolkit SDK members 032_RalraNor uses: the scan filter, point and
 // measurement types of WAIToolkit.MathTools, the CAD boundary option of CytaVik.Toolkit.Cad, and the namespaces WAI and
 // WAIInterface of the toolkit that 032 imports while calling nothing in them.
 namespace WAIToolkit.MathTools
