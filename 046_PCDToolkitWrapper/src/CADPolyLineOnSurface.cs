@@ -9,9 +9,9 @@ internal partial class CADPolyLineOnSurface : CytaVik.Toolkit.Cad.ICADPolyLineOn
 {
     unsafe private ICadPolylineOnSurface* m_pPolyline;
 
-    protected virtual void Dispose([MarshalAs(UnmanagedType.U1)] bool A_0)
+    protected virtual void Dispose([MarshalAs(UnmanagedType.U1)] bool disposing)
     {
-        if (A_0)
+        if (disposing)
         {
             {
                 // The native polyline is released only on explicit disposal, not from a finalizer.

@@ -27,9 +27,9 @@ internal class CommandViewerHelper : IPCDMISCommandViewerHelper, IDisposable
     }
 
     [EditorBrowsable(EditorBrowsableState.Never)]
-    protected virtual unsafe void Dispose([MarshalAs(UnmanagedType.U1)] bool A_0)
+    protected virtual unsafe void Dispose([MarshalAs(UnmanagedType.U1)] bool disposing)
     {
-        if (A_0)
+        if (disposing)
         {
             this.m_pPartProgram = null;
             this.m_CurrentCommand = null;

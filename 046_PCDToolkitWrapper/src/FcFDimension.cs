@@ -196,10 +196,10 @@ internal class FcFDimension : LegacyCommand, IDimension
 	}
 
 	[HandleProcessCorruptedStateExceptions]
-	protected override void Dispose([MarshalAs(UnmanagedType.U1)] bool A_0)
+	protected override void Dispose([MarshalAs(UnmanagedType.U1)] bool disposing)
 	{
 		// Forwards the disposing flag unchanged to the base.
-		if (A_0)
+		if (disposing)
 		{
 			base.Dispose(true);
 		}

@@ -219,10 +219,10 @@ internal class LegacyCone : LegacyFeature, ICone
 		get
 		{
 			Point3 point = base.Get("MeasCenter") as Point3;
-			double num = 0.0;
-			double num2 = this.MeasDiameter * 0.5;
-			num = num2 / Math.Tan(this.MeasAngle * 3.141592653589793 / 360.0);
-			point -= this.MeasAxisVector * num;
+			double vertexOffset = 0.0;
+			double radius = this.MeasDiameter * 0.5;
+			vertexOffset = radius / Math.Tan(this.MeasAngle * 3.141592653589793 / 360.0);
+			point -= this.MeasAxisVector * vertexOffset;
 			GC.KeepAlive(this);
 			return point;
 		}
@@ -230,10 +230,10 @@ internal class LegacyCone : LegacyFeature, ICone
 		// stores that centre. It reads the current diameter and angle, so set those first.
 		set
 		{
-			double num = 0.0;
-			double num2 = this.MeasDiameter * 0.5;
-			num = num2 / Math.Tan(this.MeasAngle * 3.141592653589793 / 360.0);
-			value += this.MeasAxisVector * num;
+			double vertexOffset = 0.0;
+			double radius = this.MeasDiameter * 0.5;
+			vertexOffset = radius / Math.Tan(this.MeasAngle * 3.141592653589793 / 360.0);
+			value += this.MeasAxisVector * vertexOffset;
 			base.Set("MeasCenter", value);
 		}
 	}
@@ -249,10 +249,10 @@ internal class LegacyCone : LegacyFeature, ICone
 			Point3 point = base.Get("TheoCenter") as Point3;
 			if (this.TheoAngle != 0.0)
 			{
-				double num = 0.0;
-				double num2 = this.TheoDiameter * 0.5;
-				num = num2 / Math.Tan(this.TheoAngle * 3.141592653589793 / 360.0);
-				point -= this.TheoAxisVector * num;
+				double vertexOffset = 0.0;
+				double radius = this.TheoDiameter * 0.5;
+				vertexOffset = radius / Math.Tan(this.TheoAngle * 3.141592653589793 / 360.0);
+				point -= this.TheoAxisVector * vertexOffset;
 			}
 			GC.KeepAlive(this);
 			return point;
@@ -262,10 +262,10 @@ internal class LegacyCone : LegacyFeature, ICone
 		{
 			if (this.TheoAngle != 0.0)
 			{
-				double num = 0.0;
-				double num2 = this.TheoDiameter * 0.5;
-				num = num2 / Math.Tan(this.TheoAngle * 3.141592653589793 / 360.0);
-				value += this.TheoAxisVector * num;
+				double vertexOffset = 0.0;
+				double radius = this.TheoDiameter * 0.5;
+				vertexOffset = radius / Math.Tan(this.TheoAngle * 3.141592653589793 / 360.0);
+				value += this.TheoAxisVector * vertexOffset;
 			}
 			base.Set("TheoCenter", value);
 		}
@@ -284,15 +284,15 @@ internal class LegacyCone : LegacyFeature, ICone
 			double result;
 			if (point2.Dot(this.TheoAxisVector) > 0.0)
 			{
-				double num = -point2.Norm();
+				double height = -point2.Norm();
 				GC.KeepAlive(this);
-				result = num;
+				result = height;
 			}
 			else
 			{
-				double num = point2.Norm();
+				double height = point2.Norm();
 				GC.KeepAlive(this);
-				result = num;
+				result = height;
 			}
 			return result;
 		}
@@ -326,15 +326,15 @@ internal class LegacyCone : LegacyFeature, ICone
 			double result;
 			if (point2.Dot(this.TheoAxisVector) > 0.0)
 			{
-				double num = -point2.Norm();
+				double height = -point2.Norm();
 				GC.KeepAlive(this);
-				result = num;
+				result = height;
 			}
 			else
 			{
-				double num = point2.Norm();
+				double height = point2.Norm();
 				GC.KeepAlive(this);
-				result = num;
+				result = height;
 			}
 			return result;
 		}
@@ -357,15 +357,15 @@ internal class LegacyCone : LegacyFeature, ICone
 			double result;
 			if (point2.Dot(this.MeasAxisVector) > 0.0)
 			{
-				double num = -point2.Norm();
+				double height = -point2.Norm();
 				GC.KeepAlive(this);
-				result = num;
+				result = height;
 			}
 			else
 			{
-				double num = point2.Norm();
+				double height = point2.Norm();
 				GC.KeepAlive(this);
-				result = num;
+				result = height;
 			}
 			return result;
 		}

@@ -205,10 +205,10 @@ internal class LegacyDimension : LegacyCommand, IDimension
 	}
 
 	[HandleProcessCorruptedStateExceptions]
-	protected override void Dispose([MarshalAs(UnmanagedType.U1)] bool A_0)
+	protected override void Dispose([MarshalAs(UnmanagedType.U1)] bool disposing)
 	{
 		// Passes the flag straight to the base; this class holds nothing extra to release.
-		if (A_0)
+		if (disposing)
 		{
 			base.Dispose(true);
 		}

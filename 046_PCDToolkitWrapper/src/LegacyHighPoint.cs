@@ -91,21 +91,21 @@ class LegacyHighPoint : LegacyFeature, CytaVik.Toolkit.Features.IPoint
     /// base.Dispose runs in finally so it is called even if the try block throws.
     /// </summary>
     [HandleProcessCorruptedStateExceptions]
-    protected override void Dispose([MarshalAs(UnmanagedType.U1)] bool A_0)
+    protected override void Dispose([MarshalAs(UnmanagedType.U1)] bool disposing)
     {
 
-        if (A_0)
+        if (disposing)
         {
             try
             {
             }
             finally
             {
-                base.Dispose(A_0);
+                base.Dispose(disposing);
             }
         }
         else
-            base.Dispose( A_0);
+            base.Dispose( disposing);
     }
 
 

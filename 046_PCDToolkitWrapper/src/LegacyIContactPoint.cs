@@ -67,7 +67,7 @@ class LegacyIContactPoint : IContactCalibrationPoint, IDisposable
     /// <summary>
     /// Throws unconditionally, so callers cannot duplicate a contact point through this type.
     /// </summary>
-    public virtual void Copy(IContactPoint A_0)
+    public virtual void Copy(IContactPoint source)
     {
         throw new Exception("LegacyIContactPoint Copy method not implemented");
     }
@@ -169,37 +169,37 @@ class LegacyIContactPoint : IContactCalibrationPoint, IDisposable
     /// <summary>
     /// Get always returns null and Contains always returns false, so every key reads as absent.
     /// </summary>
-    public virtual object Get(string A_0)
+    public virtual object Get(string key)
     {
         return null;
     }
-    public virtual void Set(string A_0, object A_1)
+    public virtual void Set(string key, object value)
     {
     }
-    public virtual void Add(object A_0, IToolkitMetaData A_1)
+    public virtual void Add(object value, IToolkitMetaData metaData)
     {
     }
-    public virtual void Remove(string A_0)
+    public virtual void Remove(string key)
     {
     }
-    public virtual void SetMetaData(string A_0, IToolkitMetaData A_1)
+    public virtual void SetMetaData(string key, IToolkitMetaData metaData)
     {
     }
-    public virtual IToolkitMetaData GetMetaData(string A_0)
-    {
-        return null;
-    }
-    public virtual DictionaryAlias GetDictionaryAlias(string A_0)
+    public virtual IToolkitMetaData GetMetaData(string key)
     {
         return null;
     }
-    public virtual DictionaryAliasDelegate GetDictionaryAliasDelegate(string A_0)
+    public virtual DictionaryAlias GetDictionaryAlias(string key)
+    {
+        return null;
+    }
+    public virtual DictionaryAliasDelegate GetDictionaryAliasDelegate(string key)
     {
         return null;
     }
 
     [return: MarshalAs(UnmanagedType.U1)]
-    public virtual bool Contains(string A_0)
+    public virtual bool Contains(string key)
     {
         return false;
     }
@@ -235,9 +235,9 @@ class LegacyIContactPoint : IContactCalibrationPoint, IDisposable
     /// <summary>
     /// Nothing is released here; the native pointers are not owned by this class.
     /// </summary>
-    protected virtual void Dispose([MarshalAs(UnmanagedType.U1)] bool A_0)
+    protected virtual void Dispose([MarshalAs(UnmanagedType.U1)] bool disposing)
     {
-        if (A_0)
+        if (disposing)
         {
 
         }

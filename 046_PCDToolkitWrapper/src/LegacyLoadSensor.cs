@@ -117,20 +117,20 @@ class LegacyLoadSensor : LegacyCommand, IProbe
         }
     }
     [HandleProcessCorruptedStateExceptions]
-    protected override void Dispose([MarshalAs(UnmanagedType.U1)] bool A_0)
+    protected override void Dispose([MarshalAs(UnmanagedType.U1)] bool disposing)
     {
-        if (A_0)
+        if (disposing)
         {
             try
             {
             }
             finally
             {
-                base.Dispose(A_0);
+                base.Dispose(disposing);
             }
         }
         else
-            base.Dispose(A_0);
+            base.Dispose(disposing);
     }
 
 

@@ -16,9 +16,9 @@ class LegacyPointCloud : LegacyCommand, IPointCloud
        Set("ID", value);
     }
     [HandleProcessCorruptedStateExceptions]
-    protected override void Dispose([MarshalAs(UnmanagedType.U1)] bool A_0)
+    protected override void Dispose([MarshalAs(UnmanagedType.U1)] bool disposing)
     {
-        if (A_0)
+        if (disposing)
         {
             try
             {
@@ -26,10 +26,10 @@ class LegacyPointCloud : LegacyCommand, IPointCloud
             finally
             {
                 // Base disposal runs in finally so it still happens if the try block throws.
-                base.Dispose(A_0);
+                base.Dispose(disposing);
             }
         }
         else
-            base.Dispose(A_0);
+            base.Dispose(disposing);
     }
 }

@@ -11,19 +11,19 @@ class LegacyPointCloudMesh : LegacyCommand, IPointCloudMesh
 {
     public unsafe LegacyPointCloudMesh(DataModel.ICommand* i_PCDMISCommand, ICommandManager i_CmdMgr) : base(i_PCDMISCommand, i_CmdMgr) { }
     [HandleProcessCorruptedStateExceptions]
-    protected override void Dispose([MarshalAs(UnmanagedType.U1)] bool A_0)
+    protected override void Dispose([MarshalAs(UnmanagedType.U1)] bool disposing)
     {
-        if (A_0)
+        if (disposing)
         {
             try
             {
             }
             finally
             {
-                base.Dispose(A_0);
+                base.Dispose(disposing);
             }
         }
         else
-            base.Dispose(A_0);
+            base.Dispose(disposing);
     }
 }

@@ -2453,7 +2453,7 @@ internal partial class Module1 {
     [PrePrepareMethod]
     [ReliabilityContract(Consistency.WillNotCorruptState, Cer.Success)]
     [SecurityCritical]
-    internal static void OnDomainUnload(object A_0, System.EventArgs A_1) {
+    internal static void OnDomainUnload(object sender, System.EventArgs args) {
         // Runs at most once per module: only while the exit handler is enabled, and only for the
         // first caller, since the exchange sets the guard to 1 and later calls see 1 and skip.
         // Without the guard a second unload event would run the exit callbacks twice.

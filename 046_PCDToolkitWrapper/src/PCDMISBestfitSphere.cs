@@ -153,9 +153,9 @@ internal partial class PCDMISBestfitSphere : PCDMISBestfit, IBestfitSphere
     /// down the process unseen.
     /// </summary>
     [HandleProcessCorruptedStateExceptions]
-    protected override void Dispose([MarshalAs(UnmanagedType.U1)] bool A_0)
+    protected override void Dispose([MarshalAs(UnmanagedType.U1)] bool disposing)
     {
-        if (A_0)
+        if (disposing)
         {
             try
             {

@@ -38,9 +38,9 @@ internal class PCDMISControlManager : BaseControlManager, IPCDMISControlManager,
     {
     }
 
-    protected virtual void Dispose([MarshalAs(UnmanagedType.U1)] bool A_0)
+    protected virtual void Dispose([MarshalAs(UnmanagedType.U1)] bool disposing)
     {
-        if (A_0)
+        if (disposing)
         {
             {
                 this.ReleasePartProgram();

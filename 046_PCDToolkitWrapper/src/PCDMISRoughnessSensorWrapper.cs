@@ -61,9 +61,9 @@ class PCDMISRoughnessSensorWrapper : IRoughnessSensor, IDisposable
     /// <summary>
     /// Disposal releases nothing; the native probe pointer is not owned here.
     /// </summary>
-    protected virtual void Dispose([MarshalAs(UnmanagedType.U1)] bool A_0)
+    protected virtual void Dispose([MarshalAs(UnmanagedType.U1)] bool disposing)
     {
-        if (A_0)
+        if (disposing)
         {
         }
     }

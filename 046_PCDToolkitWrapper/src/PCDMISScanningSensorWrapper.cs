@@ -63,9 +63,9 @@ class PCDMISScanningSensorWrapper : IScanningSensor, IDisposable
     /// <summary>
     /// Does not release the probe pointer or the tips; they are owned elsewhere.
     /// </summary>
-    protected virtual void Dispose([MarshalAs(UnmanagedType.U1)] bool A_0)
+    protected virtual void Dispose([MarshalAs(UnmanagedType.U1)] bool disposing)
     {
-        if (A_0)
+        if (disposing)
         {
 
         }

@@ -180,9 +180,9 @@ internal partial class ToolkitOpticalProbeWrapper : IOpticalSensor, ICalibratabl
     /// owner.
     /// </summary>
     [EditorBrowsable(EditorBrowsableState.Never)]
-    protected virtual void Dispose([MarshalAs(UnmanagedType.U1)] bool A_0)
+    protected virtual void Dispose([MarshalAs(UnmanagedType.U1)] bool disposing)
     {
-        if (A_0)
+        if (disposing)
             this.Cleanup();
     }
 

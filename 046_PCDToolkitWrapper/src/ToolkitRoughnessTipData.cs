@@ -59,9 +59,9 @@ class ToolkitRoughnessTipData : IRoughnessTip, IDisposable
     /// <summary>
     /// Nothing is released, so the tip pointer stays owned elsewhere.
     /// </summary>
-    protected virtual void Dispose([MarshalAs(UnmanagedType.U1)] bool A_0)
+    protected virtual void Dispose([MarshalAs(UnmanagedType.U1)] bool disposing)
     {
-        if (A_0)
+        if (disposing)
         {
 
         }

@@ -14,9 +14,9 @@ class ToolkitSensorComponent : ISensorComponent, IDisposable
     {
         this.hardwareComponent = PCDMISHardwareComponent;
     }
-    protected virtual void Dispose([MarshalAs(UnmanagedType.U1)] bool A_0)
+    protected virtual void Dispose([MarshalAs(UnmanagedType.U1)] bool disposing)
     {
-        if (A_0)
+        if (disposing)
         {
         }
 

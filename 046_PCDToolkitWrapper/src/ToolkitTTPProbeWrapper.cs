@@ -153,9 +153,9 @@ internal partial class ToolkitTTPProbeWrapper : ITTPSensor, ICalibratableParamet
     /// is called.
     /// </summary>
     [EditorBrowsable(EditorBrowsableState.Never)]
-    protected virtual void Dispose([MarshalAs(UnmanagedType.U1)] bool A_0)
+    protected virtual void Dispose([MarshalAs(UnmanagedType.U1)] bool disposing)
     {
-        if (A_0)
+        if (disposing)
             this.Cleanup();
     }
 

@@ -14,10 +14,10 @@ namespace PCDToolkitWrapper
 
         //---------------------------------------------------------------------
 
-        protected virtual void Dispose([MarshalAs(UnmanagedType.U1)] bool A_0)
+        protected virtual void Dispose([MarshalAs(UnmanagedType.U1)] bool disposing)
         {
             // Cleanup runs only when Dispose is called explicitly, not from finalization.
-            if (A_0)
+            if (disposing)
             {
                 Destroy();
             }

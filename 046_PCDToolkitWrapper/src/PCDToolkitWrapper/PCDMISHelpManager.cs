@@ -25,9 +25,9 @@ namespace PCDToolkitWrapper
 
         //---------------------------------------------------------------------
 
-        protected virtual void Dispose([MarshalAs(UnmanagedType.U1)] bool A_0)
+        protected virtual void Dispose([MarshalAs(UnmanagedType.U1)] bool disposing)
         {
-            if (A_0)
+            if (disposing)
             {
                 Destroy();
             }

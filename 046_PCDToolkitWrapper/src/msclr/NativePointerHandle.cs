@@ -42,10 +42,10 @@ namespace msclr
             }
 
             [HandleProcessCorruptedStateExceptions]
-            protected virtual unsafe void Dispose([MarshalAs(UnmanagedType.U1)] bool A_0)
+            protected virtual unsafe void Dispose([MarshalAs(UnmanagedType.U1)] bool disposing)
             {
                 // True when reached from Dispose(); false when reached from a finalizer.
-                if (A_0)
+                if (disposing)
                 {
                     Module1.cog(_ptr);
                     GC.KeepAlive(this);
@@ -97,11 +97,11 @@ namespace msclr
             }
 
             [HandleProcessCorruptedStateExceptions]
-            protected virtual void Dispose([MarshalAs(UnmanagedType.U1)] bool A_0)
+            protected virtual void Dispose([MarshalAs(UnmanagedType.U1)] bool disposing)
             {
                 // Both branches free the same buffer, since unmanaged memory must be released on
                 // either path.
-                if (A_0)
+                if (disposing)
                 {
                     FinalizeString();
                 }
@@ -155,11 +155,11 @@ namespace msclr
                 GC.KeepAlive(this);
             }
 
-            protected virtual void Dispose([MarshalAs(UnmanagedType.U1)] bool A_0)
+            protected virtual void Dispose([MarshalAs(UnmanagedType.U1)] bool disposing)
             {
                 // The list is only walked on explicit disposal; a finalizer pass leaves the
                 // managed entries to their own finalizers.
-                if (A_0)
+                if (disposing)
                 {
                     DisposeCleanUpList();
                 }
