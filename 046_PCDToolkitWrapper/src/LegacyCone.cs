@@ -221,7 +221,7 @@ internal class LegacyCone : LegacyFeature, ICone
 			Point3 point = base.Get("MeasCenter") as Point3;
 			double vertexOffset = 0.0;
 			double radius = this.MeasDiameter * 0.5;
-			vertexOffset = radius / Math.Tan(this.MeasAngle * 3.141592653589793 / 360.0);
+			vertexOffset = radius / Math.Tan(this.MeasAngle * Math.PI / 360.0);
 			point -= this.MeasAxisVector * vertexOffset;
 			GC.KeepAlive(this);
 			return point;
@@ -232,7 +232,7 @@ internal class LegacyCone : LegacyFeature, ICone
 		{
 			double vertexOffset = 0.0;
 			double radius = this.MeasDiameter * 0.5;
-			vertexOffset = radius / Math.Tan(this.MeasAngle * 3.141592653589793 / 360.0);
+			vertexOffset = radius / Math.Tan(this.MeasAngle * Math.PI / 360.0);
 			value += this.MeasAxisVector * vertexOffset;
 			base.Set("MeasCenter", value);
 		}
@@ -251,7 +251,7 @@ internal class LegacyCone : LegacyFeature, ICone
 			{
 				double vertexOffset = 0.0;
 				double radius = this.TheoDiameter * 0.5;
-				vertexOffset = radius / Math.Tan(this.TheoAngle * 3.141592653589793 / 360.0);
+				vertexOffset = radius / Math.Tan(this.TheoAngle * Math.PI / 360.0);
 				point -= this.TheoAxisVector * vertexOffset;
 			}
 			GC.KeepAlive(this);
@@ -264,7 +264,7 @@ internal class LegacyCone : LegacyFeature, ICone
 			{
 				double vertexOffset = 0.0;
 				double radius = this.TheoDiameter * 0.5;
-				vertexOffset = radius / Math.Tan(this.TheoAngle * 3.141592653589793 / 360.0);
+				vertexOffset = radius / Math.Tan(this.TheoAngle * Math.PI / 360.0);
 				value += this.TheoAxisVector * vertexOffset;
 			}
 			base.Set("TheoCenter", value);
