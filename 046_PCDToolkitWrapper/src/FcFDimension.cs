@@ -152,16 +152,16 @@ internal class FcFDimension : LegacyCommand, IDimension
 	public unsafe FcFDimension(DataModel.ICommand* i_PCDMISCommand, ICommandManager i_CmdMgr, IMeasurementRoutine* i_PartProgram)
 		: base(i_PCDMISCommand, i_CmdMgr)
 	{
-		bool flag = false;
+		bool constructed = false;
 		// On failure the base is disposed so no native reference is left behind.
 		try
 		{
 			m_pPartProgram = i_PartProgram;
-			flag = true;
+			constructed = true;
 		}
 		finally
 		{
-			if (!flag)
+			if (!constructed)
 			{
 				base.Dispose(true);
 			}
@@ -171,16 +171,16 @@ internal class FcFDimension : LegacyCommand, IDimension
 	public unsafe FcFDimension(DataModel.ICommand* i_PCDMISCommand, ICommandManager i_CmdMgr)
 		: base(i_PCDMISCommand, i_CmdMgr)
 	{
-		bool flag = false;
+		bool constructed = false;
 		try
 		{
 			// No part program in this form; m_pPartProgram stays null.
 			m_pPartProgram = null;
-			flag = true;
+			constructed = true;
 		}
 		finally
 		{
-			if (!flag)
+			if (!constructed)
 			{
 				base.Dispose(true);
 			}

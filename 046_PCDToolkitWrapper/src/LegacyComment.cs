@@ -26,20 +26,20 @@ using CytaVik.Toolkit.CommandExecution.Execution;
 internal class LegacyComment : LegacyCommand
 {
 	/// <summary>
-	/// If storing the routine pointer throws, the flag stays false and the base object is disposed.
+	/// If storing the routine pointer throws, constructed stays false and the base object is disposed.
 	/// This keeps a half-built object from holding the native command.
 	/// </summary>
 	public unsafe LegacyComment(DataModel.ICommand* i_PCDMISCommand, ICommandManager i_CmdMgr, IMeasurementRoutine* i_PartProgram): base(i_PCDMISCommand, i_CmdMgr)
 	{
-		bool flag = false;
+		bool constructed = false;
 		try
 		{
 			this.m_pPartProgram = i_PartProgram;
-			flag = true;
+			constructed = true;
 		}
 		finally
 		{
-			if (!flag)
+			if (!constructed)
 			{
 				base.Dispose(true);
 			}
@@ -51,15 +51,15 @@ internal class LegacyComment : LegacyCommand
 	/// </summary>
 	public unsafe LegacyComment(DataModel.ICommand* i_PCDMISCommand, ICommandManager i_CmdMgr): base(i_PCDMISCommand, i_CmdMgr)
 	{
-		bool flag = false;
+		bool constructed = false;
 		try
 		{
 			this.m_pPartProgram = null;
-			flag = true;
+			constructed = true;
 		}
 		finally
 		{
-			if (!flag)
+			if (!constructed)
 			{
 				base.Dispose(true);
 			}

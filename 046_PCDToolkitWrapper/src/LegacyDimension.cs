@@ -160,17 +160,17 @@ internal class LegacyDimension : LegacyCommand, IDimension
 	public unsafe LegacyDimension(DataModel.ICommand* i_PCDMISCommand, ICommandManager i_CmdMgr, IMeasurementRoutine* i_PartProgram)
 		: base(i_PCDMISCommand, i_CmdMgr)
 	{
-		bool flag = false;
+		bool constructed = false;
 		// If storing the pointer failed, the base is disposed so the half-built command does not
 		// hold its native resources.
 		try
 		{
 			m_pPartProgram = i_PartProgram;
-			flag = true;
+			constructed = true;
 		}
 		finally
 		{
-			if (!flag)
+			if (!constructed)
 			{
 				base.Dispose(true);
 			}
@@ -180,16 +180,16 @@ internal class LegacyDimension : LegacyCommand, IDimension
 	public unsafe LegacyDimension(DataModel.ICommand* i_PCDMISCommand, ICommandManager i_CmdMgr)
 		: base(i_PCDMISCommand, i_CmdMgr)
 	{
-		bool flag = false;
+		bool constructed = false;
 		try
 		{
 			// This form has no part program; code using m_pPartProgram must allow null.
 			m_pPartProgram = null;
-			flag = true;
+			constructed = true;
 		}
 		finally
 		{
-			if (!flag)
+			if (!constructed)
 			{
 				base.Dispose(true);
 			}
