@@ -10,17 +10,17 @@ internal partial class Module1 {
     [FixedAddressValueType]
     internal static int exitGuardFlag;
     [FixedAddressValueType]
-    internal static e.Progress progressStateA;
+    internal static CrtImplementationDetails.Progress progressStateA;
     [FixedAddressValueType]
-    internal static e.Progress progressStateB;
+    internal static CrtImplementationDetails.Progress progressStateB;
     [FixedAddressValueType]
     internal static int exitHandlerEnabled;
     [FixedAddressValueType]
     internal static bool pendingFlag;
     [FixedAddressValueType]
-    internal static e.Progress progressStateC;
+    internal static CrtImplementationDetails.Progress progressStateC;
     [FixedAddressValueType]
-    internal static e.Progress progressStateD;
+    internal static CrtImplementationDetails.Progress progressStateD;
     [FixedAddressValueType]
     internal static unsafe delegate*<void>* __onexitend_app_domain;
     [FixedAddressValueType]
@@ -2336,19 +2336,19 @@ internal partial class Module1 {
     }
 
     internal static void ThrowNestedLoadError(System.Exception innerException, System.Exception nestedException) {
-        throw new e.ModuleLoadExceptionHandlerException("A nested exception occurred after the primary exception that caused the C++ module to fail to load.\n", innerException, nestedException);
+        throw new CrtImplementationDetails.ModuleLoadExceptionHandlerException("A nested exception occurred after the primary exception that caused the C++ module to fail to load.\n", innerException, nestedException);
     }
 
     internal static void ThrowLoadError(string errorMessage) {
-        throw new e.ModuleLoadException(errorMessage);
+        throw new CrtImplementationDetails.ModuleLoadException(errorMessage);
     }
 
     internal static void ThrowLoadError(string errorMessage, System.Exception innerException) {
-        throw new e.ModuleLoadException(errorMessage, innerException);
+        throw new CrtImplementationDetails.ModuleLoadException(errorMessage, innerException);
     }
 
     internal static void RegisterUninitializer(System.EventHandler handler) {
-        e.ModuleUninitializer._ModuleUninitializer.AddHandler(handler);
+        CrtImplementationDetails.ModuleUninitializer._ModuleUninitializer.AddHandler(handler);
     }
 
     [return: MarshalAs(UnmanagedType.U1)]
@@ -2397,23 +2397,23 @@ internal partial class Module1 {
     }
 
     internal static void ResetProgressC() {
-        progressStateC = e.Progress.NotStarted;
+        progressStateC = CrtImplementationDetails.Progress.NotStarted;
     }
 
     internal static void ResetProgressA() {
-        progressStateA = e.Progress.NotStarted;
+        progressStateA = CrtImplementationDetails.Progress.NotStarted;
     }
 
     internal static void ResetProgressD() {
-        progressStateD = e.Progress.NotStarted;
+        progressStateD = CrtImplementationDetails.Progress.NotStarted;
     }
 
     internal static void ResetProgressB() {
-        progressStateB = e.Progress.NotStarted;
+        progressStateB = CrtImplementationDetails.Progress.NotStarted;
     }
 
     [SecuritySafeCritical]
-    internal static unsafe void OnDefaultAppDomainLoadFailed(e.LanguageSupport* a) {
+    internal static unsafe void OnDefaultAppDomainLoadFailed(CrtImplementationDetails.LanguageSupport* a) {
         // The message is stored before the default domain is initialized, so a failure there
         // reports this stage.
         SetLoadErrorMessage((BufferHandle*)(a), "The C++ module failed to load while attempting to initialize the default appdomain." + "\n");
@@ -2422,7 +2422,7 @@ internal partial class Module1 {
 
     [SecurityCritical]
     [DebuggerStepThrough]
-    internal static unsafe void OnUnloadRegistrationFailed(e.LanguageSupport* a) {
+    internal static unsafe void OnUnloadRegistrationFailed(CrtImplementationDetails.LanguageSupport* a) {
         // The message is stored before the unload handler is registered, so a failure during
         // registration reports this stage.
         SetLoadErrorMessage((BufferHandle*)(a), "The C++ module failed to load during registration for the unload events." + "\n");
@@ -2472,7 +2472,7 @@ internal partial class Module1 {
     [ReliabilityContract(Consistency.WillNotCorruptState, Cer.Success)]
     [SecurityCritical]
     [DebuggerStepThrough]
-    internal static unsafe void HandleUnloadFailure(e.LanguageSupport* a, System.Exception innerException) {
+    internal static unsafe void HandleUnloadFailure(CrtImplementationDetails.LanguageSupport* a, System.Exception innerException) {
         try {
             int context = (Interlocked.Decrement(ref initializedCount) == 0) ? 1 : 0;
             RunAppExitCallback();
@@ -2491,20 +2491,20 @@ internal partial class Module1 {
     }
 
     [SecurityCritical]
-    internal static unsafe e.LanguageSupport* ConstructLanguageSupport(e.LanguageSupport* a) {
+    internal static unsafe CrtImplementationDetails.LanguageSupport* ConstructLanguageSupport(CrtImplementationDetails.LanguageSupport* a) {
         AllocHandle((BufferHandle*)(a));
-        return (e.LanguageSupport*)(a);
+        return (CrtImplementationDetails.LanguageSupport*)(a);
     }
 
     [SecurityCritical]
-    internal static unsafe void DestroyLanguageSupport(e.LanguageSupport* a) {
+    internal static unsafe void DestroyLanguageSupport(CrtImplementationDetails.LanguageSupport* a) {
         FreeHandle((BufferHandle*)(a));
     }
 
     [ReliabilityContract(Consistency.WillNotCorruptState, Cer.Success)]
     [SecurityCritical]
     [DebuggerStepThrough]
-    internal static unsafe void InitializeLanguageSupport(e.LanguageSupport* a) {
+    internal static unsafe void InitializeLanguageSupport(CrtImplementationDetails.LanguageSupport* a) {
         bool discarded = false;
         RuntimeHelpers.PrepareConstrainedRegions();
         try {
@@ -2714,7 +2714,7 @@ internal partial class Module1 {
 
     [DebuggerStepThrough]
     internal static System.ModuleHandle GetThisModuleHandle() {
-        return typeof(e.ThisModule).Module.ModuleHandle;
+        return typeof(CrtImplementationDetails.ThisModule).Module.ModuleHandle;
     }
 
     [DebuggerStepThrough]

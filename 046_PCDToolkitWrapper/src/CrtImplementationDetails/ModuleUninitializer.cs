@@ -5,7 +5,7 @@ using System.Runtime.ConstrainedExecution;
 using System.Security;
 using System.Threading;
 
-namespace e
+namespace CrtImplementationDetails
 {
 	/// <summary>
 	/// A stack of unload handlers, run when the app domain unloads or the process exits.

@@ -4,7 +4,7 @@ using System.Runtime.CompilerServices;
 using System.Runtime.Serialization;
 using System.Security;
 
-namespace e
+namespace CrtImplementationDetails
 {
 	/// <summary>
 	/// Carries both the primary load failure and a nested exception raised while handling it.

@@ -4,7 +4,7 @@ using System.Runtime.CompilerServices;
 using System.Runtime.Serialization;
 using System.Security;
 
-namespace e
+namespace CrtImplementationDetails
 {
 	/// <summary>
 	/// Raised when the C++ module fails to load. Nested is a message prefix for a second failure
