@@ -2258,17 +2258,17 @@ internal partial class Module1 {
     }
 
     internal static unsafe int GetDTYPE(DataModel.ICommand* i_Cmd, string i_Key) {
-        CytaVik.Toolkit.Command.IToolkitCommand result = GetIToolkitCommand(i_Cmd);
-        int result2 = -1;
+        CytaVik.Toolkit.Command.IToolkitCommand iToolkitCommand = GetIToolkitCommand(i_Cmd);
+        int result = -1;
         // An empty key, a command with no manager, or a manager of a different type all give -1.
         // Otherwise the key is added if new, and the id is returned whether the key was new or
         // already there.
-        if (i_Key.Length > 0 && result != null && result.CommandManager != null && result.CommandManager as PCDMISCommandManager != null) {
-            PCDMISCommandManager commandManager = (PCDMISCommandManager)result.CommandManager;
-            result2 = commandManager.DataKeys.AddOrGet((string)i_Key);
+        if (i_Key.Length > 0 && iToolkitCommand != null && iToolkitCommand.CommandManager != null && iToolkitCommand.CommandManager as PCDMISCommandManager != null) {
+            PCDMISCommandManager commandManager = (PCDMISCommandManager)iToolkitCommand.CommandManager;
+            result = commandManager.DataKeys.AddOrGet((string)i_Key);
         }
 
-        return result2;
+        return result;
     }
 
     internal static unsafe string GetKEY(DataModel.ICommand* i_Cmd, int i_DTYPE) {
