@@ -2265,7 +2265,7 @@ internal partial class Module1 {
         // already there.
         if (i_Key.Length > 0 && iToolkitCommand != null && iToolkitCommand.CommandManager != null && iToolkitCommand.CommandManager as PCDMISCommandManager != null) {
             PCDMISCommandManager commandManager = (PCDMISCommandManager)iToolkitCommand.CommandManager;
-            result = commandManager.DataKeys.AddOrGet((string)i_Key);
+            result = commandManager.DataKeys.AddOrGet(i_Key);
         }
 
         return result;
