@@ -213,7 +213,7 @@ namespace CytaVik.CustomCommands
             // This flag and the content keys below are stored with the command, so changing a
             // default affects only newly created commands.
             Add(false, ToolkitFactory.GetInstance().CreateIMetaData(ReportLastExecutionDataKey));
-            Add((int)0, ToolkitFactory.GetInstance().CreateIMetaData(ReportDimensionKey));
+            Add((int)ReportDimensionEnum.All, ToolkitFactory.GetInstance().CreateIMetaData(ReportDimensionKey));
             Add(Resources.FileNamingPartName, ToolkitFactory.GetInstance().CreateIMetaData(FileNamePart1KeyContentKey));
             Add(Resources.FileNameingSerialNumber, ToolkitFactory.GetInstance().CreateIMetaData(FileNamePart2KeyContentKey));
             Add(Resources.FileNamingDate, ToolkitFactory.GetInstance().CreateIMetaData(FileNamePart3KeyContentKey));
