@@ -302,17 +302,17 @@ namespace CytaVik.CustomCommands
 
         private string getNumberOfSectionsDelegate()
         {
-            int num = 0;
+            int selectedCount = 0;
             var count = this.SectionData.Count;
             for (int i = 0; i < count; ++i)
             {
                 if (this.SectionData[i].Selected)
                 {
-                    ++num;
+                    ++selectedCount;
                 }
             }
 
-            return num.ToString();
+            return selectedCount.ToString();
         }
 
         public SerializableList<BladeSectionData> SectionData
@@ -470,7 +470,7 @@ namespace CytaVik.CustomCommands
                     var line = (this.getSection(sd.SectionName, this.CommandManager) as IMeasuredLine);
                     var pts = line.DataPoints;
                     var cnt = pts.Count;
-                    var num = 0;
+                    var removedCount = 0;
                     this.sendDebugMessage(sd.SectionName);
                     // Removing from the list while indexing forward. Decrementing both cnt and i
                     // keeps the next point from being skipped after a removal.
@@ -488,12 +488,12 @@ namespace CytaVik.CustomCommands
                             pts.Remove(p);
                             --cnt;
                             --i;
-                            ++num;
+                            ++removedCount;
                         }
                     }
 
                     this.sendDebugMessage(
-                        string.Format("BladeScanRT - Filter: {0} point(s) removed by Quality Tag {1}", num, quality));
+                        string.Format("BladeScanRT - Filter: {0} point(s) removed by Quality Tag {1}", removedCount, quality));
                     
                 }
             }
@@ -753,32 +753,32 @@ namespace CytaVik.CustomCommands
 
         private IMeasuredLine getMeasuredLine(string name, bool serialized, ICommandManager commandManager)
         {
-            IMeasuredLine obj = this.Get(name) as IMeasuredLine;
+            IMeasuredLine measuredLine = this.Get(name) as IMeasuredLine;
             // A stored entry is reused only if it is an executable command line. Otherwise a new
             // "ExecutingLine" is created, stored under the name, and parented to this command.
-            if (obj == null || !(obj is IExecute) || !(obj is IToolkitCommand) || obj == null)
+            if (measuredLine == null || !(measuredLine is IExecute) || !(measuredLine is IToolkitCommand) || measuredLine == null)
             {
-                obj =
+                measuredLine =
                     commandManager.CreateCommand(ToolkitFactory.GetInstance().CreateIOD("ExecutingLine")) as
                         IMeasuredLine;
-                if (obj != null && obj is IExecute && obj is IToolkitCommand && obj != null)
+                if (measuredLine != null && measuredLine is IExecute && measuredLine is IToolkitCommand && measuredLine != null)
                 {
-                    ((IToolkitCommand)obj).Set("ID", name);
-                    this.Add((object)obj, ToolkitFactory.GetInstance().CreateIMetaData(name, false, serialized, false));
-                    ((IToolkitCommand)obj).ParentCommand = (IToolkitCommand)this;
+                    ((IToolkitCommand)measuredLine).Set("ID", name);
+                    this.Add((object)measuredLine, ToolkitFactory.GetInstance().CreateIMetaData(name, false, serialized, false));
+                    ((IToolkitCommand)measuredLine).ParentCommand = (IToolkitCommand)this;
                 }
                 else
                 {
-                    obj = (IMeasuredLine)null;
+                    measuredLine = (IMeasuredLine)null;
                 }
             }
 
-            if (obj != null)
+            if (measuredLine != null)
             {
-                ((IToolkitCommand)obj).GetMetaData("ID").CopyToNew = true;
+                ((IToolkitCommand)measuredLine).GetMetaData("ID").CopyToNew = true;
             }
 
-            return obj;
+            return measuredLine;
         }
 
         private void setupMeasuredLine(ref IMeasuredLine line)
@@ -850,28 +850,28 @@ namespace CytaVik.CustomCommands
 
         private IMeasuredLine getSection(string name, bool serialized, ICommandManager cmdMgr)
         {
-            var obj = this.Get(name) as IMeasuredLine;
-            if (obj == null || !( obj is IExecute) || !( obj is IToolkitCommand) || obj == null)
+            var measuredLine = this.Get(name) as IMeasuredLine;
+            if (measuredLine == null || !( measuredLine is IExecute) || !( measuredLine is IToolkitCommand) || measuredLine == null)
             {
-                obj = cmdMgr.CreateCommand(ToolkitFactory.GetInstance().CreateIOD("ExecutingLine")) as IMeasuredLine;
-                if (obj != null && obj is IExecute && obj is IToolkitCommand && obj != null)
+                measuredLine = cmdMgr.CreateCommand(ToolkitFactory.GetInstance().CreateIOD("ExecutingLine")) as IMeasuredLine;
+                if (measuredLine != null && measuredLine is IExecute && measuredLine is IToolkitCommand && measuredLine != null)
                 {
-                    ((IToolkitCommand)obj).Set("ID", name);
-                    this.Add((object)obj, ToolkitFactory.GetInstance().CreateIMetaData(name, false, serialized, false));
-                    ((IToolkitCommand)obj).ParentCommand = (IToolkitCommand)this;
+                    ((IToolkitCommand)measuredLine).Set("ID", name);
+                    this.Add((object)measuredLine, ToolkitFactory.GetInstance().CreateIMetaData(name, false, serialized, false));
+                    ((IToolkitCommand)measuredLine).ParentCommand = (IToolkitCommand)this;
                 }
                 else
                 {
-                    obj = null;
+                    measuredLine = null;
                 }
             }
 
-            if (obj != null)
+            if (measuredLine != null)
             {
-                ((IToolkitCommand)obj).GetMetaData("ID").CopyToNew = true;
+                ((IToolkitCommand)measuredLine).GetMetaData("ID").CopyToNew = true;
             }
 
-            return obj;
+            return measuredLine;
         }
 
         private static void splitBothData(IToolkitCommand line, ref IToolkitCommand lineCv,
@@ -1113,13 +1113,13 @@ namespace CytaVik.CustomCommands
                 }
                 else
                 {
-                    IToolkitCommand obj = (IToolkitCommand)this.Get(sd.SectionName);
-                    if (obj != null)
+                    IToolkitCommand sectionLine = (IToolkitCommand)this.Get(sd.SectionName);
+                    if (sectionLine != null)
                     {
                         IGraphicsManager graphicsManager = this.CommandManager.PartProgramManager.GraphicsManager;
-                        if (graphicsManager != null && obj is IMeasuredLine)
+                        if (graphicsManager != null && sectionLine is IMeasuredLine)
                         {
-                            graphicsManager.ClearCommandGraphics(obj);
+                            graphicsManager.ClearCommandGraphics(sectionLine);
                         }
 
                         // Only the derived CV and CC children are removed. The unselected
@@ -1145,10 +1145,10 @@ namespace CytaVik.CustomCommands
 
         private int getCountOfSectionsToScan()
         {
-            int num = 0;
+            int count = 0;
             if (!this.isTestExecution())
             {
-                num = this.measuredSectionsIndicesList.Count;
+                count = this.measuredSectionsIndicesList.Count;
             }
             else
             {
@@ -1156,12 +1156,12 @@ namespace CytaVik.CustomCommands
                 {
                     if (this.TestSectionData[i].Selected)
                     {
-                        ++num;
+                        ++count;
                     }
                 }
             }
 
-            return num;
+            return count;
         }
 
         private void updateCurrentSectionDataForClearanceMovementAndRotaryTable()
@@ -1308,16 +1308,16 @@ namespace CytaVik.CustomCommands
                         countSections, this.DefinedPath ? "DEFINED" : "UNDEFINED", controllerTypeEnum.ToString());
             }
 
-            for (int index1 = 0; index1 < countSections; ++index1)
+            for (int sectionIndex = 0; sectionIndex < countSections; ++sectionIndex)
             {
-                bool flag = !this.isTestExecution()
-                    ? this.measuredSectionsIndicesList.Contains(index1)
-                    : this.TestSectionData[index1].Selected;
-                if (flag)
+                bool toScan = !this.isTestExecution()
+                    ? this.measuredSectionsIndicesList.Contains(sectionIndex)
+                    : this.TestSectionData[sectionIndex].Selected;
+                if (toScan)
                 {
                     this.CurrentSectionData = !this.isTestExecution()
-                        ? this.SectionData[index1]
-                        : this.TestSectionData[index1];
+                        ? this.SectionData[sectionIndex]
+                        : this.TestSectionData[sectionIndex];
                     ++index;
                     if (this.SendDebugMessage)
                     {
@@ -1339,7 +1339,7 @@ namespace CytaVik.CustomCommands
                 // list.
                 if (!this.isTestExecution())
                 {
-                    this.SectionData[index1].Measured = flag;
+                    this.SectionData[sectionIndex].Measured = toScan;
                 }
             }
 
@@ -1348,33 +1348,33 @@ namespace CytaVik.CustomCommands
             {
                 executionManager.PartProgramManager.CurrentSettings.DebugMessage =
                     string.Format("BladeScanRT - DataPoints sent back from Controller");
-                for (int index1 = 0; index1 < this.measuredLines.Length; ++index1)
+                for (int lineIndex = 0; lineIndex < this.measuredLines.Length; ++lineIndex)
                 {
-                    IMeasuredLine measuredLine = this.measuredLines[index1];
+                    IMeasuredLine measuredLine = this.measuredLines[lineIndex];
                     if (measuredLine != null && measuredLine.DataPoints != null)
                     {
-                        int count1 = measuredLine.DataPoints.FindAll((p => p.Quality == 0)).Count;
-                        int count2 = measuredLine.DataPoints.FindAll((p => p.Quality == 5)).Count;
-                        int count3 = measuredLine.DataPoints.FindAll((p => p.Quality == 9)).Count;
+                        int countQuality0 = measuredLine.DataPoints.FindAll((p => p.Quality == 0)).Count;
+                        int countQuality5 = measuredLine.DataPoints.FindAll((p => p.Quality == 5)).Count;
+                        int countQuality9 = measuredLine.DataPoints.FindAll((p => p.Quality == 9)).Count;
                         this.sendDebugMessage(string.Format(
                             "BladeScanRT - ID = {0}, Point Count(total) = {1}, ", measuredLine.GetId(),
                             measuredLine.DataPoints.Count) +
                                               string.Format(
                                                   "Point Count(Quality Tag = 0) = {0}, Point Count(Quality Tag = 5) = {1}, ",
-                                                  count1, count2) +
-                                              string.Format("Point Count(Quality Tag = 9) = {0}", count3));
-                        for (int index2 = 0; index2 < measuredLine.DataPoints.Count; ++index2)
+                                                  countQuality0, countQuality5) +
+                                              string.Format("Point Count(Quality Tag = 9) = {0}", countQuality9));
+                        for (int pointIndex = 0; pointIndex < measuredLine.DataPoints.Count; ++pointIndex)
                         {
                             executionManager.PartProgramManager.CurrentSettings.DebugMessage = string.Format(
                                 "BladeScanRT - {0:F4}, {1:F4}, {2:F4}, {3:F4}, {4:F4}, {5:F4}, {6}, {7}",
-                                measuredLine.DataPoints[index2].MeasCentroid.X,
-                                measuredLine.DataPoints[index2].MeasCentroid.Y,
-                                measuredLine.DataPoints[index2].MeasCentroid.Z,
-                                measuredLine.DataPoints[index2].MeasVector.X,
-                                measuredLine.DataPoints[index2].MeasVector.Y,
-                                measuredLine.DataPoints[index2].MeasVector.Z,
-                                measuredLine.DataPoints[index2].Tag,
-                                measuredLine.DataPoints[index2].Quality);
+                                measuredLine.DataPoints[pointIndex].MeasCentroid.X,
+                                measuredLine.DataPoints[pointIndex].MeasCentroid.Y,
+                                measuredLine.DataPoints[pointIndex].MeasCentroid.Z,
+                                measuredLine.DataPoints[pointIndex].MeasVector.X,
+                                measuredLine.DataPoints[pointIndex].MeasVector.Y,
+                                measuredLine.DataPoints[pointIndex].MeasVector.Z,
+                                measuredLine.DataPoints[pointIndex].Tag,
+                                measuredLine.DataPoints[pointIndex].Quality);
                         }
                     }
                 }
@@ -1646,12 +1646,12 @@ namespace CytaVik.CustomCommands
 
         private Point3 createClearanceMovePoint(Point3 movePointCAD)
         {
-            Point3 point3;
-            this.getCadToPartTransform().TransformPointForward(Transform.TransformOptions.Location,movePointCAD, out point3);
+            Point3 clearancePoint;
+            this.getCadToPartTransform().TransformPointForward(Transform.TransformOptions.Location,movePointCAD, out clearancePoint);
             // Z is overwritten after the transform, so the clearance point keeps the XY of the
             // part-frame mid move point at the fixed height.
-            point3.Z = ClearanceMoveHeight + ProbeRadius;
-            return point3;
+            clearancePoint.Z = ClearanceMoveHeight + ProbeRadius;
+            return clearancePoint;
         }
 
         private List<double> getSectionHeightList()
@@ -1661,40 +1661,40 @@ namespace CytaVik.CustomCommands
                 return null;
             }
 
-            List<double> doubleList = new List<double>();
+            List<double> sectionHeights = new List<double>();
             foreach (var sectionData in this.SectionData)
             {
-                doubleList.Add(sectionData.SectionHeight);
+                sectionHeights.Add(sectionData.SectionHeight);
             }
 
-            return doubleList;
+            return sectionHeights;
         }
 
         private List<int> findMeasuredSectionsIndicesList(List<double> sectionHeights)
         {
             // The height match tolerance is 0.1 mm, converted to inches (about 0.0039) when the
             // program uses inch units.
-            double num = this.Unit == MEASUREMENT_UNITS.UNIT_MM ? 0.1 : 0.1 / 25.4;
-            List<int> intList = new List<int>();
-            for (int index1 = 0; index1 < this.SectionData.Count; ++index1)
+            double heightTolerance = this.Unit == MEASUREMENT_UNITS.UNIT_MM ? 0.1 : 0.1 / 25.4;
+            List<int> indices = new List<int>();
+            for (int sectionIndex = 0; sectionIndex < this.SectionData.Count; ++sectionIndex)
             {
-                if (this.SectionData[index1].Selected)
+                if (this.SectionData[sectionIndex].Selected)
                 {
-                    BladeSectionData sectionData = this.SectionData[index1];
+                    BladeSectionData sectionData = this.SectionData[sectionIndex];
                     // A selected section is added once for every height within tolerance,
                     // including its own, so sections with near-equal heights produce duplicate
                     // indices.
                     foreach (double sectionHeight in sectionHeights)
                     {
-                        if (Math.Abs(sectionData.SectionHeight - sectionHeight) < num)
+                        if (Math.Abs(sectionData.SectionHeight - sectionHeight) < heightTolerance)
                         {
-                            intList.Add(index1);
+                            indices.Add(sectionIndex);
                         }
                     }
                 }
             }
 
-            return intList;
+            return indices;
         }
 
         private List<int> getMeasuredSectionsIndicesList()
@@ -1755,33 +1755,33 @@ namespace CytaVik.CustomCommands
 
             ITransform iTransform = new CytaVik.Toolkit.MathTools.Transform(this.RotaryTableAxisInPart, new Point3(),
                 Transform.WorkPlanes.WORK_PLANE_NONE);
-            Point3 point3 = iTransform.TransformPointForward(Transform.TransformOptions.Orientation, machineTipVector);
+            Point3 tipVector = iTransform.TransformPointForward(Transform.TransformOptions.Orientation, machineTipVector);
             Point3 pointVector = iTransform.TransformPointForward(Transform.TransformOptions.Orientation, vectorInPart);
 
             // Both vectors are flattened into the plane perpendicular to the table axis. A vector
             // parallel to the axis has no heading, so the table is left where it is.
-            point3.Z = 0.0;
+            tipVector.Z = 0.0;
             pointVector.Z = 0.0;
-            if (point3.Norm() < 1e-6 || pointVector.Norm() < 1e-6)
+            if (tipVector.Norm() < 1e-6 || pointVector.Norm() < 1e-6)
             {
                 return;
             }
 
             // Angles are normalized to [0, 360). For example, a tip at 350° and a point vector at
             // 10° give a delta of -340, which is later wrapped by the 360 adjustments.
-            double num = Math.Atan2(point3.Y, point3.X) * 180.0 / Math.PI;
-            if (num < 0.0)
+            double tipAngle = Math.Atan2(tipVector.Y, tipVector.X) * 180.0 / Math.PI;
+            if (tipAngle < 0.0)
             {
-                num += 360.0;
+                tipAngle += 360.0;
             }
 
-            double atan2 = Math.Atan2(pointVector.Y, pointVector.X) * 180.0 / Math.PI;
-            if (atan2 < 0.0)
+            double pointAngle = Math.Atan2(pointVector.Y, pointVector.X) * 180.0 / Math.PI;
+            if (pointAngle < 0.0)
             {
-                atan2 += 360.0;
+                pointAngle += 360.0;
             }
 
-            double angleDelta = atan2 - num;
+            double angleDelta = pointAngle - tipAngle;
 
             // The sign of the delta depends on the table's rotation sense. The result is wrapped
             // once into [0, 360), which is enough because both parts lie within one turn.
