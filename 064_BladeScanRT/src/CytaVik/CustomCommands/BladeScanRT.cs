@@ -238,8 +238,8 @@ namespace CytaVik.CustomCommands
                 // Offsets the mid point along the surface normal so that the probe centre sits
                 // ClearanceDistance plus the tip radius away from the surface, minus the point's
                 // offset from the nose line.
-                return (Point3)this.CurrentMidPoint +
-                       (Point3)surfaceVector * (this.ClearanceDistance + this.ProbeRadius - distToLine);
+                return this.CurrentMidPoint +
+                       surfaceVector * (this.ClearanceDistance + this.ProbeRadius - distToLine);
             }
         }
 
@@ -769,7 +769,7 @@ namespace CytaVik.CustomCommands
                 }
                 else
                 {
-                    measuredLine = (IMeasuredLine)null;
+                    measuredLine = null;
                 }
             }
 
@@ -787,17 +787,17 @@ namespace CytaVik.CustomCommands
             Point3 startPoint = this.CurrentMidPoint;
             // The theoretical start, line vector and surface vector are converted from CAD to part
             // coordinates before being set on the line.
-            cadtopartX.TransformPointForward(Transform.TransformOptions.Location, (Point3)startPoint, out startPoint);
+            cadtopartX.TransformPointForward(Transform.TransformOptions.Location, startPoint, out startPoint);
             line.TheoStartPoint = startPoint;
             double distance = 0.0;
             Point3 currentLineVector = this.getCurrentLineVector(2, false, out distance);
-            cadtopartX.TransformPointForward(Transform.TransformOptions.Orientation, (Point3)currentLineVector,
+            cadtopartX.TransformPointForward(Transform.TransformOptions.Orientation, currentLineVector,
                 out currentLineVector);
 
             line.TheoLength = distance;
             line.TheoLineVector = currentLineVector;
             currentLineVector = this.calcSurfaceVector(this.CurrentSectionData, 0);
-            cadtopartX.TransformPointForward(Transform.TransformOptions.Orientation, (Point3)currentLineVector,
+            cadtopartX.TransformPointForward(Transform.TransformOptions.Orientation, currentLineVector,
                 out currentLineVector);
             line.SurfaceVector = currentLineVector;
         }
@@ -1228,7 +1228,7 @@ namespace CytaVik.CustomCommands
             // before moving. Prehit and retract go to the same point.
             Point3 currentMidMovePoint = this.CurrentMidMovePoint;
             this.getCadToPartTransform().TransformPointForward(Transform.TransformOptions.Location,
-                (Point3) currentMidMovePoint, out currentMidMovePoint);
+                currentMidMovePoint, out currentMidMovePoint);
             ((IMoveMachine)executionManager).MoveMachine(currentMidMovePoint, executionManager.MoveSpeed);
             executionManager.WaitForAllObjectsToExecute();
             if (this.SendDebugMessage)
@@ -1242,7 +1242,7 @@ namespace CytaVik.CustomCommands
         {
             Point3 currentMidMovePoint = this.CurrentMidMovePoint;
             this.getCadToPartTransform().TransformPointForward(Transform.TransformOptions.Location,
-                (Point3) currentMidMovePoint, out currentMidMovePoint);
+                currentMidMovePoint, out currentMidMovePoint);
             ((IMoveMachine)executionManager).MoveMachine(currentMidMovePoint, executionManager.MoveSpeed);
             executionManager.WaitForAllObjectsToExecute();
             if (this.SendDebugMessage)
@@ -1823,7 +1823,7 @@ namespace CytaVik.CustomCommands
         /// </summary>
         private void calculateAndAdjustSectionSideForMeasurement()
         {
-            Point3 firstVector = (Point3) null;
+            Point3 firstVector = null;
             var sameSideCount = 0;
             foreach (var sectionData in this.SectionData)
             {
