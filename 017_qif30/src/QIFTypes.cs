@@ -1,4 +1,4 @@
-// QIF 3.0 types (namespace qif30) that the generated files and QifWriter name and no file of the first commit holds,
+// QIF 3.0 types (namespace qif30) that the generated files and QifWriter name,
 // written from that use: the document, its features, characteristics and results, measured values, references, and
 // the plan, rule and method types the generated files include. Element and attribute names follow the type names;
 // sections a writer does not touch (product, definitions) are kept as read (XmlAnyElement).

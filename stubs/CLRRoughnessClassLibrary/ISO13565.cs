@@ -104,6 +104,6 @@ namespace CLRRoughnessClassLibrary
     }
 }
 
-// Namespaces that 084 imports while calling nothing in them.
+// Namespaces that RoughnessEvaluation imports while calling nothing in them.
 namespace CLRRoughnessClassLibrary.Base { public static partial class NamespaceMarker { } }
 namespace CLRRoughnessClassLibrary.Geometry { public static partial class NamespaceMarker { } }

@@ -1,4 +1,4 @@
-// The namespace RoughnessClassLibrary.Geometry, which 084 imports while calling nothing in it.
+// The namespace RoughnessClassLibrary.Geometry, which RoughnessEvaluation imports while calling nothing in it.
 namespace RoughnessClassLibrary.Geometry
 {
     public static partial class NamespaceMarker

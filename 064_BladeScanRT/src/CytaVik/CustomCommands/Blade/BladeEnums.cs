@@ -1,5 +1,5 @@
 // The blade library of the custom commands (namespace CytaVik.CustomCommands.Blade), missing from the code base:
-// written from its callers in 064. Its enums first.
+// written from its callers in BladeScanRT. Its enums first.
 namespace CytaVik.CustomCommands.Blade
 {
     /// <summary>
