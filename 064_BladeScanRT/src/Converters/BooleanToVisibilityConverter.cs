@@ -10,25 +10,25 @@ namespace BladeScanRT.Converters
         public object Convert(object value, Type targetType, object parameter, CultureInfo culture)
         {
             // Null or non-bool input counts as false and so becomes Hidden.
-            bool flag = value as bool? == true;
+            bool visible = value as bool? == true;
             if (parameter is string && (string)parameter == "inverse")
-                flag = !flag;
+                visible = !visible;
             // Hidden rather than Collapsed, so the element still takes up layout space.
-            return flag ? Visibility.Visible : Visibility.Hidden;
+            return visible ? Visibility.Visible : Visibility.Hidden;
         }
 
         public object ConvertBack(object value, Type targetType, object parameter, CultureInfo culture)
         {
-            bool flag = false;
+            bool visible = false;
             // Any value other than Visible, including Collapsed, maps back to false before
             // inversion.
             if (value is Visibility)
-                flag = (Visibility)value == Visibility.Visible;
+                visible = (Visibility)value == Visibility.Visible;
             else
-                flag = false;
+                visible = false;
             if (parameter is string && (string)parameter == "inverse")
-                flag = !flag;
-            return flag;        
+                visible = !visible;
+            return visible;        
         }
     }
 }

@@ -160,12 +160,12 @@ namespace RougnnessEvaluation.Models
         /// </summary>
         private void writeDataToFile(StreamWriter sw, string description, List<double> profile, bool needHeaderFooter)
         {
-            int num = (profile == null ? 0 : profile.Count);
+            int pointCount = (profile == null ? 0 : profile.Count);
             if (needHeaderFooter)
             {
-                sw.WriteLine("[" + description + "]" + "    Total number of points:" + string.Format("{0}", num));
+                sw.WriteLine("[" + description + "]" + "    Total number of points:" + string.Format("{0}", pointCount));
             }
-            if ((num > 0) && (profile != null))
+            if ((pointCount > 0) && (profile != null))
             {
                 foreach (var item in profile)
                 {
