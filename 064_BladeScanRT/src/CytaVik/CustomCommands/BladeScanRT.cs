@@ -1463,25 +1463,25 @@ namespace CytaVik.CustomCommands
 
         public Point3 calcSurfaceVector(BladeSectionData sectionData, int activeSide)
         {
-            // The local names are swapped against the getters: cvPoints holds the concave list and
-            // ccPoints holds the convex list. The later sign tests depend on this exact pairing.
-            List<TargetPoint> cvPoints = this.getCCPoints(sectionData);
-            List<TargetPoint> ccPoints = this.getCVPoints(sectionData);
+            // For sides 0 and 2 the side vector points from the concave mid point to the convex one,
+            // for side 1 the other way. The later sign tests depend on this direction.
+            List<TargetPoint> ccPoints = this.getCCPoints(sectionData);
+            List<TargetPoint> cvPoints = this.getCVPoints(sectionData);
             Point3 sideVector;
             if (activeSide == 0 || activeSide == 2)
             {
-                sideVector = ccPoints[this.getPointIndexInMidDistance(ccPoints)].Point - cvPoints[this.getPointIndexInMidDistance(cvPoints)].Point;
+                sideVector = cvPoints[this.getPointIndexInMidDistance(cvPoints)].Point - ccPoints[this.getPointIndexInMidDistance(ccPoints)].Point;
             }
             else
             {
-                sideVector = cvPoints[this.getPointIndexInMidDistance(cvPoints)].Point - ccPoints[this.getPointIndexInMidDistance(ccPoints)].Point;
+                sideVector = ccPoints[this.getPointIndexInMidDistance(ccPoints)].Point - cvPoints[this.getPointIndexInMidDistance(cvPoints)].Point;
             }
 
             // sideDistance is the gap between the two mid points. When it is zero, the orientation
             // falls back to the chord normal below.
             double sideDistance = sideVector.Normalize(true);
-            ccPoints.Clear();
             cvPoints.Clear();
+            ccPoints.Clear();
             List<TargetPoint> targetPointList =
                 activeSide == 0 ? this.getCVPoints(sectionData) : this.getCCPoints(sectionData);
             Point3 chordVector = targetPointList[targetPointList.Count - 1].Point - targetPointList[0].Point;
