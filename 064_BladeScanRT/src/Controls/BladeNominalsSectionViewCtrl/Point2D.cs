@@ -112,7 +112,7 @@ namespace BladeScanRT.Controls.BladeNominalsSectionViewCtrl
             else
                 return false;
         }
-        public double cross(Point2D point)
+        public double dot(Point2D point)
         {
             // This returns X*point.X + Y*point.Y.
             return X * point.X + Y * point.Y;
@@ -140,7 +140,7 @@ namespace BladeScanRT.Controls.BladeNominalsSectionViewCtrl
             Point2D newPoint = new Point2D(this.X - line.StartPoint.X, this.Y - line.StartPoint.Y);
             double distance = newPoint.normalize();
             Point2D vec = line.Vector;
-            double tmp = newPoint.cross(vec);
+            double tmp = newPoint.dot(vec);
             distance = distance * tmp;
             return line.StartPoint.moveAlong(vec, distance);
         }

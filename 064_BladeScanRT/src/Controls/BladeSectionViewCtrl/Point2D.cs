@@ -234,9 +234,9 @@ namespace BladeScanRT.Controls.BladeSectionViewCtrl
         /// </summary>
         /// <param name="point">指定点</param>
         /// <returns></returns>
-        public double cross(Point2D point)
+        public double dot(Point2D point)
         {
-            // Despite its name, this returns the dot product. Example: (1,2) and (3,4) give 11.
+            // The dot product. Example: (1,2) and (3,4) give 11.
             return X * point.X + Y * point.Y;
         }
 
@@ -272,7 +272,7 @@ namespace BladeScanRT.Controls.BladeSectionViewCtrl
             var vec_dir = line.Vector;
 
             // 两个向量的内积
-            var angle = vec.cross(vec_dir);
+            var angle = vec.dot(vec_dir);
 
             // 获取距离
             length = length * angle;

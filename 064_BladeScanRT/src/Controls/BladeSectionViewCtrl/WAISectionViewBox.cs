@@ -730,10 +730,10 @@ namespace BladeScanRT.Controls.BladeSectionViewCtrl
 
                                 Point2D tempPoint1 = new Point2D(currentMousePoint.X - projectPoint.X,
                                     currentMousePoint.Y - projectPoint.Y);
-                                // When the cross product is negative the cursor is on the side
+                                // When the dot product is negative the cursor is on the side
                                 // opposite SurfaceVec, and the distance is clamped to 0 so the
                                 // path cannot cross the center line.
-                                if (tempPoint1.cross(SurfaceVec) < 0)
+                                if (tempPoint1.dot(SurfaceVec) < 0)
                                     centerDist = 0;
 
                                 // Both path lines keep their start and get an end at start +
