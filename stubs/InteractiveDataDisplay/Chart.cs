@@ -1,5 +1,5 @@
 // Stand-in for InteractiveDataDisplay.WPF's Chart (not served): compile-only, a content control holding the plotted
-// graphs with the auto-fit switch that 084 sets.
+// graphs with the auto-fit switch that RoughnessEvaluation sets.
 using System.Windows;
 using System.Windows.Controls;
 

@@ -1,5 +1,5 @@
 // Stand-in for InteractiveDataDisplay.WPF's LineGraph (not served): compile-only, a polyline of data points with the
-// stroke that 084 sets.
+// stroke that RoughnessEvaluation sets.
 using System.Windows;
 using System.Windows.Media;
 

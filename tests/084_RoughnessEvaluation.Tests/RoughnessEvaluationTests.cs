@@ -33,7 +33,7 @@ namespace RoughnessEvaluation.Tests
             if (Directory.Exists(m_Folder)) Directory.Delete(m_Folder, true);
         }
 
-        /// <summary>A roughness trace as 003 and 082 leave it: heights and lengths in mm, its settings.</summary>
+        /// <summary>A roughness trace as RoughnessScan and ConstructedRoughnessScan leave it: heights and lengths in mm, its settings.</summary>
         class Trace : CytaVik.Toolkit.Command.Command, IRoughness
         {
             public Trace(ICommandManager i_Manager, string i_ID) : base(Guid.NewGuid(), Guid.NewGuid(), i_Manager, i_ID)

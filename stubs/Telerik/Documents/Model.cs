@@ -1,5 +1,5 @@
 // Stand-in for Telerik Document Processing's spreadsheet model (Telerik.Windows.Documents.Spreadsheet.Model), which is
-// not served: the members the spreadsheet report (002) and viewer (065) call, over ClosedXML's workbook. Indexes are
+// not served: the members the spreadsheet report (ExcelFormReport) and viewer (ExcelViewer) call, over ClosedXML's workbook. Indexes are
 // 0-based as in the callers (ClosedXML's are 1-based); sizes are device-independent pixels (ClosedXML keeps row
 // heights in points and column widths in characters). Members typed with WPF types (Color, FontFamily) serve the
 // designer and viewer only.
