@@ -543,10 +543,10 @@ namespace LanreFen.BlueFire.Core.Data
         /// </summary>
         public static Color InterpolateColors(Color c1, Color c2, double ratio, double alpha)
         {
-            double num = c1.R + ratio * (c2.R - c1.R);
-            double num2 = c1.G + ratio * (c2.G - c1.G);
-            double num3 = c1.B + ratio * (c2.B - c1.B);
-            return FromArgb((byte)(255.0 * alpha), (byte)num, (byte)num2, (byte)num3);
+            double red = c1.R + ratio * (c2.R - c1.R);
+            double green = c1.G + ratio * (c2.G - c1.G);
+            double blue = c1.B + ratio * (c2.B - c1.B);
+            return FromArgb((byte)(255.0 * alpha), (byte)red, (byte)green, (byte)blue);
         }
 
         /// <summary>

@@ -71,10 +71,10 @@ namespace LanreFen.BlueFire.Core.Data
 
         public override bool Equals(object obj)
         {
-            TargetKey key2 = obj as TargetKey;
+            TargetKey other = obj as TargetKey;
             // Must compare the same three members that GetHashCode mixes, or keys will misbehave
             // in dictionaries and sets.
-            return key2 != null && ((((SerialNumber == key2.SerialNumber) && (DeviceType == key2.DeviceType)) && (TipSerialNumber == key2.TipSerialNumber)));
+            return other != null && ((((SerialNumber == other.SerialNumber) && (DeviceType == other.DeviceType)) && (TipSerialNumber == other.TipSerialNumber)));
         }
 
         /// <summary>

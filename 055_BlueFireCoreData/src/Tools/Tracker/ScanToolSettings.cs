@@ -163,23 +163,23 @@ namespace BlueFire.Core.Data.Tools.Tracker.Alrinor
       double lineWidthPercent = currentSettings != null ? ((IScanToolSettings)currentSettings).ScanLineWidthPercent : 1.0;
       double d1 = this.MinStandOff / this.Standoff;
       double d2 = this.MaxStandOff / this.Standoff;
-      double num1 = this.LineWidth * lineWidthPercent * 0.5 * d1;
-      double num2 = this.LineWidth * lineWidthPercent * 0.5;
-      double num3 = this.LineWidth * lineWidthPercent * 0.5 * d2;
+      double nearHalfWidth = this.LineWidth * lineWidthPercent * 0.5 * d1;
+      double halfWidth = this.LineWidth * lineWidthPercent * 0.5;
+      double farHalfWidth = this.LineWidth * lineWidthPercent * 0.5 * d2;
       // The sign of Z flips with drawFromTool. Standard, drawing from the tool: -50 at the near
       // edge and +50 at the far edge.
-      double num4 = drawFromTool ? this.MinStandOff - this.Standoff : this.Standoff - this.MinStandOff;
+      double nearStandOff = drawFromTool ? this.MinStandOff - this.Standoff : this.Standoff - this.MinStandOff;
       double standOff = (drawFromTool ? this.MaxStandOff - this.Standoff : this.Standoff - this.MaxStandOff);
       return new List<Point>()
       {
-        new Point(-num2, 0.0, 0.0),
-        new Point(-num1, 0.0, num4),
-        new Point(num1, 0.0, num4),
-        new Point(num2, 0.0, 0.0),
-        new Point(-num2, 0.0, 0.0),
-        new Point(-num3, 0.0, standOff),
-        new Point(num3, 0.0, standOff),
-        new Point(num2, 0.0, 0.0)
+        new Point(-halfWidth, 0.0, 0.0),
+        new Point(-nearHalfWidth, 0.0, nearStandOff),
+        new Point(nearHalfWidth, 0.0, nearStandOff),
+        new Point(halfWidth, 0.0, 0.0),
+        new Point(-halfWidth, 0.0, 0.0),
+        new Point(-farHalfWidth, 0.0, standOff),
+        new Point(farHalfWidth, 0.0, standOff),
+        new Point(halfWidth, 0.0, 0.0)
       };
     }
   }
