@@ -410,7 +410,7 @@ namespace LanreFen.A2M.API
 
         private void OnLoadEvent(LoadEvent e)
         {
-            LoadInternal(e.FileName, (Dictionary<string, object>)e.ExtraParameters);
+            LoadInternal(e.FileName, e.ExtraParameters);
         }
 
         private void OnLoadProjectRequest(LoadProjectRequest e)

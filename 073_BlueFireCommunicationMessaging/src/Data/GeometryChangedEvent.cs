@@ -17,9 +17,9 @@ namespace BlueFire.Communication.Messaging.Data
         }
 
         /// <summary>
-        /// The cast sends this to the general DataEvent visit, so visitors have no
-        /// geometry-specific overload to handle.
+        /// Visitors handle this in the general DataEvent visit; there is no
+        /// geometry-specific overload.
         /// </summary>
-        public override T Accept<T>(IDataEventVisitor<T> visitor) => visitor.Visit((DataEvent) this);
+        public override T Accept<T>(IDataEventVisitor<T> visitor) => visitor.Visit(this);
     }
 }

@@ -26,6 +26,6 @@ namespace BlueFire.Communication.Messaging.Data
         /// </summary>
         public override int GetHashCode() => ItemId.GetHashCode()*23 + GetType().GetHashCode();
 
-        public override T Accept<T>(IDataEventVisitor<T> visitor) => visitor.Visit((DataEvent) this);
+        public override T Accept<T>(IDataEventVisitor<T> visitor) => visitor.Visit(this);
     }
 }

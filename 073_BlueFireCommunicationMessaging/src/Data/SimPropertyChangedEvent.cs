@@ -46,10 +46,10 @@ namespace BlueFire.Communication.Messaging.Data
         public override int GetHashCode() => ItemId.GetHashCode()*23 + PropertyName.GetHashCode();
 
         /// <summary>
-        /// The cast sends this to the general DataEvent visit, so visitors do not see a separate
+        /// Visitors handle this in the general DataEvent visit; there is no separate
         /// simulation-property overload.
         /// </summary>
-        public override T Accept<T>(IDataEventVisitor<T> visitor) => visitor.Visit((DataEvent) this);
+        public override T Accept<T>(IDataEventVisitor<T> visitor) => visitor.Visit(this);
 
         public override string ToString()
         {

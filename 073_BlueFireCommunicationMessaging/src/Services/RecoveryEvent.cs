@@ -5,8 +5,8 @@ using Newtonsoft.Json;
 namespace BlueFire.Communication.Messaging.Services
 {
     /// <summary>
-    /// The cast makes the visitor handle this as a plain ServiceEvent, so no recovery-specific
-    /// overload is chosen.
+    /// The visitor handles this as a plain ServiceEvent; there is no recovery-specific
+    /// overload.
     /// </summary>
     [System.Serializable]
     public class RecoveryEvent : ServiceEvent
@@ -21,7 +21,7 @@ namespace BlueFire.Communication.Messaging.Services
 
         public override void Accept( IServiceEventVisitor visitor )
         {
-            visitor.Visit( (ServiceEvent)this );
+            visitor.Visit( this );
         }
 
         /// <summary>

@@ -160,7 +160,7 @@ namespace BlueFire.Core.Data.Tools.Tracker.Alrinor
     public override List<Point> GetActiveSurfacePoints(bool drawFromTool, IScanToolSettings currentSettings)
     {
       // A null currentSettings means the full line width, 100%.
-      double lineWidthPercent = currentSettings != null ? ((IScanToolSettings)currentSettings).ScanLineWidthPercent : 1.0;
+      double lineWidthPercent = currentSettings != null ? currentSettings.ScanLineWidthPercent : 1.0;
       double d1 = this.MinStandOff / this.Standoff;
       double d2 = this.MaxStandOff / this.Standoff;
       double nearHalfWidth = this.LineWidth * lineWidthPercent * 0.5 * d1;

@@ -39,11 +39,11 @@ namespace BlueFire.Communication.Messaging.Services.Sensors
     public int PointsCount => Lines?.Sum(l => l.Count) ?? 0;
 
     /// <summary>
-    /// The cast sends this event to the general ServiceEvent overload of the visitor.
+    /// This event goes to the general ServiceEvent overload of the visitor.
     /// </summary>
     public override void Accept(IServiceEventVisitor visitor)
     {
-      visitor.Visit((ServiceEvent) this);
+      visitor.Visit(this);
     }
 
     public override string ToString()

@@ -12,11 +12,11 @@ namespace BlueFire.Communication.Messaging.Services.Sensors
     public MeasureStaticPointResult Result { get; set; }
 
     /// <summary>
-    /// The cast sends this event to the general ServiceEvent overload of the visitor.
+    /// This event goes to the general ServiceEvent overload of the visitor.
     /// </summary>
     public override void Accept(IServiceEventVisitor visitor)
     {
-      visitor.Visit((ServiceEvent) this);
+      visitor.Visit(this);
     }
   }
 }
