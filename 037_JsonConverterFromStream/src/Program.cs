@@ -48,7 +48,7 @@ namespace JsonConverterFromStream
         {
             try
             {
-                return JsonConvert.DeserializeObject<SdcAnalysisDocument>(analysisStream); ;
+                return JsonConvert.DeserializeObject<SdcAnalysisDocument>(analysisStream);
             }
             catch (System.Exception)
             {
@@ -67,8 +67,8 @@ namespace JsonConverterFromStream
             {
                 // The JSON is read as an array of Key/Value objects, not as one object, e.g.
                 // [{"Key":"P1","Value":"T1"}] gives { "P1": "T1" }.
-                return (JsonConvert.DeserializeObject<List<KeyValuePair<string, string>>>(probeListStream) as IEnumerable<KeyValuePair<string, string>>
-                    ).ToDictionary(x => x.Key, x => x.Value);
+                return JsonConvert.DeserializeObject<List<KeyValuePair<string, string>>>(probeListStream)
+                    .ToDictionary(x => x.Key, x => x.Value);
             }
             catch (System.Exception)
             {
