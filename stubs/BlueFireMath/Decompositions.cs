@@ -1,5 +1,5 @@
-// Stand-in for the matrix decompositions of the product's native maths library (023's ILuDecomposition,
-// ISingularValueDecomposition and IMatrixOperations), done by MathNet.Numerics. Called by 023: LU Solve
+// Stand-in for the matrix decompositions of the product's native maths library (LanreFen.BlueFire.Core's ILuDecomposition,
+// ISingularValueDecomposition and IMatrixOperations), done by MathNet.Numerics. Called by LanreFen.BlueFire.Core: LU Solve
 // (Savitzky-Golay coefficients), SVD Solve with and without a null-space vector (Gauss-Newton step), Determinante
 // (Cramer's rule) and GetEigenDecomposition (bounding box, principal axes).
 using System;

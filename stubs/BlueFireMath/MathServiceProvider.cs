@@ -1,5 +1,5 @@
-// Stand-in for the product's native maths library, which serves 023's IMathServiceProvider (registered with
-// MathFactory.Register). Only what 023's jobs call is done, by MathNet.Numerics: SVD (Gauss-Newton solver), LU
+// Stand-in for the product's native maths library, which serves LanreFen.BlueFire.Core's IMathServiceProvider (registered with
+// MathFactory.Register). Only what the core library's jobs call is done, by MathNet.Numerics: SVD (Gauss-Newton solver), LU
 // (Savitzky-Golay coefficients), determinant and eigen decomposition (Cramer, bounding box, PCA), the random
 // generator (Hooke-Jeeves) and the quadratic program (bounding-mesh decimation).
 using System;

@@ -1,4 +1,4 @@
-// Stand-in for the quadratic program solver of the product's native maths library (023's IQuadraticSolver, called by
+// Stand-in for the quadratic program solver of the product's native maths library (LanreFen.BlueFire.Core's IQuadraticSolver, called by
 // the bounding-mesh decimation). MathNet.Numerics has no constrained quadratic program, so this is the dual active-set
 // method (Goldfarb-Idnani) with each step's equality-constrained system solved by MathNet. It needs H positive
 // definite on the space left free by the equality rows (lower bound = upper bound).

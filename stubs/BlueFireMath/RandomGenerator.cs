@@ -1,5 +1,5 @@
-// Stand-in for the random generator of the product's native maths library (023's IRandom), over a MathNet.Numerics
-// random source. 023 calls only GetInt(min, max) (Hooke-Jeeves exploration order), with max inclusive.
+// Stand-in for the random generator of the product's native maths library (LanreFen.BlueFire.Core's IRandom), over a MathNet.Numerics
+// random source. HookeJeevesSolver calls only GetInt(min, max) (Hooke-Jeeves exploration order), with max inclusive.
 using System;
 using System.Collections.Generic;
 using LanreFen.BlueFire.Core.Interfaces;

@@ -48,7 +48,7 @@ namespace BlueFire.Core.Data.Tools.Tracker
 
     public ReflectorCategory Category { get; set; }
 
-#if REFLECTOR_NAMES_V1 // unused helpers written for reflector names (OneInchSteel, Cushion...) and a GetDescription that 023's ReflectorType does not have
+#if REFLECTOR_NAMES_V1 // unused helpers written for reflector names (OneInchSteel, Cushion...) and a GetDescription that LanreFen.BlueFire.Core's ReflectorType does not have
     /// <summary>
     /// Returns the ball radius, half the diameter in millimetres. Example: OneInch gives 38.1 * 0.5
     /// = 19.05. Types not listed return 0.
