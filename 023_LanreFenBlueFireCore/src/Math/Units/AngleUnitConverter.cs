@@ -17,9 +17,9 @@ public static class AngleUnitConverter
                 return unconverted;
             case AngleUnits.Degree:
                 // Example: π rad × (180 / π) = 180°.
-                return unconverted * (180 / System.Math.PI);
+                return unconverted * BfMath.R2DFactor;
             default:
-                return unconverted * (180 / System.Math.PI);
+                return unconverted * BfMath.R2DFactor;
         }
     }
 
@@ -34,9 +34,9 @@ public static class AngleUnitConverter
             case AngleUnits.Radian:
                 return unconverted;
             case AngleUnits.Degree:
-                return (float)(unconverted * (180 / System.Math.PI));
+                return (float)(unconverted * BfMath.R2DFactor);
             default:
-                return (float)(unconverted * (180 / System.Math.PI));
+                return (float)(unconverted * BfMath.R2DFactor);
         }
     }
 
@@ -56,9 +56,9 @@ public static class AngleUnitConverter
             case AngleUnits.Radian:
                 return converted;
             case AngleUnits.Degree:
-                return converted * (System.Math.PI / 180);
+                return converted * BfMath.D2RFactor;
             default:
-                return converted * (System.Math.PI / 180);
+                return converted * BfMath.D2RFactor;
         }
     }
 
@@ -69,9 +69,9 @@ public static class AngleUnitConverter
             case AngleUnits.Radian:
                 return converted;
             case AngleUnits.Degree:
-                return (float)(converted * (System.Math.PI / 180));
+                return (float)(converted * BfMath.D2RFactor);
             default:
-                return (float)(converted * (System.Math.PI / 180));
+                return (float)(converted * BfMath.D2RFactor);
         }
     }
 
