@@ -30,12 +30,12 @@ namespace LanreFen.BlueFire.Core.Math.PrincipalComponentAnalysis
                 msv += points[i].ToVector() / points.Count;
             }
 
-            double value1 = 0.0;
-            double value2 = 0.0;
-            double value3 = 0.0;
-            double value4 = 0.0;
-            double value5 = 0.0;
-            double value6 = 0.0;
+            double sumXX = 0.0;
+            double sumXY = 0.0;
+            double sumXZ = 0.0;
+            double sumYY = 0.0;
+            double sumYZ = 0.0;
+            double sumZZ = 0.0;
 
             for (int i = 0; i < points.Count; i++)
             {
@@ -43,25 +43,25 @@ namespace LanreFen.BlueFire.Core.Math.PrincipalComponentAnalysis
                 var p = points[i];
                 // Sums x·x minus mean·mean per point. Summed over n points this equals n times the
                 // covariance, so the scale is n-fold but the eigenvectors are the same.
-                value1 += p.X * p.X - msv.X * msv.X;
-                value2 += p.X * p.Y - msv.X * msv.Y;
-                value3 += p.X * p.Z - msv.X * msv.Z;
-                value4 += p.Y * p.Y - msv.Y * msv.Y;
-                value5 += p.Y * p.Z - msv.Y * msv.Z;
-                value6 += p.Z * p.Z - msv.Z * msv.Z;
+                sumXX += p.X * p.X - msv.X * msv.X;
+                sumXY += p.X * p.Y - msv.X * msv.Y;
+                sumXZ += p.X * p.Z - msv.X * msv.Z;
+                sumYY += p.Y * p.Y - msv.Y * msv.Y;
+                sumYZ += p.Y * p.Z - msv.Y * msv.Z;
+                sumZZ += p.Z * p.Z - msv.Z * msv.Z;
             }
 
-            cov[0, 0] = value1;
-            cov[0, 1] = value2;
-            cov[0, 2] = value3;
+            cov[0, 0] = sumXX;
+            cov[0, 1] = sumXY;
+            cov[0, 2] = sumXZ;
 
-            cov[1, 0] = value2;
-            cov[1, 1] = value4;
-            cov[1, 2] = value5;
+            cov[1, 0] = sumXY;
+            cov[1, 1] = sumYY;
+            cov[1, 2] = sumYZ;
 
-            cov[2, 0] = value3;
-            cov[2, 1] = value5;
-            cov[2, 2] = value6;
+            cov[2, 0] = sumXZ;
+            cov[2, 1] = sumYZ;
+            cov[2, 2] = sumZZ;
 
             // The eigenvector with the largest eigenvalue is the direction of greatest spread.
             return BuildAxis(cov);
@@ -86,36 +86,36 @@ namespace LanreFen.BlueFire.Core.Math.PrincipalComponentAnalysis
                 msv += points[i].ToVector() / points.Length;
             }
 
-            double value1 = 0.0;
-            double value2 = 0.0;
-            double value3 = 0.0;
-            double value4 = 0.0;
-            double value5 = 0.0;
-            double value6 = 0.0;
+            double sumXX = 0.0;
+            double sumXY = 0.0;
+            double sumXZ = 0.0;
+            double sumYY = 0.0;
+            double sumYZ = 0.0;
+            double sumZZ = 0.0;
 
             for (int i = 0; i < points.Length; i++)
             {
                 //Step 2: Calcluate covariance
                 var p = points[i];
-                value1 += p.X * p.X - msv.X * msv.X;
-                value2 += p.X * p.Y - msv.X * msv.Y;
-                value3 += p.X * p.Z - msv.X * msv.Z;
-                value4 += p.Y * p.Y - msv.Y * msv.Y;
-                value5 += p.Y * p.Z - msv.Y * msv.Z;
-                value6 += p.Z * p.Z - msv.Z * msv.Z;
+                sumXX += p.X * p.X - msv.X * msv.X;
+                sumXY += p.X * p.Y - msv.X * msv.Y;
+                sumXZ += p.X * p.Z - msv.X * msv.Z;
+                sumYY += p.Y * p.Y - msv.Y * msv.Y;
+                sumYZ += p.Y * p.Z - msv.Y * msv.Z;
+                sumZZ += p.Z * p.Z - msv.Z * msv.Z;
             }
 
-            cov[0, 0] = value1;
-            cov[0, 1] = value2;
-            cov[0, 2] = value3;
+            cov[0, 0] = sumXX;
+            cov[0, 1] = sumXY;
+            cov[0, 2] = sumXZ;
 
-            cov[1, 0] = value2;
-            cov[1, 1] = value4;
-            cov[1, 2] = value5;
+            cov[1, 0] = sumXY;
+            cov[1, 1] = sumYY;
+            cov[1, 2] = sumYZ;
 
-            cov[2, 0] = value3;
-            cov[2, 1] = value5;
-            cov[2, 2] = value6;
+            cov[2, 0] = sumXZ;
+            cov[2, 1] = sumYZ;
+            cov[2, 2] = sumZZ;
 
             // The points are passed along so the frame can be centered on their extent, not on
             // their mean.
