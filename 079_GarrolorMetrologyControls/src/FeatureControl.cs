@@ -20,7 +20,7 @@ namespace Garrolor.Metrology.Controls
     /// marshals each tick to the UI thread.
     /// </summary>
     private readonly Timer _timeoutTimer = new Timer {Enabled = true, AutoReset = true, Interval = 500};
-    // The feature types that 009 and 063 name; the icon templates are keyed by these names.
+    // The feature types that DimensionSharedViews and GeometricToleranceView name; the icon templates are keyed by these names.
     public enum IconEnum
     {
       Undefined,

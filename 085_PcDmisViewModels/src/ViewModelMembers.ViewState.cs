@@ -1,4 +1,4 @@
-// Members that 097's views (and 106) read and write on the view models, written from those callers:
+// Members that the PcDmisViews views (and PcDmisViewFactory) read and write on the view models, written from those callers:
 // state the view model keeps (window positions, selections, the password typed, parameter files).
 namespace PcDmisViewModels
 {

@@ -1,5 +1,5 @@
 // Stand-in for the measuring host's ManagedUtilities.StringUtility (not in the code base): the value checks and the
-// date format that 112's trace field dialogs call, written from their callers and messages.
+// date format that TraceFieldView's trace field dialogs call, written from their callers and messages.
 using System;
 using System.Globalization;
 using System.Linq;

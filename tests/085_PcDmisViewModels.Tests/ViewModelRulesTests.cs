@@ -9,7 +9,7 @@ using Xunit;
 namespace PcDmisViewModels.Tests
 {
     /// <summary>
-    /// The rules of 085 that hold no WPF types: the thickness gage's create/add state and the summary
+    /// The rules of PcDmisViewModels that hold no WPF types: the thickness gage's create/add state and the summary
     /// tree's command and search rules (Module1), the shopping cart's not-sold-online flag. The values the host's
     /// native layer fills (the chosen features, a point's gage distance, the requester, the supported countries) are set on
     /// their fields, as the native side does.

@@ -6,7 +6,7 @@ using Xunit;
 
 namespace PcDmisViews.Tests
 {
-    /// <summary>The parts of 097 that run without WPF: its settings file, command images and data folders.</summary>
+    /// <summary>The parts of PcDmisViews that run without WPF: its settings file, command images and data folders.</summary>
     public class ViewServicesTests
     {
         [Fact]

@@ -1,6 +1,6 @@
 namespace CommonResources.Properties {
-    // The labels of the strategy editor's parameters and feature types that the string table lacked (added for
-    // 047's completed enums, shown through 008's ParameterLabels and FeatureTypeLabels).
+    // The labels of the strategy editor's parameters and feature types (the members of
+    // the EnumTypes enums, shown through EnumStrings' ParameterLabels and FeatureTypeLabels).
     public partial class Resources {
 
         public static string On_Error_Read_Position {

@@ -1,6 +1,6 @@
 namespace PcDmisShared.ViewModels
 {
-    // 009_DimensionSharedViews imports this namespace and uses nothing in it.
+    // DimensionSharedViews imports this namespace and uses nothing in it.
     internal static class NamespaceMarker
     {
     }
