@@ -75,9 +75,9 @@ namespace PcDmisViewModels
         /// <summary>
         /// Dispose method.
         /// </summary>
-        protected void Dispose(bool A_0)
+        protected void Dispose(bool disposing)
         {
-            if (A_0)
+            if (disposing)
             {
                 this.autoDispose();
                 return;
@@ -288,12 +288,12 @@ namespace PcDmisViewModels
         /// <summary>
         /// C# Dispose pattern.
         /// </summary>
-        protected virtual void Dispose(bool A_0)
+        protected virtual void Dispose(bool disposing)
         {
             // Order matters: resources are released first, then the property-changed registration,
             // and the native layer last. The nested finally blocks make each step run even if an
             // earlier step throws.
-            if (A_0)
+            if (disposing)
             {
                 try
                 {

@@ -67,9 +67,9 @@ namespace PcDmisViewModels
             return nativePointer;
         }
         
-        protected void Dispose(bool A_0)
+        protected void Dispose(bool disposing)
         {
-            if (A_0)
+            if (disposing)
             {
                 this.autoDispose();
                 return;
@@ -179,9 +179,9 @@ namespace PcDmisViewModels
         /// Order matters: resources are released first, then the registration, and the native layer
         /// last. The nested finally blocks make each step run even if an earlier step throws.
         /// </summary>
-        protected virtual void Dispose(bool A_0)
+        protected virtual void Dispose(bool disposing)
         {
-            if (A_0)
+            if (disposing)
             {
                 try
                 {

@@ -72,9 +72,9 @@ namespace PcDmisViewModels
             return nativePointer;
         }
         
-        protected void Dispose(bool A_0)
+        protected void Dispose(bool disposing)
         {
-            if (A_0)
+            if (disposing)
             {
                 this.autoDispose();
                 return;
