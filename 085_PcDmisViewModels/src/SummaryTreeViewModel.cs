@@ -1595,7 +1595,7 @@ namespace PcDmisViewModels
 			{
 				return deleteTreeViewItem(summaryElements, hTreeItem);
 			}
-			int num = default(int);
+			int index = default(int);
 			SummaryTreeViewItem summaryTreeViewItem = default(SummaryTreeViewItem);
 			foreach (SummaryTreeViewItem tempSummaryElement in tempSummaryElements)
 			{
@@ -1610,14 +1610,14 @@ namespace PcDmisViewModels
 					}
 					else
 					{
-						num = tempSummaryElements.IndexOf(tempSummaryElement);
-						if (num < tempSummaryElements.Count - 1)
+						index = tempSummaryElements.IndexOf(tempSummaryElement);
+						if (index < tempSummaryElements.Count - 1)
 						{
-							summaryTreeViewItem = tempSummaryElements[num + 1];
+							summaryTreeViewItem = tempSummaryElements[index + 1];
 						}
 						else
 						{
-							summaryTreeViewItem = tempSummaryElements[num - 1];
+							summaryTreeViewItem = tempSummaryElements[index - 1];
 						}
 					}
 					// The handle is freed before removal. No code after this point may use
@@ -1911,17 +1911,17 @@ namespace PcDmisViewModels
 			{
 				if (elements.hItem == hTreeItem)
 				{
-					ulong num;
+					ulong hParentItem;
 					// Top-level items report 0 as their parent, not the reserved root value.
 					if (elements.hParent != 18446744073709486080u)
 					{
-						num = elements.hParent;
+						hParentItem = elements.hParent;
 					}
 					else
 					{
-						num = 0uL;
+						hParentItem = 0uL;
 					}
-					*hParent = num;
+					*hParent = hParentItem;
 					GC.KeepAlive(this);
 					return true;
 				}
@@ -1938,34 +1938,34 @@ namespace PcDmisViewModels
 		[return: MarshalAs(UnmanagedType.U1)]
 		private unsafe bool getPrevSiblingItem(ObservableCollection<SummaryTreeViewItem> elementsList, ulong* hSiblingItem, ulong hTreeItem)
 		{
-			int num = 0;
+			int index = 0;
 			if (0 < elementsList.Count)
 			{
 				while (true)
 				{
-					if (elementsList[num].hItem == hTreeItem)
+					if (elementsList[index].hItem == hTreeItem)
 					{
-						ulong num2;
-						if (num > 0)
+						ulong hPrevItem;
+						if (index > 0)
 						{
-							num2 = elementsList[num - 1].hItem;
+							hPrevItem = elementsList[index - 1].hItem;
 						}
 						else
 						{
 							// 0 means the item is first in its list.
-							num2 = 0uL;
+							hPrevItem = 0uL;
 						}
-						*hSiblingItem = num2;
+						*hSiblingItem = hPrevItem;
 						return true;
 					}
-					if (elementsList[num].ChildElements != null && getPrevSiblingItem(elementsList[num].ChildElements, hSiblingItem, hTreeItem))
+					if (elementsList[index].ChildElements != null && getPrevSiblingItem(elementsList[index].ChildElements, hSiblingItem, hTreeItem))
 					{
 						// This exits with true because the nested search found the item and
 						// already set the output.
 						break;
 					}
-					num++;
-					if (num >= elementsList.Count)
+					index++;
+					if (index >= elementsList.Count)
 					{
 						GC.KeepAlive(this);
 						return false;
@@ -1995,11 +1995,11 @@ namespace PcDmisViewModels
 			SummaryTreeViewItem nextSiblingTreeItem;
 			if ((nextSiblingTreeItem = getNextSiblingTreeItem(hTreeItem)) == null && item.hParent != 18446744073709486080u)
 			{
-				ulong num = hTreeItem;
-				while (num != 0)
+				ulong hAncestor = hTreeItem;
+				while (hAncestor != 0)
 				{
-					num = getParentItem(num);
-					nextSiblingTreeItem = getNextSiblingTreeItem(num);
+					hAncestor = getParentItem(hAncestor);
+					nextSiblingTreeItem = getNextSiblingTreeItem(hAncestor);
 					if (nextSiblingTreeItem != null)
 					{
 						break;
@@ -2012,17 +2012,17 @@ namespace PcDmisViewModels
 		[return: MarshalAs(UnmanagedType.U1)]
 		private bool getNextSiblingTreeItem(ObservableCollection<SummaryTreeViewItem> elementsList, ref SummaryTreeViewItem hNextSiblingItem, ulong hTreeItem)
 		{
-			int num = 0;
+			int index = 0;
 			if (0 < elementsList.Count)
 			{
 				while (true)
 				{
-					if (elementsList[num].hItem == hTreeItem)
+					if (elementsList[index].hItem == hTreeItem)
 					{
 						SummaryTreeViewItem summaryTreeViewItem;
-						if (num < elementsList.Count - 1)
+						if (index < elementsList.Count - 1)
 						{
-							summaryTreeViewItem = elementsList[num + 1];
+							summaryTreeViewItem = elementsList[index + 1];
 						}
 						else
 						{
@@ -2033,12 +2033,12 @@ namespace PcDmisViewModels
 						hNextSiblingItem = summaryTreeViewItem;
 						return true;
 					}
-					if (elementsList[num].ChildElements != null && getNextSiblingTreeItem(elementsList[num].ChildElements, ref hNextSiblingItem, hTreeItem))
+					if (elementsList[index].ChildElements != null && getNextSiblingTreeItem(elementsList[index].ChildElements, ref hNextSiblingItem, hTreeItem))
 					{
 						break;
 					}
-					num++;
-					if (num >= elementsList.Count)
+					index++;
+					if (index >= elementsList.Count)
 					{
 						GC.KeepAlive(this);
 						return false;
@@ -2057,16 +2057,16 @@ namespace PcDmisViewModels
 			{
 				if (elements.hItem == hTreeItem)
 				{
-					ulong num;
+					ulong hFirstChild;
 					if (elements.ChildElements != null && elements.ChildElements.Count > 0)
 					{
-						num = elements.ChildElements[0].hItem;
+						hFirstChild = elements.ChildElements[0].hItem;
 					}
 					else
 					{
-						num = 0uL;
+						hFirstChild = 0uL;
 					}
-					*hChildItem = num;
+					*hChildItem = hFirstChild;
 					GC.KeepAlive(this);
 					return true;
 				}
@@ -2108,15 +2108,15 @@ namespace PcDmisViewModels
 			{
 				return 0uL;
 			}
-			ulong num = getPrevSiblingItem(hTreeItem);
-			if (num == 0)
+			ulong hPrevVisible = getPrevSiblingItem(hTreeItem);
+			if (hPrevVisible == 0)
 			{
 				// A top-level item with no previous sibling returns 0, meaning there is none.
-				num = ((item.hParent != 18446744073709486080u) ? getParentItem(hTreeItem) : 0);
+				hPrevVisible = ((item.hParent != 18446744073709486080u) ? getParentItem(hTreeItem) : 0);
 			}
 			else
 			{
-				if ((item = getItem(num)) == null)
+				if ((item = getItem(hPrevVisible)) == null)
 				{
 					return 0uL;
 				}
@@ -2133,10 +2133,10 @@ namespace PcDmisViewModels
 						}
 					}
 				}
-				num = item.hItem;
+				hPrevVisible = item.hItem;
 			}
 			GC.KeepAlive(this);
-			return num;
+			return hPrevVisible;
 		}
 
 		public void expand([MarshalAs(UnmanagedType.U1)] bool collapse, ulong hTreeItem)
@@ -2156,7 +2156,7 @@ namespace PcDmisViewModels
 		[return: MarshalAs(UnmanagedType.U1)]
 		public bool setExpandStatus([MarshalAs(UnmanagedType.U1)] bool expandState, ulong hTreeItem, ObservableCollection<SummaryTreeViewItem> summaryElementsCollection)
 		{
-			bool flag = false;
+			bool found = false;
 			foreach (SummaryTreeViewItem item in summaryElementsCollection)
 			{
 				if (hTreeItem == item.hItem)
@@ -2172,26 +2172,26 @@ namespace PcDmisViewModels
 					// PreviousIsItemExpanded is kept equal to the new state so that the view's
 					// expand event is not sent back.
 					item.PreviousIsItemExpanded = expandState;
-					flag = true;
+					found = true;
 					break;
 				}
 				if (item.ChildElements != null)
 				{
-					flag = setExpandStatus(expandState, hTreeItem, item.ChildElements);
-					if (flag)
+					found = setExpandStatus(expandState, hTreeItem, item.ChildElements);
+					if (found)
 					{
 						break;
 					}
 				}
 			}
 			GC.KeepAlive(this);
-			return flag;
+			return found;
 		}
 
 		[return: MarshalAs(UnmanagedType.U1)]
 		public bool setTempExpandStatus([MarshalAs(UnmanagedType.U1)] bool expandState, ulong hTreeItem, IList<SummaryTreeViewItem> tempSummaryElementsList)
 		{
-			bool flag = false;
+			bool found = false;
 			foreach (SummaryTreeViewItem tempSummaryElements in tempSummaryElementsList)
 			{
 				if (hTreeItem == tempSummaryElements.hItem)
@@ -2203,20 +2203,20 @@ namespace PcDmisViewModels
 					}
 					tempSummaryElements.IsItemExpanded = expandState;
 					tempSummaryElements.PreviousIsItemExpanded = expandState;
-					flag = true;
+					found = true;
 					break;
 				}
 				if (tempSummaryElements.ChildElements != null)
 				{
-					flag = setTempExpandStatus(expandState, hTreeItem, tempSummaryElements.ChildElements);
-					if (flag)
+					found = setTempExpandStatus(expandState, hTreeItem, tempSummaryElements.ChildElements);
+					if (found)
 					{
 						break;
 					}
 				}
 			}
 			GC.KeepAlive(this);
-			return flag;
+			return found;
 		}
 
 		public void setLoopedItemStatus([MarshalAs(UnmanagedType.U1)] bool expandState, ulong hTreeItem)
@@ -2227,27 +2227,27 @@ namespace PcDmisViewModels
 		[return: MarshalAs(UnmanagedType.U1)]
 		public bool setLoopedItemVisiblity([MarshalAs(UnmanagedType.U1)] bool expandState, ulong hTreeItem, ObservableCollection<SummaryTreeViewItem> summaryElementsCollection)
 		{
-			bool flag = false;
+			bool found = false;
 			foreach (SummaryTreeViewItem item in summaryElementsCollection)
 			{
 				if (hTreeItem == item.hItem)
 				{
 					GraphElementStatus shownStatus = expandState ? GraphElementStatus.Show : GraphElementStatus.Hide;
 					item.ShownStatus = shownStatus;
-					flag = true;
+					found = true;
 					break;
 				}
 				if (item.ChildElements != null)
 				{
-					flag = setLoopedItemVisiblity(expandState, hTreeItem, item.ChildElements);
-					if (flag)
+					found = setLoopedItemVisiblity(expandState, hTreeItem, item.ChildElements);
+					if (found)
 					{
 						break;
 					}
 				}
 			}
 			GC.KeepAlive(this);
-			return flag;
+			return found;
 		}
 
 		public ulong getSelectedItem()
@@ -2437,10 +2437,10 @@ namespace PcDmisViewModels
 				summaryTreeViewItem.MarkedStatus = markedStatus;
 				if (summaryTreeViewItem.ChildElements != null && (summaryTreeViewItem.MarkedStatus == markstatus.Marked || summaryTreeViewItem.MarkedStatus == markstatus.Unmarked))
 				{
-					markstatus markedStatus2 = summaryTreeViewItem.MarkedStatus;
-					if (markedStatus2 == markstatus.Marked || markedStatus2 == markstatus.Unmarked)
+					markstatus itemStatus = summaryTreeViewItem.MarkedStatus;
+					if (itemStatus == markstatus.Marked || itemStatus == markstatus.Unmarked)
 					{
-						MarkChildItems(summaryTreeViewItem, markedStatus2);
+						MarkChildItems(summaryTreeViewItem, itemStatus);
 					}
 				}
 				result = true;
@@ -2455,7 +2455,7 @@ namespace PcDmisViewModels
 		[return: MarshalAs(UnmanagedType.U1)]
 		public bool setMarkChildItems(SummaryTreeViewItem summaryTreeViewItem, ulong hItem, [MarshalAs(UnmanagedType.U1)] bool status)
 		{
-			bool flag = false;
+			bool found = false;
 			foreach (SummaryTreeViewItem childElement in summaryTreeViewItem.ChildElements)
 			{
 				if (childElement.hItem == hItem)
@@ -2466,27 +2466,27 @@ namespace PcDmisViewModels
 					{
 						if (childElement.MarkedStatus == markstatus.Marked || childElement.MarkedStatus == markstatus.Unmarked)
 						{
-							markstatus markedStatus3 = childElement.MarkedStatus;
-							if (markedStatus3 == markstatus.Marked || markedStatus3 == markstatus.Unmarked)
+							markstatus childStatus = childElement.MarkedStatus;
+							if (childStatus == markstatus.Marked || childStatus == markstatus.Unmarked)
 							{
-								MarkChildItems(childElement, markedStatus3);
+								MarkChildItems(childElement, childStatus);
 							}
 						}
 					}
-					flag = true;
+					found = true;
 					break;
 				}
 				if (childElement.ChildElements != null)
 				{
-					flag = setMarkChildItems(childElement, hItem, status);
-					if (flag)
+					found = setMarkChildItems(childElement, hItem, status);
+					if (found)
 					{
 						break;
 					}
 				}
 			}
 			GC.KeepAlive(this);
-			return flag;
+			return found;
 		}
 
 		[return: MarshalAs(UnmanagedType.U1)]
@@ -2498,13 +2498,13 @@ namespace PcDmisViewModels
 			// Unmarked give PartiallyMarked.
 			if (element.hItem == markItem.hParent)
 			{
-				int num = 0;
+				int childCount = 0;
 				markstatus markstatus = markstatus.Marked;
 				// ChildElements is not checked for null here. The match on hParent means the item
 				// is already in this list.
 				foreach (SummaryTreeViewItem childElement in element.ChildElements)
 				{
-					if (num != 0)
+					if (childCount != 0)
 					{
 						if (markstatus != childElement.MarkedStatus)
 						{
@@ -2516,9 +2516,9 @@ namespace PcDmisViewModels
 					{
 						markstatus = childElement.MarkedStatus;
 					}
-					num++;
+					childCount++;
 				}
-				if (element.ChildElements.Count == num)
+				if (element.ChildElements.Count == childCount)
 				{
 					element.MarkedStatus = markstatus;
 				}
@@ -2527,9 +2527,9 @@ namespace PcDmisViewModels
 			}
 			if (element.ChildElements != null)
 			{
-				foreach (SummaryTreeViewItem childElement2 in element.ChildElements)
+				foreach (SummaryTreeViewItem child in element.ChildElements)
 				{
-					result = onMarkChildItems(childElement2, markItem);
+					result = onMarkChildItems(child, markItem);
 					if (result)
 					{
 						break;
@@ -2692,9 +2692,9 @@ namespace PcDmisViewModels
 			{
 				if (element.ChildElements != null)
 				{
-					int num = 0;
+					int childCount = 0;
 					GraphElementStatus graphElementStatus = GraphElementStatus.Hide;
-					bool flag = false;
+					bool isPartiallyHidden = false;
 					// Children without a graph element are skipped. A group of only such children
 					// gets HasGraphElement set to false.
 					foreach (SummaryTreeViewItem childElement in element.ChildElements)
@@ -2703,12 +2703,12 @@ namespace PcDmisViewModels
 						{
 							continue;
 						}
-						if (num != 0)
+						if (childCount != 0)
 						{
 							if (graphElementStatus != childElement.ShownStatus)
 							{
 								element.ShownStatus = GraphElementStatus.PartiallyHidden;
-								flag = true;
+								isPartiallyHidden = true;
 								break;
 							}
 						}
@@ -2716,15 +2716,15 @@ namespace PcDmisViewModels
 						{
 							graphElementStatus = childElement.ShownStatus;
 						}
-						num++;
+						childCount++;
 					}
-					if (!flag)
+					if (!isPartiallyHidden)
 					{
 						element.ShownStatus = graphElementStatus;
 					}
 					// When no child has graphics, the status stays at the initial Hide and
 					// HasGraphElement becomes false.
-					if (num == 0)
+					if (childCount == 0)
 					{
 						element.HasGraphElement = false;
 					}
@@ -2739,9 +2739,9 @@ namespace PcDmisViewModels
 			}
 			else if (element.ChildElements != null)
 			{
-				foreach (SummaryTreeViewItem childElement2 in element.ChildElements)
+				foreach (SummaryTreeViewItem child in element.ChildElements)
 				{
-					result = onShowChildItems(childElement2, showItem);
+					result = onShowChildItems(child, showItem);
 					if (result)
 					{
 						break;
@@ -2866,15 +2866,15 @@ namespace PcDmisViewModels
 				}
 				summaryTreeViewItem = getNextVisibleTreeItem(summaryTreeViewItem.hItem);
 			}
-			SummaryTreeViewItem summaryTreeViewItem2 = summaryElements[0];
-			if (summaryTreeViewItem2 != SelectedTreeViewItem)
+			SummaryTreeViewItem firstItem = summaryElements[0];
+			if (firstItem != SelectedTreeViewItem)
 			{
-				if (summaryTreeViewItem2.CommandName.StartsWith(character, StringComparison.InvariantCultureIgnoreCase))
+				if (firstItem.CommandName.StartsWith(character, StringComparison.InvariantCultureIgnoreCase))
 				{
-					selectItem(summaryTreeViewItem2, usingDispatcher: false);
+					selectItem(firstItem, usingDispatcher: false);
 					return;
 				}
-				summaryTreeViewItem = getNextVisibleTreeItem(summaryTreeViewItem2.hItem);
+				summaryTreeViewItem = getNextVisibleTreeItem(firstItem.hItem);
 				while (summaryTreeViewItem != null)
 				{
 					if (summaryTreeViewItem.CommandName.StartsWith(character, StringComparison.InvariantCultureIgnoreCase))
@@ -2920,123 +2920,123 @@ namespace PcDmisViewModels
 				GC.KeepAlive(this);
 				return;
 			}
-			SummaryTreeViewItem summaryTreeViewItem = null;
+			SummaryTreeViewItem lastMovedItem = null;
 			// There are fewer children now than in the list, so the missing children move up into
 			// the group's parent right after the group, keeping their order. There are more
 			// children now, so the listed items move into this group at its end.
 			if (commandChildrenList.Count < item.ChildElements.Count)
 			{
-				int num2;
+				int insertIndex;
 				if (getItem(item.hParent) == null)
 				{
-					num2 = summaryElements.IndexOf(item) + 1;
+					insertIndex = summaryElements.IndexOf(item) + 1;
 				}
 				else
 				{
-					int item2 = getItem(item.hParent).ChildElements.IndexOf(item);
-					num2 = item2 + 1;
+					int groupIndex = getItem(item.hParent).ChildElements.IndexOf(item);
+					insertIndex = groupIndex + 1;
 				}
-				int num3 = 0;
+				int childIndex = 0;
 				if (0 < item.ChildElements.Count)
 				{
 					do
 					{
-						if (!commandChildrenList.Contains(item.ChildElements[num3].hItem))
+						if (!commandChildrenList.Contains(item.ChildElements[childIndex].hItem))
 						{
-							SummaryTreeViewItem summaryTreeViewItem2 = item.ChildElements[num3];
-							if (summaryTreeViewItem2 != null)
+							SummaryTreeViewItem child = item.ChildElements[childIndex];
+							if (child != null)
 							{
 								// hParent is changed before deleteTreeViewItem, and the later
 								// insert puts the same object back. deleteTreeViewItem in the
 								// loaded state removes it by handle.
-								summaryTreeViewItem2.hParent = item.hParent;
-								deleteTreeViewItem(summaryTreeViewItem2.hItem);
-								if (!item.ChildElements.Contains(summaryTreeViewItem2))
+								child.hParent = item.hParent;
+								deleteTreeViewItem(child.hItem);
+								if (!item.ChildElements.Contains(child))
 								{
-									num3--;
+									childIndex--;
 								}
 								if (getItem(item.hParent) == null)
 								{
-									summaryElements.Insert(num2, summaryTreeViewItem2);
-									summaryTreeViewItem = summaryTreeViewItem2;
+									summaryElements.Insert(insertIndex, child);
+									lastMovedItem = child;
 								}
 								else
 								{
-									getItem(item.hParent).ChildElements.Insert(num2, summaryTreeViewItem2);
-									summaryTreeViewItem = summaryTreeViewItem2;
+									getItem(item.hParent).ChildElements.Insert(insertIndex, child);
+									lastMovedItem = child;
 								}
-								num2++;
+								insertIndex++;
 							}
 						}
-						num3++;
+						childIndex++;
 					}
-					while (num3 < item.ChildElements.Count);
+					while (childIndex < item.ChildElements.Count);
 				}
 			}
 			else if (commandChildrenList.Count > item.ChildElements.Count)
 			{
-				int num4 = 0;
+				int listIndex = 0;
 				if (0 < commandChildrenList.Count)
 				{
 					do
 					{
-						SummaryTreeViewItem item3 = getItem(commandChildrenList[num4]);
-						if (item3 != null && !item.ChildElements.Contains(item3))
+						SummaryTreeViewItem listedItem = getItem(commandChildrenList[listIndex]);
+						if (listedItem != null && !item.ChildElements.Contains(listedItem))
 						{
-							item3.hParent = hItem;
-							deleteTreeViewItem(item3.hItem);
-							if (!item.ChildElements.Contains(item3))
+							listedItem.hParent = hItem;
+							deleteTreeViewItem(listedItem.hItem);
+							if (!item.ChildElements.Contains(listedItem))
 							{
-								item.ChildElements.Add(item3);
+								item.ChildElements.Add(listedItem);
 							}
-							summaryTreeViewItem = item3;
+							lastMovedItem = listedItem;
 						}
-						num4++;
+						listIndex++;
 					}
-					while (num4 < commandChildrenList.Count);
+					while (listIndex < commandChildrenList.Count);
 				}
 			}
 			// Only the last moved item becomes selected, and the earlier selection is cleared
 			// first.
-			if (summaryTreeViewItem != null)
+			if (lastMovedItem != null)
 			{
 				removeSelectedTreeViewItems();
-				selectItem(summaryTreeViewItem, usingDispatcher: false);
+				selectItem(lastMovedItem, usingDispatcher: false);
 			}
 		}
 
 		public List<SummaryTreeViewItem> FindParent(IEnumerable itemSource, SummaryTreeViewItem summaryTreeViewItem, ValueType treeviewItemId, IEnumerable secChildItemSource, List<SummaryTreeViewItem> groupParentList)
 		{
 			IEnumerable enumerable = secChildItemSource ?? itemSource;
-			SummaryTreeViewItem summaryTreeViewItem2 = null;
+			SummaryTreeViewItem foundAncestor = null;
 			IEnumerator enumerator = enumerable.GetEnumerator();
 			try
 			{
 				while (enumerator.MoveNext())
 				{
-					SummaryTreeViewItem summaryTreeViewItem3 = (SummaryTreeViewItem)enumerator.Current;
-					if (summaryTreeViewItem3.hItem == summaryTreeViewItem.hParent)
+					SummaryTreeViewItem element = (SummaryTreeViewItem)enumerator.Current;
+					if (element.hItem == summaryTreeViewItem.hParent)
 					{
 						if (groupParentList == null)
 						{
 							groupParentList = new List<SummaryTreeViewItem>();
 						}
-						groupParentList.Add(summaryTreeViewItem3);
+						groupParentList.Add(element);
 						// The search stops when it reaches an ancestor whose parent is
 						// treeviewItemId. Ancestors found along the way are gathered from nearest
 						// to farthest.
-						if (treeviewItemId is ulong parentId && summaryTreeViewItem3.hParent == parentId)
+						if (treeviewItemId is ulong parentId && element.hParent == parentId)
 						{
-							summaryTreeViewItem2 = summaryTreeViewItem3;
+							foundAncestor = element;
 							break;
 						}
-						groupParentList = FindParent(itemSource, summaryTreeViewItem3, treeviewItemId, null, groupParentList);
+						groupParentList = FindParent(itemSource, element, treeviewItemId, null, groupParentList);
 					}
-					else if (summaryTreeViewItem3.ChildElements != null && summaryTreeViewItem3.ChildElements.Count > 0)
+					else if (element.ChildElements != null && element.ChildElements.Count > 0)
 					{
-						groupParentList = FindParent(itemSource, summaryTreeViewItem, treeviewItemId, summaryTreeViewItem3.ChildElements, groupParentList);
+						groupParentList = FindParent(itemSource, summaryTreeViewItem, treeviewItemId, element.ChildElements, groupParentList);
 					}
-					if (summaryTreeViewItem2 != null)
+					if (foundAncestor != null)
 					{
 						break;
 					}
@@ -3062,8 +3062,8 @@ namespace PcDmisViewModels
 			// hidden children.
 			if (treeItem.HasItems && !treeItem.IsExpanded)
 			{
-				FrameworkElement obj = (FrameworkElement)treeItem.Template.FindName("PART_Header", treeItem);
-				rectangle.Fill = new VisualBrush(obj);
+				FrameworkElement header = (FrameworkElement)treeItem.Template.FindName("PART_Header", treeItem);
+				rectangle.Fill = new VisualBrush(header);
 			}
 			else
 			{
@@ -3204,7 +3204,7 @@ namespace PcDmisViewModels
 
 		public int countNumberOfVisibleCommands()
 		{
-			int num = 0;
+			int count = 0;
 			if (haveAllCommandsLoaded == true)
 			{
 				foreach (SummaryTreeViewItem summaryElement in summaryElements)
@@ -3213,31 +3213,31 @@ namespace PcDmisViewModels
 					// so for example a group with two visible leaves adds 2.
 					if (summaryElement.IsItemInCollapsedView == false && (summaryElement.ChildElements == null || summaryElement.ChildElements.Count == 0))
 					{
-						num++;
+						count++;
 					}
-					num += checkVisibleCommandsInChildElement(summaryElement);
+					count += checkVisibleCommandsInChildElement(summaryElement);
 				}
 			}
 			GC.KeepAlive(this);
-			return num;
+			return count;
 		}
 
 		public int checkVisibleCommandsInChildElement(SummaryTreeViewItem treeItem)
 		{
-			int num = 0;
+			int count = 0;
 			if (treeItem.ChildElements != null)
 			{
 				foreach (SummaryTreeViewItem childElement in treeItem.ChildElements)
 				{
 					if (childElement.IsItemInCollapsedView == false && (childElement.ChildElements == null || childElement.ChildElements.Count == 0))
 					{
-						num++;
+						count++;
 					}
-					num += checkVisibleCommandsInChildElement(childElement);
+					count += checkVisibleCommandsInChildElement(childElement);
 				}
 			}
 			GC.KeepAlive(this);
-			return num;
+			return count;
 		}
 
 		public string GetSearchFilterResult()
@@ -3247,13 +3247,13 @@ namespace PcDmisViewModels
 			// with a filter suffix when filter types are chosen.
 			if (!string.IsNullOrWhiteSpace(SearchTextBoxString) && (IsRegexChecked || IsMatchCaseChecked || IsMatchWordChecked))
 			{
-				int num = countNumberOfVisibleCommands();
-				result = ((SelectedFilterItems.Count <= 0) ? (num + " " + Resources.SearchResults + " (" + Resources.AdvancedSearchResults + ")") : (num + " " + Resources.SearchResults + " (" + Resources.SummaryModeAdvFilterResult + ")"));
+				int visibleCount = countNumberOfVisibleCommands();
+				result = ((SelectedFilterItems.Count <= 0) ? (visibleCount + " " + Resources.SearchResults + " (" + Resources.AdvancedSearchResults + ")") : (visibleCount + " " + Resources.SearchResults + " (" + Resources.SummaryModeAdvFilterResult + ")"));
 			}
 			if (result == null && SelectedFilterItems != null)
 			{
-				int num2 = countNumberOfVisibleCommands();
-				result = ((SelectedFilterItems.Count <= 0) ? (num2 + " " + Resources.SearchResults) : (num2 + " " + Resources.SearchResults + " (" + Resources.SummaryModeFilterResult + ")"));
+				int visibleCount = countNumberOfVisibleCommands();
+				result = ((SelectedFilterItems.Count <= 0) ? (visibleCount + " " + Resources.SearchResults) : (visibleCount + " " + Resources.SearchResults + " (" + Resources.SummaryModeFilterResult + ")"));
 			}
 			GC.KeepAlive(this);
 			return result;
@@ -3334,22 +3334,22 @@ namespace PcDmisViewModels
 			{
 				return false;
 			}
-			int num = 0;
+			int index = 0;
 			if (0 < elementsList.Count)
 			{
 				while (true)
 				{
-					if (elementsList[num].hItem == hRefItem)
+					if (elementsList[index].hItem == hRefItem)
 					{
-						elementsList.Insert(num + 1, item);
+						elementsList.Insert(index + 1, item);
 						return true;
 					}
-					if (elementsList[num].ChildElements != null && addAfterReferenceCmd(item, elementsList[num].ChildElements, hRefItem))
+					if (elementsList[index].ChildElements != null && addAfterReferenceCmd(item, elementsList[index].ChildElements, hRefItem))
 					{
 						break;
 					}
-					num++;
-					if (num >= elementsList.Count)
+					index++;
+					if (index >= elementsList.Count)
 					{
 						GC.KeepAlive(this);
 						return false;
@@ -3365,54 +3365,54 @@ namespace PcDmisViewModels
 		{
 			if (haveAllCommandsLoaded == true)
 			{
-				int num = 0;
+				int index = 0;
 				if (0 < summaryElements.Count)
 				{
-					while (summaryElements[num].hItem != hRefItem)
+					while (summaryElements[index].hItem != hRefItem)
 					{
-						if (summaryElements[num].ChildElements != null)
+						if (summaryElements[index].ChildElements != null)
 						{
 							CustomCollection customCollection = summaryElements;
-							if (addAfterReferenceCmd(item, customCollection[num].ChildElements, hRefItem))
+							if (addAfterReferenceCmd(item, customCollection[index].ChildElements, hRefItem))
 							{
 								return;
 							}
 						}
-						num++;
-						if (num >= summaryElements.Count)
+						index++;
+						if (index >= summaryElements.Count)
 						{
 							return;
 						}
 					}
-					summaryElements.Insert(num + 1, item);
+					summaryElements.Insert(index + 1, item);
 				}
 			}
 			else
 			{
-				int num2 = 0;
+				int index = 0;
 				if (0 >= tempSummaryElements.Count)
 				{
 					return;
 				}
 				while (true)
 				{
-					if (tempSummaryElements[num2].hItem == hRefItem)
+					if (tempSummaryElements[index].hItem == hRefItem)
 					{
-						tempSummaryElements.Insert(num2 + 1, item);
+						tempSummaryElements.Insert(index + 1, item);
 						GC.KeepAlive(this);
 						break;
 					}
-					if (tempSummaryElements[num2].ChildElements != null)
+					if (tempSummaryElements[index].ChildElements != null)
 					{
 						IList<SummaryTreeViewItem> list = tempSummaryElements;
-						if (addAfterReferenceCmd(item, list[num2].ChildElements, hRefItem))
+						if (addAfterReferenceCmd(item, list[index].ChildElements, hRefItem))
 						{
 							GC.KeepAlive(this);
 							break;
 						}
 					}
-					num2++;
-					if (num2 >= tempSummaryElements.Count)
+					index++;
+					if (index >= tempSummaryElements.Count)
 					{
 						break;
 					}
@@ -3458,21 +3458,21 @@ namespace PcDmisViewModels
 
 		private markstatus setMarkStatusOnParent(SummaryTreeViewItem item)
 		{
-			int num = 0;
+			int childCount = 0;
 			// This recurses through nested groups. A nested group counts as one child, with the
 			// status that comes out of its own children.
 			markstatus markstatus = markstatus.Marked;
-			bool flag = false;
+			bool isPartiallyMarked = false;
 			foreach (SummaryTreeViewItem childElement in item.ChildElements)
 			{
 				if (childElement.ChildElements == null)
 				{
-					if (num != 0)
+					if (childCount != 0)
 					{
 						if (markstatus != childElement.MarkedStatus)
 						{
 							item.MarkedStatus = markstatus.PartiallyMarked;
-							flag = true;
+							isPartiallyMarked = true;
 						}
 					}
 					else
@@ -3480,21 +3480,21 @@ namespace PcDmisViewModels
 						markstatus = childElement.MarkedStatus;
 					}
 				}
-				else if (num != 0)
+				else if (childCount != 0)
 				{
 					if (markstatus != setMarkStatusOnParent(childElement))
 					{
 						item.MarkedStatus = markstatus.PartiallyMarked;
-						flag = true;
+						isPartiallyMarked = true;
 					}
 				}
 				else
 				{
 					markstatus = setMarkStatusOnParent(childElement);
 				}
-				num++;
+				childCount++;
 			}
-			if (item.ChildElements.Count == num && !flag)
+			if (item.ChildElements.Count == childCount && !isPartiallyMarked)
 			{
 				item.MarkedStatus = markstatus;
 			}
@@ -3737,40 +3737,40 @@ namespace PcDmisViewModels
 
 		private GraphElementStatus setShowHideStatusOnParent(SummaryTreeViewItem item)
 		{
-			int num = 0;
+			int childCount = 0;
 			GraphElementStatus graphElementStatus = GraphElementStatus.Hide;
-			bool flag = false;
+			bool isPartiallyHidden = false;
 			foreach (SummaryTreeViewItem childElement in item.ChildElements)
 			{
 				// Only leaf children with graphics start the comparison. Nested groups are
 				// compared against the status already written on item.
 				if (childElement.ChildElements == null && childElement.HasGraphElement)
 				{
-					if (num != 0)
+					if (childCount != 0)
 					{
 						if (graphElementStatus != childElement.ShownStatus)
 						{
 							item.ShownStatus = GraphElementStatus.PartiallyHidden;
-							flag = true;
+							isPartiallyHidden = true;
 						}
 					}
 					else
 					{
 						graphElementStatus = childElement.ShownStatus;
 					}
-					num++;
-					if (!flag)
+					childCount++;
+					if (!isPartiallyHidden)
 					{
 						item.ShownStatus = graphElementStatus;
 					}
 				}
 				else if (childElement.ChildElements != null)
 				{
-					GraphElementStatus graphElementStatus2 = setShowHideStatusOnParent(childElement);
-					if (graphElementStatus2 != item.ShownStatus)
+					GraphElementStatus childStatus = setShowHideStatusOnParent(childElement);
+					if (childStatus != item.ShownStatus)
 					{
 						item.ShownStatus = GraphElementStatus.PartiallyHidden;
-						flag = true;
+						isPartiallyHidden = true;
 					}
 				}
 			}
@@ -3824,7 +3824,7 @@ namespace PcDmisViewModels
 		[return: MarshalAs(UnmanagedType.U1)]
 		private bool OnlyFeaturesSelected()
 		{
-			bool flag = true;
+			bool onlyFeatures = true;
 			// A single selected item must be of this group type. With more items, each group must
 			// contain only handled commands, and each plain item must be handled.
 			if (SelectedTreeViewItems.Count == 1)
@@ -3836,28 +3836,28 @@ namespace PcDmisViewModels
 					return false;
 				}
 			}
-			foreach (SummaryTreeViewItem summaryTreeViewItem2 in SelectedTreeViewItems)
+			foreach (SummaryTreeViewItem selectedItem in SelectedTreeViewItems)
 			{
-				if (summaryTreeViewItem2 == null)
+				if (selectedItem == null)
 				{
 					continue;
 				}
-				if (summaryTreeViewItem2.CommandType == 752)
+				if (selectedItem.CommandType == 752)
 				{
-					flag = isFeature(summaryTreeViewItem2);
-					if (!flag)
+					onlyFeatures = isFeature(selectedItem);
+					if (!onlyFeatures)
 					{
 						break;
 					}
 				}
-				else if (!Module1.IsHandledCommand(summaryTreeViewItem2.CommandType))
+				else if (!Module1.IsHandledCommand(selectedItem.CommandType))
 				{
-					flag = false;
+					onlyFeatures = false;
 					break;
 				}
 			}
 			GC.KeepAlive(this);
-			return flag;
+			return onlyFeatures;
 		}
 
 		/// <summary>
