@@ -181,21 +181,20 @@ namespace PcDmisViewModels
 			}
 			set
 			{
-				int num;
+				int changed;
 				// Checks for a change before storing the value, so PropertyChanged is raised only
 				// when the index really differs. The same pattern is used for the other index and
 				// flag setters below.
 				if (this.methodIndex == value)
 				{
-					num = 0;
+					changed = 0;
 				}
 				else
 				{
-					num = 1;
+					changed = 1;
 				}
 				this.methodIndex = value;
-				byte b = (byte)num;
-				if (b != 0)
+				if (changed != 0)
 				{
 					this.RaisePropertyChanged("MethodIndex");
 				}
@@ -210,18 +209,17 @@ namespace PcDmisViewModels
 			}
 			set
 			{
-				int num;
+				int changed;
 				if (this.materialIndex == value)
 				{
-					num = 0;
+					changed = 0;
 				}
 				else
 				{
-					num = 1;
+					changed = 1;
 				}
 				this.materialIndex = value;
-				byte b = (byte)num;
-				if (b != 0)
+				if (changed != 0)
 				{
 					this.RaisePropertyChanged("MaterialIndex");
 				}
@@ -236,18 +234,17 @@ namespace PcDmisViewModels
 			}
 			set
 			{
-				int num;
+				int changed;
 				if (this.partSensorsIndex == value)
 				{
-					num = 0;
+					changed = 0;
 				}
 				else
 				{
-					num = 1;
+					changed = 1;
 				}
 				this.partSensorsIndex = value;
-				byte b = (byte)num;
-				if (b != 0)
+				if (changed != 0)
 				{
 					this.RaisePropertyChanged("PartSensorsIndex");
 				}
@@ -266,9 +263,9 @@ namespace PcDmisViewModels
 			}
 			set
 			{
-				bool flag = this.lowThreshold != value;
+				bool changed = this.lowThreshold != value;
 				this.lowThreshold = value;
-				if (flag)
+				if (changed)
 				{
 					this.RaisePropertyChanged("LowThreshold");
 				}
@@ -283,9 +280,9 @@ namespace PcDmisViewModels
 			}
 			set
 			{
-				bool flag = this.highThreshold != value;
+				bool changed = this.highThreshold != value;
 				this.highThreshold = value;
-				if (flag)
+				if (changed)
 				{
 					this.RaisePropertyChanged("HighThreshold");
 				}
@@ -348,18 +345,17 @@ namespace PcDmisViewModels
 			[param: MarshalAs(UnmanagedType.U1)]
 			set
 			{
-				int num;
+				int changed;
 				if (this.isDefaultPartSensorEnabled == value)
 				{
-					num = 0;
+					changed = 0;
 				}
 				else
 				{
-					num = 1;
+					changed = 1;
 				}
 				this.isDefaultPartSensorEnabled = value;
-				byte b = (byte)num;
-				if (b != 0)
+				if (changed != 0)
 				{
 					this.RaisePropertyChanged("IsDefaultPartSensorEnabled");
 				}
@@ -376,18 +372,17 @@ namespace PcDmisViewModels
 			[param: MarshalAs(UnmanagedType.U1)]
 			set
 			{
-				int num;
+				int changed;
 				if (this.isMultiplePartSensors == value)
 				{
-					num = 0;
+					changed = 0;
 				}
 				else
 				{
-					num = 1;
+					changed = 1;
 				}
 				this.isMultiplePartSensors = value;
-				byte b = (byte)num;
-				if (b != 0)
+				if (changed != 0)
 				{
 					this.RaisePropertyChanged("IsMultiplePartSensors");
 				}
@@ -471,16 +466,16 @@ namespace PcDmisViewModels
 			// Clearing and re-adding the items makes the bound collection report the changed
 			// element states, which do not raise notifications of their own.
 			this.Sensors.Clear();
-			int num = 0;
+			int index = 0;
 			if (0 < this.sensors.Count)
 			{
 				do
 				{
 					ObservableCollection<SensorDataElement> targetSensors = this.Sensors;
-					SensorDataElement item = this.sensors[num];
+					SensorDataElement item = this.sensors[index];
 					targetSensors.Add(item);
 				}
-				while (++num < this.sensors.Count);
+				while (++index < this.sensors.Count);
 			}
 			GC.KeepAlive(this);
 		}

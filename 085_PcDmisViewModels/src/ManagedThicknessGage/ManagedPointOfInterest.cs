@@ -123,19 +123,18 @@ namespace PcDmisViewModels.ManagedThicknessGage
 			[param: MarshalAs(UnmanagedType.U1)]
 			set
 			{
-				byte b;
+				byte changed;
 				if (this.reportThickness == value)
 				{
-					b = 0;
+					changed = 0;
 				}
 				else
 				{
-					b = 1;
+					changed = 1;
 				}
-				byte b2 = b;
 				// IsDirty is OR-ed rather than overwritten, so setting the same value again keeps
 				// a dirty flag left by an earlier change.
-				this.IsDirty = this.IsDirty || (b2 != 0);
+				this.IsDirty = this.IsDirty || (changed != 0);
 				this.reportThickness = value;
 				this.ThicknessToolTip = this.getToolTip(value, this.thicknessAvailable);
 				// Raised unconditionally, even when the value did not change.
@@ -162,17 +161,16 @@ namespace PcDmisViewModels.ManagedThicknessGage
 			[param: MarshalAs(UnmanagedType.U1)]
 			set
 			{
-				byte b;
+				byte changed;
 				if (this.reportPrimaryDropPoint == value)
 				{
-					b = 0;
+					changed = 0;
 				}
 				else
 				{
-					b = 1;
+					changed = 1;
 				}
-				byte b2 = b;
-				this.IsDirty = this.IsDirty || (b2 != 0);
+				this.IsDirty = this.IsDirty || (changed != 0);
 				this.reportPrimaryDropPoint = value;
 				this.PrimaryDropPointToolTip = this.getToolTip(value, this.primaryDropPointAvailable);
 				this.RaisePropertyChanged("ReportPrimaryDropPoint");
@@ -198,17 +196,16 @@ namespace PcDmisViewModels.ManagedThicknessGage
 			[param: MarshalAs(UnmanagedType.U1)]
 			set
 			{
-				byte b;
+				byte changed;
 				if (this.reportSecondaryDropPoint == value)
 				{
-					b = 0;
+					changed = 0;
 				}
 				else
 				{
-					b = 1;
+					changed = 1;
 				}
-				byte b2 = b;
-				this.IsDirty = this.IsDirty || (b2 != 0);
+				this.IsDirty = this.IsDirty || (changed != 0);
 				this.reportSecondaryDropPoint = value;
 				this.SecondaryDropPointToolTip = this.getToolTip(value, this.secondaryDropPointAvailable);
 				this.RaisePropertyChanged("ReportSecondaryDropPoint");

@@ -279,8 +279,7 @@ namespace PcDmisViewModels.ManagedThicknessGage
 #endif
                 if (!this.HasSimpleCurves)
                 {
-                    string caption = "PC-DMIS";
-                    MessageBox.Show(PcDmisShared.Properties.Resources.ThicknessGageNotSimpleCurve, caption);
+                    MessageBox.Show(PcDmisShared.Properties.Resources.ThicknessGageNotSimpleCurve, "PC-DMIS");
                     return false;
                 }
                 // Smoothness is checked only after the curves pass as simple, so the user sees one
@@ -290,8 +289,7 @@ namespace PcDmisViewModels.ManagedThicknessGage
 #endif
                 if (!this.HasOkSmoothness)
                 {
-                    string text2 = "PC-DMIS";
-                    MessageBox.Show(PcDmisShared.Properties.Resources.ThicknessGageWavyCurve, text2);
+                    MessageBox.Show(PcDmisShared.Properties.Resources.ThicknessGageWavyCurve, "PC-DMIS");
                     return false;
                 }
             }
