@@ -40,16 +40,16 @@ namespace PcDmisViewModels
 		[return: MarshalAs(UnmanagedType.U1)]
 		public unsafe bool IsDisposed()
 		{
-			int num;
+			int disposed;
 			if (!this.isDisposed && this.nativePointer != null)
 			{
-				num = 0;
+				disposed = 0;
 			}
 			else
 			{
-				num = 1;
+				disposed = 1;
 			}
-			return (byte)num != 0;
+			return disposed != 0;
 		}
 
 		public void TryNotDisposed()

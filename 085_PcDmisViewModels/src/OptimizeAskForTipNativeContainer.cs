@@ -54,10 +54,10 @@ public sealed partial class OptimizeAskForTipNativeContainer : IDisposable
 		if (!this.isDisposed && nativePointer != null)
 		{
 			isDisposed = 0;
-			return (byte)isDisposed != 0;
+			return isDisposed != 0;
 		}
 		isDisposed = 1;
-		return (byte)isDisposed != 0;
+		return isDisposed != 0;
 	}
 
 	public void TryNotDisposed()
