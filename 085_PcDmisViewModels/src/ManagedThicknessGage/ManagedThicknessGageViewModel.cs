@@ -381,7 +381,7 @@ namespace PcDmisViewModels.ManagedThicknessGage
     }
 }
 
-namespace b
+namespace CrtImplementationDetails
 {
     using System;
     using System.Collections;
