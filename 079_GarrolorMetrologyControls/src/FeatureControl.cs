@@ -587,11 +587,11 @@ namespace Garrolor.Metrology.Controls
       // Swaps positions with the neighbour above in SelectedItems. No check is made for index 0;
       // the buttons from UpdateCanMove are meant to prevent that call. The list order itself only
       // changes when DoReorder runs. The MoveUp and MoveDown flags mark the pair until then.
-      ListItem item2 = SelectedItems[currentIndex - 1];
-      item2.SelectedPosition++;
+      ListItem neighbour = SelectedItems[currentIndex - 1];
+      neighbour.SelectedPosition++;
       item.SelectedPosition--;
 
-      item2.MoveDown = true;
+      neighbour.MoveDown = true;
       item.MoveUp = true;
     }
 
@@ -604,11 +604,11 @@ namespace Garrolor.Metrology.Controls
       int currentIndex = SelectedItems.IndexOf(item);
       // Mirror of MoveSelectedItemUp using the neighbour below; there is no check for the last
       // index.
-      ListItem item2 = SelectedItems[currentIndex + 1];
-      item2.SelectedPosition--;
+      ListItem neighbour = SelectedItems[currentIndex + 1];
+      neighbour.SelectedPosition--;
       item.SelectedPosition++;
 
-      item2.MoveUp = true;
+      neighbour.MoveUp = true;
       item.MoveDown = true;
     }
 
