@@ -1711,19 +1711,19 @@ namespace PcDmisViewModels
 				{
 					if (tempSummaryElement.hItem == hTreeItem)
 					{
-						string commandName2 = tempSummaryElement.CommandName;
+						string commandName = tempSummaryElement.CommandName;
 						GC.KeepAlive(this);
-						return commandName2;
+						return commandName;
 					}
 					if (tempSummaryElement.ChildElements == null)
 					{
 						continue;
 					}
-					string itemText2 = getItemText(tempSummaryElement.ChildElements, hTreeItem);
-					if (itemText2 != null)
+					string itemText = getItemText(tempSummaryElement.ChildElements, hTreeItem);
+					if (itemText != null)
 					{
 						GC.KeepAlive(this);
-						return itemText2;
+						return itemText;
 					}
 				}
 			}
@@ -2093,9 +2093,9 @@ namespace PcDmisViewModels
 			}
 			else if (tempSummaryElements.Count > 0)
 			{
-				ulong hItem2 = tempSummaryElements[0].hItem;
+				ulong hItem = tempSummaryElements[0].hItem;
 				GC.KeepAlive(this);
-				return hItem2;
+				return hItem;
 			}
 			GC.KeepAlive(this);
 			return 0uL;
@@ -3091,8 +3091,8 @@ namespace PcDmisViewModels
 			border.Height = 40.0;
 			border.Width = width;
 			border.Opacity = 0.5;
-			BrushConverter brushConverter2 = new BrushConverter();
-			border.Background = brushConverter2.ConvertFrom("#FF0097BA") as SolidColorBrush;
+			BrushConverter backgroundConverter = new BrushConverter();
+			border.Background = backgroundConverter.ConvertFrom("#FF0097BA") as SolidColorBrush;
 			border.Child = textBlock;
 			GC.KeepAlive(this);
 			return border;
@@ -3706,8 +3706,8 @@ namespace PcDmisViewModels
 			DeleteTreeView method = deleteTreeViewItemUsingDispatcher;
 			// The boxed state must be a ulong, because the unboxing cast throws for any other
 			// type.
-			ulong hTreeItem2 = (ulong)hTreeItem;
-			object[] args = new object[1] { hTreeItem2 };
+			ulong hItem = (ulong)hTreeItem;
+			object[] args = new object[1] { hItem };
 			DispatcherHelper.UIDispatcher.Invoke(method, DispatcherPriority.SystemIdle, args);
 			GC.KeepAlive(this);
 		}

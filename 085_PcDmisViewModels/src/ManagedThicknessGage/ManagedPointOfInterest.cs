@@ -332,9 +332,9 @@ namespace PcDmisViewModels.ManagedThicknessGage
 			// A single zero point is used as position, vector, nominal and actual, and Point,
 			// ThicknessBottom and GageBottom all share one object. Replace these objects rather
 			// than mutating them, or all three will change together.
-			ManagedPoint3 managedPoint = new ManagedPoint3(0.0, 0.0, 0.0);
-			ManagedPoint managedPoint2 = new ManagedPoint(managedPoint, managedPoint);
-			this.Point = new ManagedMeasuredPoint(managedPoint2, managedPoint2);
+			ManagedPoint3 zero = new ManagedPoint3(0.0, 0.0, 0.0);
+			ManagedPoint zeroPoint = new ManagedPoint(zero, zero);
+			this.Point = new ManagedMeasuredPoint(zeroPoint, zeroPoint);
 			this.ThicknessBottom = this.Point;
 			this.GageBottom = this.ThicknessBottom;
 		}
