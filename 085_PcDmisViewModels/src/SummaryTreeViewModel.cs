@@ -3372,8 +3372,7 @@ namespace PcDmisViewModels
 					{
 						if (summaryElements[index].ChildElements != null)
 						{
-							CustomCollection customCollection = summaryElements;
-							if (addAfterReferenceCmd(item, customCollection[index].ChildElements, hRefItem))
+							if (addAfterReferenceCmd(item, summaryElements[index].ChildElements, hRefItem))
 							{
 								return;
 							}
@@ -3404,8 +3403,7 @@ namespace PcDmisViewModels
 					}
 					if (tempSummaryElements[index].ChildElements != null)
 					{
-						IList<SummaryTreeViewItem> list = tempSummaryElements;
-						if (addAfterReferenceCmd(item, list[index].ChildElements, hRefItem))
+						if (addAfterReferenceCmd(item, tempSummaryElements[index].ChildElements, hRefItem))
 						{
 							GC.KeepAlive(this);
 							break;

@@ -471,9 +471,7 @@ namespace PcDmisViewModels
 			{
 				do
 				{
-					ObservableCollection<SensorDataElement> targetSensors = this.Sensors;
-					SensorDataElement item = this.sensors[index];
-					targetSensors.Add(item);
+					this.Sensors.Add(this.sensors[index]);
 				}
 				while (++index < this.sensors.Count);
 			}
