@@ -1,5 +1,5 @@
-// Missing from the decompiled part: the managed ring-buffer strategy enum that NativeModule's ToManaged/ToNative cast
-// to and from, and the frame descriptor's ringBufferStrategy field holds. Written from those uses.
+// The managed ring-buffer strategy enum that NativeModule's ToManaged/ToNative cast to and from, and the frame
+// descriptor's ringBufferStrategy field holds.
 namespace ScanLibCSharpNS
 {
     /// <summary>

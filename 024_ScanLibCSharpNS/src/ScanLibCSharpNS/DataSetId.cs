@@ -1,5 +1,5 @@
-// Missing from the decompiled part: the managed id of a data set held on the sensor, written from NativeModule's
-// ToNative/ToManaged (None and the four mapped sets) and from 061, which loads a calibration file as Auto or UserDefined.
+// The managed id of a data set held on the sensor: None and the four sets NativeModule's ToNative/ToManaged map, and
+// Auto or UserDefined, as the service tool (ServiceToolUserControl) loads a calibration file.
 namespace ScanLibCSharpNS
 {
     /// <summary>
