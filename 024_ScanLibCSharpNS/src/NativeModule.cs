@@ -2151,26 +2151,26 @@ internal partial class NativeModule
 
 	internal static int TranslateOpenMode(int _Mode)
 	{
-		int num = 0;
+		int translated = 0;
 		// A missing mode bit 1 sets 4 and a missing bit 2 sets 2, while bit 8 is kept as 8 and bit
 		// 4 moves to 16. For example, mode 1 gives 2 and mode 3 gives 0.
 		if ((_Mode & 1) == 0)
 		{
-			num |= 4;
+			translated |= 4;
 		}
 		if ((_Mode & 2) == 0)
 		{
-			num |= 2;
+			translated |= 2;
 		}
 		if ((_Mode & 8) != 0)
 		{
-			num |= 8;
+			translated |= 8;
 		}
 		if ((_Mode & 4) != 0)
 		{
-			num |= 16;
+			translated |= 16;
 		}
-		return num;
+		return translated;
 	}
 
 	internal unsafe static std.qd* StringListAllocatorFromPair(std.qv* self)
@@ -3619,7 +3619,7 @@ internal partial class NativeModule
 	{
 		// The flag records whether the domain count was raised. Cleanup must then lower it exactly
 		// once, and never when the increment did not happen.
-		bool flag = false;
+		bool domainCountRaised = false;
 		RuntimeHelpers.PrepareConstrainedRegions();
 		try
 		{
@@ -3633,7 +3633,7 @@ internal partial class NativeModule
 			finally
 			{
 				Interlocked.Increment(ref ees);
-				flag = true;
+				domainCountRaised = true;
 			}
 			// Each init step may replace the handle string first, so a failure reports the message
 			// of the stage that was running.
@@ -3641,7 +3641,7 @@ internal partial class NativeModule
 		}
 		catch (Exception ex)
 		{
-			if (flag)
+			if (domainCountRaised)
 			{
 				Cleanup(self, ex);
 			}
@@ -3651,7 +3651,7 @@ internal partial class NativeModule
 		}
 		catch
 		{
-			if (flag)
+			if (domainCountRaised)
 			{
 				Cleanup(self, null);
 			}
