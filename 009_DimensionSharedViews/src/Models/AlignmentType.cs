@@ -14,7 +14,7 @@ namespace DimensionSharedViews.Models
         DatumReferenceFrame,
         [LocalizableDescription(nameof(Resources.CurrentAlignment), typeof(Resources))]
         CurrentAlignment,
-        // 063's output alignment other than the datum reference frame.
+        // GeometricToleranceView's output alignment other than the datum reference frame.
         FWD
     }
 }

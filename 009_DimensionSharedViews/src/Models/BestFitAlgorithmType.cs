@@ -11,7 +11,7 @@ namespace DimensionSharedViews.Models
         MinMax,
         VectorMinMax,
         Optimized,
-        // The fallback value of 035's algorithm converter.
+        // The fallback value of ExactMeasureGdtView's algorithm converter.
         BestFit,
     }
 }

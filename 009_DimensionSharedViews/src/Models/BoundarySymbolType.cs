@@ -9,7 +9,7 @@ namespace DimensionSharedViews.Models
         RFS = 9680,
         LMB = 9665,
         MMB = 9664,
-        // Datum boundaries of 035's and 063's frame editors (distinct values, no glyph code).
+        // Datum boundaries of ExactMeasureGdtView's and GeometricToleranceView's frame editors (distinct values, no glyph code).
         Intersectedplanes = 1,
         ProjectionZone = 2,
         Freestatezone = 3,

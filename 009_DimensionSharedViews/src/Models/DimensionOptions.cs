@@ -42,7 +42,7 @@ namespace DimensionSharedViews.Models
         [LocalizedEnum.LocalizableDescription("Z", typeof(Resources))] PLANAR_Z,
         [LocalizedEnum.LocalizableDescription("RadialArc", typeof(Resources))] FCF_PLANAR_RADIAL_ARC,
         [LocalizedEnum.LocalizableDescription("RightAngleToRadial", typeof(Resources))] PLANAR_RIGHT_ANGLE_TO_RADIAL,
-        // The plane and radial choices of 063's planar zone dialog.
+        // The plane and radial choices of GeometricToleranceView's planar zone dialog.
         XY,
         XZ,
         YZ,
@@ -85,7 +85,7 @@ namespace DimensionSharedViews.Models
         AB = 2,
         ABC = 3,
 
-        // The same states under the names 063 uses: Datum_X is the first datum still to define,
+        // The same states under the names GeometricToleranceView uses: Datum_X is the first datum still to define,
         // PrimaryX the last one defined.
         Datum_A = None,
         Datum_B = A,
@@ -109,7 +109,7 @@ namespace DimensionSharedViews.Models
         Single,
         Composite,
         Perunit,
-        // 063's segment kinds: a lower segment of a composite frame, a tolerance segment.
+        // GeometricToleranceView's segment kinds: a lower segment of a composite frame, a tolerance segment.
         Lower,
         Tolerance,
     }
@@ -154,7 +154,7 @@ namespace DimensionSharedViews.Models
     {
         [LocalizedEnum.LocalizableDescription("NOMINAL_WITH_DEVIATIONS", typeof(Resources))] DEVIATION_LIMIT_MODE,
         [LocalizedEnum.LocalizableDescription("TOLERANCE_CODE", typeof(Resources))] TOLERANCE_CODE_MODE,
-        // 063: size at maximum material condition, without +/- tolerances.
+        // GeometricToleranceView: size at maximum material condition, without +/- tolerances.
         Mmc,
     }
 
@@ -181,7 +181,7 @@ namespace DimensionSharedViews.Models
         X,
         Composite,
         UnComposite,
-        // The symbols of 035's and 063's frame editors that this list lacked.
+        // The symbols of ExactMeasureGdtView's and GeometricToleranceView's frame editors.
         Profile,
         Datum,
         Distance,
@@ -195,7 +195,7 @@ namespace DimensionSharedViews.Models
     {
         Translation = 0x0001,
         None = 0x0000,
-        // 063's datum translation symbols: the ISO separator and a fixed datum.
+        // GeometricToleranceView's datum translation symbols: the ISO separator and a fixed datum.
         Separator = 0x0002,
         Fixed = 0x0003,
     }
@@ -269,7 +269,7 @@ namespace DimensionSharedViews.Models
     {
         Axis,
         Vector,
-        // The planar and radial zones of 035's and 063's planar zone dialogs.
+        // The planar and radial zones of ExactMeasureGdtView's and GeometricToleranceView's planar zone dialogs.
         Planar,
         Radial,
         CompositePlanarZone,

@@ -19,7 +19,7 @@ namespace DimensionSharedViews.Models
         [LocalizableDescription(nameof(Resources.ConstrainedL2), typeof(Resources))]
         ConstrainedL2,
 
-        // 063's fitting choices.
+        // GeometricToleranceView's fitting choices.
         Normal,
         RegularB,
         RegularC

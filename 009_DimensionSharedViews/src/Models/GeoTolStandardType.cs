@@ -16,7 +16,7 @@ namespace DimensionSharedViews.Models
         [LocalizableDescription(nameof(Resources.ASMEStandard), typeof(Resources))]
         ASME,
 
-        // 063's standards (editions and the older frame editor).
+        // GeometricToleranceView's standards (editions and the older frame editor).
         Legacy,
         GDT,
         Asme2009,

@@ -19,7 +19,7 @@ namespace DimensionSharedViews.Models
         [LocalizableDescription(nameof(Resources.CircularElements), typeof(Resources))]
         CircularElements,
 
-        // 063's size options: no indicator given (blank), maximum.
+        // GeometricToleranceView's size options: no indicator given (blank), maximum.
         NoIndicatorSpecified,
         Max
     }

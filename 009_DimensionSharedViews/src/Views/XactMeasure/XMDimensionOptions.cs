@@ -19,7 +19,7 @@ namespace DimensionSharedViews.Views.XactMeasure
         Multiple,
         Composite,
         Perunit,
-        // 035's states of its two-line frame editor.
+        // ExactMeasureGdtView's states of its two-line frame editor.
         Basic,
         Standard
     }
@@ -27,14 +27,14 @@ namespace DimensionSharedViews.Views.XactMeasure
     public enum Segment1DatumState
     {
         Segment1DatAToAdd, Segment1DatBToAdd, Segment1DatCToAdd, Segment1ABC, Segment1A, Segment1AB, Segment1NoDatum,
-        // The same states under the names 035 uses: HasDatumX is the datum slot to fill next.
+        // The same states under the names ExactMeasureGdtView uses: HasDatumX is the datum slot to fill next.
         HasDatumA = Segment1DatAToAdd, HasDatumB = Segment1DatBToAdd, HasDatumC = Segment1DatCToAdd, None = Segment1NoDatum
     }
 
     public enum Segment2DatumState
     {
         Segment2DatAToAdd, Segment2DatBToAdd, Segment2DatCToAdd, Segment2ABC, Segment2A, Segment2AB, Segment2NoDatum,
-        // The same states under the names 035 uses: HasDatumX is the datum slot to fill next.
+        // The same states under the names ExactMeasureGdtView uses: HasDatumX is the datum slot to fill next.
         HasDatumA = Segment2DatAToAdd, HasDatumB = Segment2DatBToAdd, HasDatumC = Segment2DatCToAdd, None = Segment2NoDatum
     }
 
