@@ -3,8 +3,8 @@ using System.Windows.Forms;
 namespace Cannoli.Services
 {
     /// <summary>
-    /// The name prompt that InputBoxNameRetriever asks for under Cannoli.Services: 039's WinForms InputBox, its answer
-    /// kept in Response.
+    /// The name prompt that InputBoxNameRetriever asks for under Cannoli.Services: the WinForms Services.InputBox, its
+    /// answer kept in Response.
     /// </summary>
     public class InputBox
     {

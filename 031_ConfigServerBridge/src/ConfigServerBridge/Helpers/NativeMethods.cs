@@ -4,8 +4,8 @@ using System.Runtime.InteropServices;
 namespace ConfigServerBridge.Helpers
 {
     /// <summary>
-    /// The Win32 PostMessage that ClientApplicationHelper posts the host's import messages with (as 011 and 056
-    /// declare it for their own messages).
+    /// The Win32 PostMessage that ClientApplicationHelper posts the host's import messages with (as DefaultsDialog and
+    /// LaunchHelpDialog declare it for their own messages).
     /// </summary>
     internal static class NativeMethods
     {
