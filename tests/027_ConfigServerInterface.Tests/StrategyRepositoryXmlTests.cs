@@ -16,7 +16,7 @@ namespace ConfigServerInterface.Tests
 
         public StrategyRepositoryXmlTests()
         {
-            _dir = Path.Combine(Path.GetTempPath(), "i19-027-" + Guid.NewGuid().ToString("N")) + Path.DirectorySeparatorChar;
+            _dir = Path.Combine(Path.GetTempPath(), "StrategyRepositoryXmlTests-" + Guid.NewGuid().ToString("N")) + Path.DirectorySeparatorChar;
             Directory.CreateDirectory(_dir);
             Environment.SetEnvironmentVariable("PCDMIS_SETTINGS_DIR", Path.Combine(_dir, "settings"));
             ArgumentListInfo.PathXmlData = "DataPath:" + _dir;

@@ -22,7 +22,7 @@ namespace ConfigServerBridge.Tests
 
         public SensorMappingTests()
         {
-            _dir = Path.Combine(Path.GetTempPath(), "i19-031-" + Guid.NewGuid().ToString("N"));
+            _dir = Path.Combine(Path.GetTempPath(), "SensorMappingTests-" + Guid.NewGuid().ToString("N"));
             Directory.CreateDirectory(_dir);
             File.Copy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Block.mapXML"), Path.Combine(_dir, "Block.mapXML"));
             // As the host starts the editor: SensorMappingFile: names the part program, the mapping lies beside it.

@@ -31,7 +31,7 @@ namespace Services.Tests
 
         public StrategyRepositoryWrapperTests()
         {
-            _dir = Path.Combine(Path.GetTempPath(), "i19-039-" + Guid.NewGuid().ToString("N")) + Path.DirectorySeparatorChar;
+            _dir = Path.Combine(Path.GetTempPath(), "StrategyRepositoryWrapperTests-" + Guid.NewGuid().ToString("N")) + Path.DirectorySeparatorChar;
             Directory.CreateDirectory(_dir);
             Environment.SetEnvironmentVariable("PCDMIS_SETTINGS_DIR", Path.Combine(_dir, "settings"));
             ArgumentListInfo.PathXmlData = "DataPath:" + _dir;

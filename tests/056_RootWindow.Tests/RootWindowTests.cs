@@ -40,8 +40,8 @@ namespace RootWindow.Tests
         [Fact]
         public void FactoryDefaultStrategiesShowTheirParametersAndAnEditedValueIsSaved()
         {
-            // The editor's data folder (DataPath:) and settings (Version:); the factory defaults come from 027.
-            string dir = Path.Combine(Path.GetTempPath(), "i29-056-" + Guid.NewGuid().ToString("N")) + Path.DirectorySeparatorChar;
+            // The editor's data folder (DataPath:) and settings (Version:); the factory defaults come from ConfigServerInterface.
+            string dir = Path.Combine(Path.GetTempPath(), "RootWindowTests-" + Guid.NewGuid().ToString("N")) + Path.DirectorySeparatorChar;
             Directory.CreateDirectory(dir);
             Environment.SetEnvironmentVariable("PCDMIS_SETTINGS_DIR", Path.Combine(dir, "settings"));
             ArgumentListInfo.PathXmlData = "DataPath:" + dir;
