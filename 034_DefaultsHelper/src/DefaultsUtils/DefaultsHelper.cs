@@ -44,7 +44,7 @@ namespace DefaultsUtils
 
             // A HashSet collapses repeat feature types, so each command is listed once even if
             // several strategies share it.
-            HashSet<FeatureTypeEnum> _strategies = new HashSet<FeatureTypeEnum>();  // something to store our strategies in
+            HashSet<FeatureTypeEnum> commandTypes = new HashSet<FeatureTypeEnum>();  // something to store our command types in
 
             if (strategies != null)
             {
@@ -60,12 +60,12 @@ namespace DefaultsUtils
                     // the current probe mode.
                     if (GetProbeMode(strategy) == probeMachineMode)
                     {
-                        _strategies.Add(strategy.FeatureType);
+                        commandTypes.Add(strategy.FeatureType);
                     }
                 }
             }
         
-            return _strategies;  // return it all
+            return commandTypes;  // return it all
         }
 
         public IEnumerable<FeatureTypeEnum> GetAllowedVisionCommandTypes()
