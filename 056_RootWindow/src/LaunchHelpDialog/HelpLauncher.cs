@@ -16,11 +16,10 @@ namespace LaunchHelpDialog
                 return;
             }
             // The help ID is added to 0x00080000, so help ID 12 gives 0x0008000C.
-            IntPtr wParam = new IntPtr(0x00080000 + _helpID);
-            IntPtr lParam = new IntPtr(0x00000000);
-            // lParam and wParam are passed in swapped positions, so the offset help ID reaches the
-            // host as lParam and zero as wParam.
-            NativeMethods.PostMessage(mainWndHWND, NativeMethods.OnHelpDialog, lParam, wParam);
+            IntPtr lParam = new IntPtr(0x00080000 + _helpID);
+            IntPtr wParam = new IntPtr(0x00000000);
+            // The offset help ID reaches the host as lParam and zero as wParam.
+            NativeMethods.PostMessage(mainWndHWND, NativeMethods.OnHelpDialog, wParam, lParam);
         }
 
         IntPtr GetPcdmisMainFrameID()

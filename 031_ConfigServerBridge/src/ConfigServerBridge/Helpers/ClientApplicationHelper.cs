@@ -119,11 +119,10 @@ namespace ConfigServerBridge.Helpers
                 return;
             }
 
-            // The import code is sent in wParam and the sensor-mapping flag in lParam; the local
-            // names are swapped relative to their slots.
-            IntPtr lParam = (IntPtr)APP_DO_MAPPED_IMPORT;
-            IntPtr wParam = sensorMapping ? (IntPtr)1 : (IntPtr)0;
-            NativeMethods.PostMessage(InteractorMainFrameID, APP_WM_APP_INFO_MESSGE, lParam, wParam);
+            // The import code is sent in wParam and the sensor-mapping flag in lParam.
+            IntPtr wParam = (IntPtr)APP_DO_MAPPED_IMPORT;
+            IntPtr lParam = sensorMapping ? (IntPtr)1 : (IntPtr)0;
+            NativeMethods.PostMessage(InteractorMainFrameID, APP_WM_APP_INFO_MESSGE, wParam, lParam);
         }
 
         public static bool IsProcessOpen(string i_Name)
