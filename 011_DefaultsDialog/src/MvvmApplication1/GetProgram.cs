@@ -37,7 +37,7 @@ namespace MvvmApplication1
             // exists yet.
             if (System.Windows.Application.Current == null)
             {
-                System.Windows.Application app = new System.Windows.Application();
+                new System.Windows.Application();
             }
 
             System.Windows.Application.Current.Resources.MergedDictionaries.Add(
