@@ -17,7 +17,7 @@ Partial Public Class Calibrator
     ''' The writers read back the temporary data files of LeseMEs and LesePMs (formulas, recalls,
     ''' divisions, points), which LesePMs has closed. The mapping tables of UserDataPath\MappingData
     ''' and the stylus data of the plan's calibData folder are loaded here. AfM_schema names the
-    ''' schema version the PMI writers follow ("FDT 4.0 Schema V.1.02", see Calibrator.37).
+    ''' schema version the PMI writers follow ("FDT 4.0 Schema V.1.02", see Write_PMI_Profile_ProfileOfALine).
     ''' OPT1 to OPT3 are not used; Data_Export passes "". A cancel request ends the element lists
     ''' early; the document is still closed, so XML_Doc can load what was written.
     ''' </summary>
