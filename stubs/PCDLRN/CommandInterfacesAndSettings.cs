@@ -1,4 +1,4 @@
-// Stand-in for the host automation members 086_PcDmisDispatcher uses (added for 086): the command interfaces its
+// Stand-in for the host automation members PcDmisDispatcher uses: the command interfaces its
 // code casts to (ICommand, ICommands), the scan method of a scan command (ScanCommand.Method, BSCANMETH_ENUM), the mode
 // of a mode command (ModalCommand.ManDCCMode), a basic scan's hit data copied to its path, option states
 // (STATUS_VALUES), the current alignment and command of a part program's commands, the edit window's command and

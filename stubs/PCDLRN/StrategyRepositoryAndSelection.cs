@@ -1,4 +1,4 @@
-// Stand-in for the host automation members the strategy editor (031_ConfigServerBridge) uses (added for 031): the
+// Stand-in for the host automation members the strategy editor (ConfigServerBridge) uses: the
 // part program told where the measurement-strategy repository is (InjectRepositoryInfo) and reading a strategy group
 // from it (ReadMSEXml: <folder><group>.MSExml), feature highlighting in the graphics, the host's warning about
 // commands that refer to features about to be deleted, the host's string array (indexed from 1), and the quick

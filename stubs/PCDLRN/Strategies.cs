@@ -1,4 +1,4 @@
-// Stand-in for the host automation members 025_CalFileCreator uses (added for 025): a command's kind (a DCC feature,
+// Stand-in for the host automation members CalFileCreator uses: a command's kind (a DCC feature,
 // a basic scan), its measurement strategies (the current strategy's type number), a feature's data (the tip radius
 // of its hits) and its rows of hits, and the strategy numbers (ES_STRATEGIES).
 //

@@ -1,5 +1,5 @@
 // Stand-in for the measuring host's command member _ID (the command's ID under its hidden default name), which
-// 095_Alignment's Step3c reads (added for 095).
+// Alignment's Step3c reads.
 namespace PCDLRN
 {
     public partial class Command

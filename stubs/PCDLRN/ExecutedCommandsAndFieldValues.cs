@@ -1,4 +1,4 @@
-// Stand-in for the host automation members 004_Pcd2Excel uses (added for 004): the host's folder, a part program's
+// Stand-in for the host automation members Pcd2Excel uses: the host's folder, a part program's
 // executed commands and statistics count, a command's kind (dimension, statistics, trace field), its instances, its
 // fields read as values and by data type count, its qualified ("Ex") fields, its dimension, statistics and trace field
 // views, and expressions solved by the host (its language strings).

@@ -1,4 +1,4 @@
-// Stand-in for the host automation members 115_CalypsoConverter uses (added for 115): the host's transformation
+// Stand-in for the host automation members CalypsoConverter uses: the host's transformation
 // matrix (DmisMatrix), an alignment given by the axis normal to a work plane and an origin, turned about that axis
 // and moved; it carries points and vectors into the alignment (forward) and back out of it. Also: a command's field
 // as a number (cmd[field]) and the command before it (GetPrev), the host's UI language, a yes/no setting, the part

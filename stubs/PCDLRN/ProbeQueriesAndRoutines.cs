@@ -1,5 +1,5 @@
-// Stand-in for the host automation members 049_ExecutionTimeCalibrationTool uses (added for 049): a field's value as
-// the host's VARIANT (the command's default property, which 049 casts to numbers and enums).
+// Stand-in for the host automation members ExecutionTimeCalibrationTool uses: a field's value as
+// the host's VARIANT (the command's default property, which ExecutionTimeCalibrationTool casts to numbers and enums).
 using System.Globalization;
 
 namespace PCDLRN

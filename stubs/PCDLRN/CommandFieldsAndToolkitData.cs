@@ -1,8 +1,8 @@
-// Stand-in for the host automation members 032_RalraNor uses (added for 032): a command's fields read and written without
+// Stand-in for the host automation members RalraNor.PcdmisAutomationHelper uses: a command's fields read and written without
 // a type index (index 0), as parameterized properties (get_GetToggleValue), under a qualifier (the "Ex" calls, kept as
-// 004's ".Ex:" values), as expressions, and its toolkit data (the values a toolkit command or strategy keeps by key); a
+// the ".Ex:" values of ExecutedCommandsAndFieldValues.cs), as expressions, and its toolkit data (the values a toolkit command or strategy keeps by key); a
 // command's kind (measured feature), its hits, flow control, basic scan and dimension views; toolkit commands added by
-// their creation GUID; a range of commands removed; the host enums 032 names; the application's documents folder and
+// their creation GUID; a range of commands removed; the host enums RalraNor names; the application's documents folder and
 // text settings; the type of the host's ProgId (Host.GetTypeFromProgID); a command as a cursor (Next, Prev).
 //
 // File format additions (".<name> <text>" lines of a command):

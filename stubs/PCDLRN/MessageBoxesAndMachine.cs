@@ -1,4 +1,4 @@
-// Stand-in for the host automation members 101_PellaNor uses (added for 101): the host's message boxes as application
+// Stand-in for the host automation members PellaNor uses: the host's message boxes as application
 // events (OnOpenPCDMessageBox, OnClosePCDMessageBox), a command executed on its own (Command.Execute, which shows the
 // host's message box where the command asks the operator), the readout window by number, a machine command by its
 // number (the stand-in's device is a rotary probe wrist), a tip's number (what Tips.Add gives the host's callers) and

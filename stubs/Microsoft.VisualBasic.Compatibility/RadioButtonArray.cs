@@ -1,4 +1,4 @@
-// Stand-in for more of the Visual Basic 6 compatibility library (added for 004): VB6.CopyArray and VB6.RadioButtonArray,
+// Stand-in for more of the Visual Basic 6 compatibility library: VB6.CopyArray and VB6.RadioButtonArray,
 // a control array of option buttons numbered with SetIndex, raising the members' events with the member as sender.
 using System;
 using System.Collections.Generic;

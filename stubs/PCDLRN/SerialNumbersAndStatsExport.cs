@@ -1,4 +1,4 @@
-// Stand-in for the host automation members 093_QdasConfigurator uses (added for 093): the types PointData,
+// Stand-in for the host automation members QdasConfigurator uses: the types PointData,
 // DimensionCmd, Comment and ModalCmd (only declared there and set to Nothing), a command's default property (a field's value),
 // a part program's serial and revision numbers and its statistics file export, and the application's hidden data
 // folder and registry numbers (those written through the automation).
@@ -17,7 +17,7 @@ namespace PCDLRN
 
     public partial class Command
     {
-        /// <summary>The command's default property: a field's value as a VARIANT (see Variant in Added_049.cs).</summary>
+        /// <summary>The command's default property: a field's value as a VARIANT (see Variant in ProbeQueriesAndRoutines.cs).</summary>
         public dynamic this[ENUM_FIELD_TYPES DataType, int TypeIndex]
         {
             get { return Variant(GetText(DataType, TypeIndex)); }
