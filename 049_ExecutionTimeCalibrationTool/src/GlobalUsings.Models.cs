@@ -1,4 +1,4 @@
-// Where one of this tool's model names is also 032's, this tool's class is meant (the names that meet).
+// Where one of this tool's model names is also RalraNor's, this tool's class is meant (the names that meet).
 global using AlignByBestfit = ExecutionTimeCalibrationTool.Models.AlignByBestfit;
 global using AlignByBestfit2D = ExecutionTimeCalibrationTool.Models.AlignByBestfit2D;
 global using AlignByBestfit3D = ExecutionTimeCalibrationTool.Models.AlignByBestfit3D;

@@ -1,7 +1,7 @@
-// Namespaces of this tool that its files import while what they use from them is 032's (see GlobalUsings.RalraNor.cs) or nothing.
+// Namespaces of this tool that its files import while what they use from them is RalraNor's (see GlobalUsings.RalraNor.cs) or nothing.
 namespace ExecutionTimeCalibrationTool.Models.Interfaces { }
 namespace ExecutionTimeCalibrationTool.Constants { }
-// The view model base the main view model imports from Core is 074's Core.ViewModelBase.
+// The view model base the main view model imports from Core is Core.ViewModelBase.
 namespace ExecutionTimeCalibrationTool.Core { }
 namespace ExecutionTimeCalibrationTool.Utilities { }
 namespace ExecutionTimeCalibrationTool.Helpers { }

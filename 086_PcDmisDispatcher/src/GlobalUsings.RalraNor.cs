@@ -1,4 +1,4 @@
-// Enums and types of this fork that it names without holding them: they are 032's (RalraNor.PcdmisAutomationHelper),
+// Enums and types of this fork that it names without holding them: they are RalraNor.PcdmisAutomationHelper's,
 // the library this one was forked from, and are joined to it here.
 global using InOutTypeEnum = RalraNor.PcdmisAutomationHelper.ClassLibrary.InOutTypeEnum;
 global using FindNomsTypeEnum = RalraNor.PcdmisAutomationHelper.ClassLibrary.FindNomsTypeEnum;

@@ -1,5 +1,5 @@
 // Stand-in for the host toolkit's touch-trigger probe strategy library (namespace TTPStrategies).
-// 032_RalraNor imports the namespace and calls nothing in it; a later part adds the members it calls here.
+// RalraNor.PcdmisAutomationHelper imports the namespace and calls nothing in it.
 namespace TTPStrategies
 {
     public static partial class NamespaceMarker

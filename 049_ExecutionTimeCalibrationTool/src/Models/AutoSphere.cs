@@ -1,4 +1,4 @@
-// AutoSphere of this tool (missing from the files shipped): 032's AutoSphere written on this tool's AutoRotor, which
+// AutoSphere of this tool (missing from the files shipped): RalraNor's AutoSphere written on this tool's AutoRotor, which
 // carries the theoretical diameter's expression (TheoDiamExpr) that CalibrateRoutineTemplateBuilder sets.
 using System;
 using System.Collections.Generic;

@@ -1,4 +1,4 @@
-// ConstructedPlane of this library (missing from the files shipped), written after 032's (RalraNor.PcdmisAutomationHelper.ClassLibrary)
+// ConstructedPlane of this library (missing from the files shipped), modelled on RalraNor.PcdmisAutomationHelper.ClassLibrary's,
 // in this library's vocabulary (FromPcdmisCommand/ToPcdmisCommand).
 using PcDmisDispatcher.Enum;
 using PcDmisDispatcher.ConstructedMethods;

@@ -1,4 +1,4 @@
-// ConstructedSet of this library (missing from the files shipped), written after 032's (RalraNor.PcdmisAutomationHelper.ClassLibrary)
+// ConstructedSet of this library (missing from the files shipped), modelled on RalraNor.PcdmisAutomationHelper.ClassLibrary's,
 // in this library's vocabulary (FromPcdmisCommand/ToPcdmisCommand).
 using System;
 using System.Collections.Generic;

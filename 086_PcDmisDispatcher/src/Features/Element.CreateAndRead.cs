@@ -1,6 +1,6 @@
 // The missing half of PcDmisDispatcher.Features.Element (the half shipped holds the id map, Disabled and
-// ToPcdmisCommand): UID, the command types, creation and the read from a command, after 032's Element, in this
-// library's vocabulary. Like 032's (and this library's BaseMethod), what a concrete element does not give throws.
+// ToPcdmisCommand): UID, the command types, creation and the read from a command, after RalraNor.PcdmisAutomationHelper's Element, in this
+// library's vocabulary. Like RalraNor's (and this library's BaseMethod), what a concrete element does not give throws.
 using System;
 using System.Collections.Generic;
 

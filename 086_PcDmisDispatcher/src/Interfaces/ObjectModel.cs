@@ -1,6 +1,6 @@
 // The interfaces of this library's object model (namespace PcDmisDispatcher.Interfaces), missing from the files shipped;
 // written from their implementers (Point, Vector, VectorPoint, BasicHit, ScanPoint, Feature, Element, RegistrySettings)
-// in this library's own vocabulary (FromPcdmisCommand/ToPcdmisCommand), after 032's RalraNor.PcdmisAutomationHelper.Interfaces.
+// in this library's own vocabulary (FromPcdmisCommand/ToPcdmisCommand), after RalraNor.PcdmisAutomationHelper.Interfaces.
 using System.Collections.Generic;
 
 namespace PcDmisDispatcher.Interfaces

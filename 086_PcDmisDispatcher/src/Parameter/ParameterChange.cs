@@ -1,4 +1,4 @@
-// ParameterChange and the measurement speeds and distances of this library (missing from the files shipped), written after 032's (RalraNor.PcdmisAutomationHelper.ClassLibrary)
+// ParameterChange and the measurement speeds and distances of this library (missing from the files shipped), modelled on RalraNor.PcdmisAutomationHelper.ClassLibrary's,
 // in this library's vocabulary (FromPcdmisCommand/ToPcdmisCommand).
 using PcDmisDispatcher.Features;
 using System;
