@@ -58,16 +58,16 @@ namespace Alignment
 			[MethodImpl(MethodImplOptions.Synchronized)]
 			set
 			{
-				EventHandler obj = m_PrevBtn_Click;
+				EventHandler handler = m_PrevBtn_Click;
 				if (_m_PrevBtn != null)
 				{
-					_m_PrevBtn.Click -= obj;
+					_m_PrevBtn.Click -= handler;
 				}
 
 				_m_PrevBtn = value;
 				if (_m_PrevBtn != null)
 				{
-					_m_PrevBtn.Click += obj;
+					_m_PrevBtn.Click += handler;
 				}
 			}
 		}
@@ -84,16 +84,16 @@ namespace Alignment
 			[MethodImpl(MethodImplOptions.Synchronized)]
 			set
 			{
-				EventHandler obj = m_CancelBtn_Click;
+				EventHandler handler = m_CancelBtn_Click;
 				if (_m_CancelBtn != null)
 				{
-					_m_CancelBtn.Click -= obj;
+					_m_CancelBtn.Click -= handler;
 				}
 
 				_m_CancelBtn = value;
 				if (_m_CancelBtn != null)
 				{
-					_m_CancelBtn.Click += obj;
+					_m_CancelBtn.Click += handler;
 				}
 			}
 		}
@@ -110,16 +110,16 @@ namespace Alignment
 			[MethodImpl(MethodImplOptions.Synchronized)]
 			set
 			{
-				EventHandler obj = m_FinishBtn_Click;
+				EventHandler handler = m_FinishBtn_Click;
 				if (_m_FinishBtn != null)
 				{
-					_m_FinishBtn.Click -= obj;
+					_m_FinishBtn.Click -= handler;
 				}
 
 				_m_FinishBtn = value;
 				if (_m_FinishBtn != null)
 				{
-					_m_FinishBtn.Click += obj;
+					_m_FinishBtn.Click += handler;
 				}
 			}
 		}

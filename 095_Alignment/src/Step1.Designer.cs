@@ -49,15 +49,15 @@ namespace Alignment
             [MethodImpl(MethodImplOptions.Synchronized)]
             set
             {
-                EventHandler value1 = new EventHandler(NextButn_Click);
+                EventHandler handler = new EventHandler(NextButn_Click);
                 if (_NextButn != null)
                 {
-                    _NextButn.Click -= value1;
+                    _NextButn.Click -= handler;
                 }
                 _NextButn = value;
                 if (_NextButn != null)
                 {
-                    _NextButn.Click += value1;
+                    _NextButn.Click += handler;
                 }
             }
         }
@@ -74,18 +74,18 @@ namespace Alignment
             [MethodImpl(MethodImplOptions.Synchronized)]
             set
             {
-                EventHandler value1 = new EventHandler(CancelButn_Click);
-                KeyPressEventHandler value2 = new KeyPressEventHandler(CancelButn_KeyPress);
+                EventHandler handler = new EventHandler(CancelButn_Click);
+                KeyPressEventHandler keyPressHandler = new KeyPressEventHandler(CancelButn_KeyPress);
                 if (_CancelButn != null)
                 {
-                    _CancelButn.Click -= value1;
-                    _CancelButn.KeyPress -= value2;
+                    _CancelButn.Click -= handler;
+                    _CancelButn.KeyPress -= keyPressHandler;
                 }
                 _CancelButn = value;
                 if (_CancelButn != null)
                 {
-                    _CancelButn.Click += value1;
-                    _CancelButn.KeyPress += value2;
+                    _CancelButn.Click += handler;
+                    _CancelButn.KeyPress += keyPressHandler;
                 }
             }
         }

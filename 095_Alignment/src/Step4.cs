@@ -47,16 +47,16 @@ namespace Alignment
 			[MethodImpl(MethodImplOptions.Synchronized)]
 			set
 			{
-				EventHandler obj = lstPoints_SelectedIndexChanged;
+				EventHandler handler = lstPoints_SelectedIndexChanged;
 				if (_lstPoints is object)
 				{
-					_lstPoints.SelectedIndexChanged -= obj;
+					_lstPoints.SelectedIndexChanged -= handler;
 				}
 
 				_lstPoints = value;
 				if (_lstPoints is object)
 				{
-					_lstPoints.SelectedIndexChanged += obj;
+					_lstPoints.SelectedIndexChanged += handler;
 				}
 			}
 		}
@@ -71,16 +71,16 @@ namespace Alignment
 			[MethodImpl(MethodImplOptions.Synchronized)]
 			set
 			{
-				EventHandler obj = AddPointButn_Click;
+				EventHandler handler = AddPointButn_Click;
 				if (_AddPointButn is object)
 				{
-					_AddPointButn.Click -= obj;
+					_AddPointButn.Click -= handler;
 				}
 
 				_AddPointButn = value;
 				if (_AddPointButn is object)
 				{
-					_AddPointButn.Click += obj;
+					_AddPointButn.Click += handler;
 				}
 			}
 		}
@@ -123,16 +123,16 @@ namespace Alignment
 			[MethodImpl(MethodImplOptions.Synchronized)]
 			set
 			{
-				EventHandler obj = btnCancel_Click;
+				EventHandler handler = btnCancel_Click;
 				if (_btnCancel is object)
 				{
-					_btnCancel.Click -= obj;
+					_btnCancel.Click -= handler;
 				}
 
 				_btnCancel = value;
 				if (_btnCancel is object)
 				{
-					_btnCancel.Click += obj;
+					_btnCancel.Click += handler;
 				}
 			}
 		}
@@ -147,16 +147,16 @@ namespace Alignment
 			[MethodImpl(MethodImplOptions.Synchronized)]
 			set
 			{
-				EventHandler obj = btnNext_Click;
+				EventHandler handler = btnNext_Click;
 				if (_btnNext is object)
 				{
-					_btnNext.Click -= obj;
+					_btnNext.Click -= handler;
 				}
 
 				_btnNext = value;
 				if (_btnNext is object)
 				{
-					_btnNext.Click += obj;
+					_btnNext.Click += handler;
 				}
 			}
 		}
@@ -171,16 +171,16 @@ namespace Alignment
 			[MethodImpl(MethodImplOptions.Synchronized)]
 			set
 			{
-				EventHandler obj = btnPrev_Click;
+				EventHandler handler = btnPrev_Click;
 				if (_btnPrev is object)
 				{
-					_btnPrev.Click -= obj;
+					_btnPrev.Click -= handler;
 				}
 
 				_btnPrev = value;
 				if (_btnPrev is object)
 				{
-					_btnPrev.Click += obj;
+					_btnPrev.Click += handler;
 				}
 			}
 		}
