@@ -47,17 +47,17 @@ namespace Alignment
 			[MethodImpl(MethodImplOptions.Synchronized)]
 			set
 			{
-				EventHandler value2 = btnCancel_Click;
+				EventHandler handler = btnCancel_Click;
 				Button btnCancel = _btnCancel;
 				if (btnCancel != null)
 				{
-					btnCancel.Click -= value2;
+					btnCancel.Click -= handler;
 				}
 				_btnCancel = value;
 				btnCancel = _btnCancel;
 				if (btnCancel != null)
 				{
-					btnCancel.Click += value2;
+					btnCancel.Click += handler;
 				}
 			}
 		}
@@ -68,17 +68,17 @@ namespace Alignment
 			[MethodImpl(MethodImplOptions.Synchronized)]
 			set
 			{
-				EventHandler value2 = btnPrev_Click;
+				EventHandler handler = btnPrev_Click;
 				Button btnPrev = _btnPrev;
 				if (btnPrev != null)
 				{
-					btnPrev.Click -= value2;
+					btnPrev.Click -= handler;
 				}
 				_btnPrev = value;
 				btnPrev = _btnPrev;
 				if (btnPrev != null)
 				{
-					btnPrev.Click += value2;
+					btnPrev.Click += handler;
 				}
 			}
 		}
@@ -89,17 +89,17 @@ namespace Alignment
 			[MethodImpl(MethodImplOptions.Synchronized)]
 			set
 			{
-				EventHandler value2 = btnNext_Click;
+				EventHandler handler = btnNext_Click;
 				Button btnNext = _btnNext;
 				if (btnNext != null)
 				{
-					btnNext.Click -= value2;
+					btnNext.Click -= handler;
 				}
 				_btnNext = value;
 				btnNext = _btnNext;
 				if (btnNext != null)
 				{
-					btnNext.Click += value2;
+					btnNext.Click += handler;
 				}
 			}
 		}
@@ -110,17 +110,17 @@ namespace Alignment
 			[MethodImpl(MethodImplOptions.Synchronized)]
 			set
 			{
-				EventHandler value2 = btnAddLine_Click;
+				EventHandler handler = btnAddLine_Click;
 				Button btnAddLine = _btnAddLine;
 				if (btnAddLine != null)
 				{
-					btnAddLine.Click -= value2;
+					btnAddLine.Click -= handler;
 				}
 				_btnAddLine = value;
 				btnAddLine = _btnAddLine;
 				if (btnAddLine != null)
 				{
-					btnAddLine.Click += value2;
+					btnAddLine.Click += handler;
 				}
 			}
 		}
@@ -138,17 +138,17 @@ namespace Alignment
 			[MethodImpl(MethodImplOptions.Synchronized)]
 			set
 			{
-				EventHandler value2 = lstLines_SelectedIndexChanged;
+				EventHandler handler = lstLines_SelectedIndexChanged;
 				ListBox lstLines = _lstLines;
 				if (lstLines != null)
 				{
-					lstLines.SelectedIndexChanged -= value2;
+					lstLines.SelectedIndexChanged -= handler;
 				}
 				_lstLines = value;
 				lstLines = _lstLines;
 				if (lstLines != null)
 				{
-					lstLines.SelectedIndexChanged += value2;
+					lstLines.SelectedIndexChanged += handler;
 				}
 			}
 		}
@@ -422,39 +422,36 @@ namespace Alignment
 			}
 			Cursor.Current = Cursors.WaitCursor;
 			Application.DoEvents();
-			object obj = null;
+			object index = null;
 			object currentCommand = My.MyProject.Forms.Step1.m_cmds.CurrentCommand;
-			string str = "GetUniqueID";
-			int num;
+			int nItems;
 			Command command;
-			int num2a = 0;
-			int num2b = 0;
-			object[] args = new object[] { num2a, num2b };
-			int num3a = 0;
-			int num3b = 0;
-			object[] array = args;
-			bool[] array2 = new bool[] { true, true };
-			bool[] array3 = array2;
-			NewLateBinding.LateCall(currentCommand, null, str, args, null, null, array2, true);
-			if (array3[0])
+			int activeJ = 0;
+			int activeK = 0;
+			object[] args = new object[] { activeJ, activeK };
+			int cmdJ = 0;
+			int cmdK = 0;
+			bool[] copyBack = new bool[] { true, true };
+			NewLateBinding.LateCall(currentCommand, null, "GetUniqueID", args, null, null, copyBack, true);
+			if (copyBack[0])
 			{
-				num2a = Conversions.ToInteger(RuntimeHelpers.GetObjectValue(array[0]));
+				activeJ = Conversions.ToInteger(RuntimeHelpers.GetObjectValue(args[0]));
 			}
-			if (array3[1])
+			if (copyBack[1])
 			{
-				num2b = Conversions.ToInteger(RuntimeHelpers.GetObjectValue(array[1]));
+				activeK = Conversions.ToInteger(RuntimeHelpers.GetObjectValue(args[1]));
 			}
-			num = My.MyProject.Forms.Step1.m_cmds.Count;
+			nItems = My.MyProject.Forms.Step1.m_cmds.Count;
 			this.NumLines = 0;
 			btnNext.Enabled = false;
-			object obj2 = default;
-			if (ObjectFlowControl.ForLoopControl.ForLoopInitObj(obj, 1, num, 1, ref obj2, ref obj))
+			object loopState = default;
+			if (ObjectFlowControl.ForLoopControl.ForLoopInitObj(index, 1, nItems, 1, ref loopState, ref index))
 			{
 				do
 				{
-					command = My.MyProject.Forms.Step1.m_cmds.Item(RuntimeHelpers.GetObjectValue(obj));
-					command.GetUniqueID(ref num3a, ref num3b);
-					if (Conversions.ToBoolean(Operators.OrObject(num2a != num3a | num2b != num3b, Operators.CompareObjectEqual(obj, num, false))))
+					command = My.MyProject.Forms.Step1.m_cmds.Item(RuntimeHelpers.GetObjectValue(index));
+					command.GetUniqueID(ref cmdJ, ref cmdK);
+					if (Conversions.ToBoolean(Operators.OrObject(activeJ != cmdJ | activeK != cmdK, Operators.CompareObjectEqual(index, nItems, false))))
 					{
 						if (Module2.IsLine(command))
 						{
@@ -464,10 +461,10 @@ namespace Alignment
 					}
 					else
 					{
-						obj = num;
+						index = nItems;
 					}
 				}
-				while (ObjectFlowControl.ForLoopControl.ForNextCheckObj(obj, obj2, ref obj));
+				while (ObjectFlowControl.ForLoopControl.ForNextCheckObj(index, loopState, ref index));
 			}
 			Cursor.Current = Cursors.Default;
 			Application.DoEvents();
@@ -561,20 +558,20 @@ namespace Alignment
 		private void AddLine(string ID)
 		{
 			lstLines.Items.Add(ID);
-			object obj = lstLines.Items.Count;
-			lstLines.SetSelected(Conversions.ToInteger(Operators.SubtractObject(obj, 1)), true);
+			object count = lstLines.Items.Count;
+			lstLines.SetSelected(Conversions.ToInteger(Operators.SubtractObject(count, 1)), true);
 			this.NumLines = checked(this.NumLines + 1);
 		}
 
 		public void AppEvents_OnAddObject(IPartProgram PartProg, ICommand NewCommand)
 		{
-			object obj = NewCommand;
-			if (Conversions.ToBoolean(NewLateBinding.LateGet(obj, null, "Feature", new object[0], null, null, null)) && My.MyProject.Application.OpenForms["Step32DLinePoint"] != null && My.MyProject.Application.OpenForms["Step32DLinePoint"].Enabled)
+			object cmd = NewCommand;
+			if (Conversions.ToBoolean(NewLateBinding.LateGet(cmd, null, "Feature", new object[0], null, null, null)) && My.MyProject.Application.OpenForms["Step32DLinePoint"] != null && My.MyProject.Application.OpenForms["Step32DLinePoint"].Enabled)
 			{
     		    Step32DLinePoint f = (Step32DLinePoint)My.MyProject.Application.OpenForms["Step32DLinePoint"];
 				AddObjectHandlerType del;
     		    del = new AddObjectHandlerType(f.AddObject);
-    		    f.Invoke(del, new object[] { obj});
+    		    f.Invoke(del, new object[] { cmd});
 			}
 		}
 
