@@ -75,22 +75,22 @@ namespace RalraNor.PcdmisAutomationHelper.ClassLibrary
         return false;
       try
       {
-        string text1 = cmd.GetText(ENUM_FIELD_TYPES.TRACE_DATA_SOURCE, 0);
+        string dataSource = cmd.GetText(ENUM_FIELD_TYPES.TRACE_DATA_SOURCE, 0);
         // Data source is stored as an integer string, and display setting as an enum name; either
         // one failing to parse throws and makes this return false.
-        this.CurrentDataSource = (TraceDataSourceEnum) int.Parse(text1);
-        string text2 = cmd.GetText(ENUM_FIELD_TYPES.DISPLAY_TRACE, 0);
-        this.DisplayDuringExecution = (DisplayTraceEnum) Enum.Parse(typeof (DisplayTraceEnum), text2, true);
+        this.CurrentDataSource = (TraceDataSourceEnum) int.Parse(dataSource);
+        string displayTrace = cmd.GetText(ENUM_FIELD_TYPES.DISPLAY_TRACE, 0);
+        this.DisplayDuringExecution = (DisplayTraceEnum) Enum.Parse(typeof (DisplayTraceEnum), displayTrace, true);
         this.TraceName = cmd.GetText(ENUM_FIELD_TYPES.TRACE_NAME, 0);
         this.ValueOptions.Clear();
-        int num = 1;
-        string text3;
+        int optionIndex = 1;
+        string option;
         // Options are read from index 1 until an empty string comes back, so an empty option ends
         // the list and the options after it are lost.
-        for (text3 = cmd.GetText(ENUM_FIELD_TYPES.TRACE_VALUE_OPTION, num); text3 != string.Empty; text3 = cmd.GetText(ENUM_FIELD_TYPES.TRACE_VALUE_OPTION, num))
+        for (option = cmd.GetText(ENUM_FIELD_TYPES.TRACE_VALUE_OPTION, optionIndex); option != string.Empty; option = cmd.GetText(ENUM_FIELD_TYPES.TRACE_VALUE_OPTION, optionIndex))
         {
-          this.ValueOptions.Add(text3);
-          ++num;
+          this.ValueOptions.Add(option);
+          ++optionIndex;
         }
         this.TraceValue = cmd.GetText(ENUM_FIELD_TYPES.TRACE_VALUE, 0);
         this.DisplayMessage = cmd.GetText(ENUM_FIELD_TYPES.TRACE_DISPLAY_MESSAGE, 0);
