@@ -180,10 +180,9 @@ namespace RalraNor.PcdmisAutomationHelper.ClassLibrary
                 // returns false.
                 if (base.fromPcdmisCommand(cmd))
                 {
-                    // Any text other than exactly "OUT" is read as the second value (2), so an
-                    // empty or unexpected text becomes that value.
-                    int num1 = cmd.GetText(ENUM_FIELD_TYPES.INOUT_TYPE, 0) == "OUT" ? 1 : 2;
-                    this.circularFeatureType = (CircularFeatureTypeEnum)num1;
+                    // Any text other than exactly "OUT" is read as IN, so an empty or unexpected
+                    // text becomes IN.
+                    this.circularFeatureType = cmd.GetText(ENUM_FIELD_TYPES.INOUT_TYPE, 0) == "OUT" ? CircularFeatureTypeEnum.OUT : CircularFeatureTypeEnum.IN;
                     string text = cmd.GetText(ENUM_FIELD_TYPES.WORK_PLANE, 0);
                     // ZPLUS is the fallback, so an unrecognised or empty plane name leaves the
                     // plane at ZPLUS. The matches below ignore case.
