@@ -122,14 +122,14 @@ namespace PcDmisDispatcher.ConstructedFeatures
                     // the curve fields are checked.
                     return -1;
                 }
-                ConstructedCurve obj2 = (ConstructedCurve)obj;
-                if (this.CurveType != obj2.CurveType ||
-                    Math.Abs(this.ThinningTolerance - obj2.ThinningTolerance) > epsilon ||
-                    this.ThinningType != obj2.ThinningType ||
-                    this.NumberHits != obj2.NumberHits ||
-                    this.NumberControlPoints != obj2.NumberControlPoints ||
-                    Math.Abs(this.TheoLength - obj2.TheoLength) > epsilon ||
-                    Math.Abs(this.MeasLength - obj2.MeasLength) > epsilon)
+                ConstructedCurve feature = (ConstructedCurve)obj;
+                if (this.CurveType != feature.CurveType ||
+                    Math.Abs(this.ThinningTolerance - feature.ThinningTolerance) > epsilon ||
+                    this.ThinningType != feature.ThinningType ||
+                    this.NumberHits != feature.NumberHits ||
+                    this.NumberControlPoints != feature.NumberControlPoints ||
+                    Math.Abs(this.TheoLength - feature.TheoLength) > epsilon ||
+                    Math.Abs(this.MeasLength - feature.MeasLength) > epsilon)
                 {
                     return -1;
                 }
