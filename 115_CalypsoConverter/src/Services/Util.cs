@@ -1463,14 +1463,14 @@ namespace CalypsoConverter.Services
             if (!string.IsNullOrEmpty(rangeStr) && rangeStr.Contains('-'))
             {
                 int indexOfH = rangeStr.IndexOf('-');
-                string str1 = rangeStr.Substring(0, indexOfH);
-                string str2 = rangeStr.Substring(indexOfH + 1, rangeStr.Length - indexOfH - 1);
-                if (!string.IsNullOrEmpty(str1) && !string.IsNullOrEmpty(str2))
+                string beginText = rangeStr.Substring(0, indexOfH);
+                string endText = rangeStr.Substring(indexOfH + 1, rangeStr.Length - indexOfH - 1);
+                if (!string.IsNullOrEmpty(beginText) && !string.IsNullOrEmpty(endText))
                 {
                     // A range such as P(1-3) expands to P_1, P_2, P_3 after ToFeatureId on the
                     // prefix. Non-numeric bounds make Convert throw.
-                    int begin = Convert.ToInt32(str1);
-                    int end = Convert.ToInt32(str2);
+                    int begin = Convert.ToInt32(beginText);
+                    int end = Convert.ToInt32(endText);
                     string formulaWithoutBracket = recallForm.Substring(0, indexOfLeftBracket);
                     for (int i = begin; i <= end; i++)
                     {
