@@ -3,7 +3,7 @@ using Cannoli.v5_0.Interfaces;
 namespace Cannoli.v5_0.Messaging
 {
     /// <summary>
-    /// EmptyHoldingPen, which 005's views and view models call when they stop listening: the message kept under a
+    /// EmptyHoldingPen, which SizeCommandViewControl's views and view models call when they stop listening: the message kept under a
     /// key while nobody listened (for RecieveMissedNotifies) is dropped, so a later registration does not get a
     /// stale one.
     /// </summary>

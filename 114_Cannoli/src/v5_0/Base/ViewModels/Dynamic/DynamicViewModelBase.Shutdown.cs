@@ -1,4 +1,4 @@
-// Members that 100_CyteTix's StartPage.Shutdown calls (added for issue 21).
+// Members that CyteTix.StartPage.Shutdown calls.
 using System.Threading;
 
 namespace Cannoli.v5_0.Base.ViewModels.Dynamic

@@ -4,7 +4,7 @@ using Cannoli.v5_0.Interfaces.ViewModels;
 namespace Cannoli.v5_0.Base.ViewModels.Simple
 {
     /// <summary>
-    /// The plainest simple view model (089's NotifyPropertyViewModel derives from it): it raises
+    /// The plainest simple view model (OptimizeWizard.Core.NotifyPropertyViewModel derives from it): it raises
     /// PropertyChanged on the caller's thread; both the event and RaisePropertyChanged can be overridden.
     /// </summary>
     public abstract class SimpleViewModelBase : IViewModel
