@@ -1,4 +1,4 @@
-// Added for issue 21: the open-file dialog that 100_CyteTix's SetThumbnailCommand uses.
+// The open-file dialog that CyteTix's SetThumbnailCommand uses.
 using System.Windows;
 using Microsoft.Win32;
 
