@@ -1,5 +1,5 @@
 // Stand-in for the Blend SDK's Microsoft.Expression.Interactivity.Core.ActionCommand (Microsoft.Expression.Interactions,
-// not served): an ICommand that runs an Action and can always execute. 110's view models build their commands with it.
+// not served): an ICommand that runs an Action and can always execute. Galvonia.Launcher's view models build their commands with it.
 using System;
 using System.Windows.Input;
 

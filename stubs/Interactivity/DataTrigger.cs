@@ -1,6 +1,6 @@
 // Stand-in for the Blend SDK's Microsoft.Expression.Interactivity.Core triggers (Microsoft.Expression.Interactions,
 // not served): PropertyChangedTrigger invokes its actions whenever its Binding changes; DataTrigger does so when the
-// bound value equals Value. 079's and 089's DataTriggerOnLoad derive from DataTrigger.
+// bound value equals Value. Garrolor.Metrology.Controls' and OptimizeWizard's DataTriggerOnLoad derive from DataTrigger.
 using System;
 using System.ComponentModel;
 using System.Windows;

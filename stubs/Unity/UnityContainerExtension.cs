@@ -1,6 +1,6 @@
 // Stand-in for legacy Unity 4's container-extension API (Microsoft.Practices.Unity UnityContainerExtension,
 // AddNewExtension, ObjectBuilder's UnityBuildStage and ObjectBuilder2's strategies, build-plan policies and
-// builder context), as 020_HoneycombCore's LazySupportExtension uses it. An extension's strategies run, in
+// builder context), as Honeycomb.Core's LazySupportExtension uses it. An extension's strategies run, in
 // stage order, before the served Unity 5 container is asked; a build-plan policy set for a type (or its open
 // generic type) builds that type. What they build is their own code's work.
 using System;
