@@ -127,7 +127,7 @@ namespace CyteTix.Tests
             Assert.Equal(startTabs.StartTabs, shown);
 
             // An adapter's tab shows the browser of its content service (HomeElementDataTemplateSelector), which
-            // reads it (folder explorer: Read, then GetNodes, which Mono cannot run: it names 077's MessageBoxService
+            // reads it (folder explorer: Read, then GetNodes, which Mono cannot run: it names Cannoli.Services' MessageBoxService
             // and reads the folders of its settings service, a Cannoli SimpleModelBase).
             Assert.All(startTabs.StartTabs.Skip(1), i_T => Assert.IsAssignableFrom<IHomeElementContentCRUDableService>(i_T));
 
@@ -135,7 +135,7 @@ namespace CyteTix.Tests
             start.Load();
             Assert.Equal(new[] { "AdapterServiceRecent", "AdapterServiceFavorites" }, start.StartPageElements.Select(i_E => i_E.Identity));
 
-            // 103's open tile and details open with the first IApplicationBasic adapter.
+            // EditPcDmis's open tile and details open with the first IApplicationBasic adapter.
             Assert.Equal("EditApplicationEditPcDmis", container.Adapters.OfType<Honeycomb.Sdk.v1_0.Adapter.Application.IApplicationBasic>().Single().Identity);
         }
     }

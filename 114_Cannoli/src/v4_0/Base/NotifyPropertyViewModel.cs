@@ -11,7 +11,7 @@ namespace Cannoli.v4_0.Base
     /// </summary>
     [Obsolete("Use Cannoli.v5_0.Base.ViewModels.Raw.NotifyPropertyViewModel instead", false)]
     [DataContract, Serializable]
-    // Its base has the same name: XmlSerializer (models that derive from it, e.g. 003's lookup table) needs another.
+    // Its base has the same name: XmlSerializer (models that derive from it, e.g. RoughnessScan's lookup table) needs another.
     [System.Xml.Serialization.XmlType("V4NotifyPropertyViewModel")]
     public class NotifyPropertyViewModel : v5_0.Base.ViewModels.Raw.NotifyPropertyViewModel, Cannoli.Interfaces.ViewModels.IViewModel
     {

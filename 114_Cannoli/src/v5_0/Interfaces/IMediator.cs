@@ -40,7 +40,7 @@ namespace Cannoli.v5_0.Interfaces
         /// </summary>
         Task NotifyColleagues<TMessage>(TMessage key, object args = null, bool keepIfMissed = true, [CallerMemberName] string caller = null, [CallerFilePath] string filePath = null, [CallerLineNumber] int line = 0);
 
-        /// <summary>The same as NotifyColleagues (the name that 085's tree items use).</summary>
+        /// <summary>The same as NotifyColleagues (the name that SummaryTreeViewItem uses).</summary>
         Task TriggerColleagues<TMessage>(TMessage key, object args = null, bool keepIfMissed = true, [CallerMemberName] string caller = null, [CallerFilePath] string filePath = null, [CallerLineNumber] int line = 0);
 
         void CreateChildRelationship(object parent, object child);
