@@ -89,12 +89,12 @@ namespace RenbeTix
         // Copies the field to a local first, so a handler removed on another thread after the null
         // check cannot cause a null call.
         [SpecialName]
-        protected virtual void raise_OnHostApplicationEventBusy(IHostApplication value0, [MarshalAs(UnmanagedType.U1)] bool value1)
+        protected virtual void raise_OnHostApplicationEventBusy(IHostApplication i_Sender, [MarshalAs(UnmanagedType.U1)] bool i_IsBusy)
         {
             HostApplicationBusyHandler hostApplicationBusyHandler = this.busyHandler;
             if (hostApplicationBusyHandler != null)
             {
-                hostApplicationBusyHandler(value0, value1);
+                hostApplicationBusyHandler(i_Sender, i_IsBusy);
             }
         }
 
@@ -115,12 +115,12 @@ namespace RenbeTix
         // Same copy-then-invoke pattern as the busy event; raising with no subscribers does
         // nothing.
         [SpecialName]
-        protected virtual void raise_OnHostApplicationEventOpened(IHostApplication value0, Honeycomb.Sdk.v1_0.Adapter.Service.Nodes.IFile value1)
+        protected virtual void raise_OnHostApplicationEventOpened(IHostApplication i_Sender, Honeycomb.Sdk.v1_0.Adapter.Service.Nodes.IFile i_File)
         {
             HostApplicationOpenHandler hostApplicationOpenHandler = this.openedHandler;
             if (hostApplicationOpenHandler != null)
             {
-                hostApplicationOpenHandler(value0, value1);
+                hostApplicationOpenHandler(i_Sender, i_File);
             }
         }
 
@@ -139,12 +139,12 @@ namespace RenbeTix
         }
 
         [SpecialName]
-        protected virtual void raise_OnHostApplicationEventCreated(IHostApplication value0, Honeycomb.Sdk.v1_0.Adapter.Service.Nodes.IFile value1)
+        protected virtual void raise_OnHostApplicationEventCreated(IHostApplication i_Sender, Honeycomb.Sdk.v1_0.Adapter.Service.Nodes.IFile i_File)
         {
             HostApplicationCreateHandler hostApplicationCreateHandler = this.createdHandler;
             if (hostApplicationCreateHandler != null)
             {
-                hostApplicationCreateHandler(value0, value1);
+                hostApplicationCreateHandler(i_Sender, i_File);
             }
         }
 
@@ -163,12 +163,12 @@ namespace RenbeTix
         }
 
         [SpecialName]
-        protected virtual void raise_OnHostApplicationEventSaved(IHostApplication value0, Honeycomb.Sdk.v1_0.Adapter.Service.Nodes.IFile value1)
+        protected virtual void raise_OnHostApplicationEventSaved(IHostApplication i_Sender, Honeycomb.Sdk.v1_0.Adapter.Service.Nodes.IFile i_File)
         {
             HostApplicationSaveHandler hostApplicationSaveHandler = this.savedHandler;
             if (hostApplicationSaveHandler != null)
             {
-                hostApplicationSaveHandler(value0, value1);
+                hostApplicationSaveHandler(i_Sender, i_File);
             }
         }
 
@@ -188,12 +188,12 @@ namespace RenbeTix
 
         // The extra bool is passed through unchanged to every close subscriber.
         [SpecialName]
-        protected virtual void raise_OnHostApplicationEventClosed(IHostApplication value0, Honeycomb.Sdk.v1_0.Adapter.Service.Nodes.IFile value1, [MarshalAs(UnmanagedType.U1)] bool value2)
+        protected virtual void raise_OnHostApplicationEventClosed(IHostApplication i_Sender, Honeycomb.Sdk.v1_0.Adapter.Service.Nodes.IFile i_File, [MarshalAs(UnmanagedType.U1)] bool i_Saved)
         {
             HostApplicationCloseHandler hostApplicationCloseHandler = this.closedHandler;
             if (hostApplicationCloseHandler != null)
             {
-                hostApplicationCloseHandler(value0, value1, value2);
+                hostApplicationCloseHandler(i_Sender, i_File, i_Saved);
             }
         }
 
@@ -214,12 +214,12 @@ namespace RenbeTix
         // Handlers run on the raising thread in subscription order; an exception from one stops
         // the rest.
         [SpecialName]
-        protected virtual void raise_OnHostApplicationEventCanOpenRoutine(IHostApplication value0, [MarshalAs(UnmanagedType.U1)] bool value1)
+        protected virtual void raise_OnHostApplicationEventCanOpenRoutine(IHostApplication i_Sender, [MarshalAs(UnmanagedType.U1)] bool i_IsBusy)
         {
             HostApplicationEventCanOpenRoutineHandler hostApplicationEventCanOpenRoutineHandler = this.canOpenRoutineHandler;
             if (hostApplicationEventCanOpenRoutineHandler != null)
             {
-                hostApplicationEventCanOpenRoutineHandler(value0, value1);
+                hostApplicationEventCanOpenRoutineHandler(i_Sender, i_IsBusy);
             }
         }
 
@@ -238,12 +238,12 @@ namespace RenbeTix
         }
 
         [SpecialName]
-        protected virtual void raise_OnHostApplicationEventCanCreateRoutine(IHostApplication value0, [MarshalAs(UnmanagedType.U1)] bool value1)
+        protected virtual void raise_OnHostApplicationEventCanCreateRoutine(IHostApplication i_Sender, [MarshalAs(UnmanagedType.U1)] bool i_IsBusy)
         {
             HostApplicationEventCanCreateRoutineHandler hostApplicationEventCanCreateRoutineHandler = this.canCreateRoutineHandler;
             if (hostApplicationEventCanCreateRoutineHandler != null)
             {
-                hostApplicationEventCanCreateRoutineHandler(value0, value1);
+                hostApplicationEventCanCreateRoutineHandler(i_Sender, i_IsBusy);
             }
         }
 
@@ -264,9 +264,9 @@ namespace RenbeTix
 
         // Only the explicit Dispose path releases resources; false, as from a finalizer, does
         // nothing.
-        protected virtual void Dispose([MarshalAs(UnmanagedType.U1)] bool flag)
+        protected virtual void Dispose([MarshalAs(UnmanagedType.U1)] bool disposing)
         {
-            if (flag)
+            if (disposing)
             {
                 this.ReleaseResources();
             }

@@ -78,60 +78,60 @@ namespace b
         /// </summary>
         public override string ToString()
         {
-            string str;
+            string innerText;
             if (this.InnerException != null)
             {
-                str = this.InnerException.ToString();
+                innerText = this.InnerException.ToString();
             }
             else
             {
-                str = string.Empty;
+                innerText = string.Empty;
             }
-            string str2;
+            string nestedText;
             if (this.NestedException != null)
             {
-                str2 = this.NestedException.ToString();
+                nestedText = this.NestedException.ToString();
             }
             else
             {
-                str2 = string.Empty;
+                nestedText = string.Empty;
             }
             object[] args = new object[4];
             Type type = base.GetType();
             args[0] = type;
-            string str3;
+            string messageText;
             if (this.Message != null)
             {
-                str3 = this.Message;
+                messageText = this.Message;
             }
             else
             {
-                str3 = string.Empty;
+                messageText = string.Empty;
             }
-            args[1] = str3;
-            string str4;
-            if (str != null)
+            args[1] = messageText;
+            string innerArg;
+            if (innerText != null)
             {
-                str4 = str;
+                innerArg = innerText;
             }
             else
             {
-                str4 = string.Empty;
+                innerArg = string.Empty;
             }
-            args[2] = str4;
-            string str5;
-            if (str2 != null)
+            args[2] = innerArg;
+            string nestedArg;
+            if (nestedText != null)
             {
-                str5 = str2;
+                nestedArg = nestedText;
             }
             else
             {
-                str5 = string.Empty;
+                nestedArg = string.Empty;
             }
-            args[3] = str5;
-            string str6 = string.Format(formatString, args);
+            args[3] = nestedArg;
+            string text = string.Format(formatString, args);
             GC.KeepAlive(this);
-            return str6;
+            return text;
         }
 
         /// <summary>
