@@ -29,26 +29,22 @@ public class CreationRoutineOptions
 				// One option object may implement several of these interfaces, so each check runs
 				// independently rather than as an else chain.
 				IRoutineCreateOptionRevisionNumber irroutineCreateOptionRevisionNumber = irroutineCreateOption as IRoutineCreateOptionRevisionNumber;
-				bool flag = irroutineCreateOptionRevisionNumber != null;
-				if (flag)
+				if (irroutineCreateOptionRevisionNumber != null)
 				{
 					this.revisionNumber = irroutineCreateOptionRevisionNumber.RoutineCreateOptionRevisionNumber;
 				}
 				IRoutineCreateOptionSerialNumber irroutineCreateOptionSerialNumber = irroutineCreateOption as IRoutineCreateOptionSerialNumber;
-				bool flag2 = irroutineCreateOptionSerialNumber != null;
-				if (flag2)
+				if (irroutineCreateOptionSerialNumber != null)
 				{
 					this.serialNumber = irroutineCreateOptionSerialNumber.RoutineCreateOptionSerialNumber;
 				}
 				IRoutineCreateOptionUnitType irroutineCreateOptionUnitType = irroutineCreateOption as IRoutineCreateOptionUnitType;
-				bool flag3 = irroutineCreateOptionUnitType != null;
-				if (flag3)
+				if (irroutineCreateOptionUnitType != null)
 				{
 					this.measureUnits = irroutineCreateOptionUnitType.RoutineCreateOptionUnitType;
 				}
 				IRoutineCreateOptionGDTStandardType irroutineCreateOptionGDTStandardType = irroutineCreateOption as IRoutineCreateOptionGDTStandardType;
-				bool flag4 = irroutineCreateOptionGDTStandardType != null;
-				if (flag4)
+				if (irroutineCreateOptionGDTStandardType != null)
 				{
 					this.gdtStandard = irroutineCreateOptionGDTStandardType.RoutineCreateOptionGDTStandardType;
 				}
