@@ -11,17 +11,17 @@ namespace CyteTix.Converters
         public object Convert(object value, Type targetType, object parameter,
                                System.Globalization.CultureInfo culture)
         {
-            bool flag = false;
-            // Anything other than bool or bool? leaves the flag false, which gives Collapsed.
+            bool isVisible = false;
+            // Anything other than bool or bool? leaves isVisible false, which gives Collapsed.
             if (value is bool)
             {
-                flag = (bool)value;
+                isVisible = (bool)value;
             }
             else if (value is bool?)
             {
                 bool? nullable = (bool?)value;
                 // A null bool? counts as false.
-                flag = nullable.GetValueOrDefault();
+                isVisible = nullable.GetValueOrDefault();
             }
             if (parameter != null)
             {
@@ -29,10 +29,10 @@ namespace CyteTix.Converters
                 // bool.Parse throw.
                 if (bool.Parse((string)parameter))
                 {
-                    flag = !flag;
+                    isVisible = !isVisible;
                 }
             }
-            if (flag)
+            if (isVisible)
             {
                 return Visibility.Visible;
             }
