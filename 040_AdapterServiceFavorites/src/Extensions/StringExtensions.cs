@@ -84,7 +84,7 @@ namespace Adapter.Service.Favorites.Extensions
         public static string ObjectToXml<T>(this T i_Value)
         {
             // NOTE: This could easily not work if value if not a serializable type
-            if (((object) i_Value) == null) return null;
+            if (i_Value == null) return null;
 
             // Encode the string
             var serializer = new XmlSerializer(typeof(T));
@@ -109,7 +109,7 @@ namespace Adapter.Service.Favorites.Extensions
             System.Collections.Generic.IEnumerable<string> i_Comments = null)
         {
             // NOTE: This could easily not work if value if not a serializable type
-            if (((object) i_Value) == null) return null;
+            if (i_Value == null) return null;
 
             var serializer = new XmlSerializer(typeof(T));
             var settings = new XmlWriterSettings

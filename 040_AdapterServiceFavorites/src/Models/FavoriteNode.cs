@@ -74,7 +74,7 @@ namespace Adapter.Service.Favorites.Models
 				return false;
 
 			if (InnerNode == null)
-				await LoadRealNode(i_SecurityTokens, ((INode)i_Node).UID, i_CancellationToken, i_Progress);
+				await LoadRealNode(i_SecurityTokens, i_Node.UID, i_CancellationToken, i_Progress);
 
 			var nodeWithThumbnail = InnerNode as IHasThumbnail;
 			if (nodeWithThumbnail == null)
