@@ -169,7 +169,7 @@ namespace Honeycomb.Sdk.v1_0
         foreach (var item in file.FileItems)
         {
           // Skips an item that is the container itself, which would otherwise recurse without end.
-          if ((object)file == (object)item)
+          if (file == item)
             continue;
 
           // An item only counts when it is of the same file kind as its container.
