@@ -82,7 +82,7 @@ namespace CyteTix.Services
         /// ActiveCollection. A limit of 0 or below shows every item; with a limit of 3 and 10
         /// items, 3 are shown.
         /// </summary>
-        public ObservableCollection<TreeNode> LimitedActiveCollection => new ObservableCollection<TreeNode>(CollectionLimit >= 1 ? (IEnumerable<TreeNode>)ActiveCollection.Take(CollectionLimit) : ActiveCollection);
+        public ObservableCollection<TreeNode> LimitedActiveCollection => new ObservableCollection<TreeNode>(CollectionLimit >= 1 ? ActiveCollection.Take(CollectionLimit) : ActiveCollection);
 
         public int CollectionLimit
         {

@@ -112,7 +112,7 @@ namespace CyteTix.Views.HomeElementContentBrowserView.Controls
 
             foreach (Menu menu in menus)
             {
-                foreach (var item in (menu as ItemsControl).Items)
+                foreach (var item in menu.Items)
                 {
                     if (item is MenuItem mi)
                     {
@@ -130,7 +130,7 @@ namespace CyteTix.Views.HomeElementContentBrowserView.Controls
 
             foreach (Menu menu in menus)
             {
-                foreach (var item in (menu as ItemsControl).Items)
+                foreach (var item in menu.Items)
                 {
                     if (item is MenuItem mi)
                     {
