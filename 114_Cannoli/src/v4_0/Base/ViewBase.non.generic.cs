@@ -36,7 +36,7 @@ namespace Cannoli.v4_0.Base
         public new States State
         {
             get { return (States)base.State.Value; }
-            set { base.State = (States)value == States.Loaded ? Cannoli.v5_0.Interfaces.Enums.States.Loaded : Cannoli.v5_0.Interfaces.Enums.States.Unloaded; }
+            set { base.State = value == States.Loaded ? Cannoli.v5_0.Interfaces.Enums.States.Loaded : Cannoli.v5_0.Interfaces.Enums.States.Unloaded; }
         }
 
         #endregion

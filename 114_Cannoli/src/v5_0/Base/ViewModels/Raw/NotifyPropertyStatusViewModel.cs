@@ -201,7 +201,7 @@ namespace Cannoli.v5_0.Base.ViewModels.Raw {
         /// </summary>
         private void Dispose(bool i_Disposing) {
             // Unregister this instance, allowing for polymorphic behavior
-            Mediator?.UnRegisterInstance(this as NotifyPropertyStatusViewModel);
+            Mediator?.UnRegisterInstance(this);
 
             // Only explicit disposal suppresses the finalizer, because the finalizer path passes
             // false. Both paths unregister from the Mediator.

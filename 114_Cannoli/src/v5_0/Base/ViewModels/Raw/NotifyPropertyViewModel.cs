@@ -131,7 +131,7 @@ namespace Cannoli.v5_0.Base.ViewModels.Raw {
             if (i_ParamName != null && Container.ContainsKey(i_ParamName))
                 return (T)Container[i_ParamName];
             else
-                return (T)default(T);
+                return default(T);
         }
 
         /// <summary>
