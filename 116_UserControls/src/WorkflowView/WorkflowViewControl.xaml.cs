@@ -113,7 +113,7 @@ namespace UserControls.WorkflowView
                 pluginViewControl.tabViewControl.tabPanel.Visibility = Visibility.Collapsed;
             }
 
-            flowOutIcon.RenderTransform = myRotateTransform as Transform;
+            flowOutIcon.RenderTransform = myRotateTransform;
         }
     }
 

@@ -204,12 +204,12 @@ namespace UserControls.WorkflowView
 
         internal void PluginViewControlViewModel_CurrentPluginItemClicked(object obj)
         {
-            ViewModelMediator.Notify(VMMChannel.OUT_CurrentWorkflowItemClicked.ToString(), WorkflowViewModel.CurrentWorkflowItem as IViewModelData);
+            ViewModelMediator.Notify(VMMChannel.OUT_CurrentWorkflowItemClicked.ToString(), WorkflowViewModel.CurrentWorkflowItem);
         }
 
         internal void PluginViewControlViewModel_CurrentPluginItemChangedLeave(object obj)
         {
-            ViewModelMediator.Notify(VMMChannel.OUT_CurrentWorkflowItemChangedLeave.ToString(), WorkflowViewModel.CurrentWorkflowItem as IViewModelData);
+            ViewModelMediator.Notify(VMMChannel.OUT_CurrentWorkflowItemChangedLeave.ToString(), WorkflowViewModel.CurrentWorkflowItem);
         }
 
         /// <summary>
@@ -219,7 +219,7 @@ namespace UserControls.WorkflowView
         internal void PluginViewControlViewModel_CurrentPluginItemChangedEnter(object obj)
         {
             WorkflowViewModel.CurrentWorkflowItem = obj as Workflow;
-            ViewModelMediator.Notify(VMMChannel.OUT_CurrentWorkflowItemChangedEnter.ToString(), WorkflowViewModel.CurrentWorkflowItem as IViewModelData);
+            ViewModelMediator.Notify(VMMChannel.OUT_CurrentWorkflowItemChangedEnter.ToString(), WorkflowViewModel.CurrentWorkflowItem);
         }
 
         public Workflow GetWorkflow(string id)
@@ -229,27 +229,27 @@ namespace UserControls.WorkflowView
         }
         public void SetWorkflow(Workflow workflow)
         {
-            WorkflowViewModel.ViewModelPluginViewControl.ViewModelCommand.Execute(workflow as IViewModelData); 
+            WorkflowViewModel.ViewModelPluginViewControl.ViewModelCommand.Execute(workflow); 
         }
 
         internal void CurrentWorkflowItemProgressStateChanged()
         {
-            ViewModelMediator.Notify(VMMChannel.OUT_CurrentWorkflowItemProgressStateChanged.ToString(), WorkflowViewModel.CurrentWorkflowItem as IViewModelData);
+            ViewModelMediator.Notify(VMMChannel.OUT_CurrentWorkflowItemProgressStateChanged.ToString(), WorkflowViewModel.CurrentWorkflowItem);
         }
 
         internal void CurrentWorkflowItemInfoClicked()
         {
-            ViewModelMediator.Notify(VMMChannel.OUT_CurrentWorkflowItemInfoClicked.ToString(), WorkflowViewModel.CurrentWorkflowItem as IViewModelData);
+            ViewModelMediator.Notify(VMMChannel.OUT_CurrentWorkflowItemInfoClicked.ToString(), WorkflowViewModel.CurrentWorkflowItem);
         }
 
         internal void NavigateToPreviousWorkflowItem()
         {
-            ViewModelMediator.Notify(VMMChannel.OUT_NavigateToPreviousWorkflowItem.ToString(), WorkflowViewModel.CurrentWorkflowItem as IViewModelData);
+            ViewModelMediator.Notify(VMMChannel.OUT_NavigateToPreviousWorkflowItem.ToString(), WorkflowViewModel.CurrentWorkflowItem);
         }
 
         internal void NavigateToNextWorkflowItem()
         {
-            ViewModelMediator.Notify(VMMChannel.OUT_NavigateToNextWorkflowItem.ToString(), WorkflowViewModel.CurrentWorkflowItem as IViewModelData);
+            ViewModelMediator.Notify(VMMChannel.OUT_NavigateToNextWorkflowItem.ToString(), WorkflowViewModel.CurrentWorkflowItem);
         }
 
         internal void SetFlowOutTip(object o)
