@@ -1,4 +1,4 @@
-// Namespaces that the SDK's progress files import; no type of the first commit lives in them.
+// Namespaces that the SDK's progress files import but that hold no type: declared here so those imports resolve.
 namespace Honeycomb.Sdk.v1_0.Adapter.Service.Graph
 {
 }
