@@ -207,10 +207,10 @@ namespace Adapter.Service.FolderExplorer.Models
                 }
 
                 // Anything else specific
-                var test01 = CheckFolderPath(Location);
-                if (test01 != string.Empty)
+                var pathError = CheckFolderPath(Location);
+                if (pathError != string.Empty)
                 {
-                    errorList.Add(test01);
+                    errorList.Add(pathError);
                 }
             }
 
@@ -222,10 +222,10 @@ namespace Adapter.Service.FolderExplorer.Models
                 }
 
                 // Anything else specific
-                var test01 = CheckExtensions(FileExtensionsAsString);
-                if (test01 != string.Empty)
+                var extensionsError = CheckExtensions(FileExtensionsAsString);
+                if (extensionsError != string.Empty)
                 {
-                    errorList.Add(test01);
+                    errorList.Add(extensionsError);
                 }
             }
 
