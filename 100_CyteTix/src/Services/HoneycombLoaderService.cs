@@ -135,7 +135,7 @@ namespace CyteTix.Services
             if (Directory.Exists(_adapterPendingPath))
             {
                 // Try to do this 20 times before message
-                int x = 0;
+                int attempts = 0;
                 var removed = false;
                 while (!removed)
                 {
@@ -161,7 +161,7 @@ namespace CyteTix.Services
                         catch (Exception e)
                         {
                             _logger.Error(e, "The_system_could_not_properly_update_adapters");
-                            if (x >= 20)
+                            if (attempts >= 20)
                             {
                                 System.Windows.MessageBox.Show("The_system_could_not_properly_update_adapters");
                                 break;
@@ -171,15 +171,15 @@ namespace CyteTix.Services
                     catch (Exception e)
                     {
                         _logger.Error(e, "The_system_could_not_properly_backup_previous_adapters");
-                        if (x >= 50)
+                        if (attempts >= 50)
                         {
                             System.Windows.MessageBox.Show(
                                 "Initialize_The_system_could_not_properly_backup_previous_adapters");
                             break;
                         }
                     }
-                    x++;
-                    // Each pass waits 100 ms, so x counts attempts: after 20 failed moves of the
+                    attempts++;
+                    // Each pass waits 100 ms and counts one attempt: after 20 failed moves of the
                     // pending folder (about 2 seconds) a message box is shown and the loop stops,
                     // and backup failures do the same after 50 attempts. Otherwise the loop exits
                     // once the pending folder has been moved.
