@@ -147,11 +147,11 @@ namespace UserControls.Services
             {
                 if (Mediators.ContainsKey(mediatorId))
                 {
-                    _ = Mediators.TryGetValue(mediatorId, out IViewModelMediator tempx);
+                    _ = Mediators.TryGetValue(mediatorId, out IViewModelMediator mediator);
                     
-                    if(tempx != null)
+                    if(mediator != null)
                     {
-                        result = tempx.Notify(channelId, args);
+                        result = mediator.Notify(channelId, args);
                     }
                 }
             }
@@ -165,11 +165,11 @@ namespace UserControls.Services
             {
                 if (Mediators.ContainsKey(mediatorId))
                 {
-                    _ = Mediators.TryGetValue(mediatorId, out IViewModelMediator tempx);
+                    _ = Mediators.TryGetValue(mediatorId, out IViewModelMediator mediator);
 
-                    if (tempx != null)
+                    if (mediator != null)
                     {
-                        result = tempx.Notify(channelId, args);
+                        result = mediator.Notify(channelId, args);
                     }
                 }
             }
