@@ -20,7 +20,7 @@ namespace Garrolor.Metrology.Controls
     /// marshals each tick to the UI thread.
     /// </summary>
     private readonly Timer _timeoutTimer = new Timer {Enabled = true, AutoReset = true, Interval = 500};
-    // The feature types that 009 and 063 name; the icon templates are keyed by these names.
+    // The feature types that DimensionSharedViews and GeometricToleranceView name; the icon templates are keyed by these names.
     public enum IconEnum
     {
       Undefined,
@@ -587,11 +587,11 @@ namespace Garrolor.Metrology.Controls
       // Swaps positions with the neighbour above in SelectedItems. No check is made for index 0;
       // the buttons from UpdateCanMove are meant to prevent that call. The list order itself only
       // changes when DoReorder runs. The MoveUp and MoveDown flags mark the pair until then.
-      ListItem item2 = SelectedItems[currentIndex - 1];
-      item2.SelectedPosition++;
+      ListItem neighbour = SelectedItems[currentIndex - 1];
+      neighbour.SelectedPosition++;
       item.SelectedPosition--;
 
-      item2.MoveDown = true;
+      neighbour.MoveDown = true;
       item.MoveUp = true;
     }
 
@@ -604,11 +604,11 @@ namespace Garrolor.Metrology.Controls
       int currentIndex = SelectedItems.IndexOf(item);
       // Mirror of MoveSelectedItemUp using the neighbour below; there is no check for the last
       // index.
-      ListItem item2 = SelectedItems[currentIndex + 1];
-      item2.SelectedPosition--;
+      ListItem neighbour = SelectedItems[currentIndex + 1];
+      neighbour.SelectedPosition--;
       item.SelectedPosition++;
 
-      item2.MoveUp = true;
+      neighbour.MoveUp = true;
       item.MoveDown = true;
     }
 

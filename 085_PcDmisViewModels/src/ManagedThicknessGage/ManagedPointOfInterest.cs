@@ -123,19 +123,18 @@ namespace PcDmisViewModels.ManagedThicknessGage
 			[param: MarshalAs(UnmanagedType.U1)]
 			set
 			{
-				byte b;
+				byte changed;
 				if (this.reportThickness == value)
 				{
-					b = 0;
+					changed = 0;
 				}
 				else
 				{
-					b = 1;
+					changed = 1;
 				}
-				byte b2 = b;
 				// IsDirty is OR-ed rather than overwritten, so setting the same value again keeps
 				// a dirty flag left by an earlier change.
-				this.IsDirty = this.IsDirty || (b2 != 0);
+				this.IsDirty = this.IsDirty || (changed != 0);
 				this.reportThickness = value;
 				this.ThicknessToolTip = this.getToolTip(value, this.thicknessAvailable);
 				// Raised unconditionally, even when the value did not change.
@@ -162,17 +161,16 @@ namespace PcDmisViewModels.ManagedThicknessGage
 			[param: MarshalAs(UnmanagedType.U1)]
 			set
 			{
-				byte b;
+				byte changed;
 				if (this.reportPrimaryDropPoint == value)
 				{
-					b = 0;
+					changed = 0;
 				}
 				else
 				{
-					b = 1;
+					changed = 1;
 				}
-				byte b2 = b;
-				this.IsDirty = this.IsDirty || (b2 != 0);
+				this.IsDirty = this.IsDirty || (changed != 0);
 				this.reportPrimaryDropPoint = value;
 				this.PrimaryDropPointToolTip = this.getToolTip(value, this.primaryDropPointAvailable);
 				this.RaisePropertyChanged("ReportPrimaryDropPoint");
@@ -198,17 +196,16 @@ namespace PcDmisViewModels.ManagedThicknessGage
 			[param: MarshalAs(UnmanagedType.U1)]
 			set
 			{
-				byte b;
+				byte changed;
 				if (this.reportSecondaryDropPoint == value)
 				{
-					b = 0;
+					changed = 0;
 				}
 				else
 				{
-					b = 1;
+					changed = 1;
 				}
-				byte b2 = b;
-				this.IsDirty = this.IsDirty || (b2 != 0);
+				this.IsDirty = this.IsDirty || (changed != 0);
 				this.reportSecondaryDropPoint = value;
 				this.SecondaryDropPointToolTip = this.getToolTip(value, this.secondaryDropPointAvailable);
 				this.RaisePropertyChanged("ReportSecondaryDropPoint");
@@ -335,9 +332,9 @@ namespace PcDmisViewModels.ManagedThicknessGage
 			// A single zero point is used as position, vector, nominal and actual, and Point,
 			// ThicknessBottom and GageBottom all share one object. Replace these objects rather
 			// than mutating them, or all three will change together.
-			ManagedPoint3 managedPoint = new ManagedPoint3(0.0, 0.0, 0.0);
-			ManagedPoint managedPoint2 = new ManagedPoint(managedPoint, managedPoint);
-			this.Point = new ManagedMeasuredPoint(managedPoint2, managedPoint2);
+			ManagedPoint3 zero = new ManagedPoint3(0.0, 0.0, 0.0);
+			ManagedPoint zeroPoint = new ManagedPoint(zero, zero);
+			this.Point = new ManagedMeasuredPoint(zeroPoint, zeroPoint);
 			this.ThicknessBottom = this.Point;
 			this.GageBottom = this.ThicknessBottom;
 		}
