@@ -238,12 +238,11 @@ namespace LanreFen.BlueFire.Core.Math
 
 
         /// <summary>
-        /// Computes the vector minus the scalar, the same as the operator with the operands
-        /// swapped.
+        /// Subtracts each component from the scalar.
         /// </summary>
         public static Vector2D operator -(float b, Vector2D a)
         {
-            return new Vector2D(a.X - b, a.Y - b);
+            return new Vector2D(b - a.X, b - a.Y);
         }
 
 
