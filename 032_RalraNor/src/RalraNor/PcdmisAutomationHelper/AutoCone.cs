@@ -144,9 +144,8 @@ namespace RalraNor.PcdmisAutomationHelper
                     // from 1, so i + 1 is used.
                     for(int i = 0; i < this.PermHits; i++)
                     {
-                        string type = cmdPcdmis.GetText(PCDLRN.ENUM_FIELD_TYPES.SAMPLE_HIT_TYPE, i + 1);
-                        // Only the text "Basic Hit" maps to 0; every other type is stored as -1.
-                        this.SampleHitsType.Add(type.Equals("Basic Hit") ? 0 : -1);
+                        // The type is stored as its toggle index, matching how it is written back.
+                        this.SampleHitsType.Add(cmdPcdmis.GetToggleValue(PCDLRN.ENUM_FIELD_TYPES.SAMPLE_HIT_TYPE, i + 1));
                         // Each sample keeps a theoretical point and vector and a measured point;
                         // there is no measured vector.
                         BasicHit hit = new BasicHit(
