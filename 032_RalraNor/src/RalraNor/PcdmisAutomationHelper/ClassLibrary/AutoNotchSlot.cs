@@ -94,6 +94,8 @@ namespace RalraNor.PcdmisAutomationHelper.ClassLibrary
                 {
                     return false;
                 }
+
+                indent = Convert.ToDouble(cmdPcdmis.GetText(ENUM_FIELD_TYPES.F_INDENT, 1));
             }            
             catch (Exception)
             {
@@ -117,6 +119,7 @@ namespace RalraNor.PcdmisAutomationHelper.ClassLibrary
                 //fill the command with basic slot values
                 if (base.toPcdmisCommand(ref cmdPcdmis))
                 {
+                    cmdPcdmis.PutText(indent.ToString(), ENUM_FIELD_TYPES.F_INDENT, 1);
                     // PC-DMIS hit fields are 1-based, hence hit + 1; list index 0 maps to hit 1.
                     for (int hit = 0; hit < BasicHits.Count; hit++)
                     {
