@@ -645,7 +645,7 @@ Friend Class MainForm
 			CommonDialog1Save.FilterIndex = 1
 		End If
 		
-		CommonDialog1Save.ShowDialog()
+		If CommonDialog1Save.ShowDialog() <> System.Windows.Forms.DialogResult.OK Then Exit Sub
 		
 		OutputFileNameText.Text = CommonDialog1Save.FileName
 		If bExcelFlag Then
@@ -738,10 +738,12 @@ L0:
 	
 	Private Sub HRow_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles HRow.Leave
 		
-		If Not IsNumeric(HRow.Text) Or Val(HRow.Text) < 0 Then
+		If Not IsNumeric(HRow.Text) Or Val(HRow.Text) < 0 OrElse CDbl(HRow.Text) > Short.MaxValue Then
 			HRow.Focus()
-			HRow.Text = Str(ByColHeaderStartRow)
+			HRow.Text = Str(IIf(LayoutMode = 1, ByColHeaderStartRow, ByRowHeaderStartRow))
 			Exit Sub
+		ElseIf LayoutMode = 1 Then
+			ByColHeaderStartRow = Int(CDbl(HRow.Text))
 		Else
 			' Int drops any fraction, so "3.7" is stored as 3.
 			ByRowHeaderStartRow = Int(CDbl(HRow.Text))
@@ -751,10 +753,12 @@ L0:
 	
 	Private Sub HCol_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles HCol.Leave
 		
-		If Not IsNumeric(HCol.Text) Or Val(HCol.Text) < 0 Then
+		If Not IsNumeric(HCol.Text) Or Val(HCol.Text) < 0 OrElse CDbl(HCol.Text) > Short.MaxValue Then
 			HCol.Focus()
-			HCol.Text = Str(ByColHeaderStartCol)
+			HCol.Text = Str(IIf(LayoutMode = 1, ByColHeaderStartCol, ByRowHeaderStartCol))
 			Exit Sub
+		ElseIf LayoutMode = 1 Then
+			ByColHeaderStartCol = Int(CDbl(HCol.Text))
 		Else
 			ByRowHeaderStartCol = Int(CDbl(HCol.Text))
 		End If
@@ -763,10 +767,12 @@ L0:
 	
 	Private Sub DRow_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles DRow.Leave
 		
-		If Not IsNumeric(DRow.Text) Or Val(DRow.Text) < 0 Then
+		If Not IsNumeric(DRow.Text) Or Val(DRow.Text) < 0 OrElse CDbl(DRow.Text) > Short.MaxValue Then
 			DRow.Focus()
-			DRow.Text = Str(ByColDataStartRow)
+			DRow.Text = Str(IIf(LayoutMode = 1, ByColDataStartRow, ByRowDataStartRow))
 			Exit Sub
+		ElseIf LayoutMode = 1 Then
+			ByColDataStartRow = Int(CDbl(DRow.Text))
 		Else
 			ByRowDataStartRow = Int(CDbl(DRow.Text))
 		End If
@@ -775,10 +781,12 @@ L0:
 	
 	Private Sub DCol_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles DCol.Leave
 		
-		If Not IsNumeric(DCol.Text) Or Val(DCol.Text) < 0 Then
+		If Not IsNumeric(DCol.Text) Or Val(DCol.Text) < 0 OrElse CDbl(DCol.Text) > Short.MaxValue Then
 			DCol.Focus()
-			DCol.Text = Str(ByColDataStartCol)
+			DCol.Text = Str(IIf(LayoutMode = 1, ByColDataStartCol, ByRowDataStartCol))
 			Exit Sub
+		ElseIf LayoutMode = 1 Then
+			ByColDataStartCol = Int(CDbl(DCol.Text))
 		Else
 			ByRowDataStartCol = Int(CDbl(DCol.Text))
 		End If
@@ -950,10 +958,17 @@ L0:
 			If Not System.Windows.Forms.Cursor.Current.Equals(System.Windows.Forms.Cursors.WaitCursor) Then System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.WaitCursor
 			' DoEvents lets the wait cursor appear before the settings file is written.
 			System.Windows.Forms.Application.DoEvents()
-			ByRowHeaderStartRow = Int(CDbl(HRow.Text))
-			ByRowHeaderStartCol = Int(CDbl(HCol.Text))
-			ByRowDataStartRow = Int(CDbl(DRow.Text))
-			ByRowDataStartCol = Int(CDbl(DCol.Text))
+			If LayoutMode = 1 Then
+				ByColHeaderStartRow = Int(CDbl(HRow.Text))
+				ByColHeaderStartCol = Int(CDbl(HCol.Text))
+				ByColDataStartRow = Int(CDbl(DRow.Text))
+				ByColDataStartCol = Int(CDbl(DCol.Text))
+			Else
+				ByRowHeaderStartRow = Int(CDbl(HRow.Text))
+				ByRowHeaderStartCol = Int(CDbl(HCol.Text))
+				ByRowDataStartRow = Int(CDbl(DRow.Text))
+				ByRowDataStartCol = Int(CDbl(DCol.Text))
+			End If
             SaveIniFile(Pcd2ExcelFullIniFile, False)
 			bCancelFlag = False
 			' Clearing bExecuteFlag lets Execute return. Hide does not dispose the form, so its
@@ -1151,7 +1166,7 @@ L0:
 			' A name with no folder is placed in the part program folder before the next number is
 			' searched.
 			If Test = 0 Then
-				OutputFileNameText.Text = PartProgPath & "\" & OutputFileNameText.Text
+				OutputFileNameText.Text = PartProgPath & OutputFileNameText.Text
 			End If
 			
 			If bExcelFlag Then
