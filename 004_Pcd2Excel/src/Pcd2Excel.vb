@@ -129,14 +129,14 @@ Module Pcd2Excel
 
                 If bs1 > pv Then pv = bs1
             Else
-                pv = 0
+                If pv < 0 Then pv = 0
             End If
             s1 = Dir()
         Loop
         If pv <> -1 Then
-            s2 = Path & "\" & pprefix & VB6.Format(pv + 1) & ("." + pExt)
+            s2 = If(pos > 0, Path & "\", "") & pprefix & VB6.Format(pv + 1) & ("." + pExt)
         Else
-            s2 = Path & "\" & pprefix & ("." + pExt)
+            s2 = If(pos > 0, Path & "\", "") & pprefix & ("." + pExt)
         End If
         CreateNextFilename = s2
 
