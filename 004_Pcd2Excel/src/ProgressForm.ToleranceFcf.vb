@@ -201,9 +201,9 @@ Partial Friend Class ProgressForm
                         WriteCSVToleranceValues(DmisCmd, j, 14, MaxLabelCount, LabelID, TolerancesFields, j, strFieldIndex, strFieldIndex)
                     End If
                 Next
-                ' Exit For leaves the segment loop, so once a segment without summary axes is met,
-                ' no later segment of this command is written.
-                Exit For
+                ' Continue For moves on to the next segment, so the summary rows below are skipped
+                ' for a segment without summary axes.
+                Continue For
             End If
 
             If ToExcel Then
@@ -220,10 +220,10 @@ Partial Friend Class ProgressForm
             ' consecutive rows. For example, 2 ref IDs with 3 summary axes give j = 1 to 6.
             For j = 1 To iRefIDs * iDataCount
                 If ((j - 1) Mod iDataCount) = 0 Then
-                    ' The division is floating-point and is converted to Short on assignment. With
-                    ' iDataCount = 3, j = 1 gives 1/3 = 0 and j = 4 gives 4/3 = 1, so the summary
-                    ' index passed below is 1 for rows 1-3 and 2 for rows 4-6.
-                    iSegmentIndex = j / iDataCount
+                    ' The division is integer division on j - 1. With iDataCount = 3, j = 1 gives
+                    ' 0/3 = 0 and j = 4 gives 3/3 = 1, so the summary index passed below is 1 for
+                    ' rows 1-3 and 2 for rows 4-6.
+                    iSegmentIndex = (j - 1) \ iDataCount
                 End If
 
                 ReDim TolerancesFields(MaxLabelCount)
