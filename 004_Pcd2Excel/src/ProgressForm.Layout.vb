@@ -709,7 +709,7 @@ Partial Friend Class ProgressForm
         L3B_Fields_Bilateral(FULL_UnusedIndx) = PCDLRN.ENUM_FIELD_TYPES.LINE3_UNUSEDZONE
         L3B_Fields_Bilateral(FULL_SegIndx) = 0
         L3B_Fields_Bilateral(FULL_ShiftXIndx) = 0
-        L3B_Fields(FULL_ShiftYIndx) = 0
+        L3B_Fields_Bilateral(FULL_ShiftYIndx) = 0
         L3B_Fields_Bilateral(FULL_ShiftZIndx) = 0
         L3B_Fields_Bilateral(FULL_RotXIndx) = 0
         L3B_Fields_Bilateral(FULL_RotYIndx) = 0
