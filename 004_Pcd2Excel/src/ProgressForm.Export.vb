@@ -213,7 +213,7 @@ Partial Friend Class ProgressForm
         End If
         ' The sheet is named after the export date and time.
         ExcelSheet.Name = DateTime
-        ' Blocks user input in Excel during the export. This is restored at ExportStopped.
+        ' Blocks user input in Excel during the export. This is restored at ExportStopped and NoLinesExecutedFound.
         ExcelApp.Interactive = False
         ExcelApp.Visible = bShowExcelFlag
         ExcelSheet.EnableCalculation = False
@@ -382,6 +382,7 @@ ExportStopped:
         GoTo CloseExcel
 
 NoLinesExecutedFound:
+        ExcelApp.Interactive = True
         MessagesList.Items.Add(MyLoadResString(226))
         MessagesList.SelectedIndex = MessagesList.Items.Count - 1
 
