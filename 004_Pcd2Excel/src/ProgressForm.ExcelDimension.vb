@@ -117,12 +117,12 @@ Partial Friend Class ProgressForm
 			Case PCDLRN.OBTYPE.FEATURE_CONTROL_FRAME 'Tolleranze poste a sinistra
 				' The third argument is True when field labels are off or PCD labels are chosen.
 				WriteFCF(True, DmisCmd, (Not bFieldsLabel) Or FieldsLabelMode = 0, Inst)
-				Exit Function
+				Return True
 			Case PCDLRN.OBTYPE.ASME_TOLERANCE_COMMAND, PCDLRN.OBTYPE.ISO_TOLERANCE_COMMAND
 				CurrID = "" 'L'insieme delle tolleranze FCF non ha intestazioni. Forzo l'Assegnazione campi Fields Labels in WriteToleranceHeader
 				CurrDescription = "" 'L'insieme delle tolleranze FCF non ha intestazioni. Forzo l'assegnazione delle descrizioni CampiTolleranza in WriteToleranceHeader
 				WriteTolerance(True, DmisCmd, (Not bFieldsLabel) Or FieldsLabelMode = 0, Inst)
-				Exit Function
+				Return True
 			Case PCDLRN.OBTYPE.DIMENSION_TRUE_START_POSITION 'Coordinate del centro teorico (simbolo o elemento)
 				HeaderCol = 2
 				HeaderRow = 2
