@@ -98,11 +98,11 @@ Partial Friend Class StartForm
         Buffer = Microsoft.VisualBasic.Space(10)
         RetSize = GetPrivateProfileString("OUTPUTFILE", "SEPARATOR", "", Buffer, 10, IniFile)
         If RetSize > 0 Then
-            strSeparator = Microsoft.VisualBasic.Trim(Buffer)
+            strSeparator = Microsoft.VisualBasic.Left(Buffer, RetSize)
         Else
-            bufferLoc = New String(Chr(0), 1)
+            bufferLoc = New String(Chr(0), 4)
             resultFlag = GetLocaleInfo(1024, 12, bufferLoc, Microsoft.VisualBasic.Len(bufferLoc))
-            strSeparator = bufferLoc
+            strSeparator = Microsoft.VisualBasic.Left(bufferLoc, Microsoft.VisualBasic.InStr(bufferLoc, Chr(0)) - 1)
         End If
         RetSize = GetPrivateProfileInt("OUTPUTFILE", "EXPORT MODE", 0, IniFile)
         If RetSize = 0 Then
