@@ -139,10 +139,12 @@ Friend Class Form1
             Dim b As String
             b = "%" & i & "%"
 
+            pos = 1
             Do
-                pos = InStr(1, SubstString, b)
+                pos = InStr(pos, SubstString, b)
                 If pos > 0 Then
                     SubstString = VB.Left(SubstString, pos - 1) & item.ToString & Mid(SubstString, pos + Len(b))
+                    pos = pos + Len(item.ToString)
                 End If
             Loop While pos > 0
 
@@ -281,6 +283,7 @@ Friend Class Form1
                     'Fill the comboboxes + also when we change a comboboxe selection
                     'update the other comboboxes
                     CommandTypesCombo.Items.Clear() 'clear the combobox
+                    DataTypesCombo.Items.Clear()
                     'add and item for "All Fields"
                     Str = My.Resources.str108
                     CommandTypesCombo.Items.Add(Str)
