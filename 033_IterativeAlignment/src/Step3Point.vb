@@ -71,8 +71,8 @@ Partial Friend Class Step3Point
 	
 	Private Sub Step3Point_KeyPress(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.KeyPressEventArgs) Handles MyBase.KeyPress
 		Dim KeyAscii As Short = Asc(eventArgs.KeyChar)
-		' KeyPreview is on, so Enter anywhere on the form runs the Next handler.
-		If KeyAscii = 13 Then
+		' KeyPreview is on, so Enter anywhere on the form runs the Next handler while Next is enabled.
+		If KeyAscii = 13 And m_NextBtn.Enabled Then
 			m_NextBtn_Click(m_NextBtn, New System.EventArgs())
 		End If
 		eventArgs.KeyChar = Chr(KeyAscii)
@@ -146,7 +146,7 @@ Partial Friend Class Step3Point
 			' there.
 			If Me.m_InputList.GetSelected(CInt(i)) Then
 				CmdID = Compatibility.VB6.GetItemString(Me.m_InputList, CInt(i))
-				For j = 0 To Step4Point.m_InputList.Items.Count - 1
+				For j = Step4Point.m_InputList.Items.Count - 1 To 0 Step -1
 					If Compatibility.VB6.GetItemString(Step4Point.m_InputList, CInt(j)) = CmdID Then
 						Step4Point.m_InputList.Items.RemoveAt(CInt(j))
 						
