@@ -37,13 +37,7 @@ Friend Class Step43D
 		End Select
 		m_AxisCB.SelectedIndex = 0
 		
-		m_AxisCB.Items.Clear()
 		m_InputList.Items.Clear()
-		m_AxisCB.Items.Add("Default")
-		m_AxisCB.Items.Add("XAXIS")
-		m_AxisCB.Items.Add("YAXIS")
-		m_AxisCB.Items.Add("ZAXIS")
-		m_AxisCB.SelectedIndex = 0
 
         System.Windows.Forms.Cursor.Current = Cursors.WaitCursor
 		iTotal = Step1.m_Cmds.Count
@@ -75,7 +69,7 @@ Friend Class Step43D
 	
     Private Sub Step43D_KeyPress(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.KeyPressEventArgs) Handles MyBase.KeyPress
         Dim KeyAscii As Short = Asc(eventArgs.KeyChar)
-        If KeyAscii = 13 Then
+        If KeyAscii = 13 And m_NextBtn.Enabled Then
             ' KeyPreview is set, so Enter reaches the form from any control.
             m_NextBtn_Click(m_NextBtn, New System.EventArgs())
         End If
