@@ -62,8 +62,8 @@ Friend Class Step2
         index = CShort(ComponentList.SelectedIndex)
         NewProbe.ConnectionDescription(index)
         cnt = NewProbe.ConnectionCount
-        NewProbe.ActiveConnection = cnt
-        lstNewProbe.SelectedIndex = cnt
+        NewProbe.ActiveConnection = cnt - 1
+        lstNewProbe.SelectedIndex = cnt - 1
     End Sub
 
     Private Sub ComponentList_SelectedIndexChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles ComponentList.SelectedIndexChanged
@@ -71,7 +71,9 @@ Friend Class Step2
         Dim cnt As Integer
 
         index = CShort(ComponentList.SelectedIndex)
-        NewProbe.ActiveComponent = index
+        If index <> -1 Then
+            NewProbe.ActiveComponent = index
+        End If
 
         cnt = NewProbe.ConnectionCount
         ' Selects the last connection; with 4 connections that is index 3, the last row
@@ -153,7 +155,7 @@ Friend Class Step2
         Dim sConn As String
 
         lstNewProbe.Items.Clear()
-        For i = 0 To CShort(NewProbe.ConnectionCount)
+        For i = 0 To CShort(NewProbe.ConnectionCount) - 1
             sConn = LTrim(prbNew.ConnectionDescription(i))
             If Len(sConn) > 0 Then
                 ' LTrim strips only spaces, so leading tabs (Asc 9) are removed here; the length
