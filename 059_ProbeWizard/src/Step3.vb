@@ -196,7 +196,10 @@ Friend Class Step3
 				' 0 to 90 by 45 gives nine tips, 0,0 through 15,90. Str puts a space before
 				' non-negative numbers, as in " 7.5".
 				Do While MinA <= MaxA
-					MinB = txtAngle(3).Text
+					MinB = 0
+					If txtAngle(3).Text <> "" Then
+						MinB = txtAngle(3).Text
+					End If
 					Do While MinB <= MaxB
 						lstTipList.Items.Add(((Str(MinA) & "," & Str(MinB))))
 						MinB = MinB + BIncr
@@ -204,13 +207,11 @@ Friend Class Step3
 					MinA = MinA + AIncr
 				Loop 
 			ElseIf AIncr = 0 And BIncr > 0 Then 
-				MinB = txtAngle(3).Text
 				Do While MinB <= MaxB
 					lstTipList.Items.Add(((Str(MinA) & "," & Str(MinB))))
 					MinB = MinB + BIncr
 				Loop 
 			ElseIf BIncr = 0 And AIncr > 0 Then 
-				MinA = txtAngle(0).Text
 				Do While MinA <= MaxA
 					lstTipList.Items.Add(((Str(MinA) & "," & Str(MinB))))
 					MinA = MinA + AIncr
