@@ -25,9 +25,19 @@ Friend Class Step4
                 MsgBox(My.Resources.str163, MsgBoxStyle.OkOnly, My.Resources.str102)
                 Exit Sub
             End If
-            ' The combo box index is zero-based and the tool list is one-based, so the first entry
-            ' (index 0) maps to ToolList.Item(1).
-            Tool = ToolList.Item(ind + 1)
+            ' The combo box index is zero-based and the tool list is one-based, and empty entries of
+            ' the tool list were left out of the combo box, so only filled entries are counted here.
+            Dim i As Integer
+            Dim pos As Integer = -1
+            For i = 1 To ToolList.Count
+                If Not ToolList.Item(i) Is Nothing Then
+                    pos = pos + 1
+                    If pos = ind Then
+                        Tool = ToolList.Item(i)
+                        Exit For
+                    End If
+                End If
+            Next i
             QualSettings = NewProbe.QualificationSettings
             ProbeName = NewProbe.Name
             NumHits = QualSettings.NumHits
