@@ -255,7 +255,7 @@ Public Class FindReplaceManager
     ''' different grid instance does.
     ''' </summary>
     Private Function SearchContentChanged(searchText As String, dataGridView As DataGridView) As Boolean
-        Return mySavedSearchText.Trim() <> searchText Or
+        Return mySavedSearchText <> searchText Or
                Not ReferenceEquals(mySavedDataGridView, dataGridView)
     End Function
 
@@ -415,9 +415,11 @@ Public Class FindReplaceManager
                                 Next
                             Else
                                 Dim foundString = FindStringWithNoMatchCase(cell.Value.ToString(), searchText)
-                                cell.Value = cell.Value.ToString().Replace(foundString, replaceText)
-                                dataGridView.EndEdit()
-                                replaceCounts += 1
+                                If foundString <> String.Empty Then
+                                    cell.Value = cell.Value.ToString().Replace(foundString, replaceText)
+                                    dataGridView.EndEdit()
+                                    replaceCounts += 1
+                                End If
                             End If
                         End If
                     Else
@@ -431,7 +433,7 @@ Public Class FindReplaceManager
                                     End If
                                 Next
                             Else
-                                cell.Value = cell.Value.Replace(searchText, replaceText)
+                                cell.Value = cell.Value.ToString().Replace(searchText, replaceText)
                                 replaceCounts += 1
                             End If
                         End If
@@ -449,9 +451,11 @@ Public Class FindReplaceManager
                                 Next
                             Else
                                 Dim foundString = FindStringWithNoMatchCase(cell.Value.ToString(), searchText)
-                                cell.Value = cell.Value.ToString().Replace(foundString, replaceText)
-                                dataGridView.EndEdit()
-                                replaceCounts += 1
+                                If foundString <> String.Empty Then
+                                    cell.Value = cell.Value.ToString().Replace(foundString, replaceText)
+                                    dataGridView.EndEdit()
+                                    replaceCounts += 1
+                                End If
                             End If
                         End If
                     Else
@@ -465,7 +469,7 @@ Public Class FindReplaceManager
                                     End If
                                 Next
                             Else
-                                cell.Value = cell.Value.Replace(searchText, replaceText)
+                                cell.Value = cell.Value.ToString().Replace(searchText, replaceText)
                                 replaceCounts += 1
                             End If
                         End If
