@@ -233,8 +233,8 @@ Partial Public Class frmKFieldSetup
                 Exit Sub
             End If
 
-            ' The file is written only when the grid holds more than two rows.
-            If dgvKFieldList.Rows.Count > 2 Then
+            ' The file is written only when the grid holds at least one row.
+            If dgvKFieldList.Rows.Count > 0 Then
                 Dim updatedKFList As CollectionKeyFields = New CollectionKeyFields()
                 For Each aRow As DataGridViewRow In dgvKFieldList.Rows
 
