@@ -663,7 +663,7 @@ Partial Public Class frmKFieldSetup
 
                 ' These keys use the common flag set, with FromMeasEnvDef True and FromInspCharDef
                 ' False.
-                Case "K2301", "K2302", "K2303", "K2311", "K2312", "K2320", "K2401", "K2403", "K4402"
+                Case "K2301", "K2302", "K2303", "K2311", "K2312", "K2320", "K2401", "K2402", "K2403"
 
                     RemoveItemsFromComboBoxWhereFrom(row:=dgRow, NotCalcPartNo:=True, FromPartDef:=False,
                                                      FromMeasEnvDef:=True, FromMachineTable:=True, FromInspCharDef:=False,
