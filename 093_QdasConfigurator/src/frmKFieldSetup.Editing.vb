@@ -238,6 +238,7 @@ Partial Public Class frmKFieldSetup
 
                 'the cell value
                 cell.Value = maximumLength
+                SetFileDirty(True) 'file has been modified --> set File status to dirty
 
                 'retrieve the original font of this cell in this row:
                 Dim originalFontCurrentCell As Font = cell.InheritedStyle.Font
