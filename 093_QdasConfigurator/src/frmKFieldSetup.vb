@@ -203,7 +203,7 @@ Partial Public Class frmKFieldSetup
 
         Try
 
-            Dim o As New OpenFileDialog
+            Using o As New OpenFileDialog
             With o
                 Do
                     .InitialDirectory = Path.Combine(PcdQdas_ObjectLibrary.FileManager.GetSystemVisibleDataPath(True), "Settings")
@@ -227,6 +227,7 @@ Partial Public Class frmKFieldSetup
                 actionStatus = ActionStatusEnum.FileOpened
 
             End With
+            End Using
 
         Catch ex As Exception
             ' A failed load is reported here, and the state is not set to FileOpened.
