@@ -474,7 +474,7 @@ Partial Public Class frmMain
                     ' unchanged.
                     tmpChardata.K2110 = chardata.K2110
                     tmpChardata.K2111 = chardata.K2111
-                    If tmpChardata.K2101 IsNot Nothing Then
+                    If chardata.K2101 IsNot Nothing Then
                         tmpChardata.K2101 = chardata.K2101
                     End If
                     ModifyCharacteristicDataOnRows(tmpChardata)
