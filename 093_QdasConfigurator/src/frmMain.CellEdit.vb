@@ -180,16 +180,20 @@ Partial Public Class frmMain
                         dgvPartData.Rows(e.RowIndex).Cells(e.ColumnIndex).ErrorText = gRM.GetString("sOutOfMaxLimitation")
                         IncreaseErrorCount()
                     Else
-                        dgvPartData.Rows(e.RowIndex).Cells(e.ColumnIndex).ErrorText = ""
-                        If HasError() Then DecreaseErrorCount()
+                        If dgvPartData.Rows(e.RowIndex).Cells(e.ColumnIndex).ErrorText <> "" Then
+                            dgvPartData.Rows(e.RowIndex).Cells(e.ColumnIndex).ErrorText = ""
+                            If HasError() Then DecreaseErrorCount()
+                        End If
                     End If
                 Case "D"
                     Try
                         ' CDate follows the current culture's date format; the parsed value itself
                         ' is discarded.
                         Dim tmp As Date = CDate(CStr(dgvPartData.Rows(e.RowIndex).Cells(1).FormattedValue).Trim)
-                        dgvPartData.Rows(e.RowIndex).Cells(e.ColumnIndex).ErrorText = ""
-                        If HasError() Then DecreaseErrorCount()
+                        If dgvPartData.Rows(e.RowIndex).Cells(e.ColumnIndex).ErrorText <> "" Then
+                            dgvPartData.Rows(e.RowIndex).Cells(e.ColumnIndex).ErrorText = ""
+                            If HasError() Then DecreaseErrorCount()
+                        End If
                     Catch ex As Exception
                         gLogManager.Print("[Exception Error] " + "Exception is thrown in " + "dgvPartData.CellEndEdit in frmMain" + ", Error Message:" + "The Date Format is incorrect" + ",Row=" + e.RowIndex.ToString() + ",Col=" + e.ColumnIndex.ToString())
                         dgvPartData.Rows(e.RowIndex).Cells(e.ColumnIndex).ErrorText = "The Date Format is incorrect"
@@ -211,8 +215,9 @@ Partial Public Class frmMain
     End Sub
 
     ''' <summary>
-    ''' This is a full check for a cell with no previous state. Each failure adds to the error count
-    ''' and nothing is decremented. The status bar is not refreshed here.
+    ''' This is a full check for a cell with no previous state. Each failure adds to the error count,
+    ''' a mandatory one only when the cell shows no error yet, and nothing is decremented. The
+    ''' status bar is not refreshed here.
     ''' </summary>
     Private Sub VerifyCellValueForCharData(ByVal rowIndex As Integer, ByVal columnIndex As Integer)
         ' The key is looked up by header text. A column whose header is not in the key list, or
@@ -274,8 +279,10 @@ Partial Public Class frmMain
         If myKeyCode.Mandatory And myKeyCode.WhereFrom = classKeyField.EnumWhereFromValues.QDAS_CFG.ToString Then
             Dim tmpValue As String = dgvCharacteristicsData.Rows(rowIndex).Cells(columnIndex).FormattedValue.ToString.Trim
             If tmpValue = "" Then
-                dgvCharacteristicsData.Rows(rowIndex).Cells(columnIndex).ErrorText = gRM.GetString("sMandatoryField")
-                IncreaseErrorCount()
+                If dgvCharacteristicsData.Rows(rowIndex).Cells(columnIndex).ErrorText.Trim = "" Then
+                    dgvCharacteristicsData.Rows(rowIndex).Cells(columnIndex).ErrorText = gRM.GetString("sMandatoryField")
+                    IncreaseErrorCount()
+                End If
             End If
         End If
 
@@ -337,13 +344,15 @@ Partial Public Class frmMain
                             Case "D"
                                 Dim myValue As Date = CDate(myCellValue)
                         End Select
-                        dgvCharacteristicsData.Rows(rowIndex).Cells(columnIndex).ErrorText = ""
-                        If HasError() Then DecreaseErrorCount()
+                        If dgvCharacteristicsData.Rows(rowIndex).Cells(columnIndex).ErrorText <> "" Then
+                            dgvCharacteristicsData.Rows(rowIndex).Cells(columnIndex).ErrorText = ""
+                            If HasError() Then DecreaseErrorCount()
+                        End If
                     Catch ex As Exception
                         gLogManager.Print("[Exception Error] " + "Exception is thrown in " + "dgvCharacteristicData.CellEndEdit in frmMain" + ", Error Message: Invalid Data Format" + ",Row=" + rowIndex.ToString() + ",Col=" + columnIndex.ToString())
 
+                        If dgvCharacteristicsData.Rows(rowIndex).Cells(columnIndex).ErrorText = "" Then IncreaseErrorCount()
                         dgvCharacteristicsData.Rows(rowIndex).Cells(columnIndex).ErrorText = gRM.GetString("sInvalidData")
-                        IncreaseErrorCount()
                         UpdateErrorCounterOnStatusbar()
                     End Try
                 End If
