@@ -26,8 +26,8 @@ Partial Public Class frmMain
 
             ElseIf lColumnName = "FileNumber" Then
 
-                ' Compared as text, so "10" sorts before "2".
-                e.SortResult = String.Compare(CStr(e.CellValue1), CStr(e.CellValue2))
+                ' Compared as numbers, so 2 sorts before 10.
+                e.SortResult = CInt(e.CellValue1).CompareTo(CInt(e.CellValue2))
 
                 ' Rows with the same FileNumber keep their order within the file.
                 If e.SortResult = 0 Then
@@ -398,6 +398,7 @@ Partial Public Class frmMain
     ''' </summary>
     Private Sub UpdateDataGridViewByInjectingDfqData(partData As Dictionary(Of String, String),
                                                      characteristicDataList As Dictionary(Of Integer, Dictionary(Of String, String)))
+        UnhighlightCellsWithDataUpdate()
         Dim lPartDataCellUpdateInfoList As List(Of CellUpdateInfo) = UpdatePartDataGridView(partData)
         Dim lCharacteristicsDataCellUpdateInfoList As List(Of CellUpdateInfo) = UpdateCharacteristicDataListDataGridView(characteristicDataList)
 
