@@ -282,7 +282,11 @@ Partial Public Class frmMain
             Dim ret As Boolean = CreateDefaultQdasDataXmlFileByReadingStatFile(CStr(myTempFileName), statXmlFile, subCatName, catName)
 
             If ret = True Then
-                OpenFile(CStr(myTempFileName), True)
+                If Not OpenFile(CStr(myTempFileName), True) Then
+                    actionStatus = ActionStatusEnum.IdleWithoutFileOpened
+                    DisableControls()
+                    Exit Sub
+                End If
                 ' Marked dirty because the content so far exists only in the temp file.
                 SetFileDirty(True)
 
