@@ -1,6 +1,7 @@
 Option Compare Text
 
 Imports System.IO
+Imports System.Linq
 Imports PcdQdas_ObjectLibrary
 
 Partial Class frmMain
@@ -53,7 +54,11 @@ Partial Class frmMain
             End If
             If CreateDefaultQdasDataXmlFile(newDataFileName) Then
                 '5. Open new app data file 
-                OpenFile(newDataFileName, True)
+                If Not OpenFile(newDataFileName, True) Then
+                    actionStatus = ActionStatusEnum.IdleWithoutFileOpened
+                    DisableControls()
+                    Exit Sub
+                End If
                 ' A new document starts dirty because its content exists only in the default file,
                 ' not under a name chosen by the user.
                 SetFileDirty(True)
@@ -222,7 +227,7 @@ Partial Class frmMain
 
                 ' Every form except the main one is closed so that none keeps showing data from
                 ' the file that is about to be reloaded.
-                For Each form As Form In Application.OpenForms
+                For Each form As Form In Application.OpenForms.Cast(Of Form)().ToList()
                     If form.Name <> Me.Name Then
                         form.Hide()
                         form.Close()
@@ -235,6 +240,7 @@ Partial Class frmMain
                     ' Local edits are dropped in favour of the external version.
                     SetFileDirty(False)
                     If Not CloseFile() Then
+                        isFileBeingWatched = False
                         Exit Sub
                     End If
                 End If
@@ -243,6 +249,7 @@ Partial Class frmMain
             End If
             isFileBeingWatched = False
         Catch ex As Exception
+            isFileBeingWatched = False
             gLogManager.Print("[Exception Error] Exception is thrown in OnQdasDataFileChanged of frmMain, Error Message:" + ex.Message)
             MessageBox.Show(ex.Message, "OnQdasDataFileChanged",
                 MessageBoxButtons.OK, MessageBoxIcon.Error)
