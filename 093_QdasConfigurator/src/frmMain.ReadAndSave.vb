@@ -172,6 +172,7 @@ Partial Public Class frmMain
         UpdateStatusMessage(gRM.GetString("sCheckDuplicatesForK2001") & "...")
 
         Dim K2001List As New List(Of String)()
+        Dim K2001RowIndexList As New List(Of Integer)()
         For Each row As DataGridViewRow In dgvCharacteristicsData.Rows
             MyProgressBar.Value += 1
             Dim iPercentage As Integer = (MyProgressBar.Value / MyProgressBar.Maximum) * 100
@@ -183,7 +184,7 @@ Partial Public Class frmMain
                 ' not duplicates despite Option Compare Text.
                 If K2001List.Contains(keyValueInRow) Then
                     isDuplicatedItemFound = True
-                    index1 = K2001List.IndexOf(keyValueInRow)
+                    index1 = K2001RowIndexList(K2001List.IndexOf(keyValueInRow))
                     index2 = row.Index
                     If Not duplicatedRows.Contains(index1) Then duplicatedRows.Add(index1)
                     duplicatedRows.Add(index2)
@@ -191,6 +192,7 @@ Partial Public Class frmMain
                 ' Added even when already present; IndexOf still returns the first occurrence, so
                 ' that row is recorded once and each later repeat is added.
                 K2001List.Add(keyValueInRow)
+                K2001RowIndexList.Add(row.Index)
             End If
         Next
 
@@ -209,7 +211,7 @@ Partial Public Class frmMain
         If gPcdActivePartName IsNot Nothing Then
             ' Drops the last four characters of the part name, e.g. "Part.abc" becomes
             ' "Part.QdasData.xml".
-            mySaveFileDialog.InitialDirectory = gPcdActivePartName.Substring(0, gPcdActivePartName.Length - 4) & ".QdasData.xml"
+            mySaveFileDialog.InitialDirectory = Path.GetDirectoryName(gPcdActivePartName)
             mySaveFileDialog.FileName = gPcdActivePartName.Substring(0, gPcdActivePartName.Length - 4) & ".QdasData.xml"
         End If
 
@@ -483,7 +485,7 @@ Partial Public Class frmMain
                 If keyValue.StartsWith("(") And keyValue.Contains(")") Then
                     ' Catalogue items read "(n) text"; "(12) old" and "12" both become prefix
                     ' "(12) ".
-                    subStrOfKeyValue = keyValue.Substring(0, keyValue.IndexOf(") ", StringComparison.Ordinal) + 2)
+                    subStrOfKeyValue = (keyValue & " ").Substring(0, (keyValue & " ").IndexOf(") ", StringComparison.Ordinal) + 2)
                 Else
                     subStrOfKeyValue = "(" & keyValue & ") "
                 End If
