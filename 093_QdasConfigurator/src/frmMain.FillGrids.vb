@@ -370,9 +370,11 @@ Partial Public Class frmMain
                 'Mark the file dirty if the current settings were applied to the QDAS data
                 SetFileDirty(blnCopyItemToQdasData)
 
+            Else
+                Return False
             End If
-            ' This is also reached when deserialization returned Nothing, so True means only that
-            ' no exception was thrown.
+            ' This is reached only when deserialization returned data and no exception was
+            ' thrown.
             Return True
 
         Catch ex As Exception
