@@ -406,7 +406,7 @@ Public Class frmStudySettings
                                 End If
                             End If
                         ElseIf Not (.Cells(3).FormattedValue = "") Then
-                            If CInt(.Cells(1).FormattedValue) >= CInt(.Cells(3).FormattedValue) Then
+                            If CInt(.Cells(1).FormattedValue) > CInt(.Cells(3).FormattedValue) Then
                                 DataGridViewStudySetting.Rows(e.RowIndex).Cells(e.ColumnIndex).Value = ""
                             End If
                         End If
