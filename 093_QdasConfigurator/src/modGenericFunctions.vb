@@ -43,9 +43,9 @@ Module modGenericFunctions
         numberFormatInfo.NumberDecimalSeparator = "."
         numberFormatInfo.NumberGroupSeparator = ","
         Try
-            ' The current culture is tried first. The point-decimal format is used only if this
-            ' parse throws.
-            resultValue = Double.Parse(myString)
+            ' The current culture is tried first, without group separators. The point-decimal
+            ' format is used only if this parse throws.
+            resultValue = Double.Parse(myString, System.Globalization.NumberStyles.Float)
         Catch ex As Exception
             Try
                 resultValue = Double.Parse(myString, numberFormatInfo)
