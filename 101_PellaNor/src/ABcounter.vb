@@ -53,9 +53,13 @@ Class ABcounter
         updateAB(s)
     End Sub
     Public Sub Decrement(ByVal s As String)
-        ' Negates by prefixing "-", so "2.5" adds -2.5. "-2.5" becomes "--2.5", fails to parse and
-        ' is dropped.
-        updateAB("-" + s)
+        ' Negates by adding or removing a leading "-", so "2.5" adds -2.5 and "-2.5" adds 2.5.
+        Dim t As String = s.Trim()
+        If t.StartsWith("-") Then
+            updateAB(t.Substring(1))
+        Else
+            updateAB("-" + t)
+        End If
     End Sub
     Public Sub Preset(ByVal valueA As Double, ByVal valueB As Double)
         A = valueA
