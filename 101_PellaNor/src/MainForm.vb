@@ -449,7 +449,11 @@ Public Class MainForm
                     Send("UPDATEAB:" + ABAngles.GetAB)
                     ' With no status yet, the hit count is right-aligned in 34 columns. For
                     ' example, a count of "5" becomes "  5" and then 31 more leading spaces.
-                    Banner2 = strHitCt.PadLeft(34)
+                    If Not String.IsNullOrEmpty(strCurStat) Then
+                        Banner2 = strCurStat + strHitCt
+                    Else
+                        Banner2 = If(strHitCt, "").PadLeft(34)
+                    End If
                     Send("BANNER2:" & Banner2)
                 ElseIf MsgType = ";" Then '  A statement or question from the probe
                     If Not PcdSide.bInsertingTip Then
