@@ -37,7 +37,16 @@ Public Class UDP_Com
         udp_send(RemoteAddress, RemotePort, what)
     End Sub
     Public Sub Close()
-        udp_send("127.0.0.1", LocalPort, SpecificCloseMsg)
+        If bRunning Then
+            Try
+                Using closer As New UdpClient()
+                    Dim closeBytes As [Byte]() = Encoding.ASCII.GetBytes(SpecificCloseMsg)
+                    closer.Send(closeBytes, closeBytes.Length, "127.0.0.1", LocalPort)
+                End Using
+            Catch ex As Exception
+
+            End Try
+        End If
         Threading.Thread.Sleep(30)
 
         Udp_Client.Close()
@@ -52,7 +61,12 @@ Public Class UDP_Com
         While True
             ' Accepts datagrams from any sender. The sender endpoint is not used.
             Dim RemoteIpEndPoint As New System.Net.IPEndPoint(System.Net.IPAddress.Any, 0)
+            Err.Clear()
             resp = Udp_Client.Receive(RemoteIpEndPoint)
+            If Err.Number <> 0 Then
+                If TypeOf Err.GetException() Is ObjectDisposedException Then Exit Sub
+                Continue While
+            End If
             data = System.Text.Encoding.ASCII.GetString(resp)
             swDebugger.Send("---RAW from Utility---" + data)
             ' The close marker ends the reader thread instead of being reported as data.
