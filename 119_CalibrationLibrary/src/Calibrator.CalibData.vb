@@ -37,13 +37,13 @@ Partial Public Class Calibrator
                     ' Only a strictly later time, by at least one second, replaces the current
                     ' pick.
                     If DateDiff("s", NewestCalibFileAccess, FileAccess) > 0 Then
-                        NewestCalibFileAccess = FileTime
+                        NewestCalibFileAccess = FileAccess
                         NewestCalibFile = ThisFile
                     End If
                 Next
 
                 If Trim(NewestCalibFile) <> "" Then
-                    Dim SR_CalibData As New StreamReader(NewestCalibFile, FileEncoding)
+                    Using SR_CalibData As New StreamReader(NewestCalibFile, FileEncoding)
                     Dim FileLine As String = ""
                     Dim PointerPos As Integer = 0
                     Dim ParName As String = ""
@@ -260,6 +260,7 @@ Partial Public Class Calibrator
 
                     End While
                     SR_CalibData.Close()
+                    End Using
 
                     ' The last system has no following header to flush it, so its styli are stored
                     ' here after the file ends.
