@@ -64,7 +64,12 @@ Partial Public Class Calibrator
                         Case "evaluation:"
                             ' Wenn keine Sollpunkte im Element angemeldet wurden kann hier noch omgeofit stehen (COPA)
                             ' Wenn die Merkmalstype aber nicht angemeldet wurde (z.B. Abstand2D) dann kommt zur Zeit keine Einpassung !!
+                            ' The line after evaluation: is its value and is always read; further
+                            ' lines only while they lie deeper than the evaluation: line.
                             For j = 1 To 10
+                                If i + 1 >= Insp_ConstructedGeo.Count OrElse (j > 1 AndAlso Val(Trim(Insp_ConstructedGeo(i + 1).Ebene)) <= Val(Padding)) Then
+                                    Exit For
+                                End If
                                 i = i + 1
                                 Zeile_TXT = Trim(Insp_ConstructedGeo(i).Text.Replace("#", ""))
                                 Select Case LCase(Zeile_TXT)
