@@ -1076,7 +1076,7 @@ Partial Public Class Calibrator
                 ' Only coordinate systems with at least one best-fit element get records in the
                 ' data file. Each block has a type line, one line per element, an evaluation-kind
                 ' line and a loop line.
-                If ReferencePoints.Count > 0 Then
+                If Val(MMStart) > 0 And Val(MMEnd) > Val(MMStart) AndAlso ReferencePoints.Count > 0 Then
                     IoOut_69_(0) = Trim(KS_Einzeln.MMNR)
                     IoOut_69_(1) = "KS-Typ"
                     IoOut_69_(2) = KS_Einzeln.Typ
@@ -1146,6 +1146,8 @@ Partial Public Class Calibrator
             ' An exception ends processing of all further coordinate systems. Entries added before
             ' it stay in CoordinateSystems.
             FatalErrors += 1 : Logfile("", LangString(124) & vbCrLf & ex.Message & vbCrLf & ex.StackTrace)
+            If ReserveWriterB IsNot Nothing Then ReserveWriterB.Close()
+            If _outputStream69 IsNot Nothing Then _outputStream69.Close()
         End Try
     End Function
 End Class
