@@ -411,9 +411,9 @@ Partial Public Class Calibrator
                             End Select
 
 
-                            Select Case LCase(Left(eingabe, 9))
+                            Select Case LCase(Left(eingabe, 7))
 
-                                Case "nomend:" : Einschraenkung.IstSol_nomStart = Trim(Mid(eingabe, 10))
+                                Case "nomend:" : Einschraenkung.IstSol_nomEnde = Trim(Mid(eingabe, 8))
 
                             End Select
 
