@@ -56,8 +56,10 @@ Partial Public Class Calibrator
 				End If
 			Next
 
-			' If the element's block runs to the end of the list, no end is found and nothing is
-			' read.
+			' If the element's block runs to the end of the list, it ends at the last node.
+			If naxisebene1 > 0 And naxisebene2 = -1 Then
+				naxisebene2 = Insp_Geometry.Count - 1
+			End If
 			If naxisebene2 > naxisebene1 Then
 				Select Case LCase(Trim([Type]))
 					Case ""
