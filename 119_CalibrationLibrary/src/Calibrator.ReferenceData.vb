@@ -34,14 +34,15 @@ Partial Public Class Calibrator
                         i = z
                     End If
                 Else
-                    ' If no later line closes the block, j stays 0, so nothing is read. The same
-                    ' happens when the name is not found.
+                    ' If no later line closes the block, it runs to the end of the list. If the
+                    ' name is not found, j stays 0, so nothing is read.
                     If Val(Insp_ConstructedGeo(z).Ebene) <= Val(k) Then
                         j = z
                         Exit For
                     End If
                 End If
             Next
+            If k <> -99 And j = 0 Then j = Insp_ConstructedGeo.Count - 1
 
             Dim LOAD_ As String = ""
             Dim COMP As String = ""
@@ -327,14 +328,14 @@ Partial Public Class Calibrator
                                             ElementVektor_X = Trim(Mid(Zeile, 4, Len(Zeile) - 3))
                                             Geometry.ElementVektor_X = Trim(Mid(Zeile, 4, Len(Zeile) - 3))
                                             If projectionLayer > 0 Then
-                                                Geometry.ProjectedDirectionVector.x = Mid(Zeile, 3).Replace(",", ".".Replace(")", ""))
+                                                Geometry.ProjectedDirectionVector.x = Mid(Zeile, 3).Replace(",", ".").Replace(")", "")
                                             End If
                                         End If
                                         If LCase(Left(Zeile, 2)) = "y:" Then
                                             ElementVektor_Y = Trim(Mid(Zeile, 4, Len(Zeile) - 3))
                                             Geometry.ElementVektor_Y = Trim(Mid(Zeile, 4, Len(Zeile) - 3))
                                             If projectionLayer > 0 Then
-                                                Geometry.ProjectedDirectionVector.y = Mid(Zeile, 3).Replace(",", ".".Replace(")", ""))
+                                                Geometry.ProjectedDirectionVector.y = Mid(Zeile, 3).Replace(",", ".").Replace(")", "")
                                             End If
                                         End If
                                         If LCase(Left(Zeile, 2)) = "z:" Then
@@ -371,7 +372,7 @@ Partial Public Class Calibrator
                                         If posKlammer > 0 Then
                                             Geometry.VectorX2 = Trim(Mid(Zeile, 6, posKlammer - 6))
                                         Else
-                                            Geometry.VectorX2 = Trim(Mid(Zeile, 6, Len(Zeile) - 6))
+                                            Geometry.VectorX2 = Trim(Mid(Zeile, 6, Len(Zeile) - 5))
                                         End If
 
                                     Case 1
@@ -381,7 +382,7 @@ Partial Public Class Calibrator
 
                                             Geometry.VectorY2 = Trim(Mid(Zeile, 6, posKlammer - 6))
                                         Else
-                                            Geometry.VectorY2 = Trim(Mid(Zeile, 6, Len(Zeile) - 6))
+                                            Geometry.VectorY2 = Trim(Mid(Zeile, 6, Len(Zeile) - 5))
                                         End If
 
                                     Case 2
@@ -390,7 +391,7 @@ Partial Public Class Calibrator
                                         If posKlammer > 0 Then
                                             Geometry.VectorZ2 = Trim(Mid(Zeile, 6, posKlammer - 6))
                                         Else
-                                            Geometry.VectorZ2 = Trim(Mid(Zeile, 6, Len(Zeile) - 6))
+                                            Geometry.VectorZ2 = Trim(Mid(Zeile, 6, Len(Zeile) - 5))
                                         End If
                                         ' After the third row, further array lines are ignored.
                                         useMatrix = False
@@ -420,14 +421,14 @@ Partial Public Class Calibrator
                                                     ' splits into point / 2.53 / 3.14 / 0.596. LEN1 and
                                                     ' LEN2 take the first two numbers.
                                                     Dim DummyArraye = Zeile.Replace(")", "").Split(" ")
-                                                    If DummyArraye.Count < 2 Then Exit For
+                                                    If DummyArraye.Count < 3 Then Exit For
                                                     Geometry.LEN1 = DummyArraye(1)
                                                     Geometry.LEN2 = DummyArraye(2)
                                                     Exit For
                                                 Case Else
                                                     ' The search stops once it leaves the feature's
                                                     ' block.
-                                                    If Insp_ConstructedGeo(z).Ebene < k Then Exit For
+                                                    If Insp_ConstructedGeo(z).Ebene <= k Then Exit For
                                             End Select
                                         Next
                                     End With
