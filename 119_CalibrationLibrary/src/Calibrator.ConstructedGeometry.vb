@@ -38,7 +38,7 @@ Partial Public Class Calibrator
                     Case 1
                         ' The block ends at the first later line whose Ebene is not greater than
                         ' the header's. That closing line is still included in the parse loop. If
-                        ' no such line exists, endIndex stays 0.
+                        ' no such line exists, the block runs to the last line of the list.
                         If Insp_ConstructedGeo(index).Ebene <= CInt(Val(startLevel)) Then
                             endIndex = index
                             searchState = 2
@@ -46,6 +46,9 @@ Partial Public Class Calibrator
                         End If
                 End Select
             Next
+            If searchState = 1 Then
+                endIndex = Insp_ConstructedGeo.Count - 1
+            End If
 
             ' Only "param" and "param_koord" read data. Any other Art just clears SchleifenName
             ' and returns.
