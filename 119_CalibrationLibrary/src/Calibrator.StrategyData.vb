@@ -29,7 +29,7 @@ Partial Public Class Calibrator
                     Case Is > 0
                         On Error Resume Next
                         exponent = Microsoft.VisualBasic.Right(Wert, Len(Wert) - kommaPos)
-                        basis = Trim(Format((Val(Wert) * 10 ^ exponent), "0." & wandelWert))
+                        basis = Trim(Format((Val(Microsoft.VisualBasic.Left(Wert, kommaPos - 1)) * 10 ^ exponent), "0." & wandelWert))
                         ' If scaling fails, the plain value is formatted without the exponent.
                         If Err.Number > 0 Then basis = Trim(Format(Val(Wert), "0." & wandelWert))
 
@@ -191,6 +191,7 @@ Partial Public Class Calibrator
                                         pos = InStr(14, MMT_, "'")
                                         If pos > 14 Then
                                             If LCase(Mid(MMT_, 14, pos - 14)) = LCase(MMNR__) Then
+                                                i = i_
                                                 mm_gefunden = "J"
                                                 Exit For
                                             End If
