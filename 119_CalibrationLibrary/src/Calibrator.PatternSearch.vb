@@ -786,7 +786,7 @@ Partial Public Class Calibrator
                                             End If
                                         Next
                                         'Zeile "456"  ==> die letzte Zeile des Teilungsprogrammes
-                                        If (Val(Right(TEXT, Len(TEXT) - 4)) = Val(Teilung.Anzahl)) Then
+                                        If (AD_PL = Val(Teilung.Anzahl)) Then
                                             Exit For
                                         End If
                                 End Select
