@@ -125,7 +125,7 @@ Partial Public Class Calibrator
                         ' loops.
                         Inspset_SatzNr += 1
                         xKlammer = InStr(Inspset(Inspset_SatzNr), ")")
-                        xCote1 = InStr(23, Inspset(Inspset_SatzNr), "'")
+                        xCote1 = InStr(Inspset(Inspset_SatzNr), "'")
                         xCote2 = InStr(xCote1 + 1, Inspset(Inspset_SatzNr), "'")
                         If xKlammer > 0 Then
                             MeasurementPlan.KoordinatenamenErwPosAusgabe = TextFilter(Mid(Inspset(Inspset_SatzNr), xCote1 + 1, xCote2 - xCote1 - 1))
@@ -269,8 +269,8 @@ Partial Public Class Calibrator
                                 xCote1 = InStr(Inspset(Inspset_SatzNr), "'")
                                 xCote2 = InStr(xCote1 + 1, Inspset(Inspset_SatzNr), "'")
                                 If xCote2 > 0 Then
-                                    'Posparameter [0] "1" eintragen, da bereits vorhanden und Inhalt ergänzen 
-                                    MeasurementPlan.PostPara(0) = "1"
+                                    'Posparameter [0] hochzählen, Inhalt ergänzen
+                                    MeasurementPlan.PostPara(0) = Trim(Str(Val(MeasurementPlan.PostPara(0)) + 1))
                                     MeasurementPlan.PostPara.Add(Mid(Inspset(Inspset_SatzNr), xCote1 + 1, xCote2 - xCote1 - 1))
                                 Else
                                     'Multizeiligen Kommentar suchen, Posparameter [0] hochzählen, Kommentar ergänzen
@@ -299,8 +299,8 @@ Partial Public Class Calibrator
                                 xCote1 = InStr(Inspset(Inspset_SatzNr), "'")
                                 xCote2 = InStr(xCote1 + 1, Inspset(Inspset_SatzNr), "'")
                                 If xCote2 > 0 Then
-                                    'Preparameter [0] "1" eintragen, da bereits vorhanden und Inhalt ergänzen 
-                                    MeasurementPlan.PrePara(0) = "1"
+                                    'Preparameter [0] hochzählen, Inhalt ergänzen
+                                    MeasurementPlan.PrePara(0) = Trim(Str(Val(MeasurementPlan.PrePara(0)) + 1))
                                     MeasurementPlan.PrePara.Add(Mid(Inspset(Inspset_SatzNr), xCote1 + 1, xCote2 - xCote1 - 1))
                                 Else
                                     'Multizeiligen Kommentar suchen, Preparameter [0] hochzählen, Kommentar ergänzen
