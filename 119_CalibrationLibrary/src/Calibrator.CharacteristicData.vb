@@ -137,7 +137,7 @@ Partial Public Class Calibrator
                         If Left(LCase(Insp_Measurement(x).Text.Replace("#", "")), Len(Userattribute(y).Name)) = Userattribute(y).Name Then
 
                             Userattribute_Neu.Name = Userattribute(y).Name
-                            Userattribute_Neu.Wert = Mid(Insp_MeasElements(x).Text.Replace("#", ""), FirstPartUserAttribut, SecondPartUserAttribut - FirstPartUserAttribut)
+                            Userattribute_Neu.Wert = Mid(Insp_Measurement(x).Text.Replace("#", ""), FirstPartUserAttribut, SecondPartUserAttribut - FirstPartUserAttribut)
                             Userattribute(y) = Userattribute_Neu
 
                         End If
@@ -152,10 +152,8 @@ Partial Public Class Calibrator
 
                     If Settings > 0 Then
 
-                        ' Collecting stops on leaving the settings level only after a second
-                        ' "settings:" line has been seen. With a single one, every later line is
-                        ' read as a setting until the loop exits.
-                        If Settings > 1 And Insp_Measurement(x).Ebene < Ebene_Settings Then
+                        ' Collecting stops on leaving the settings level.
+                        If Settings > 0 And Insp_Measurement(x).Ebene < Ebene_Settings Then
                             Settings = 0
                         End If
 
