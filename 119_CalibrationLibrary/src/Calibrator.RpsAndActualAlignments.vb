@@ -26,12 +26,12 @@ Partial Public Class Calibrator
         CurrentCoordinateSystem.Schleife_Start = ""
         CurrentCoordinateSystem.Schleife_End = ""
         CurrentCoordinateSystem.Schleife_Step = ""
-        CurrentCoordinateSystem.Typ = CurrentCoordinateSystem.Typ
+        CurrentCoordinateSystem.Typ = ""
 
 
         Try
             If My.Computer.FileSystem.FileExists(UserDataPath & "\TEMP\RPS_Daten.dat") Then
-                Dim RPS_Datein As New StreamReader(UserDataPath & "\TEMP\RPS_Daten.dat", System.Text.Encoding.UTF8)
+                Using RPS_Datein As New StreamReader(UserDataPath & "\TEMP\RPS_Daten.dat", System.Text.Encoding.UTF8)
 
                 Do While Not RPS_Datein.EndOfStream
                     ' Fields are separated by Chr(20). Field 0 names the coordinate system and is
@@ -80,6 +80,7 @@ Partial Public Class Calibrator
 
                 Loop
                 RPS_Datein.Close()
+                End Using
 
             End If
 
@@ -135,7 +136,7 @@ Partial Public Class Calibrator
                 If My.Computer.FileSystem.FileExists(UserDataPath & "\TEMP\actuals\" & MeasurementPlan.PPName & "\actuals") = True Then
 
                     'Messplan einlesen, Istdaten suchen
-                    Dim akt_Datein As New StreamReader(UserDataPath & "\TEMP\actuals\" & MeasurementPlan.PPName & "\actuals", System.Text.Encoding.UTF8)
+                    Using akt_Datein As New StreamReader(UserDataPath & "\TEMP\actuals\" & MeasurementPlan.PPName & "\actuals", System.Text.Encoding.UTF8)
 
                     ' OPen stays -1 until the header line is seen, so nothing before the feature's
                     ' block is parsed.
@@ -238,6 +239,7 @@ Partial Public Class Calibrator
                     Loop
 
                     akt_Datein.Close()
+                    End Using
                 End If
 
             End If
