@@ -23,7 +23,7 @@ Partial Public Class Calibrator
             If My.Computer.FileSystem.FileExists(UserDataPath & "\MappingData\cstype.map") Then
                 ' Encoding.Default is the system ANSI code page, so map files must be saved in
                 ' that encoding for non-ASCII terms to read correctly.
-                Dim sr As New StreamReader(UserDataPath & "\MappingData\cstype.map", System.Text.Encoding.Default)
+                Using sr As New StreamReader(UserDataPath & "\MappingData\cstype.map", System.Text.Encoding.Default)
                 Dim daten() As String
                 Dim inData As String
                 While Not sr.EndOfStream
@@ -42,12 +42,12 @@ Partial Public Class Calibrator
                         End If
                     End If
                 End While
-                sr.Close()
+                End Using
             End If
 
             Map_Feature = New Dictionary(Of String, String)
             If My.Computer.FileSystem.FileExists(UserDataPath & "\MappingData\Feature.map") Then
-                Dim sr As New StreamReader(UserDataPath & "\MappingData\Feature.map", System.Text.Encoding.Default)
+                Using sr As New StreamReader(UserDataPath & "\MappingData\Feature.map", System.Text.Encoding.Default)
                 Dim daten() As String
                 Dim inData As String
                 While Not sr.EndOfStream
@@ -59,12 +59,12 @@ Partial Public Class Calibrator
                         End If
                     End If
                 End While
-                sr.Close()
+                End Using
             End If
 
             Map_CreationMethod = New Dictionary(Of String, String)
             If My.Computer.FileSystem.FileExists(UserDataPath & "\MappingData\CreationMethod.map") Then
-                Dim sr As New StreamReader(UserDataPath & "\MappingData\CreationMethod.map", System.Text.Encoding.Default)
+                Using sr As New StreamReader(UserDataPath & "\MappingData\CreationMethod.map", System.Text.Encoding.Default)
                 Dim daten() As String
                 Dim inData As String
                 While Not sr.EndOfStream
@@ -76,12 +76,12 @@ Partial Public Class Calibrator
                         End If
                     End If
                 End While
-                sr.Close()
+                End Using
             End If
 
             Map_CoordinateType = New Dictionary(Of String, String)
             If My.Computer.FileSystem.FileExists(UserDataPath & "\MappingData\CoordinateType.map") Then
-                Dim sr As New StreamReader(UserDataPath & "\MappingData\CoordinateType.map", System.Text.Encoding.Default)
+                Using sr As New StreamReader(UserDataPath & "\MappingData\CoordinateType.map", System.Text.Encoding.Default)
                 Dim daten() As String
                 Dim inData As String
                 While Not sr.EndOfStream
@@ -93,12 +93,12 @@ Partial Public Class Calibrator
                         End If
                     End If
                 End While
-                sr.Close()
+                End Using
             End If
 
             Map_ProbingStrategy = New Dictionary(Of String, String)
             If My.Computer.FileSystem.FileExists(UserDataPath & "\MappingData\ProbingStrategy.map") Then
-                Dim sr As New StreamReader(UserDataPath & "\MappingData\ProbingStrategy.map", System.Text.Encoding.Default)
+                Using sr As New StreamReader(UserDataPath & "\MappingData\ProbingStrategy.map", System.Text.Encoding.Default)
                 Dim daten() As String
                 Dim inData As String
                 While Not sr.EndOfStream
@@ -110,13 +110,13 @@ Partial Public Class Calibrator
                         End If
                     End If
                 End While
-                sr.Close()
+                End Using
             End If
 
             Map_FdtKind_DimensionType = New Dictionary(Of String, PMIData_FdtKind_DimensionType_Def)
             Dim temp_FdtKind_DimensionType As New PMIData_FdtKind_DimensionType_Def
             If My.Computer.FileSystem.FileExists(UserDataPath & "\MappingData\FdtKind_DimensionType.map") Then
-                Dim sr As New StreamReader(UserDataPath & "\MappingData\FdtKind_DimensionType.map", System.Text.Encoding.Default)
+                Using sr As New StreamReader(UserDataPath & "\MappingData\FdtKind_DimensionType.map", System.Text.Encoding.Default)
                 Dim daten() As String
                 Dim inData As String
                 Dim daten2() As String
@@ -137,12 +137,12 @@ Partial Public Class Calibrator
                         End If
                     End If
                 End While
-                sr.Close()
+                End Using
             End If
 
             Map_ClearensGroup = New Dictionary(Of String, String)
             If My.Computer.FileSystem.FileExists(UserDataPath & "\MappingData\ClearensGroup.map") Then
-                Dim sr As New StreamReader(UserDataPath & "\MappingData\ClearensGroup.map", System.Text.Encoding.Default)
+                Using sr As New StreamReader(UserDataPath & "\MappingData\ClearensGroup.map", System.Text.Encoding.Default)
                 Dim daten() As String
                 Dim inData As String
                 While Not sr.EndOfStream
@@ -154,13 +154,13 @@ Partial Public Class Calibrator
                         End If
                     End If
                 End While
-                sr.Close()
+                End Using
             End If
 
             Map_ToleranceZone = New Dictionary(Of String, ToleranceZone_DEF)
             Dim temp_ToleranceZone As New ToleranceZone_DEF
             If My.Computer.FileSystem.FileExists(UserDataPath & "\MappingData\ToleranceZone.map") Then
-                Dim sr As New StreamReader(UserDataPath & "\MappingData\ToleranceZone.map", System.Text.Encoding.Default)
+                Using sr As New StreamReader(UserDataPath & "\MappingData\ToleranceZone.map", System.Text.Encoding.Default)
                 Dim daten() As String
                 Dim inData As String
                 Dim daten2() As String
@@ -185,7 +185,7 @@ Partial Public Class Calibrator
                         End If
                     End If
                 End While
-                sr.Close()
+                End Using
             End If
 
             ' This map is fixed in code, not read from a file; both keys are lowercase to match
@@ -196,7 +196,7 @@ Partial Public Class Calibrator
 
             Map_Strategy = New Dictionary(Of String, String)
             If My.Computer.FileSystem.FileExists(UserDataPath & "\MappingData\Strategy.map") Then
-                Dim sr As New StreamReader(UserDataPath & "\MappingData\Strategy.map", System.Text.Encoding.Default)
+                Using sr As New StreamReader(UserDataPath & "\MappingData\Strategy.map", System.Text.Encoding.Default)
                 Dim daten() As String
                 Dim inData As String
                 While Not sr.EndOfStream
@@ -208,12 +208,12 @@ Partial Public Class Calibrator
                         End If
                     End If
                 End While
-                sr.Close()
+                End Using
             End If
 
             Map_Global = New Dictionary(Of String, String)
             If My.Computer.FileSystem.FileExists(UserDataPath & "\MappingData\Global.map") Then
-                Dim sr As New StreamReader(UserDataPath & "\MappingData\Global.map", System.Text.Encoding.Default)
+                Using sr As New StreamReader(UserDataPath & "\MappingData\Global.map", System.Text.Encoding.Default)
                 Dim daten() As String
                 Dim inData As String
                 While Not sr.EndOfStream
@@ -225,7 +225,7 @@ Partial Public Class Calibrator
                         End If
                     End If
                 End While
-                sr.Close()
+                End Using
             End If
 
         Catch ex As Exception
@@ -274,11 +274,10 @@ Partial Public Class Calibrator
                         ' Cancellation is checked only here, once, before the export starts.
                         If Not ct.IsCancellationRequested Then
                             Export_Data_Kompakt_XML("", "", "", Trim(MeasurementPlan.PPName), ct)
+                            ' Parsing runs only when the export ran; a parse error is counted as
+                            ' fatal below.
+                            XML_Doc.LoadXml(XML_String.ToString)
                         End If
-                        ' Parsing runs even when cancellation skipped the export, so it reads
-                        ' whatever XML_String already holds; a parse error is counted as fatal
-                        ' below.
-                        XML_Doc.LoadXml(XML_String.ToString)
                     End If
             End Select
         Catch ex As Exception
