@@ -343,7 +343,7 @@ Partial Public Class Calibrator
             ' entries go one after another into a single pattern element. Each field is skipped
             ' only when it is exactly empty, because the comparison is not trimmed.
             If Trim(ME_Data_.SchleifenName) <> "" Then
-                XML_String.AppendLine(Funktionen.Tab_(4) & "<pattern name=" & _quoteMark & Trim(ME_Data_.SchleifenName) & _quoteMark & ">")
+                XML_String.AppendLine(Funktionen.Tab_(4) & "<pattern name=" & _quoteMark & Funktionen.XML_Sonderzeichen(Trim(ME_Data_.SchleifenName)) & _quoteMark & ">")
                 Call Lese_TeilungsDaten(Trim(ME_Data_.MMID))
 
                 For z = 0 To TeilungsDaten.Count - 1
@@ -482,9 +482,6 @@ Partial Public Class Calibrator
                     If Trim(ME_Data_.TasterAngleA) <> "" And Trim(ME_Data_.TasterAngleB) <> "" Then
                         XML_String.AppendLine(Funktionen.Tab_(4) & "<stylus_caa_angle>" & Trim(ME_Data_.TasterAngleA) & "," & Trim(ME_Data_.TasterAngleB) & "</stylus_caa_angle>")
                     End If
-                    If Trim(ME_Data_.TasterAngleA) <> "" And Trim(ME_Data_.TasterAngleB) <> "" Then
-                        XML_String.AppendLine(Funktionen.Tab_(4) & "<stylus_caa_angle>" & Trim(ME_Data_.TasterAngleA) & "," & Trim(ME_Data_.TasterAngleB) & "</stylus_caa_angle>")
-                    End If
                 End If
             End If
 
@@ -527,13 +524,18 @@ Partial Public Class Calibrator
                                 XML_String.AppendLine(Funktionen.Tab_(6) & "<stylusname>" & Trim(ME_Data_.Segments.Item(Z).TasterName) & "</stylusname>")
                             End If
 
-                            If StylusData.ContainsKey(StylLange & "_" & ME_Data_.TasterNummer) Then
-                                XML_String.AppendLine(Funktionen.Tab_(6) & "<stylusvector>" & FormatVal(StylusData.Item(StylLange & "_" & ME_Data_.TasterNummer).VectorX) & "," & FormatVal(StylusData.Item(StylLange & "_" & ME_Data_.TasterNummer).VectorY) & "," & FormatVal(StylusData.Item(StylLange & "_" & ME_Data_.TasterNummer).VectorZ) & "</stylusvector>")
+                            Dim SegmentTaster As String = ME_Data_.TasterNummer
+                            If Trim(ME_Data_.Segments.Item(Z).TasterNummer) <> "" And Trim(ME_Data_.Segments.Item(Z).TasterNummer) <> "()" Then
+                                SegmentTaster = ME_Data_.Segments.Item(Z).TasterNummer
                             End If
-                            If StylusData.ContainsKey(StylLange & "_" & ME_Data_.TasterNummer) Then
-                                XML_String.AppendLine(Funktionen.Tab_(6) & "<stylusinfo>" & FormatVal(StylusData.Item(StylLange & "_" & ME_Data_.TasterNummer).X) & "," & FormatVal(StylusData.Item(StylLange & "_" & ME_Data_.TasterNummer).Y) & "," & FormatVal(StylusData.Item(StylLange & "_" & ME_Data_.TasterNummer).Z) & "," & FormatVal(StylusData.Item(StylLange & "_" & ME_Data_.TasterNummer).R) & "</stylusinfo>")
+
+                            If StylusData.ContainsKey(StylLange & "_" & SegmentTaster) Then
+                                XML_String.AppendLine(Funktionen.Tab_(6) & "<stylusvector>" & FormatVal(StylusData.Item(StylLange & "_" & SegmentTaster).VectorX) & "," & FormatVal(StylusData.Item(StylLange & "_" & SegmentTaster).VectorY) & "," & FormatVal(StylusData.Item(StylLange & "_" & SegmentTaster).VectorZ) & "</stylusvector>")
                             End If
-                            If Trim(ME_Data_.TasterAngleA) <> "" And Trim(ME_Data_.TasterAngleB) <> "" Then
+                            If StylusData.ContainsKey(StylLange & "_" & SegmentTaster) Then
+                                XML_String.AppendLine(Funktionen.Tab_(6) & "<stylusinfo>" & FormatVal(StylusData.Item(StylLange & "_" & SegmentTaster).X) & "," & FormatVal(StylusData.Item(StylLange & "_" & SegmentTaster).Y) & "," & FormatVal(StylusData.Item(StylLange & "_" & SegmentTaster).Z) & "," & FormatVal(StylusData.Item(StylLange & "_" & SegmentTaster).R) & "</stylusinfo>")
+                            End If
+                            If Trim(ME_Data_.TasterAngleA) <> "" And Trim(ME_Data_.TasterAngleB) <> "" And (Trim(ME_Data_.Segments.Item(Z).TasterAngleA) = "" Or Trim(ME_Data_.Segments.Item(Z).TasterAngleB) = "") Then
                                 XML_String.AppendLine(Funktionen.Tab_(4) & "<stylus_caa_angle>" & Trim(ME_Data_.TasterAngleA) & "," & Trim(ME_Data_.TasterAngleB) & "</stylus_caa_angle>")
                             End If
 
