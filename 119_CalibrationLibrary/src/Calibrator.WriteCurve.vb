@@ -520,12 +520,17 @@ Partial Public Class Calibrator
                         XML_String.AppendLine(Tab_(6) & "<stylusname>" & Trim(ME_Data_.CurveSegments(i).TasterName) & "</stylusname>")
                     End If
 
-                    If StylusData.ContainsKey(StylusName & "_" & ME_Data_.TasterNummer) Then
-                        XML_String.AppendLine(Tab_(6) & "<stylusvector>" & FormatVal(StylusData(StylusName & "_" & ME_Data_.TasterNummer).VectorX) & "," & FormatVal(StylusData(StylusName & "_" & ME_Data_.TasterNummer).VectorY) & "," & FormatVal(StylusData(StylusName & "_" & ME_Data_.TasterNummer).VectorZ) & "</stylusvector>")
+                    Dim SegmentTaster As String = ME_Data_.TasterNummer
+                    If Trim(ME_Data_.CurveSegments(i).TasterNummer) <> "" And Trim(ME_Data_.CurveSegments(i).TasterNummer) <> "()" Then
+                        SegmentTaster = ME_Data_.CurveSegments(i).TasterNummer
                     End If
 
-                    If StylusData.ContainsKey(StylusName & "_" & ME_Data_.TasterNummer) Then
-                        XML_String.AppendLine(Tab_(6) & "<stylusinfo>" & FormatVal(StylusData(StylusName & "_" & ME_Data_.TasterNummer).X) & "," & FormatVal(StylusData(StylusName & "_" & ME_Data_.TasterNummer).Y) & "," & FormatVal(StylusData(StylusName & "_" & ME_Data_.TasterNummer).Z) & "," & FormatVal(StylusData(StylusName & "_" & ME_Data_.TasterNummer).R) & "</stylusinfo>")
+                    If StylusData.ContainsKey(StylusName & "_" & SegmentTaster) Then
+                        XML_String.AppendLine(Tab_(6) & "<stylusvector>" & FormatVal(StylusData(StylusName & "_" & SegmentTaster).VectorX) & "," & FormatVal(StylusData(StylusName & "_" & SegmentTaster).VectorY) & "," & FormatVal(StylusData(StylusName & "_" & SegmentTaster).VectorZ) & "</stylusvector>")
+                    End If
+
+                    If StylusData.ContainsKey(StylusName & "_" & SegmentTaster) Then
+                        XML_String.AppendLine(Tab_(6) & "<stylusinfo>" & FormatVal(StylusData(StylusName & "_" & SegmentTaster).X) & "," & FormatVal(StylusData(StylusName & "_" & SegmentTaster).Y) & "," & FormatVal(StylusData(StylusName & "_" & SegmentTaster).Z) & "," & FormatVal(StylusData(StylusName & "_" & SegmentTaster).R) & "</stylusinfo>")
                     End If
 
 
