@@ -78,18 +78,18 @@ Partial Public Class Calibrator
                                     ' Derived, not read: the point count divided by the rotation
                                     ' count, with one decimal. The comma is replaced so the XML
                                     ' always uses a period. Example: 36 points over 2.5 rotations
-                                    ' gives "14.4". An empty or zero rotation count is a Double
-                                    ' division by zero and gives a non-finite value, not an
-                                    ' exception.
-                                    Strats_Def.HitsPerRotation = Format(Val(Strats_Def.AnzahlPunkte) / Val(Strats_Def.NumberOfRotations), "0.0").Replace(",", ".") 'Punkte pro Umdrehung berechnen
+                                    ' gives "14.4". No value is derived for an empty or zero
+                                    ' rotation count.
+                                    If Val(Strats_Def.NumberOfRotations) <> 0 Then Strats_Def.HitsPerRotation = Format(Val(Strats_Def.AnzahlPunkte) / Val(Strats_Def.NumberOfRotations), "0.0").Replace(",", ".") 'Punkte pro Umdrehung berechnen
                                     If Trim(Strats_Def.HitsPerRotation) <> "" Then XML_String.AppendLine(Tab_(6) & "<hitsperrotation>" & Strats_Def.HitsPerRotation & "</hitsperrotation>")
                                     If Trim(Strats_Def.DirectionOfRotation) <> "" Then XML_String.AppendLine(Tab_(6) & "<direction_of_rotation>" & Strats_Def.DirectionOfRotation & "</direction_of_rotation>")
                                     If Trim(Strats_Def.StartLevel) <> "" Then XML_String.AppendLine(Tab_(6) & "<startlevel>" & FormatVal(Strats_Def.StartLevel) & "</startlevel>")
                                     Dim Pitch$ = ""
-                                    If Trim(Strats_Def.StartLevel) <> "" And Trim(Strats_Def.EndLevel) <> "" Then
+                                    If Trim(Strats_Def.StartLevel) <> "" And Trim(Strats_Def.EndLevel) <> "" And Val(Strats_Def.NumberOfRotations) <> 0 Then
                                         ' Rise per rotation. Example: levels 0 and 10 over 2
                                         ' rotations give 5. Pitch stays empty, and no tag is
-                                        ' written, unless both levels are given.
+                                        ' written, unless both levels and a nonzero rotation
+                                        ' count are given.
                                         Pitch = (Val(Strats_Def.EndLevel) - Val(Strats_Def.StartLevel)) / Val(Strats_Def.NumberOfRotations)
                                     End If
                                     If Microsoft.VisualBasic.Trim(Pitch) <> "" Then XML_String.AppendLine(Tab_(6) & "<pitch>" & FormatVal(Pitch) & "</pitch>")
