@@ -59,7 +59,6 @@ Partial Public Class Calibrator
 
 
             XML_String.AppendLine(Tab_(3) & "<fdtkind>" & Mapping.fdtkind & "</fdtkind>")
-            XML_String.AppendLine(Tab_(3) & "<dimensiontype>" & "m" & "</dimensiontype>")
 
 
             XML_String.AppendLine(Tab_(3) & "<tolerance_zone_shape>" & Mapping.ToleranceZoneShape & "</tolerance_zone_shape>")
@@ -263,18 +262,18 @@ Partial Public Class Calibrator
 
                 If feat_indiv.Count > 0 Then
 
-                    ' The zone values always come from the control feature of the first element,
-                    ' whichever element put entries into feat_indiv. P_Zone holds the lower
+                    ' The zone values always come from the first control feature in feat_indiv.
+                    ' P_Zone holds the lower
                     ' tolerance, s_Zone the upper and o_Zone the nominal.
-                    P_Zone = Trim(CheckFeatures(PM_Data_.BorePatternData.FeatureElements.First.MMC_ControlFeature).TolU)
-                    s_Zone = Trim(CheckFeatures(PM_Data_.BorePatternData.FeatureElements.First.MMC_ControlFeature).TolO)
-                    o_Zone = Trim(CheckFeatures(PM_Data_.BorePatternData.FeatureElements.First.MMC_ControlFeature).SollWert)
+                    P_Zone = Trim(CheckFeatures(feat_indiv.First).TolU)
+                    s_Zone = Trim(CheckFeatures(feat_indiv.First).TolO)
+                    o_Zone = Trim(CheckFeatures(feat_indiv.First).SollWert)
 
                     ' "formel" in any of the three marks formula-driven values. The formulas of
                     ' the control feature replace them by Formel_Art, and Formel_Wert is read at
                     ' the same index as a parallel list.
                     If LCase(P_Zone) = "formel" Or LCase(s_Zone) = "formel" Or LCase(o_Zone) = "formel" Then
-                        Lese_Formeln(Trim(PM_Data_.BorePatternData.FeatureElements.First.MMC_ControlFeature))
+                        Lese_Formeln(Trim(feat_indiv.First))
                         For z4 = 0 To Formel_Art.Count - 1
 
                             Select Case Trim(LCase(Formel_Art(z4)))
@@ -834,7 +833,7 @@ Partial Public Class Calibrator
 
                     End If
 
-                    ' DeltaType "a" sends nominal and limits through WinkelAusBogenMass. Commas
+                    ' DeltaType "a" sends nominal, limits and actual through WinkelAusBogenMass. Commas
                     ' are then replaced by points, so "0,5" becomes "0.5", which keeps the decimal
                     ' separator fixed regardless of culture.
                     Select Case LCase(Trim(PM_Data_.DeltaType))
@@ -851,7 +850,7 @@ Partial Public Class Calibrator
                             End Select
 
                             If Trim(IW) <> "" Then
-                                XML_String.AppendLine(Tab_(3) & "<actual>" & FormatVal(IW) & "</actual>")
+                                XML_String.AppendLine(Tab_(3) & "<actual>" & WinkelAusBogenMass(IW, 10).Replace(",", ".") & "</actual>")
                             End If
 
                         Case Else
