@@ -141,7 +141,7 @@ Partial Public Class Calibrator
 					LangString(1) = "file"
 					LangString(2) = "to open"
 					LangString(3) = "break up"
-					LangString(4) = "and"
+					LangString(4) = "yes"
 					LangString(5) = "no"
 					LangString(6) = "abort"
 					LangString(7) = "conclude"
