@@ -28,6 +28,11 @@ Partial Public Class Calibrator
         Dim i As Integer
 
         Dim satznummer1 As SatzNr_DEF = Nothing
+        Dim ks_log As System.IO.StreamWriter = Nothing
+        Dim controlfeatures_PM As System.IO.StreamWriter = Nothing
+        Dim measElements_Dat As System.IO.StreamWriter = Nothing
+        Dim GraphikElement_Dat As System.IO.StreamWriter = Nothing
+        Dim GraphikElement_Dat_PARA As System.IO.StreamWriter = Nothing
         Try
             SatzNr_ME = New Dictionary(Of String, SatzNr_DEF)
             SatzNr_ME_Geometry = New Dictionary(Of String, SatzNr_DEF)
@@ -93,11 +98,11 @@ Partial Public Class Calibrator
             pos2 = 0
             Dim kstream As FileStream = Nothing
             kstream = New FileStream(UserDataPath & "\TEMP\KS.log", FileMode.Create)
-            Dim ks_log As New System.IO.StreamWriter(kstream, System.Text.Encoding.UTF8)
+            ks_log = New System.IO.StreamWriter(kstream, System.Text.Encoding.UTF8)
             Dim logZeile As String = ""
             Dim controlFeaturesPMstream As FileStream = Nothing
             controlFeaturesPMstream = New FileStream(UserDataPath & "\TEMP\controlFeatures_PM", FileMode.Create)
-            Dim controlfeatures_PM As New System.IO.StreamWriter(controlFeaturesPMstream, System.Text.Encoding.UTF8)
+            controlfeatures_PM = New System.IO.StreamWriter(controlFeaturesPMstream, System.Text.Encoding.UTF8)
             Dim zeile As String = ""
 
 
@@ -307,9 +312,8 @@ Partial Public Class Calibrator
 
                 End Select
 
-                ' This is a second header form with a 9-character suffix. Unlike the 7-character
-                ' form, it adds to SatzNr_PM without a ContainsKey check, so a repeated name
-                ' throws here.
+                ' This is a second header form with a 9-character suffix. Like the 7-character
+                ' form, it keeps only the first range of a repeated name in SatzNr_PM.
                 Select Case Microsoft.VisualBasic.Right(Trim(val), 9)
                     Case "' '' ->''"
                         If pos1 > 0 Then
@@ -319,7 +323,9 @@ Partial Public Class Calibrator
                             satznummer1.Start = pos1
                             satznummer1.Ende = pos2
                             satznummer1.RefMMNR = Trim(refGeo_)
-                            SatzNr_PM.Add(key, satznummer1)
+                            If SatzNr_PM.ContainsKey(key) = False Then
+                                SatzNr_PM.Add(key, satznummer1)
+                            End If
 
                             pos1 = i
                             Select Case Left(val, 2)
@@ -348,7 +354,7 @@ Partial Public Class Calibrator
 
                 End Select
             Next
-            ' This closes the last characteristic. A name already in SatzNr_PM throws here.
+            ' This closes the last characteristic. A name already in SatzNr_PM keeps its first range.
             If pos2 < pos1 Then
                 pos2 = i - 1
                 satznummer1.Start = pos1
@@ -356,7 +362,9 @@ Partial Public Class Calibrator
                 satznummer1.RefMMNR = Trim(refGeo_)
                 satznummer1.Type = ""
 
-                SatzNr_PM.Add(key, satznummer1)
+                If SatzNr_PM.ContainsKey(key) = False Then
+                    SatzNr_PM.Add(key, satznummer1)
+                End If
                 zeile = key & Chr(20) & Trim(Str(pos1)) & Chr(20) & Trim(Str(pos2)) & Chr(20) & Trim(refGeo_)
                 controlfeatures_PM.WriteLine(zeile)
             End If
@@ -448,7 +456,7 @@ Partial Public Class Calibrator
 
             Dim measstream As FileStream = Nothing
             measstream = New FileStream(UserDataPath & "\TEMP\measElements_Dat", FileMode.Create)
-            Dim measElements_Dat As New System.IO.StreamWriter(measstream, System.Text.Encoding.UTF8)
+            measElements_Dat = New System.IO.StreamWriter(measstream, System.Text.Encoding.UTF8)
             Dim zeile2 As String = ""
             Dim val2 As String = ""
             Geometry.RefGeo = ""
@@ -749,6 +757,7 @@ Partial Public Class Calibrator
             Dim Teilstring1 As String = ""
 
             Dim PM_G_Def As New PM_Gruppen_DEF
+            PM_Gruppen = New List(Of PM_Gruppen_DEF)
 
 
 
@@ -761,9 +770,8 @@ Partial Public Class Calibrator
                 Select Case LCase(Left(Teilstring, 17))
                     Case "ommsetoftasks"
                         pos6 = pos6 + 1
-                        ' A new list replaces PM_Gruppen at every group start. After the loop it
-                        ' holds only groups added after the last "ommsetoftasks" line.
-                        PM_Gruppen = New List(Of PM_Gruppen_DEF)
+                        ' Each group gets its own list of contained characteristics.
+                        PM_G_Def.enthaltenes_PM = New List(Of String)
                         PM_G_Def.Maskiert = "off"
                         Teilstring2 = Trim(Insp_Measurement.Item(i + 1).Text.Replace("#", ""))
                         pos7 = InStr(Teilstring2, "'")
@@ -808,9 +816,8 @@ Partial Public Class Calibrator
                         Case "ommcontrolfeature", "ommgeolinks"
                             PM_Gruppen_Mess = "OK"
                             PmCounter = PmCounter + 1
-                            ' A new list is created for each characteristic, so enthaltenes_PM
-                            ' holds only the latest name, while PmCounter counts all of them.
-                            PM_G_Def.enthaltenes_PM = New List(Of String)
+                            ' enthaltenes_PM collects every characteristic name of the group, and
+                            ' PmCounter counts them.
                             Teilstring2 = Trim(Insp_Measurement.Item(i + 1).Text.Replace("#", ""))
                             pos7 = InStr(Teilstring2, "'")
                             pos8 = InStr(pos7 + 1, Teilstring2, "'")
@@ -972,12 +979,12 @@ Partial Public Class Calibrator
 
             Dim GEstream As FileStream = Nothing
             GEstream = New FileStream(UserDataPath & "\TEMP\GraphicElement_DAT", FileMode.Create)
-            Dim GraphikElement_Dat As New System.IO.StreamWriter(GEstream, System.Text.Encoding.UTF8)
+            GraphikElement_Dat = New System.IO.StreamWriter(GEstream, System.Text.Encoding.UTF8)
             Dim zeileGE As String = ""
 
             Dim GEstreamPARA As FileStream = Nothing
             GEstreamPARA = New FileStream(UserDataPath & "\TEMP\GraphicElement_PARA", FileMode.Create)
-            Dim GraphikElement_Dat_PARA As New System.IO.StreamWriter(GEstreamPARA, System.Text.Encoding.UTF8)
+            GraphikElement_Dat_PARA = New System.IO.StreamWriter(GEstreamPARA, System.Text.Encoding.UTF8)
 
             For i = 0 To Insp_ConstructedGeo.Count - 1
                 If ct.IsCancellationRequested Then Exit For
@@ -1034,9 +1041,9 @@ Partial Public Class Calibrator
                                         GE_Parameter(9) = (GE_Parameter(1) & Chr(20) & GE_Parameter(2) & Chr(20) & GE_Parameter(3) & Chr(20) & GE_Parameter(4) & Chr(20) & GE_Parameter(5) & Chr(20) & GE_Parameter(6) & Chr(20) & GE_Parameter(7) & Chr(20) & GE_Parameter(8))
                                         GraphikElement_Dat_PARA.WriteLine(GE_Parameter(9))
                                     End If
-                                    ' Scanning continues after x4, because Next moves one line
-                                    ' further. The closing line itself is never read as a header.
-                                    i = x4
+                                    ' Scanning continues at x4, because Next moves one line
+                                    ' further. The closing line can then be read as a header.
+                                    i = x4 - 1
                                     Exit For
                                 End If
 
@@ -1089,7 +1096,7 @@ Partial Public Class Calibrator
                                                 ' The end check comes after parsing, so the closing
                                                 ' line of the block is parsed as well.
                                                 If Insp_ConstructedGeo.Item(x5).Ebene <= pos10 Then
-                                                    x4 = x5
+                                                    x4 = x5 - 1
                                                     Exit For
                                                 End If
                                             Next
@@ -1121,7 +1128,7 @@ Partial Public Class Calibrator
                                                 End Select
 
                                                 If Insp_ConstructedGeo.Item(x5).Ebene <= pos10 Then
-                                                    x4 = x5
+                                                    x4 = x5 - 1
                                                     Exit For
                                                 End If
                                             Next
@@ -1184,6 +1191,12 @@ Partial Public Class Calibrator
         Catch ex As Exception
             FatalErrors += 1
             Logfile("", vbCrLf & "SucheSatznummern:" & vbCrLf & ex.Message & vbCrLf & ex.StackTrace & vbCrLf)
+        Finally
+            If ks_log IsNot Nothing Then ks_log.Close()
+            If controlfeatures_PM IsNot Nothing Then controlfeatures_PM.Close()
+            If measElements_Dat IsNot Nothing Then measElements_Dat.Close()
+            If GraphikElement_Dat IsNot Nothing Then GraphikElement_Dat.Close()
+            If GraphikElement_Dat_PARA IsNot Nothing Then GraphikElement_Dat_PARA.Close()
         End Try
 
 
