@@ -109,7 +109,7 @@ Partial Public Class Calibrator
 
                 AuswerteData.RefElement.Clear()
                 Dim MM_ValueString() As String
-                Dim fileReader As New System.IO.StreamReader(UserDataPath & "\TEMP\" & "Auswertung.dat", System.Text.Encoding.UTF8)
+                Using fileReader As New System.IO.StreamReader(UserDataPath & "\TEMP\" & "Auswertung.dat", System.Text.Encoding.UTF8)
                 While Not fileReader.EndOfStream
                     ' Fields are separated by character 20: ID, key, value. A matching line with
                     ' fewer fields than its key needs throws and ends reading through the handler.
@@ -156,7 +156,7 @@ Partial Public Class Calibrator
                         End Select
                     End If
                 End While
-                fileReader.Close()
+                End Using
             End If
         Catch ex As Exception
             FatalErrors += 1
@@ -264,6 +264,7 @@ Partial Public Class Calibrator
                             If linenr < elementfound Then
                                 elementfound = -1
                                 BorePatternFeatures.FeatureElements.Add(TempElement)
+                                TempElement = New FeatureElement_DEF
                             End If
 
                         End If
