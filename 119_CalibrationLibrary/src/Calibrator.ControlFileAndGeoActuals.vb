@@ -13,6 +13,7 @@ Partial Public Class Calibrator
     ''' only when ControlFileWrite is "true" in any letter case. Any other value skips the listing.
     ''' </summary>
     Private Sub SchreibeKontrollDatei(ByVal ct As CancellationToken)
+        Dim file As System.IO.StreamWriter = Nothing
         Try
             If LCase(ControlFileWrite) = "true" Then
                 Dim cnt As Integer = 0
@@ -23,7 +24,7 @@ Partial Public Class Calibrator
                 End If
 
                 ' An existing Inspection.txt is overwritten, not appended to.
-                Dim file As New System.IO.StreamWriter(UserDataPath & "\Control\Inspection.txt")
+                file = New System.IO.StreamWriter(UserDataPath & "\Control\Inspection.txt")
                 ' cnt runs on across all sections while i restarts at 0 in each section. If
                 ' Insp_Start has 3 items, the first Geometry line starts "000004 :
                 ' 000000:insp_Geometry".
@@ -143,6 +144,13 @@ Partial Public Class Calibrator
             ' FatalErrors and is logged.
             FatalErrors += 1
             Logfile("", vbCrLf & "SchreibeKontrollDatei:" & vbCrLf & ex.Message & vbCrLf & ex.StackTrace & vbCrLf)
+            If file IsNot Nothing Then
+                Try
+                    file.Dispose()
+                Catch
+                End Try
+                file = Nothing
+            End If
         End Try
     End Sub
 
