@@ -765,7 +765,7 @@ Partial Public Class Calibrator
                         IoOut_68_(1) = LCase(ElementVektor_X)
                         IoOut_68_(2) = LCase(ElementVektor_Y)
                         IoOut_68_(3) = LCase(ElementVektor_Z)
-                        IoOut_68_(4) = RueckRufAdresse(RealRueckRufzaehler)
+                        IoOut_68_(4) = RueckRufAdresse(Max(RealRueckRufzaehler - 1, 0))
                         _outputLine68 = IoOut_68_(0) + ChrW(20) + IoOut_68_(1) + ChrW(20) + IoOut_68_(2) + ChrW(20) + IoOut_68_(3) + ChrW(20) + IoOut_68_(4)
                         ElementVectorWriter.WriteLine(_outputLine68)
 
@@ -819,7 +819,7 @@ Partial Public Class Calibrator
 
                         If MehrfachStrategie(0).Zaehler > 1 Then  'bei einer Strategie kam noch eine Nullstrategie 
                             For b = 1 To MehrfachStrategie(0).Zaehler
-                                Select Case LCase(Trim(MehrfachStrategie(MehrfachStrategie(0).Zaehler).PointsDefinition))
+                                Select Case LCase(Trim(MehrfachStrategie(b).PointsDefinition))
                                     Case "step"
                                         'kommt doch nicht leer bei maskierung
 
