@@ -273,7 +273,7 @@ Partial Public Class Calibrator
                                                     cf_nr = cf_nr + 1
                                                     ' Continuation lines are trimmed on the right only,
                                                     ' so their leading spaces stay in the comment.
-                                                    CF_Par = RTrim(Insp_ControllFeatures(cf_nr).Text.Replace("#", ""))
+                                                    CF_Par = RTrim(Insp_ConstructedGeo(cf_nr).Text.Replace("#", ""))
                                                     lang = InStr(CF_Par, "'")
                                                     PM.PM_Kommentar(0) = Trim(Str(i))
                                                     If lang = 0 Then
@@ -309,7 +309,7 @@ Partial Public Class Calibrator
 
                                     If lang_CF > 0 And pos_klammer_auf > 0 Then
                                         If pos_klammer_auf - lang_CF > 0 Then
-                                            PM.Text.Add(Mid(CF_Par, lang_CF, pos_klammer_auf - lang_CF - 1))
+                                            PM.Text.Add(Mid(CF_Par, lang_CF, pos_klammer_auf - lang_CF))
                                         End If
                                         lang_CF = -1
                                     End If
@@ -397,10 +397,11 @@ Partial Public Class Calibrator
                                     End Select
 
                                     Select Case LCase(CF_Par)
-                                        Case "evaluation: "
-                                            cf_nr = cf_nr + 1
-                                            CF_Par = Trim(Insp_ControllFeatures(cf_nr).Text.Replace("#", ""))
-                                            PM_5.Evaluation = Trim(CF_Par)
+                                        Case "evaluation:"
+                                            ' Reads the value line without consuming it, so the
+                                            ' feature and reference checks further down still
+                                            ' see the evaluation: header.
+                                            PM_5.Evaluation = Trim(Insp_ControllFeatures(cf_nr + 1).Text.Replace("#", ""))
                                             If Trim(LCase(PM_5.Evaluation)) = "default" Then
                                                 PM_5.Evaluation = AuswerteDaten_.Evaluation
                                             End If
@@ -1382,7 +1383,7 @@ Partial Public Class Calibrator
                                         Case "referencesystem: '"
                                             pos = 18
                                             pos_klammer_auf = InStr(19, CF_Par, "'")
-                                            PM_5.BezugsSystem = Trim(Mid(CF_Par, pos + 1, pos_klammer_auf - pos - 1))
+                                            If pos_klammer_auf > 0 Then PM_5.BezugsSystem = Trim(Mid(CF_Par, pos + 1, pos_klammer_auf - pos - 1))
                                             PM.BezugsSystem = PM_5.BezugsSystem
                                             PM.BorePatternData.Name = PM_5.BezugsSystem
                                     End Select
@@ -1744,11 +1745,11 @@ Partial Public Class Calibrator
                                     'Element E
                                     Select Case Trim(LCase(Left(CF_Par, 11)))
                                         Case "referencee:"
-                                            RefA = (Insp_ControllFeatures(cf_nr).Ebene + 1)
+                                            RefE = (Insp_ControllFeatures(cf_nr).Ebene + 1)
                                             cf_nr = cf_nr + 1
                                     End Select
 
-                                    If RefA > 0 Then
+                                    If RefE > 0 Then
                                         Select Case LCase(Left(CF_Par, 13))
                                             Case "identifier: '"
                                                 If RefE_Found = False Then
@@ -1756,7 +1757,6 @@ Partial Public Class Calibrator
                                                     RefE_Found = True
                                                 End If
 
-                                                PM.RefF = Mid(CF_Par, 14, Len(CF_Par) - 14)
                                                 Schreibe_Auswertedaten(key, "REF_ELEMENT", PM.RefF)
 
                                                 If Trim(AuswerteDaten_.Filter) <> "" Then FilterFound = "J"
@@ -2367,7 +2367,7 @@ Partial Public Class Calibrator
 
 
                             If LCase(PM_5.EvalType) = "default" Then
-                                PM_5.EvalType = PM.EvalType
+                                PM_5.EvalType = PM_6.EvalType
                             End If
 
                             ' Final mapping of the eval type to its canonical name and print
