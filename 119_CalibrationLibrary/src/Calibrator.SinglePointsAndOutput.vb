@@ -58,7 +58,7 @@ Partial Public Class Calibrator
                     ' InStr returns 0 when the closing bracket is missing, so such files are
                     ' skipped. For "M12(P1)", the brackets are at 4 and 7, giving Mid(name, 5, 2)
                     ' = "P1".
-                    If InP_B_2 > InP_B_1 Then
+                    If InP_B_2 > InP_B_1 AndAlso Mid(patternname_, InP_B_1 + 1, 1) <> "(" Then
                         EponP = New List(Of Einzelp_DEF)
                         patternname = Mid(patternname_, InP_B_1 + 1, InP_B_2 - InP_B_1 - 1)
 
