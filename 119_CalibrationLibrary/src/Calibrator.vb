@@ -349,11 +349,12 @@ Partial Public Class Calibrator
     Try
 
       If My.Computer.FileSystem.FileExists(Inspection_FilePath + "\username") Then
-        Dim Sr As New System.IO.StreamReader(Inspection_FilePath + "\username", FileEncoding)
+        Using Sr As New System.IO.StreamReader(Inspection_FilePath + "\username", FileEncoding)
         ' Only the first line is used. For an empty file ReadLine returns Nothing, which then
         ' becomes PPName. If the file is missing, PPName keeps its previous value.
         MeasurementPlan.PPName = Sr.ReadLine
         Sr.Close()
+        End Using
 
       End If
 
@@ -378,7 +379,7 @@ Partial Public Class Calibrator
       Inspset = New List(Of String)
 
       If My.Computer.FileSystem.FileExists(Inspection_FilePath + "\inspset") Then
-        Dim Sr As New System.IO.StreamReader(Inspection_FilePath + "\inspset", FileEncoding)
+        Using Sr As New System.IO.StreamReader(Inspection_FilePath + "\inspset", FileEncoding)
         Do While Sr.EndOfStream = False
           ' On cancellation the loop stops quietly, leaving Inspset with only the lines read so
           ' far. No error is counted.
@@ -390,6 +391,7 @@ Partial Public Class Calibrator
 
         Sr.Close()
         Sr.Dispose()
+        End Using
 
       End If
 
