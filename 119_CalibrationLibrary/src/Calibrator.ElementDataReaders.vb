@@ -13,7 +13,7 @@ Partial Public Class Calibrator
 			Formel_Text = New List(Of String)
 			Formel_Wert = New List(Of String)
 			If My.Computer.FileSystem.FileExists(UserDataPath & "\TEMP\Formel.dat") Then
-				Dim sr = New StreamReader(UserDataPath & "\TEMP\Formel.dat", System.Text.Encoding.UTF8)
+				Using sr = New StreamReader(UserDataPath & "\TEMP\Formel.dat", System.Text.Encoding.UTF8)
 				Do While Not sr.EndOfStream
                     ' Fields are split on character code 20. A matching line with fewer than four
                     ' fields throws, and the lists keep the entries read before it.
@@ -25,6 +25,7 @@ Partial Public Class Calibrator
                     End If
 				Loop
 				sr.Close()
+				End Using
 			End If
 		Catch ex As Exception
 			' Any read error counts as fatal here, unlike the probing point reader below, which
@@ -39,7 +40,7 @@ Partial Public Class Calibrator
 			RueckRuf_Art = New List(Of String)
 			RueckRuf_Adresse = New List(Of String)
 			If My.Computer.FileSystem.FileExists(UserDataPath & "\TEMP\Rueckruf.dat") Then
-				Dim sr = New StreamReader(UserDataPath & "\TEMP\Rueckruf.dat", System.Text.Encoding.UTF8)
+				Using sr = New StreamReader(UserDataPath & "\TEMP\Rueckruf.dat", System.Text.Encoding.UTF8)
 				Do While Not sr.EndOfStream
                     Dim ss4 = sr.ReadLine.Split(Chr(20))
                     If Trim(UCase(SuchMMNR4)) = UCase(ss4(0)) Then
@@ -48,6 +49,7 @@ Partial Public Class Calibrator
                     End If
 				Loop
 				sr.Close()
+				End Using
 			End If
 		Catch ex As Exception
 			FatalErrors += 1
@@ -64,10 +66,14 @@ Partial Public Class Calibrator
 			Teilung_Temp.Poslist_Z = New List(Of String)
 			Dim i1 As Integer = 0
 			If My.Computer.FileSystem.FileExists(UserDataPath & "\TEMP\Teilung.dat") Then
-				Dim sr = New StreamReader(UserDataPath & "\TEMP\Teilung.dat", System.Text.Encoding.UTF8)
+				Using sr = New StreamReader(UserDataPath & "\TEMP\Teilung.dat", System.Text.Encoding.UTF8)
 				Do While Not sr.EndOfStream
 					Dim ss1 = sr.ReadLine.Split(Chr(20))
 					If Trim(UCase(SuchMMNR)) = UCase(ss1(0)) Then
+						Teilung_Temp = New Teilung_DEF
+						Teilung_Temp.Poslist_X = New List(Of String)
+						Teilung_Temp.Poslist_Y = New List(Of String)
+						Teilung_Temp.Poslist_Z = New List(Of String)
 						Teilung_Temp.ID = Trim(ss1(0))
 						Teilung_Temp.Anzahl = Trim(ss1(1))
 						Teilung_Temp.x = Trim(ss1(2))
@@ -112,6 +118,7 @@ Partial Public Class Calibrator
 					End If
 				Loop
 				sr.Close()
+				End Using
 			End If
 		Catch ex As Exception
 			FatalErrors += 1
@@ -125,7 +132,7 @@ Partial Public Class Calibrator
             ' none match, the record stays empty.
             Loop_ = New Loop_DEF
             If My.Computer.FileSystem.FileExists(UserDataPath & "\TEMP\Schleife.dat") Then
-                Dim sr = New StreamReader(UserDataPath & "\TEMP\Schleife.dat", System.Text.Encoding.UTF8)
+                Using sr = New StreamReader(UserDataPath & "\TEMP\Schleife.dat", System.Text.Encoding.UTF8)
                 Do While Not sr.EndOfStream
                     Dim ss1 = sr.ReadLine.Split(Chr(20))
                     If Trim(UCase(SuchMMNR)) = UCase(ss1(0)) Then
@@ -139,6 +146,7 @@ Partial Public Class Calibrator
                     End If
                 Loop
                 sr.Close()
+                End Using
             End If
         Catch ex As Exception
             FatalErrors += 1
@@ -156,7 +164,7 @@ Partial Public Class Calibrator
                 EinzelP = New List(Of Einzelp_DEF)
                 Dim EinzelP_Temp As New Einzelp_DEF
 
-                Dim sr = New StreamReader(UserDataPath & "\TEMP\Einzelp.EPD", System.Text.Encoding.UTF8)
+                Using sr = New StreamReader(UserDataPath & "\TEMP\Einzelp.EPD", System.Text.Encoding.UTF8)
 
                 Do While Not sr.EndOfStream
                     Dim ss1 = sr.ReadLine.Split(Chr(20))
@@ -174,6 +182,7 @@ Partial Public Class Calibrator
                     End If
                 Loop
                 sr.Close()
+                End Using
 
             End If
 
