@@ -56,7 +56,7 @@ Module Funktionen
             ReturnwertS = Left(InWert, pos1 - 1) & "." & Mid(InWert, pos1 + 1)
         End If
         If pos2 > 0 Then
-            ReturnwertS = Left(InWert, pos2 - 1) & "." & Mid(InWert, pos2 + 1)
+            ReturnwertS = Left(ReturnwertS, pos2 - 1) & "." & Mid(ReturnwertS, pos2 + 1)
         End If
         Return ReturnwertS
     End Function
@@ -82,7 +82,7 @@ Module Funktionen
         pos1 = InStr(WertS, ",")
         pos2 = InStr(WertS, ".")
 
-        ReturnwertS = InWert
+        ReturnwertS = WertS
         If pos1 > 0 Then
             ReturnwertS = Left(WertS, pos1 - 1) & "." & Mid(WertS, pos1 + 1)
         End If
@@ -386,8 +386,8 @@ Module Funktionen
                         ' the angle text contains a comma.
                         WinkelAusVector.Drehwinkel1 = FG_Winkel_Rechen.ToString
 
-                        Vect_1 = New Vector3D(Val(Richtungsvektor_Y(0)), Val(Richtungsvektor_Y(1)), Val(Richtungsvektor_Y(2)))
-                        Vect_2 = New Vector3D(0, 1, 0)
+                        Vect_1 = New Vector3D(Val(Richtungsvektor_X(0)), Val(Richtungsvektor_X(1)), Val(Richtungsvektor_X(2)))
+                        Vect_2 = New Vector3D(1, 0, 0)
                         FG_Winkel_Rechen = Vector3D.AngleBetween(Vect_1, Vect_2)
                         WinkelAusVector.Drehwinkel2 = FG_Winkel_Rechen.ToString
                         WinkelAusVector.Drehwinkel2UmAchse = ST_Sys.Achse2.Replace("y", "z").Replace("Y", "Z") 'Drehe um Z 
@@ -594,7 +594,7 @@ Module Funktionen
                         Vect_2 = New Vector3D(0, 0, 1)
                         FG_Winkel_Rechen = Vector3D.AngleBetween(Vect_1, Vect_2)
                         WinkelAusVector.Drehwinkel2 = FG_Winkel_Rechen.ToString
-                        WinkelAusVector.Drehwinkel2UmAchse = ST_Sys.Achse2.Replace("z", "x").Replace("Z", "X") 'Drehe um X 
+                        WinkelAusVector.Drehwinkel2UmAchse = ST_Sys.Achse2.Replace("y", "x").Replace("Y", "X") 'Drehe um X 
 
                     Case "-y"
                         'Drehe um -Y
@@ -605,7 +605,7 @@ Module Funktionen
                         Vect_2 = New Vector3D(0, 0, 1)
                         FG_Winkel_Rechen = Vector3D.AngleBetween(Vect_1, Vect_2) * -1
                         WinkelAusVector.Drehwinkel2 = FG_Winkel_Rechen.ToString
-                        WinkelAusVector.Drehwinkel2UmAchse = ST_Sys.Achse2.Replace("z", "x").Replace("Z", "X") 'Drehe um X 
+                        WinkelAusVector.Drehwinkel2UmAchse = ST_Sys.Achse2.Replace("y", "x").Replace("Y", "X") 'Drehe um X 
                 End Select
 
             Case "-z"
@@ -645,7 +645,7 @@ Module Funktionen
                         Vect_2 = New Vector3D(0, 0, 1)
                         FG_Winkel_Rechen = Vector3D.AngleBetween(Vect_1, Vect_2)
                         WinkelAusVector.Drehwinkel2 = FG_Winkel_Rechen.ToString
-                        WinkelAusVector.Drehwinkel2UmAchse = ST_Sys.Achse2.Replace("z", "x").Replace("Z", "X") 'Drehe um X 
+                        WinkelAusVector.Drehwinkel2UmAchse = ST_Sys.Achse2.Replace("y", "x").Replace("Y", "X") 'Drehe um X 
 
                     Case "-y"
                         'Drehe um -Y
@@ -656,7 +656,7 @@ Module Funktionen
                         Vect_2 = New Vector3D(0, 0, 1)
                         FG_Winkel_Rechen = Vector3D.AngleBetween(Vect_1, Vect_2) * -1
                         WinkelAusVector.Drehwinkel2 = FG_Winkel_Rechen.ToString
-                        WinkelAusVector.Drehwinkel2UmAchse = ST_Sys.Achse2.Replace("z", "x").Replace("Z", "X") 'Drehe um X 
+                        WinkelAusVector.Drehwinkel2UmAchse = ST_Sys.Achse2.Replace("y", "x").Replace("Y", "X") 'Drehe um X 
                 End Select
         End Select
 
