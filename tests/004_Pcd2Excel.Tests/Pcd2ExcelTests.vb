@@ -236,6 +236,27 @@ END
         End Try
     End Sub
 
+    <Fact>
+    Public Sub OptionsDialogInColumnLayoutKeepsTheRowStartCells()
+        Dim prg As String = MakePart(Dimensions, Settings(0, "out.xls", 1) & "[DIMENSION BY ROW]" & vbLf & "HEADER ROW=3" & vbLf &
+            "[DIMENSION BY COL]" & vbLf & "HEADER ROW=7" & vbLf)
+        Dim form As Object = NewForm("MainForm")
+        form.SetPartName(prg, "part.prg", New PCDLRN.Application().Path)
+        form.Show()
+        ' An edit left by focus is a column cell: by row shows its own cell, by column the edit again.
+        form.HRow.Focus()
+        form.HRow.Text = "8"
+        form.DRow.Focus()
+        form.ByRowOption.Checked = True
+        Assert.Equal(" 3", form.HRow.Text)
+        form.ByColumnOption.Checked = True
+        Assert.Equal(" 8", form.HRow.Text)
+        form.ContinueCommand.PerformClick()
+        Dim ini As String = Path.Combine(folder, "part.P2X")
+        Assert.Equal("3", ReadIni(ini, "DIMENSION BY ROW", "HEADER ROW"))
+        Assert.Equal("8", ReadIni(ini, "DIMENSION BY COL", "HEADER ROW"))
+    End Sub
+
     ' By row each record is a row from B9 down, its fields to the right; by column the same turned.
     <Theory>
     <InlineData(0, True)>
