@@ -257,6 +257,17 @@ END
         Assert.Equal("8", ReadIni(ini, "DIMENSION BY COL", "HEADER ROW"))
     End Sub
 
+    <Fact>
+    Public Sub OptionsDialogGivesBackAStartCellTooLarge()
+        Dim form As Object = NewForm("MainForm")
+        form.SetPartName(MakePart(Dimensions, Settings(0, "out.xls")), "part.prg", New PCDLRN.Application().Path)
+        form.Show()
+        form.HRow.Focus()
+        form.HRow.Text = "40000"
+        form.DRow.Focus()
+        Assert.Equal(" 2", form.HRow.Text)
+    End Sub
+
     ' By row each record is a row from B9 down, its fields to the right; by column the same turned.
     <Theory>
     <InlineData(0, True)>
