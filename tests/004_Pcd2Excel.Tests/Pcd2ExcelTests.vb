@@ -323,6 +323,32 @@ END
         Assert.DoesNotContain(lines, Function(l) l.StartsWith(",ANG1"))
     End Sub
 
+    ' Neither segment has summary axes; the second is written after the first.
+    <Fact>
+    Public Sub ExportsTheSegmentsAfterOneWithoutSummaryAxes()
+        Dim prg As String = MakePart("PCDLRN STAND-IN PART PROGRAM
+NAME SEGMENTS
+COMMAND ASME_TOLERANCE_COMMAND
+ID 0 POS1
+REF_ID 1 CIR2
+SEGMENT_TOGGLE 1 1
+SEGMENT_TOGGLE 2 1
+.Ex:SEG=1:SEGMENT_TYPE:1 1
+.Ex:SEG=1:AXIS:1 TP
+.Ex:SEG=1:DIM_MEASURED:1 0.08
+.Ex:SEG=2:AXIS:1 TP
+.Ex:SEG=2:DIM_MEASURED:1 0.05
+END
+", Settings(0, "out.xls", useStat:=0))
+        RunBatch(prg)
+
+        Using book As New XLWorkbook(New MemoryStream(File.ReadAllBytes(Path.Combine(folder, "out.xls"))))
+            Dim row = Function(r As Integer) String.Join("|", Enumerable.Range(2, 7).Select(Function(c) book.Worksheet(1).Cell(r, c).Value.ToString()))
+            Assert.Equal("POS1|Asme Tolerance Command (CIR2)||TP|SEG=1||0.08", row(11))
+            Assert.Equal("POS1|Asme Tolerance Command (CIR2)||TP|SEG=2||0.05", row(14))
+        End Using
+    End Sub
+
     ' EXPORT MODE 1: only the commands run in the last execution (here without the statistics commands, which did
     ' not run); none run, nothing is written.
     <Theory>
