@@ -740,7 +740,7 @@ L0:
 		
 		If Not IsNumeric(HRow.Text) Or Val(HRow.Text) < 0 OrElse CDbl(HRow.Text) > Short.MaxValue Then
 			HRow.Focus()
-			HRow.Text = Str(IIf(LayoutMode = 1, ByColHeaderStartRow, ByRowHeaderStartRow))
+			HRow.Text = Str(If(LayoutMode = 1, ByColHeaderStartRow, ByRowHeaderStartRow))
 			Exit Sub
 		ElseIf LayoutMode = 1 Then
 			ByColHeaderStartRow = Int(CDbl(HRow.Text))
@@ -755,7 +755,7 @@ L0:
 		
 		If Not IsNumeric(HCol.Text) Or Val(HCol.Text) < 0 OrElse CDbl(HCol.Text) > Short.MaxValue Then
 			HCol.Focus()
-			HCol.Text = Str(IIf(LayoutMode = 1, ByColHeaderStartCol, ByRowHeaderStartCol))
+			HCol.Text = Str(If(LayoutMode = 1, ByColHeaderStartCol, ByRowHeaderStartCol))
 			Exit Sub
 		ElseIf LayoutMode = 1 Then
 			ByColHeaderStartCol = Int(CDbl(HCol.Text))
@@ -769,7 +769,7 @@ L0:
 		
 		If Not IsNumeric(DRow.Text) Or Val(DRow.Text) < 0 OrElse CDbl(DRow.Text) > Short.MaxValue Then
 			DRow.Focus()
-			DRow.Text = Str(IIf(LayoutMode = 1, ByColDataStartRow, ByRowDataStartRow))
+			DRow.Text = Str(If(LayoutMode = 1, ByColDataStartRow, ByRowDataStartRow))
 			Exit Sub
 		ElseIf LayoutMode = 1 Then
 			ByColDataStartRow = Int(CDbl(DRow.Text))
@@ -783,7 +783,7 @@ L0:
 		
 		If Not IsNumeric(DCol.Text) Or Val(DCol.Text) < 0 OrElse CDbl(DCol.Text) > Short.MaxValue Then
 			DCol.Focus()
-			DCol.Text = Str(IIf(LayoutMode = 1, ByColDataStartCol, ByRowDataStartCol))
+			DCol.Text = Str(If(LayoutMode = 1, ByColDataStartCol, ByRowDataStartCol))
 			Exit Sub
 		ElseIf LayoutMode = 1 Then
 			ByColDataStartCol = Int(CDbl(DCol.Text))
