@@ -214,6 +214,21 @@ namespace RalraNor.Tests
         }
 
         [Fact]
+        public void AConeKeepsTheTypeOfEachSampleHit()
+        {
+            var cone = new AutoCone { ID = "CON1", PermHits = 2 };
+            cone.RemeasFeatID.AddRange(new[] { "", "", "" });
+            cone.SampleHitsType.AddRange(new[] { 0, 2 });
+            cone.SampleHits.Add(new BasicHit());
+            cone.SampleHits.Add(new BasicHit());
+            Command cmd = cone.CreateCommand(Host.NewProgram("cone.prg"));
+
+            var read = new AutoCone();
+            Assert.True(read.fromPcdmisCommand(cmd));
+            Assert.Equal(new[] { 0, 2 }, read.SampleHitsType);
+        }
+
+        [Fact]
         public void ARotorKeepsAFractionalPitchAndItsHitCount()
         {
             Command cmd = NewCommand(OBTYPE.CONTACT_CIRCLE_FEATURE);
