@@ -229,6 +229,19 @@ namespace RalraNor.Tests
         }
 
         [Fact]
+        public void ANotchSlotKeepsItsIndent()
+        {
+            var notch = new AutoNotchSlot { ID = "SLT1", Indent = 2.5 };
+            notch.RemeasFeatID.AddRange(new[] { "", "", "" });
+            for (int h = 0; h < 4; h++) { notch.BasicHitsType.Add(0); notch.BasicHits.Add(new BasicHit()); }
+            Command cmd = notch.CreateCommand(Host.NewProgram("notch.prg"));
+
+            var read = new AutoNotchSlot();
+            Assert.True(read.fromPcdmisCommand(cmd));
+            Assert.Equal(2.5, read.Indent);
+        }
+
+        [Fact]
         public void ARotorKeepsAFractionalPitchAndItsHitCount()
         {
             Command cmd = NewCommand(OBTYPE.CONTACT_CIRCLE_FEATURE);
