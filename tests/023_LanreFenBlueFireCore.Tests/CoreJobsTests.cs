@@ -151,6 +151,13 @@ namespace LanreFen.BlueFire.Core.Tests
         }
 
         [Fact]
+        public void Vector2D_ScalarMinusVector_SubtractsEachComponentFromTheScalar()
+        {
+            var v = 10f - new Vector2D(1f, 4f);
+            Near(9, v.X); Near(6, v.Y);
+        }
+
+        [Fact]
         public void JsonSerializationService_WritesAndReadsBack()
         {
             var service = new JsonSerializationService(new ILogTestDouble());
