@@ -79,6 +79,23 @@ Public Class DataFieldEditTests
         End Using
     End Sub
 
+    ' A change-to text that holds its own placeholder (%7%) is put in the log line once, as typed.
+    <Fact>
+    Public Sub LogsAChangeToTextThatHoldsItsPlaceholder()
+        OpenPart()
+        Using f As Form = ShowForm()
+            Dim types As ComboBox = Find(Of ComboBox)(f, "CommandTypesCombo")
+            types.SelectedIndex = types.Items.IndexOf("Auto Plane")
+            Dim data As ComboBox = Find(Of ComboBox)(f, "DataTypesCombo")
+            data.SelectedIndex = data.Items.IndexOf("ID")
+            Find(Of TextBox)(f, "Text1").Text = "0"
+            Find(Of TextBox)(f, "ChangeToText").Text = "x%7%"
+            Find(Of Button)(f, "Command1").PerformClick()
+
+            Assert.EndsWith("from ""PLN1"" to ""x%7%""", Find(Of ListBox)(f, "Output").Items(0).ToString())
+        End Using
+    End Sub
+
     ' With verification on, each command is asked for first (Yes / No / Cancel box): Yes changes it, No skips it,
     ' Cancel ends the run and the commands after it stay as they were.
     <Fact>
