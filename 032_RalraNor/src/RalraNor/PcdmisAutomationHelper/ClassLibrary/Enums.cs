@@ -404,7 +404,7 @@ namespace RalraNor.PcdmisAutomationHelper.ClassLibrary
     }
 
     /// <summary>
-    /// The kind of a sample hit: "Basic Hit" is 0 and any other kind -1, as AutoCone and AutoBasicSlot read them.
+    /// The kind of a sample hit: "Basic Hit" is 0 and any other kind -1, as AutoBasicSlot reads them.
     /// </summary>
     public enum HitsTypeEnum
     {
