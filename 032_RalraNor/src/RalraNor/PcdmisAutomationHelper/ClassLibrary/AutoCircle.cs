@@ -227,10 +227,7 @@ namespace RalraNor.PcdmisAutomationHelper.ClassLibrary
                     // sets how many rows are read; PermHits 3 reads rows 1, 2 and 3.
                     for (int j = 0; j < PermHits; j++)
                     {
-                        string bHitType = cmdPcdmis.GetText(ENUM_FIELD_TYPES.SAMPLE_HIT_TYPE, j + 1);
-                        // Only the exact text "Basic Hit" is stored as 0; every other hit type
-                        // text is stored as -1.
-                        SampleHitsType.Add(bHitType.Equals("Basic Hit") ? 0 : -1);
+                        SampleHitsType.Add(cmdPcdmis.GetToggleValue(ENUM_FIELD_TYPES.SAMPLE_HIT_TYPE, j + 1));
                         hitPoint = new BasicHit
                             (
                             Convert.ToDouble(cmdPcdmis.GetText(ENUM_FIELD_TYPES.SAMPLE_HIT_THEO_X, j + 1)), // Theo X
