@@ -189,10 +189,7 @@ namespace RalraNor.PcdmisAutomationHelper.ClassLibrary
                 // hit is loaded per PermHits and indexes sent to the command are 1-based (i + 1).
                 for (int i = 0; i < PermHits; i++)
                 {
-                    string hitType = cmdPcdmis.GetText(ENUM_FIELD_TYPES.SAMPLE_HIT_TYPE, i + 1);
-                    // Only the exact text "Basic Hit" maps to 0; any other toggle text, including
-                    // a different case or spelling, is stored as -1.
-                    sampleHitsType.Add(hitType.Equals("Basic Hit") ? 0 : -1);
+                    sampleHitsType.Add(cmdPcdmis.GetToggleValue(ENUM_FIELD_TYPES.SAMPLE_HIT_TYPE, i + 1));
 
                     sampleHits.Add(new BasicHit(
                         Convert.ToDouble(cmdPcdmis.GetText(ENUM_FIELD_TYPES.SAMPLE_HIT_THEO_X, i + 1)),
@@ -247,7 +244,7 @@ namespace RalraNor.PcdmisAutomationHelper.ClassLibrary
                     // returned after the earlier fields have already been written.
                     for (int i = 0; i < PermHits; i++)
                     {
-                        // The stored int (0 or -1 from a read) is passed back as the toggle value,
+                        // The stored toggle index from a read is passed back as the toggle value,
                         // not the "Basic Hit" text.
                         cmdPcdmis.SetToggleString(sampleHitsType[i], ENUM_FIELD_TYPES.SAMPLE_HIT_TYPE, i + 1);
                         cmdPcdmis.PutText(SampleHits[i].TheoHit.Point.X.ToString(), ENUM_FIELD_TYPES.SAMPLE_HIT_THEO_X, i + 1);
