@@ -90,10 +90,7 @@ namespace RalraNor.PcdmisAutomationHelper.ClassLibrary
                     SampleHitsType.Clear();
                     // Only the hit type at index 1 is read, so all sample hits share one type
                     // entry in SampleHitsType.
-                    string hitsType = cmdPcdmis.GetText(PCDLRN.ENUM_FIELD_TYPES.SAMPLE_HIT_TYPE, 1);
-                    // Any text other than "Basic Hit" is stored as -1, so the exact type name is
-                    // lost and is not restored on write.
-                    SampleHitsType.Add( hitsType.Equals("Basic Hit") ? 0 : -1 );
+                    SampleHitsType.Add( cmdPcdmis.GetToggleValue(PCDLRN.ENUM_FIELD_TYPES.SAMPLE_HIT_TYPE, 1) );
 
                     // Cleared before refilling so that reading the same command twice does not
                     // append duplicate hits.
