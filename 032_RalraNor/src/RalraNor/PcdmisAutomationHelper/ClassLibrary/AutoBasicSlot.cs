@@ -130,10 +130,8 @@ namespace RalraNor.PcdmisAutomationHelper.ClassLibrary
                 SampleHits.Clear();
                 for (int i = 0; i < PermHits; i++)
                 {
-                    string f = cmdPcdmis.GetText(ENUM_FIELD_TYPES.SAMPLE_HIT_TYPE, i + 1);
-                    // Only the exact text "Basic Hit" maps to 0; any other hit type becomes -1,
-                    // and that value is written back unchanged by SetToggleString.
-                    SampleHitsType.Add((f.Equals("Basic Hit")) ? 0 : -1);
+                    // The toggle index is written back unchanged by SetToggleString.
+                    SampleHitsType.Add(cmdPcdmis.GetToggleValue(ENUM_FIELD_TYPES.SAMPLE_HIT_TYPE, i + 1));
                     // Measured hit vectors are not read and are always set to 0, 0, 0, so they are
                     // lost on a read and write round trip.
                     SampleHits.Add(new RalraNor.PcdmisAutomationHelper.ClassLibrary.BasicHit(Convert.ToDouble(cmdPcdmis.GetText(ENUM_FIELD_TYPES.SAMPLE_HIT_THEO_X, i + 1)), Convert.ToDouble(cmdPcdmis.GetText(ENUM_FIELD_TYPES.SAMPLE_HIT_THEO_Y, i + 1)), Convert.ToDouble(cmdPcdmis.GetText(ENUM_FIELD_TYPES.SAMPLE_HIT_THEO_Z, i + 1)), Convert.ToDouble(cmdPcdmis.GetText(ENUM_FIELD_TYPES.SAMPLE_HIT_THEO_I, i + 1)), Convert.ToDouble(cmdPcdmis.GetText(ENUM_FIELD_TYPES.SAMPLE_HIT_THEO_J, i + 1)), Convert.ToDouble(cmdPcdmis.GetText(ENUM_FIELD_TYPES.SAMPLE_HIT_THEO_K, i + 1)), Convert.ToDouble(cmdPcdmis.GetText(ENUM_FIELD_TYPES.SAMPLE_HIT_MEAS_X, i + 1)), Convert.ToDouble(cmdPcdmis.GetText(ENUM_FIELD_TYPES.SAMPLE_HIT_MEAS_Y, i + 1)), Convert.ToDouble(cmdPcdmis.GetText(ENUM_FIELD_TYPES.SAMPLE_HIT_MEAS_Z, i + 1)), 0, 0, 0));
