@@ -183,8 +183,7 @@ namespace RalraNor.PcdmisAutomationHelper.ClassLibrary
                         {
                             // Unlike the surface point, each hit here has its own type, read at
                             // its 1-based index.
-                            string hitsType = cmdPcdmis.GetText(PCDLRN.ENUM_FIELD_TYPES.SAMPLE_HIT_TYPE, counter + 1);
-                            SampleHitsType.Add(hitsType.Equals("Basic Hit") ? 0 : -1);
+                            SampleHitsType.Add(cmdPcdmis.GetToggleValue(PCDLRN.ENUM_FIELD_TYPES.SAMPLE_HIT_TYPE, counter + 1));
 
                             sampleHits.Add(new BasicHit(
                                 Convert.ToDouble(cmdPcdmis.GetText(PCDLRN.ENUM_FIELD_TYPES.SAMPLE_HIT_THEO_X, counter + 1)),
