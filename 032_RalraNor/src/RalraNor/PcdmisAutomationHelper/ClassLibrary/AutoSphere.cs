@@ -109,9 +109,7 @@ namespace RalraNor.PcdmisAutomationHelper.ClassLibrary
                 // Hit slots use 1-based indexes, so hits 1 to SampleHistNum are read.
                 for (int i = 0; i < sampleHistNum; i++)
                 {
-                    string f = cmdPcdmis.GetText(PCDLRN.ENUM_FIELD_TYPES.SAMPLE_HIT_TYPE, i + 1);
-                    // Only "Basic Hit" maps to 0; every other type text maps to -1.
-                    this.SampleHitsType.Add((f.Equals("Basic Hit")) ? 0 : -1);
+                    this.SampleHitsType.Add(cmdPcdmis.GetToggleValue(PCDLRN.ENUM_FIELD_TYPES.SAMPLE_HIT_TYPE, i + 1));
                     this.SampleHits.Add(new RalraNor.PcdmisAutomationHelper.ClassLibrary.BasicHit(Convert.ToDouble(cmdPcdmis.GetText(PCDLRN.ENUM_FIELD_TYPES.SAMPLE_HIT_THEO_X, i + 1)), Convert.ToDouble(cmdPcdmis.GetText(PCDLRN.ENUM_FIELD_TYPES.SAMPLE_HIT_THEO_Y, i + 1)), Convert.ToDouble(cmdPcdmis.GetText(PCDLRN.ENUM_FIELD_TYPES.SAMPLE_HIT_THEO_Z, i + 1)), Convert.ToDouble(cmdPcdmis.GetText(PCDLRN.ENUM_FIELD_TYPES.SAMPLE_HIT_THEO_I, i + 1)), Convert.ToDouble(cmdPcdmis.GetText(PCDLRN.ENUM_FIELD_TYPES.SAMPLE_HIT_THEO_J, i + 1)), Convert.ToDouble(cmdPcdmis.GetText(PCDLRN.ENUM_FIELD_TYPES.SAMPLE_HIT_THEO_K, i + 1)), Convert.ToDouble(cmdPcdmis.GetText(PCDLRN.ENUM_FIELD_TYPES.SAMPLE_HIT_MEAS_X, i + 1)), Convert.ToDouble(cmdPcdmis.GetText(PCDLRN.ENUM_FIELD_TYPES.SAMPLE_HIT_MEAS_Y, i + 1)), Convert.ToDouble(cmdPcdmis.GetText(PCDLRN.ENUM_FIELD_TYPES.SAMPLE_HIT_MEAS_Z, i + 1)), 0, 0, 0));
                 }
                 // Angles go through Convert.ToDouble, matching the double angle properties.
