@@ -222,10 +222,7 @@ namespace RalraNor.PcdmisAutomationHelper.ClassLibrary
                 // count of zero or less leaves both lists empty.
                 for (short i = 0; i < Convert.ToInt16(this.PermHits); i++)
                 {
-                    string strType = cmdPcdmis.GetText(ENUM_FIELD_TYPES.SAMPLE_HIT_TYPE, i + 1);
-                    // Only the exact text "Basic Hit" counts as a basic hit, and any other text,
-                    // including an empty string, is stored as a high point hit.
-                    this.SampleHitsType.Add(strType.Equals("Basic Hit") ? (int)HitsTypeEnum.BASIC_HIT : (int)HitsTypeEnum.HIGH_POINT_HIT);
+                    this.SampleHitsType.Add(cmdPcdmis.GetToggleValue(ENUM_FIELD_TYPES.SAMPLE_HIT_TYPE, i + 1));
                     this.SampleHits.Add(new BasicHit(
                         Convert.ToDouble(cmdPcdmis.GetText(ENUM_FIELD_TYPES.SAMPLE_HIT_THEO_X, i + 1)),
                         Convert.ToDouble(cmdPcdmis.GetText(ENUM_FIELD_TYPES.SAMPLE_HIT_THEO_Y, i + 1)),
