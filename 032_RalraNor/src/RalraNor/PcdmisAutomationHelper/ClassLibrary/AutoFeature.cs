@@ -270,8 +270,7 @@ namespace RalraNor.PcdmisAutomationHelper.ClassLibrary
                 for (int i = 0; i < this.BasicHitsNum; i++)
                 {
                     // Hit fields on the command are 1-based, so hit i is read at index i + 1.
-                    // "Basic Hit" is stored as 0 and any other text as -1.
-                    this.BasicHitsType.Add(cmdPcdmis.GetText(ENUM_FIELD_TYPES.HIT_TYPE, i + 1).Equals("Basic Hit") ? 0 : -1);
+                    this.BasicHitsType.Add(cmdPcdmis.GetToggleValue(ENUM_FIELD_TYPES.HIT_TYPE, i + 1));
                     // Measured vectors are always set to 0,0,0 because only the measured point is
                     // read.
                     this.BasicHits.Add(new BasicHit(        //Theo X,Y,Z
