@@ -402,13 +402,4 @@ namespace RalraNor.PcdmisAutomationHelper.ClassLibrary
         VALUE_OPTIONS = 0,
         OPERATOR_SELECTION = 1
     }
-
-    /// <summary>
-    /// The kind of a sample hit: "Basic Hit" is 0 and any other kind -1, as AutoBasicSlot reads them.
-    /// </summary>
-    public enum HitsTypeEnum
-    {
-        BASIC_HIT = 0,
-        HIGH_POINT_HIT = -1
-    }
 }
