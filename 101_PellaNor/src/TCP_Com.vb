@@ -66,7 +66,9 @@ Public Class TCP_Com
         Dim bytes(1024) As Byte
         Dim data As String = Nothing
         While bRunning
-            Dim iRead As Integer = stream.Read(bytes, 0, bytes.Length)
+            ' A read that throws leaves iRead at 0, so the data of an earlier read is not raised again.
+            Dim iRead As Integer = 0
+            iRead = stream.Read(bytes, 0, bytes.Length)
             ' Translate data bytes to a ASCII string.
             If iRead Then
                 data = System.Text.Encoding.ASCII.GetString(bytes, 0, iRead)
