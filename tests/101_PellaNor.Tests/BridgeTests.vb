@@ -70,6 +70,21 @@ Public Class BridgeTests
         End Using
     End Sub
 
+    ' The utility's connection is reset: the bridge takes the line it last read only once.
+    <Fact>
+    Public Sub TakesTheLastLineOnceWhenTheUtilityResetsTheConnection()
+        Using run As New BridgeRun()
+            run.WaitAttached()
+            run.Client.Send("VERSION")
+            run.Client.Until("VERSION:" & BridgeRun.BridgeVersion)
+            run.Client.Reset()
+            ' The driver samples the bridge's log every 100 ms: two seconds let the last lines in.
+            Threading.Thread.Sleep(2000)
+            run.Finish()
+            Assert.Single(run.Log().Split({vbCr, vbLf}, StringSplitOptions.RemoveEmptyEntries), Function(l) l = "-<--VERSION")
+        End Using
+    End Sub
+
     ' The host's message box goes to the utility with its buttons (4: Yes and No); the utility's answer presses it.
     <Fact>
     Public Sub PassesTheHostsMessageBoxToTheUtilityAndPressesItsAnswer()

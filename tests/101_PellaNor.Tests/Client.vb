@@ -81,6 +81,12 @@ Public Class Client
         Return seen
     End Function
 
+    ''' <summary>Drops the connection with a reset, as when the utility ends with data unread.</summary>
+    Public Sub Reset()
+        Tcp.Client.LingerState = New LingerOption(True, 0)
+        Tcp.Client.Close()
+    End Sub
+
     Public Sub Dispose() Implements IDisposable.Dispose
         Tcp.Close()
     End Sub
