@@ -28,11 +28,12 @@ Public Class BridgeTests
 
     ' What the utility sends (lines split at "|") and what the bridge answers, up to the VERSION sent last: a verb it
     ' does not know gets no answer; SELECT lights the axis asked for and turns the other off, and asked again turns
-    ' it off.
+    ' it off; a NEG of a negative step turns the axis up.
     <Theory>
     <InlineData("VERSION", "VERSION:{0}")>
     <InlineData("COM:JUMP:1|VERSION", "VERSION:{0}")>
     <InlineData("ABTimeout:60000|COM:SELECT:A|COM:SELECT:B|COM:SELECT:B|VERSION", "SELECTA:1|SELECTB:0|SELECTB:1|SELECTA:0|SELECTB:0|VERSION:{0}")>
+    <InlineData("WristMinA:0|WristMaxA:90|WristMinB:-180|WristMaxB:180|ABTimeout:60000|COM:SELECT:A|COM:NEG:-30|VERSION", "SELECTA:1|SELECTB:0|UPDATEAB:30.0 0.0|VERSION:{0}")>
     Public Sub AnswersTheUtility(ByVal lines As String, ByVal answers As String)
         Using run As New BridgeRun()
             run.WaitAttached()
