@@ -8,7 +8,7 @@ Partial Public Class Calibrator
     ''' the folder is missing or has no .txt file, both tables stay empty and no error is counted.
     ''' </summary>
     Private Sub LeseCalibData()
-        Dim FileTime, FileAccess As Date
+        Dim FileAccess As Date
         Dim NewestCalibFile As String = ""
         ' This start value lets any real file time count as newer.
         Dim NewestCalibFileAccess As Date = "01.01.1900"
@@ -32,7 +32,6 @@ Partial Public Class Calibrator
             If My.Computer.FileSystem.DirectoryExists(Inspection_FilePath & "\calibData") Then
                 Dim MyDir() As String = Directory.GetFiles(Inspection_FilePath & "\calibData", "*.txt")
                 For Each ThisFile As String In MyDir
-                    FileTime = My.Computer.FileSystem.GetFileInfo(ThisFile).CreationTime
                     FileAccess = My.Computer.FileSystem.GetFileInfo(ThisFile).LastAccessTime
                     ' Only a strictly later time, by at least one second, replaces the current
                     ' pick.
