@@ -258,7 +258,6 @@ Partial Public Class Calibrator
                         End Select
 
                     End While
-                    SR_CalibData.Close()
                     End Using
 
                     ' The last system has no following header to flush it, so its styli are stored

@@ -24,7 +24,6 @@ Partial Public Class Calibrator
                         Formel_Wert.Add(Trim(ss3(3)))
                     End If
 				Loop
-				sr.Close()
 				End Using
 			End If
 		Catch ex As Exception
@@ -48,7 +47,6 @@ Partial Public Class Calibrator
                         RueckRuf_Adresse.Add(Trim(ss4(2)))
                     End If
 				Loop
-				sr.Close()
 				End Using
 			End If
 		Catch ex As Exception
@@ -117,7 +115,6 @@ Partial Public Class Calibrator
 						TeilungsDaten.Add(Teilung_Temp)
 					End If
 				Loop
-				sr.Close()
 				End Using
 			End If
 		Catch ex As Exception
@@ -145,7 +142,6 @@ Partial Public Class Calibrator
                         Loop_.BreakCondition = Trim(ss1(6))
                     End If
                 Loop
-                sr.Close()
                 End Using
             End If
         Catch ex As Exception
@@ -181,7 +177,6 @@ Partial Public Class Calibrator
                         EinzelP.Add(EinzelP_Temp)
                     End If
                 Loop
-                sr.Close()
                 End Using
 
             End If
