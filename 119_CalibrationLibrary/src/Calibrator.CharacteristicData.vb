@@ -153,7 +153,7 @@ Partial Public Class Calibrator
                     If Settings > 0 Then
 
                         ' Collecting stops on leaving the settings level.
-                        If Settings > 0 And Insp_Measurement(x).Ebene < Ebene_Settings Then
+                        If Insp_Measurement(x).Ebene < Ebene_Settings Then
                             Settings = 0
                         End If
 
