@@ -59,9 +59,6 @@ Partial Public Class Calibrator
 		Try
 			TeilungsDaten = New List(Of Teilung_DEF)
 			Dim Teilung_Temp As New Teilung_DEF
-			Teilung_Temp.Poslist_X = New List(Of String)
-			Teilung_Temp.Poslist_Y = New List(Of String)
-			Teilung_Temp.Poslist_Z = New List(Of String)
 			Dim i1 As Integer = 0
 			If My.Computer.FileSystem.FileExists(UserDataPath & "\TEMP\Teilung.dat") Then
 				Using sr = New StreamReader(UserDataPath & "\TEMP\Teilung.dat", System.Text.Encoding.UTF8)
