@@ -149,7 +149,6 @@ Partial Public Class Calibrator
                     file.Dispose()
                 Catch
                 End Try
-                file = Nothing
             End If
         End Try
     End Sub
