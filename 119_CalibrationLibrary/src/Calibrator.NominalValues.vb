@@ -410,13 +410,6 @@ Partial Public Class Calibrator
                                 Case "actstart:" : Einschraenkung.IstSol_actStart = Trim(Mid(eingabe, 10))
                             End Select
 
-
-                            Select Case LCase(Left(eingabe, 7))
-
-                                Case "nomend:" : Einschraenkung.IstSol_nomEnde = Trim(Mid(eingabe, 8))
-
-                            End Select
-
                             Select Case LCase(Left(eingabe, 18))
                                 Case "activerestriction:"
                                     Einschraenkung.Sollvektorrichtung = Trim(Mid(eingabe, 19))
