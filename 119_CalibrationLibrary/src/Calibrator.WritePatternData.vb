@@ -18,7 +18,7 @@ Partial Public Class Calibrator
             ' A blank loop name writes nothing at all, not even an empty pattern element.
             If Trim(ME_Data_.SchleifenName) = "" Then Exit Sub
 
-            XML_String.AppendLine(Tab_(4) & "<pattern name=" & _quoteMark & System.Security.SecurityElement.Escape(Trim(ME_Data_.SchleifenName)) & _quoteMark & ">")
+            XML_String.AppendLine(Tab_(4) & "<pattern name=" & _quoteMark & XML_Sonderzeichen(Trim(ME_Data_.SchleifenName)) & _quoteMark & ">")
 
             Dim MMID As String = Trim(ME_Data_.MMID)
             Dim PatternFeatureNames As String

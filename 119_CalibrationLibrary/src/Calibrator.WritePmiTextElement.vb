@@ -12,7 +12,7 @@ Partial Public Class Calibrator
 			XML_String.AppendLine(Tab_(3) & "<dimensiontype>" & Mapping.dimensiontype & "</dimensiontype>")
 			' Writes one text element per line; an empty Text list writes none.
 			For n = 0 To PM_Data_.Text.Count - 1
-				XML_String.AppendLine(Tab_(3) & "<text>" & System.Security.SecurityElement.Escape(PM_Data_.Text.Item(n)) & "</text>")
+				XML_String.AppendLine(Tab_(3) & "<text>" & XML_Sonderzeichen(PM_Data_.Text.Item(n)) & "</text>")
 			Next
 			XML_String.AppendLine(Tab_(2) & "</pmi>")
 		Catch ex As Exception

@@ -18,13 +18,13 @@ Partial Public Class Calibrator
                     ' is ignored.
                     If Trim(DATA_.Name) <> "" Then
                         XML_String.AppendLine(Tab_(3) & "<" & LCase(Type) & "_datum>")
-                        XML_String.AppendLine(Tab_(4) & "<feature>" & System.Security.SecurityElement.Escape(Trim(DATA_.Name)) & "</feature>")
+                        XML_String.AppendLine(Tab_(4) & "<feature>" & XML_Sonderzeichen(Trim(DATA_.Name)) & "</feature>")
                         ' The csys line is written only when the datum is a known measure element.
                         If MeasureElements.ContainsKey(DATA_.Name) Then
                             XML_String.AppendLine(Tab_(4) & "<csys>" & MeasureElements.Item(DATA_.Name).BezugsSystem & "</csys>")
                         End If
                         If Trim(DATA_.MMC_ControlFeature) <> "" Then
-                            XML_String.AppendLine(Tab_(4) & "<" & LCase(Type) & "_control_feature>" & System.Security.SecurityElement.Escape(DATA_.MMC_ControlFeature) & "</" & LCase(Type) & "_control_feature>")
+                            XML_String.AppendLine(Tab_(4) & "<" & LCase(Type) & "_control_feature>" & XML_Sonderzeichen(DATA_.MMC_ControlFeature) & "</" & LCase(Type) & "_control_feature>")
                             Select Case LCase(DATA_.MMCType)
                                 Case "mmc", "lmc"
                                     Dim sTMP = LCase(Type) & "_info"
