@@ -79,7 +79,6 @@ Partial Public Class Calibrator
                     End If
 
                 Loop
-                RPS_Datein.Close()
                 End Using
 
             End If
@@ -237,8 +236,6 @@ Partial Public Class Calibrator
                         End If
 
                     Loop
-
-                    akt_Datein.Close()
                     End Using
                 End If
 

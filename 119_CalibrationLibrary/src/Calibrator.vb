@@ -353,7 +353,6 @@ Partial Public Class Calibrator
         ' Only the first line is used. For an empty file ReadLine returns Nothing, which then
         ' becomes PPName. If the file is missing, PPName keeps its previous value.
         MeasurementPlan.PPName = Sr.ReadLine
-        Sr.Close()
         End Using
 
       End If
@@ -388,9 +387,6 @@ Partial Public Class Calibrator
           End If
           Inspset.Add(Sr.ReadLine)
         Loop
-
-        Sr.Close()
-        Sr.Dispose()
         End Using
 
       End If
