@@ -263,8 +263,7 @@ Partial Public Class Calibrator
                 If feat_indiv.Count > 0 Then
 
                     ' The zone values always come from the first control feature in feat_indiv.
-                    ' P_Zone holds the lower
-                    ' tolerance, s_Zone the upper and o_Zone the nominal.
+                    ' P_Zone holds the lower tolerance, s_Zone the upper and o_Zone the nominal.
                     P_Zone = Trim(CheckFeatures(feat_indiv.First).TolU)
                     s_Zone = Trim(CheckFeatures(feat_indiv.First).TolO)
                     o_Zone = Trim(CheckFeatures(feat_indiv.First).SollWert)
@@ -833,9 +832,9 @@ Partial Public Class Calibrator
 
                     End If
 
-                    ' DeltaType "a" sends nominal, limits and actual through WinkelAusBogenMass. Commas
-                    ' are then replaced by points, so "0,5" becomes "0.5", which keeps the decimal
-                    ' separator fixed regardless of culture.
+                    ' DeltaType "a" sends nominal, limits and actual through WinkelAusBogenMass.
+                    ' Commas are then replaced by points, so "0,5" becomes "0.5", which keeps the
+                    ' decimal separator fixed regardless of culture.
                     Select Case LCase(Trim(PM_Data_.DeltaType))
                         Case "a"
                             XML_String.AppendLine(Tab_(3) & "<value>" & WinkelAusBogenMass(NW, 10).Replace(",", ".") & "</value>")

@@ -95,9 +95,9 @@ Partial Public Class Calibrator
             End If
 
             ' Line and line2d elements, and records without RefA, always use the vector-derived
-            ' axis. Otherwise the signed
-            ' RefAchse code of the RefA element (1..3 for x..z) decides. Or does not
-            ' short-circuit, so the RefA lookup runs for lines too and a missing key throws.
+            ' axis. Otherwise the signed RefAchse code of the RefA element (1..3 for x..z)
+            ' decides. Or does not short-circuit, so the RefA lookup runs for lines too and a
+            ' missing key throws.
             If Trim(PM_Data_.RefA) = "" OrElse ((Trim(MeasureElements(Trim(PM_Data_.RefA)).RefAchse) = "" Or LCase(MeasureElements(Trim(SatzNr_PM(PM_Data_.MMID).RefMMNR)).Typ) = "line") Or (LCase(MeasureElements(Trim(SatzNr_PM(PM_Data_.MMID).RefMMNR)).Typ) = "line2d")) Then
                 refaxis = refaxis_MV
             Else
