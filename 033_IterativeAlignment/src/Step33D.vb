@@ -55,7 +55,7 @@ Partial Friend Class Step33D
 	Private Sub Step33D_KeyPress(ByVal eventSender As Object, ByVal eventArgs As KeyPressEventArgs) Handles MyBase.KeyPress
         Dim KeyAscii As Short = Asc(eventArgs.KeyChar)
 
-        If KeyAscii = System.Windows.Forms.Keys.Return Then
+        If KeyAscii = System.Windows.Forms.Keys.Return And m_NextBtn.Enabled Then
             Call m_NextBtn_Click(Me.m_NextBtn, New System.EventArgs())
         End If
 
