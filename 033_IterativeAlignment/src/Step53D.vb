@@ -55,7 +55,7 @@ Partial Friend Class Step53D
     Private Sub Step53D_KeyPress(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.KeyPressEventArgs) Handles Me.KeyPress
         Dim KeyCode As Short = Asc(eventArgs.KeyChar)
 
-        If KeyCode = System.Windows.Forms.Keys.Enter Then
+        If KeyCode = System.Windows.Forms.Keys.Enter And m_NextBtn.Enabled Then
             Call m_NextBtn_Click(m_NextBtn, New System.EventArgs())
         End If
 
