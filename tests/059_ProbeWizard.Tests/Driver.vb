@@ -6,7 +6,8 @@ Imports System.Windows.Forms
 ''' Plays the operator of the wizard in a child process (the wizard ends its process with End): it runs
 ''' ProbeWizard.exe's own entry point and, from a timer in the wizard's message loop, fills in and clicks
 ''' through the steps; the host stand-in writes the part program back to its file when the process ends.
-''' Argument: calibrate (Insert New, then Calibrate on step 4), finish or cancel (Replace Existing, then that button).
+''' Arguments: calibrate (Insert New, then Calibrate on step 4), finish or cancel (Replace Existing, then that button);
+''' then, if given, the six texts of step 3's equally spaced tips (A start, end, increment, B start, end, increment).
 ''' </summary>
 Public Module Driver
     Private ReadOnly Steps As New Queue(Of Func(Of Boolean))
@@ -15,6 +16,7 @@ Public Module Driver
     <STAThread>
     Public Function Main(ByVal args As String()) As Integer
         Dim job As String = args(0)
+        Dim angles As String() = If(args.Length > 1, args(1).Split(","c), {"0", "30", "15", "90", "90", "90"})
         Steps.Enqueue(Function() Fill(Activated(Shown("Step1")), "Text1", "NEWPROBE") AndAlso
                           Click(Shown("Step1"), If(job = "calibrate", "InsertNew", "Replace_Renamed"), "NextButn"))
         Steps.Enqueue(Function() Activated(Shown("Step2")) IsNot Nothing)
@@ -22,10 +24,10 @@ Public Module Driver
             Steps.Enqueue(Function() Choose(Shown("Step2"), "ComponentList", component))
         Next
         Steps.Enqueue(Function() Click(Shown("Step2"), "NextButn"))
-        ' Equally spaced tips: A from 0 to 30 by 15, B 90.
+        ' Equally spaced tips: unless given, A from 0 to 30 by 15, B 90.
         Steps.Enqueue(Function() Click(Shown("Step3"), "optEqSpcd") AndAlso
-                          Fill(Shown("Step3"), "_txtAngle_0", "0", "_txtAngle_1", "30", "_txtAngle_2", "15",
-                               "_txtAngle_3", "90", "_txtAngle_4", "90", "_txtAngle_5", "90") AndAlso
+                          Fill(Shown("Step3"), "_txtAngle_0", angles(0), "_txtAngle_1", angles(1), "_txtAngle_2", angles(2),
+                               "_txtAngle_3", angles(3), "_txtAngle_4", angles(4), "_txtAngle_5", angles(5)) AndAlso
                           Click(Shown("Step3"), "AddButn", "NextButn"))
         Select Case job
             Case "calibrate"

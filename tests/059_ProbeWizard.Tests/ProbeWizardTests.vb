@@ -33,6 +33,16 @@ Public Class ProbeWizardTests
         Assert.Contains("PROBE PROBE1" & vbLf, saved)
     End Sub
 
+    <Theory>
+    <InlineData("0,15,15,,90,90", "TIP T1A0B90 A=0 B=90", "TIP T1A15B0 A=15 B=0", "TIP T1A15B90 A=15 B=90")>
+    <InlineData("0,0,,,90,90", "TIP T1A0B90 A=0 B=90")>
+    <InlineData(",30,15,90,90,", "TIP T1A0B90 A=0 B=90", "TIP T1A15B90 A=15 B=90", "TIP T1A30B90 A=30 B=90")>
+    Public Sub Equally_spaced_tips_start_at_0_where_the_start_is_left_empty(ByVal angles As String, ByVal ParamArray tips As String())
+        Dim saved As String = RunWizard("finish " & angles)
+
+        Assert.Contains("CONNECTION TIP2BY20MM" & vbLf & "TIP T1A0B0 A=0 B=0" & vbLf & String.Join(vbLf, tips) & vbLf, saved)
+    End Sub
+
     Private Shared Function RunWizard(ByVal job As String) As String
         Dim dir As String = Path.Combine(Path.GetTempPath(), "059-" & Guid.NewGuid().ToString("N"))
         Directory.CreateDirectory(dir)
