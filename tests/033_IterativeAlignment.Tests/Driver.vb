@@ -6,6 +6,7 @@ Imports System.Windows.Forms
 ''' Plays the operator of the wizard in a child process (the wizard ends its process with End): it runs
 ''' IterativeAlignment.exe's own entry point and, from a timer in the wizard's message loop, clicks through
 ''' the steps; the host stand-in writes the part program back to its file when the process ends.
+''' Arguments: points or 3d; then, with enter, the operator presses Enter on each input step before picking enough.
 ''' </summary>
 Public Module Driver
     Private ReadOnly Steps As New Queue(Of Func(Of Boolean))
@@ -23,16 +24,21 @@ Public Module Driver
                 End If
             End Sub
         Dim isPoints As Boolean = args(0) = "points"
+        Dim early As Boolean = args.Length > 1 AndAlso args(1) = "enter"
         Steps.Enqueue(Function() Click(Activated(Shown("Step1")), If(isPoints, "m_PointInput", "m_3DInput"), "m_NextBtn"))
         Steps.Enqueue(Function() Click(Shown("Step2"), "m_NextBtn"))
         If isPoints Then
             Steps.Enqueue(Function() Shown("Step3Point") IsNot Nothing AndAlso host.ActivePartProgram.Commands.Add(PCDLRN.OBTYPE.MEASURED_POINT, True) IsNot Nothing)
+            If early Then Steps.Enqueue(Function() Enter(Shown("Step3Point")))
             Steps.Enqueue(Function() Pick(Shown("Step3Point"), "", "PNT1", "PNT2"))
             Steps.Enqueue(Function() Pick(Shown("Step4Point"), "", "PNT4", "PNT5"))
             Steps.Enqueue(Function() Pick(Shown("Step5Point"), "", "PNT6"))
         Else
+            If early Then Steps.Enqueue(Function() Enter(Shown("Step33D")))
             Steps.Enqueue(Function() Pick(Shown("Step33D"), "XAXIS", "PLN1", "PNT1", "PNT2"))
+            If early Then Steps.Enqueue(Function() Enter(Shown("Step43D")))
             Steps.Enqueue(Function() Pick(Shown("Step43D"), "", "PNT4", "PNT5"))
+            If early Then Steps.Enqueue(Function() Enter(Shown("Step53D")))
             Steps.Enqueue(Function() Pick(Shown("Step53D"), "", "PNT6"))
         End If
         Steps.Enqueue(Function() Click(Shown("Finish"), "m_FinishBtn"))
@@ -80,6 +86,13 @@ Public Module Driver
             Dim c As Control = f.Controls.Find(n, True)(0)
             If TypeOf c Is RadioButton Then CType(c, RadioButton).Checked = True Else CType(c, Button).PerformClick()
         Next
+        Return True
+    End Function
+
+    ''' <summary>Presses Enter on the form; False while it does not show.</summary>
+    Private Function Enter(ByVal f As Form) As Boolean
+        If f Is Nothing Then Return False
+        GetType(Control).GetMethod("OnKeyPress", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f, {New KeyPressEventArgs(ChrW(13))})
         Return True
     End Function
 

@@ -40,6 +40,17 @@ Public Class IterativeAlignmentTests
         Assert.DoesNotContain(".PointTolerance", iter)
     End Sub
 
+    <Theory>
+    <InlineData("points")>
+    <InlineData("3d")>
+    Public Sub Enter_before_enough_inputs_are_picked_stays_on_the_step(ByVal job As String)
+        Dim iter As String = Block(RunWizard(job & " enter"), "ITER_ALIGN")
+
+        Assert.Matches("\.LevelFeatures PNT1,PNT2,(PNT7|PLN1)\n", iter)
+        Assert.Contains(".RotateFeatures PNT4,PNT5" & vbLf, iter)
+        Assert.Contains(".OriginFeatures PNT6" & vbLf, iter)
+    End Sub
+
     Private Shared Function Block(ByVal saved As String, ByVal type As String) As String
         Return Regex.Match(saved, "COMMAND " & type & "\n[\s\S]*?\nEND\n").Value
     End Function
