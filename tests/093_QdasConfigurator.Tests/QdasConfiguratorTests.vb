@@ -449,6 +449,40 @@ Public Class QdasConfiguratorTests
         End Using
     End Sub
 
+    ' A K-field file of only two fields (kept as it is when the operator declines the update to the full list).
+    <Fact>
+    Public Sub KFieldSetupSavesAFileOfTwoFields()
+        Dim settings As String = Path.Combine(PcdQdas_ObjectLibrary.FileManager.GetSystemVisibleDataPath(True), "Settings")
+        Dim cfgFile As String = Path.Combine(settings, "Two.qdascfg.xml")
+        Dim lastCfgFile As String = CStr(ProgramSettings("strLastQdasConfigFileName"))
+        Using op As New TestOperator()
+            Dim form As frmMain = NewMainForm()
+            Try
+                form.Show()
+                Dim all As PcdQdas_ObjectLibrary.CollectionKeyFields = PcdQdas_ObjectLibrary.CollectionKeyFields.XmlDeserializeKeyFields(Path.Combine(settings, "Default.qdascfg.xml"))
+                Dim two As New PcdQdas_ObjectLibrary.CollectionKeyFields()
+                two.Add(all.Search("K1001"))
+                two.Add(all.Search("K1002"))
+                two.XMLSerializeKeyFields(cfgFile)
+                ProgramSettings("strLastQdasConfigFileName") = "Two.qdascfg.xml"
+
+                Click(form, "menuSetupKFieldConfiguration")
+                Dim setup As Form = Application.OpenForms.Cast(Of Form)().Single(Function(f) f.Name = "frmKFieldSetup")
+                Dim grid As DataGridView = Find(Of DataGridView)(setup, "dgvKFieldList")
+                grid.Rows.Cast(Of DataGridViewRow)().First(Function(r) CStr(r.Cells("colKey").Value) = "K1001").Cells("colCustomFieldName").Value = "Serial"
+                Click(setup, "menuSave")
+                setup.Close()
+
+                Assert.Equal("Serial", PcdQdas_ObjectLibrary.CollectionKeyFields.XmlDeserializeKeyFields(cfgFile).Search("K1001").CustomFieldName)
+                Assert.Empty(op.Errors)
+            Finally
+                Finish(form)
+                ProgramSettings("strLastQdasConfigFileName") = lastCfgFile
+                File.Delete(cfgFile)
+            End Try
+        End Using
+    End Sub
+
     ' Quick Replace of the K-field setup opens on the replace page and replaces in the K-field grid.
     <Fact>
     Public Sub KFieldSetupReplacesInItsGrid()
