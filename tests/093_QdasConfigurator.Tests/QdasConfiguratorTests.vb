@@ -483,6 +483,39 @@ Public Class QdasConfiguratorTests
         End Using
     End Sub
 
+    ''' <summary>Types a value into a grid cell as the operator does (begin edit, type, leave the cell).</summary>
+    Private Shared Sub TypeInto(grid As DataGridView, cell As DataGridViewCell, text As String)
+        grid.CurrentCell = cell
+        grid.BeginEdit(True)
+        grid.EditingControl.Text = text
+        grid.EndEdit()
+    End Sub
+
+    <Fact>
+    Public Sub ValidPartDataEditKeepsTheErrorOfAnotherCell()
+        Using op As New TestOperator()
+            Dim form As frmMain = NewMainForm()
+            Dim part As PCDLRN.PartProgram = OpenRoutineCopy("errors")
+            Try
+                form.Show()
+                OpenDataFileOf(form, part)
+                Dim partGrid As DataGridView = Find(Of DataGridView)(form, "dgvPartData")
+                Dim valueOf As Func(Of String, DataGridViewCell) = Function(key) partGrid.Rows.Cast(Of DataGridViewRow)().First(Function(r) CStr(r.Cells(0).Value) = key).Cells(1)
+
+                ' K1003 holds at most 20 characters: one error. A valid K1100 does not take it away.
+                TypeInto(partGrid, valueOf("K1003"), New String("7"c, 21))
+                TypeInto(partGrid, valueOf("K1100"), "Hall 2")
+
+                Assert.NotEqual("", valueOf("K1003").ErrorText)
+                Assert.Equal("1", CType(Member(form, "StatusErrorCounter"), ToolStripItem).Text)
+                Assert.Empty(op.Errors)
+            Finally
+                Finish(form)
+                part.Close()
+            End Try
+        End Using
+    End Sub
+
     ' Quick Replace of the K-field setup opens on the replace page and replaces in the K-field grid.
     <Fact>
     Public Sub KFieldSetupReplacesInItsGrid()
