@@ -516,6 +516,50 @@ Public Class QdasConfiguratorTests
         End Using
     End Sub
 
+    ' The data file changes on disk while the replace window is open; the operator takes the new version.
+    <Fact>
+    Public Sub ExternallyChangedDataFileIsReloadedWithAnotherWindowOpen()
+        Dim answer As Func(Of Form, Boolean) =
+            Function(f)
+                If f.GetType().Name <> "MessageBoxForm" OrElse f.AcceptButton Is Nothing Then Return False
+                ' Reload the changed file: Yes.
+                CType(f.AcceptButton, Button).PerformClick()
+                Return True
+            End Function
+        Using op As New TestOperator(answer)
+            Dim form As frmMain = NewMainForm()
+            Dim part As PCDLRN.PartProgram = OpenRoutineCopy("reload")
+            Try
+                form.Show()
+                Dim dataFile As String = OpenDataFileOf(form, part)
+                Click(form, "menuQuickReplace")
+
+                Threading.Thread.Sleep(1100)
+                Dim changed As PcdQdas_ObjectLibrary.classQdasData = PcdQdas_ObjectLibrary.classQdasData.XmlDeserializeQdasData(dataFile)
+                changed.PartData.K1002 = "BRACKET-C"
+                changed.XMLSerializeQdasData(dataFile)
+                ' The watcher reports the write (its filter is written in lower case, which Mono matches with case).
+                Dim watcher As FileSystemWatcher = CType(Member(form, "fileWatcherQdasDataFile"), FileSystemWatcher)
+                GetType(FileSystemWatcher).GetMethod("OnChanged", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(watcher, {New FileSystemEventArgs(WatcherChangeTypes.Changed, Path.GetDirectoryName(dataFile), Path.GetFileName(dataFile))})
+
+                Dim partGrid As DataGridView = Find(Of DataGridView)(form, "dgvPartData")
+                Dim k1002 As Func(Of String) = Function() CStr(partGrid.Rows.Cast(Of DataGridViewRow)().First(Function(r) CStr(r.Cells(0).Value) = "K1002").Cells(1).Value)
+                Dim deadline As Date = Date.Now.AddSeconds(20)
+                While k1002() <> "BRACKET-C" AndAlso Date.Now < deadline
+                    Application.DoEvents()
+                    Threading.Thread.Sleep(50)
+                End While
+
+                Assert.Equal("BRACKET-C", k1002())
+                Assert.DoesNotContain(op.Messages, Function(m) m.StartsWith("OnQdasDataFileChanged"))
+                Assert.Empty(op.Errors)
+            Finally
+                Finish(form)
+                part.Close()
+            End Try
+        End Using
+    End Sub
+
     ' Quick Replace of the K-field setup opens on the replace page and replaces in the K-field grid.
     <Fact>
     Public Sub KFieldSetupReplacesInItsGrid()
