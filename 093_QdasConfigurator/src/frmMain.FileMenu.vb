@@ -1,7 +1,6 @@
 Option Compare Text
 
 Imports System.IO
-Imports System.Linq
 Imports PcdQdas_ObjectLibrary
 
 Partial Class frmMain
