@@ -8,7 +8,7 @@ Partial Public Class Calibrator
     ''' the folder is missing or has no .txt file, both tables stay empty and no error is counted.
     ''' </summary>
     Private Sub LeseCalibData()
-        Dim FileTime, FileAccess As Date
+        Dim FileAccess As Date
         Dim NewestCalibFile As String = ""
         ' This start value lets any real file time count as newer.
         Dim NewestCalibFileAccess As Date = "01.01.1900"
@@ -32,18 +32,17 @@ Partial Public Class Calibrator
             If My.Computer.FileSystem.DirectoryExists(Inspection_FilePath & "\calibData") Then
                 Dim MyDir() As String = Directory.GetFiles(Inspection_FilePath & "\calibData", "*.txt")
                 For Each ThisFile As String In MyDir
-                    FileTime = My.Computer.FileSystem.GetFileInfo(ThisFile).CreationTime
                     FileAccess = My.Computer.FileSystem.GetFileInfo(ThisFile).LastAccessTime
                     ' Only a strictly later time, by at least one second, replaces the current
                     ' pick.
                     If DateDiff("s", NewestCalibFileAccess, FileAccess) > 0 Then
-                        NewestCalibFileAccess = FileTime
+                        NewestCalibFileAccess = FileAccess
                         NewestCalibFile = ThisFile
                     End If
                 Next
 
                 If Trim(NewestCalibFile) <> "" Then
-                    Dim SR_CalibData As New StreamReader(NewestCalibFile, FileEncoding)
+                    Using SR_CalibData As New StreamReader(NewestCalibFile, FileEncoding)
                     Dim FileLine As String = ""
                     Dim PointerPos As Integer = 0
                     Dim ParName As String = ""
@@ -259,7 +258,7 @@ Partial Public Class Calibrator
                         End Select
 
                     End While
-                    SR_CalibData.Close()
+                    End Using
 
                     ' The last system has no following header to flush it, so its styli are stored
                     ' here after the file ends.

@@ -349,11 +349,11 @@ Partial Public Class Calibrator
     Try
 
       If My.Computer.FileSystem.FileExists(Inspection_FilePath + "\username") Then
-        Dim Sr As New System.IO.StreamReader(Inspection_FilePath + "\username", FileEncoding)
+        Using Sr As New System.IO.StreamReader(Inspection_FilePath + "\username", FileEncoding)
         ' Only the first line is used. For an empty file ReadLine returns Nothing, which then
         ' becomes PPName. If the file is missing, PPName keeps its previous value.
         MeasurementPlan.PPName = Sr.ReadLine
-        Sr.Close()
+        End Using
 
       End If
 
@@ -378,7 +378,7 @@ Partial Public Class Calibrator
       Inspset = New List(Of String)
 
       If My.Computer.FileSystem.FileExists(Inspection_FilePath + "\inspset") Then
-        Dim Sr As New System.IO.StreamReader(Inspection_FilePath + "\inspset", FileEncoding)
+        Using Sr As New System.IO.StreamReader(Inspection_FilePath + "\inspset", FileEncoding)
         Do While Sr.EndOfStream = False
           ' On cancellation the loop stops quietly, leaving Inspset with only the lines read so
           ' far. No error is counted.
@@ -387,9 +387,7 @@ Partial Public Class Calibrator
           End If
           Inspset.Add(Sr.ReadLine)
         Loop
-
-        Sr.Close()
-        Sr.Dispose()
+        End Using
 
       End If
 

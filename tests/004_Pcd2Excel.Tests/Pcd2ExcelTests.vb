@@ -236,6 +236,38 @@ END
         End Try
     End Sub
 
+    <Fact>
+    Public Sub OptionsDialogInColumnLayoutKeepsTheRowStartCells()
+        Dim prg As String = MakePart(Dimensions, Settings(0, "out.xls", 1) & "[DIMENSION BY ROW]" & vbLf & "HEADER ROW=3" & vbLf &
+            "[DIMENSION BY COL]" & vbLf & "HEADER ROW=7" & vbLf)
+        Dim form As Object = NewForm("MainForm")
+        form.SetPartName(prg, "part.prg", New PCDLRN.Application().Path)
+        form.Show()
+        ' An edit left by focus is a column cell: by row shows its own cell, by column the edit again.
+        form.HRow.Focus()
+        form.HRow.Text = "8"
+        form.DRow.Focus()
+        form.ByRowOption.Checked = True
+        Assert.Equal(" 3", form.HRow.Text)
+        form.ByColumnOption.Checked = True
+        Assert.Equal(" 8", form.HRow.Text)
+        form.ContinueCommand.PerformClick()
+        Dim ini As String = Path.Combine(folder, "part.P2X")
+        Assert.Equal("3", ReadIni(ini, "DIMENSION BY ROW", "HEADER ROW"))
+        Assert.Equal("8", ReadIni(ini, "DIMENSION BY COL", "HEADER ROW"))
+    End Sub
+
+    <Fact>
+    Public Sub OptionsDialogGivesBackAStartCellTooLarge()
+        Dim form As Object = NewForm("MainForm")
+        form.SetPartName(MakePart(Dimensions, Settings(0, "out.xls")), "part.prg", New PCDLRN.Application().Path)
+        form.Show()
+        form.HRow.Focus()
+        form.HRow.Text = "40000"
+        form.DRow.Focus()
+        Assert.Equal(" 2", form.HRow.Text)
+    End Sub
+
     ' By row each record is a row from B9 down, its fields to the right; by column the same turned.
     <Theory>
     <InlineData(0, True)>
@@ -289,6 +321,32 @@ END
         Assert.Contains(",FCF1,""Feature Control Frame (CIR1)"",,CIR1,.5,.38,.12", lines)
         Assert.Contains(",POS1,""Asme Tolerance Command (CIR2)"",CIR2,TP,SEG=1,0,0.08,0.1,,,0.08", lines)
         Assert.DoesNotContain(lines, Function(l) l.StartsWith(",ANG1"))
+    End Sub
+
+    ' Neither segment has summary axes; the second is written after the first.
+    <Fact>
+    Public Sub ExportsTheSegmentsAfterOneWithoutSummaryAxes()
+        Dim prg As String = MakePart("PCDLRN STAND-IN PART PROGRAM
+NAME SEGMENTS
+COMMAND ASME_TOLERANCE_COMMAND
+ID 0 POS1
+REF_ID 1 CIR2
+SEGMENT_TOGGLE 1 1
+SEGMENT_TOGGLE 2 1
+.Ex:SEG=1:SEGMENT_TYPE:1 1
+.Ex:SEG=1:AXIS:1 TP
+.Ex:SEG=1:DIM_MEASURED:1 0.08
+.Ex:SEG=2:AXIS:1 TP
+.Ex:SEG=2:DIM_MEASURED:1 0.05
+END
+", Settings(0, "out.xls", useStat:=0))
+        RunBatch(prg)
+
+        Using book As New XLWorkbook(New MemoryStream(File.ReadAllBytes(Path.Combine(folder, "out.xls"))))
+            Dim row = Function(r As Integer) String.Join("|", Enumerable.Range(2, 7).Select(Function(c) book.Worksheet(1).Cell(r, c).Value.ToString()))
+            Assert.Equal("POS1|Asme Tolerance Command (CIR2)||TP|SEG=1||0.08", row(11))
+            Assert.Equal("POS1|Asme Tolerance Command (CIR2)||TP|SEG=2||0.05", row(14))
+        End Using
     End Sub
 
     ' EXPORT MODE 1: only the commands run in the last execution (here without the statistics commands, which did

@@ -214,6 +214,34 @@ namespace RalraNor.Tests
         }
 
         [Fact]
+        public void AConeKeepsTheTypeOfEachSampleHit()
+        {
+            var cone = new AutoCone { ID = "CON1", PermHits = 2 };
+            cone.RemeasFeatID.AddRange(new[] { "", "", "" });
+            cone.SampleHitsType.AddRange(new[] { 0, 2 });
+            cone.SampleHits.Add(new BasicHit());
+            cone.SampleHits.Add(new BasicHit());
+            Command cmd = cone.CreateCommand(Host.NewProgram("cone.prg"));
+
+            var read = new AutoCone();
+            Assert.True(read.fromPcdmisCommand(cmd));
+            Assert.Equal(new[] { 0, 2 }, read.SampleHitsType);
+        }
+
+        [Fact]
+        public void ANotchSlotKeepsItsIndent()
+        {
+            var notch = new AutoNotchSlot { ID = "SLT1", Indent = 2.5 };
+            notch.RemeasFeatID.AddRange(new[] { "", "", "" });
+            for (int h = 0; h < 4; h++) { notch.BasicHitsType.Add(0); notch.BasicHits.Add(new BasicHit()); }
+            Command cmd = notch.CreateCommand(Host.NewProgram("notch.prg"));
+
+            var read = new AutoNotchSlot();
+            Assert.True(read.fromPcdmisCommand(cmd));
+            Assert.Equal(2.5, read.Indent);
+        }
+
+        [Fact]
         public void ARotorKeepsAFractionalPitchAndItsHitCount()
         {
             Command cmd = NewCommand(OBTYPE.CONTACT_CIRCLE_FEATURE);

@@ -449,6 +449,117 @@ Public Class QdasConfiguratorTests
         End Using
     End Sub
 
+    ' A K-field file of only two fields (kept as it is when the operator declines the update to the full list).
+    <Fact>
+    Public Sub KFieldSetupSavesAFileOfTwoFields()
+        Dim settings As String = Path.Combine(PcdQdas_ObjectLibrary.FileManager.GetSystemVisibleDataPath(True), "Settings")
+        Dim cfgFile As String = Path.Combine(settings, "Two.qdascfg.xml")
+        Dim lastCfgFile As String = CStr(ProgramSettings("strLastQdasConfigFileName"))
+        Using op As New TestOperator()
+            Dim form As frmMain = NewMainForm()
+            Try
+                form.Show()
+                Dim all As PcdQdas_ObjectLibrary.CollectionKeyFields = PcdQdas_ObjectLibrary.CollectionKeyFields.XmlDeserializeKeyFields(Path.Combine(settings, "Default.qdascfg.xml"))
+                Dim two As New PcdQdas_ObjectLibrary.CollectionKeyFields()
+                two.Add(all.Search("K1001"))
+                two.Add(all.Search("K1002"))
+                two.XMLSerializeKeyFields(cfgFile)
+                ProgramSettings("strLastQdasConfigFileName") = "Two.qdascfg.xml"
+
+                Click(form, "menuSetupKFieldConfiguration")
+                Dim setup As Form = Application.OpenForms.Cast(Of Form)().Single(Function(f) f.Name = "frmKFieldSetup")
+                Dim grid As DataGridView = Find(Of DataGridView)(setup, "dgvKFieldList")
+                grid.Rows.Cast(Of DataGridViewRow)().First(Function(r) CStr(r.Cells("colKey").Value) = "K1001").Cells("colCustomFieldName").Value = "Serial"
+                Click(setup, "menuSave")
+                setup.Close()
+
+                Assert.Equal("Serial", PcdQdas_ObjectLibrary.CollectionKeyFields.XmlDeserializeKeyFields(cfgFile).Search("K1001").CustomFieldName)
+                Assert.Empty(op.Errors)
+            Finally
+                Finish(form)
+                ProgramSettings("strLastQdasConfigFileName") = lastCfgFile
+                File.Delete(cfgFile)
+            End Try
+        End Using
+    End Sub
+
+    ''' <summary>Types a value into a grid cell as the operator does (begin edit, type, leave the cell).</summary>
+    Private Shared Sub TypeInto(grid As DataGridView, cell As DataGridViewCell, text As String)
+        grid.CurrentCell = cell
+        grid.BeginEdit(True)
+        grid.EditingControl.Text = text
+        grid.EndEdit()
+    End Sub
+
+    <Fact>
+    Public Sub ValidPartDataEditKeepsTheErrorOfAnotherCell()
+        Using op As New TestOperator()
+            Dim form As frmMain = NewMainForm()
+            Dim part As PCDLRN.PartProgram = OpenRoutineCopy("errors")
+            Try
+                form.Show()
+                OpenDataFileOf(form, part)
+                Dim partGrid As DataGridView = Find(Of DataGridView)(form, "dgvPartData")
+                Dim valueOf As Func(Of String, DataGridViewCell) = Function(key) partGrid.Rows.Cast(Of DataGridViewRow)().First(Function(r) CStr(r.Cells(0).Value) = key).Cells(1)
+
+                ' K1003 holds at most 20 characters: one error. A valid K1100 does not take it away.
+                TypeInto(partGrid, valueOf("K1003"), New String("7"c, 21))
+                TypeInto(partGrid, valueOf("K1100"), "Hall 2")
+
+                Assert.NotEqual("", valueOf("K1003").ErrorText)
+                Assert.Equal("1", CType(Member(form, "StatusErrorCounter"), ToolStripItem).Text)
+                Assert.Empty(op.Errors)
+            Finally
+                Finish(form)
+                part.Close()
+            End Try
+        End Using
+    End Sub
+
+    ' The data file changes on disk while the replace window is open; the operator takes the new version.
+    <Fact>
+    Public Sub ExternallyChangedDataFileIsReloadedWithAnotherWindowOpen()
+        Dim answer As Func(Of Form, Boolean) =
+            Function(f)
+                If f.GetType().Name <> "MessageBoxForm" OrElse f.AcceptButton Is Nothing Then Return False
+                ' Reload the changed file: Yes.
+                CType(f.AcceptButton, Button).PerformClick()
+                Return True
+            End Function
+        Using op As New TestOperator(answer)
+            Dim form As frmMain = NewMainForm()
+            Dim part As PCDLRN.PartProgram = OpenRoutineCopy("reload")
+            Try
+                form.Show()
+                Dim dataFile As String = OpenDataFileOf(form, part)
+                Click(form, "menuQuickReplace")
+
+                Threading.Thread.Sleep(1100)
+                Dim changed As PcdQdas_ObjectLibrary.classQdasData = PcdQdas_ObjectLibrary.classQdasData.XmlDeserializeQdasData(dataFile)
+                changed.PartData.K1002 = "BRACKET-C"
+                changed.XMLSerializeQdasData(dataFile)
+                ' The watcher reports the write (its filter is written in lower case, which Mono matches with case).
+                Dim watcher As FileSystemWatcher = CType(Member(form, "fileWatcherQdasDataFile"), FileSystemWatcher)
+                GetType(FileSystemWatcher).GetMethod("OnChanged", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(watcher, {New FileSystemEventArgs(WatcherChangeTypes.Changed, Path.GetDirectoryName(dataFile), Path.GetFileName(dataFile))})
+
+                Dim partGrid As DataGridView = Find(Of DataGridView)(form, "dgvPartData")
+                Dim k1002 As Func(Of String) = Function() CStr(partGrid.Rows.Cast(Of DataGridViewRow)().First(Function(r) CStr(r.Cells(0).Value) = "K1002").Cells(1).Value)
+                Dim deadline As Date = Date.Now.AddSeconds(20)
+                While k1002() <> "BRACKET-C" AndAlso Date.Now < deadline
+                    Application.DoEvents()
+                    Threading.Thread.Sleep(50)
+                End While
+
+                Assert.Equal("BRACKET-C", k1002())
+                Assert.DoesNotContain(op.Messages, Function(m) m.StartsWith("OnQdasDataFileChanged"))
+                Assert.Empty(op.Errors)
+            Finally
+                Finish(form)
+                part.Close()
+            End Try
+        End Using
+    End Sub
+
     ' Quick Replace of the K-field setup opens on the replace page and replaces in the K-field grid.
     <Fact>
     Public Sub KFieldSetupReplacesInItsGrid()

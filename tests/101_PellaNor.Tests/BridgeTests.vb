@@ -28,11 +28,12 @@ Public Class BridgeTests
 
     ' What the utility sends (lines split at "|") and what the bridge answers, up to the VERSION sent last: a verb it
     ' does not know gets no answer; SELECT lights the axis asked for and turns the other off, and asked again turns
-    ' it off.
+    ' it off; a NEG of a negative step turns the axis up.
     <Theory>
     <InlineData("VERSION", "VERSION:{0}")>
     <InlineData("COM:JUMP:1|VERSION", "VERSION:{0}")>
     <InlineData("ABTimeout:60000|COM:SELECT:A|COM:SELECT:B|COM:SELECT:B|VERSION", "SELECTA:1|SELECTB:0|SELECTB:1|SELECTA:0|SELECTB:0|VERSION:{0}")>
+    <InlineData("WristMinA:0|WristMaxA:90|WristMinB:-180|WristMaxB:180|ABTimeout:60000|COM:SELECT:A|COM:NEG:-30|VERSION", "SELECTA:1|SELECTB:0|UPDATEAB:30.0 0.0|VERSION:{0}")>
     Public Sub AnswersTheUtility(ByVal lines As String, ByVal answers As String)
         Using run As New BridgeRun()
             run.WaitAttached()
@@ -67,6 +68,21 @@ Public Class BridgeTests
             Dim saved As String = run.Finish()
             Assert.Contains("TIP " & tip & " A=" & a & " B=" & b & vbLf, saved)
             Assert.EndsWith("COMMAND SET_ACTIVE_TIP MARKED" & vbLf & "ID 0 " & tip & vbLf & "END" & vbLf, saved)
+        End Using
+    End Sub
+
+    ' The utility's connection is reset: the bridge takes the line it last read only once.
+    <Fact>
+    Public Sub TakesTheLastLineOnceWhenTheUtilityResetsTheConnection()
+        Using run As New BridgeRun()
+            run.WaitAttached()
+            run.Client.Send("VERSION")
+            run.Client.Until("VERSION:" & BridgeRun.BridgeVersion)
+            run.Client.Reset()
+            ' The driver samples the bridge's log every 100 ms: two seconds let the last lines in.
+            Threading.Thread.Sleep(2000)
+            run.Finish()
+            Assert.Single(run.Log().Split({vbCr, vbLf}, StringSplitOptions.RemoveEmptyEntries), Function(l) l = "-<--VERSION")
         End Using
     End Sub
 
