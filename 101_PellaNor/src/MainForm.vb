@@ -348,6 +348,15 @@ Public Class MainForm
         If Not bCrippleCommunications Then TcpSender.Close()
         PcdSide.StopLoop()
     End Sub
+    ''' <summary>
+    ''' The second banner line: the status followed by the hit count. With no status yet, the hit count is
+    ''' right-aligned in 34 columns; for example, a count of "5" becomes "  5" and then 31 more leading spaces
+    ''' (34 spaces before any count has come).
+    ''' </summary>
+    Private Function HitCountBanner() As String
+        If Not String.IsNullOrEmpty(strCurStat) Then Return strCurStat + strHitCt
+        Return If(strHitCt, "").PadLeft(34)
+    End Function
     Private Delegate Sub LogDelegate(ByVal [text] As String)
     Private Sub LogText(ByVal text As String)
         ' Datagram and PCD events may come from other threads. Text is marshalled to the UI thread
@@ -447,13 +456,7 @@ Public Class MainForm
                     Dim BAngle As Double = Double.Parse(ShortMsg)
                     ABAngles.Preset(AAngle, BAngle)
                     Send("UPDATEAB:" + ABAngles.GetAB)
-                    ' With no status yet, the hit count is right-aligned in 34 columns. For
-                    ' example, a count of "5" becomes "  5" and then 31 more leading spaces.
-                    If Not String.IsNullOrEmpty(strCurStat) Then
-                        Banner2 = strCurStat + strHitCt
-                    Else
-                        Banner2 = If(strHitCt, "").PadLeft(34)
-                    End If
+                    Banner2 = HitCountBanner()
                     Send("BANNER2:" & Banner2)
                 ElseIf MsgType = ";" Then '  A statement or question from the probe
                     If Not PcdSide.bInsertingTip Then
@@ -472,11 +475,7 @@ Public Class MainForm
                     ABAngles.SelectAB("N")
                     PcdSide.RequestRefresh()   'to make sure selection set is cleared
                     strHitCt = ShortMsg.PadLeft(3)
-                    If Not String.IsNullOrEmpty(strCurStat) Then
-                        Banner2 = strCurStat + strHitCt
-                    Else
-                        Banner2 = strHitCt.PadLeft(34)
-                    End If
+                    Banner2 = HitCountBanner()
                     Send("BANNER2:" & Banner2)
                 ElseIf MsgType = "S" Then
                     ABAngles.SelectAB("N")
