@@ -520,10 +520,7 @@ Partial Public Class Calibrator
                         XML_String.AppendLine(Tab_(6) & "<stylusname>" & Trim(ME_Data_.CurveSegments(i).TasterName) & "</stylusname>")
                     End If
 
-                    Dim SegmentTaster As String = ME_Data_.TasterNummer
-                    If Trim(ME_Data_.CurveSegments(i).TasterNummer) <> "" And Trim(ME_Data_.CurveSegments(i).TasterNummer) <> "()" Then
-                        SegmentTaster = ME_Data_.CurveSegments(i).TasterNummer
-                    End If
+                    Dim SegmentTaster As String = SegmentTasterNummer(ME_Data_.CurveSegments(i).TasterNummer, ME_Data_.TasterNummer)
 
                     If StylusData.ContainsKey(StylusName & "_" & SegmentTaster) Then
                         XML_String.AppendLine(Tab_(6) & "<stylusvector>" & FormatVal(StylusData(StylusName & "_" & SegmentTaster).VectorX) & "," & FormatVal(StylusData(StylusName & "_" & SegmentTaster).VectorY) & "," & FormatVal(StylusData(StylusName & "_" & SegmentTaster).VectorZ) & "</stylusvector>")

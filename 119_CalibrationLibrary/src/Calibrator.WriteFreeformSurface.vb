@@ -524,10 +524,7 @@ Partial Public Class Calibrator
                                 XML_String.AppendLine(Funktionen.Tab_(6) & "<stylusname>" & Trim(ME_Data_.Segments.Item(Z).TasterName) & "</stylusname>")
                             End If
 
-                            Dim SegmentTaster As String = ME_Data_.TasterNummer
-                            If Trim(ME_Data_.Segments.Item(Z).TasterNummer) <> "" And Trim(ME_Data_.Segments.Item(Z).TasterNummer) <> "()" Then
-                                SegmentTaster = ME_Data_.Segments.Item(Z).TasterNummer
-                            End If
+                            Dim SegmentTaster As String = Funktionen.SegmentTasterNummer(ME_Data_.Segments.Item(Z).TasterNummer, ME_Data_.TasterNummer)
 
                             If StylusData.ContainsKey(StylLange & "_" & SegmentTaster) Then
                                 XML_String.AppendLine(Funktionen.Tab_(6) & "<stylusvector>" & FormatVal(StylusData.Item(StylLange & "_" & SegmentTaster).VectorX) & "," & FormatVal(StylusData.Item(StylLange & "_" & SegmentTaster).VectorY) & "," & FormatVal(StylusData.Item(StylLange & "_" & SegmentTaster).VectorZ) & "</stylusvector>")

@@ -856,6 +856,14 @@ Module Funktionen
         Tab_ = TabStr_
     End Function
     ''' <summary>
+    ''' The stylus number of a scan segment: its own where it has one (neither empty nor "()"), else
+    ''' the element's.
+    ''' </summary>
+    Public Function SegmentTasterNummer(ByVal SegmentNummer As String, ByVal ElementNummer As String) As String
+        If Trim(SegmentNummer) <> "" And Trim(SegmentNummer) <> "()" Then Return SegmentNummer
+        Return ElementNummer
+    End Function
+    ''' <summary>
     ''' Escapes the five XML special characters one character at a time. Text that is already
     ''' escaped is escaped again: "&amp;amp;" becomes "&amp;amp;amp;". Empty input gives "".
     ''' </summary>
