@@ -41,6 +41,21 @@ namespace SizeCommandViewControl.Tests
         }
 
         [Fact]
+        public void AHostSelectionCountsAFeaturePickedTwoLevelsBelowAnUnselectedItem()
+        {
+            var service = DialogService.Instance;
+            service.PopulateFeatures(@"[
+                {""UniqueID"": 1, ""FeatureType"": 0, ""FeatureID"": ""SET1"", ""IsSelected"": false, ""Children"": [
+                    {""UniqueID"": 2, ""FeatureType"": 0, ""FeatureID"": ""SET2"", ""IsSelected"": false, ""Children"": [
+                        {""UniqueID"": 3, ""FeatureType"": 0, ""FeatureID"": ""CIR1"", ""IsSelected"": true, ""SelectedIndex"": 1}]}]},
+                {""UniqueID"": 4, ""FeatureType"": 0, ""FeatureID"": ""CYL1"", ""IsSelected"": false}]");
+
+            service.SelectFeature("CYL1");
+
+            Assert.Equal(2, service.GetFeatureTreeViewModel().FeatureList[1].SelectedIndex);
+        }
+
+        [Fact]
         public void HostLimits_AreSplitIntoValueAndSign()
         {
             var service = DialogService.Instance;

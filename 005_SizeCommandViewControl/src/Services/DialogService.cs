@@ -159,8 +159,7 @@ namespace SizeCommandViewControl.Services
             return number;
         }
         /// <summary>
-        /// This counts the node itself plus the selected children and their subtrees. A selected
-        /// node below an unselected child is not counted.
+        /// This counts the node itself if selected and every selected node in its subtree, at any depth.
         /// </summary>
         private int GetSelectedItemNumber(FeatureTreeItem i_FeatureTreeItem)
         {
@@ -173,10 +172,7 @@ namespace SizeCommandViewControl.Services
             {
                 foreach (var featureTreeItem in i_FeatureTreeItem.Children)
                 {
-                    if (featureTreeItem.IsSelected)
-                    {
-                        number += GetSelectedItemNumber(featureTreeItem);
-                    }
+                    number += GetSelectedItemNumber(featureTreeItem);
                 }              
             }
             return number;
