@@ -65,6 +65,19 @@ namespace Adapter.Service.FolderExplorer.Tests
         }
 
         [Fact]
+        public void A_linked_routine_document_is_found_by_its_type()
+        {
+            var folder = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N"));
+            Directory.CreateDirectory(folder);
+            File.WriteAllText(Path.Combine(folder, "Block.prg"), "PART");
+            var node = new FileNode(new FileInfo(Path.Combine(folder, "Block.prg")));
+            node.AddFile(Path.Combine(folder, "Block.txt"));
+            node.AddFileItem(new FileRoutineDocument(Path.Combine(folder, "Block.pdf")));
+
+            Assert.Equal(Path.Combine(folder, "Block.pdf"), node.GetFileItem<IFileRoutineDocument>().FilePath);
+        }
+
+        [Fact]
         public async Task Shortcuts_of_a_vanished_folder_read_as_none()
         {
             var resolve = typeof(ServiceFolderExplorer).GetMethod("ResolveFolderShortcuts", BindingFlags.NonPublic | BindingFlags.Static);

@@ -171,9 +171,8 @@ namespace Adapter.Service.FolderExplorer.Models
         public T GetFileItem<T>(CancellationToken? i_CancellationToken = null,
             IProgress<IProgressProvider> i_Progress = null) where T : IFile
         {
-            // Casts the whole FileItems list to T, so this only works when T is a type that the
-            // list itself satisfies.
-            return (T) FileItems;
+            // The first linked item of type T; default when there is none.
+            return FileItems == null ? default : FileItems.OfType<T>().FirstOrDefault();
         }
 
         #endregion Public Methods
