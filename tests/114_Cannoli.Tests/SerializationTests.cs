@@ -30,4 +30,12 @@ public class SerializationTests
         }
         Assert.Null("{ not json".FromJson<Probe>(i_LogException: false));
     }
+
+    [Fact]
+    public void ObsoleteBinaryHelperReadsWhatItWrites()
+    {
+        var bytes = Cannoli.Infrastructure.BinarySerializationHelper.Serialize(new Probe { Name = "T1A0B0" });
+
+        Assert.Equal("T1A0B0", Cannoli.Infrastructure.BinarySerializationHelper.Deserialize<Probe>(bytes).Name);
+    }
 }

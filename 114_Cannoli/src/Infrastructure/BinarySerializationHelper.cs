@@ -14,11 +14,7 @@ namespace Cannoli.Infrastructure
 
         public static T Deserialize<T>(this byte[] obj) where T : class
         {
-            using (MemoryStream ms = new MemoryStream(obj))
-            {
-                BinaryFormatter binFormatter = new BinaryFormatter();
-                return binFormatter.Deserialize(ms) as T;
-            }
+            return Cannoli.v5_0.Helpers.BinarySerializationHelper.Deserialize<T>(obj);
         }
 
         public static T GetClone<T>(this T toClone) where T : class
