@@ -63,8 +63,8 @@ namespace BelleZa.SdcSchema.lanrefen.metr.meas.v1_0_0
         public uint Index { get; set; }
 
         /// <summary>
-        /// Required on read, and Clone deep-copies it through its own Clone method, unlike the
-        /// point lists below.
+        /// Required on read, and Clone deep-copies it through its own Clone method, as it does the
+        /// points of the lists below.
         /// </summary>
         [JsonProperty("toolEndPath")]
         [JsonRequired]
@@ -91,8 +91,8 @@ namespace BelleZa.SdcSchema.lanrefen.metr.meas.v1_0_0
         public virtual object Clone()
         {
             // MeasurementRef is carried into the copy, so the clone compares equal to the source
-            // by reference. Nominals and Samples get new lists but share their point objects with
-            // the source, so editing a point through the clone also changes the original.
+            // by reference. Nominals and Samples get new lists of cloned points, so editing a point
+            // through the clone leaves the original as it was.
             return new SdcMeasurement
             {
                 MeasurementRef = MeasurementRef,
@@ -100,8 +100,8 @@ namespace BelleZa.SdcSchema.lanrefen.metr.meas.v1_0_0
                 Bucket = Bucket,
                 Index = Index,
                 ToolEndPath = (ISdcToolEndPath)ToolEndPath.Clone(),
-                Nominals = Nominals.ToList(),
-                Samples = Samples.ToList()
+                Nominals = Nominals.Select(n => (ISdcNominalPoint)n?.Clone()).ToList(),
+                Samples = Samples.Select(s => (ISdcSamplePoint)s?.Clone()).ToList()
             };
         }
 
