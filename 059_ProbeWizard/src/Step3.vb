@@ -149,15 +149,19 @@ Friend Class Step3
 		Dim AxA, AxB As Single
 		
 		If optSnglTip.Checked Then
-			' Both fields must hold a number; the assignment converts the text to Single.
-			AxA = txtAngle(0).Text
-			AxB = txtAngle(3).Text
+			' An empty field leaves its value at 0; the assignment converts the text to Single.
+			If txtAngle(0).Text <> "" Then
+				AxA = txtAngle(0).Text
+			End If
+			If txtAngle(3).Text <> "" Then
+				AxB = txtAngle(3).Text
+			End If
 			' Int rounds down, so negatives work too: -10 / 7.5 = -1.33, Int gives -2, remainder
 			' 0.67, so it warns. The tip is still added after the warning.
 			If (AxA / 7.5 - Int(AxA / 7.5)) > 0 Or (AxB / 7.5 - Int(AxB / 7.5)) > 0 Then
 				MsgBox("not divisible by 7.5 degrees")
 			End If
-			lstTipList.Items.Add(((txtAngle(0).Text & "," & txtAngle(3).Text)))
+			lstTipList.Items.Add(((Str(AxA) & "," & Str(AxB))))
 		Else
 			' An empty field leaves its value at 0.
 			If txtAngle(2).Text <> "" Then

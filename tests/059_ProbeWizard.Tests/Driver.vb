@@ -7,7 +7,8 @@ Imports System.Windows.Forms
 ''' ProbeWizard.exe's own entry point and, from a timer in the wizard's message loop, fills in and clicks
 ''' through the steps; the host stand-in writes the part program back to its file when the process ends.
 ''' Arguments: calibrate (Insert New, then Calibrate on step 4), finish or cancel (Replace Existing, then that button);
-''' then, if given, the six texts of step 3's equally spaced tips (A start, end, increment, B start, end, increment).
+''' then, if given, the six texts of step 3's equally spaced tips (A start, end, increment, B start, end, increment),
+''' or the two texts (A, B) of a single tip.
 ''' </summary>
 Public Module Driver
     Private ReadOnly Steps As New Queue(Of Func(Of Boolean))
@@ -24,11 +25,17 @@ Public Module Driver
             Steps.Enqueue(Function() Choose(Shown("Step2"), "ComponentList", component))
         Next
         Steps.Enqueue(Function() Click(Shown("Step2"), "NextButn"))
-        ' Equally spaced tips: unless given, A from 0 to 30 by 15, B 90.
-        Steps.Enqueue(Function() Click(Shown("Step3"), "optEqSpcd") AndAlso
-                          Fill(Shown("Step3"), "_txtAngle_0", angles(0), "_txtAngle_1", angles(1), "_txtAngle_2", angles(2),
-                               "_txtAngle_3", angles(3), "_txtAngle_4", angles(4), "_txtAngle_5", angles(5)) AndAlso
-                          Click(Shown("Step3"), "AddButn", "NextButn"))
+        ' Equally spaced tips: unless given, A from 0 to 30 by 15, B 90. Two texts (A, B) add a single tip instead.
+        If angles.Length = 2 Then
+            Steps.Enqueue(Function() Click(Shown("Step3"), "optSnglTip") AndAlso
+                              Fill(Shown("Step3"), "_txtAngle_0", angles(0), "_txtAngle_3", angles(1)) AndAlso
+                              Click(Shown("Step3"), "AddButn", "NextButn"))
+        Else
+            Steps.Enqueue(Function() Click(Shown("Step3"), "optEqSpcd") AndAlso
+                              Fill(Shown("Step3"), "_txtAngle_0", angles(0), "_txtAngle_1", angles(1), "_txtAngle_2", angles(2),
+                                   "_txtAngle_3", angles(3), "_txtAngle_4", angles(4), "_txtAngle_5", angles(5)) AndAlso
+                              Click(Shown("Step3"), "AddButn", "NextButn"))
+        End If
         Select Case job
             Case "calibrate"
                 Steps.Enqueue(Function() Choose(Shown("Step4"), "Combo1", "SPHERE25") AndAlso Click(Shown("Step4"), "CalibrateBtn"))

@@ -43,6 +43,15 @@ Public Class ProbeWizardTests
         Assert.Contains("CONNECTION TIP2BY20MM" & vbLf & "TIP T1A0B0 A=0 B=0" & vbLf & String.Join(vbLf, tips) & vbLf, saved)
     End Sub
 
+    <Theory>
+    <InlineData(",90", "TIP T1A0B90 A=0 B=90")>
+    <InlineData("15,", "TIP T1A15B0 A=15 B=0")>
+    Public Sub A_single_tip_takes_0_for_an_angle_left_empty(ByVal angles As String, ByVal tip As String)
+        Dim saved As String = RunWizard("finish " & angles)
+
+        Assert.Contains("CONNECTION TIP2BY20MM" & vbLf & "TIP T1A0B0 A=0 B=0" & vbLf & tip & vbLf, saved)
+    End Sub
+
     Private Shared Function RunWizard(ByVal job As String) As String
         Dim dir As String = Path.Combine(Path.GetTempPath(), "059-" & Guid.NewGuid().ToString("N"))
         Directory.CreateDirectory(dir)
