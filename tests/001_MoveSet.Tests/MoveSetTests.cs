@@ -52,7 +52,7 @@ namespace MoveSet.Tests
         }
 
         [Fact]
-        public void MoveList_GivesThePartPointsOfItsMoves_AndUpdateCoordsRewritesItThroughTheCadTransform()
+        public void MoveList_GivesThePartPointsOfItsMoves_AndUpdateCoordsRewritesItsMovesThroughTheCadTransformAndKeepsOtherKinds()
         {
             using (HostCommandManager manager = new HostCommandManager())
             {
@@ -64,7 +64,8 @@ namespace MoveSet.Tests
                 command.UpdateCoords(new Transform(new[] { 1.0, 0, 0, 0, 0, 1, 0, 10, 0, 0, 1, 0, 0, 0, 0, 1 }), null, null);
 
                 List<Move> stored = JsonConvert.DeserializeObject<List<Move>>(command.MoveList);
-                Assert.Equal(new[] { new Point3(1, 12, 3) }, stored.Select(m => m.toPoint3()));
+                Assert.Equal(new[] { new Point3(1, 12, 3), new Point3(7, 7, 7) }, stored.Select(m => m.toPoint3()));
+                Assert.Equal(MoveTypeEnum.MoveCircular, stored[1].Type);
                 Assert.Equal(new[] { new Point3(101, 12, 3) }, command.MovePoints);
             }
         }

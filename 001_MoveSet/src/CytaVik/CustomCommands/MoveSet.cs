@@ -94,7 +94,7 @@ namespace CytaVik.CustomCommands
 
         /// <summary>
         /// Rewrites the stored list through the CAD transform and then rebuilds MovePoints. Entries
-        /// that are not of type Move are dropped from the saved list here, not only skipped.
+        /// that are not of type Move stay in the saved list as they are.
         /// </summary>
         public override void UpdateCoords(ITransform i_TransformCad, ITransform i_TransformMachine, ITransform i_TransformPart)
         {
@@ -113,6 +113,7 @@ namespace CytaVik.CustomCommands
             {
                 if (move.Type != MoveTypeEnum.Move)
                 {
+                    newMoveSet.Add(move);
                     continue;
                 }
 
