@@ -181,6 +181,16 @@ namespace RalraNor.Tests
         }
 
         [Fact]
+        public void AnEditedPolygonVisionCloneLeavesTheSourceAsItWas()
+        {
+            var polygon = new AutoPolygonVision();
+            polygon.Control.Add("AUTO");
+            var copy = (AutoPolygonVision)polygon.Clone();
+            copy.Control.Add("MANUAL");
+            Assert.Equal(new[] { "AUTO" }, polygon.Control);
+        }
+
+        [Fact]
         public void AClonedFeatureWritesItsBasicHitsAndAReadCircleComparesEqual()
         {
             var line = new AutoLine { ID = "LIN1", BasicHitsNum = 2 };

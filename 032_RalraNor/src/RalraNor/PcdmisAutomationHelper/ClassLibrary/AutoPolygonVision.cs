@@ -127,8 +127,8 @@ namespace RalraNor.PcdmisAutomationHelper.ClassLibrary
             fromPcdmisCommand(cmdPcdmis);
         }
         /// <summary>
-        /// Copy constructor. The three vectors are cloned, but every list field is assigned by
-        /// reference, so the copy and the source share and change the same list instances.
+        /// Copy constructor. The three vectors are cloned and every list field gets a new list with
+        /// the same items, so the copy and the source do not share list instances.
         /// </summary>
         public AutoPolygonVision (AutoPolygonVision inputPolygon) : base (inputPolygon as AutoFeature)
         {
@@ -155,41 +155,41 @@ namespace RalraNor.PcdmisAutomationHelper.ClassLibrary
             targetColor = inputPolygon.TargetColor;
             nominalColor = inputPolygon.NominalColor;
             magnification = inputPolygon.Magnification;
-            targetFocus = inputPolygon.TargetFocus;
-            targetFilterClean = inputPolygon.TargetFilterClean;
-            targetFilterCleanStrength = inputPolygon.TargetFilterCleanStrength;
-            targetFilterOutlier = inputPolygon.TargetFilterOutlier;
-            targetEdgeDensity = inputPolygon.TargetEdgeDensity;
-            targetEdgeStartValue = inputPolygon.TargetEdgeStartValue;
-            targetEdgeEndValue = inputPolygon.TargetEdgeEndValue;
-            targetEdgeTolerance = inputPolygon.TargetEdgeTolerance;
-            targetEdgeUnderScan = inputPolygon.TargetEdgeUnderScan;
-            targetEdgeSelect = inputPolygon.TargetEdgeSelect;
-            targetEdgeStrength = inputPolygon.TargetEdgeStrength;
-            targetEdgePolarity = inputPolygon.TargetEdgePolarity;
-            targetEdgeImageRGBMixingR = inputPolygon.TargetEdgeImageRGBMixingR;
-            targetEdgeImageRGBMixingG = inputPolygon.TargetEdgeImageRGBMixingG;
-            targetEdgeImageRGBMixingB = inputPolygon.TargetEdgeImageRGBMixingB;
-            targetEdgeSensilight = inputPolygon.TargetEdgeSensilight;
+            targetFocus = new List<TargetFocusEnum>(inputPolygon.TargetFocus);
+            targetFilterClean = new List<string>(inputPolygon.TargetFilterClean);
+            targetFilterCleanStrength = new List<string>(inputPolygon.TargetFilterCleanStrength);
+            targetFilterOutlier = new List<string>(inputPolygon.TargetFilterOutlier);
+            targetEdgeDensity = new List<TargetEdgeDensityEnum>(inputPolygon.TargetEdgeDensity);
+            targetEdgeStartValue = new List<string>(inputPolygon.TargetEdgeStartValue);
+            targetEdgeEndValue = new List<string>(inputPolygon.TargetEdgeEndValue);
+            targetEdgeTolerance = new List<string>(inputPolygon.TargetEdgeTolerance);
+            targetEdgeUnderScan = new List<string>(inputPolygon.TargetEdgeUnderScan);
+            targetEdgeSelect = new List<string>(inputPolygon.TargetEdgeSelect);
+            targetEdgeStrength = new List<string>(inputPolygon.TargetEdgeStrength);
+            targetEdgePolarity = new List<string>(inputPolygon.TargetEdgePolarity);
+            targetEdgeImageRGBMixingR = new List<string>(inputPolygon.TargetEdgeImageRGBMixingR);
+            targetEdgeImageRGBMixingG = new List<string>(inputPolygon.TargetEdgeImageRGBMixingG);
+            targetEdgeImageRGBMixingB = new List<string>(inputPolygon.TargetEdgeImageRGBMixingB);
+            targetEdgeSensilight = new List<bool>(inputPolygon.TargetEdgeSensilight);
             plusTolerance = inputPolygon.PlusTolerance;
             minusTolerance = inputPolygon.MinusTolerance;
-            control = inputPolygon.Control;
-            findSurface = inputPolygon.FindSurface;
-            duration = inputPolygon.Duration;
-            targetDirection = inputPolygon.TargetDirection;
-            range = inputPolygon.Range;
-            targetEdgeCrosshairCenter = inputPolygon.TargetEdgeCrosshairCenter;
-            targetEdgeSize = inputPolygon.TargetEdgeSize;
-            illumCalOverrideEdge = inputPolygon.IllumCalOverrideEdge;
-            illumBulbIntensityEdge = inputPolygon.IllumBulbIntensityEdge;
-            illumOnOffToggleEdge = inputPolygon.IllumOnOffToggleEdge;
+            control = new List<string>(inputPolygon.Control);
+            findSurface = new List<bool>(inputPolygon.FindSurface);
+            duration = new List<string>(inputPolygon.Duration);
+            targetDirection = new List<string>(inputPolygon.TargetDirection);
+            range = new List<string>(inputPolygon.Range);
+            targetEdgeCrosshairCenter = new List<string>(inputPolygon.TargetEdgeCrosshairCenter);
+            targetEdgeSize = new List<string>(inputPolygon.TargetEdgeSize);
+            illumCalOverrideEdge = new List<string>(inputPolygon.IllumCalOverrideEdge);
+            illumBulbIntensityEdge = new List<string>(inputPolygon.IllumBulbIntensityEdge);
+            illumOnOffToggleEdge = new List<string>(inputPolygon.IllumOnOffToggleEdge);
             graphAnalysisPointSize = inputPolygon.GraphAnalysisPointSize;
             graphAnalysisPlusTolerance = inputPolygon.GraphAnalysisPlusTolerance;
             graphAnalysisMinusTolerance = inputPolygon.GraphAnalysisMinusTolerance;
             // These two lists are read straight from the source's private fields rather than
-            // through properties; the effect is the same by-reference sharing.
-            targetFilterOutlierDisThreshold = inputPolygon.targetFilterOutlierDisThreshold;
-            targetFilterOutlierStdDevThreshold = inputPolygon.targetFilterOutlierStdDevThreshold;
+            // through properties.
+            targetFilterOutlierDisThreshold = new List<string>(inputPolygon.targetFilterOutlierDisThreshold);
+            targetFilterOutlierStdDevThreshold = new List<string>(inputPolygon.targetFilterOutlierStdDevThreshold);
         }
 
         private void initialize()
