@@ -44,15 +44,15 @@ namespace RalraNor.PcdmisAutomationHelper.ClassLibrary
         }
 
         /// <summary>
-        /// Reads the mode from a command and maps it onto the shared Modes scale. Returns false for
-        /// any command type other than GOTO or IF_GOTO, and then modeType is left unchanged.
+        /// Reads the mode from a GOTO or IF_GOTO command and maps it onto the shared Modes scale.
+        /// Returns false for any command type other than those and the subclass's
+        /// SupportedCommandTypes, and then modeType is left unchanged.
         /// </summary>
         public override bool fromPcdmisCommand(PCDLRN.Command cmd)
         {
-            // Every subclass shares this guard, so only GOTO and IF_GOTO commands are accepted
-            // here. A subclass whose SupportedCommandTypes lists another type makes this base read
-            // return false for that command.
-            if ((cmd.Type != PCDLRN.OBTYPE.GOTO_COMMAND) && (cmd.Type != PCDLRN.OBTYPE.IF_GOTO_COMMAND))
+            // Every subclass shares this guard. A command of the subclass's own supported type
+            // carries no mode field: its type gives the mode, so modeType is kept.
+            if ((cmd.Type != PCDLRN.OBTYPE.GOTO_COMMAND) && (cmd.Type != PCDLRN.OBTYPE.IF_GOTO_COMMAND) && !SupportedCommandTypes.Contains(cmd.Type))
             {
                 return false;
             }
@@ -67,7 +67,7 @@ namespace RalraNor.PcdmisAutomationHelper.ClassLibrary
             {
                 modeType = outMode;
             }
-            else
+            else if (cmd.Type == PCDLRN.OBTYPE.GOTO_COMMAND)
             {
                 // GOTO-type commands store a mode offset by 9 from the IF_GOTO-type numbering, so
                 // 9 is added to bring both onto one Modes scale. For example, a raw GOTO mode
@@ -79,12 +79,13 @@ namespace RalraNor.PcdmisAutomationHelper.ClassLibrary
         }
 
         /// <summary>
-        /// Writes modeType into the command's MODE_TYPE field, shifted back for GOTO commands.
-        /// Returns false and writes nothing for other command types.
+        /// Writes modeType into the MODE_TYPE field of a GOTO or IF_GOTO command, shifted back for
+        /// GOTO commands; a command of another of the subclass's SupportedCommandTypes gets no
+        /// mode. Returns false and writes nothing for other command types.
         /// </summary>
         public override bool toPcdmisCommand(ref PCDLRN.Command cmd)
         {
-            if ((cmd.Type != PCDLRN.OBTYPE.GOTO_COMMAND) && (cmd.Type != PCDLRN.OBTYPE.IF_GOTO_COMMAND))
+            if ((cmd.Type != PCDLRN.OBTYPE.GOTO_COMMAND) && (cmd.Type != PCDLRN.OBTYPE.IF_GOTO_COMMAND) && !SupportedCommandTypes.Contains(cmd.Type))
             {
                 return false;
             }
@@ -1303,8 +1304,8 @@ namespace RalraNor.PcdmisAutomationHelper.ClassLibrary
             {
                 return false;
             }
-            // The SRC_EXPR field is written only after the base has accepted the command type and
-            // written the mode. A false result from the base leaves the expression unwritten.
+            // The SRC_EXPR field is written only after the base has accepted the command type. A
+            // false result from the base leaves the expression unwritten.
             if (base.toPcdmisCommand(ref cmd))
             {
                 cmd.PutText(expression, PCDLRN.ENUM_FIELD_TYPES.SRC_EXPR, 0);
@@ -1537,7 +1538,7 @@ namespace RalraNor.PcdmisAutomationHelper.ClassLibrary
             {
                 return false;
             }
-            // The pattern matches Case: the mode is checked, then the base writes MODE_TYPE, then
+            // The pattern matches Case: the mode is checked, then the base accepts the type, then
             // the condition goes into SRC_EXPR slot 0.
             if (base.toPcdmisCommand(ref cmd))
             {

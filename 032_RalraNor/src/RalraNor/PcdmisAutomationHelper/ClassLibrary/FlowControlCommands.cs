@@ -85,7 +85,8 @@ namespace RalraNor.PcdmisAutomationHelper.ClassLibrary
 		/// <returns>True if the command was successfully converted.</returns>
 		public override bool fromPcdmisCommand(PCDLRN.Command cmd)
 		{
-			// The base conversion runs first because it sets ModeType, which the next check tests.
+			// The base conversion runs first because it sets ModeType from a GOTO or IF_GOTO
+			// command, and the next check tests it.
 			if (base.fromPcdmisCommand(cmd) == false)
 				return false;
 
