@@ -91,6 +91,13 @@ namespace RalraNor.Tests
         }
 
         [Fact]
+        public void AnElseIfBuiltFromItsCommandKeepsItsCondition()
+        {
+            var elseIf = new ElseIf { Expression = "V1<0" };
+            Assert.Equal(0, new ElseIf(elseIf.CreateCommand(Host.NewProgram("flow.prg"))).CompareTo(elseIf));
+        }
+
+        [Fact]
         public void ASubroutineKeepsItsArguments()
         {
             PartProgram program = Host.NewProgram("flow.prg");

@@ -18,10 +18,10 @@ namespace RalraNor.PcdmisAutomationHelper.ClassLibrary
 		}
 
 		/// <summary>
-		/// Unlike the parameterless constructor, this one does not set ModeType first. ModeType
-		/// comes from base.fromPcdmisCommand.
+		/// The parameterless constructor sets ModeType first; base.fromPcdmisCommand changes it only
+		/// for a GOTO or IF_GOTO command.
 		/// </summary>
-		public CaseEnd(Command cmd)
+		public CaseEnd(Command cmd) : this()
 		{
 			fromPcdmisCommand(cmd);
 		}

@@ -137,7 +137,7 @@ namespace RalraNor.PcdmisAutomationHelper.ClassLibrary
             ModeType = Modes.ENDWHILE;
         }
 
-        public WhileEnd(PCDLRN.Command cmd)
+        public WhileEnd(PCDLRN.Command cmd) : this()
         {
             fromPcdmisCommand(cmd);
         }
@@ -204,7 +204,7 @@ namespace RalraNor.PcdmisAutomationHelper.ClassLibrary
             ModeType = Modes.ENDIF;
         }
 
-        public IfEnd(PCDLRN.Command cmd)
+        public IfEnd(PCDLRN.Command cmd) : this()
         {
             fromPcdmisCommand(cmd);
         }
@@ -265,7 +265,7 @@ namespace RalraNor.PcdmisAutomationHelper.ClassLibrary
             ModeType = Modes.ENDSELECT;
         }
 
-        public SelectEnd(PCDLRN.Command cmd)
+        public SelectEnd(PCDLRN.Command cmd) : this()
         {
             fromPcdmisCommand(cmd);
         }
@@ -326,7 +326,7 @@ namespace RalraNor.PcdmisAutomationHelper.ClassLibrary
             ModeType = Modes.DO;
         }
 
-        public Do(PCDLRN.Command cmd)
+        public Do(PCDLRN.Command cmd) : this()
         {
             fromPcdmisCommand(cmd);
         }
@@ -387,7 +387,7 @@ namespace RalraNor.PcdmisAutomationHelper.ClassLibrary
             ModeType = Modes.ENDDEFAULTCASE;
         }
 
-        public DefaultCaseEnd(PCDLRN.Command cmd)
+        public DefaultCaseEnd(PCDLRN.Command cmd) : this()
         {
             fromPcdmisCommand(cmd);
         }
@@ -448,7 +448,7 @@ namespace RalraNor.PcdmisAutomationHelper.ClassLibrary
             ModeType = Modes.ENDELSEIF;
         }
 
-        public ElseIfEnd(PCDLRN.Command cmd)
+        public ElseIfEnd(PCDLRN.Command cmd) : this()
         {
             fromPcdmisCommand(cmd);
         }
@@ -509,7 +509,7 @@ namespace RalraNor.PcdmisAutomationHelper.ClassLibrary
             ModeType = Modes.ENDELSE;
         }
 
-        public ElseEnd(PCDLRN.Command cmd)
+        public ElseEnd(PCDLRN.Command cmd) : this()
         {
             fromPcdmisCommand(cmd);
         }
@@ -1251,10 +1251,10 @@ namespace RalraNor.PcdmisAutomationHelper.ClassLibrary
         }
 
         /// <summary>
-        /// The expression is not initialised before the read, so it stays null if fromPcdmisCommand
+        /// The default constructor runs first, so the expression stays empty if fromPcdmisCommand
         /// fails or rejects the mode.
         /// </summary>
-        public Case(PCDLRN.Command cmd)
+        public Case(PCDLRN.Command cmd) : this()
         {
             fromPcdmisCommand(cmd);
         }
@@ -1348,7 +1348,7 @@ namespace RalraNor.PcdmisAutomationHelper.ClassLibrary
             ModeType = Modes.DEFAULTCASE;            
         }
 
-        public DefaultCase(PCDLRN.Command cmd)
+        public DefaultCase(PCDLRN.Command cmd) : this()
         {
             fromPcdmisCommand(cmd);            
         }
@@ -1409,7 +1409,7 @@ namespace RalraNor.PcdmisAutomationHelper.ClassLibrary
             ModeType = Modes.ELSE;
         }
 
-        public Else(PCDLRN.Command cmd)
+        public Else(PCDLRN.Command cmd) : this()
         {
             fromPcdmisCommand(cmd);
         }
@@ -1490,10 +1490,10 @@ namespace RalraNor.PcdmisAutomationHelper.ClassLibrary
         }
 
         /// <summary>
-        /// The expression stays null when the read fails, because this constructor skips the
-        /// default initialisation.
+        /// The expression stays empty when the read fails, because the default constructor runs
+        /// first.
         /// </summary>
-        public ElseIf(PCDLRN.Command cmd)
+        public ElseIf(PCDLRN.Command cmd) : this()
         {
             fromPcdmisCommand(cmd);
         }

@@ -35,10 +35,11 @@ namespace RalraNor.PcdmisAutomationHelper.ClassLibrary
 		/// </summary>
 		/// <param name="cmd">The command used to populate the new command.</param>
 		public If(PCDLRN.Command cmd)
+			: this()
 		{
-			// ModeType is not preset here, so it holds whatever the base conversion sets from the
-			// command. If the command is not an IF block, the object is left partly filled and the
-			// failed result is ignored.
+			// The default constructor presets ModeType to IF; a GOTO or IF_GOTO command sets it from
+			// its mode field. If the command is not an IF block, the object is left partly filled
+			// and the failed result is ignored.
 			this.fromPcdmisCommand(cmd);
 		}
 
@@ -197,8 +198,8 @@ namespace RalraNor.PcdmisAutomationHelper.ClassLibrary
 		/// <param name="cmd">The command used to populate the new command.</param>
 		public IfGoTo(PCDLRN.Command cmd)
 		{
-			// ModeType is not preset before the conversion, as with If(Command). A non-IFGOTO
-			// command leaves the fields unset.
+			// ModeType is not preset before the conversion; the IF_GOTO command's mode field gives
+			// it. A non-IFGOTO command leaves the fields unset.
 			this.fromPcdmisCommand(cmd);
 		}
 
@@ -356,6 +357,7 @@ namespace RalraNor.PcdmisAutomationHelper.ClassLibrary
 		/// </summary>
 		/// <param name="cmd">The command used to populate the new command.</param>
 		public Select(PCDLRN.Command cmd)
+			: this()
 		{
 			this.fromPcdmisCommand(cmd);
 		}
@@ -503,6 +505,7 @@ namespace RalraNor.PcdmisAutomationHelper.ClassLibrary
 		/// </summary>
 		/// <param name="cmd">The command used to populate the new command.</param>
 		public Until(PCDLRN.Command cmd)
+			: this()
 		{
 			this.fromPcdmisCommand(cmd);
 		}
@@ -650,6 +653,7 @@ namespace RalraNor.PcdmisAutomationHelper.ClassLibrary
 		/// </summary>
 		/// <param name="cmd">The command used to populate the new command.</param>
 		public While(PCDLRN.Command cmd)
+			: this()
 		{
 			this.fromPcdmisCommand(cmd);
 		}
