@@ -25,6 +25,7 @@ namespace RalraNor.Tests
             yield return new object[] { new LegacyDistance { ID = "D7", Feat1 = "PNT1", Feat2 = "PLN2" } };
             yield return new object[] { new ConstructedCircle { ID = "CIR9", TheoDiameter = 12.5, ConstructedMethod = new CircleBestFitMethod() } };
             yield return new object[] { new Case { Expression = "V1==2" } };
+            yield return new object[] { new TableFormat() };
         }
 
         [Theory]

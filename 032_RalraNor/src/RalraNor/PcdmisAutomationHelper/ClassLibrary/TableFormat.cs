@@ -582,11 +582,13 @@ namespace RalraNor.PcdmisAutomationHelper.ClassLibrary
         }
 
         /// <summary>
-        /// One entry per supported table, each starting with every column and row shown.
+        /// One entry per supported table, each starting with every column and row shown, and an
+        /// entry without columns or rows for Empty, the ID of a table format not yet read.
         /// </summary>
         private void initialSettingOptions()
         {
             settingOptions = new List<TableSetting>();
+            settingOptions.Add(new TableSetting(TableIDEnum.Empty, new IDCheckPairList(), new IDCheckPairList()));
             settingOptions.Add(new TableSetting(TableIDEnum.BASIC_TABLE, new BasicTableColumns(), new TableRows()));
             settingOptions.Add(new TableSetting(TableIDEnum.DATUM_SHIFT_TABLE, new DatumShiftTableColumns(), new TableRows()));
             settingOptions.Add(new TableSetting(TableIDEnum.DIMENSION_FORMAT, new DimensionFormatColumns(), new TableRows()));
