@@ -161,16 +161,16 @@ namespace GeometricToleranceView.Views
       switch (this.PlanarZoneAxis)
       {
         case PlanarZoneAxis.XY:
-          this._I = "1.0";
-          this._J = this._K = "0.0";
+          this._K = "1.0";
+          this._I = this._J = "0.0";
           break;
         case PlanarZoneAxis.XZ:
           this._J = "1.0";
           this._I = this._K = "0.0";
           break;
         case PlanarZoneAxis.YZ:
-          this._K = "1.0";
-          this._I = this._J = "0.0";
+          this._I = "1.0";
+          this._J = this._K = "0.0";
           break;
         default:
           break;
