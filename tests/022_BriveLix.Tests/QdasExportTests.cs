@@ -195,4 +195,14 @@ public class QdasExportTests : IClassFixture<QdasFolder>
         Assert.Equal("1", QdasRegistryService.GetRegistryKey("NeedPasswordForQDASConfigurator"));
         Assert.Null(QdasRegistryService.GetRegistryKey("NeedAdminRightsForQDASConfigurator"));
     }
+
+    [Fact]
+    public void CharacteristicTypeThatIsNoMemberKeepsItsLetters()
+    {
+        string code = "H0012XQ1A3";
+        new CharacteristicCodeGenerator().UpdateCharacteristicType(CharacteristicTypeEnum.TP, ref code);
+
+        Assert.Equal("H0012XQ1A3", code);
+        Assert.Equal(CharacteristicTypeEnum.LX, new CharacteristicCodeGenerator().GetCharacteristicType("H0012LX1A3"));
+    }
 }

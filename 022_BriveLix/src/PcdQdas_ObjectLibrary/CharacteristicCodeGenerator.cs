@@ -80,12 +80,10 @@ namespace PcdQdas_ObjectLibrary
                     eCharacteristicType = CharacteristicTypeEnum.AD;
                 else
                 {
-                    // A code that does parse as a member name yields None, and a code that does
-                    // not parse yields AD. When None is returned, CreateCharacteristicCode writes
-                    // the original two characters back out.
-                    if (!Enum.TryParse(strType, out eCharacteristicType))
-                        eCharacteristicType = CharacteristicTypeEnum.AD;
-                    else
+                    // A member name yields that member, and anything else (digits included, which
+                    // TryParse alone reads as a value) yields None. When None is returned,
+                    // CreateCharacteristicCode writes the original two characters back out.
+                    if (!Enum.TryParse(strType, out eCharacteristicType) || !Enum.IsDefined(typeof(CharacteristicTypeEnum), strType))
                         eCharacteristicType = CharacteristicTypeEnum.None;
                 }
             }
