@@ -95,8 +95,7 @@ namespace DimensionSharedViews.Behaviors
         }
 
         /// <summary>
-        /// Counts this item if selected and descends only into selected children, so a selected
-        /// child under an unselected parent is counted but its unselected subtree is not visited.
+        /// Counts this item if selected and every selected item in its subtree, at any depth.
         /// </summary>
         private int GetSelectedItemNumber(FeatureTreeItem i_FeatureTreeItem)
         {
@@ -111,10 +110,7 @@ namespace DimensionSharedViews.Behaviors
             {
                 foreach (FeatureTreeItem item in i_FeatureTreeItem.Children)
                 {
-                    if (item.IsSelected)
-                    {
-                        selectedItemNumber = selectedItemNumber + this.GetSelectedItemNumber(item);
-                    }
+                    selectedItemNumber = selectedItemNumber + this.GetSelectedItemNumber(item);
                 }
             }
 
