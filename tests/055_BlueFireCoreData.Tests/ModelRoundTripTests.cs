@@ -83,5 +83,16 @@ namespace BlueFire.Core.Data.Tests
             Assert.Equal(160, copy.Standoff);
             Assert.Equal(80, copy.LineWidth);
         }
+
+        [Fact]
+        public void ScanWindow_WidensToItsFarEdge()
+        {
+            var settings = new AlrinorTScanSettings();
+
+            var points = settings.GetActiveSurfacePoints(true, null);
+
+            Assert.Equal(settings.HalfLineWidthAtMaxStandOff, points[6].X, 9);
+            Assert.Equal(30, points[6].Z, 9);
+        }
     }
 }

@@ -86,7 +86,7 @@ namespace BlueFire.Core.Data.Tools.Tracker.Alrinor
 
         /// <summary>
         /// Builds the scan window as two closed outlines in the XZ plane: the near trapezoid from
-        /// the standoff down to MinStandOff, then the far rectangle up to MaxStandOff. Both start
+        /// the standoff down to MinStandOff, then the far trapezoid up to MaxStandOff. Both start
         /// and end at (±half width, 0, 0).
         /// </summary>
         public override List<Point> GetActiveSurfacePoints(bool drawFromTool, IScanToolSettings currentSettings)
@@ -101,8 +101,8 @@ namespace BlueFire.Core.Data.Tools.Tracker.Alrinor
             // With the defaults (LineWidth 100, factor 1), the half width is 50 at the standoff
             // and about 32.6 at MinStandOff.
             var leftBottomMaxSo = (LineWidth * scanWidth) / 2 * scaleFactor;
-            // The far part keeps the standoff half width, so it is drawn as a rectangle and not
-            // widened.
+            // The half width at the standoff; the far edge widens from it in the same proportion,
+            // to about 60.4 at MaxStandOff with the defaults.
             var rightBottomMaxSo = (LineWidth * scanWidth) / 2;
 
             // The sign picks the frame. Seen from the tool, the near end lies at -50 and the far
@@ -114,7 +114,7 @@ namespace BlueFire.Core.Data.Tools.Tracker.Alrinor
                 ? MaxStandOff - Standoff
                 : Standoff - MaxStandOff;
 
-            // Consumers get this exact point order: near trapezoid first, then far rectangle. Each
+            // Consumers get this exact point order: near trapezoid first, then far trapezoid. Each
             // outline repeats its first corner to close it.
             return new List<Point>
             {
@@ -123,8 +123,8 @@ namespace BlueFire.Core.Data.Tools.Tracker.Alrinor
                 new Point(leftBottomMaxSo, 0, bottomHeight),
                 new Point(rightBottomMaxSo, 0, 0),
                 new Point(-rightBottomMaxSo, 0, 0),
-                new Point(-rightBottomMaxSo, 0, topHeight),
-                new Point(rightBottomMaxSo, 0, topHeight),
+                new Point(-rightBottomMaxSo * MaxStandOff / Standoff, 0, topHeight),
+                new Point(rightBottomMaxSo * MaxStandOff / Standoff, 0, topHeight),
                 new Point(rightBottomMaxSo, 0, 0),
             };
         }
