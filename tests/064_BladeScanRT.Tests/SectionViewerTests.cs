@@ -7,6 +7,8 @@ using BladeScanRT.Controls.BladeSectionViewCtrl;
 using CytaVik.CustomCommands.Blade;
 using CytaVik.Toolkit.MathTools;
 using Xunit;
+using Line2D = BladeScanRT.Controls.BladeSectionViewCtrl.Line2D;
+using Point2D = BladeScanRT.Controls.BladeSectionViewCtrl.Point2D;
 
 namespace BladeScanRT.Tests
 {
@@ -91,6 +93,16 @@ namespace BladeScanRT.Tests
                 // A 50 x 30 window in the 400 x 300 view: the scale grows by the tighter fit, 8 times.
                 Assert.Equal(before * 8, box.MyScalePercentage, 6);
             });
+        }
+
+        [Fact]
+        public void SectionViewer_PicksALineOnlyNearTheSegment()
+        {
+            var line = new Line2D(new Point2D(0, 0), new Point2D(10, 0));
+
+            Assert.True(new Point2D(5, 0.5).isClosestTo(line, 1));
+            Assert.True(new Point2D(10.5, 0.5).isClosestTo(line, 1));
+            Assert.False(new Point2D(20, 0.5).isClosestTo(line, 1));
         }
 
         private static void mouse(Control i_Control, string i_Handler, MouseButtons i_Buttons, int i_X, int i_Y)

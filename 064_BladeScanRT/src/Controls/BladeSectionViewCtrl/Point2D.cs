@@ -312,6 +312,11 @@ namespace BladeScanRT.Controls.BladeSectionViewCtrl
         /// <returns></returns>
         public bool isClosestTo(Line2D line, double tol)
         {
+            // Beyond either end of the segment only the nearer end point counts.
+            if (projectTo(line).distanceTo(line.Point) > line.Length / 2)
+            {
+                return Math.Min(distanceTo(line.StartPoint), distanceTo(line.EndPoint)) < tol;
+            }
             return distanceTo(line) < tol;
         }
 
