@@ -11,9 +11,9 @@ namespace RalvoLio.Models
     {
         /// <summary>
         /// Shared mutable static field: changing its bounds affects every caller that receives
-        /// Empty.
+        /// Empty. It is null for a reference type, whose default value no bound can hold.
         /// </summary>
-        public static Interval<T> Empty = new Interval<T>(
+        public static Interval<T> Empty = default(T) == null ? null : new Interval<T>(
             new IntervalValue<T>(default(T), IntervalValueType.Exclusive),
             new IntervalValue<T>(default(T), IntervalValueType.Exclusive));
 
@@ -231,7 +231,8 @@ namespace RalvoLio.Models
         {
             if (!Intersects(interval))
             {
-                // Disjoint input returns the shared Empty instance, not a new object.
+                // Disjoint input returns the shared Empty instance (null for a reference type), not
+                // a new object.
                 return Empty;
             }
             // The tighter of the two bounds is kept on each side.

@@ -54,6 +54,15 @@ public class RalvoLioModelsTests
     }
 
     [Fact]
+    public void IntervalsOverStringsCanBeBuilt()
+    {
+        var letters = new Interval<string>(new IntervalValue<string>("a", IntervalValueType.Inclusive), new IntervalValue<string>("m", IntervalValueType.Exclusive));
+
+        Assert.True(letters.Contains("c"));
+        Assert.False(letters.Contains("m"));
+    }
+
+    [Fact]
     public void FeaturesRoundTripThroughTheDiscriminator()
     {
         var features = new List<Feature>
