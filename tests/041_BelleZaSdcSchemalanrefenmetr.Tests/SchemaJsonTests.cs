@@ -139,8 +139,7 @@ namespace BelleZa.SdcSchema.lanrefen.metr.Tests
         [Fact]
         public void AClonedMeasurementDoesNotShareItsPoints()
         {
-            // The schema's SdcToolEndPath does not declare ICloneable, so cloning the default end path throws.
-            var measurement = new metr.meas.v1_0_0.SdcMeasurement { ToolEndPath = new CloneableToolEndPath(),
+            var measurement = new metr.meas.v1_0_0.SdcMeasurement {
                 Nominals = { new metr.meas.v1_0_0.SdcNominalPoint { Point = new SdcVector3(1, 2, 3) } },
                 Samples = { new metr.meas.v1_0_0.SdcSamplePoint { Point = new SdcVector3(1, 2, 3) } } };
             var copy = (metr.meas.v1_0_0.SdcMeasurement)measurement.Clone();
@@ -150,8 +149,6 @@ namespace BelleZa.SdcSchema.lanrefen.metr.Tests
             Assert.Equal(1, measurement.Nominals[0].Point.Data[0]);
             Assert.Equal(1, measurement.Samples[0].Point.Data[0]);
         }
-
-        class CloneableToolEndPath : SdcToolEndPath, System.ICloneable { }
 
         [Fact]
         public void AVirtualParameterReadWithNullPropertiesIsCloned()

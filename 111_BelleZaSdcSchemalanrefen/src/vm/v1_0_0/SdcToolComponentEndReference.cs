@@ -195,7 +195,7 @@ namespace BelleZa.SdcSchema.lanrefen.vm.v1_0_0 {
     /// is "instance/component/end".
     /// </summary>
     [JsonObject(MemberSerialization.OptIn)]
-    public class SdcToolEndPath : ISdcToolEndPath, IEquatable<SdcToolEndPath> {
+    public class SdcToolEndPath : ISdcToolEndPath, IEquatable<SdcToolEndPath>, ICloneable {
         [JsonIgnore]
         public const string SdcStaticJsonType = "lanrefen.vm:ToolEndPath-1.0.0";
         [JsonIgnore]
