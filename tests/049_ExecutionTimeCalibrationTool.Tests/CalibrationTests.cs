@@ -65,6 +65,15 @@ namespace ExecutionTimeCalibrationTool.Tests
         }
 
         [Fact]
+        public void ASelectBuiltFromItsCommandKeepsItsExpression()
+        {
+            var app = new PCDLRN.Application();
+            PCDLRN.PartProgram prg = app.PartPrograms.CreateRoutine(Path.Combine(Path.GetTempPath(), "049_Tests", Guid.NewGuid().ToString("N") + ".prg"), string.Empty, "CMM1", "MAIN");
+
+            Assert.Equal("V1", new Select(new Select { Expression = "V1" }.CreateCommand(prg)).Expression);
+        }
+
+        [Fact]
         public void ACancelledBuildGivesNoTemplate()
         {
             Assert.Null(CalibrateRoutineTemplateBuilder.BuildAsync(false, "MAIN", false, "", false, false,

@@ -22,13 +22,13 @@ namespace ExecutionTimeCalibrationTool.Models
 
         public Select()
         {
-            // The parameterless constructor sets the mode, but the command constructor does not;
-            // there the mode comes from base.fromPcdmisCommand.
+            // The command constructor runs this first; base.fromPcdmisCommand changes the mode only
+            // for a GOTO or IF_GOTO command.
             this.ModeType = Modes.ESELECT;
             this.expression = string.Empty;
         }
 
-        public Select(Command cmd)
+        public Select(Command cmd) : this()
         {
             fromPcdmisCommand(cmd);
         }
@@ -61,8 +61,8 @@ namespace ExecutionTimeCalibrationTool.Models
 
         public override bool fromPcdmisCommand(Command cmd)
         {
-            // The base reads the shared control data first, which sets ModeType before it is
-            // checked.
+            // The base accepts the command type first (a GOTO or IF_GOTO command also sets
+            // ModeType), then the mode is checked.
             if (!base.fromPcdmisCommand(cmd))
             {
                 return false;

@@ -14,10 +14,10 @@ namespace ExecutionTimeCalibrationTool.Models
         }
 
         /// <summary>
-        /// ModeType comes from the command through the base read; a mismatch leaves whatever mode
-        /// the base set.
+        /// The parameterless constructor sets ModeType first; the base read changes it only for a
+        /// GOTO or IF_GOTO command.
         /// </summary>
-        public WhileEnd(Command cmd)
+        public WhileEnd(Command cmd) : this()
         {
             fromPcdmisCommand(cmd);
         }

@@ -15,10 +15,10 @@ namespace ExecutionTimeCalibrationTool.Models.ClassLibrary
         }
 
         /// <summary>
-        /// ModeType comes from the command through the base read; a mismatch leaves whatever mode
-        /// the base set.
+        /// The parameterless constructor sets ModeType first; the base read changes it only for a
+        /// GOTO or IF_GOTO command.
         /// </summary>
-        public ElseEnd(Command cmd)
+        public ElseEnd(Command cmd) : this()
         {
             fromPcdmisCommand(cmd);
         }
