@@ -24,6 +24,8 @@ namespace RalraNor.Tests
             yield return new object[] { new FileIOCommand { FileIOCommandType = FileIOCommandTypeEnum.WRITELINE, FilePointer = "FPTR", Text = "\"X=\"+V1" } };
             yield return new object[] { new LegacyDistance { ID = "D7", Feat1 = "PNT1", Feat2 = "PLN2" } };
             yield return new object[] { new ConstructedCircle { ID = "CIR9", TheoDiameter = 12.5, ConstructedMethod = new CircleBestFitMethod() } };
+            yield return new object[] { new Case { Expression = "V1==2" } };
+            yield return new object[] { new TableFormat() };
         }
 
         [Theory]
@@ -87,6 +89,13 @@ namespace RalraNor.Tests
             var types = new List<OBTYPE>();
             foreach (Command c in program.Commands) types.Add(c.Type);
             return types.ToArray();
+        }
+
+        [Fact]
+        public void AnElseIfBuiltFromItsCommandKeepsItsCondition()
+        {
+            var elseIf = new ElseIf { Expression = "V1<0" };
+            Assert.Equal(0, new ElseIf(elseIf.CreateCommand(Host.NewProgram("flow.prg"))).CompareTo(elseIf));
         }
 
         [Fact]
