@@ -1,6 +1,5 @@
 Imports System.Globalization
 Imports System.IO
-Imports System.Reflection
 Imports System.Threading
 Imports System.Windows.Forms
 Imports System.Xml
@@ -20,58 +19,12 @@ Public Class CalibrationLibraryTests
         If Directory.Exists(root) Then Directory.Delete(root, True)
     End Sub
 
-    ''' <summary>A fresh copy of the plan folder and a user data folder with the mapping tables.</summary>
-    Private Function NewConverter() As CalibrationLibrary.Calibrator
-        Dim plan As String = Path.Combine(root, "TestPart")
-        Dim here As String = Path.GetDirectoryName(GetType(CalibrationLibraryTests).Assembly.Location)
-        For Each file As String In Directory.GetFiles(Path.Combine(here, "Plan", "TestPart"), "*", SearchOption.AllDirectories)
-            Dim target As String = Path.Combine(plan, file.Substring(Path.Combine(here, "Plan", "TestPart").Length + 1))
-            Directory.CreateDirectory(Path.GetDirectoryName(target))
-            System.IO.File.Copy(file, target)
-        Next
-        ' The folders Run creates before its first step; the readers name the temporary one "TEMP".
-        Dim user As String = Path.Combine(root, "ConvertZCal")
-        For Each folder As String In {"Control", "TEMP", "MappingData"}
-            Directory.CreateDirectory(Path.Combine(user, folder))
-        Next
-        For Each file As String In Directory.GetFiles(Path.Combine(here, "MappingData"))
-            System.IO.File.Copy(file, Path.Combine(user, "MappingData", Path.GetFileName(file)))
-        Next
-
-        ' The settings the plan converter gives the reader.
-        Dim converter As New CalibrationLibrary.Calibrator()
-        converter.SetLanguageString("eng")
-        converter.UserDataPath = user
-        converter.Inspection_FilePath = plan
-        converter.SinglePointBasis = "basissystem"
-        converter.SaveXMLFiletoTestplanDirectory = "true"
-        converter.ActualsPathEqualTestplanPath = "true"
-        converter.ControlFileWrite = "false"
-        converter.CalypsoActuals_Path = ""
-        Return converter
-    End Function
-
-    Private Shared Sub RunStep(ByVal converter As CalibrationLibrary.Calibrator, ByVal name As String, ParamArray args() As Object)
-        Dim method As MethodInfo = GetType(CalibrationLibrary.Calibrator).GetMethod(name, BindingFlags.Instance Or BindingFlags.NonPublic)
-        method.Invoke(converter, args)
-    End Sub
-
     <Fact>
     Public Sub ReadsThePlanFolderIntoThePlanXml()
-        Dim converter As CalibrationLibrary.Calibrator = NewConverter()
-        Dim ct As CancellationToken = CancellationToken.None
+        Dim converter As CalibrationLibrary.Calibrator = PlanFolder.NewConverter(root)
 
         ' The steps of CalypsoTestplanJob.Run, then the save the plan converter calls afterwards.
-        RunStep(converter, "Lese_INSPSET", ct)
-        RunStep(converter, "Lese_INSPSET_Parameter", ct)
-        RunStep(converter, "Lese_INSPECTION", ct)
-        RunStep(converter, "KopiereGeoActuals")
-        RunStep(converter, "Suche_KS", ct)
-        RunStep(converter, "LeseStartSystemData", ct)
-        RunStep(converter, "SucheAlleSicherheitsEbenen", ct)
-        RunStep(converter, "LeseMEs", ct)
-        RunStep(converter, "LesePMs", ct)
-        RunStep(converter, "Data_Export", "XML_KOMPAKT", ct)
+        PlanFolder.RunSteps(converter, "Data_Export")
         converter.Save_XML_Document().Wait()
 
         Assert.Equal(0, converter.FatalErrors)
@@ -122,7 +75,7 @@ Public Class CalibrationLibraryTests
 
     <Fact>
     Public Sub ConversionRefusesAfterTheExpiryDate()
-        Dim converter As CalibrationLibrary.Calibrator = NewConverter()
+        Dim converter As CalibrationLibrary.Calibrator = PlanFolder.NewConverter(root)
         ' Run would create this folder as its first step once past the date check.
         converter.UserDataPath = Path.Combine(converter.UserDataPath, "NotCreated")
         Dim job As Task = converter.ConvertCalypsoTestplan(CancellationToken.None)
