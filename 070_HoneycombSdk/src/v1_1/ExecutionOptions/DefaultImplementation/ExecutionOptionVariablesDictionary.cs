@@ -25,8 +25,8 @@ namespace Honeycomb.Sdk.v1_1.ExecutionOptions.DefaultImplementation
     {
       try
       {
-        // Overwrites an existing name. A null name throws, and the method then returns false.
-        this.Variables[i_Name] = i_Value;
+        // An existing name is kept: adding it again, or a null name, throws, and the method then returns false.
+        this.Variables.Add(i_Name, i_Value);
       }
       catch (System.Exception)
       {
