@@ -1,4 +1,5 @@
 using System.Linq;
+using System.Threading;
 using SmartRemoteProxy;
 using WLIRemote;
 using WLISensor;
@@ -106,6 +107,34 @@ namespace SmartRemoteProxy.Tests
 
                 server.DeInit();
             }
+        }
+
+        [Fact]
+        public void ClearFrameBuffer_LeavesTheSharedRequestToTheCallHoldingTheLock()
+        {
+            using (var sensor = new SensorServer())
+            {
+                var server = new ServerConfigProxy();
+                Assert.True(server.InitializeSmartRemoteProxy("127.0.0.1", "cell.cfg", null, null));
+                var camera = new Camera();
+                var clear = new Thread(camera.ClearFrameBuffer);
+                lock (Camera.Lock)
+                {
+                    // While another call holds the lock, the clear waits and leaves the request as that call set it.
+                    clear.Start();
+                    Assert.False(clear.Join(500));
+                    Assert.Null(camera.Request.CConfReq);
+                }
+                Assert.True(clear.Join(5000));
+                Assert.Equal("set CConfReq/ClearFrameBuffer", sensor.Log.Last());
+                server.DeInit();
+            }
+        }
+
+        private class Camera : CameraConfigProxy
+        {
+            public static object Lock => m_Lock;
+            public WLIRequest Request => m_WLIRequest;
         }
 
         [Fact]

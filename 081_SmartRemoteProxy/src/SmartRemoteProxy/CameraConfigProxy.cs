@@ -141,16 +141,17 @@ namespace SmartRemoteProxy
         /// </summary>
         public void ClearFrameBuffer()
         {
-            // This Set request, like ChangeLiveImagingStatus, is sent without taking m_Lock, so it
-            // can interleave with locked calls on the same proxy.
-            m_CameraConfigRequest.Getorset = CameraConfigRequest.Types.GetOrSet.Set;
-            m_CameraConfigRequest.TypeOfValue = CameraConfigRequest.Types.ValueType.ClearFrameBuffer;
-            m_CameraConfigRequest.Value = 1;
+            lock (m_Lock)
+            {
+                m_CameraConfigRequest.Getorset = CameraConfigRequest.Types.GetOrSet.Set;
+                m_CameraConfigRequest.TypeOfValue = CameraConfigRequest.Types.ValueType.ClearFrameBuffer;
+                m_CameraConfigRequest.Value = 1;
 
 
 
-            m_WLIRequest.CConfReq = m_CameraConfigRequest;
-            SendRequestAndGetResponse();
+                m_WLIRequest.CConfReq = m_CameraConfigRequest;
+                SendRequestAndGetResponse();
+            }
         }
 
 
@@ -171,19 +172,22 @@ namespace SmartRemoteProxy
 
         public void ChangeLiveImagingStatus(bool LiveImagingStatus_p)
         {
-            m_CameraConfigRequest.Getorset = CameraConfigRequest.Types.GetOrSet.Set;
-            m_CameraConfigRequest.TypeOfValue = CameraConfigRequest.Types.ValueType.LiveImage;
-            if (LiveImagingStatus_p)
+            lock (m_Lock)
             {
-                m_CameraConfigRequest.Value = 1;
-            }
-            else
-            {
-                m_CameraConfigRequest.Value = 0;
-            }
+                m_CameraConfigRequest.Getorset = CameraConfigRequest.Types.GetOrSet.Set;
+                m_CameraConfigRequest.TypeOfValue = CameraConfigRequest.Types.ValueType.LiveImage;
+                if (LiveImagingStatus_p)
+                {
+                    m_CameraConfigRequest.Value = 1;
+                }
+                else
+                {
+                    m_CameraConfigRequest.Value = 0;
+                }
 
-            m_WLIRequest.CConfReq = m_CameraConfigRequest;
-            SendRequestAndGetResponse();
+                m_WLIRequest.CConfReq = m_CameraConfigRequest;
+                SendRequestAndGetResponse();
+            }
         }
 
         [Obsolete("GetCameraGainRange() is obsolete, please use GetCameraGainValuesRange() instead.")]
