@@ -11,7 +11,8 @@
 // A request can be made to fail once (FailNext): it answers ErrResp with the code given, and a failed INIT connects no
 // data link. What a set request sent can be read back whole (Stored).
 // The camera's area of interest is a parameter like the others, the whole image on a fresh sensor; the image size the
-// camera gives is that of its area of interest.
+// camera gives is that of its area of interest. A live-image request is answered, and the camera's image of its area of
+// interest follows on the image data link (DataPort): line size and line count (4 bytes each), then a byte a pixel.
 using System;
 using System.Collections;
 using System.Collections.Generic;
@@ -124,6 +125,8 @@ namespace WLISensor
                     CloseDataSockets();
                 if (request.MeasConfReq?.TypeOfValue == MeasurementConfigRequest.Types.ValueType.StartMeasure)
                     lock (_dataSockets) _dataSockets[1].Send(new byte[1]);
+                if (request.DataReq?.TypeOfValue == DataRequest.Types.ValueType.LiveImage && response.DataResp != null)
+                    lock (_dataSockets) _dataSockets[0].Send(CameraImage());
             }
         }
 
@@ -171,6 +174,10 @@ namespace WLISensor
                     var aoi = ((CameraConfigRequest)_store[AoiKey]).AOIParametersMsg;
                     answer = new CameraConfigResponse { ImgSizeMsg = new ImgSize { COLUMNS = aoi.AOIWIDTH, ROWS = aoi.AOIHEIGHT } };
                 }
+                else if (key == Key(WLIRequest.RequestOneofCase.DataReq, DataRequest.Types.ValueType.LiveImage))
+                {
+                    answer = new DataResponse { TypeOfValue = DataRequest.Types.ValueType.LiveImage };
+                }
                 else if (_store.TryGetValue(key, out var stored))
                 {
                     answer = stored.Descriptor == respField.MessageType ? stored.Descriptor.Parser.ParseFrom(stored.ToByteString())
@@ -186,6 +193,21 @@ namespace WLISensor
             set?.Accessor.SetValue(answer, true);
             respField.Accessor.SetValue(response, answer);
             return response;
+        }
+
+        // The camera's image of its area of interest as the image data link carries it: the grey value of a pixel is its
+        // column plus its row on the sensor (modulo 256).
+        private byte[] CameraImage()
+        {
+            AOIParameters aoi;
+            lock (_store) aoi = ((CameraConfigRequest)_store[AoiKey]).AOIParametersMsg;
+            var frame = new byte[8 + aoi.AOIWIDTH * aoi.AOIHEIGHT];
+            BitConverter.GetBytes((int)aoi.AOIWIDTH).CopyTo(frame, 0);
+            BitConverter.GetBytes((int)aoi.AOIHEIGHT).CopyTo(frame, 4);
+            for (uint row = 0; row < aoi.AOIHEIGHT; row++)
+                for (uint column = 0; column < aoi.AOIWIDTH; column++)
+                    frame[8 + row * aoi.AOIWIDTH + column] = (byte)(aoi.AOIXOFFSET + column + aoi.AOIYOFFSET + row);
+            return frame;
         }
 
         private static FieldDescriptor Field(MessageDescriptor type, string name) =>

@@ -69,6 +69,11 @@ namespace SmartRemoteProxy.Tests
                 Assert.Equal(new[] { 0.9f, 0.8f }, quality);
                 Assert.Equal(0.5f, offset);
 
+                // The camera's image of its area of interest arrives on the image data link.
+                camera.SetCameraAOI(10, 20, 4, 2);
+                data.GetCameraImageData(out byte[] image);
+                Assert.Equal(new byte[] { 30, 31, 32, 33, 31, 32, 33, 34 }, image);
+
                 // An error answer reaches the caller with its code, and the code's text can be asked for.
                 var objective = new ObjectiveConfigProxy();
                 var error = Assert.Throws<ServerResponseErrorException>(() => objective.GetObjectiveID(out uint _));

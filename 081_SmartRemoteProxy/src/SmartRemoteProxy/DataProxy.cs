@@ -171,19 +171,22 @@ namespace SmartRemoteProxy
             {
                 pImageData_p = null;
                 // The flag is reset before the request is sent so that a value left over from an
-                // earlier call cannot satisfy the wait below. Nothing in this class sets it to
-                // true, so the wait depends on code outside the class.
-                m_MeasDataReceived = false;
+                // earlier call cannot satisfy the wait below. frame_recvd sets it when the image
+                // arrives on the stream data link.
+                m_ImgDataReceived = false;
 
                 DataRequest datarequest = new DataRequest();
                 datarequest.TypeOfValue = DataRequest.Types.ValueType.LiveImage;
                
+                // As for the live stream, the stream interface receives the image only once it
+                // holds a request.
+                m_StreamDataInterface.RequestedData = datarequest;
                 m_WLIRequest.DataReq = datarequest;
                 SendRequestAndGetResponse();
 
                 // This busy-waits on the calling thread for at most FrameReceiveTimeout
                 // milliseconds, which is 20000 by default. The call is not made inside m_Lock.
-                bool resp = SpinWait.SpinUntil(() => {return m_MeasDataReceived;}, FrameReceiveTimeout);
+                bool resp = SpinWait.SpinUntil(() => {return m_ImgDataReceived;}, FrameReceiveTimeout);
 
                 if (resp == false) 
                 {
@@ -192,7 +195,7 @@ namespace SmartRemoteProxy
                     throw new ProxyDataTransferException("Error: No data received.");
                 }
 
-                pImageData_p = m_MeasData.data;
+                pImageData_p = m_Data;
             }
         }
 
