@@ -136,10 +136,34 @@ namespace SmartRemoteProxy.Tests
             }
         }
 
+        [Fact]
+        public void GetCameraImageColorDepthSettings_GivesTheDepthAndShiftTheSensorPacks()
+        {
+            using (var sensor = new SensorServer())
+            {
+                var server = new ServerConfigProxy();
+                Assert.True(server.InitializeSmartRemoteProxy("127.0.0.1", "cell.cfg", null, null));
+                // A 12-bit camera whose pixels are shifted right by 4 for 8 bits: the sensor packs them as 12004.
+                var camera = new Camera();
+                camera.SetOnSensor(CameraConfigRequest.Types.ValueType.Bpp, 12004);
+                camera.GetCameraImageColorDepthSettings(out uint depth, out uint shift);
+                Assert.Equal(12u, depth);
+                Assert.Equal(4u, shift);
+                server.DeInit();
+            }
+        }
+
         private class Camera : CameraConfigProxy
         {
             public static object Lock => m_Lock;
             public WLIRequest Request => m_WLIRequest;
+
+            // A value of the sensor's that this proxy only reads.
+            public void SetOnSensor(CameraConfigRequest.Types.ValueType type, uint value)
+            {
+                m_WLIRequest.CConfReq = new CameraConfigRequest { Getorset = CameraConfigRequest.Types.GetOrSet.Set, TypeOfValue = type, Value = value };
+                SendRequestAndGetResponse();
+            }
         }
 
         [Fact]

@@ -129,10 +129,7 @@ namespace SmartRemoteProxy
                 value_set = m_WLIResponse.CConfResp.ValueSet;
                 value_set.ToString();
                 pImageColorDepth_p = (uint)value_set / 1000;
-                // The shift is taken back out through a double fraction. For 12004 that is 12.004
-                // % 1 = 0.004, and 0.004 * 1000 gives about 4.0. If rounding error lands just
-                // under the integer, the cast to uint truncates it to one less.
-                p16BitTo8BitConversionRightShift_p = (uint)(((double)value_set / 1000 % 1) * 1000);
+                p16BitTo8BitConversionRightShift_p = value_set % 1000;
             }
         }
 
