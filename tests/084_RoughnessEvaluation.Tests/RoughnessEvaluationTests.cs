@@ -255,5 +255,20 @@ namespace RoughnessEvaluation.Tests
                 }
             }
         }
+
+        [Fact]
+        public void TheIso4287ReportWithTheMaterialRatioCurveCanBeChosen()
+        {
+            using (var manager = new HostCommandManager())
+            {
+                var command = Prepared(manager, Create, "Ra");
+
+                // The edit window's PDF REPORT field; exportPdfFile draws the Rmr curve for index 3.
+                command.PdfReport.Selected = "ISO 4287 with Rmr";
+
+                Assert.Equal(3, command.PdfReport.SelectedIndex);
+                Assert.Matches(@"Block_RE1_ISO4287WithRmr_Report_[-0-9]+\.pdf$", command.getExportFileName(ExportedFileTypeEnum.Pdf));
+            }
+        }
     }
 }

@@ -238,7 +238,7 @@ namespace CytaVik.CustomCommands
 
       private void initializePdfReportToggle()
       {
-         var pdfReportList = new List<string> { RougnnessEvaluation.Properties.Resources.pdfReportNone, "ISO 4287", "ISO 13565" };
+         var pdfReportList = new List<string> { RougnnessEvaluation.Properties.Resources.pdfReportNone, "ISO 4287", "ISO 13565", "ISO 4287 with Rmr" };
          Add(new Toggle(pdfReportList, 0), ToolkitFactory.GetInstance().CreateIMetaData(PdfReportToggleKey));
       }
 
