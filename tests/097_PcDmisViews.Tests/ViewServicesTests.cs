@@ -82,6 +82,9 @@ namespace PcDmisViews.Tests
                 DynamicInspectionCommandImageService.getImageGeometryPathData(99999, 0));
             Assert.NotEqual(DynamicInspectionCommandImageService.getImageGeometryPathData("Unknown"),
                 DynamicInspectionCommandImageService.getImageGeometryPathData(505, 0));
+            // A DCC linear open scan (10066) has its own icon.
+            Assert.NotEqual(DynamicInspectionCommandImageService.getImageGeometryPathData("Unknown"),
+                DynamicInspectionCommandImageService.getImageGeometryPathData(10066, 0));
         }
 
         [Fact]
