@@ -213,13 +213,13 @@ Partial Public Class frmMain
             'add dynamic colums
             For keyIndex = 3 To gMyKeyList.Count - 1
                 MyProgressBar.Value = keyIndex
-                ' And binds tighter than Or, so Status is tested only together with the QDAS_CFG
-                ' source. A key from TRACE, PCD_HEADER or PCD_COMMENT enters the body whatever its
-                ' Status. Under Option Compare Text these WhereFrom tests also ignore case.
-                If (gMyKeyList.Item(keyIndex).Status And (gMyKeyList.Item(keyIndex).WhereFrom = PcdQdas_ObjectLibrary.classKeyField.EnumWhereFromValues.QDAS_CFG.ToString) Or _
+                ' A key enters the body only when its Status is set and it comes from QDAS_CFG,
+                ' TRACE, PCD_HEADER or PCD_COMMENT; the saves drop the values of keys that are off.
+                ' Under Option Compare Text these WhereFrom tests also ignore case.
+                If (gMyKeyList.Item(keyIndex).Status And ((gMyKeyList.Item(keyIndex).WhereFrom = PcdQdas_ObjectLibrary.classKeyField.EnumWhereFromValues.QDAS_CFG.ToString) Or _
                         (gMyKeyList.Item(keyIndex).WhereFrom = PcdQdas_ObjectLibrary.classKeyField.EnumWhereFromValues.Trace.ToString) Or _
                         (gMyKeyList.Item(keyIndex).WhereFrom = PcdQdas_ObjectLibrary.classKeyField.EnumWhereFromValues.PCD_HEADER.ToString) Or _
-                        (gMyKeyList.Item(keyIndex).WhereFrom = PcdQdas_ObjectLibrary.classKeyField.EnumWhereFromValues.PCD_COMMENT.ToString)) Then
+                        (gMyKeyList.Item(keyIndex).WhereFrom = PcdQdas_ObjectLibrary.classKeyField.EnumWhereFromValues.PCD_COMMENT.ToString))) Then
 
                     Dim key As String = gMyKeyList.Item(keyIndex).Key ' K2002
                     Dim fieldname As String = gMyKeyList.Item(keyIndex).FieldName

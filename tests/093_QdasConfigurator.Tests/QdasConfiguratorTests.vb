@@ -516,6 +516,29 @@ Public Class QdasConfiguratorTests
         End Using
     End Sub
 
+    ' Only the keys that are on get a row of the part grid: K1001 (from the trace, on) has one, K1008 (from the trace, off) none.
+    <Fact>
+    Public Sub PartGridHoldsOnlyTheKeysThatAreOn()
+        Dim cfgFile As String = Path.Combine(PcdQdas_ObjectLibrary.FileManager.GetSystemVisibleDataPath(True), "Settings", "Default.qdascfg.xml")
+        Using op As New TestOperator()
+            Dim form As frmMain = NewMainForm()
+            Dim part As PCDLRN.PartProgram = OpenRoutineCopy("keys")
+            Try
+                form.Show()
+                OpenDataFileOf(form, part)
+                Dim keys As List(Of String) = Find(Of DataGridView)(form, "dgvPartData").Rows.Cast(Of DataGridViewRow)().Select(Function(r) CStr(r.Cells(0).Value)).ToList()
+                Dim cfg As PcdQdas_ObjectLibrary.CollectionKeyFields = PcdQdas_ObjectLibrary.CollectionKeyFields.XmlDeserializeKeyFields(cfgFile)
+
+                Assert.Contains("K1001", keys)
+                Assert.Empty(keys.Where(Function(k) Not cfg.Search(k).Status))
+                Assert.Empty(op.Errors)
+            Finally
+                Finish(form)
+                part.Close()
+            End Try
+        End Using
+    End Sub
+
     ' The data file changes on disk while the replace window is open; the operator takes the new version.
     <Fact>
     Public Sub ExternallyChangedDataFileIsReloadedWithAnotherWindowOpen()
