@@ -66,6 +66,7 @@ Partial Public Class frmKFieldSetup
             For n As Integer = 0 To dgvKFieldList.Rows.Count - 1
                 If Not dgvKFieldList.Rows(n).Cells(myMouseLocation.ColumnIndex).ReadOnly And Not dgvKFieldList.Rows(n).Cells(myMouseLocation.ColumnIndex).ReadOnly Then
                     dgvKFieldList.Rows(n).Cells(myMouseLocation.ColumnIndex).Value = currentCellValue
+                    SetFileDirty(True) 'file has been modified --> set File status to dirty
                 End If
             Next n
         Catch ex As Exception
@@ -87,6 +88,7 @@ Partial Public Class frmKFieldSetup
             For n As Integer = 0 To dgvKFieldList.Rows.Count - 1
                 If dgvKFieldList.Rows(n).Cells(myMouseLocation.ColumnIndex).Selected And Not dgvKFieldList.Rows(n).Cells(myMouseLocation.ColumnIndex).ReadOnly Then
                     dgvKFieldList.Rows(n).Cells(myMouseLocation.ColumnIndex).Value = currentCellValue
+                    SetFileDirty(True) 'file has been modified --> set File status to dirty
                 End If
             Next n
         Catch ex As Exception
@@ -106,6 +108,7 @@ Partial Public Class frmKFieldSetup
             For n As Integer = 0 To dgvKFieldList.Rows.Count - 1
                 If dgvKFieldList.Rows(n).Cells(myMouseLocation.ColumnIndex).Selected And Not dgvKFieldList.Rows(n).Cells(myMouseLocation.ColumnIndex).ReadOnly Then
                     dgvKFieldList.Rows(n).Cells(myMouseLocation.ColumnIndex).Value = currentCellValue
+                    SetFileDirty(True) 'file has been modified --> set File status to dirty
                 End If
             Next n
         Catch ex As Exception

@@ -614,6 +614,33 @@ Public Class QdasConfiguratorTests
         End Using
     End Sub
 
+    ' "Value for all" of the Status column's menu changes the list, so the window counts it as a change to save.
+    <Fact>
+    Public Sub KFieldSetupValueForAllIsAChangeToSave()
+        Using op As New TestOperator()
+            Dim form As frmMain = NewMainForm()
+            Try
+                form.Show()
+                Click(form, "menuSetupKFieldConfiguration")
+                Dim setup As frmKFieldSetup = Application.OpenForms.OfType(Of frmKFieldSetup)().Single()
+                Dim grid As DataGridView = Find(Of DataGridView)(setup, "dgvKFieldList")
+                Dim dirty As FieldInfo = GetType(frmKFieldSetup).GetField("isFileDirty", BindingFlags.Instance Or BindingFlags.NonPublic)
+                Assert.False(CBool(dirty.GetValue(setup)))
+                ' The menu takes the value of the cell the mouse entered last: K1001's Status (on).
+                Dim k1001 As DataGridViewRow = grid.Rows.Cast(Of DataGridViewRow)().First(Function(r) CStr(r.Cells("colKey").Value) = "K1001")
+                GetType(frmKFieldSetup).GetField("myMouseLocation", BindingFlags.Instance Or BindingFlags.NonPublic).SetValue(setup, New DataGridViewCellEventArgs(grid.Columns("colStatus").Index, k1001.Index))
+                Click(setup, "dgvContextMenuStatus_ValueForAll")
+
+                Assert.True(CBool(dirty.GetValue(setup)))
+                Assert.Empty(op.Errors)
+                setup.SetFileDirty(False)
+                setup.Close()
+            Finally
+                Finish(form)
+            End Try
+        End Using
+    End Sub
+
     ' The host's settings ask for administrator rights or not; the platform says whether this user is one (under
     ' Mono an administrator is a member of the group root).
     <Theory>
