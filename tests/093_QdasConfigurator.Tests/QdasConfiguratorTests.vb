@@ -135,6 +135,32 @@ Public Class QdasConfiguratorTests
         End Using
     End Sub
 
+    ' File|Open shows the file dialog for data files; the operator cancels it.
+    <Fact>
+    Public Sub FileOpenShowsTheDialogForDataFiles()
+        Dim dialog As String = Nothing
+        Dim answer As Func(Of Form, Boolean) =
+            Function(f)
+                If f.Name = "frmMain" OrElse f.GetType().Name = "MessageBoxForm" Then Return False
+                dialog = f.Text
+                f.Close()
+                Return True
+            End Function
+        Using op As New TestOperator(answer)
+            Dim form As frmMain = NewMainForm()
+            Try
+                form.Show()
+                Click(form, "menuOpen")
+
+                Assert.NotNull(dialog)
+                Assert.Empty(op.Errors)
+                Assert.Empty(op.Messages)
+            Finally
+                Finish(form)
+            End Try
+        End Using
+    End Sub
+
     <Fact>
     Public Sub SavedEditsOfAnOpenedDataFileReachTheFile()
         Dim settings As String = Path.Combine(PcdQdas_ObjectLibrary.FileManager.GetSystemVisibleDataPath(True), "Settings")
