@@ -1,5 +1,9 @@
 using System.Collections.Generic;
+using System.Runtime.Serialization;
 using System.Threading.Tasks;
+using UserControls.ArchiveView;
+using UserControls.BaseIf;
+using UserControls.FileView;
 using UserControls.Services;
 using Xunit;
 
@@ -21,5 +25,23 @@ public class ViewModelMediatorServiceTests
         Assert.Equal(new object[] { "controller 1" }, received);
         Assert.Same(service, ViewModelMediatorService.Current);
         Assert.Null(service.NotifyColleagues("unknown mediator", "channel", (object)null));
+    }
+
+    // Built without their constructors, which ask WPF for design mode.
+    [Fact]
+    public void A_control_leaving_a_shared_mediator_leaves_it_to_the_control_still_holding_it()
+    {
+        var archive = (ArchiveViewControlViewModel)FormatterServices.GetUninitializedObject(typeof(ArchiveViewControlViewModel));
+        var file = (FileViewControlViewModel)FormatterServices.GetUninitializedObject(typeof(FileViewControlViewModel));
+        archive.CreateSharedMediator("archive and file");
+        file.CreateSharedMediator("archive and file");
+        IViewModelMediator shared = file.ViewModelMediator;
+
+        archive.Dispose();
+
+        Assert.Contains(FileViewControlViewModel.VMMChannel.IN_ContentChanged.ToString(), shared.Content.ChannelList.Keys);
+        Assert.DoesNotContain(ArchiveViewControlViewModel.VMMChannel.IN_FolderChanged.ToString(), shared.Content.ChannelList.Keys);
+        file.Dispose();
+        Assert.Null(shared.Content);
     }
 }

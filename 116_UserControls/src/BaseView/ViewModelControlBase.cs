@@ -21,6 +21,11 @@ namespace UserControls.BaseView
         /// </summary>
         private static long IDGenerator_ = 0;
         private long Id_ = 0;
+        /// <summary>
+        /// How many controls hold each mediator: the one that created it and each that joined it
+        /// through CreateSharedMediator. Only the last one to let go tears it down.
+        /// </summary>
+        private static readonly System.Collections.Generic.Dictionary<IViewModelMediator, int> Holders_ = new System.Collections.Generic.Dictionary<IViewModelMediator, int>();
         private IViewModelBase ViewModel_;
 
         /// <summary>
@@ -173,17 +178,29 @@ namespace UserControls.BaseView
                 // The service registration is what lets CreateSharedMediator in another control
                 // find this mediator by id.
                 ViewModelMediatorService.Current.Register(ViewModelMediator);
+                Holders_[ViewModelMediator] = 1;
             }
         }
 
         /// <summary>
-        /// Teardown runs in the reverse order of RegisterViewModelMediator: leave the service,
-        /// unregister, drop derived channels, drop IN_SetData, then dispose.
+        /// While other controls still hold the mediator, only this control's channels are taken
+        /// out and the rest registered again. The last holder tears it down in the reverse order of
+        /// RegisterViewModelMediator: leave the service, unregister, drop derived channels, drop
+        /// IN_SetData, then dispose.
         /// </summary>
         private void UnRegisterViewModelMediator()
         {
             if (ViewModelMediator != null)
             {
+                if (--Holders_[ViewModelMediator] > 0)
+                {
+                    ViewModelMediator.UnRegister();
+                    UnRegisterVMMChannels(ViewModelMediator.Content);
+                    ViewModelMediator.Register();
+                    ViewModelMediator = null;
+                    return;
+                }
+                Holders_.Remove(ViewModelMediator);
                 ViewModelMediatorService.Current.UnRegister(ViewModelMediator.Content.MediatorId);
                 ViewModelMediator.UnRegister();
                 UnRegisterVMMChannels(ViewModelMediator.Content);
@@ -219,6 +236,7 @@ namespace UserControls.BaseView
                     // register it with the service again, since it is already there. A mediator of
                     // another type is not joined, and ViewModelMediator stays null.
                     ViewModelMediator = (ViewModelMediator)mediator;
+                    Holders_[ViewModelMediator]++;
                     RegisterVMMChannels(ViewModelMediator.Content);
 
                     ViewModelMediator.Register();
