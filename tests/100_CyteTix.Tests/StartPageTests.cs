@@ -51,6 +51,45 @@ namespace CyteTix.Tests
             Assert.Contains(unity.Registrations, i_R => i_R.RegisteredType == typeof(CyteTix.Interfaces.INavigationManager) && i_R.MappedToType == typeof(CyteTix.Views.DetailsView.DetailsViewModel));
         }
 
+        private class CountingIoC : Cannoli.IoC
+        {
+            public int Resolved;
+            private class Locator : CommonServiceLocator.ServiceLocatorImplBase
+            {
+                public CountingIoC Owner;
+                protected override object DoGetInstance(Type i_Type, string i_Key) { System.Threading.Interlocked.Increment(ref Owner.Resolved); return new Cannoli.v5_0.Messaging.Mediator(); }
+                protected override IEnumerable<object> DoGetAllInstances(Type i_Type) => new object[0];
+            }
+            public override CommonServiceLocator.IServiceLocator Container => new Locator { Owner = this };
+            public override void Reset() { }
+            public override object EnsureGetInstance(Type i_Type, string i_Name) => Container.GetInstance(i_Type, i_Name);
+        }
+
+        [Fact]
+        public void A_view_model_left_to_the_collector_does_not_reach_the_container_from_the_finalizer()
+        {
+            var previous = Cannoli.IoC.Current;
+            var ioc = new CountingIoC();
+            Cannoli.IoC.Current = ioc;
+            try
+            {
+                // Made on a thread of its own, so no stack keeps it.
+                var thread = new System.Threading.Thread(() => new CyteTix.Core.ViewModelBase());
+                thread.Start();
+                thread.Join();
+                GC.Collect();
+                GC.WaitForPendingFinalizers();
+
+                Assert.Equal(0, ioc.Resolved);
+                new CyteTix.Core.ViewModelBase().Dispose();
+                Assert.Equal(1, ioc.Resolved);
+            }
+            finally
+            {
+                Cannoli.IoC.Current = previous;
+            }
+        }
+
         [Fact]
         public void A_folder_becomes_a_file_url_with_unsafe_characters_escaped()
         {

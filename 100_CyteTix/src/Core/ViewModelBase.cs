@@ -8,8 +8,7 @@ using NLog;
 namespace CyteTix.Core
 {
     /// <summary>
-    /// Base for view models that unregister themselves from the mediator when disposed or
-    /// finalized.
+    /// Base for view models that unregister themselves from the mediator when disposed.
     /// </summary>
     public class ViewModelBase : DynamicViewModelBase, IViewStatusAware
     {
@@ -59,12 +58,11 @@ namespace CyteTix.Core
 
         protected override void Dispose(bool i_disposing)
         {
-            // This runs on both the dispose and the finalizer paths, so the mediator getter may
-            // resolve from the container during finalization.
-            MediatorService.UnRegisterInstance(this);
-
+            // Only on the dispose path: the finalizer thread must not resolve from the container
+            // or change the shared mediator, whose weak registrations drop a collected model.
             if (i_disposing)
             {
+                MediatorService.UnRegisterInstance(this);
                 GC.SuppressFinalize(this);
             }
         }
