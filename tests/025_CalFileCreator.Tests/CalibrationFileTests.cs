@@ -73,5 +73,44 @@ namespace CalFileCreator.Tests
             Assert.False(File.Exists(Path.Combine(Path.GetDirectoryName(part.FullName), "Gauge.CAL")));
             Assert.False(viewModel.IsCreatingCAL);
         }
+
+        private class CountingIoC : Cannoli.IoC
+        {
+            public int Resolved;
+            private class Locator : CommonServiceLocator.ServiceLocatorImplBase
+            {
+                public CountingIoC Owner;
+                protected override object DoGetInstance(System.Type i_Type, string i_Key) { System.Threading.Interlocked.Increment(ref Owner.Resolved); return new Cannoli.v5_0.Messaging.Mediator(); }
+                protected override System.Collections.Generic.IEnumerable<object> DoGetAllInstances(System.Type i_Type) => new object[0];
+            }
+            public override CommonServiceLocator.IServiceLocator Container => new Locator { Owner = this };
+            public override void Reset() { }
+            public override object EnsureGetInstance(System.Type i_Type, string i_Name) => Container.GetInstance(i_Type, i_Name);
+        }
+
+        [Fact]
+        public void A_view_model_left_to_the_collector_does_not_reach_the_container_from_the_finalizer()
+        {
+            var previous = Cannoli.IoC.Current;
+            var ioc = new CountingIoC();
+            Cannoli.IoC.Current = ioc;
+            try
+            {
+                // Made on a thread of its own, so no stack keeps it.
+                var thread = new System.Threading.Thread(() => new CalFileCreator.Core.ViewModelBase());
+                thread.Start();
+                thread.Join();
+                GC.Collect();
+                GC.WaitForPendingFinalizers();
+
+                Assert.Equal(0, ioc.Resolved);
+                new CalFileCreator.Core.ViewModelBase().Dispose();
+                Assert.Equal(1, ioc.Resolved);
+            }
+            finally
+            {
+                Cannoli.IoC.Current = previous;
+            }
+        }
     }
 }

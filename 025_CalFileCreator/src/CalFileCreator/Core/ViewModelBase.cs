@@ -80,15 +80,12 @@ namespace CalFileCreator.Core
         protected override void Dispose(bool i_Disposing)
         {
 
-            // Unregistering runs on both the Dispose and finalizer paths. An instance never
-            // disposed is still removed from the mediator when finalized.
-            MediatorService.UnRegisterInstance(this);
-
-
-            // Finalization is suppressed only after an explicit Dispose, so the finalizer does not
-            // unregister a second time.
+            // Unregistering runs only on the Dispose path: the finalizer thread must not resolve
+            // from the container or change the shared mediator, whose weak registrations drop a
+            // collected instance. Finalization is suppressed only after an explicit Dispose.
             if (i_Disposing)
             {
+                MediatorService.UnRegisterInstance(this);
                 GC.SuppressFinalize(this);
             }
         }
