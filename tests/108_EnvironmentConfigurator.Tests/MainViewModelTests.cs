@@ -110,4 +110,43 @@ public class EnvironmentFileTests : IDisposable
         Assert.Equal("Vision", item.Type);
         Assert.Equal("Cam", item.ControllerName);
     }
+
+    private class CountingIoC : Cannoli.IoC
+    {
+        public int Resolved;
+        private class Locator : CommonServiceLocator.ServiceLocatorImplBase
+        {
+            public CountingIoC Owner;
+            protected override object DoGetInstance(Type i_Type, string i_Key) { System.Threading.Interlocked.Increment(ref Owner.Resolved); return new Cannoli.v5_0.Messaging.Mediator(); }
+            protected override System.Collections.Generic.IEnumerable<object> DoGetAllInstances(Type i_Type) => new object[0];
+        }
+        public override CommonServiceLocator.IServiceLocator Container => new Locator { Owner = this };
+        public override void Reset() { }
+        public override object EnsureGetInstance(Type i_Type, string i_Name) => Container.GetInstance(i_Type, i_Name);
+    }
+
+    [Fact]
+    public void A_view_model_left_to_the_collector_does_not_reach_the_container_from_the_finalizer()
+    {
+        var previous = Cannoli.IoC.Current;
+        var ioc = new CountingIoC();
+        Cannoli.IoC.Current = ioc;
+        try
+        {
+            // Made on a thread of its own, so no stack keeps it.
+            var thread = new System.Threading.Thread(() => new EnvironmentConfigurator.Core.ViewModelBase());
+            thread.Start();
+            thread.Join();
+            GC.Collect();
+            GC.WaitForPendingFinalizers();
+
+            Assert.Equal(0, ioc.Resolved);
+            new EnvironmentConfigurator.Core.ViewModelBase().Dispose();
+            Assert.Equal(1, ioc.Resolved);
+        }
+        finally
+        {
+            Cannoli.IoC.Current = previous;
+        }
+    }
 }

@@ -67,13 +67,12 @@ public class ViewModelBase : DynamicViewModelBase, IViewStatusAware
     /// <param name="i_Disposing">True if explicitly disposing things, otherwise false</param>
     protected override void Dispose(bool i_Disposing)
     {
-        // Unregisters on both paths, including from the finalizer, so the mediator drops this
-        // instance.
-        MediatorService.UnRegisterInstance(this);
-
-        // Suppresses finalization only after an explicit Dispose, so the unregistration runs once.
+        // Unregisters only on the Dispose path: the finalizer thread must not resolve from the
+        // container or change the shared mediator, whose weak registrations drop a collected
+        // instance. Suppresses finalization only after an explicit Dispose.
         if (i_Disposing)
         {
+            MediatorService.UnRegisterInstance(this);
             GC.SuppressFinalize(this);
         }
     }
