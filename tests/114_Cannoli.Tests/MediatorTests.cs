@@ -83,4 +83,49 @@ public class MediatorTests
         mediator.UnRegisterInstance(kept);
         Assert.False(mediator.IsKeyRegistered(Messages.Saved));
     }
+
+    private class CountingIoC : Cannoli.IoC
+    {
+        public int Resolved;
+        private class Locator : CommonServiceLocator.ServiceLocatorImplBase
+        {
+            public CountingIoC Owner;
+            protected override object DoGetInstance(Type i_Type, string i_Key) { if (i_Type == typeof(IMediator)) Interlocked.Increment(ref Owner.Resolved); return new Mediator(); }
+            protected override IEnumerable<object> DoGetAllInstances(Type i_Type) => new object[0];
+        }
+        public override CommonServiceLocator.IServiceLocator Container => new Locator { Owner = this };
+        public override void Reset() { }
+        public override object EnsureGetInstance(Type i_Type, string i_Name) => Container.GetInstance(i_Type, i_Name);
+    }
+
+    private class StatusModel : Cannoli.v5_0.Base.ViewModels.Raw.NotifyPropertyStatusViewModel
+    {
+        public override void Load() { }
+        public override void UnLoad() { }
+    }
+
+    [Fact]
+    public void AModelLeftToTheCollectorDoesNotReachTheContainerFromTheFinalizer()
+    {
+        var previous = Cannoli.IoC.Current;
+        var ioc = new CountingIoC();
+        Cannoli.IoC.Current = ioc;
+        try
+        {
+            // Made on a thread of its own, so no stack keeps it.
+            var thread = new Thread(() => new StatusModel());
+            thread.Start();
+            thread.Join();
+            GC.Collect();
+            GC.WaitForPendingFinalizers();
+
+            Assert.Equal(0, ioc.Resolved);
+            new StatusModel().Dispose();
+            Assert.Equal(1, ioc.Resolved);
+        }
+        finally
+        {
+            Cannoli.IoC.Current = previous;
+        }
+    }
 }

@@ -200,13 +200,13 @@ namespace Cannoli.v5_0.Base.ViewModels.Raw {
         /// The bulk of the clean-up code is implemented in Dispose(bool disposing)
         /// </summary>
         private void Dispose(bool i_Disposing) {
-            // Unregister this instance, allowing for polymorphic behavior
-            Mediator?.UnRegisterInstance(this);
-
-            // Only explicit disposal suppresses the finalizer, because the finalizer path passes
-            // false. Both paths unregister from the Mediator.
-            if (i_Disposing)
+            // Only explicit disposal unregisters this instance and suppresses the finalizer: the
+            // finalizer path passes false, and its thread must not resolve from the container or
+            // change the shared Mediator, whose weak registrations drop a collected instance.
+            if (i_Disposing) {
+                Mediator?.UnRegisterInstance(this);
                 GC.SuppressFinalize(this);
+            }
         }
 
         /// <summary>
