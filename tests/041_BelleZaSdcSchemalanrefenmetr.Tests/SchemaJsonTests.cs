@@ -119,6 +119,14 @@ namespace BelleZa.SdcSchema.lanrefen.metr.Tests
         }
 
         [Fact]
+        public void ClonedToolEndsKeepTheirIds()
+        {
+            var id = new SdcToolComponentEnd__Ref(System.Guid.NewGuid());
+            var clones = new[] { new SdcLaserStripeEnd { ToolComponentEndRef = id }.Clone() };
+            Assert.All(clones, c => Assert.Equal(id, ((ISdcToolComponentEnd)c).ToolComponentEndRef));
+        }
+
+        [Fact]
         public void ClonesDoNotShareTheirPointsOrDataSets()
         {
             var polygon = new mg.v1_0_0.SdcPolygon3 { Points = { new SdcVector3(1, 2, 3) } };

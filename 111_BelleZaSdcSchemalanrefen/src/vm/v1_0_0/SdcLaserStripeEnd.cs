@@ -49,13 +49,14 @@ namespace BelleZa.SdcSchema.lanrefen.vm.v1_0_0
         }
 
         /// <summary>
-        /// Each vector is cloned, and a null vector would throw here. ToolComponentEndRef is not
-        /// assigned, so the copy holds Empty rather than the source's identity.
+        /// Each vector is cloned, and a null vector would throw here. ToolComponentEndRef is a value
+        /// struct, so copying it keeps the source's identity.
         /// </summary>
         public virtual object Clone()
         {
             return new SdcLaserStripeEnd()
             {
+                ToolComponentEndRef = ToolComponentEndRef,
                 TargetPoint = (ISdcVector3)TargetPoint.Clone(),
                 TargetZAxis = (ISdcVector3)TargetZAxis.Clone(),
                 TargetXAxis = (ISdcVector3)TargetXAxis.Clone()
