@@ -122,7 +122,9 @@ namespace BelleZa.SdcSchema.lanrefen.metr.Tests
         public void ClonedToolEndsKeepTheirIds()
         {
             var id = new SdcToolComponentEnd__Ref(System.Guid.NewGuid());
-            var clones = new[] { new SdcLaserStripeEnd { ToolComponentEndRef = id }.Clone() };
+            var clones = new[] {
+                new SdcLaserStripeEnd { ToolComponentEndRef = id }.Clone(), new SdcStylusSphereEnd { ToolComponentEndRef = id }.Clone(),
+                new SdcStylusCylinderEnd { ToolComponentEndRef = id }.Clone(), new SdcStylusDiskEnd { ToolComponentEndRef = id }.Clone() };
             Assert.All(clones, c => Assert.Equal(id, ((ISdcToolComponentEnd)c).ToolComponentEndRef));
         }
 

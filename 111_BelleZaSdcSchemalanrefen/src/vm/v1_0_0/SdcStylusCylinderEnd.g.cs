@@ -36,6 +36,7 @@ namespace BelleZa.SdcSchema.lanrefen.vm.v1_0_0
 
         public virtual object Clone() => new SdcStylusCylinderEnd
         {
+            ToolComponentEndRef = ToolComponentEndRef,
             Diameter = Diameter,
             Length = Length,
             ShapeOffset = (ISdcVector3) ShapeOffset.Clone(),

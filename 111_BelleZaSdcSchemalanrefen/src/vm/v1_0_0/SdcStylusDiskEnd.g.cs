@@ -36,6 +36,7 @@ namespace BelleZa.SdcSchema.lanrefen.vm.v1_0_0
 
         public virtual object Clone() => new SdcStylusDiskEnd
         {
+            ToolComponentEndRef = ToolComponentEndRef,
             Diameter = Diameter,
             Thickness = Thickness,
             ShapeOffset = (ISdcVector3) ShapeOffset.Clone(),

@@ -36,6 +36,7 @@ namespace BelleZa.SdcSchema.lanrefen.vm.v1_0_0
 
         public virtual object Clone() => new SdcStylusSphereEnd
         {
+            ToolComponentEndRef = ToolComponentEndRef,
             Diameter = Diameter,
             ShapeOffset = (ISdcVector3) ShapeOffset.Clone(),
             ShankDirection = (ISdcVector3) ShankDirection.Clone(),
