@@ -129,6 +129,14 @@ namespace BelleZa.SdcSchema.lanrefen.metr.Tests
         }
 
         [Fact]
+        public void ADefaultPlasticsWorkspaceIsClonedAndWrittenAndReadBack()
+        {
+            var workspace = (ws.rp.v1_0_0.SdcReinforcedPlasticsWorkspace)new ws.rp.v1_0_0.SdcReinforcedPlasticsWorkspace { Name = "w" }.Clone();
+            var read = JsonConvert.DeserializeObject<ws.rp.v1_0_0.SdcReinforcedPlasticsWorkspace>(JsonConvert.SerializeObject(workspace));
+            Assert.IsType<ws.rp.v1_0_0.SdcDigimatProject>(read.LoadCase.DigimatProject);
+        }
+
+        [Fact]
         public void ClonesDoNotShareTheirPointsOrDataSets()
         {
             var polygon = new mg.v1_0_0.SdcPolygon3 { Points = { new SdcVector3(1, 2, 3) } };

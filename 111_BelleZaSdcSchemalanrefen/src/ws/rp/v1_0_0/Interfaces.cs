@@ -4,6 +4,6 @@ using BelleZa.SdcSchema.lanrefen.generated;
 
 namespace BelleZa.SdcSchema.lanrefen.ws.rp.v1_0_0
 {
-    public interface ISdcDigimatProject : ISdcSerializable, System.ICloneable { }
+    public interface ISdcDigimatProject : ISdcModel, ISdcSerializable, System.ICloneable { }
     public interface ISdcInputDeck : ISdcSerializable, System.ICloneable { }
 }

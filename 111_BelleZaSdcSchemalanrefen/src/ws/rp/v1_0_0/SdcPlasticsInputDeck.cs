@@ -25,8 +25,8 @@ namespace BelleZa.SdcSchema.lanrefen.ws.rp.v1_0_0
 
         /// <summary>
         /// The copy clones DigimatProject and builds a new Files dictionary, so adding or removing
-        /// entries on the copy leaves the original untouched. This throws if DigimatProject is
-        /// still null.
+        /// entries on the copy leaves the original untouched. This throws if DigimatProject has
+        /// been set to null.
         /// </summary>
         public virtual object Clone() =>
         	new SdcPlasticsInputDeck()
@@ -83,12 +83,12 @@ namespace BelleZa.SdcSchema.lanrefen.ws.rp.v1_0_0
 		[JsonProperty("jobResultsModified", DefaultValueHandling = DefaultValueHandling.Include, NullValueHandling = NullValueHandling.Ignore)]
 		public bool? JobResultsModified { get; set; } = false;
 		/// <summary>
-		/// The JSON must contain this property or deserialisation fails. It starts as null until it
-		/// is assigned or read.
+		/// The JSON must contain this property or deserialisation fails. It starts as a new, empty
+		/// Digimat project.
 		/// </summary>
 		[JsonProperty("digimatProject", Required = Required.Always)]
 		public global::BelleZa.SdcSchema.lanrefen.ws.rp.v1_0_0.ISdcModel DigimatProject { get; set; } =
-null!;
+new global::BelleZa.SdcSchema.lanrefen.ws.rp.v1_0_0.SdcDigimatProject();
 		/// <summary>
 		/// This must be present in JSON. The Empty default holds Guid.Empty.
 		/// </summary>
