@@ -234,6 +234,19 @@ namespace CalypsoConverter.Tests
             Assert.Equal(0, circle.Pitch);
         }
 
+        /// <summary>Levelled on a cylinder with the Z origin on a plane across it: a sphere adds no second Z origin and the best fit only rotates.</summary>
+        [Fact]
+        public void ZOriginFromAPlaneIsTakenOnce()
+        {
+            Feature Feat(string id, FeatureType type) => new Feature { ID = id, FeatureType = type, Geo = new Geo { vz = new Vector(0, 0, 1) } };
+            var aln = (Alignment)PcDmisCommands.CreateFeatureAlignment("Aln", "", new List<Feature>
+                { Feat("Cyl1", FeatureType.Cylinder), Feat("Plane1", FeatureType.Plane), Feat("Sphere1", FeatureType.Sphere) }, new List<string>(), false);
+
+            Assert.Equal(new[] { "XAXIS Cyl1", "YAXIS Cyl1", "ZAXIS Plane1" },
+                aln.AlignActions.OfType<AlignByTranslate>().Select(t => t.AxisTranslatedAlong + " " + t.FeatureTranslatedTo).ToArray());
+            Assert.Equal(AutofitConstraintEnum.ROTONLY, aln.AlignActions.OfType<AlignByBestfit2D>().Single().AutofitConstraint);
+        }
+
         /// <summary>A tip vector in the XZ plane whose J is a hair below zero keeps its direction.</summary>
         [Fact]
         public void TipVectorWithJJustBelowZeroKeepsItsDirection()

@@ -212,6 +212,7 @@ namespace CalypsoConverter.Services
                 {
                     // normal to z axis
                     actions.Add(new AlignByTranslate(NormalAxisType.ZAXIS, feature.ID));
+                    t3Done = true;
                 }
             }
             return actions;
