@@ -59,6 +59,17 @@ namespace CalypsoConverter.Tests
         }
 
         [Fact]
+        public void AngularityTolerancesAreConvertedToInchOnce()
+        {
+            var angularity = new Angularity { uppertol = 0.254, lowertol = -0.127 };
+
+            angularity.toUnitInch();
+
+            Assert.Equal(0.01, angularity.uppertol.Value, 9);
+            Assert.Equal(-0.005, angularity.lowertol.Value, 9);
+        }
+
+        [Fact]
         public void ProjectedAngleFromACircleGetsItsParameters()
         {
             var angle = new Angle

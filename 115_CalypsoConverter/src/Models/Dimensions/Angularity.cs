@@ -10,9 +10,6 @@ namespace CalypsoConverter.Models.Dimensions
         public override void toUnitInch()
         {
             base.toUnitInch();
-            // Tolerances are converted here after the base class conversion.
-            uppertol = uppertol.MMToInch();
-            lowertol = lowertol.MMToInch();
         }
 
         RalraNor.PcdmisAutomationHelper.ClassLibrary.Element IPcdCommandGenerator.CreateElement(PartProgram prg)
