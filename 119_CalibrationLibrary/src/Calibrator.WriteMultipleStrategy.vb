@@ -43,6 +43,10 @@ Partial Public Class Calibrator
                             ZDummy = "circlesection"
                         Case "helix"
                             ZDummy = "helix"
+                        Case "annulusarea"
+                            ZDummy = "circle_on_plane"
+                        Case "surfaceline"
+                            ZDummy = "surface_line"
                     End Select
                     XML_String.AppendLine(Tab_(5) & "<defined_path" & ">")
 

@@ -91,6 +91,20 @@ Public Class PlanXmlWritersTests
         Assert.Equal("28.6478897565", pmi("actual").InnerText)
     End Sub
 
+    ' Each segment's path type is its own, also for the types whose points are written further on.
+    <Fact>
+    Public Sub EachSegmentWritesItsOwnPathType()
+        Dim writer As Calibrator = NewWriter()
+        Dim segments As New List(Of Calibrator.Segments_DEF) From {
+            New Calibrator.Segments_DEF With {.Type = "pointSet"}, New Calibrator.Segments_DEF With {.Type = "annulusArea"},
+            New Calibrator.Segments_DEF With {.Type = "surfaceLine"}}
+        Run(writer, "WriteMultipleStrategy", New Calibrator.ME_Data With {.MMID = "Plane1", .Segments = segments})
+
+        Assert.Equal(0, writer.FatalErrors)
+        Assert.Equal({"point_set", "circle_on_plane", "surface_line"},
+                     Written(writer).SelectNodes("defined_paths/defined_path/type").Cast(Of XmlNode).Select(Function(n) n.InnerText).ToArray())
+    End Sub
+
     ' A "d" in a plan value is its exponent; plan values are rounded to the plan's decimal places.
     <Fact>
     Public Sub PlanValuesKeepTheirExponentAndRounding()
