@@ -119,6 +119,24 @@ namespace BelleZa.SdcSchema.lanrefen.metr.Tests
         }
 
         [Fact]
+        public void ClonedToolEndsKeepTheirIds()
+        {
+            var id = new SdcToolComponentEnd__Ref(System.Guid.NewGuid());
+            var clones = new[] {
+                new SdcLaserStripeEnd { ToolComponentEndRef = id }.Clone(), new SdcStylusSphereEnd { ToolComponentEndRef = id }.Clone(),
+                new SdcStylusCylinderEnd { ToolComponentEndRef = id }.Clone(), new SdcStylusDiskEnd { ToolComponentEndRef = id }.Clone() };
+            Assert.All(clones, c => Assert.Equal(id, ((ISdcToolComponentEnd)c).ToolComponentEndRef));
+        }
+
+        [Fact]
+        public void ADefaultPlasticsWorkspaceIsClonedAndWrittenAndReadBack()
+        {
+            var workspace = (ws.rp.v1_0_0.SdcReinforcedPlasticsWorkspace)new ws.rp.v1_0_0.SdcReinforcedPlasticsWorkspace { Name = "w" }.Clone();
+            var read = JsonConvert.DeserializeObject<ws.rp.v1_0_0.SdcReinforcedPlasticsWorkspace>(JsonConvert.SerializeObject(workspace));
+            Assert.IsType<ws.rp.v1_0_0.SdcDigimatProject>(read.LoadCase.DigimatProject);
+        }
+
+        [Fact]
         public void ClonesDoNotShareTheirPointsOrDataSets()
         {
             var polygon = new mg.v1_0_0.SdcPolygon3 { Points = { new SdcVector3(1, 2, 3) } };

@@ -1,4 +1,5 @@
 using System.Linq;
+using System.Threading;
 using SmartRemoteProxy;
 using WLIRemote;
 using WLISensor;
@@ -68,6 +69,11 @@ namespace SmartRemoteProxy.Tests
                 Assert.Equal(new[] { 0.9f, 0.8f }, quality);
                 Assert.Equal(0.5f, offset);
 
+                // The camera's image of its area of interest arrives on the image data link.
+                camera.SetCameraAOI(10, 20, 4, 2);
+                data.GetCameraImageData(out byte[] image);
+                Assert.Equal(new byte[] { 30, 31, 32, 33, 31, 32, 33, 34 }, image);
+
                 // An error answer reaches the caller with its code, and the code's text can be asked for.
                 var objective = new ObjectiveConfigProxy();
                 var error = Assert.Throws<ServerResponseErrorException>(() => objective.GetObjectiveID(out uint _));
@@ -105,6 +111,58 @@ namespace SmartRemoteProxy.Tests
                 Assert.Equal(new[] { 3.0, 4.0 }, move.RepeatedDoubleValue);
 
                 server.DeInit();
+            }
+        }
+
+        [Fact]
+        public void ClearFrameBuffer_LeavesTheSharedRequestToTheCallHoldingTheLock()
+        {
+            using (var sensor = new SensorServer())
+            {
+                var server = new ServerConfigProxy();
+                Assert.True(server.InitializeSmartRemoteProxy("127.0.0.1", "cell.cfg", null, null));
+                var camera = new Camera();
+                var clear = new Thread(camera.ClearFrameBuffer);
+                lock (Camera.Lock)
+                {
+                    // While another call holds the lock, the clear waits and leaves the request as that call set it.
+                    clear.Start();
+                    Assert.False(clear.Join(500));
+                    Assert.Null(camera.Request.CConfReq);
+                }
+                Assert.True(clear.Join(5000));
+                Assert.Equal("set CConfReq/ClearFrameBuffer", sensor.Log.Last());
+                server.DeInit();
+            }
+        }
+
+        [Fact]
+        public void GetCameraImageColorDepthSettings_GivesTheDepthAndShiftTheSensorPacks()
+        {
+            using (var sensor = new SensorServer())
+            {
+                var server = new ServerConfigProxy();
+                Assert.True(server.InitializeSmartRemoteProxy("127.0.0.1", "cell.cfg", null, null));
+                // A 12-bit camera whose pixels are shifted right by 4 for 8 bits: the sensor packs them as 12004.
+                var camera = new Camera();
+                camera.SetOnSensor(CameraConfigRequest.Types.ValueType.Bpp, 12004);
+                camera.GetCameraImageColorDepthSettings(out uint depth, out uint shift);
+                Assert.Equal(12u, depth);
+                Assert.Equal(4u, shift);
+                server.DeInit();
+            }
+        }
+
+        private class Camera : CameraConfigProxy
+        {
+            public static object Lock => m_Lock;
+            public WLIRequest Request => m_WLIRequest;
+
+            // A value of the sensor's that this proxy only reads.
+            public void SetOnSensor(CameraConfigRequest.Types.ValueType type, uint value)
+            {
+                m_WLIRequest.CConfReq = new CameraConfigRequest { Getorset = CameraConfigRequest.Types.GetOrSet.Set, TypeOfValue = type, Value = value };
+                SendRequestAndGetResponse();
             }
         }
 

@@ -135,6 +135,32 @@ Public Class QdasConfiguratorTests
         End Using
     End Sub
 
+    ' File|Open shows the file dialog for data files; the operator cancels it.
+    <Fact>
+    Public Sub FileOpenShowsTheDialogForDataFiles()
+        Dim dialog As String = Nothing
+        Dim answer As Func(Of Form, Boolean) =
+            Function(f)
+                If f.Name = "frmMain" OrElse f.GetType().Name = "MessageBoxForm" Then Return False
+                dialog = f.Text
+                f.Close()
+                Return True
+            End Function
+        Using op As New TestOperator(answer)
+            Dim form As frmMain = NewMainForm()
+            Try
+                form.Show()
+                Click(form, "menuOpen")
+
+                Assert.NotNull(dialog)
+                Assert.Empty(op.Errors)
+                Assert.Empty(op.Messages)
+            Finally
+                Finish(form)
+            End Try
+        End Using
+    End Sub
+
     <Fact>
     Public Sub SavedEditsOfAnOpenedDataFileReachTheFile()
         Dim settings As String = Path.Combine(PcdQdas_ObjectLibrary.FileManager.GetSystemVisibleDataPath(True), "Settings")
@@ -516,6 +542,29 @@ Public Class QdasConfiguratorTests
         End Using
     End Sub
 
+    ' Only the keys that are on get a row of the part grid: K1001 (from the trace, on) has one, K1008 (from the trace, off) none.
+    <Fact>
+    Public Sub PartGridHoldsOnlyTheKeysThatAreOn()
+        Dim cfgFile As String = Path.Combine(PcdQdas_ObjectLibrary.FileManager.GetSystemVisibleDataPath(True), "Settings", "Default.qdascfg.xml")
+        Using op As New TestOperator()
+            Dim form As frmMain = NewMainForm()
+            Dim part As PCDLRN.PartProgram = OpenRoutineCopy("keys")
+            Try
+                form.Show()
+                OpenDataFileOf(form, part)
+                Dim keys As List(Of String) = Find(Of DataGridView)(form, "dgvPartData").Rows.Cast(Of DataGridViewRow)().Select(Function(r) CStr(r.Cells(0).Value)).ToList()
+                Dim cfg As PcdQdas_ObjectLibrary.CollectionKeyFields = PcdQdas_ObjectLibrary.CollectionKeyFields.XmlDeserializeKeyFields(cfgFile)
+
+                Assert.Contains("K1001", keys)
+                Assert.Empty(keys.Where(Function(k) Not cfg.Search(k).Status))
+                Assert.Empty(op.Errors)
+            Finally
+                Finish(form)
+                part.Close()
+            End Try
+        End Using
+    End Sub
+
     ' The data file changes on disk while the replace window is open; the operator takes the new version.
     <Fact>
     Public Sub ExternallyChangedDataFileIsReloadedWithAnotherWindowOpen()
@@ -587,6 +636,33 @@ Public Class QdasConfiguratorTests
             Finally
                 Finish(form)
                 File.WriteAllText(cfgFile, before)
+            End Try
+        End Using
+    End Sub
+
+    ' "Value for all" of the Status column's menu changes the list, so the window counts it as a change to save.
+    <Fact>
+    Public Sub KFieldSetupValueForAllIsAChangeToSave()
+        Using op As New TestOperator()
+            Dim form As frmMain = NewMainForm()
+            Try
+                form.Show()
+                Click(form, "menuSetupKFieldConfiguration")
+                Dim setup As frmKFieldSetup = Application.OpenForms.OfType(Of frmKFieldSetup)().Single()
+                Dim grid As DataGridView = Find(Of DataGridView)(setup, "dgvKFieldList")
+                Dim dirty As FieldInfo = GetType(frmKFieldSetup).GetField("isFileDirty", BindingFlags.Instance Or BindingFlags.NonPublic)
+                Assert.False(CBool(dirty.GetValue(setup)))
+                ' The menu takes the value of the cell the mouse entered last: K1001's Status (on).
+                Dim k1001 As DataGridViewRow = grid.Rows.Cast(Of DataGridViewRow)().First(Function(r) CStr(r.Cells("colKey").Value) = "K1001")
+                GetType(frmKFieldSetup).GetField("myMouseLocation", BindingFlags.Instance Or BindingFlags.NonPublic).SetValue(setup, New DataGridViewCellEventArgs(grid.Columns("colStatus").Index, k1001.Index))
+                Click(setup, "dgvContextMenuStatus_ValueForAll")
+
+                Assert.True(CBool(dirty.GetValue(setup)))
+                Assert.Empty(op.Errors)
+                setup.SetFileDirty(False)
+                setup.Close()
+            Finally
+                Finish(form)
             End Try
         End Using
     End Sub

@@ -129,10 +129,7 @@ namespace SmartRemoteProxy
                 value_set = m_WLIResponse.CConfResp.ValueSet;
                 value_set.ToString();
                 pImageColorDepth_p = (uint)value_set / 1000;
-                // The shift is taken back out through a double fraction. For 12004 that is 12.004
-                // % 1 = 0.004, and 0.004 * 1000 gives about 4.0. If rounding error lands just
-                // under the integer, the cast to uint truncates it to one less.
-                p16BitTo8BitConversionRightShift_p = (uint)(((double)value_set / 1000 % 1) * 1000);
+                p16BitTo8BitConversionRightShift_p = value_set % 1000;
             }
         }
 
@@ -141,16 +138,17 @@ namespace SmartRemoteProxy
         /// </summary>
         public void ClearFrameBuffer()
         {
-            // This Set request, like ChangeLiveImagingStatus, is sent without taking m_Lock, so it
-            // can interleave with locked calls on the same proxy.
-            m_CameraConfigRequest.Getorset = CameraConfigRequest.Types.GetOrSet.Set;
-            m_CameraConfigRequest.TypeOfValue = CameraConfigRequest.Types.ValueType.ClearFrameBuffer;
-            m_CameraConfigRequest.Value = 1;
+            lock (m_Lock)
+            {
+                m_CameraConfigRequest.Getorset = CameraConfigRequest.Types.GetOrSet.Set;
+                m_CameraConfigRequest.TypeOfValue = CameraConfigRequest.Types.ValueType.ClearFrameBuffer;
+                m_CameraConfigRequest.Value = 1;
 
 
 
-            m_WLIRequest.CConfReq = m_CameraConfigRequest;
-            SendRequestAndGetResponse();
+                m_WLIRequest.CConfReq = m_CameraConfigRequest;
+                SendRequestAndGetResponse();
+            }
         }
 
 
@@ -171,19 +169,22 @@ namespace SmartRemoteProxy
 
         public void ChangeLiveImagingStatus(bool LiveImagingStatus_p)
         {
-            m_CameraConfigRequest.Getorset = CameraConfigRequest.Types.GetOrSet.Set;
-            m_CameraConfigRequest.TypeOfValue = CameraConfigRequest.Types.ValueType.LiveImage;
-            if (LiveImagingStatus_p)
+            lock (m_Lock)
             {
-                m_CameraConfigRequest.Value = 1;
-            }
-            else
-            {
-                m_CameraConfigRequest.Value = 0;
-            }
+                m_CameraConfigRequest.Getorset = CameraConfigRequest.Types.GetOrSet.Set;
+                m_CameraConfigRequest.TypeOfValue = CameraConfigRequest.Types.ValueType.LiveImage;
+                if (LiveImagingStatus_p)
+                {
+                    m_CameraConfigRequest.Value = 1;
+                }
+                else
+                {
+                    m_CameraConfigRequest.Value = 0;
+                }
 
-            m_WLIRequest.CConfReq = m_CameraConfigRequest;
-            SendRequestAndGetResponse();
+                m_WLIRequest.CConfReq = m_CameraConfigRequest;
+                SendRequestAndGetResponse();
+            }
         }
 
         [Obsolete("GetCameraGainRange() is obsolete, please use GetCameraGainValuesRange() instead.")]
