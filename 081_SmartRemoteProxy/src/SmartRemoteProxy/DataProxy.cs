@@ -69,9 +69,6 @@ namespace SmartRemoteProxy
         private SingleDataInterface m_SingleDataInterface;
 
         private bool m_ImgDataReceived;
-        private bool m_MeasDataReceived;
-
-        private MeasDataEventArgs m_MeasData;
 
         private byte[] m_Data;
 
@@ -91,7 +88,6 @@ namespace SmartRemoteProxy
             m_SingleDataInterface.OnMeasDataReceived += meas_data_recvd;
 
             m_ImgDataReceived = false;
-            m_MeasDataReceived = false;
         }
 
 
