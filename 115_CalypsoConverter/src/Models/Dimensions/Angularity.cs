@@ -7,11 +7,6 @@ namespace CalypsoConverter.Models.Dimensions
 {
     public class Angularity : Dimension, IPcdCommandGenerator
     {
-        public override void toUnitInch()
-        {
-            base.toUnitInch();
-        }
-
         RalraNor.PcdmisAutomationHelper.ClassLibrary.Element IPcdCommandGenerator.CreateElement(PartProgram prg)
         {
             adjustTolerances(prg);
