@@ -65,6 +65,7 @@ namespace LanreFen.A2M.API.Tests
                 component.Measurements.OnMeasurementPoints += (s, e) => measured = e.Points.ToList();
                 var info = new RealMeasurementsInfo { Compensations = new CompensationSet { CellTransform = Transform.Create(100, 0, 0, 0, 0, 0) } };
                 automation.Publish(new MeasurementCloudEvent(info, new List<Point> { new Point(1, 2, 3) }));
+                WaitFor(() => measured != null);
                 Assert.Equal(new Point(101, 2, 3), measured.Single());
 
                 // Load, save and execution requests.
@@ -78,6 +79,7 @@ namespace LanreFen.A2M.API.Tests
                 automation.Publish(new SaveEvent("cell-saved.prj"));
                 var executionId = Guid.NewGuid();
                 automation.Publish(new StartProgramRequest { ExecutionId = executionId });
+                WaitFor(() => load != null && save != null && programStarted);
                 Assert.Equal("cell.prj", load.Filename);
                 Assert.Equal("cell-saved.prj", save.Filename);
                 Assert.True(programStarted);
@@ -85,6 +87,7 @@ namespace LanreFen.A2M.API.Tests
                 component.SetLoadFinished();
                 component.StopExecution("operator stop");
                 component.StopExecution("again");
+                WaitFor(() => received.OfType<MetrologyLoadFinishedEvent>().Any() && received.OfType<StopExecutionRequest>().Any());
 
                 Assert.True((bool)received.OfType<MetrologyLoadFinishedEvent>().Single().Success);
                 var stop = received.OfType<StopExecutionRequest>().Single();
