@@ -111,15 +111,14 @@ Partial Public Class Calibrator
         X_ = Val(X_Koordinate)
         Y_ = Val(Y_Koordinate)
 
-        ' Double division does not throw. X = 0 gives an infinite ratio and an angle of ±90°, and
-        ' X = Y = 0 gives NaN.
+        ' Double division does not throw. X = 0 gives an infinite ratio, and X = Y = 0 gives NaN.
         tanW_ = Y_ / X_
         cos_W = X_ / r
         sin_W = Y_ / r
 
-        ' Atan of Y/X gives angles from -90° to +90° only. For example, X 3 and Y 4 give R 5 and W
-        ' about 53.13°.
-        Dim w As Double = Math.Atan(tanW_)
+        ' Atan2 keeps the quadrant: angles from -180° to +180°. For example, X 3 and Y 4 give R 5
+        ' and W about 53.13°, X -3 and Y -4 give W about -126.87°.
+        Dim w As Double = Math.Atan2(Y_, X_)
 
         ZylKoord.W = (Wandlewert((w * (180 / Math.PI)), 5))
         ZylKoord.H = (Wandlewert((Z_Koordinate), 5))

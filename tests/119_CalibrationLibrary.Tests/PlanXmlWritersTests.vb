@@ -112,4 +112,15 @@ Public Class PlanXmlWritersTests
         Assert.Equal("3", Funktionen.Wandlewert2("3.14159", 0))
     End Sub
 
+    ' The cylinder angle of a point keeps its quadrant, also with a negative X.
+    <Fact>
+    Public Sub CylinderAngleKeepsTheQuadrant()
+        Dim writer As Calibrator = NewWriter()
+        Run(writer, "BerechneZylinderKoordinaten", "-3", "-4", "2")
+        Assert.Equal("5", writer.ZylKoord.R)
+        Assert.Equal(-126.8699, Double.Parse(writer.ZylKoord.W, Globalization.CultureInfo.InvariantCulture), 4)
+        Run(writer, "BerechneZylinderKoordinaten", "-3", "4", "2")
+        Assert.Equal(126.8699, Double.Parse(writer.ZylKoord.W, Globalization.CultureInfo.InvariantCulture), 4)
+    End Sub
+
 End Class
