@@ -151,10 +151,9 @@ Partial Public Class Calibrator
 
         'Variable für "normale" Einzelpunkt- Daten
         Try
-            ' The list is only replaced when the file exists. Without the file, EinzelP keeps
-            ' whatever it held before.
+            ' The list is replaced first, so without the file EinzelP is empty.
+            EinzelP = New List(Of Einzelp_DEF)
             If My.Computer.FileSystem.FileExists(UserDataPath & "\TEMP\Einzelp.EPD") Then
-                EinzelP = New List(Of Einzelp_DEF)
                 Dim EinzelP_Temp As New Einzelp_DEF
 
                 Using sr = New StreamReader(UserDataPath & "\TEMP\Einzelp.EPD", System.Text.Encoding.UTF8)

@@ -5,8 +5,9 @@ Imports Xunit
 Imports CalibrationLibrary
 
 ''' <summary>
-''' The writers of the compact plan XML and the plan value conversions, each called on one element
-''' as the export calls it. No plan is read, so the Shared plan lists stay untouched.
+''' The writers of the compact plan XML, the element data they read and the plan value conversions,
+''' each called on one element as the export calls it. No plan is read, so the Shared plan lists stay
+''' untouched.
 ''' </summary>
 Public Class PlanXmlWritersTests
     Implements IDisposable
@@ -110,6 +111,21 @@ Public Class PlanXmlWritersTests
     Public Sub PlanValuesKeepTheirExponentAndRounding()
         Assert.Equal("150.000", Run(NewWriter(), "CalypsoExpozahl", "1.5d2", 3))
         Assert.Equal("3", Funktionen.Wandlewert2("3.14159", 0))
+    End Sub
+
+    ' An element without a single-point file gets no points, not those of the element read before.
+    <Fact>
+    Public Sub ElementWithoutPointFileHasNoPoints()
+        Dim writer As Calibrator = NewWriter()
+        Dim points As String = Path.Combine(root, "TEMP", "Einzelp.EPD")
+        File.WriteAllLines(points, {String.Join(Chr(20), "P1", "1", "1", "2", "3", "0", "0", "1")})
+        Run(writer, "LeseEinzelpunkte", "P1")
+        Assert.Equal("2", writer.EinzelP.Single().y)
+        File.Delete(points)
+        Run(writer, "LeseEinzelpunkte", "P2")
+
+        Assert.Equal(0, writer.FatalErrors)
+        Assert.Empty(writer.EinzelP)
     End Sub
 
     ' The cylinder angle of a point keeps its quadrant, also with a negative X.
