@@ -35,10 +35,9 @@ Partial Public Class Calibrator
                         ' neither key nor value is trimmed, so "a = b" stores " b" under "a ".
                         daten = inData.Split(New Char() {"="c})
                         If daten.Count > 1 Then
-                            ' Dictionary.Add throws on a repeated key, which jumps to the Catch
-                            ' and stops every later map from loading; the maps below use the same
-                            ' rule.
-                            Map_cstype.Add(LCase(daten(0)), daten(1))
+                            ' Of a repeated key the first line is kept, and reading goes on; the
+                            ' maps below use the same rule.
+                            If Not Map_cstype.ContainsKey(LCase(daten(0))) Then Map_cstype.Add(LCase(daten(0)), daten(1))
                         End If
                     End If
                 End While
@@ -55,7 +54,7 @@ Partial Public Class Calibrator
                     If Left(Trim(inData), 2) <> "//" Then
                         daten = inData.Split(New Char() {"="c})
                         If daten.Count > 1 Then
-                            Map_Feature.Add(LCase(daten(0)), daten(1))
+                            If Not Map_Feature.ContainsKey(LCase(daten(0))) Then Map_Feature.Add(LCase(daten(0)), daten(1))
                         End If
                     End If
                 End While
@@ -72,7 +71,7 @@ Partial Public Class Calibrator
                     If Left(Trim(inData), 2) <> "//" Then
                         daten = inData.Split(New Char() {"="c})
                         If daten.Count > 1 Then
-                            Map_CreationMethod.Add(LCase(daten(0)), daten(1))
+                            If Not Map_CreationMethod.ContainsKey(LCase(daten(0))) Then Map_CreationMethod.Add(LCase(daten(0)), daten(1))
                         End If
                     End If
                 End While
@@ -89,7 +88,7 @@ Partial Public Class Calibrator
                     If Left(Trim(inData), 2) <> "//" Then
                         daten = inData.Split(New Char() {"="c})
                         If daten.Count > 1 Then
-                            Map_CoordinateType.Add(LCase(daten(0)), daten(1))
+                            If Not Map_CoordinateType.ContainsKey(LCase(daten(0))) Then Map_CoordinateType.Add(LCase(daten(0)), daten(1))
                         End If
                     End If
                 End While
@@ -106,7 +105,7 @@ Partial Public Class Calibrator
                     If Left(Trim(inData), 2) <> "//" Then
                         daten = inData.Split(New Char() {"="c})
                         If daten.Count > 1 Then
-                            Map_ProbingStrategy.Add(LCase(daten(0)), daten(1))
+                            If Not Map_ProbingStrategy.ContainsKey(LCase(daten(0))) Then Map_ProbingStrategy.Add(LCase(daten(0)), daten(1))
                         End If
                     End If
                 End While
@@ -132,7 +131,7 @@ Partial Public Class Calibrator
                             If daten2.Count > 1 Then
                                 temp_FdtKind_DimensionType.FdtKind = daten2(0)
                                 temp_FdtKind_DimensionType.DimensionType = daten2(1)
-                                Map_FdtKind_DimensionType.Add(LCase(daten(0)), temp_FdtKind_DimensionType)
+                                If Not Map_FdtKind_DimensionType.ContainsKey(LCase(daten(0))) Then Map_FdtKind_DimensionType.Add(LCase(daten(0)), temp_FdtKind_DimensionType)
                             End If
                         End If
                     End If
@@ -150,7 +149,7 @@ Partial Public Class Calibrator
                     If Left(Trim(inData), 2) <> "//" Then
                         daten = inData.Split(New Char() {"="c})
                         If daten.Count > 1 Then
-                            Map_ClearensGroup.Add(LCase(daten(0)), daten(1))
+                            If Not Map_ClearensGroup.ContainsKey(LCase(daten(0))) Then Map_ClearensGroup.Add(LCase(daten(0)), daten(1))
                         End If
                     End If
                 End While
@@ -180,7 +179,7 @@ Partial Public Class Calibrator
                                 temp_ToleranceZone.Standard = daten2(3)
                                 ' Unlike the other maps, this key is not lowercased, so lookups
                                 ' here must match the file's case exactly.
-                                Map_ToleranceZone.Add(daten(0), temp_ToleranceZone)
+                                If Not Map_ToleranceZone.ContainsKey(daten(0)) Then Map_ToleranceZone.Add(daten(0), temp_ToleranceZone)
                             End If
                         End If
                     End If
@@ -204,7 +203,7 @@ Partial Public Class Calibrator
                     If Left(Trim(inData), 2) <> "//" Then
                         daten = inData.Split(New Char() {"="c})
                         If daten.Count > 1 Then
-                            Map_Strategy.Add(LCase(daten(0)), daten(1))
+                            If Not Map_Strategy.ContainsKey(LCase(daten(0))) Then Map_Strategy.Add(LCase(daten(0)), daten(1))
                         End If
                     End If
                 End While
@@ -221,7 +220,7 @@ Partial Public Class Calibrator
                     If Left(Trim(inData), 2) <> "//" Then
                         daten = inData.Split(New Char() {"="c})
                         If daten.Count > 1 Then
-                            Map_Global.Add(LCase(daten(0)), daten(1))
+                            If Not Map_Global.ContainsKey(LCase(daten(0))) Then Map_Global.Add(LCase(daten(0)), daten(1))
                         End If
                     End If
                 End While

@@ -73,6 +73,25 @@ Public Class CalibrationLibraryTests
         Assert.Equal("flatness", text("/convertZCal/pmi_data/pmi[@uid='Flatness1']/fdtkind"))
     End Sub
 
+    ' A key that a mapping file names twice (keys are read in any case) keeps its first value and
+    ' stops no later mapping file from loading.
+    <Fact>
+    Public Sub RepeatedMappingKeyKeepsTheLaterMaps()
+        Dim converter As CalibrationLibrary.Calibrator = PlanFolder.NewConverter(root)
+        System.IO.File.AppendAllText(Path.Combine(converter.UserDataPath, "MappingData", "Feature.map"), "OMGeoCircle=Circle" & vbCrLf)
+        PlanFolder.RunSteps(converter, "Data_Export")
+        converter.Save_XML_Document().Wait()
+
+        Assert.Equal(0, converter.Warnings)
+        Dim doc As New XmlDocument()
+        doc.Load(Path.Combine(converter.Inspection_FilePath, "TestPart_KOMP.xml"))
+        Dim circle As String = "/convertZCal/me_data/me[@uid='Circle1']"
+        Assert.Equal("circle", doc.SelectSingleNode(circle & "/template/feature").InnerText.Trim())
+        Assert.Equal("cartesian", doc.SelectSingleNode(circle & "/geometry/coordinatetype").InnerText.Trim())
+        Assert.Equal("circle_on_plane", doc.SelectSingleNode(circle & "/strategy/type").InnerText.Trim())
+        Assert.Equal("location", doc.SelectSingleNode("/convertZCal/pmi_data/pmi[@uid='Diameter1']/fdtkind").InnerText.Trim())
+    End Sub
+
     <Fact>
     Public Sub ConversionRefusesAfterTheExpiryDate()
         Dim converter As CalibrationLibrary.Calibrator = PlanFolder.NewConverter(root)
