@@ -1,5 +1,6 @@
 using System;
 using System.Collections.Generic;
+using System.Linq;
 using Honeycomb.Sdk.v1_0.Adapter.Application.EventPublishers;
 using Honeycomb.Sdk.v1_0.Adapter.Events;
 
@@ -10,7 +11,7 @@ namespace Honeycomb.Shared
         public ApplicationStateEventHandler()
         {
             GlobalEventChannel.RegisterBeginBroadcast<IApplicationStatePublisher>(
-                (i_EventSource, i_Channel) =>
+                _beginBroadcast = (i_EventSource, i_Channel) =>
                     {
                         i_Channel.Subscribe<T>(
                             this,
@@ -24,7 +25,7 @@ namespace Honeycomb.Shared
                     });
 
             GlobalEventChannel.RegisterEndBroadcast<IApplicationStatePublisher>(
-                (i_EventSource, i_Channel) =>
+                _endBroadcast = (i_EventSource, i_Channel) =>
                     {
                         if (!_pendingEvents.ContainsKey(i_Channel))
                         {
@@ -46,10 +47,27 @@ namespace Honeycomb.Shared
 
         private readonly Dictionary<IEventChannel, T> _pendingEvents = new Dictionary<IEventChannel, T>();
 
+        private readonly Action<IEventObject, IEventChannel> _beginBroadcast;
+
+        private readonly Action<IEventObject, IEventChannel> _endBroadcast;
+
+        /// <summary>
+        /// Takes this handler's two callbacks out of the global lists; each publisher already
+        /// present gets the callbacks that remain, as a new publisher would.
+        /// </summary>
         public void Dispose()
         {
-            GlobalEventChannel.RegisterBeginBroadcast<IApplicationStatePublisher>(
-                (i_EventSource, i_Channel) => { i_Channel.Unsubscribe<T>(this); });
+            GlobalEventChannel.GlobalBeginSubscribersWaitingForPublishers.RemoveAll(i_X => i_X.Value == _beginBroadcast);
+            GlobalEventChannel.GlobalEndSubscribersWaitingForPublishers.RemoveAll(i_X => i_X.Value == _endBroadcast);
+            foreach (var r_Publisher in GlobalEventChannel.GlobalPublishers.OfType<IApplicationStatePublisher>())
+            {
+                r_Publisher.ChannelProvider.UnRegisterBeginBroadcast<IApplicationStatePublisher>();
+                r_Publisher.ChannelProvider.UnRegisterEndBroadacast<IApplicationStatePublisher>();
+                foreach (var r_Action in GlobalEventChannel.GlobalBeginSubscribersWaitingForPublishers.Where(i_X => i_X.Key == typeof(IApplicationStatePublisher)))
+                    r_Publisher.ChannelProvider.RegisterBeginBroadcast(r_Action.Key, r_Action.Value);
+                foreach (var r_Action in GlobalEventChannel.GlobalEndSubscribersWaitingForPublishers.Where(i_X => i_X.Key == typeof(IApplicationStatePublisher)))
+                    r_Publisher.ChannelProvider.RegisterEndBroadcast(r_Action.Key, r_Action.Value);
+            }
         }
     }
 }

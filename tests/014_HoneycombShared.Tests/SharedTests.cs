@@ -144,6 +144,28 @@ namespace Honeycomb.Shared.Tests
         }
 
         [Fact]
+        public async Task A_disposed_handler_leaves_the_global_lists_and_hears_no_later_broadcast()
+        {
+            var begun = new List<string>();
+            var publisher = new Publisher();
+            using (new GlobalEventChannel<IApplicationStatePublisher>(publisher))
+            {
+            }
+            var begins = GlobalEventChannel.GlobalBeginSubscribersWaitingForPublishers.Count;
+            var ends = GlobalEventChannel.GlobalEndSubscribersWaitingForPublishers.Count;
+
+            new ApplicationStateEventHandler<string> { OnBeginBroadcast = begun.Add }.Dispose();
+            Assert.Equal(begins, GlobalEventChannel.GlobalBeginSubscribersWaitingForPublishers.Count);
+            Assert.Equal(ends, GlobalEventChannel.GlobalEndSubscribersWaitingForPublishers.Count);
+
+            using (var channel = new GlobalEventChannel<IApplicationStatePublisher>(publisher))
+            {
+                await channel.PublishAsync(publisher, "Part.prg".AsTask());
+            }
+            Assert.Empty(begun);
+        }
+
+        [Fact]
         public async Task A_publish_whose_only_subscriber_is_the_publisher_completes()
         {
             var publisher = new Publisher();
