@@ -101,6 +101,24 @@ public class QdasExportTests : IClassFixture<QdasFolder>
     }
 
     [Fact]
+    public void StatisticsWhoseMergeStopsMidwayFailAndWriteNoFile()
+    {
+        string dataFile = q.Out("midway.QdasData.xml");
+        Directory.CreateDirectory(Path.GetDirectoryName(dataFile));
+        QdasExportService.CreateQdasDataFile(q.Cfg, q.Catalog, q.Settings, q.Predefined, "en-US", q.Stat, dataFile);
+        // A feature control frame without its symbol, between LOC1.X and LOC1.D, stops the merge after LOC1.X.
+        string stat = q.Out("midway.stat.xml");
+        File.WriteAllText(stat, File.ReadAllText(q.Stat).Replace("  <DimensionCmd OutputMode=\"STATS\"",
+            "  <DimensionCmd OutputMode=\"BOTH\" DimensionID=\"FCF1\" Type=\"184\" FeatureID=\"CIR1\" Axis=\"X\" />\n  <DimensionCmd OutputMode=\"STATS\""));
+        string outFile = q.Out("midway");
+
+        Assert.True(new QdasDataAdapter(dataFile).AdaptToPcdmisStatisticData(q.Stat));
+        Assert.False(new QdasDataAdapter(dataFile).AdaptToPcdmisStatisticData(stat));
+        Assert.NotNull(Record.Exception(() => QdasExportService.CreateQdasAsciiFile(dataFile, stat, "", "", outFile, classQdasInterfaceSettings.EnumQdasFileType.DFQ)));
+        Assert.False(File.Exists(outFile + ".dfq"));
+    }
+
+    [Fact]
     public void CounterGivesEachRunOfANumberedFileItsOwnFile()
     {
         string dataFile = q.Out("counter.QdasData.xml");

@@ -29,8 +29,8 @@ namespace BriveLix
         /// <summary>
         /// This merges one inspection run into the characteristic templates loaded from
         /// QdasDataFile. It fills PartData, CharacteristicDataList and KeyFieldSettings, and
-        /// FileName when a trace field supplies it. Any exception is swallowed and the method still
-        /// returns true, so a true result does not mean the merge finished. After a failure, the
+        /// FileName when a trace field supplies it. Any exception is swallowed and the method
+        /// returns false, so only a true result means the merge finished. After a failure, the
         /// properties can be partly updated or left from an earlier call.
         /// </summary>
         public bool AdaptToPcdmisStatisticData(string statisticsDataXmlFile)
@@ -233,6 +233,7 @@ namespace BriveLix
             }
             catch (Exception)
             {
+                return false;
             }
 
             return true;
