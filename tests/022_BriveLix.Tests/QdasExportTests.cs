@@ -188,6 +188,23 @@ public class QdasExportTests : IClassFixture<QdasFolder>
     }
 
     [Fact]
+    public void SortingKeepsTheLeadingAllAndNoneItemsAheadOfFilesInNumberOrder()
+    {
+        var list = new CollectionCharacteristicsData
+        {
+            new classCharacteristicData { UID = "lead", CmdCounter = 0, OrderInFile = "0" },
+            new classCharacteristicData { UID = "4a", CmdCounter = 1, FileNumber = "4", OrderInFile = "1" },
+            new classCharacteristicData { UID = "all", CmdCounter = 2, FileNumber = "ALL", OrderInFile = "1" },
+            new classCharacteristicData { UID = "1b", CmdCounter = 3, FileNumber = "1", OrderInFile = "2" },
+            new classCharacteristicData { UID = "none", CmdCounter = 4, FileNumber = "NONE", OrderInFile = "1" },
+            new classCharacteristicData { UID = "1a", CmdCounter = 5, FileNumber = "1", OrderInFile = "1" },
+        };
+        list.SortAllItems();
+
+        Assert.Equal(new[] { "lead", "all", "none", "1a", "1b", "4a" }, list.Select(c => c.UID));
+    }
+
+    [Fact]
     public void WrittenDfqParsesBackIntoPartAndCharacteristics()
     {
         string outFile = q.Out("parse");

@@ -392,8 +392,9 @@ namespace PcdQdas_ObjectLibrary
         }
 
         /// <summary>
-        /// Rebuilds the list grouped by file "1".."n" and, within each file, by OrderInFile
-        /// 1..count. It assumes file numbers are consecutive integers starting at 1.
+        /// Rebuilds the list grouped by file "1".."n", n the highest file number, and, within each
+        /// file, by OrderInFile 1..count. Items in no such file (the leading item, "ALL", "NONE")
+        /// come first, in their order.
         /// </summary>
         public void SortAllItems()
         {
@@ -404,7 +405,8 @@ namespace PcdQdas_ObjectLibrary
             if (NumberOfFiles == 0)
                 return;
 
-            for (int i = 1; i <= NumberOfFiles; i++)
+            int locLastFile = GetFileNumberList().Max(fileNumber => int.TryParse(fileNumber, out int number) ? number : 0);
+            for (int i = 1; i <= locLastFile; i++)
             {
                 locColCharData = new CollectionCharacteristicsData();
                 int charNumber = GetCharacteristicDataNumber(i);
@@ -417,8 +419,10 @@ namespace PcdQdas_ObjectLibrary
                 }
                 locColArray.Add( locColCharData );
             }
-            // Items whose file number is outside 1..n, such as "ALL" or "NONE", are dropped by
-            // this Clear.
+            // Items whose file number is outside 1..n, such as "ALL" or "NONE", are kept ahead of
+            // the files, so this Clear drops none of them.
+            locColArray.Insert(0, new CollectionCharacteristicsData(this.Where(charData =>
+                !locColArray.Cast<CollectionCharacteristicsData>().Any(fileData => fileData.Contains(charData))).ToList()));
             Clear();
             foreach( object local in locColArray)
             {
