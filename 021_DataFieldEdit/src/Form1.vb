@@ -171,8 +171,14 @@ Friend Class Form1
         dt = VB6.GetItemData(DataTypesCombo, DataTypesCombo.SelectedIndex)
 
         Dim uid1, uid2 As Integer, ft As Short
-        ' Text1 must hold a whole number within Short range, or the implicit conversion throws
-        ' before any command is touched.
+        ' Text1 must hold a whole number within Short range. A box that is no number is refused
+        ' with a message; a number outside Short range makes the implicit conversion throw.
+        ' Either way no command is touched.
+        If Not IsNumeric(Text1.Text) Then
+            Str = My.Resources.str118
+            MsgBox(Str)
+            Exit Sub
+        End If
         ft = Text1.Text
 
 

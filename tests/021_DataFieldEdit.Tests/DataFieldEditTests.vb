@@ -132,4 +132,32 @@ Public Class DataFieldEditTests
         End Using
     End Sub
 
+    ' An empty type index is no number: a box says so (and is closed with OK), and no command changes.
+    <Fact>
+    Public Sub RefusesATypeIndexThatIsNoNumber()
+        Dim part As PCDLRN.PartProgram = OpenPart()
+        Using f As Form = ShowForm(), answer As New System.Windows.Forms.Timer() With {.Interval = 50}
+            Dim shown As String = Nothing
+            AddHandler answer.Tick,
+                Sub()
+                    Dim box As Form = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(o) o.Modal)
+                    If box Is Nothing Then Return
+                    shown = CStr(box.GetType().GetField("msgbox_text", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(box))
+                    box.Controls.OfType(Of Button)().First(Function(b) b.Text = "OK").PerformClick()
+                End Sub
+            answer.Start()
+
+            Dim types As ComboBox = Find(Of ComboBox)(f, "CommandTypesCombo")
+            types.SelectedIndex = types.Items.IndexOf("(All command types)")
+            Dim data As ComboBox = Find(Of ComboBox)(f, "DataTypesCombo")
+            data.SelectedIndex = data.Items.IndexOf("ID")
+            Find(Of TextBox)(f, "Text1").Text = ""
+            Find(Of TextBox)(f, "ChangeToText").Text = "X"
+            Find(Of Button)(f, "Command1").PerformClick()
+
+            Assert.Equal("Type Index: enter a whole number.", shown)
+            Assert.Equal("CIR1,CIR2,PLN1", String.Join(",", part.Commands.Cast(Of PCDLRN.Command)().Select(Function(c) c.ID)))
+        End Using
+    End Sub
+
 End Class

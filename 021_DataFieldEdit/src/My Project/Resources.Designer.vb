@@ -131,6 +131,12 @@ Namespace My.Resources
             End Get
         End Property
 
+        Friend ReadOnly Property str118() As String
+            Get
+                Return ResourceManager.GetString("str118", resourceCulture)
+            End Get
+        End Property
+
         Friend ReadOnly Property str119() As String
             Get
                 Return ResourceManager.GetString("str119", resourceCulture)
