@@ -521,10 +521,12 @@ Public Class PcdAdapter
         fformat = sTmp
     End Function
     Private Sub ResetPcdOk()
-        ' PCD_OFF is sent only on a change from attached to detached.
+        ' PCD_OFF is sent only on a change from attached to detached. The part pointers go too, so
+        ' the next attach fetches them again.
         If (bPcdOk) Then
             RaiseEvent PCDNotify("PCD_OFF")
         End If
+        ResetPartPointers()
         AppEvents = Nothing
         MyPCDMIS = Nothing
         MyPartProgram = Nothing

@@ -16,7 +16,8 @@ Friend NotInheritable Class BridgeRun
     Public Shared ReadOnly NoHitsBanner As String = "BANNER2:" & "0".PadLeft(34)
     Public ReadOnly PartFile As String
     Public ReadOnly Client As Client
-    Private ReadOnly HostProcess, UtilityProcess, Bridge As Process
+    Private HostProcess As Process
+    Private ReadOnly UtilityProcess, Bridge As Process
     Private ReadOnly BridgeLog As Task(Of String)
     Private ReadOnly Turn As Net.Sockets.TcpListener = HostTurn.Take()
 
@@ -49,6 +50,16 @@ Friend NotInheritable Class BridgeRun
         End If
         Return Process.Start(New ProcessStartInfo(program, "300") With {.UseShellExecute = False})
     End Function
+
+    ''' <summary>The host closes: its process ends (StartHost starts it again).</summary>
+    Public Sub CloseHost()
+        HostProcess.Kill()
+        HostProcess.WaitForExit()
+    End Sub
+
+    Public Sub StartHost()
+        HostProcess = StartNamed("PCDLRN")
+    End Sub
 
     ''' <summary>The version the bridge reports: its assembly's.</summary>
     Public Shared ReadOnly Property BridgeVersion As String

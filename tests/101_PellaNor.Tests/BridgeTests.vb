@@ -86,6 +86,20 @@ Public Class BridgeTests
         End Using
     End Sub
 
+    ' The host closes and starts again with its part program: the bridge says the host is gone, then attaches to it
+    ' again and announces the part program as at the start.
+    <Fact>
+    Public Sub AttachesAgainWhenTheHostRestarts()
+        Using run As New BridgeRun()
+            run.WaitAttached()
+            run.CloseHost()
+            run.Client.Until("BANNER1:V" & BridgeRun.BridgeVersion & " NO PCDMIS")
+            run.StartHost()
+            Dim seen As List(Of String) = run.Client.Until("BANNER1:PC-DMIS and MEAS ROUTINE Active", 60)
+            Assert.Contains("PCD_VER:1.0", seen)
+        End Using
+    End Sub
+
     ' The host's message box goes to the utility with its buttons (4: Yes and No); the utility's answer presses it.
     <Fact>
     Public Sub PassesTheHostsMessageBoxToTheUtilityAndPressesItsAnswer()
