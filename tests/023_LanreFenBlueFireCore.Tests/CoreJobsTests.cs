@@ -207,6 +207,17 @@ namespace LanreFen.BlueFire.Core.Tests
         }
 
         [Fact]
+        public void Point_NearEqualPointsAreOneKeyInHashedCollections()
+        {
+            var a = new Point(1, 2, 3);
+            var b = new Point(1 + 1e-7, 2, 3 - 1e-7);
+
+            Assert.Equal(a, b);
+            Assert.Single(new HashSet<Point> { a, b });
+            Assert.True(new Dictionary<Point, int> { [a] = 1 }.ContainsKey(b));
+        }
+
+        [Fact]
         public void Segment_ClosestPointStaysOnTheSegment()
         {
             var segment = new Segment(new Point(0, 0, 0), new Point(1, 0, 0));

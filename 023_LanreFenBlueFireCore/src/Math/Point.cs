@@ -11,7 +11,7 @@ namespace LanreFen.BlueFire.Core.Math
 {
     /// <summary>
     /// Mutable 3D point serialized through protobuf and Json; equality is tolerance based (1e-06
-    /// per axis) while the hash uses exact bits, so near-equal points can hash differently.
+    /// per axis), so the hash is constant and hashed collections of points search linearly.
     /// </summary>
     [Serializable]
     [ProtoContract]
@@ -908,14 +908,9 @@ namespace LanreFen.BlueFire.Core.Math
 
         public override int GetHashCode()
         {
-            unchecked
-            {
-                var hashCode = 1753160635;
-                hashCode = hashCode * -1521134295 + _x.GetHashCode();
-                hashCode = hashCode * -1521134295 + _y.GetHashCode();
-                hashCode = hashCode * -1521134295 + _z.GetHashCode();
-                return hashCode;
-            }
+            // As for Transform and JointSet: tolerance-based equality cannot be hashed
+            // consistently, so a constant hash keeps equal points in the same bucket.
+            return 0;
         }
 
         public static bool operator ==(Point leftParam, Point rightParam)
