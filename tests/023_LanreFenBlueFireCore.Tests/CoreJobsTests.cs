@@ -207,6 +207,18 @@ namespace LanreFen.BlueFire.Core.Tests
         }
 
         [Fact]
+        public void JointTypeSet_RoundTripsThroughTheJsonService()
+        {
+            var service = new JsonSerializationService(new ILogTestDouble());
+            var types = new JointTypeSet(Data.Machines.JointType.Rotational, Data.Machines.JointType.Linear);
+
+            Assert.True(service.TrySerialize(types, out var message));
+            Assert.True(service.TryDeserialize(message, out JointTypeSet read));
+
+            Assert.Equal(types, read);
+        }
+
+        [Fact]
         public void Point_NearEqualPointsAreOneKeyInHashedCollections()
         {
             var a = new Point(1, 2, 3);

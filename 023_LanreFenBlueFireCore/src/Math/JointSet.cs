@@ -534,7 +534,7 @@ namespace LanreFen.BlueFire.Core.Math
         }
     }
 
-    [JsonObject(MemberSerialization.OptIn)]
+    [JsonArray]
     [Serializable]
     public class JointTypeSet : List<JointType>
     {
