@@ -64,6 +64,19 @@ namespace BlueFire.Core.Data.Tests
         }
 
         [Fact]
+        public void DhTable_RemovingALink_DropsItsOwnHomeValue()
+        {
+            var first = new DhLink { A = 150 };
+            var table = new DhTable();
+            table.AddJointRange(new System.Collections.Generic.List<DhLink> { first, new DhLink { A = 600 }, new DhLink { A = 100 } });
+            table.HomePosition = new JointSet(1.0, 2, 3);
+
+            table.RemoveJoint(first);
+
+            Assert.Equal(new[] { 2.0, 3 }, table.HomePosition.ToArray());
+        }
+
+        [Fact]
         public void AnItemWithoutTransform_Clones()
         {
             var part = new Part { Name = "Bracket" };

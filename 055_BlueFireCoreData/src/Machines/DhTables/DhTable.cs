@@ -1,4 +1,5 @@
 using System.Collections.Generic;
+using System.Linq;
 using LanreFen.BlueFire.Core.Math;
 using System.Collections.ObjectModel;
 
@@ -73,9 +74,10 @@ namespace BlueFire.Core.Data.Machines.DhTables
         public void RemoveJoint(DhLink dhLink)
         {
             // If the link is not found, Remove does nothing and the resize keeps the same length.
+            var index = Joints.IndexOf(dhLink);
             Joints.Remove(dhLink);
 
-            HomePosition = HomePosition.Clone().Resize(Joints.Count);
+            HomePosition = new JointSet(HomePosition.Where((value, i) => i != index)).Resize(Joints.Count);
         }
 
         #endregion
