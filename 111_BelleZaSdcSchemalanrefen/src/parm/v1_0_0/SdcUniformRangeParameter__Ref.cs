@@ -99,12 +99,12 @@ namespace BelleZa.SdcSchema.lanrefen.parm.v1_0_0
     ///<inheritdoc />
     public virtual object Clone()
     {
-      // Range is shared with the copy, not cloned, so editing Minimum or Maximum on one instance
-      // shows up in the other. Tags and Properties get fresh collections; Alternatives gets a new
-      // dictionary whose parameter values are shared. Null collections stay null.
+      // Range is cloned, so editing Minimum or Maximum on the copy leaves the source alone. Tags
+      // and Properties get fresh collections; Alternatives gets a new dictionary whose parameter
+      // values are shared. A null Range and null collections stay null.
       return new SdcUniformRangeParameter {
         RangeType = RangeType,
-        Range = Range,
+        Range = (SdcRange1)Range?.Clone(),
         Name = Name,
         State = State,
         Tolerance = (ISdcTolerance)Tolerance.Clone(),
