@@ -96,5 +96,18 @@ namespace QIFExportLibrary.Tests
             Assert.Equal(2, runs.Length);
             Assert.Equal(2, runs[1].Descendants(Q + "MeasuredPointSet").Count());
         }
+
+        [Fact]
+        public void Write_SelfContained_ARunWithAFailedCharacteristicIsAFailedInspection()
+        {
+            string folder = Folder();
+            string result = Path.Combine(folder, "result.qif");
+
+            new QifWriter(Path.Combine(folder, "part.qif"), Measured.Replace(@"""Status"": ""PASS""", @"""Status"": ""FAIL"""), QifOutputModeEnum.MBD_Results).Write(result);
+
+            XElement run = XElement.Load(result).Descendants(Q + "MeasurementResults").Single();
+            Assert.Equal("FAIL", run.Descendants(Q + "DiameterCharacteristicMeasurement").Single().Element(Q + "Status").Value);
+            Assert.Equal("FAIL", run.Element(Q + "InspectionStatus").Value);
+        }
     }
 }
