@@ -98,16 +98,20 @@ namespace QIFExportLibrary.Tests
         }
 
         [Fact]
-        public void Write_SelfContained_ARunWithAFailedCharacteristicIsAFailedInspection()
+        public void Write_SelfContained_AndResultsOnly_ARunWithAFailedCharacteristicIsAFailedInspection()
         {
             string folder = Folder();
-            string result = Path.Combine(folder, "result.qif");
+            string failed = Measured.Replace(@"""Status"": ""PASS""", @"""Status"": ""FAIL""");
 
-            new QifWriter(Path.Combine(folder, "part.qif"), Measured.Replace(@"""Status"": ""PASS""", @"""Status"": ""FAIL"""), QifOutputModeEnum.MBD_Results).Write(result);
+            new QifWriter(Path.Combine(folder, "part.qif"), failed, QifOutputModeEnum.MBD_Results).Write(Path.Combine(folder, "result.qif"));
+            new QifWriter(Path.Combine(folder, "part.qif"), failed, QifOutputModeEnum.Results_Only).Write(Path.Combine(folder, "results.qif"));
 
-            XElement run = XElement.Load(result).Descendants(Q + "MeasurementResults").Single();
-            Assert.Equal("FAIL", run.Descendants(Q + "DiameterCharacteristicMeasurement").Single().Element(Q + "Status").Value);
-            Assert.Equal("FAIL", run.Element(Q + "InspectionStatus").Value);
+            foreach (string result in new[] { "result.qif", "results.qif" })
+            {
+                XElement run = XElement.Load(Path.Combine(folder, result)).Descendants(Q + "MeasurementResults").Single();
+                Assert.Equal("FAIL", run.Descendants(Q + "DiameterCharacteristicMeasurement").Single().Element(Q + "Status").Value);
+                Assert.Equal("FAIL", run.Element(Q + "InspectionStatus").Value);
+            }
         }
     }
 }

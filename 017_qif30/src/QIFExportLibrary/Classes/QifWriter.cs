@@ -1301,7 +1301,7 @@ namespace QIFExportLibrary.Classes
             var measurementResults = new MeasurementResultsType
             {
                 id = qifId++,
-                InspectionStatus = new InspectionStatusType { Item = InspectionStatusEnumType.PASS },
+                InspectionStatus = new InspectionStatusType { Item = measurCharac.CharacteristicMeasurements.CharacteristicMeasurement.Any(item => item.Status.Item == CharacteristicStatusEnumType.FAIL) ? InspectionStatusEnumType.FAIL : InspectionStatusEnumType.PASS },
                 MeasuredFeatures = measuredFeatures,
                 MeasuredCharacteristics = measurCharac,
                 MeasuredPointSets = measuredPointSetList,
