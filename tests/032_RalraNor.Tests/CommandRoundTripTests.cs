@@ -191,6 +191,19 @@ namespace RalraNor.Tests
         }
 
         [Fact]
+        public void APolygonVisionCloneWritesItsCoverageOnceAndComparesEqualToItsSource()
+        {
+            var polygon = new AutoPolygonVision { ID = "POLY2", TargetType = "AUTOMATIC HIT TARGET", TargetCoverage = "50" };
+            polygon.RemeasFeatID.AddRange(new[] { "", "", "" });
+            var copy = (AutoPolygonVision)polygon.Clone();
+            Assert.Equal(0, polygon.CompareTo(copy));
+
+            Command cmd = NewCommand(OBTYPE.VISION_POLYGON_FEATURE);
+            Assert.True(copy.toPcdmisCommand(ref cmd));
+            Assert.Equal("50%", cmd.GetText(ENUM_FIELD_TYPES.TARGET_COVERAGE, 0));
+        }
+
+        [Fact]
         public void AClonedFeatureWritesItsBasicHitsAndAReadCircleComparesEqual()
         {
             var line = new AutoLine { ID = "LIN1", BasicHitsNum = 2 };

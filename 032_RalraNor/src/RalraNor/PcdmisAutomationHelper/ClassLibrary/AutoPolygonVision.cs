@@ -147,10 +147,7 @@ namespace RalraNor.PcdmisAutomationHelper.ClassLibrary
             waveFile = inputPolygon.WaveFile;
             diagnosticsType = inputPolygon.DiagnosticsType;
             targetType = inputPolygon.TargetType;
-            // The copy gets a "%" appended to its coverage text, so copy and source differ in this
-            // field. CompareTo uses Contains for coverage, so a copy still compares equal to its
-            // source.
-            targetCoverage = inputPolygon.TargetCoverage + "%";
+            targetCoverage = inputPolygon.TargetCoverage;
             targetCoverageActiveTargets = inputPolygon.TargetCoverageActiveTargets;
             targetColor = inputPolygon.TargetColor;
             nominalColor = inputPolygon.NominalColor;
@@ -489,8 +486,7 @@ namespace RalraNor.PcdmisAutomationHelper.ClassLibrary
 
                         case "AUTOMATIC HIT TARGET":
                             // A "%" is appended on write. If TargetCoverage already carries one,
-                            // as a copy made by the copy constructor does, the written text has
-                            // two.
+                            // the written text has two.
                             cmdPcdmis.PutText(TargetCoverage+"%", PCDLRN.ENUM_FIELD_TYPES.TARGET_COVERAGE);
                             cmdPcdmis.PutText(targetCoverageActiveTargets, PCDLRN.ENUM_FIELD_TYPES.TARGET_COVERAGE_ACTIVE_TARGETS);
 
