@@ -106,6 +106,27 @@ namespace ConfigServerBridge.Tests
         }
 
         [Fact]
+        public void SelectingFeaturesOfDifferentSensorsKeepsTheirSensors()
+        {
+            var vm = Loaded();
+            // The operator selects CIR1 (probe) and CIR2 (camera); each row's selection sends SensorComboReset, which
+            // the UI thread hands to the view model.
+            var reset = typeof(OptimizeSensorWindowViewModel).GetMethod("SensorComboReset",
+                System.Reflection.BindingFlags.Instance | System.Reflection.BindingFlags.NonPublic);
+            foreach (var name in new[] { "CIR1", "CIR2" })
+            {
+                vm.Features.Single(f => f.Name == name).IsSelected = true;
+                reset.Invoke(vm, new object[] { null });
+            }
+
+            // The combo shows the default sensor; the features keep their own sensors and strategies.
+            Assert.Equal("T1A0B0", vm.SelectedMeasurementSensor.Name);
+            Assert.Equal(new[] { "T1A0B0", "CAM1" }, new[] { "CIR1", "CIR2" }.Select(n => vm.Features.Single(f => f.Name == n).Sensor.Name));
+            Assert.Equal("TTP_STRATEGY", vm.Features.Single(f => f.Name == "CIR2").StrategyName);
+            vm.CloseWindow();
+        }
+
+        [Fact]
         public void SensorOrderReordersTheFeatures()
         {
             var vm = Loaded();

@@ -1133,8 +1133,8 @@ namespace StrategyEditorMainView.Views.OptimizeSensorWindow
 
         /// <summary>
         /// Shows the common sensor of the selected features, or the default sensor when they
-        /// differ. Setting SelectedMeasurementSensor here also applies that sensor to the
-        /// selection.
+        /// differ. A common sensor is set through SelectedMeasurementSensor, which also applies it
+        /// to the selection; the default sensor is only shown, so the features keep their sensors.
         /// </summary>
         private void SensorComboReset(object obj)
         {
@@ -1158,8 +1158,14 @@ namespace StrategyEditorMainView.Views.OptimizeSensorWindow
                 }
             }
 
-            this.SelectedMeasurementSensor = isSameSensorSelected ? currentSensorSelected :
-                this.SensorToFeatureMapping.GetDefaultMeasurementSensorInfo();
+            if (isSameSensorSelected)
+            {
+                this.SelectedMeasurementSensor = currentSensorSelected;
+            }
+            else
+            {
+                this.Set(this.SensorToFeatureMapping.GetDefaultMeasurementSensorInfo(), "SelectedMeasurementSensor");
+            }
         }
 
         /// <summary>
