@@ -34,9 +34,8 @@ namespace Garrolor.Metrology.Controls
         /// <param name="e">the event args that triggered the change</param>
         private static void MyNodeChanged(DependencyObject d, DependencyPropertyChangedEventArgs e)
         {
-            // Only acts on this control type; the node is assumed non-null, so setting MyNode to
-            // null throws on Position.
-            if (!(d is NodeConnectionControl nodeConnectionControl)) return;
+            // Only acts on this control type with a node; a null MyNode leaves the grid placement.
+            if (!(d is NodeConnectionControl nodeConnectionControl) || nodeConnectionControl.MyNode == null) return;
             // Fractional grid coordinates are truncated toward zero, so a position of (2.7, 1.2)
             // lands in column 2, row 1.
             int col = (int)nodeConnectionControl.MyNode.Position.X;
