@@ -81,8 +81,8 @@ namespace Garrolor.Metrology.Controls
         /// <param name="e">the routed event args</param>
         private void LoadComplete(object sender, RoutedEventArgs e)
         {
-            // Runs once after loading so Root and MyNode are both set; changing MyNode or its
-            // direction later does not refresh the visual state.
+            // Runs once after loading so Root is set; a null MyNode leaves the visual state, and
+            // changing MyNode or its direction later does not refresh it.
             UpdateConnectionState();
             Loaded -= LoadComplete;
         }
@@ -94,6 +94,7 @@ namespace Garrolor.Metrology.Controls
         {
             // The template needs a visual state named exactly as each ConnectionDirection value's
             // name.
+            if (MyNode == null) return;
             VisualStateManager.GoToElementState(Root, MyNode.ConnectionDirection.ToString(), true);
         }
     }
