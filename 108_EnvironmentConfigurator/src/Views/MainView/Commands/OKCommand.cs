@@ -8,7 +8,8 @@ using System.Windows.Forms;
 namespace EnvironmentConfigurator.Views.MainView.Commands
 {
     /// <summary>
-    /// Saves the current environment, asking for a path first when none is set, then returns home.
+    /// Saves the current environment, asking for a path first when none is set, then returns home;
+    /// a cancelled path dialog saves nothing and stays.
     /// </summary>
     public class OKCommand : IOKCommand
     {
@@ -27,12 +28,16 @@ namespace EnvironmentConfigurator.Views.MainView.Commands
                     ViewModel.FileName = System.IO.Path.GetFileNameWithoutExtension(fileDlg.FileName);
                     ViewModel.SaveFile();
                 }
+                else
+                {
+                    return;
+                }
             }
             else
             {
                 ViewModel.SaveFile();
             }
-            // Goes home even if the save dialog was cancelled, discarding unsaved edits.
+            // Goes home once saved; a cancelled save dialog stays on the unsaved edits.
             ViewModel.GoHome();
         }
 
