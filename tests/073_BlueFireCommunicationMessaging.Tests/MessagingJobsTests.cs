@@ -141,5 +141,17 @@ namespace BlueFire.Communication.Tests
             Assert.Equal(key, deleteBack.ActOnItemId);
             Assert.Equal(ConnectionState.ConnectedToReal, statusBack.State);
         }
+
+        [Fact]
+        public void Requests_KeepTheirRequestIdThroughJson()
+        {
+            // A reply names the request by its id, so the request read back on the other side keeps it.
+            var serializer = new JsonSerializationService(new ILogTestDouble());
+            var activate = new RequestActivateCalibration(new BfKey(Guid.NewGuid()), default(CalibrationAction));
+
+            Assert.True(serializer.TrySerialize(activate, out var json));
+            Assert.True(serializer.TryDeserialize(json, out RequestActivateCalibration activateBack));
+            Assert.Equal(activate.RequestId, activateBack.RequestId);
+        }
     }
 }

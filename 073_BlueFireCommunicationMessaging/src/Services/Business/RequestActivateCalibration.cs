@@ -5,14 +5,14 @@ using Newtonsoft.Json;
 namespace BlueFire.Communication.Messaging.Services.Business
 {
     /// <summary>
-    /// Each instance gets a new request id, so a reply can be matched to it.
+    /// Each new request gets a new request id, so a reply can be matched to it; read back from JSON, it keeps its own.
     /// </summary>
     [Serializable]
     public class RequestActivateCalibration : BusinessEvent
     {
         [JsonConstructor]
-        public RequestActivateCalibration([JsonProperty("ActOnItemId")] BfKey itemId, CalibrationAction action)
-            : base(itemId, Guid.NewGuid())
+        public RequestActivateCalibration([JsonProperty("ActOnItemId")] BfKey itemId, CalibrationAction action, Guid? requestId = null)
+            : base(itemId, requestId ?? Guid.NewGuid())
         {
             this.Action = action;
         }
