@@ -148,10 +148,14 @@ namespace BlueFire.Communication.Tests
             // A reply names the request by its id, so the request read back on the other side keeps it.
             var serializer = new JsonSerializationService(new ILogTestDouble());
             var activate = new RequestActivateCalibration(new BfKey(Guid.NewGuid()), default(CalibrationAction));
+            var delete = new RequestDeleteEvent(new BfKey(Guid.NewGuid()));
 
             Assert.True(serializer.TrySerialize(activate, out var json));
             Assert.True(serializer.TryDeserialize(json, out RequestActivateCalibration activateBack));
+            Assert.True(serializer.TrySerialize(delete, out json));
+            Assert.True(serializer.TryDeserialize(json, out RequestDeleteEvent deleteBack));
             Assert.Equal(activate.RequestId, activateBack.RequestId);
+            Assert.Equal(delete.RequestId, deleteBack.RequestId);
         }
     }
 }

@@ -278,11 +278,11 @@ namespace BlueFire.Communication.Messaging.Services.Business
     public class RequestDeleteEvent : BusinessEvent
     {
         /// <summary>
-        /// Passes a new Guid to the base for every instance, so two delete requests for the same
-        /// item still carry different values.
+        /// Passes a new Guid to the base for every new request, so two delete requests for the same
+        /// item still carry different values; read back from JSON, a request keeps its own.
         /// </summary>
         [JsonConstructor]
-        public RequestDeleteEvent([JsonProperty("ActOnItemId")] BfKey itemId) : base(itemId, Guid.NewGuid())
+        public RequestDeleteEvent([JsonProperty("ActOnItemId")] BfKey itemId, Guid? requestId = null) : base(itemId, requestId ?? Guid.NewGuid())
         {
         }
     }
