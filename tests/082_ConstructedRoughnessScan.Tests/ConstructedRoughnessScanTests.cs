@@ -109,6 +109,21 @@ namespace ConstructedRoughnessScan.Tests
         }
 
         [Fact]
+        public void CopyKeepsDifferingTravelsIntoASyncedSetting()
+        {
+            // A fresh metric setting has its travels synced; the copied one has before 2 and after 0.
+            var source = new RoughnessSetting();
+            source.PreTravel = 2;
+            source.PostTravel = 0;
+            var target = new RoughnessSetting(RoughnessParameterSystemEnum.Metric);
+
+            target.copyFrom(source);
+
+            Assert.Equal((2, 0), (target.PreTravel, target.PostTravel));
+            Assert.Equal(source.Lt, target.Lt);
+        }
+
+        [Fact]
         public void InchSettingCountsItsPointsInMicroinches()
         {
             // Lt 0.19 inch at 20 microinches.

@@ -317,7 +317,8 @@ namespace ConstructedRoughnessScan.Models
         }
 
         /// <summary>
-        /// The system, display strings and sync flag are not copied. Because the travel setters
+        /// The system, display strings and sync flag are not copied, but sync is turned off when the
+        /// source's travels differ, so both travels copy as they are. Because the travel setters
         /// sync and recalculate, the final Ln and Lt depend on this assignment order rather than on
         /// the source's Ln and Lt.
         /// </summary>
@@ -327,6 +328,8 @@ namespace ConstructedRoughnessScan.Models
             LambdaS = roughnessSetting.LambdaS;
             Ln = roughnessSetting.Ln;
             Lt = roughnessSetting.Lt;
+            if (roughnessSetting.PreTravel != roughnessSetting.PostTravel)
+                SyncPreAndPostTravel = false;
             PreTravel = roughnessSetting.PreTravel;
             PostTravel = roughnessSetting.PostTravel;
             NumberOfSections = roughnessSetting.NumberOfSections;
