@@ -175,7 +175,7 @@ namespace BlueFire.Communication.Messaging.Services.Business
     [Serializable]
     public class RequestCreateReflectorFromStaticPoint : BusinessEvent
     {
-        public RequestCreateReflectorFromStaticPoint(BfKey staticPoint) : base(staticPoint)
+        public RequestCreateReflectorFromStaticPoint([JsonProperty("ActOnItemId")] BfKey staticPoint) : base(staticPoint)
         {
         }
     }
@@ -267,7 +267,7 @@ namespace BlueFire.Communication.Messaging.Services.Business
         /// </summary>
         public List<Tuple<Adapter, int>> Adapters { get; set; } = new List<Tuple<Adapter, int>>();
 
-        public RequestCreateToolEvent(BfKey robotId) : base(robotId) { }
+        public RequestCreateToolEvent([JsonProperty("ActOnItemId")] BfKey robotId) : base(robotId) { }
 
         public Type ToolType { get; set; }
         public string Name { get; set; }
@@ -334,7 +334,7 @@ namespace BlueFire.Communication.Messaging.Services.Business
         /// <summary>
         /// FileType and FileName are get-only, so they can only be set through this constructor.
         /// </summary>
-        public RequestExportGraphicsFile(BfKey id, string fileName, GraphicsFileType fileType) : base(id)
+        public RequestExportGraphicsFile([JsonProperty("ActOnItemId")] BfKey id, string fileName, GraphicsFileType fileType) : base(id)
         {
             this.FileName = fileName;
             this.FileType = fileType;
@@ -463,7 +463,7 @@ namespace BlueFire.Communication.Messaging.Services.Business
     {
         public List<Tuple<Transform, Transform>> Poses { get; set; } = new List<Tuple<Transform, Transform>>();
 
-        public RequestQuickAlignRobotEvent(BfKey robot) : base(robot)
+        public RequestQuickAlignRobotEvent([JsonProperty("ActOnItemId")] BfKey robot) : base(robot)
         {
         }
     }
@@ -636,7 +636,8 @@ namespace BlueFire.Communication.Messaging.Services.Business
     [Serializable]
     public class RequestAddTargetToGroupEvent : BusinessEvent
     {
-        public RequestAddTargetToGroupEvent(BfKey group, Transform targetPosition) : base(group)
+        [JsonConstructor]
+        public RequestAddTargetToGroupEvent([JsonProperty("ActOnItemId")] BfKey group, Transform targetPosition) : base(group)
         {
             TargetPosition = targetPosition;
         }
