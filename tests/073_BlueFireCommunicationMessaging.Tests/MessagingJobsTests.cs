@@ -134,17 +134,20 @@ namespace BlueFire.Communication.Tests
             Assert.True(serializer.TrySerialize(new RequestDeleteEvent(key), out var delete));
             Assert.True(serializer.TrySerialize(new RequestCreateToolEvent(key), out var tool));
             Assert.True(serializer.TrySerialize(new RequestAddTargetToGroupEvent(key, null), out var target));
+            Assert.True(serializer.TrySerialize(new AddedMotionCommandEvent(key), out var motion));
             Assert.True(serializer.TrySerialize(new ConnectionStatusEvent(key, ConnectionState.ConnectedToReal), out var status));
 
             Assert.True(serializer.TryDeserialize(activate, out RequestActivateCalibration activateBack));
             Assert.True(serializer.TryDeserialize(delete, out RequestDeleteEvent deleteBack));
             Assert.True(serializer.TryDeserialize(tool, out RequestCreateToolEvent toolBack));
             Assert.True(serializer.TryDeserialize(target, out RequestAddTargetToGroupEvent targetBack));
+            Assert.True(serializer.TryDeserialize(motion, out AddedMotionCommandEvent motionBack));
             Assert.True(serializer.TryDeserialize(status, out ConnectionStatusEvent statusBack));
             Assert.Equal(key, activateBack.ActOnItemId);
             Assert.Equal(key, deleteBack.ActOnItemId);
             Assert.Equal(key, toolBack.ActOnItemId);
             Assert.Equal(key, targetBack.ActOnItemId);
+            Assert.Equal(key, motionBack.ActOnItemId);
             Assert.Equal(ConnectionState.ConnectedToReal, statusBack.State);
         }
 

@@ -11,7 +11,7 @@ namespace BlueFire.Communication.Messaging.Services.Business
     [Serializable]
     public class AddedMotionCommandEvent : BusinessEvent
     {
-        public AddedMotionCommandEvent(BfKey motionId) : base(motionId)
+        public AddedMotionCommandEvent([JsonProperty("ActOnItemId")] BfKey motionId) : base(motionId)
         {
         }
     }
