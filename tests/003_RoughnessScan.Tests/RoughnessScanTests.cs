@@ -168,5 +168,17 @@ namespace RoughnessScan.Tests
                 Assert.False(RoughnessRegistryService.GetUserSetting("Roughness", "MoveInFromSmallHoleCenter", true));
             }
         }
+
+        [Fact]
+        public void CopyKeepsDifferingTravelsIntoASyncedSetting()
+        {
+            var source = new RoughnessSetting { PreTravel = 2, PostTravel = 0 };
+            var target = new RoughnessSetting { SyncPreAndPostTravel = true };
+
+            target.copyFrom(source);
+
+            Assert.Equal((2, 0), (target.PreTravel, target.PostTravel));
+            Assert.Equal(source.Lt, target.Lt);
+        }
     }
 }

@@ -176,8 +176,9 @@ namespace RoughnessScan.Models
 
         /// <summary>
         /// Order matters: LambdaC, travel and section count rederive Ln and Lt, so the copied Ln
-        /// and Lt end up as the recalculated values. Display strings and the roughness system are
-        /// not copied.
+        /// and Lt end up as the recalculated values. Display strings, the roughness system and the
+        /// sync flag are not copied, but sync is turned off when the source's travels differ, so
+        /// both travels copy as they are.
         /// </summary>
         public void copyFrom(RoughnessSetting roughnessSetting)
         {
@@ -185,6 +186,8 @@ namespace RoughnessScan.Models
             LambdaS = roughnessSetting.LambdaS;
             Ln = roughnessSetting.Ln;
             Lt = roughnessSetting.Lt;
+            if (roughnessSetting.PreTravel != roughnessSetting.PostTravel)
+                SyncPreAndPostTravel = false;
             PreTravel = roughnessSetting.PreTravel;
             PostTravel = roughnessSetting.PostTravel;
             NumberOfSections = roughnessSetting.NumberOfSections;
