@@ -63,4 +63,18 @@ Public Class CharacteristicsTests
         Assert.Equal({"Hello"}, doc.SelectNodes("/convertZCal/pmi_data/pmi[@uid='Text1']/text").Cast(Of XmlNode).Select(Function(n) n.InnerText).ToArray())
     End Sub
 
+    ' A reference-A block fills the first reference element only, and a reference-E block the
+    ' last only.
+    <Fact>
+    Public Sub ReferenceBlocksFillTheirOwnElements()
+        Dim converter As CalibrationLibrary.Calibrator = NewConverter(
+            "#nominal: 10.0d" & vbCrLf, "#referenceA:" & vbCrLf & "#(" & vbCrLf & "#OMCFElementFE" & vbCrLf & "#identifier: 'Plane1'" & vbCrLf & "#)" & vbCrLf,
+            "#nominal: 0.0d" & vbCrLf, "#referenceE:" & vbCrLf & "#(" & vbCrLf & "#OMCFElementFE" & vbCrLf & "#identifier: 'Circle1'" & vbCrLf & "#)" & vbCrLf)
+        PlanFolder.RunSteps(converter, "LesePMs")
+
+        Assert.Equal(0, converter.FatalErrors)
+        Assert.Equal({"Plane1", ""}, {converter.CheckFeatures("Diameter1").RefB, converter.CheckFeatures("Diameter1").RefF})
+        Assert.Equal({"", "Circle1"}, {converter.CheckFeatures("Flatness1").RefB, converter.CheckFeatures("Flatness1").RefF})
+    End Sub
+
 End Class
