@@ -34,9 +34,8 @@ namespace Garrolor.Metrology.Controls
         /// <param name="e">the event args that triggered the change</param>
         private static void MyNodeChanged(DependencyObject d, DependencyPropertyChangedEventArgs e)
         {
-            // Only acts on this control type; the node is assumed non-null, so setting MyNode to
-            // null throws on Position.
-            if (!(d is NodeConnectionControl nodeConnectionControl)) return;
+            // Only acts on this control type with a node; a null MyNode leaves the grid placement.
+            if (!(d is NodeConnectionControl nodeConnectionControl) || nodeConnectionControl.MyNode == null) return;
             // Fractional grid coordinates are truncated toward zero, so a position of (2.7, 1.2)
             // lands in column 2, row 1.
             int col = (int)nodeConnectionControl.MyNode.Position.X;
@@ -82,8 +81,8 @@ namespace Garrolor.Metrology.Controls
         /// <param name="e">the routed event args</param>
         private void LoadComplete(object sender, RoutedEventArgs e)
         {
-            // Runs once after loading so Root and MyNode are both set; changing MyNode or its
-            // direction later does not refresh the visual state.
+            // Runs once after loading so Root is set; a null MyNode leaves the visual state, and
+            // changing MyNode or its direction later does not refresh it.
             UpdateConnectionState();
             Loaded -= LoadComplete;
         }
@@ -95,6 +94,7 @@ namespace Garrolor.Metrology.Controls
         {
             // The template needs a visual state named exactly as each ConnectionDirection value's
             // name.
+            if (MyNode == null) return;
             VisualStateManager.GoToElementState(Root, MyNode.ConnectionDirection.ToString(), true);
         }
     }

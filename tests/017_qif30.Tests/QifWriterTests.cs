@@ -96,5 +96,22 @@ namespace QIFExportLibrary.Tests
             Assert.Equal(2, runs.Length);
             Assert.Equal(2, runs[1].Descendants(Q + "MeasuredPointSet").Count());
         }
+
+        [Fact]
+        public void Write_SelfContained_AndResultsOnly_ARunWithAFailedCharacteristicIsAFailedInspection()
+        {
+            string folder = Folder();
+            string failed = Measured.Replace(@"""Status"": ""PASS""", @"""Status"": ""FAIL""");
+
+            new QifWriter(Path.Combine(folder, "part.qif"), failed, QifOutputModeEnum.MBD_Results).Write(Path.Combine(folder, "result.qif"));
+            new QifWriter(Path.Combine(folder, "part.qif"), failed, QifOutputModeEnum.Results_Only).Write(Path.Combine(folder, "results.qif"));
+
+            foreach (string result in new[] { "result.qif", "results.qif" })
+            {
+                XElement run = XElement.Load(Path.Combine(folder, result)).Descendants(Q + "MeasurementResults").Single();
+                Assert.Equal("FAIL", run.Descendants(Q + "DiameterCharacteristicMeasurement").Single().Element(Q + "Status").Value);
+                Assert.Equal("FAIL", run.Element(Q + "InspectionStatus").Value);
+            }
+        }
     }
 }

@@ -101,6 +101,24 @@ public class QdasExportTests : IClassFixture<QdasFolder>
     }
 
     [Fact]
+    public void StatisticsWhoseMergeStopsMidwayFailAndWriteNoFile()
+    {
+        string dataFile = q.Out("midway.QdasData.xml");
+        Directory.CreateDirectory(Path.GetDirectoryName(dataFile));
+        QdasExportService.CreateQdasDataFile(q.Cfg, q.Catalog, q.Settings, q.Predefined, "en-US", q.Stat, dataFile);
+        // A feature control frame without its symbol, between LOC1.X and LOC1.D, stops the merge after LOC1.X.
+        string stat = q.Out("midway.stat.xml");
+        File.WriteAllText(stat, File.ReadAllText(q.Stat).Replace("  <DimensionCmd OutputMode=\"STATS\"",
+            "  <DimensionCmd OutputMode=\"BOTH\" DimensionID=\"FCF1\" Type=\"184\" FeatureID=\"CIR1\" Axis=\"X\" />\n  <DimensionCmd OutputMode=\"STATS\""));
+        string outFile = q.Out("midway");
+
+        Assert.True(new QdasDataAdapter(dataFile).AdaptToPcdmisStatisticData(q.Stat));
+        Assert.False(new QdasDataAdapter(dataFile).AdaptToPcdmisStatisticData(stat));
+        Assert.NotNull(Record.Exception(() => QdasExportService.CreateQdasAsciiFile(dataFile, stat, "", "", outFile, classQdasInterfaceSettings.EnumQdasFileType.DFQ)));
+        Assert.False(File.Exists(outFile + ".dfq"));
+    }
+
+    [Fact]
     public void CounterGivesEachRunOfANumberedFileItsOwnFile()
     {
         string dataFile = q.Out("counter.QdasData.xml");
@@ -167,6 +185,23 @@ public class QdasExportTests : IClassFixture<QdasFolder>
         list.Insert(new classCharacteristicData { UID = "b", LastUID = "removed", FileNumber = "1" });
 
         Assert.Equal(new[] { "a", "b" }, list.Select(c => c.UID));
+    }
+
+    [Fact]
+    public void SortingKeepsTheLeadingAllAndNoneItemsAheadOfFilesInNumberOrder()
+    {
+        var list = new CollectionCharacteristicsData
+        {
+            new classCharacteristicData { UID = "lead", CmdCounter = 0, OrderInFile = "0" },
+            new classCharacteristicData { UID = "4a", CmdCounter = 1, FileNumber = "4", OrderInFile = "1" },
+            new classCharacteristicData { UID = "all", CmdCounter = 2, FileNumber = "ALL", OrderInFile = "1" },
+            new classCharacteristicData { UID = "1b", CmdCounter = 3, FileNumber = "1", OrderInFile = "2" },
+            new classCharacteristicData { UID = "none", CmdCounter = 4, FileNumber = "NONE", OrderInFile = "1" },
+            new classCharacteristicData { UID = "1a", CmdCounter = 5, FileNumber = "1", OrderInFile = "1" },
+        };
+        list.SortAllItems();
+
+        Assert.Equal(new[] { "lead", "all", "none", "1a", "1b", "4a" }, list.Select(c => c.UID));
     }
 
     [Fact]

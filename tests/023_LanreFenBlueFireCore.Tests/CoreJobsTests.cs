@@ -207,6 +207,29 @@ namespace LanreFen.BlueFire.Core.Tests
         }
 
         [Fact]
+        public void JointTypeSet_RoundTripsThroughTheJsonService()
+        {
+            var service = new JsonSerializationService(new ILogTestDouble());
+            var types = new JointTypeSet(Data.Machines.JointType.Rotational, Data.Machines.JointType.Linear);
+
+            Assert.True(service.TrySerialize(types, out var message));
+            Assert.True(service.TryDeserialize(message, out JointTypeSet read));
+
+            Assert.Equal(types, read);
+        }
+
+        [Fact]
+        public void Point_NearEqualPointsAreOneKeyInHashedCollections()
+        {
+            var a = new Point(1, 2, 3);
+            var b = new Point(1 + 1e-7, 2, 3 - 1e-7);
+
+            Assert.Equal(a, b);
+            Assert.Single(new HashSet<Point> { a, b });
+            Assert.True(new Dictionary<Point, int> { [a] = 1 }.ContainsKey(b));
+        }
+
+        [Fact]
         public void Segment_ClosestPointStaysOnTheSegment()
         {
             var segment = new Segment(new Point(0, 0, 0), new Point(1, 0, 0));
