@@ -92,7 +92,6 @@ Partial Public Class Calibrator
         Dim r As Double = 0
         Dim X_ As Double = 0
         Dim Y_ As Double = 0
-        Dim tanW_ As Double = 0
         Dim cos_W As Double = 0
         Dim sin_W As Double = 0
 
@@ -111,8 +110,7 @@ Partial Public Class Calibrator
         X_ = Val(X_Koordinate)
         Y_ = Val(Y_Koordinate)
 
-        ' Double division does not throw. X = 0 gives an infinite ratio, and X = Y = 0 gives NaN.
-        tanW_ = Y_ / X_
+        ' Double division does not throw: X = Y = 0 gives NaN.
         cos_W = X_ / r
         sin_W = Y_ / r
 
