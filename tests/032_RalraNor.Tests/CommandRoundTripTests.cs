@@ -181,6 +181,25 @@ namespace RalraNor.Tests
         }
 
         [Fact]
+        public void AVisionCircleKeepsItsOutlierFilterApartFromItsDistanceThreshold()
+        {
+            var circle = new AutoCircleVision { ID = "CIR3", ActiveTargets = 1 };
+            circle.RemeasFeatID.AddRange(new[] { "", "", "" });
+            circle.TargetFocus.Add(true); circle.SurfaceMode.Add(SurfaceModeEnum.AUTO);
+            circle.SurfaceRange.Add(0); circle.SurfaceDuration.Add(0); circle.FindSurface.Add(false);
+            circle.CleanFilter.Add(false); circle.CleanFilterStrength.Add(1); circle.OutlierFilter.Add(true); circle.DistanceThreshold.Add(false);
+            circle.StdDevThreshold.Add(2); circle.EdgeSelect.Add(0); circle.EdgeStreangth.Add(3); circle.EdgePolarity.Add(0);
+            circle.RGBMixing_R.Add(1); circle.RGBMixing_G.Add(1); circle.RGBMixing_B.Add(1);
+            Command cmd = NewCommand(OBTYPE.VISION_CIRCLE_FEATURE);
+            Assert.True(circle.toPcdmisCommand(ref cmd));
+
+            var read = new AutoCircleVision();
+            Assert.True(read.fromPcdmisCommand(cmd));
+            Assert.Equal(new[] { true }, read.OutlierFilter);
+            Assert.Equal(new[] { false }, read.DistanceThreshold);
+        }
+
+        [Fact]
         public void AnEditedPolygonVisionCloneLeavesTheSourceAsItWas()
         {
             var polygon = new AutoPolygonVision();

@@ -489,10 +489,8 @@ namespace RalraNor.PcdmisAutomationHelper.ClassLibrary
                         cleanFilter.Add(cmdPcdmis.get_GetToggleValue(ENUM_FIELD_TYPES.TARGET_FILTER_CLEAN, field) == 2 ? true : false);
                         cleanFilterStrength.Add(Convert.ToInt32(cmdPcdmis.GetText(ENUM_FIELD_TYPES.TARGET_FILTER_CLEAN_STRENGTH, field)));
                         outlierFilter.Add(cmdPcdmis.get_GetToggleValue(ENUM_FIELD_TYPES.TARGET_FILTER_OUTLIER, field) == 2 ? true : false);
-                        // This reads the same TARGET_FILTER_OUTLIER toggle as the line above but
-                        // maps only 1 to false, so a value of 0 gives true here and false for the
-                        // outlier filter.
-                        distanceThreshold.Add(cmdPcdmis.get_GetToggleValue(ENUM_FIELD_TYPES.TARGET_FILTER_OUTLIER, field) == 1 ? false : true);
+                        // The distance threshold has its own toggle; only 1 maps to false here.
+                        distanceThreshold.Add(cmdPcdmis.get_GetToggleValue(ENUM_FIELD_TYPES.TARGET_FILTER_OUTLIER_DISTANCE_THRESHOLD, field) == 1 ? false : true);
                         stdDevThreshold.Add(Convert.ToInt32(cmdPcdmis.GetText(ENUM_FIELD_TYPES.TARGET_FILTER_OUTLIER_STD_DEV_THRESHOLD, field)));
 
                         edgeSelect.Add((EdgeType)cmdPcdmis.get_GetToggleValue(ENUM_FIELD_TYPES.TARGET_EDGE_EDGESELECT, field));
@@ -622,7 +620,7 @@ namespace RalraNor.PcdmisAutomationHelper.ClassLibrary
                         cmdPcdmis.SetToggleString(cleanFilter[count] ? 2 : 1, PCDLRN.ENUM_FIELD_TYPES.TARGET_FILTER_CLEAN, field);
                         cmdPcdmis.PutText(cleanFilterStrength[count].ToString(), PCDLRN.ENUM_FIELD_TYPES.TARGET_FILTER_CLEAN_STRENGTH, field);
                         cmdPcdmis.SetToggleString(outlierFilter[count] ? 2 : 1, PCDLRN.ENUM_FIELD_TYPES.TARGET_FILTER_OUTLIER, field);
-                        cmdPcdmis.SetToggleString(distanceThreshold[count] ? 2 : 1, PCDLRN.ENUM_FIELD_TYPES.TARGET_FILTER_OUTLIER, field);
+                        cmdPcdmis.SetToggleString(distanceThreshold[count] ? 2 : 1, PCDLRN.ENUM_FIELD_TYPES.TARGET_FILTER_OUTLIER_DISTANCE_THRESHOLD, field);
                         cmdPcdmis.PutText(stdDevThreshold[count].ToString(), PCDLRN.ENUM_FIELD_TYPES.TARGET_FILTER_OUTLIER_STD_DEV_THRESHOLD, field);
 
                         cmdPcdmis.SetToggleString((int)edgeSelect[count], PCDLRN.ENUM_FIELD_TYPES.TARGET_EDGE_EDGESELECT, field);
