@@ -200,6 +200,24 @@ namespace RalraNor.Tests
         }
 
         [Fact]
+        public void AVisionLineKeepsItsOutlierFilterApartFromItsDistanceThreshold()
+        {
+            var line = new AutoVisionLine { ID = "LIN3", ActiveTargets = 1 };
+            line.RemeasFeatID.AddRange(new[] { "", "", "" });
+            line.TargetFocus.Add(true); line.SurfaceMode.Add(SurfaceModeEnum.AUTO);
+            line.CleanFilter.Add(false); line.CleanFilterStrength.Add(1); line.OutlierFilter.Add(true); line.DistanceThreshold.Add(false);
+            line.StdDevThreshold.Add(2); line.EdgeSelect.Add(0); line.EdgeStreangth.Add(3); line.EdgePolarity.Add(0);
+            line.RGBMixing_R.Add(1); line.RGBMixing_G.Add(1); line.RGBMixing_B.Add(1);
+            Command cmd = NewCommand(OBTYPE.VISION_LINE_FEATURE);
+            Assert.True(line.toPcdmisCommand(ref cmd));
+
+            var read = new AutoVisionLine();
+            Assert.True(read.fromPcdmisCommand(cmd));
+            Assert.Equal(new[] { true }, read.OutlierFilter);
+            Assert.Equal(new[] { false }, read.DistanceThreshold);
+        }
+
+        [Fact]
         public void AnEditedPolygonVisionCloneLeavesTheSourceAsItWas()
         {
             var polygon = new AutoPolygonVision();

@@ -735,7 +735,7 @@ namespace RalraNor.PcdmisAutomationHelper.ClassLibrary
                         this.cleanFilter.Add((cmdPcdmis.get_GetToggleValue(ENUM_FIELD_TYPES.TARGET_FILTER_CLEAN, j) == 2 ? true : false));
                         this.CleanFilterStrength.Add(Convert.ToInt32(cmdPcdmis.GetText(ENUM_FIELD_TYPES.TARGET_FILTER_CLEAN_STRENGTH, j)));
                         this.outlierFilter.Add((cmdPcdmis.get_GetToggleValue(ENUM_FIELD_TYPES.TARGET_FILTER_OUTLIER, j) == 2 ? true : false));
-                        this.distanceThreshold.Add((cmdPcdmis.get_GetToggleValue(ENUM_FIELD_TYPES.TARGET_FILTER_OUTLIER, j) == 1 ? false : true));
+                        this.distanceThreshold.Add((cmdPcdmis.get_GetToggleValue(ENUM_FIELD_TYPES.TARGET_FILTER_OUTLIER_DISTANCE_THRESHOLD, j) == 1 ? false : true));
                         this.stdDevThreshold.Add(Convert.ToInt32(cmdPcdmis.GetText(ENUM_FIELD_TYPES.TARGET_FILTER_OUTLIER_STD_DEV_THRESHOLD, j)));
 
                         this.edgeSelect.Add((EdgeType) cmdPcdmis.get_GetToggleValue(ENUM_FIELD_TYPES.TARGET_EDGE_EDGESELECT, j));
@@ -890,7 +890,7 @@ namespace RalraNor.PcdmisAutomationHelper.ClassLibrary
                     cmdPcdmis.SetToggleString(this.cleanFilter[i] ? 2 : 1, ENUM_FIELD_TYPES.TARGET_FILTER_CLEAN , j);
                     cmdPcdmis.PutText(this.cleanFilterStrength[i].ToString(), ENUM_FIELD_TYPES.TARGET_FILTER_CLEAN_STRENGTH, j);
                     cmdPcdmis.SetToggleString((this.outlierFilter[i] ? 2 : 1), ENUM_FIELD_TYPES.TARGET_FILTER_OUTLIER , j);
-                    cmdPcdmis.SetToggleString((this.distanceThreshold[i] ? 2 : 1), ENUM_FIELD_TYPES.TARGET_FILTER_OUTLIER , j);
+                    cmdPcdmis.SetToggleString((this.distanceThreshold[i] ? 2 : 1), ENUM_FIELD_TYPES.TARGET_FILTER_OUTLIER_DISTANCE_THRESHOLD , j);
                     cmdPcdmis.PutText(stdDevThreshold[i].ToString(), ENUM_FIELD_TYPES.TARGET_FILTER_OUTLIER_STD_DEV_THRESHOLD , j);
 
                     cmdPcdmis.SetToggleString((int)edgeSelect[i], ENUM_FIELD_TYPES.TARGET_EDGE_EDGESELECT , j);
