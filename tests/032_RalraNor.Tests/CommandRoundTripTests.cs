@@ -240,6 +240,18 @@ namespace RalraNor.Tests
             Assert.Equal("50%", cmd.GetText(ENUM_FIELD_TYPES.TARGET_COVERAGE, 0));
         }
 
+        [Theory]
+        [InlineData("50", "5")]
+        [InlineData("50", "")]
+        public void PolygonVisionsWithOtherCoverageCompareAsDifferentEitherWay(string coverage, string other)
+        {
+            var polygon = new AutoPolygonVision { TargetCoverage = coverage };
+            var changed = (AutoPolygonVision)polygon.Clone();
+            changed.TargetCoverage = other;
+            Assert.Equal(-1, polygon.CompareTo(changed));
+            Assert.Equal(-1, changed.CompareTo(polygon));
+        }
+
         [Fact]
         public void AClonedFeatureWritesItsBasicHitsAndAReadCircleComparesEqual()
         {

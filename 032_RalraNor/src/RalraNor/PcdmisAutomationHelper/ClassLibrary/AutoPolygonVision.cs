@@ -612,7 +612,7 @@ namespace RalraNor.PcdmisAutomationHelper.ClassLibrary
                    DiagnosticsType != compareFeature.DiagnosticsType ||
                    ManualPreposition != compareFeature.ManualPreposition ||
                    TargetType != compareFeature.TargetType ||
-                   !TargetCoverage.Contains(compareFeature.TargetCoverage) ||
+                   TargetCoverage != compareFeature.TargetCoverage ||
                    TargetCoverageActiveTargets != compareFeature.TargetCoverageActiveTargets ||
                    TargetColor != compareFeature.TargetColor ||
                    NominalColor != compareFeature.NominalColor ||
