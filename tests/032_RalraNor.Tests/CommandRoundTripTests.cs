@@ -218,6 +218,12 @@ namespace RalraNor.Tests
         }
 
         [Fact]
+        public void AVisionLineComparedWithAnotherFeatureKindIsDifferent()
+        {
+            Assert.Equal(-1, new AutoVisionLine().CompareTo(new AutoCircle()));
+        }
+
+        [Fact]
         public void AnEditedPolygonVisionCloneLeavesTheSourceAsItWas()
         {
             var polygon = new AutoPolygonVision();

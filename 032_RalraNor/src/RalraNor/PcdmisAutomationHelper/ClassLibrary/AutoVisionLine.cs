@@ -961,7 +961,7 @@ namespace RalraNor.PcdmisAutomationHelper.ClassLibrary
         /// </summary>
         public override int CompareTo(object obj)
         {
-            if (obj is AutoFeature)
+            if (obj is AutoVisionLine)
             {
                 AutoVisionLine visionLine = obj as AutoVisionLine;
                 
