@@ -78,6 +78,21 @@ namespace Adapter.Service.FolderExplorer.Tests
         }
 
         [Fact]
+        public void A_file_added_by_its_path_is_removed_by_that_path_alone()
+        {
+            var folder = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N"));
+            Directory.CreateDirectory(folder);
+            File.WriteAllText(Path.Combine(folder, "Block.prg"), "PART");
+            var node = new FileNode(new FileInfo(Path.Combine(folder, "Block.prg")));
+            node.AddFile(Path.Combine(folder, "Block.txt"));
+            node.AddFile(Path.Combine(folder, "Block.csv"));
+
+            node.RemoveFileItem(Path.Combine(folder, "Block.txt"));
+
+            Assert.Equal(new[] { Path.Combine(folder, "Block.csv") }, node.FileNames);
+        }
+
+        [Fact]
         public async Task Shortcuts_of_a_vanished_folder_read_as_none()
         {
             var resolve = typeof(ServiceFolderExplorer).GetMethod("ResolveFolderShortcuts", BindingFlags.NonPublic | BindingFlags.Static);

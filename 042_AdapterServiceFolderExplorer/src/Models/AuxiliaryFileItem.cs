@@ -22,14 +22,14 @@ namespace Adapter.Service.FolderExplorer.Models
     }
 
     /// <summary>
-    /// Name and UID both hold the bare file name, and FilePath holds the directory, not the full
-    /// path.
+    /// Name and UID both hold the bare file name, and FilePath holds the full path, as the node's
+    /// other linked items do, so the item is removed by the path it was added with.
     /// </summary>
     public AuxiliaryFileItem(string i_FileName)
     {
       Name = Path.GetFileName(i_FileName);
       UID = Path.GetFileName(i_FileName);
-      FilePath = Path.GetDirectoryName(i_FileName);
+      FilePath = i_FileName;
       FileNames = new List<string>() { i_FileName };
     }
 
