@@ -37,17 +37,17 @@ namespace ConverterToDataTransfertObjectFromFiles.Repositories
 
         public async Task<IEnumerable<LookUpItem>> GetFilesInfoAsync()
         {
-            if (!rootDir.Exists)
-            {
-                return new List<LookUpItem>();
-            }
             // Both lists must be cleared before rescanning, because InitilizeFromRootDir only
             // appends and would otherwise duplicate entries.
             fileInfoList.Clear();
             fileAnalysisInfoList.Clear();
             // Rereads both paths from ApplicationSettings, so a changed folder setting takes
-            // effect here.
+            // effect here, the existence check below included.
             InitilizeFromRootDir();
+            if (!rootDir.Exists)
+            {
+                return new List<LookUpItem>();
+            }
             int count = 0;
             List<DocPublication> allDocs = new List<DocPublication>();
 

@@ -31,4 +31,22 @@ public class FilesFromDiskTests
         Assert.Equal("{\"analysis\":1}", repository.ReadAnalysisContent(doc));
         Assert.Equal("", repository.ReadAnalysisContent(new DocPublication(items[1])));
     }
+
+    [Fact]
+    public void ListsTheFilesOfAFolderSetAfterAMissingOne()
+    {
+        string folder = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N"));
+        ApplicationSettings.ActiveMetilPathName = folder;
+        ApplicationSettings.ActiveAnalysisPathName = folder;
+        var repository = new FilesFromDisk();
+        Assert.Empty(repository.GetFilesInfoAsync().Result);
+
+        string other = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N"));
+        Directory.CreateDirectory(other);
+        File.WriteAllText(Path.Combine(other, "Cover.metil.json"), "{}");
+        ApplicationSettings.ActiveMetilPathName = other;
+        ApplicationSettings.ActiveAnalysisPathName = other;
+
+        Assert.Equal(new[] { "cover.json" }, repository.GetFilesInfoAsync().Result.Select(i => i.DisplayName));
+    }
 }
