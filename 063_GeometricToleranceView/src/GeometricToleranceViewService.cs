@@ -1365,15 +1365,16 @@ namespace GeometricToleranceView
 
         #region --- Nominal stuff
         /// <summary>
-        /// Forwards the edit to the host first. It then copies the reported flag to every other
+        /// Forwards the edit to the host first. A reported edit is then copied to every other
         /// feature's axis with the same name, so same-named axes stay in step. A changed value of
         /// "1" means reported, and any other value means not reported.
         /// </summary>
         private void OnAxisChangedHandler(AxisChangedArg inArg)
         {
             RaiseEvent(() => OnAxisChanged(inArg.ChangedValue, inArg.AxisItem.Feature, inArg.AxisItem.Name, inArg.PropertyIndex));
-            // This assumes ChangedValue carries the reported flag as "1" or another value. For
-            // other properties the value is still compared against "1".
+            // Only the reported edit (code 0) carries the flag; name, nominal, tolerance and datum
+            // axis edits leave the other axes alone.
+            if (inArg.PropertyIndex != 0) return;
             var isReported = inArg.ChangedValue == "1";
             // The filter leaves out the item's own feature and any axis already at the target
             // flag, so only real changes are written.
