@@ -181,6 +181,14 @@ namespace BladeScanRT.Tests
             }
         }
 
+        [Fact]
+        public void NominalEditor_OkIsOffWhileTheSectionListIsNotSetYet()
+        {
+            var model = (BladeScanRT.Views.EditNominalsView.EditNominalsViewModel)System.Runtime.Serialization.FormatterServices
+                .GetUninitializedObject(typeof(BladeScanRT.Views.EditNominalsView.EditNominalsViewModel));
+            Assert.False(new BladeScanRT.Views.EditNominalsView.Commands.OKCommand { ViewModel = model }.CanExecuteCommand(null));
+        }
+
         // A part program with a scanning probe (tip horizontal) and one rotary table, and the command with two sections.
         private CytaVik.CustomCommands.BladeScanRT Scan(HostCommandManager i_Manager)
         {
