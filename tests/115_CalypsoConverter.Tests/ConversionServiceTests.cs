@@ -247,6 +247,18 @@ namespace CalypsoConverter.Tests
             Assert.Equal(AutofitConstraintEnum.ROTONLY, aln.AlignActions.OfType<AlignByBestfit2D>().Single().AutofitConstraint);
         }
 
+        /// <summary>Levelled on a plane and rotated to a cylinder along X: the cylinder gives the Y origin and a circle then the X origin.</summary>
+        [Fact]
+        public void CylinderRotatedToAfterAPlaneGivesTheYOriginAndACircleTheX()
+        {
+            Feature Feat(string id, FeatureType type, Vector vz) => new Feature { ID = id, FeatureType = type, Geo = new Geo { vz = vz } };
+            var aln = (Alignment)PcDmisCommands.CreateFeatureAlignment("Aln", "", new List<Feature>
+                { Feat("Plane1", FeatureType.Plane, new Vector(0, 0, 1)), Feat("Cyl1", FeatureType.Cylinder, new Vector(1, 0, 0)), Feat("Circle1", FeatureType.Circle, new Vector(0, 0, 1)) }, new List<string>(), false);
+
+            Assert.Equal(new[] { "ZAXIS Plane1", "YAXIS Cyl1", "XAXIS Circle1" },
+                aln.AlignActions.OfType<AlignByTranslate>().Select(t => t.AxisTranslatedAlong + " " + t.FeatureTranslatedTo).ToArray());
+        }
+
         /// <summary>A tip vector in the XZ plane whose J is a hair below zero keeps its direction.</summary>
         [Fact]
         public void TipVectorWithJJustBelowZeroKeepsItsDirection()

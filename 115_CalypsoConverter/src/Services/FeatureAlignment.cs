@@ -318,11 +318,11 @@ namespace CalypsoConverter.Services
                 // r2 done
                 r2Done = true;
                 // if feature heave low restriction, for example Cone, 
-                if (!t2Done && alnFeatures[1].FeatureType != FeatureType.Plane)
+                if (!t1Done && alnFeatures[1].FeatureType != FeatureType.Plane)
                 {
                     // y normal to x axis
                     alignment.AlignActions.Add(new AlignByTranslate(NormalAxisType.YAXIS, alnFeatures[1].ID));
-                    t2Done = true;
+                    t1Done = true;
                 }
             }
             if (alnFeatures.Count > 2)
