@@ -181,6 +181,49 @@ namespace RalraNor.Tests
         }
 
         [Fact]
+        public void AVisionCircleKeepsItsOutlierFilterApartFromItsDistanceThreshold()
+        {
+            var circle = new AutoCircleVision { ID = "CIR3", ActiveTargets = 1 };
+            circle.RemeasFeatID.AddRange(new[] { "", "", "" });
+            circle.TargetFocus.Add(true); circle.SurfaceMode.Add(SurfaceModeEnum.AUTO);
+            circle.SurfaceRange.Add(0); circle.SurfaceDuration.Add(0); circle.FindSurface.Add(false);
+            circle.CleanFilter.Add(false); circle.CleanFilterStrength.Add(1); circle.OutlierFilter.Add(true); circle.DistanceThreshold.Add(false);
+            circle.StdDevThreshold.Add(2); circle.EdgeSelect.Add(0); circle.EdgeStreangth.Add(3); circle.EdgePolarity.Add(0);
+            circle.RGBMixing_R.Add(1); circle.RGBMixing_G.Add(1); circle.RGBMixing_B.Add(1);
+            Command cmd = NewCommand(OBTYPE.VISION_CIRCLE_FEATURE);
+            Assert.True(circle.toPcdmisCommand(ref cmd));
+
+            var read = new AutoCircleVision();
+            Assert.True(read.fromPcdmisCommand(cmd));
+            Assert.Equal(new[] { true }, read.OutlierFilter);
+            Assert.Equal(new[] { false }, read.DistanceThreshold);
+        }
+
+        [Fact]
+        public void AVisionLineKeepsItsOutlierFilterApartFromItsDistanceThreshold()
+        {
+            var line = new AutoVisionLine { ID = "LIN3", ActiveTargets = 1 };
+            line.RemeasFeatID.AddRange(new[] { "", "", "" });
+            line.TargetFocus.Add(true); line.SurfaceMode.Add(SurfaceModeEnum.AUTO);
+            line.CleanFilter.Add(false); line.CleanFilterStrength.Add(1); line.OutlierFilter.Add(true); line.DistanceThreshold.Add(false);
+            line.StdDevThreshold.Add(2); line.EdgeSelect.Add(0); line.EdgeStreangth.Add(3); line.EdgePolarity.Add(0);
+            line.RGBMixing_R.Add(1); line.RGBMixing_G.Add(1); line.RGBMixing_B.Add(1);
+            Command cmd = NewCommand(OBTYPE.VISION_LINE_FEATURE);
+            Assert.True(line.toPcdmisCommand(ref cmd));
+
+            var read = new AutoVisionLine();
+            Assert.True(read.fromPcdmisCommand(cmd));
+            Assert.Equal(new[] { true }, read.OutlierFilter);
+            Assert.Equal(new[] { false }, read.DistanceThreshold);
+        }
+
+        [Fact]
+        public void AVisionLineComparedWithAnotherFeatureKindIsDifferent()
+        {
+            Assert.Equal(-1, new AutoVisionLine().CompareTo(new AutoCircle()));
+        }
+
+        [Fact]
         public void AnEditedPolygonVisionCloneLeavesTheSourceAsItWas()
         {
             var polygon = new AutoPolygonVision();
@@ -201,6 +244,18 @@ namespace RalraNor.Tests
             Command cmd = NewCommand(OBTYPE.VISION_POLYGON_FEATURE);
             Assert.True(copy.toPcdmisCommand(ref cmd));
             Assert.Equal("50%", cmd.GetText(ENUM_FIELD_TYPES.TARGET_COVERAGE, 0));
+        }
+
+        [Theory]
+        [InlineData("50", "5")]
+        [InlineData("50", "")]
+        public void PolygonVisionsWithOtherCoverageCompareAsDifferentEitherWay(string coverage, string other)
+        {
+            var polygon = new AutoPolygonVision { TargetCoverage = coverage };
+            var changed = (AutoPolygonVision)polygon.Clone();
+            changed.TargetCoverage = other;
+            Assert.Equal(-1, polygon.CompareTo(changed));
+            Assert.Equal(-1, changed.CompareTo(polygon));
         }
 
         [Fact]
